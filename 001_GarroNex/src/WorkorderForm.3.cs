@@ -1,0 +1,625 @@
+using System;
+using System.Windows.Forms;
+using GARRATO.GarroNex.BLL;
+using CSLA;
+using Infragistics.Win.UltraWinGrid;
+
+
+namespace GarroNex
+{
+	public partial class WorkorderForm: System.Windows.Forms.Form
+	{
+
+        private void BindWorkorderItem(string workorderItemId)
+        {
+            // The indexer finds the item by the ID string. Everything below binds to cdj or to its
+            // OutsideService, so cdj must be set first.
+            cdj = cdn.WorkorderItems[workorderItemId];
+            Util.BindField(byr, global::A.W.A(11671), cdj, global::A.W.A(36162));
+			Util.BindField(byw, global::A.W.A(11671), cdj, global::A.W.A(181386));
+			Util.BindField(byy, global::A.W.A(11671), cdj, global::A.W.A(36175));
+			Util.BindField(caq, global::A.W.A(11671), cdj, global::A.W.A(181401));
+			Util.BindField(byz, global::A.W.A(11671), cdj, global::A.W.A(36186));
+			Util.BindField(bza, global::A.W.A(11671), cdj, global::A.W.A(181426));
+			Util.BindField(cae, global::A.W.A(11671), cdj, global::A.W.A(137991));
+			Util.BindField(cav, global::A.W.A(11671), cdj, global::A.W.A(181443));
+			Q();
+
+			Util.BindField(bys, global::A.W.A(3974), cdj, global::A.W.A(13436));
+			Util.BindField(byu, global::A.W.A(3974), cdj, global::A.W.A(36762));
+			V();
+
+			Util.BindField(bzs, global::A.W.A(3974), cdj.OutsideService, global::A.W.A(181454));
+			Util.BindField(bzu, global::A.W.A(3974), cdj.OutsideService, global::A.W.A(181483));
+			Util.BindField(bzg, global::A.W.A(3803), cdj.OutsideService, global::A.W.A(181514));
+			Util.BindField(bzi, global::A.W.A(3803), cdj.OutsideService, global::A.W.A(181533));
+			Util.BindField(bzf, global::A.W.A(3803), cdj.OutsideService, global::A.W.A(8544));
+			Util.BindField(bzk, global::A.W.A(3974), cdj.OutsideService, global::A.W.A(181562));
+			Util.BindField(bzm, global::A.W.A(3974), cdj.OutsideService, global::A.W.A(181583));
+			Util.BindField(bzq, global::A.W.A(3974), cdj.OutsideService, global::A.W.A(181606));
+			Util.BindField(bzo, global::A.W.A(3974), cdj.OutsideService, global::A.W.A(181631));
+			Util.BindField(bzx, global::A.W.A(3974), cdj.OutsideService, global::A.W.A(181658));
+			Util.BindField(bzz, global::A.W.A(3974), cdj.OutsideService, global::A.W.A(181675));
+			Util.BindField(cab, global::A.W.A(3974), cdj.OutsideService, global::A.W.A(181690));
+			KB();
+			S();
+			T();
+			PB();
+			// ccm is set only after all bindings and the following refresh calls have run.
+			ccm = true;
+        }
+
+
+        private void GoToStartLocation()
+        {
+		    // Preventive maintenance orders open where they are, with no item or sub-item
+		    // selected.
+		    if (cdk == GARRATO.GarroNex.BLL.RootObjectTypes.Preventivemaintenance)
+		    	return;
+
+		    bool found = false;
+		    // When the item ID is not found, or none was given, the first item row is activated.
+		    // If bxp has no rows this throws.
+		    if (cdl != System.Guid.Empty)
+		    {
+		      foreach (UltraGridRow row in bxp.Rows)
+		      {
+		        if ((System.Guid)row.Cells[global::A.W.A(9769)].Value == cdl)
+		        {
+		          row.Activate();
+		          found = true;
+		          break;
+		        }
+		      }
+		    }
+		    if (!found)
+		      bxp.Rows[0].Activate();
+
+		    // Each sub-item case does the same thing with its own grid: show the page, focus the
+		    // grid, activate the row whose ID is cdm, and otherwise the first row. An empty grid
+		    // is left with no active row.
+		    switch (cdk)
+		    {
+		      case RootObjectTypes.Part:
+		        A(bwg);
+		        byr.Focus();
+		        found = false;
+		        if (cdm != System.Guid.Empty)
+		        {
+		          foreach (UltraGridRow row in byr.Rows)
+		          {
+		            if ((System.Guid)row.Cells[global::A.W.A(9769)].Value == cdm)
+		            {
+		              row.Activate();
+		              found = true;
+		              break;
+		            }
+		          }
+		        }
+		        if (found) break;
+		        if (byr.Rows.Count <= 0) break;
+		        byr.Rows[0].Activate();
+		        break;
+
+		      case RootObjectTypes.WorkorderItem:
+		        A(bwk);
+		        byz.Focus();
+		        found = false;
+		        if (cdm != System.Guid.Empty)
+		        {
+		          foreach (UltraGridRow row in byz.Rows)
+		          {
+		            if ((System.Guid)row.Cells[global::A.W.A(9769)].Value == cdm)
+		            {
+		              row.Activate();
+		              found = true;
+		              break;
+		            }
+		          }
+		        }
+		        if (found) break;
+		        if (byz.Rows.Count <= 0) break;
+		        byz.Rows[0].Activate();
+		        break;
+
+		      case RootObjectTypes.PartRequest:
+			    A(cau);
+			    cav.Focus();
+			    found = false;
+		        if (cdm != System.Guid.Empty)
+		        {
+		          foreach (UltraGridRow row in cav.Rows)
+		          {
+		            if ((System.Guid)row.Cells[global::A.W.A(9769)].Value == cdm)
+		            {
+		              row.Activate();
+		              found = true;
+		              break;
+		            }
+		          }
+		        }
+		        if (found) break;
+		        if (cav.Rows.Count <= 0) break;
+		        cav.Rows[0].Activate();
+		        break;
+
+		      case RootObjectTypes.Message:
+		        // Messages run HB before the page is shown. The other cases do not.
+		        HB();
+		        A(bwh);
+		        byy.Focus();
+		        found = false;
+		        if (cdm != System.Guid.Empty)
+		        {
+		          foreach (UltraGridRow row in byy.Rows)
+		          {
+		            if ((System.Guid)row.Cells[global::A.W.A(9769)].Value == cdm)
+		            {
+		              row.Activate();
+		              found = true;
+		              break;
+		            }
+		          }
+		        }
+		        if (found) break;
+		        if (byy.Rows.Count <= 0) break;
+		        byy.Rows[0].Activate();
+		        break;
+
+		      case RootObjectTypes.OutsideService:
+		        A(bwi);
+		        bza.Focus();
+		        found = false;
+		        if (cdm != System.Guid.Empty)
+		        {
+		          foreach (UltraGridRow row in bza.Rows)
+		          {
+		            if ((System.Guid)row.Cells[global::A.W.A(9769)].Value == cdm)
+		            {
+		              row.Activate();
+		              found = true;
+		              break;
+		            }
+		          }
+		        }
+		        if (found) break;
+		        if (bza.Rows.Count <= 0) break;
+		        bza.Rows[0].Activate();
+		        break;
+
+		      // The order itself and tasks only switch pages and have no row to find.
+		      case RootObjectTypes.Workorder:
+		        A(bwn);
+		        bys.Focus();
+		        break;
+
+		      case RootObjectTypes.Task:
+		        A(bwj);
+		        break;
+		    }
+        }
+        
+        
+		/// <summary>
+		/// Set or get where the form will start on open
+		/// </summary>
+		public RootObjectTypes GoTo
+		{
+			get
+			{
+				return cdk;
+			}
+			set
+			{
+				cdk = value;
+			}
+		}
+		/// <summary>
+		/// Set or get the workorder item to go to on open
+		/// </summary>
+		public System.Guid GoToWorkorderItemID
+		{
+			get
+			{
+				return cdl;
+			}
+			set
+			{
+				cdl = value;
+			}
+		}
+		/// <summary>
+		/// Set or get the workorder item subitem to go to on open
+		/// </summary>
+		public System.Guid GoToWorkorderItemSubItemID
+		{
+			get
+			{
+				return cdm;
+			}
+			set
+			{
+				cdm = value;
+			}
+		}
+		/// <summary>
+		/// A workorder to edit
+		/// </summary>
+		public GARRATO.GarroNex.BLL.Workorder WorkorderToEdit
+		{
+			get
+			{
+				return cdn;
+			}
+			set
+			{
+				cdn = value;
+			}
+		}
+		public bool ChangesMade
+		{
+			get
+			{
+				return cdo;
+			}
+		}
+
+        private void FillCategoryList()
+        {
+            Util.FillGZComboBoxWithNameIDList(global::A.W.A(36292), bxc, false, System.Guid.Empty, false);
+        }
+
+        private void FillPMStatusList()
+        {
+            Util.FillGZComboBoxWithNameIDList(global::A.W.A(36327), cbm, false, System.Guid.Empty, false);
+        }
+
+        private void FillProjectList()
+        {
+            Util.FillGZComboBoxWithNameIDList(global::A.W.A(117285), bxa, false, System.Guid.Empty, true);
+        }
+
+        private void FillRegionList()
+        {
+            Util.FillGZComboBoxWithNameIDList(global::A.W.A(9116), cbx, false, System.Guid.Empty, true);
+        }
+
+        private void FillServiceStatusList()
+        {
+            Util.FillGZComboBoxWithNameIDList(global::A.W.A(36327), bxi, false, System.Guid.Empty, false);
+        }
+
+        private void FillPreparedByList()
+        {
+          // Clear first so calling this again does not add the same entries twice.
+          byq.Items.Clear();
+
+          Util.ComboBeginUpdate(byq);
+          foreach (UserPickList.UserPickListInfo item in ccz)
+          {
+            // Public, external and API users are never offered. An inactive user is skipped unless
+            // that user is the quote's current preparer, so an existing quote keeps showing who
+            // prepared it.
+            if (item.Type == UserTypes.PublicUser ||
+              item.Type == UserTypes.ExternalUser ||
+              item.Type == UserTypes.API ||
+              (item.Active == false && item.ID!=cdn.WorkorderQuote.PreparedByID))
+              continue;
+            Infragistics.Win.ValueListItem nli = byq.Items.Add(item.ID, item.Name);
+          }
+          Util.ComboEndUpdate(byq);
+        }
+
+        private void FillListsForWorkorder()
+        {
+          // The true argument with the current ID seems to make sure the order's saved value is in
+          // the list. Fill methods that pass false and Guid.Empty are used for a plain reload.
+          Util.FillGZComboBoxWithNameIDList(global::A.W.A(36292), bxc, true, cdn.WorkorderCategoryID, false);
+          Util.FillGZComboBoxWithNameIDList(global::A.W.A(117285), bxa, true, cdn.ProjectID, true);
+          // The region list is filled only for templates.
+          if (cdn.IsTemplate)
+            Util.FillGZComboBoxWithNameIDList(global::A.W.A(9116), cbx, true, cdn.RegionID, true);
+          switch (cdn.WorkorderType)
+          {
+            case WorkorderTypes.Unscheduled:
+            case WorkorderTypes.WorkorderTemplate:
+              Util.FillGZComboBoxWithNameIDList(global::A.W.A(36327), bxi, true, cdn.WorkorderService.WorkorderStatusID, false);
+              break;
+
+            case WorkorderTypes.Preventivemaintenance:
+            case WorkorderTypes.PreventivemaintenanceTemplate:
+              Util.FillGZComboBoxWithNameIDList(global::A.W.A(36327), cbm, true, cdn.WorkorderPreventiveMaintenance.WorkorderStatusID, false);
+              // These unit lists are built with Add each time, so calling this twice would list
+              // every unit twice. cbb has no Hours entry, while cbe has one.
+              Infragistics.Win.ValueListItem iDays = cbb.Items.Add(AyaUnitsOfTime.Days, Util.btl.GetLocalizedText(global::A.W.A(92798)));
+              Infragistics.Win.ValueListItem iWeeks = cbb.Items.Add(AyaUnitsOfTime.Weeks, Util.btl.GetLocalizedText(global::A.W.A(92845)));
+              cbb.Items.Add(AyaUnitsOfTime.Months, Util.btl.GetLocalizedText(global::A.W.A(92890)));
+              Infragistics.Win.ValueListItem iYears = cbb.Items.Add(AyaUnitsOfTime.Years, Util.btl.GetLocalizedText(global::A.W.A(92939)));
+              Infragistics.Win.ValueListItem iHours = cbe.Items.Add(AyaUnitsOfTime.Hours, Util.btl.GetLocalizedText(global::A.W.A(92747)));
+              cbe.Items.Add(AyaUnitsOfTime.Days, Util.btl.GetLocalizedText(global::A.W.A(92798)));
+              cbe.Items.Add(AyaUnitsOfTime.Weeks, Util.btl.GetLocalizedText(global::A.W.A(92845)));
+              Infragistics.Win.ValueListItem iMonths = cbe.Items.Add(AyaUnitsOfTime.Months, Util.btl.GetLocalizedText(global::A.W.A(92890)));
+              Infragistics.Win.ValueListItem iyears = cbe.Items.Add(AyaUnitsOfTime.Years, Util.btl.GetLocalizedText(global::A.W.A(92939)));
+              Infragistics.Win.ValueListItem iSun = cbh.Items.Add(AyaDayOfWeek.Sun, Util.btl.GetLocalizedText(global::A.W.A(92402)));
+              Infragistics.Win.ValueListItem Imon = cbh.Items.Add(AyaDayOfWeek.Mon, Util.btl.GetLocalizedText(global::A.W.A(92435)));
+              Infragistics.Win.ValueListItem iTue = cbh.Items.Add(AyaDayOfWeek.Tue, Util.btl.GetLocalizedText(global::A.W.A(92474)));
+              Infragistics.Win.ValueListItem iWed = cbh.Items.Add(AyaDayOfWeek.Wed, Util.btl.GetLocalizedText(global::A.W.A(92515)));
+              Infragistics.Win.ValueListItem iThur = cbh.Items.Add(AyaDayOfWeek.Thur, Util.btl.GetLocalizedText(global::A.W.A(92560)));
+              Infragistics.Win.ValueListItem iFri = cbh.Items.Add(AyaDayOfWeek.Fri, Util.btl.GetLocalizedText(global::A.W.A(92603)));
+              Infragistics.Win.ValueListItem iSat = cbh.Items.Add(AyaDayOfWeek.Sat, Util.btl.GetLocalizedText(global::A.W.A(92642)));
+              Infragistics.Win.ValueListItem iMNth = cbh.Items.Add(AyaDayOfWeek.Mnth, Util.btl.GetLocalizedText(global::A.W.A(92685)));
+              break;
+
+            case WorkorderTypes.Quote:
+            case WorkorderTypes.QuoteTemplate:
+              if (cdn.WorkorderQuote.PreparedByID != System.Guid.Empty)
+              {
+                // This looks up the preparer's name in ccz by the ID's string form, so it expects
+                // that user to be in ccz. The item is added and selected here, so a saved preparer
+                // still shows when FillPreparedByList is not called.
+                Infragistics.Win.ValueListItem nli1 = byq.Items.Add(cdn.WorkorderQuote.PreparedByID, ccz[cdn.WorkorderQuote.PreparedByID.ToString()].Name);
+                byq.SelectedItem = nli1;
+             
+              }        
+              
+              // Quote statuses are added in a fixed order and the enum value is stored as each
+              // item's data value.
+              Infragistics.Win.ValueListItem iWaiting = caw.Items.Add(WorkorderQuoteStatusTypes.Awaiting, Util.btl.GetLocalizedText(global::A.W.A(95065)));
+              caw.Items.Add(WorkorderQuoteStatusTypes.Converted, Util.btl.GetLocalizedText(global::A.W.A(95144)));
+              Infragistics.Win.ValueListItem iWon = caw.Items.Add(WorkorderQuoteStatusTypes.Won, Util.btl.GetLocalizedText(global::A.W.A(95229)));
+              Infragistics.Win.ValueListItem iLost = caw.Items.Add(WorkorderQuoteStatusTypes.Lost, Util.btl.GetLocalizedText(global::A.W.A(95314)));
+              Infragistics.Win.ValueListItem iPending = caw.Items.Add(WorkorderQuoteStatusTypes.Pending, Util.btl.GetLocalizedText(global::A.W.A(95397)));
+              Infragistics.Win.ValueListItem iExpired = caw.Items.Add(WorkorderQuoteStatusTypes.Expired, Util.btl.GetLocalizedText(global::A.W.A(95468)));
+              break;
+          }
+        }
+        
+        
+        #region events of form
+
+        private void ClientInfo_Click(object sender, System.EventArgs e)
+        {
+            // Without a client there is nothing to show, so no form opens.
+            if (cdn.ClientID == System.Guid.Empty)
+				return;
+			ClientInfoForm frm = new ClientInfoForm();
+			frm.ClientToEdit = Client.GetItem(cdn.ClientID);
+			frm.Visible = false;
+			frm.ShowDialog();
+        }
+
+        private void ProjectEdit_Click(object sender, System.EventArgs e)
+        {
+              ProjectInfoForm frm = new ProjectInfoForm();
+		      if ((bxa.Value != null) && ((System.Guid)bxa.Value != System.Guid.Empty))
+		        frm.ProjectToEdit = Project.GetItem((System.Guid)bxa.Value);
+		      else
+		      {
+		        // With no project selected, a new one is created only when the user's right is at
+		        // least 3. Otherwise nothing opens.
+		        if (AyaBizUtils.Right(global::A.W.A(70304)) < 3)
+			        return;
+		        frm.ProjectToEdit = Project.NewItem();
+		      }
+		
+              frm.Visible = false;
+              DialogResult dr = frm.ShowDialog();
+              if (frm.ChangesMade)
+              {
+	            // The ID is cleared before the list is refilled and set again afterwards. Going
+	            // through empty makes the property really change, so the combo picks up the edited
+	            // or newly created project, even if its ID was already selected.
+	            cdn.ProjectID = System.Guid.Empty;
+		        Util.FillGZComboBoxWithNameIDList(global::A.W.A(117285), bxa, false, System.Guid.Empty, true);
+			    cdn.ProjectID = frm.ProjectToEdit.ID;
+              }
+        }
+
+        private void CategoryList_Click(object sender, System.EventArgs e)
+        {
+		      GenericListForm frm = new GenericListForm();
+		      WorkorderCategories wc = WorkorderCategories.GetItems();
+		      frm.SelectedRecordID = bxc.Value;
+		      frm.GridDataSource = wc;
+		      frm.ShowDialog();
+
+		    if (frm.ChangesMade)
+		    {
+			    // Like the project editor: the category goes to empty while the list is refilled,
+			    // then is set to the record picked in the list form.
+			    cdn.WorkorderCategoryID = System.Guid.Empty;
+			    Util.FillGZComboBoxWithNameIDList(global::A.W.A(36292), bxc, false, System.Guid.Empty, false);
+			    cdn.WorkorderCategoryID = (System.Guid)frm.SelectedRecordID;
+		    }
+        }
+
+        private void ServiceStatusList_Click(object sender, System.EventArgs e)
+        {
+              GenericListForm frm = new GenericListForm();
+              WorkorderStatuses ws = WorkorderStatuses.GetItems();
+              frm.SelectedRecordID = bxi.Value;
+              frm.GridDataSource = ws;
+              DialogResult dr = frm.ShowDialog();
+
+              if (frm.ChangesMade)
+              {
+                // The status is cleared while the list reloads, then set to the row picked in the
+                // list form.
+                cdn.WorkorderService.WorkorderStatusID = System.Guid.Empty;
+                Util.FillGZComboBoxWithNameIDList(global::A.W.A(36327), bxi, false, System.Guid.Empty, false);
+                cdn.WorkorderService.WorkorderStatusID = (System.Guid)frm.SelectedRecordID;
+              }
+        }
+
+        private void PMStatusList_Click(object sender, System.EventArgs e)
+        {
+              GenericListForm frm = new GenericListForm();
+              WorkorderStatuses ws = WorkorderStatuses.GetItems();
+              frm.SelectedRecordID = cbm.Value;
+              frm.GridDataSource = ws;
+              DialogResult dr = frm.ShowDialog();
+
+              if (frm.ChangesMade)
+              {
+                // The same clear, refill and reselect as for the service status, but for the
+                // preventive maintenance status and its combo cbm.
+                cdn.WorkorderPreventiveMaintenance.WorkorderStatusID = System.Guid.Empty;
+                Util.FillGZComboBoxWithNameIDList(global::A.W.A(36327), cbm, false, System.Guid.Empty, false);
+                cdn.WorkorderPreventiveMaintenance.WorkorderStatusID = (System.Guid)frm.SelectedRecordID;
+              }
+        }
+
+        private void GrowHeaderPanels(object sender, System.EventArgs e)
+        {
+            // Templates do not change their header height. Grow and shrink each move by 80 pixels,
+            // so they must run in pairs or the panels drift.
+            if (cdn.IsTemplate)
+				return;
+              bws.Height += 80;
+              bwb.Height += 80;
+        }
+
+        private void ShrinkHeaderPanels(object sender, System.EventArgs e)
+        {
+            if (cdn.IsTemplate)
+				return;
+              bws.Height -= 80;
+              bwb.Height -= 80;
+        }
+
+        private void HeaderPanel_Resize(object sender, System.EventArgs e)
+        {
+              //Skip this while minimized
+              if (WindowState == FormWindowState.Minimized)
+                return;
+
+              //Make them an even third of the panel and then into the sub-parts
+              int sup3rd = bwb.Width / 3;
+              bwp.Width = sup3rd;
+              bwq.Width = sup3rd;
+              bwr.Width = sup3rd;
+
+              // Worked example for a 900-pixel panel: sup3rd = 300, sub3rd = 100, fieldwidth = 300
+              // - 100 - 16 = 184 and labels get 100 - 16 = 84. Each field starts at sub3rd, so it
+              // begins where its label's share of the column ends. Integer division drops
+              // remainders, so the three columns can total up to 2 pixels less than the panel.
+              int sub3rd = sup3rd / 3;
+
+
+              int fieldwidth = sup3rd - sub3rd;
+              fieldwidth -= 16;
+              int labelwidth = 16;
+
+              cbw.Width = sub3rd + fieldwidth;
+              cbv.Width = sub3rd - labelwidth;
+              cbu.Left = sub3rd;
+              cbu.Width = fieldwidth;
+              cce.Width = sub3rd + fieldwidth - labelwidth;
+              cby.Width = sub3rd + fieldwidth;
+              cbx.Left = sub3rd;
+              cbx.Width = fieldwidth;
+              bww.Width = sub3rd - labelwidth;
+              bwx.Left = sub3rd;
+              bwx.Width = fieldwidth;
+              bxb.Width = sub3rd - labelwidth;
+              bxa.Left = sub3rd;
+              bxa.Width = fieldwidth;
+              bxd.Width = sub3rd - labelwidth;
+              bxc.Left = sub3rd;
+              bxc.Width = fieldwidth;
+              // From here on the fields are 8 pixels wider than the ones above; for a 900-pixel
+              // panel that is 192 instead of 184.
+              fieldwidth += 8;
+              bwz.Width = sub3rd - labelwidth;
+              bwy.Left = sub3rd;
+              bwy.Width = fieldwidth;
+              cbr.Width = sub3rd - labelwidth;
+              cbq.Left = sub3rd;
+              cbq.Width = fieldwidth;
+              bwv.Width = sub3rd - labelwidth;
+              bwu.Left = sub3rd;
+              bwu.Width = fieldwidth;
+        }
+
+        private void ServicePanel_Resize(object sender, System.EventArgs e)
+        {
+            //Bail if minimized
+            if (WindowState == FormWindowState.Minimized)
+              return;
+            //Make them an even third of the panel and then into the sub-parts
+            int sup3rd = bwc.Width / 3;
+            bxf.Width = sup3rd;
+            bxg.Width = sup3rd;
+            bxh.Width = sup3rd;
+            // The same split as the header panel: for a 900-pixel panel the labels are 84 wide and
+            // the fields start at 100 and are 184 wide.
+            int sub3rd = sup3rd / 3;
+            int fieldwidth = sup3rd - sub3rd;
+            fieldwidth -= 16;
+            int labelwidth = 16;
+            bxj.Width = sub3rd - labelwidth;
+            bxi.Left = sub3rd;
+            bxi.Width = fieldwidth;
+            car.Width = sub3rd - labelwidth;
+            cas.Left = sub3rd;
+            cas.Width = fieldwidth;
+            bxn.Width = sub3rd - labelwidth;
+            bxm.Left = sub3rd;
+            bxm.Width = fieldwidth;
+            bxk.Width = sub3rd - labelwidth;
+            bxl.Left = sub3rd;
+            bxl.Width = fieldwidth;
+        }
+
+        private void QuotePanel_Resize(object sender, System.EventArgs e)
+        {
+              //If minimized then skip this
+              if (WindowState == FormWindowState.Minimized)
+                  return;
+              //Make everything an equal third
+              int sup3rd = bwd.Width / 3;
+              byj.Width = sup3rd;
+              byk.Width = sup3rd;
+              byl.Width = sup3rd;
+              int sub3rd = sup3rd / 3;
+
+
+              int fieldwidth = sup3rd - sub3rd;
+              fieldwidth -= 16;
+              int labelwidth = 16;
+
+              cao.Width = sub3rd - labelwidth;
+              byq.Left = sub3rd;
+              // This field gets back the 16 pixels taken off fieldwidth, so for a 900-pixel panel
+              // it is 200 wide while the other fields are 184.
+              byq.Width = fieldwidth+16;
+
+              can.Width = sub3rd - labelwidth;
+              bym.Left = sub3rd;
+              bym.Width = fieldwidth;
+
+              cam.Width = sub3rd - labelwidth;
+              byn.Left = sub3rd;
+              byn.Width = fieldwidth;
+
+              caw.Left = sub3rd;
+              caw.Width = fieldwidth;
+              cax.Width = sub3rd - labelwidth;
+
+              // Only the fields below this point get the extra 8 pixels.
+              fieldwidth += 8;
+
+              cak.Width = sub3rd - labelwidth;
+              byp.Left = sub3rd;
+              byp.Width = fieldwidth;
+              cal.Width = sub3rd - labelwidth;
+              byo.Left = sub3rd;
+              byo.Width = fieldwidth;
+        }
+        
+        #endregion
+
+
+    }
+
+}

@@ -1,0 +1,2690 @@
+namespace GarroNex
+{
+    public partial class WorkorderForm : System.Windows.Forms.Form
+    {
+        #region Windows Form Designer generated code
+
+        /// <summary>
+        /// Required method for Designer support - do not modify 
+        /// the contents of this method with the code editor.
+        /// </summary>
+        private void A()
+        {
+            ccf = new System.ComponentModel.Container();
+            Infragistics.Win.Appearance UAC = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UAD = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UAE = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UAF = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UAG = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UAH = new Infragistics.Win.Appearance();
+            Infragistics.Win.ValueListItem UAI = new Infragistics.Win.ValueListItem();
+            Infragistics.Win.Appearance UAJ = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UAK = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UAL = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UAM = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UAN = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UAO = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UAP = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UAQ = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UAR = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UAS = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UAT = new Infragistics.Win.Appearance();
+            Infragistics.Win.UltraWinEditors.EditorButton UAU = new Infragistics.Win.UltraWinEditors.EditorButton();
+            Infragistics.Win.Appearance UAV = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UAW = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UAX = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UAY = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UAZ = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UBA = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UBB = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UBC = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UBD = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UBE = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UBF = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UBG = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UBH = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UBI = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UBJ = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UFA = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UFB = new Infragistics.Win.Appearance();
+            Infragistics.Win.UltraWinToolbars.UltraToolbar UBK = new Infragistics.Win.UltraWinToolbars.UltraToolbar(global::A.W.A(31590));
+            Infragistics.Win.UltraWinToolbars.PopupMenuTool UBL = new Infragistics.Win.UltraWinToolbars.PopupMenuTool(global::A.W.A(4691));
+            Infragistics.Win.UltraWinToolbars.ButtonTool UBM = new Infragistics.Win.UltraWinToolbars.ButtonTool(global::A.W.A(4730));
+            Infragistics.Win.UltraWinToolbars.ButtonTool UBN = new Infragistics.Win.UltraWinToolbars.ButtonTool(global::A.W.A(4777));
+            Infragistics.Win.UltraWinToolbars.ButtonTool UBO = new Infragistics.Win.UltraWinToolbars.ButtonTool(global::A.W.A(4828));
+            Infragistics.Win.UltraWinToolbars.ButtonTool UBP = new Infragistics.Win.UltraWinToolbars.ButtonTool(global::A.W.A(1468));
+            Infragistics.Win.UltraWinToolbars.ButtonTool UBQ = new Infragistics.Win.UltraWinToolbars.ButtonTool(global::A.W.A(4855));
+            Infragistics.Win.UltraWinToolbars.ButtonTool UBR = new Infragistics.Win.UltraWinToolbars.ButtonTool(global::A.W.A(4920));
+            Infragistics.Win.UltraWinToolbars.ButtonTool UBS = new Infragistics.Win.UltraWinToolbars.ButtonTool(global::A.W.A(7021));
+            Infragistics.Win.UltraWinToolbars.ButtonTool UBT = new Infragistics.Win.UltraWinToolbars.ButtonTool(global::A.W.A(5012));
+            Infragistics.Win.UltraWinToolbars.ButtonTool UBU = new Infragistics.Win.UltraWinToolbars.ButtonTool(global::A.W.A(31633));
+            Infragistics.Win.UltraWinToolbars.ButtonTool UBV = new Infragistics.Win.UltraWinToolbars.ButtonTool(global::A.W.A(5049));
+            Infragistics.Win.UltraWinToolbars.ButtonTool UBW = new Infragistics.Win.UltraWinToolbars.ButtonTool(global::A.W.A(5090));
+            Infragistics.Win.UltraWinToolbars.ButtonTool UBX = new Infragistics.Win.UltraWinToolbars.ButtonTool(global::A.W.A(172643));
+            Infragistics.Win.UltraWinToolbars.UltraToolbar UBY = new Infragistics.Win.UltraWinToolbars.UltraToolbar(global::A.W.A(31698));
+            Infragistics.Win.UltraWinToolbars.ButtonTool UBZ = new Infragistics.Win.UltraWinToolbars.ButtonTool(global::A.W.A(31739));
+            Infragistics.Win.UltraWinToolbars.ButtonTool UCA = new Infragistics.Win.UltraWinToolbars.ButtonTool(global::A.W.A(31802));
+            Infragistics.Win.UltraWinToolbars.ButtonTool UCB = new Infragistics.Win.UltraWinToolbars.ButtonTool(global::A.W.A(31861));
+            Infragistics.Win.UltraWinToolbars.ButtonTool UCC = new Infragistics.Win.UltraWinToolbars.ButtonTool(global::A.W.A(172690));
+            Infragistics.Win.UltraWinToolbars.ButtonTool UCD = new Infragistics.Win.UltraWinToolbars.ButtonTool(global::A.W.A(172779));
+            Infragistics.Win.UltraWinToolbars.ButtonTool UCE = new Infragistics.Win.UltraWinToolbars.ButtonTool(global::A.W.A(172868));
+            Infragistics.Win.UltraWinToolbars.ButtonTool UCF = new Infragistics.Win.UltraWinToolbars.ButtonTool(global::A.W.A(1468));
+            Infragistics.Win.UltraWinToolbars.UltraToolbar UCG = new Infragistics.Win.UltraWinToolbars.UltraToolbar(global::A.W.A(31906));
+            Infragistics.Win.UltraWinToolbars.ButtonTool UCH = new Infragistics.Win.UltraWinToolbars.ButtonTool(global::A.W.A(31957));
+            Infragistics.Win.UltraWinToolbars.UltraToolbar UCI = new Infragistics.Win.UltraWinToolbars.UltraToolbar(global::A.W.A(31994));
+            Infragistics.Win.UltraWinToolbars.ButtonTool UCJ = new Infragistics.Win.UltraWinToolbars.ButtonTool(global::A.W.A(32043));
+            Infragistics.Win.UltraWinToolbars.ButtonTool UCK = new Infragistics.Win.UltraWinToolbars.ButtonTool(global::A.W.A(172929));
+            Infragistics.Win.UltraWinToolbars.UltraToolbar UCL = new Infragistics.Win.UltraWinToolbars.UltraToolbar(global::A.W.A(32148));
+            Infragistics.Win.UltraWinToolbars.ButtonTool UCM = new Infragistics.Win.UltraWinToolbars.ButtonTool(global::A.W.A(31957));
+            Infragistics.Win.UltraWinToolbars.UltraToolbar UCN = new Infragistics.Win.UltraWinToolbars.UltraToolbar(global::A.W.A(32201));
+            Infragistics.Win.UltraWinToolbars.ButtonTool UCO = new Infragistics.Win.UltraWinToolbars.ButtonTool(global::A.W.A(32268));
+            Infragistics.Win.UltraWinToolbars.ButtonTool UCP = new Infragistics.Win.UltraWinToolbars.ButtonTool(global::A.W.A(4730));
+            Infragistics.Win.Appearance UCQ = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UCR = new Infragistics.Win.Appearance();
+            Infragistics.Win.UltraWinToolbars.ButtonTool UCS = new Infragistics.Win.UltraWinToolbars.ButtonTool(global::A.W.A(4777));
+            Infragistics.Win.Appearance UCT = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UCU = new Infragistics.Win.Appearance();
+            Infragistics.Win.UltraWinToolbars.ButtonTool UCV = new Infragistics.Win.UltraWinToolbars.ButtonTool(global::A.W.A(1468));
+            Infragistics.Win.Appearance UCW = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UCX = new Infragistics.Win.Appearance();
+            Infragistics.Win.UltraWinToolbars.ButtonTool UCY = new Infragistics.Win.UltraWinToolbars.ButtonTool(global::A.W.A(5012));
+            Infragistics.Win.UltraWinToolbars.ButtonTool UCZ = new Infragistics.Win.UltraWinToolbars.ButtonTool(global::A.W.A(5090));
+            Infragistics.Win.UltraWinToolbars.ButtonTool UDA = new Infragistics.Win.UltraWinToolbars.ButtonTool(global::A.W.A(4920));
+            Infragistics.Win.Appearance UDB = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UDC = new Infragistics.Win.Appearance();
+            Infragistics.Win.UltraWinToolbars.ButtonTool UDD = new Infragistics.Win.UltraWinToolbars.ButtonTool(global::A.W.A(7021));
+            Infragistics.Win.Appearance UDE = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UDF = new Infragistics.Win.Appearance();
+            Infragistics.Win.UltraWinToolbars.ButtonTool UDG = new Infragistics.Win.UltraWinToolbars.ButtonTool(global::A.W.A(5049));
+            Infragistics.Win.Appearance UDH = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UDI = new Infragistics.Win.Appearance();
+            Infragistics.Win.UltraWinToolbars.ButtonTool UDJ = new Infragistics.Win.UltraWinToolbars.ButtonTool(global::A.W.A(31633));
+            Infragistics.Win.UltraWinToolbars.ButtonTool UDK = new Infragistics.Win.UltraWinToolbars.ButtonTool(global::A.W.A(32043));
+            Infragistics.Win.Appearance UDL = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UDM = new Infragistics.Win.Appearance();
+            Infragistics.Win.UltraWinToolbars.ButtonTool UDN = new Infragistics.Win.UltraWinToolbars.ButtonTool(global::A.W.A(31739));
+            Infragistics.Win.Appearance UDO = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UDP = new Infragistics.Win.Appearance();
+            Infragistics.Win.UltraWinToolbars.ButtonTool UDQ = new Infragistics.Win.UltraWinToolbars.ButtonTool(global::A.W.A(31802));
+            Infragistics.Win.Appearance UDR = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UDS = new Infragistics.Win.Appearance();
+            Infragistics.Win.UltraWinToolbars.ButtonTool UDT = new Infragistics.Win.UltraWinToolbars.ButtonTool(global::A.W.A(31861));
+            Infragistics.Win.Appearance UDU = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UDV = new Infragistics.Win.Appearance();
+            Infragistics.Win.UltraWinToolbars.ButtonTool UDW = new Infragistics.Win.UltraWinToolbars.ButtonTool(global::A.W.A(31957));
+            Infragistics.Win.Appearance UDX = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UDY = new Infragistics.Win.Appearance();
+            Infragistics.Win.UltraWinToolbars.ButtonTool UDZ = new Infragistics.Win.UltraWinToolbars.ButtonTool(global::A.W.A(172690));
+            Infragistics.Win.Appearance UEA = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UEB = new Infragistics.Win.Appearance();
+            Infragistics.Win.UltraWinToolbars.ButtonTool UEC = new Infragistics.Win.UltraWinToolbars.ButtonTool(global::A.W.A(172868));
+            Infragistics.Win.Appearance UED = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UEE = new Infragistics.Win.Appearance();
+            Infragistics.Win.UltraWinToolbars.ButtonTool UEF = new Infragistics.Win.UltraWinToolbars.ButtonTool(global::A.W.A(32268));
+            Infragistics.Win.Appearance UEG = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UEH = new Infragistics.Win.Appearance();
+            Infragistics.Win.UltraWinToolbars.ButtonTool UEI = new Infragistics.Win.UltraWinToolbars.ButtonTool(global::A.W.A(172779));
+            Infragistics.Win.Appearance UEJ = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UEK = new Infragistics.Win.Appearance();
+            Infragistics.Win.UltraWinToolbars.PopupMenuTool UEL = new Infragistics.Win.UltraWinToolbars.PopupMenuTool(global::A.W.A(4691));
+            Infragistics.Win.Appearance UEM = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UEN = new Infragistics.Win.Appearance();
+            Infragistics.Win.UltraWinToolbars.ListTool UEO = new Infragistics.Win.UltraWinToolbars.ListTool(global::A.W.A(5176));
+            Infragistics.Win.UltraWinToolbars.ListTool UEP = new Infragistics.Win.UltraWinToolbars.ListTool(global::A.W.A(5176));
+            Infragistics.Win.UltraWinToolbars.ButtonTool UEQ = new Infragistics.Win.UltraWinToolbars.ButtonTool(global::A.W.A(4855));
+            Infragistics.Win.Appearance UER = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UES = new Infragistics.Win.Appearance();
+            Infragistics.Win.UltraWinToolbars.ButtonTool UET = new Infragistics.Win.UltraWinToolbars.ButtonTool(global::A.W.A(4828));
+            Infragistics.Win.Appearance UEU = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UEV = new Infragistics.Win.Appearance();
+            Infragistics.Win.UltraWinToolbars.ButtonTool UEW = new Infragistics.Win.UltraWinToolbars.ButtonTool(global::A.W.A(172929));
+            Infragistics.Win.Appearance UEX = new Infragistics.Win.Appearance();
+            Infragistics.Win.Appearance UEY = new Infragistics.Win.Appearance();
+            Infragistics.Win.UltraWinToolbars.ButtonTool UEZ = new Infragistics.Win.UltraWinToolbars.ButtonTool(global::A.W.A(172643));
+            bwb = new System.Windows.Forms.Panel();
+            bwr = new System.Windows.Forms.Panel();
+            cbq = new Infragistics.Win.UltraWinEditors.UltraTextEditor();
+            cbr = new Infragistics.Win.Misc.UltraLabel();
+            bwy = new Infragistics.Win.UltraWinEditors.UltraTextEditor();
+            bwu = new Infragistics.Win.UltraWinEditors.UltraTextEditor();
+            bwv = new Infragistics.Win.Misc.UltraLabel();
+            bwz = new Infragistics.Win.Misc.UltraLabel();
+            bxe = new Infragistics.Win.UltraWinEditors.UltraCheckEditor();
+            byx = new GARRATO.WinForm.Controls.GZDateTimePicker();
+            bwq = new System.Windows.Forms.Panel();
+            bxa = new GARRATO.WinForm.Controls.GZUltraComboEditor();
+            bxb = new Infragistics.Win.Misc.UltraButton();
+            bxc = new GARRATO.WinForm.Controls.GZUltraComboEditor();
+            bxd = new Infragistics.Win.Misc.UltraButton();
+            bwx = new Infragistics.Win.UltraWinEditors.UltraTextEditor();
+            bww = new Infragistics.Win.Misc.UltraLabel();
+            bwp = new System.Windows.Forms.Panel();
+            cce = new Infragistics.Win.UltraWinEditors.UltraCheckEditor();
+            cbu = new Infragistics.Win.UltraWinEditors.UltraTextEditor();
+            cbx = new GARRATO.WinForm.Controls.GZUltraComboEditor();
+            cby = new Infragistics.Win.Misc.UltraLabel();
+            cbw = new Infragistics.Win.Misc.UltraLabel();
+            cbv = new Infragistics.Win.Misc.UltraLabel();
+            byh = new System.Windows.Forms.CheckBox();
+            bws = new Infragistics.Win.UltraWinEditors.UltraTextEditor();
+            bwt = new Infragistics.Win.Misc.UltraButton();
+            bwc = new System.Windows.Forms.Panel();
+            bxh = new System.Windows.Forms.Panel();
+            ccd = new Infragistics.Win.UltraWinEditors.UltraCheckEditor();
+            cai = new Infragistics.Win.UltraWinEditors.UltraCheckEditor();
+            cah = new Infragistics.Win.UltraWinEditors.UltraCheckEditor();
+            bxg = new System.Windows.Forms.Panel();
+            bxm = new Infragistics.Win.UltraWinEditors.UltraTextEditor();
+            bxn = new Infragistics.Win.Misc.UltraLabel();
+            bxk = new Infragistics.Win.Misc.UltraLabel();
+            bxl = new GARRATO.WinForm.Controls.GZDateTimePicker();
+            bxf = new System.Windows.Forms.Panel();
+            car = new Infragistics.Win.Misc.UltraLabel();
+            cas = new GARRATO.WinForm.Controls.GZDateTimePicker();
+            bxi = new GARRATO.WinForm.Controls.GZUltraComboEditor();
+            bxj = new Infragistics.Win.Misc.UltraButton();
+            bwd = new System.Windows.Forms.Panel();
+            byl = new System.Windows.Forms.Panel();
+            cak = new Infragistics.Win.Misc.UltraLabel();
+            byp = new GARRATO.WinForm.Controls.GZDateTimePicker();
+            cal = new Infragistics.Win.Misc.UltraLabel();
+            byo = new GARRATO.WinForm.Controls.GZDateTimePicker();
+            byk = new System.Windows.Forms.Panel();
+            cax = new Infragistics.Win.Misc.UltraLabel();
+            cam = new Infragistics.Win.Misc.UltraLabel();
+            byn = new GARRATO.WinForm.Controls.GZDateTimePicker();
+            can = new Infragistics.Win.Misc.UltraLabel();
+            bym = new GARRATO.WinForm.Controls.GZDateTimePicker();
+            caw = new GARRATO.WinForm.Controls.GZUltraComboEditor();
+            byj = new System.Windows.Forms.Panel();
+            cao = new Infragistics.Win.Misc.UltraLabel();
+            byq = new GARRATO.WinForm.Controls.GZUltraComboEditor();
+            cap = new Infragistics.Win.Misc.UltraLabel();
+            byi = new Infragistics.Win.UltraWinEditors.UltraTextEditor();
+            bwe = new System.Windows.Forms.Panel();
+            caz = new System.Windows.Forms.Panel();
+            cbm = new GARRATO.WinForm.Controls.GZUltraComboEditor();
+            cbn = new Infragistics.Win.Misc.UltraButton();
+            cbo = new System.Windows.Forms.Panel();
+            cbk = new Infragistics.Win.Misc.UltraLabel();
+            cbl = new GARRATO.WinForm.Controls.GZDateTimePicker();
+            cbp = new Infragistics.Win.Misc.UltraLabel();
+            cbj = new GARRATO.WinForm.Controls.GZDateTimePicker();
+            cbi = new Infragistics.Win.Misc.UltraLabel();
+            cbh = new Infragistics.Win.UltraWinEditors.UltraComboEditor();
+            cay = new System.Windows.Forms.Panel();
+            cbg = new Infragistics.Win.UltraWinEditors.UltraCheckEditor();
+            cbd = new Infragistics.Win.Misc.UltraLabel();
+            cbe = new Infragistics.Win.UltraWinEditors.UltraComboEditor();
+            cbf = new Infragistics.Win.UltraWinEditors.UltraNumericEditor();
+            cba = new Infragistics.Win.Misc.UltraLabel();
+            cbb = new Infragistics.Win.UltraWinEditors.UltraComboEditor();
+            cbc = new Infragistics.Win.UltraWinEditors.UltraNumericEditor();
+            bwf = new System.Windows.Forms.Panel();
+            bxp = new Infragistics.Win.UltraWinGrid.UltraGrid();
+            bwg = new System.Windows.Forms.Panel();
+            byr = new Infragistics.Win.UltraWinGrid.UltraGrid();
+            bwh = new System.Windows.Forms.Panel();
+            caq = new Infragistics.Win.UltraWinGrid.UltraGrid();
+            byy = new Infragistics.Win.UltraWinGrid.UltraGrid();
+            ccc = new System.Windows.Forms.Panel();
+            cbz = new System.Windows.Forms.Label();
+            ccb = new System.Windows.Forms.Button();
+            cca = new System.Windows.Forms.Button();
+            bwi = new System.Windows.Forms.Panel();
+            bza = new Infragistics.Win.UltraWinGrid.UltraGrid();
+            bwj = new System.Windows.Forms.Panel();
+            bzd = new System.Windows.Forms.Panel();
+            caa = new Infragistics.Win.Misc.UltraLabel();
+            cab = new GARRATO.WinForm.Controls.GZDateTimePicker();
+            bzy = new Infragistics.Win.Misc.UltraLabel();
+            bzz = new GARRATO.WinForm.Controls.GZDateTimePicker();
+            bzw = new Infragistics.Win.Misc.UltraLabel();
+            bzx = new GARRATO.WinForm.Controls.GZDateTimePicker();
+            bzc = new System.Windows.Forms.Panel();
+            bzo = new Infragistics.Win.UltraWinEditors.UltraCurrencyEditor();
+            bzp = new Infragistics.Win.Misc.UltraLabel();
+            bzq = new Infragistics.Win.UltraWinEditors.UltraCurrencyEditor();
+            bzr = new Infragistics.Win.Misc.UltraLabel();
+            bzj = new Infragistics.Win.Misc.UltraLabel();
+            bzi = new Infragistics.Win.UltraWinEditors.UltraTextEditor();
+            bzv = new Infragistics.Win.Misc.UltraButton();
+            bzu = new GARRATO.WinForm.Controls.GZUltraComboEditor();
+            bzb = new System.Windows.Forms.Panel();
+            bzm = new Infragistics.Win.UltraWinEditors.UltraCurrencyEditor();
+            bzn = new Infragistics.Win.Misc.UltraLabel();
+            bzk = new Infragistics.Win.UltraWinEditors.UltraCurrencyEditor();
+            bzl = new Infragistics.Win.Misc.UltraLabel();
+            bzg = new Infragistics.Win.UltraWinEditors.UltraTextEditor();
+            bzh = new Infragistics.Win.Misc.UltraLabel();
+            bzs = new GARRATO.WinForm.Controls.GZUltraComboEditor();
+            bzt = new Infragistics.Win.Misc.UltraButton();
+            bzf = new Infragistics.Win.UltraWinEditors.UltraTextEditor();
+            bze = new Infragistics.Win.Misc.UltraLabel();
+            bwk = new System.Windows.Forms.Panel();
+            byz = new Infragistics.Win.UltraWinGrid.UltraGrid();
+            bwl = new System.Windows.Forms.Panel();
+            cae = new Infragistics.Win.UltraWinGrid.UltraGrid();
+            cad = new System.Windows.Forms.Panel();
+            caf = new GARRATO.WinForm.Controls.GZUltraComboEditor();
+            cag = new Infragistics.Win.Misc.UltraButton();
+            bwm = new System.Windows.Forms.Panel();
+            byw = new Infragistics.Win.UltraWinGrid.UltraGrid();
+            bwn = new System.Windows.Forms.Panel();
+            caj = new Infragistics.Win.UltraWinEditors.UltraTextEditor();
+            byu = new GARRATO.WinForm.Controls.GZUltraComboEditor();
+            byv = new Infragistics.Win.Misc.UltraButton();
+            bys = new GARRATO.WinForm.Controls.GZUltraComboEditor();
+            byt = new Infragistics.Win.Misc.UltraButton();
+            bwo = new System.Windows.Forms.Panel();
+            cat = new Infragistics.Win.Misc.UltraButton();
+            bxy = new Infragistics.Win.Misc.UltraButton();
+            bxx = new Infragistics.Win.Misc.UltraButton();
+            bxw = new Infragistics.Win.Misc.UltraButton();
+            bxv = new Infragistics.Win.Misc.UltraButton();
+            bxu = new Infragistics.Win.Misc.UltraButton();
+            bxt = new Infragistics.Win.Misc.UltraButton();
+            bxs = new Infragistics.Win.Misc.UltraButton();
+            bxr = new Infragistics.Win.Misc.UltraButton();
+            bxq = new Infragistics.Win.Misc.UltraButton();
+            bxo = new System.Windows.Forms.Panel();
+            cac = new Infragistics.Win.UltraWinGrid.UltraGrid();
+            bxz = new System.Windows.Forms.Splitter();
+            bya = new System.Windows.Forms.Panel();
+            cau = new System.Windows.Forms.Panel();
+            cav = new Infragistics.Win.UltraWinGrid.UltraGrid();
+            byg = new System.Windows.Forms.ErrorProvider(ccf);
+            cbs = new System.Windows.Forms.HelpProvider();
+            cbt = new Infragistics.Win.UltraWinToolTip.UltraToolTipManager(ccf);
+            byb = new Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea();
+            byc = new Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea();
+            byd = new Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea();
+            bye = new Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea();
+            byf = new Infragistics.Win.UltraWinToolbars.UltraToolbarsManager(ccf);
+            this.bwb.SuspendLayout();
+            this.bwr.SuspendLayout();
+            ((System.ComponentModel.ISupportInitialize)(this.cbq)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.bwy)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.bwu)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.bxe)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.byx)).BeginInit();
+            this.bwq.SuspendLayout();
+            ((System.ComponentModel.ISupportInitialize)(this.bxa)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.bxc)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.bwx)).BeginInit();
+            this.bwp.SuspendLayout();
+            ((System.ComponentModel.ISupportInitialize)(this.cce)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.cbu)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.cbx)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.bws)).BeginInit();
+            this.bwc.SuspendLayout();
+            this.bxh.SuspendLayout();
+            ((System.ComponentModel.ISupportInitialize)(this.ccd)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.cai)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.cah)).BeginInit();
+            this.bxg.SuspendLayout();
+            ((System.ComponentModel.ISupportInitialize)(this.bxm)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.bxl)).BeginInit();
+            this.bxf.SuspendLayout();
+            ((System.ComponentModel.ISupportInitialize)(this.cas)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.bxi)).BeginInit();
+            this.bwd.SuspendLayout();
+            this.byl.SuspendLayout();
+            ((System.ComponentModel.ISupportInitialize)(this.byp)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.byo)).BeginInit();
+            this.byk.SuspendLayout();
+            ((System.ComponentModel.ISupportInitialize)(this.byn)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.bym)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.caw)).BeginInit();
+            this.byj.SuspendLayout();
+            ((System.ComponentModel.ISupportInitialize)(this.byq)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.byi)).BeginInit();
+            this.bwe.SuspendLayout();
+            this.caz.SuspendLayout();
+            ((System.ComponentModel.ISupportInitialize)(this.cbm)).BeginInit();
+            this.cbo.SuspendLayout();
+            ((System.ComponentModel.ISupportInitialize)(this.cbl)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.cbj)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.cbh)).BeginInit();
+            this.cay.SuspendLayout();
+            ((System.ComponentModel.ISupportInitialize)(this.cbg)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.cbe)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.cbf)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.cbb)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.cbc)).BeginInit();
+            this.bwf.SuspendLayout();
+            ((System.ComponentModel.ISupportInitialize)(this.bxp)).BeginInit();
+            this.bwg.SuspendLayout();
+            ((System.ComponentModel.ISupportInitialize)(this.byr)).BeginInit();
+            this.bwh.SuspendLayout();
+            ((System.ComponentModel.ISupportInitialize)(this.caq)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.byy)).BeginInit();
+            this.ccc.SuspendLayout();
+            this.bwi.SuspendLayout();
+            ((System.ComponentModel.ISupportInitialize)(this.bza)).BeginInit();
+            this.bwj.SuspendLayout();
+            this.bzd.SuspendLayout();
+            ((System.ComponentModel.ISupportInitialize)(this.cab)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.bzz)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.bzx)).BeginInit();
+            this.bzc.SuspendLayout();
+            ((System.ComponentModel.ISupportInitialize)(this.bzo)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.bzq)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.bzi)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.bzu)).BeginInit();
+            this.bzb.SuspendLayout();
+            ((System.ComponentModel.ISupportInitialize)(this.bzm)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.bzk)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.bzg)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.bzs)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.bzf)).BeginInit();
+            this.bwk.SuspendLayout();
+            ((System.ComponentModel.ISupportInitialize)(this.byz)).BeginInit();
+            this.bwl.SuspendLayout();
+            ((System.ComponentModel.ISupportInitialize)(this.cae)).BeginInit();
+            this.cad.SuspendLayout();
+            ((System.ComponentModel.ISupportInitialize)(this.caf)).BeginInit();
+            this.bwm.SuspendLayout();
+            ((System.ComponentModel.ISupportInitialize)(this.byw)).BeginInit();
+            this.bwn.SuspendLayout();
+            ((System.ComponentModel.ISupportInitialize)(this.caj)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.byu)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.bys)).BeginInit();
+            this.bwo.SuspendLayout();
+            this.bxo.SuspendLayout();
+            ((System.ComponentModel.ISupportInitialize)(this.cac)).BeginInit();
+            this.bya.SuspendLayout();
+            this.cau.SuspendLayout();
+            ((System.ComponentModel.ISupportInitialize)(this.cav)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.byg)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.byf)).BeginInit();
+            this.SuspendLayout();
+            // 
+            // bwb
+            // 
+            this.bwb.Controls.Add(this.bwr);
+            this.bwb.Controls.Add(this.bwq);
+            this.bwb.Controls.Add(this.bwp);
+            this.bwb.Dock = System.Windows.Forms.DockStyle.Top;
+            this.bwb.Location = new System.Drawing.Point(0, 0);
+            this.bwb.Name = global::A.W.A(32377);
+            this.bwb.Size = new System.Drawing.Size(1014, 131);
+            this.bwb.TabIndex = 0;
+            this.bwb.SizeChanged += new System.EventHandler(this.V);
+            // 
+            // bwr
+            // 
+            this.bwr.Controls.Add(this.cbq);
+            this.bwr.Controls.Add(this.cbr);
+            this.bwr.Controls.Add(this.bwy);
+            this.bwr.Controls.Add(this.bwu);
+            this.bwr.Controls.Add(this.bwv);
+            this.bwr.Controls.Add(this.bwz);
+            this.bwr.Controls.Add(this.bxe);
+            this.bwr.Controls.Add(this.byx);
+            this.bwr.Dock = System.Windows.Forms.DockStyle.Fill;
+            this.bwr.Location = new System.Drawing.Point(586, 0);
+            this.bwr.Name = global::A.W.A(32396);
+            this.bwr.Size = new System.Drawing.Size(428, 131);
+            this.bwr.TabIndex = 2;
+            // 
+            // cbq
+            // 
+            this.cbq.Anchor = System.Windows.Forms.AnchorStyles.Top;
+            this.cbq.Location = new System.Drawing.Point(324, 65);
+            this.cbq.Name = global::A.W.A(32425);
+            this.cbq.Size = new System.Drawing.Size(48, 24);
+            this.cbq.TabIndex = 153;
+            this.cbq.Tag = global::A.W.A(125684);
+            // 
+            // cbr
+            // 
+            this.cbr.Location = new System.Drawing.Point(3, 65);
+            this.cbr.Name = global::A.W.A(32476);
+            this.cbr.Size = new System.Drawing.Size(66, 19);
+            this.cbr.TabIndex = 154;
+            this.cbr.Tag = global::A.W.A(125684);
+            this.cbr.Text = global::A.W.A(32529);
+            this.cbr.WrapText = false;
+            // 
+            // bwy
+            // 
+            this.bwy.Anchor = System.Windows.Forms.AnchorStyles.Top;
+            this.bwy.Location = new System.Drawing.Point(324, 45);
+            this.bwy.Name = global::A.W.A(32614);
+            this.bwy.Size = new System.Drawing.Size(48, 24);
+            this.bwy.TabIndex = 1;
+            this.bwy.Tag = global::A.W.A(125684);
+            // 
+            // bwu
+            // 
+            this.bwu.Anchor = System.Windows.Forms.AnchorStyles.Top;
+            this.bwu.Location = new System.Drawing.Point(324, 26);
+            this.bwu.Name = global::A.W.A(32665);
+            this.bwu.Size = new System.Drawing.Size(48, 24);
+            this.bwu.TabIndex = 2;
+            this.bwu.Tag = global::A.W.A(125684);
+            // 
+            // bwv
+            // 
+            this.bwv.Location = new System.Drawing.Point(3, 26);
+            this.bwv.Name = global::A.W.A(32708);
+            this.bwv.Size = new System.Drawing.Size(109, 19);
+            this.bwv.TabIndex = 149;
+            this.bwv.Tag = global::A.W.A(125684);
+            this.bwv.Text = global::A.W.A(32753);
+            this.bwv.WrapText = false;
+            // 
+            // bwz
+            // 
+            this.bwz.Location = new System.Drawing.Point(3, 45);
+            this.bwz.Name = global::A.W.A(32830);
+            this.bwz.Size = new System.Drawing.Size(66, 19);
+            this.bwz.TabIndex = 152;
+            this.bwz.Tag = global::A.W.A(125684);
+            this.bwz.Text = global::A.W.A(32883);
+            this.bwz.WrapText = false;
+            // 
+            // bxe
+            // 
+            this.bxe.Anchor = System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Left | System.Windows.Forms.AnchorStyles.Right;
+            this.bxe.Checked = true;
+            this.bxe.CheckState = System.Windows.Forms.CheckState.Checked;
+            this.bxe.Location = new System.Drawing.Point(3, 83);
+            this.bxe.Name = global::A.W.A(32968);
+            this.bxe.Size = new System.Drawing.Size(405, 19);
+            this.bxe.TabIndex = 0;
+            this.bxe.Tag = global::A.W.A(125684);
+            this.bxe.Text = global::A.W.A(32985);
+            // 
+            // byx
+            // 
+            this.byx.GZEnabled = true;
+            this.byx.GZReadOnly = false;
+            this.byx.Location = new System.Drawing.Point(120, 0);
+            this.byx.Name = global::A.W.A(9640);
+            this.byx.Size = new System.Drawing.Size(149, 24);
+            this.byx.TabIndex = 150;
+            this.byx.Visible = false;
+            // 
+            // bwq
+            // 
+            this.bwq.BackColor = System.Drawing.SystemColors.Control;
+            this.bwq.Controls.Add(this.bxa);
+            this.bwq.Controls.Add(this.bxb);
+            this.bwq.Controls.Add(this.bxc);
+            this.bwq.Controls.Add(this.bxd);
+            this.bwq.Controls.Add(this.bwx);
+            this.bwq.Controls.Add(this.bww);
+            this.bwq.Dock = System.Windows.Forms.DockStyle.Left;
+            this.bwq.Location = new System.Drawing.Point(278, 0);
+            this.bwq.Name = global::A.W.A(33036);
+            this.bwq.Size = new System.Drawing.Size(308, 131);
+            this.bwq.TabIndex = 1;
+            // 
+            // bxa
+            // 
+            this.bxa.Anchor = System.Windows.Forms.AnchorStyles.Top;
+            this.bxa.Location = new System.Drawing.Point(202, 53);
+            this.bxa.MaxDropDownItems = 25;
+            this.bxa.Name = global::A.W.A(117567);
+            this.bxa.Size = new System.Drawing.Size(105, 24);
+            this.bxa.TabIndex = 1;
+            this.bxa.Tag = global::A.W.A(125684);
+            this.bxa.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.L);
+            // 
+            // bxb
+            // 
+            UAC.TextHAlignAsString = global::A.W.A(2655);
+            this.bxb.Appearance = UAC;
+            this.bxb.Location = new System.Drawing.Point(3, 53);
+            this.bxb.Name = global::A.W.A(172992);
+            this.bxb.Size = new System.Drawing.Size(103, 24);
+            this.bxb.TabIndex = 2;
+            this.bxb.Tag = global::A.W.A(125684);
+            this.bxb.Text = global::A.W.A(117542);
+            this.bxb.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
+            this.bxb.WrapText = false;
+            this.bxb.Click += new System.EventHandler(this.P);
+            // 
+            // bxc
+            // 
+            this.bxc.Anchor = System.Windows.Forms.AnchorStyles.Top;
+            this.bxc.Location = new System.Drawing.Point(202, 81);
+            this.bxc.Name = global::A.W.A(33067);
+            this.bxc.Size = new System.Drawing.Size(105, 24);
+            this.bxc.TabIndex = 3;
+            this.bxc.Tag = global::A.W.A(125684);
+            this.bxc.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.J);
+            // 
+            // bxd
+            // 
+            UAD.TextHAlignAsString = global::A.W.A(2655);
+            this.bxd.Appearance = UAD;
+            this.bxd.Location = new System.Drawing.Point(3, 77);
+            this.bxd.Name = global::A.W.A(33110);
+            this.bxd.Size = new System.Drawing.Size(103, 25);
+            this.bxd.TabIndex = 4;
+            this.bxd.Tag = global::A.W.A(125684);
+            this.bxd.Text = global::A.W.A(33155);
+            this.bxd.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
+            this.bxd.WrapText = false;
+            this.bxd.Click += new System.EventHandler(this.Q);
+            // 
+            // bwx
+            // 
+            this.bwx.Anchor = System.Windows.Forms.AnchorStyles.Top;
+            UAE.BackGradientStyle = Infragistics.Win.GradientStyle.None;
+            this.bwx.Appearance = UAE;
+            this.bwx.Location = new System.Drawing.Point(202, 28);
+            this.bwx.Name = global::A.W.A(33200);
+            this.bwx.Size = new System.Drawing.Size(105, 24);
+            this.bwx.TabIndex = 0;
+            this.bwx.Tag = global::A.W.A(173017);
+            // 
+            // bww
+            // 
+            this.bww.Location = new System.Drawing.Point(3, 28);
+            this.bww.Name = global::A.W.A(33219);
+            this.bww.Size = new System.Drawing.Size(199, 18);
+            this.bww.TabIndex = 153;
+            this.bww.Tag = global::A.W.A(173017);
+            this.bww.Text = global::A.W.A(33240);
+            this.bww.WrapText = false;
+            // 
+            // bwp
+            // 
+            this.bwp.AutoScroll = true;
+            this.bwp.Controls.Add(this.cce);
+            this.bwp.Controls.Add(this.cbu);
+            this.bwp.Controls.Add(this.cbx);
+            this.bwp.Controls.Add(this.cby);
+            this.bwp.Controls.Add(this.cbw);
+            this.bwp.Controls.Add(this.cbv);
+            this.bwp.Controls.Add(this.byh);
+            this.bwp.Controls.Add(this.bws);
+            this.bwp.Controls.Add(this.bwt);
+            this.bwp.Dock = System.Windows.Forms.DockStyle.Left;
+            this.bwp.Location = new System.Drawing.Point(0, 0);
+            this.bwp.Name = global::A.W.A(33293);
+            this.bwp.Size = new System.Drawing.Size(278, 131);
+            this.bwp.TabIndex = 0;
+            // 
+            // cce
+            // 
+            this.cce.Anchor = System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Left | System.Windows.Forms.AnchorStyles.Right;
+            this.cce.Checked = true;
+            this.cce.CheckState = System.Windows.Forms.CheckState.Checked;
+            this.cce.Location = new System.Drawing.Point(6, 84);
+            this.cce.Name = global::A.W.A(173020);
+            this.cce.Size = new System.Drawing.Size(224, 19);
+            this.cce.TabIndex = 158;
+            this.cce.Tag = global::A.W.A(173017);
+            this.cce.Text = global::A.W.A(173061);
+            this.cce.Visible = false;
+            // 
+            // cbu
+            // 
+            this.cbu.Anchor = System.Windows.Forms.AnchorStyles.Top;
+            UAF.BackGradientStyle = Infragistics.Win.GradientStyle.None;
+            this.cbu.Appearance = UAF;
+            this.cbu.Location = new System.Drawing.Point(201, 26);
+            this.cbu.Name = global::A.W.A(33320);
+            this.cbu.Size = new System.Drawing.Size(74, 24);
+            this.cbu.TabIndex = 154;
+            this.cbu.Visible = false;
+            // 
+            // cbx
+            // 
+            this.cbx.AllowEmptySelection = false;
+            this.cbx.Anchor = System.Windows.Forms.AnchorStyles.Top;
+            this.cbx.Location = new System.Drawing.Point(195, 53);
+            this.cbx.Name = global::A.W.A(6365);
+            this.cbx.Size = new System.Drawing.Size(80, 24);
+            this.cbx.TabIndex = 156;
+            this.cbx.Visible = false;
+            this.cbx.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.M);
+            // 
+            // cby
+            // 
+            this.cby.Anchor = System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Left | System.Windows.Forms.AnchorStyles.Right;
+            this.cby.Location = new System.Drawing.Point(6, 61);
+            this.cby.Name = global::A.W.A(6382);
+            this.cby.Size = new System.Drawing.Size(120, 16);
+            this.cby.TabIndex = 157;
+            this.cby.Tag = global::A.W.A(7011);
+            this.cby.Text = global::A.W.A(6405);
+            this.cby.Visible = false;
+            this.cby.WrapText = false;
+            // 
+            // cbw
+            // 
+            this.cbw.Font = new System.Drawing.Font(global::A.W.A(12177), 11F, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
+            this.cbw.Location = new System.Drawing.Point(6, 3);
+            this.cbw.Name = global::A.W.A(6828);
+            this.cbw.Size = new System.Drawing.Size(263, 21);
+            this.cbw.TabIndex = 151;
+            this.cbw.Tag = global::A.W.A(7011);
+            this.cbw.Text = global::A.W.A(33363);
+            this.cbw.Visible = false;
+            // 
+            // cbv
+            // 
+            this.cbv.Location = new System.Drawing.Point(6, 26);
+            this.cbv.Name = global::A.W.A(33446);
+            this.cbv.Size = new System.Drawing.Size(165, 18);
+            this.cbv.TabIndex = 155;
+            this.cbv.Tag = global::A.W.A(7011);
+            this.cbv.Text = global::A.W.A(33491);
+            this.cbv.Visible = false;
+            this.cbv.WrapText = false;
+            // 
+            // byh
+            // 
+            this.byh.Location = new System.Drawing.Point(-67, -120);
+            this.byh.Name = global::A.W.A(1614);
+            this.byh.Size = new System.Drawing.Size(67, 120);
+            this.byh.TabIndex = 148;
+            // 
+            // bws
+            // 
+            this.bws.Anchor = System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Left | System.Windows.Forms.AnchorStyles.Right;
+            this.bws.Font = new System.Drawing.Font(global::A.W.A(12177), 8.25F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
+            this.bws.Location = new System.Drawing.Point(3, 28);
+            this.bws.Multiline = true;
+            this.bws.Name = global::A.W.A(33568);
+            this.bws.ReadOnly = true;
+            this.bws.Scrollbars = System.Windows.Forms.ScrollBars.Vertical;
+            this.bws.Size = new System.Drawing.Size(273, 74);
+            this.bws.TabIndex = 147;
+            this.bws.Enter += new System.EventHandler(this.T);
+            this.bws.Leave += new System.EventHandler(this.U);
+            // 
+            // bwt
+            // 
+            this.bwt.Anchor = System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Left | System.Windows.Forms.AnchorStyles.Right;
+            UAG.TextHAlignAsString = global::A.W.A(2655);
+            this.bwt.Appearance = UAG;
+            this.bwt.ButtonStyle = Infragistics.Win.UIElementButtonStyle.ButtonSoft;
+            this.bwt.Location = new System.Drawing.Point(3, 0);
+            this.bwt.Name = global::A.W.A(10373);
+            this.bwt.Size = new System.Drawing.Size(273, 24);
+            this.bwt.TabIndex = 146;
+            this.bwt.Tag = global::A.W.A(173017);
+            this.bwt.Text = global::A.W.A(10396);
+            this.bwt.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
+            this.bwt.WrapText = false;
+            this.bwt.Click += new System.EventHandler(this.O);
+            // 
+            // bwc
+            // 
+            this.bwc.Controls.Add(this.bxh);
+            this.bwc.Controls.Add(this.bxg);
+            this.bwc.Controls.Add(this.bxf);
+            this.bwc.Dock = System.Windows.Forms.DockStyle.Top;
+            this.bwc.Location = new System.Drawing.Point(0, 131);
+            this.bwc.Name = global::A.W.A(33589);
+            this.bwc.Size = new System.Drawing.Size(1014, 82);
+            this.bwc.TabIndex = 2;
+            this.bwc.Visible = false;
+            this.bwc.SizeChanged += new System.EventHandler(this.W);
+            // 
+            // bxh
+            // 
+            this.bxh.BackColor = System.Drawing.SystemColors.Control;
+            this.bxh.Controls.Add(this.ccd);
+            this.bxh.Controls.Add(this.cai);
+            this.bxh.Controls.Add(this.cah);
+            this.bxh.Dock = System.Windows.Forms.DockStyle.Fill;
+            this.bxh.Location = new System.Drawing.Point(586, 0);
+            this.bxh.Name = global::A.W.A(33610);
+            this.bxh.Size = new System.Drawing.Size(428, 82);
+            this.bxh.TabIndex = 2;
+            // 
+            // ccd
+            // 
+            this.ccd.BackColor = System.Drawing.SystemColors.Control;
+            this.ccd.BackColorInternal = System.Drawing.SystemColors.Control;
+            this.ccd.Checked = true;
+            this.ccd.CheckState = System.Windows.Forms.CheckState.Checked;
+            this.ccd.Location = new System.Drawing.Point(6, 22);
+            this.ccd.Name = global::A.W.A(33641);
+            this.ccd.Size = new System.Drawing.Size(148, 18);
+            this.ccd.TabIndex = 155;
+            this.ccd.TabStop = false;
+            this.ccd.Tag = global::A.W.A(173017);
+            this.ccd.Text = global::A.W.A(33658);
+            this.ccd.CheckedChanged += new System.EventHandler(this.WB);
+            // 
+            // cai
+            // 
+            this.cai.Checked = true;
+            this.cai.CheckState = System.Windows.Forms.CheckState.Checked;
+            this.cai.Location = new System.Drawing.Point(3, 23);
+            this.cai.Name = global::A.W.A(33709);
+            this.cai.Size = new System.Drawing.Size(151, 18);
+            this.cai.TabIndex = 154;
+            this.cai.TabStop = false;
+            this.cai.Tag = global::A.W.A(173017);
+            this.cai.Text = global::A.W.A(33658);
+            this.cai.CheckedChanged += new System.EventHandler(this.XB);
+            // 
+            // cah
+            // 
+            this.cah.Checked = true;
+            this.cah.CheckState = System.Windows.Forms.CheckState.Checked;
+            this.cah.Location = new System.Drawing.Point(5, 0);
+            this.cah.Name = global::A.W.A(33726);
+            this.cah.Size = new System.Drawing.Size(149, 18);
+            this.cah.TabIndex = 153;
+            this.cah.Tag = global::A.W.A(125684);
+            this.cah.Text = global::A.W.A(33763);
+            this.cah.CheckedChanged += new System.EventHandler(this.VB);
+            // 
+            // bxg
+            // 
+            this.bxg.BackColor = System.Drawing.SystemColors.Control;
+            this.bxg.Controls.Add(this.bxm);
+            this.bxg.Controls.Add(this.bxn);
+            this.bxg.Controls.Add(this.bxk);
+            this.bxg.Controls.Add(this.bxl);
+            this.bxg.Dock = System.Windows.Forms.DockStyle.Left;
+            this.bxg.Location = new System.Drawing.Point(278, 0);
+            this.bxg.Name = global::A.W.A(33834);
+            this.bxg.Size = new System.Drawing.Size(308, 82);
+            this.bxg.TabIndex = 1;
+            // 
+            // bxm
+            // 
+            this.bxm.Anchor = System.Windows.Forms.AnchorStyles.Top;
+            this.bxm.Location = new System.Drawing.Point(240, 0);
+            this.bxm.Name = global::A.W.A(33998);
+            this.bxm.Size = new System.Drawing.Size(67, 24);
+            this.bxm.TabIndex = 0;
+            this.bxm.Tag = global::A.W.A(125684);
+            // 
+            // bxn
+            // 
+            this.bxn.Location = new System.Drawing.Point(3, 0);
+            this.bxn.Name = global::A.W.A(34029);
+            this.bxn.Size = new System.Drawing.Size(218, 18);
+            this.bxn.TabIndex = 143;
+            this.bxn.Tag = global::A.W.A(125684);
+            this.bxn.Text = global::A.W.A(34062);
+            this.bxn.WrapText = false;
+            // 
+            // bxk
+            // 
+            this.bxk.Location = new System.Drawing.Point(3, 41);
+            this.bxk.Name = global::A.W.A(33867);
+            this.bxk.Size = new System.Drawing.Size(208, 18);
+            this.bxk.TabIndex = 144;
+            this.bxk.Tag = global::A.W.A(125684);
+            this.bxk.Text = global::A.W.A(33896);
+            this.bxk.WrapText = false;
+            // 
+            // bxl
+            // 
+            this.bxl.Anchor = System.Windows.Forms.AnchorStyles.Top;
+            this.bxl.GZEnabled = true;
+            this.bxl.GZReadOnly = false;
+            this.bxl.Location = new System.Drawing.Point(240, 41);
+            this.bxl.Name = global::A.W.A(33971);
+            this.bxl.Size = new System.Drawing.Size(65, 24);
+            this.bxl.TabIndex = 1;
+            this.bxl.Tag = global::A.W.A(125684);
+            // 
+            // bxf
+            // 
+            this.bxf.BackColor = System.Drawing.SystemColors.Control;
+            this.bxf.Controls.Add(this.car);
+            this.bxf.Controls.Add(this.cas);
+            this.bxf.Controls.Add(this.bxi);
+            this.bxf.Controls.Add(this.bxj);
+            this.bxf.Dock = System.Windows.Forms.DockStyle.Left;
+            this.bxf.Location = new System.Drawing.Point(0, 0);
+            this.bxf.Name = global::A.W.A(34141);
+            this.bxf.Size = new System.Drawing.Size(278, 82);
+            this.bxf.TabIndex = 0;
+            // 
+            // car
+            // 
+            this.car.Location = new System.Drawing.Point(3, 41);
+            this.car.Name = global::A.W.A(173136);
+            this.car.Size = new System.Drawing.Size(189, 18);
+            this.car.TabIndex = 146;
+            this.car.Tag = global::A.W.A(125684);
+            this.car.Text = global::A.W.A(173165);
+            this.car.WrapText = false;
+            // 
+            // cas
+            // 
+            this.cas.Anchor = System.Windows.Forms.AnchorStyles.Top;
+            this.cas.GZEnabled = true;
+            this.cas.GZReadOnly = false;
+            this.cas.Location = new System.Drawing.Point(211, 41);
+            this.cas.Name = global::A.W.A(173240);
+            this.cas.Size = new System.Drawing.Size(67, 24);
+            this.cas.TabIndex = 145;
+            this.cas.Tag = global::A.W.A(125684);
+            // 
+            // bxi
+            // 
+            this.bxi.Anchor = System.Windows.Forms.AnchorStyles.Top;
+            this.bxi.AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
+            this.bxi.Location = new System.Drawing.Point(173, 0);
+            this.bxi.Name = global::A.W.A(34170);
+            this.bxi.Size = new System.Drawing.Size(105, 24);
+            this.bxi.TabIndex = 0;
+            this.bxi.Tag = global::A.W.A(125684);
+            this.bxi.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.N);
+            // 
+            // bxj
+            // 
+            UAH.TextHAlignAsString = global::A.W.A(2655);
+            this.bxj.Appearance = UAH;
+            this.bxj.Location = new System.Drawing.Point(3, 0);
+            this.bxj.Name = global::A.W.A(34209);
+            this.bxj.Size = new System.Drawing.Size(103, 24);
+            this.bxj.TabIndex = 1;
+            this.bxj.Tag = global::A.W.A(125684);
+            this.bxj.Text = global::A.W.A(34250);
+            this.bxj.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
+            this.bxj.WrapText = false;
+            this.bxj.Click += new System.EventHandler(this.R);
+            // 
+            // bwd
+            // 
+            this.bwd.Controls.Add(this.byl);
+            this.bwd.Controls.Add(this.byk);
+            this.bwd.Controls.Add(this.byj);
+            this.bwd.Dock = System.Windows.Forms.DockStyle.Top;
+            this.bwd.Location = new System.Drawing.Point(0, 213);
+            this.bwd.Name = global::A.W.A(173267);
+            this.bwd.Size = new System.Drawing.Size(1014, 136);
+            this.bwd.TabIndex = 3;
+            this.bwd.Visible = false;
+            this.bwd.SizeChanged += new System.EventHandler(this.X);
+            // 
+            // byl
+            // 
+            this.byl.BackColor = System.Drawing.SystemColors.Control;
+            this.byl.Controls.Add(this.cak);
+            this.byl.Controls.Add(this.byp);
+            this.byl.Controls.Add(this.cal);
+            this.byl.Controls.Add(this.byo);
+            this.byl.Dock = System.Windows.Forms.DockStyle.Fill;
+            this.byl.Location = new System.Drawing.Point(586, 0);
+            this.byl.Name = global::A.W.A(173284);
+            this.byl.Size = new System.Drawing.Size(428, 136);
+            this.byl.TabIndex = 148;
+            // 
+            // cak
+            // 
+            this.cak.Location = new System.Drawing.Point(5, 0);
+            this.cak.Name = global::A.W.A(173311);
+            this.cak.Size = new System.Drawing.Size(245, 18);
+            this.cak.TabIndex = 150;
+            this.cak.Tag = global::A.W.A(125684);
+            this.cak.Text = global::A.W.A(173350);
+            this.cak.WrapText = false;
+            // 
+            // byp
+            // 
+            this.byp.Anchor = System.Windows.Forms.AnchorStyles.Top;
+            this.byp.GZEnabled = true;
+            this.byp.GZReadOnly = false;
+            this.byp.Location = new System.Drawing.Point(334, 0);
+            this.byp.Name = global::A.W.A(173431);
+            this.byp.Size = new System.Drawing.Size(48, 24);
+            this.byp.TabIndex = 149;
+            this.byp.Tag = global::A.W.A(125684);
+            // 
+            // cal
+            // 
+            this.cal.Location = new System.Drawing.Point(3, 28);
+            this.cal.Name = global::A.W.A(173468);
+            this.cal.Size = new System.Drawing.Size(256, 18);
+            this.cal.TabIndex = 148;
+            this.cal.Tag = global::A.W.A(125684);
+            this.cal.Text = global::A.W.A(173503);
+            this.cal.WrapText = false;
+            // 
+            // byo
+            // 
+            this.byo.Anchor = System.Windows.Forms.AnchorStyles.Top;
+            this.byo.GZEnabled = true;
+            this.byo.GZReadOnly = false;
+            this.byo.Location = new System.Drawing.Point(334, 28);
+            this.byo.Name = global::A.W.A(173580);
+            this.byo.Size = new System.Drawing.Size(48, 24);
+            this.byo.TabIndex = 147;
+            this.byo.Tag = global::A.W.A(125684);
+            // 
+            // byk
+            // 
+            this.byk.BackColor = System.Drawing.SystemColors.Control;
+            this.byk.Controls.Add(this.cax);
+            this.byk.Controls.Add(this.cam);
+            this.byk.Controls.Add(this.byn);
+            this.byk.Controls.Add(this.can);
+            this.byk.Controls.Add(this.bym);
+            this.byk.Controls.Add(this.caw);
+            this.byk.Dock = System.Windows.Forms.DockStyle.Left;
+            this.byk.Location = new System.Drawing.Point(278, 0);
+            this.byk.Name = global::A.W.A(173613);
+            this.byk.Size = new System.Drawing.Size(308, 136);
+            this.byk.TabIndex = 147;
+            // 
+            // cax
+            // 
+            this.cax.Location = new System.Drawing.Point(3, 74);
+            this.cax.Name = global::A.W.A(125633);
+            this.cax.Size = new System.Drawing.Size(229, 18);
+            this.cax.TabIndex = 150;
+            this.cax.Tag = global::A.W.A(125684);
+            this.cax.Text = global::A.W.A(125687);
+            this.cax.WrapText = false;
+            // 
+            // cam
+            // 
+            this.cam.Location = new System.Drawing.Point(3, 28);
+            this.cam.Name = global::A.W.A(173642);
+            this.cam.Size = new System.Drawing.Size(218, 18);
+            this.cam.TabIndex = 148;
+            this.cam.Tag = global::A.W.A(125684);
+            this.cam.Text = global::A.W.A(173675);
+            this.cam.WrapText = false;
+            // 
+            // byn
+            // 
+            this.byn.Anchor = System.Windows.Forms.AnchorStyles.Top;
+            this.byn.GZEnabled = true;
+            this.byn.GZReadOnly = false;
+            this.byn.Location = new System.Drawing.Point(240, 28);
+            this.byn.Name = global::A.W.A(173750);
+            this.byn.Size = new System.Drawing.Size(67, 24);
+            this.byn.TabIndex = 147;
+            this.byn.Tag = global::A.W.A(125684);
+            // 
+            // can
+            // 
+            this.can.Location = new System.Drawing.Point(3, 0);
+            this.can.Name = global::A.W.A(173781);
+            this.can.Size = new System.Drawing.Size(205, 18);
+            this.can.TabIndex = 146;
+            this.can.Tag = global::A.W.A(125684);
+            this.can.Text = global::A.W.A(173812);
+            this.can.WrapText = false;
+            // 
+            // bym
+            // 
+            this.bym.Anchor = System.Windows.Forms.AnchorStyles.Top;
+            this.bym.GZEnabled = true;
+            this.bym.GZReadOnly = false;
+            this.bym.Location = new System.Drawing.Point(240, 0);
+            this.bym.Name = global::A.W.A(173885);
+            this.bym.Size = new System.Drawing.Size(67, 24);
+            this.bym.TabIndex = 145;
+            this.bym.Tag = global::A.W.A(125684);
+            // 
+            // caw
+            // 
+            this.caw.Anchor = System.Windows.Forms.AnchorStyles.Top;
+            this.caw.AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
+            this.caw.LimitToList = true;
+            this.caw.Location = new System.Drawing.Point(240, 74);
+            this.caw.MaxDropDownItems = 25;
+            this.caw.Name = global::A.W.A(125766);
+            this.caw.Size = new System.Drawing.Size(67, 24);
+            this.caw.SortStyle = Infragistics.Win.ValueListSortStyle.Ascending;
+            this.caw.TabIndex = 149;
+            this.caw.Tag = global::A.W.A(125684);
+            // 
+            // byj
+            // 
+            this.byj.AutoScroll = true;
+            this.byj.BackColor = System.Drawing.SystemColors.Control;
+            this.byj.Controls.Add(this.cao);
+            this.byj.Controls.Add(this.byq);
+            this.byj.Controls.Add(this.cap);
+            this.byj.Controls.Add(this.byi);
+            this.byj.Dock = System.Windows.Forms.DockStyle.Left;
+            this.byj.Location = new System.Drawing.Point(0, 0);
+            this.byj.Name = global::A.W.A(173914);
+            this.byj.Size = new System.Drawing.Size(278, 136);
+            this.byj.TabIndex = 146;
+            // 
+            // cao
+            // 
+            this.cao.Location = new System.Drawing.Point(3, 0);
+            this.cao.Name = global::A.W.A(173939);
+            this.cao.Size = new System.Drawing.Size(208, 18);
+            this.cao.TabIndex = 150;
+            this.cao.Tag = global::A.W.A(125684);
+            this.cao.Text = global::A.W.A(173970);
+            this.cao.WrapText = false;
+            // 
+            // byq
+            // 
+            this.byq.Anchor = System.Windows.Forms.AnchorStyles.Top;
+            this.byq.AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
+            this.byq.LimitToList = true;
+            this.byq.Location = new System.Drawing.Point(230, 0);
+            this.byq.Name = global::A.W.A(174043);
+            this.byq.Size = new System.Drawing.Size(48, 24);
+            this.byq.TabIndex = 149;
+            this.byq.Tag = global::A.W.A(125684);
+            this.byq.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.O);
+            // 
+            // cap
+            // 
+            this.cap.Anchor = System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Left | System.Windows.Forms.AnchorStyles.Right;
+            this.cap.Location = new System.Drawing.Point(3, 28);
+            this.cap.Name = global::A.W.A(174072);
+            this.cap.Size = new System.Drawing.Size(273, 18);
+            this.cap.TabIndex = 145;
+            this.cap.Tag = global::A.W.A(125684);
+            this.cap.Text = global::A.W.A(174103);
+            this.cap.WrapText = false;
+            // 
+            // byi
+            // 
+            this.byi.AcceptsReturn = true;
+            this.byi.Anchor = System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Left | System.Windows.Forms.AnchorStyles.Right;
+            this.byi.Location = new System.Drawing.Point(3, 46);
+            this.byi.Multiline = true;
+            this.byi.Name = global::A.W.A(174176);
+            this.byi.Scrollbars = System.Windows.Forms.ScrollBars.Vertical;
+            this.byi.Size = new System.Drawing.Size(273, 65);
+            this.byi.TabIndex = 144;
+            this.byi.Tag = global::A.W.A(125684);
+            // 
+            // bwe
+            // 
+            this.bwe.Controls.Add(this.caz);
+            this.bwe.Controls.Add(this.cbo);
+            this.bwe.Controls.Add(this.cay);
+            this.bwe.Dock = System.Windows.Forms.DockStyle.Top;
+            this.bwe.Location = new System.Drawing.Point(0, 349);
+            this.bwe.Name = global::A.W.A(174205);
+            this.bwe.Size = new System.Drawing.Size(1014, 153);
+            this.bwe.TabIndex = 4;
+            this.bwe.Visible = false;
+            this.bwe.SizeChanged += new System.EventHandler(this.Y);
+            // 
+            // caz
+            // 
+            this.caz.Controls.Add(this.cbm);
+            this.caz.Controls.Add(this.cbn);
+            this.caz.Dock = System.Windows.Forms.DockStyle.Fill;
+            this.caz.Location = new System.Drawing.Point(586, 0);
+            this.caz.Name = global::A.W.A(174216);
+            this.caz.Size = new System.Drawing.Size(428, 153);
+            this.caz.TabIndex = 2;
+            // 
+            // cbm
+            // 
+            this.cbm.Anchor = System.Windows.Forms.AnchorStyles.Top;
+            this.cbm.AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
+            UAJ.BackColor = System.Drawing.SystemColors.GrayText;
+            UAI.Appearance = UAJ;
+            UAI.DataValue = new System.Guid(global::A.W.A(10217));
+            UAI.DisplayText = "";
+            this.cbm.Items.AddRange(new Infragistics.Win.ValueListItem[] {
+            UAI});
+            this.cbm.LimitToList = true;
+            this.cbm.Location = new System.Drawing.Point(276, 9);
+            this.cbm.MaxDropDownItems = 25;
+            this.cbm.Name = global::A.W.A(174237);
+            this.cbm.Size = new System.Drawing.Size(106, 24);
+            this.cbm.SortStyle = Infragistics.Win.ValueListSortStyle.Ascending;
+            this.cbm.TabIndex = 2;
+            this.cbm.Tag = global::A.W.A(125684);
+            this.cbm.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.K);
+            // 
+            // cbn
+            // 
+            UAK.TextHAlignAsString = global::A.W.A(2655);
+            this.cbn.Appearance = UAK;
+            this.cbn.Location = new System.Drawing.Point(3, 9);
+            this.cbn.Name = global::A.W.A(174280);
+            this.cbn.Size = new System.Drawing.Size(103, 25);
+            this.cbn.TabIndex = 3;
+            this.cbn.Tag = global::A.W.A(125684);
+            this.cbn.Text = global::A.W.A(34250);
+            this.cbn.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
+            this.cbn.WrapText = false;
+            this.cbn.Click += new System.EventHandler(this.S);
+            // 
+            // cbo
+            // 
+            this.cbo.Controls.Add(this.cbk);
+            this.cbo.Controls.Add(this.cbl);
+            this.cbo.Controls.Add(this.cbp);
+            this.cbo.Controls.Add(this.cbj);
+            this.cbo.Controls.Add(this.cbi);
+            this.cbo.Controls.Add(this.cbh);
+            this.cbo.Dock = System.Windows.Forms.DockStyle.Left;
+            this.cbo.Location = new System.Drawing.Point(278, 0);
+            this.cbo.Name = global::A.W.A(174325);
+            this.cbo.Size = new System.Drawing.Size(308, 153);
+            this.cbo.TabIndex = 1;
+            // 
+            // cbk
+            // 
+            this.cbk.Location = new System.Drawing.Point(3, 99);
+            this.cbk.Name = global::A.W.A(174348);
+            this.cbk.Size = new System.Drawing.Size(208, 19);
+            this.cbk.TabIndex = 160;
+            this.cbk.Tag = global::A.W.A(125684);
+            this.cbk.Text = global::A.W.A(174395);
+            this.cbk.WrapText = false;
+            // 
+            // cbl
+            // 
+            this.cbl.Anchor = System.Windows.Forms.AnchorStyles.Top;
+            this.cbl.GZEnabled = true;
+            this.cbl.GZReadOnly = false;
+            this.cbl.Location = new System.Drawing.Point(240, 102);
+            this.cbl.Name = global::A.W.A(174512);
+            this.cbl.Size = new System.Drawing.Size(67, 24);
+            this.cbl.TabIndex = 159;
+            this.cbl.Tag = global::A.W.A(125684);
+            // 
+            // cbp
+            // 
+            this.cbp.Location = new System.Drawing.Point(3, 55);
+            this.cbp.Name = global::A.W.A(174557);
+            this.cbp.Size = new System.Drawing.Size(208, 19);
+            this.cbp.TabIndex = 158;
+            this.cbp.Tag = global::A.W.A(125684);
+            this.cbp.Text = global::A.W.A(174598);
+            this.cbp.WrapText = false;
+            // 
+            // cbj
+            // 
+            this.cbj.Anchor = System.Windows.Forms.AnchorStyles.Top;
+            this.cbj.GZEnabled = true;
+            this.cbj.GZReadOnly = false;
+            this.cbj.Location = new System.Drawing.Point(240, 55);
+            this.cbj.Name = global::A.W.A(174709);
+            this.cbj.Size = new System.Drawing.Size(67, 24);
+            this.cbj.TabIndex = 157;
+            this.cbj.Tag = global::A.W.A(125684);
+            // 
+            // cbi
+            // 
+            this.cbi.Location = new System.Drawing.Point(3, 9);
+            this.cbi.Name = global::A.W.A(174748);
+            this.cbi.Size = new System.Drawing.Size(199, 19);
+            this.cbi.TabIndex = 156;
+            this.cbi.Tag = global::A.W.A(125684);
+            this.cbi.Text = global::A.W.A(174783);
+            this.cbi.WrapText = false;
+            // 
+            // cbh
+            // 
+            this.cbh.Location = new System.Drawing.Point(221, 9);
+            this.cbh.Name = global::A.W.A(174888);
+            this.cbh.Size = new System.Drawing.Size(86, 24);
+            this.cbh.TabIndex = 155;
+            this.cbh.Tag = global::A.W.A(125684);
+            // 
+            // cay
+            // 
+            this.cay.Controls.Add(this.cbg);
+            this.cay.Controls.Add(this.cbd);
+            this.cay.Controls.Add(this.cbe);
+            this.cay.Controls.Add(this.cbf);
+            this.cay.Controls.Add(this.cba);
+            this.cay.Controls.Add(this.cbb);
+            this.cay.Controls.Add(this.cbc);
+            this.cay.Dock = System.Windows.Forms.DockStyle.Left;
+            this.cay.Location = new System.Drawing.Point(0, 0);
+            this.cay.Name = global::A.W.A(174921);
+            this.cay.Size = new System.Drawing.Size(278, 153);
+            this.cay.TabIndex = 0;
+            // 
+            // cbg
+            // 
+            this.cbg.Anchor = System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Left | System.Windows.Forms.AnchorStyles.Right;
+            this.cbg.Checked = true;
+            this.cbg.CheckState = System.Windows.Forms.CheckState.Checked;
+            this.cbg.Location = new System.Drawing.Point(3, 9);
+            this.cbg.Name = global::A.W.A(174940);
+            this.cbg.Size = new System.Drawing.Size(275, 19);
+            this.cbg.TabIndex = 159;
+            this.cbg.Tag = global::A.W.A(125684);
+            this.cbg.Text = global::A.W.A(174961);
+            // 
+            // cbd
+            // 
+            this.cbd.Location = new System.Drawing.Point(3, 83);
+            this.cbd.Name = global::A.W.A(175054);
+            this.cbd.Size = new System.Drawing.Size(266, 19);
+            this.cbd.TabIndex = 158;
+            this.cbd.Tag = global::A.W.A(125684);
+            this.cbd.Text = global::A.W.A(175091);
+            this.cbd.WrapText = false;
+            // 
+            // cbe
+            // 
+            this.cbe.Location = new System.Drawing.Point(96, 102);
+            this.cbe.Name = global::A.W.A(175198);
+            this.cbe.Size = new System.Drawing.Size(173, 24);
+            this.cbe.TabIndex = 157;
+            this.cbe.Tag = global::A.W.A(125684);
+            // 
+            // cbf
+            // 
+            this.cbf.Location = new System.Drawing.Point(3, 102);
+            this.cbf.MinValue = 0;
+            this.cbf.Name = global::A.W.A(175241);
+            this.cbf.PromptChar = ' ';
+            this.cbf.Size = new System.Drawing.Size(83, 24);
+            this.cbf.TabIndex = 156;
+            this.cbf.Tag = global::A.W.A(125684);
+            // 
+            // cba
+            // 
+            this.cba.Location = new System.Drawing.Point(3, 37);
+            this.cba.Name = global::A.W.A(175276);
+            this.cba.Size = new System.Drawing.Size(266, 18);
+            this.cba.TabIndex = 155;
+            this.cba.Tag = global::A.W.A(125684);
+            this.cba.Text = global::A.W.A(175311);
+            this.cba.WrapText = false;
+            // 
+            // cbb
+            // 
+            this.cbb.Location = new System.Drawing.Point(96, 55);
+            this.cbb.Name = global::A.W.A(175416);
+            this.cbb.Size = new System.Drawing.Size(173, 24);
+            this.cbb.TabIndex = 154;
+            this.cbb.Tag = global::A.W.A(125684);
+            // 
+            // cbc
+            // 
+            this.cbc.Location = new System.Drawing.Point(3, 55);
+            this.cbc.MinValue = 0;
+            this.cbc.Name = global::A.W.A(175457);
+            this.cbc.PromptChar = ' ';
+            this.cbc.Size = new System.Drawing.Size(83, 24);
+            this.cbc.TabIndex = 152;
+            this.cbc.Tag = global::A.W.A(125684);
+            // 
+            // bwf
+            // 
+            this.bwf.Controls.Add(this.bxp);
+            this.bwf.Dock = System.Windows.Forms.DockStyle.Top;
+            this.bwf.Location = new System.Drawing.Point(0, 502);
+            this.bwf.Name = global::A.W.A(34291);
+            this.bwf.Size = new System.Drawing.Size(1014, 92);
+            this.bwf.TabIndex = 5;
+            // 
+            // bxp
+            // 
+            this.bxp.Cursor = System.Windows.Forms.Cursors.Hand;
+            UAL.FontData.BoldAsString = global::A.W.A(34306);
+            UAL.TextHAlignAsString = global::A.W.A(2655);
+            this.bxp.DisplayLayout.CaptionAppearance = UAL;
+            this.bxp.DisplayLayout.Override.SelectTypeRow = Infragistics.Win.UltraWinGrid.SelectType.Single;
+            this.bxp.Dock = System.Windows.Forms.DockStyle.Fill;
+            this.bxp.Location = new System.Drawing.Point(0, 0);
+            this.bxp.Name = global::A.W.A(34315);
+            this.bxp.Size = new System.Drawing.Size(1014, 92);
+            this.bxp.TabIndex = 0;
+            this.bxp.Text = global::A.W.A(175490);
+            this.bxp.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.A);
+            this.bxp.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this.A);
+            this.bxp.AfterRowsDeleted += new System.EventHandler(this.HB);
+            this.bxp.AfterRowResize += new Infragistics.Win.UltraWinGrid.RowEventHandler(this.B);
+            this.bxp.BeforeRowActivate += new Infragistics.Win.UltraWinGrid.RowEventHandler(this.A);
+            this.bxp.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.A);
+            this.bxp.BeforeAutoSizeEdit += new Infragistics.Win.UltraWinGrid.CancelableAutoSizeEditEventHandler(this.A);
+            this.bxp.BeforeRowInsert += new Infragistics.Win.UltraWinGrid.BeforeRowInsertEventHandler(this.A);
+            this.bxp.BeforeRowsDeleted += new Infragistics.Win.UltraWinGrid.BeforeRowsDeletedEventHandler(this.A);
+            this.bxp.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this.A);
+            this.bxp.Enter += new System.EventHandler(this.QB);
+            this.bxp.MouseDown += new System.Windows.Forms.MouseEventHandler(this.A);
+            // 
+            // bwg
+            // 
+            this.bwg.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle;
+            this.bwg.Controls.Add(this.byr);
+            this.bwg.Dock = System.Windows.Forms.DockStyle.Top;
+            this.bwg.Location = new System.Drawing.Point(212, 594);
+            this.bwg.Name = global::A.W.A(175557);
+            this.bwg.Size = new System.Drawing.Size(802, 69);
+            this.bwg.TabIndex = 6;
+            this.bwg.Visible = false;
+            // 
+            // byr
+            // 
+            this.byr.Cursor = System.Windows.Forms.Cursors.Hand;
+            UAM.FontData.BoldAsString = global::A.W.A(34306);
+            UAM.TextHAlignAsString = global::A.W.A(2655);
+            this.byr.DisplayLayout.CaptionAppearance = UAM;
+            this.byr.Dock = System.Windows.Forms.DockStyle.Fill;
+            this.byr.Location = new System.Drawing.Point(0, 0);
+            this.byr.Name = global::A.W.A(34721);
+            this.byr.Size = new System.Drawing.Size(800, 67);
+            this.byr.TabIndex = 0;
+            this.byr.Text = global::A.W.A(34740);
+            this.byr.AfterCellUpdate += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.B);
+            this.byr.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.B);
+            this.byr.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this.B);
+            this.byr.AfterRowsDeleted += new System.EventHandler(this.IB);
+            this.byr.BeforeRowActivate += new Infragistics.Win.UltraWinGrid.RowEventHandler(this.C);
+            this.byr.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.D);
+            this.byr.BeforeAutoSizeEdit += new Infragistics.Win.UltraWinGrid.CancelableAutoSizeEditEventHandler(this.B);
+            this.byr.BeforeRowInsert += new Infragistics.Win.UltraWinGrid.BeforeRowInsertEventHandler(this.B);
+            this.byr.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this.B);
+            this.byr.Enter += new System.EventHandler(this.RB);
+            // 
+            // bwh
+            // 
+            this.bwh.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle;
+            this.bwh.Controls.Add(this.caq);
+            this.bwh.Controls.Add(this.byy);
+            this.bwh.Controls.Add(this.ccc);
+            this.bwh.Dock = System.Windows.Forms.DockStyle.Top;
+            this.bwh.Location = new System.Drawing.Point(212, 663);
+            this.bwh.Name = global::A.W.A(34446);
+            this.bwh.Size = new System.Drawing.Size(802, 42);
+            this.bwh.TabIndex = 7;
+            this.bwh.Visible = false;
+            this.bwh.SizeChanged += new System.EventHandler(this.ZB);
+            // 
+            // caq
+            // 
+            this.caq.Cursor = System.Windows.Forms.Cursors.Hand;
+            UAN.FontData.BoldAsString = global::A.W.A(34306);
+            UAN.TextHAlignAsString = global::A.W.A(2655);
+            this.caq.DisplayLayout.CaptionAppearance = UAN;
+            this.caq.DisplayLayout.Override.SelectTypeRow = Infragistics.Win.UltraWinGrid.SelectType.Single;
+            this.caq.Dock = System.Windows.Forms.DockStyle.Top;
+            this.caq.Location = new System.Drawing.Point(0, 134);
+            this.caq.Name = global::A.W.A(175576);
+            this.caq.Size = new System.Drawing.Size(800, 128);
+            this.caq.TabIndex = 3;
+            this.caq.Text = global::A.W.A(175609);
+            this.caq.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.H);
+            this.caq.AfterRowsDeleted += new System.EventHandler(this.YB);
+            this.caq.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.N);
+            this.caq.BeforeRowsDeleted += new Infragistics.Win.UltraWinGrid.BeforeRowsDeletedEventHandler(this.B);
+            // 
+            // byy
+            // 
+            this.byy.Cursor = System.Windows.Forms.Cursors.Default;
+            UAO.FontData.BoldAsString = global::A.W.A(34306);
+            UAO.TextHAlignAsString = global::A.W.A(2655);
+            this.byy.DisplayLayout.CaptionAppearance = UAO;
+            this.byy.DisplayLayout.CaptionVisible = Infragistics.Win.DefaultableBoolean.False;
+            this.byy.Dock = System.Windows.Forms.DockStyle.Top;
+            this.byy.Location = new System.Drawing.Point(0, 20);
+            this.byy.Name = global::A.W.A(34463);
+            this.byy.Size = new System.Drawing.Size(800, 114);
+            this.byy.TabIndex = 2;
+            this.byy.Text = global::A.W.A(34482);
+            this.byy.AfterCellUpdate += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.F);
+            this.byy.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.D);
+            this.byy.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this.D);
+            this.byy.AfterRowsDeleted += new System.EventHandler(this.KB);
+            this.byy.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.G);
+            this.byy.BeforeRowInsert += new Infragistics.Win.UltraWinGrid.BeforeRowInsertEventHandler(this.D);
+            this.byy.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this.D);
+            this.byy.Enter += new System.EventHandler(this.SB);
+            // 
+            // ccc
+            // 
+            this.ccc.Controls.Add(this.cbz);
+            this.ccc.Controls.Add(this.ccb);
+            this.ccc.Controls.Add(this.cca);
+            this.ccc.Dock = System.Windows.Forms.DockStyle.Top;
+            this.ccc.Location = new System.Drawing.Point(0, 0);
+            this.ccc.Name = global::A.W.A(34539);
+            this.ccc.Size = new System.Drawing.Size(800, 20);
+            this.ccc.TabIndex = 7;
+            // 
+            // cbz
+            // 
+            this.cbz.AutoSize = true;
+            this.cbz.Font = new System.Drawing.Font(global::A.W.A(12177), 8.25F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
+            this.cbz.Location = new System.Drawing.Point(44, 4);
+            this.cbz.Name = global::A.W.A(34598);
+            this.cbz.Size = new System.Drawing.Size(226, 17);
+            this.cbz.TabIndex = 4;
+            this.cbz.Text = global::A.W.A(34482);
+            // 
+            // ccb
+            // 
+            this.ccb.FlatAppearance.BorderSize = 0;
+            this.ccb.FlatStyle = System.Windows.Forms.FlatStyle.Flat;
+            this.ccb.Image = ((System.Drawing.Image)(global::A.B.Refresh16));
+            this.ccb.Location = new System.Drawing.Point(22, 0);
+            this.ccb.Name = global::A.W.A(34635);
+            this.ccb.Size = new System.Drawing.Size(17, 17);
+            this.ccb.TabIndex = 6;
+            this.ccb.UseVisualStyleBackColor = true;
+            this.ccb.Click += new System.EventHandler(this.MB);
+            // 
+            // cca
+            // 
+            this.cca.FlatAppearance.BorderSize = 0;
+            this.cca.FlatStyle = System.Windows.Forms.FlatStyle.Flat;
+            this.cca.Image = ((System.Drawing.Image)(global::A.B.New16));
+            this.cca.Location = new System.Drawing.Point(0, 0);
+            this.cca.Name = global::A.W.A(34684);
+            this.cca.Size = new System.Drawing.Size(17, 17);
+            this.cca.TabIndex = 5;
+            this.cca.UseVisualStyleBackColor = true;
+            this.cca.Click += new System.EventHandler(this.LB);
+            // 
+            // bwi
+            // 
+            this.bwi.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle;
+            this.bwi.Controls.Add(this.bza);
+            this.bwi.Dock = System.Windows.Forms.DockStyle.Top;
+            this.bwi.Location = new System.Drawing.Point(212, 705);
+            this.bwi.Name = global::A.W.A(175680);
+            this.bwi.Size = new System.Drawing.Size(802, 74);
+            this.bwi.TabIndex = 8;
+            this.bwi.Visible = false;
+            // 
+            // bza
+            // 
+            this.bza.Cursor = System.Windows.Forms.Cursors.Default;
+            UAP.FontData.BoldAsString = global::A.W.A(34306);
+            UAP.TextHAlignAsString = global::A.W.A(2655);
+            this.bza.DisplayLayout.CaptionAppearance = UAP;
+            this.bza.DisplayLayout.GroupByBox.Hidden = true;
+            this.bza.Dock = System.Windows.Forms.DockStyle.Fill;
+            this.bza.Location = new System.Drawing.Point(0, 0);
+            this.bza.Name = global::A.W.A(175701);
+            this.bza.Size = new System.Drawing.Size(800, 72);
+            this.bza.TabIndex = 4;
+            this.bza.Text = global::A.W.A(59109);
+            this.bza.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.F);
+            this.bza.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this.F);
+            this.bza.AfterRowsDeleted += new System.EventHandler(this.NB);
+            this.bza.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.K);
+            this.bza.BeforeAutoSizeEdit += new Infragistics.Win.UltraWinGrid.CancelableAutoSizeEditEventHandler(this.D);
+            this.bza.BeforeRowInsert += new Infragistics.Win.UltraWinGrid.BeforeRowInsertEventHandler(this.F);
+            this.bza.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this.F);
+            // 
+            // bwj
+            // 
+            this.bwj.AutoScroll = true;
+            this.bwj.Controls.Add(this.bzd);
+            this.bwj.Controls.Add(this.bzc);
+            this.bwj.Controls.Add(this.bzb);
+            this.bwj.Dock = System.Windows.Forms.DockStyle.Top;
+            this.bwj.Location = new System.Drawing.Point(212, 779);
+            this.bwj.Name = global::A.W.A(175724);
+            this.bwj.Size = new System.Drawing.Size(802, 312);
+            this.bwj.TabIndex = 9;
+            this.bwj.Visible = false;
+            this.bwj.SizeChanged += new System.EventHandler(this.DB);
+            // 
+            // bzd
+            // 
+            this.bzd.AutoScroll = true;
+            this.bzd.BackColor = System.Drawing.SystemColors.Control;
+            this.bzd.Controls.Add(this.caa);
+            this.bzd.Controls.Add(this.cab);
+            this.bzd.Controls.Add(this.bzy);
+            this.bzd.Controls.Add(this.bzz);
+            this.bzd.Controls.Add(this.bzw);
+            this.bzd.Controls.Add(this.bzx);
+            this.bzd.Dock = System.Windows.Forms.DockStyle.Fill;
+            this.bzd.Location = new System.Drawing.Point(480, 0);
+            this.bzd.Name = global::A.W.A(175759);
+            this.bzd.Size = new System.Drawing.Size(322, 312);
+            this.bzd.TabIndex = 2;
+            // 
+            // caa
+            // 
+            this.caa.Location = new System.Drawing.Point(0, 92);
+            this.caa.Name = global::A.W.A(175804);
+            this.caa.Size = new System.Drawing.Size(44, 19);
+            this.caa.TabIndex = 152;
+            this.caa.Tag = global::A.W.A(173017);
+            this.caa.Text = global::A.W.A(175889);
+            this.caa.WrapText = false;
+            // 
+            // cab
+            // 
+            this.cab.Anchor = System.Windows.Forms.AnchorStyles.Top;
+            this.cab.GZEnabled = true;
+            this.cab.GZReadOnly = false;
+            this.cab.Location = new System.Drawing.Point(-343, 87);
+            this.cab.Name = global::A.W.A(175988);
+            this.cab.Size = new System.Drawing.Size(77, 24);
+            this.cab.TabIndex = 151;
+            // 
+            // bzy
+            // 
+            this.bzy.Location = new System.Drawing.Point(0, 55);
+            this.bzy.Name = global::A.W.A(176071);
+            this.bzy.Size = new System.Drawing.Size(44, 19);
+            this.bzy.TabIndex = 150;
+            this.bzy.Tag = global::A.W.A(173017);
+            this.bzy.Text = global::A.W.A(176146);
+            this.bzy.WrapText = false;
+            // 
+            // bzz
+            // 
+            this.bzz.Anchor = System.Windows.Forms.AnchorStyles.Top;
+            this.bzz.GZEnabled = true;
+            this.bzz.GZReadOnly = false;
+            this.bzz.Location = new System.Drawing.Point(-324, 50);
+            this.bzz.Name = global::A.W.A(176235);
+            this.bzz.Size = new System.Drawing.Size(58, 24);
+            this.bzz.TabIndex = 149;
+            // 
+            // bzw
+            // 
+            this.bzw.Location = new System.Drawing.Point(0, 20);
+            this.bzw.Name = global::A.W.A(176308);
+            this.bzw.Size = new System.Drawing.Size(77, 18);
+            this.bzw.TabIndex = 148;
+            this.bzw.Tag = global::A.W.A(173017);
+            this.bzw.Text = global::A.W.A(176385);
+            this.bzw.WrapText = false;
+            // 
+            // bzx
+            // 
+            this.bzx.Anchor = System.Windows.Forms.AnchorStyles.Top;
+            this.bzx.GZEnabled = true;
+            this.bzx.GZReadOnly = false;
+            this.bzx.Location = new System.Drawing.Point(-324, 14);
+            this.bzx.Name = global::A.W.A(176476);
+            this.bzx.Size = new System.Drawing.Size(68, 24);
+            this.bzx.TabIndex = 147;
+            // 
+            // bzc
+            // 
+            this.bzc.AutoScroll = true;
+            this.bzc.BackColor = System.Drawing.SystemColors.Control;
+            this.bzc.Controls.Add(this.bzo);
+            this.bzc.Controls.Add(this.bzp);
+            this.bzc.Controls.Add(this.bzq);
+            this.bzc.Controls.Add(this.bzr);
+            this.bzc.Controls.Add(this.bzj);
+            this.bzc.Controls.Add(this.bzi);
+            this.bzc.Controls.Add(this.bzv);
+            this.bzc.Controls.Add(this.bzu);
+            this.bzc.Dock = System.Windows.Forms.DockStyle.Left;
+            this.bzc.Location = new System.Drawing.Point(240, 0);
+            this.bzc.Name = global::A.W.A(176551);
+            this.bzc.Size = new System.Drawing.Size(240, 312);
+            this.bzc.TabIndex = 1;
+            // 
+            // bzo
+            // 
+            this.bzo.Anchor = System.Windows.Forms.AnchorStyles.Top;
+            this.bzo.Location = new System.Drawing.Point(-342, 123);
+            this.bzo.MaskInput = "";
+            this.bzo.Name = global::A.W.A(176598);
+            this.bzo.Size = new System.Drawing.Size(58, 24);
+            this.bzo.TabIndex = 158;
+            this.bzo.Tag = global::A.W.A(173017);
+            // 
+            // bzp
+            // 
+            this.bzp.Location = new System.Drawing.Point(0, 129);
+            this.bzp.Name = global::A.W.A(176683);
+            this.bzp.Size = new System.Drawing.Size(48, 19);
+            this.bzp.TabIndex = 159;
+            this.bzp.Tag = global::A.W.A(173017);
+            this.bzp.Text = global::A.W.A(176770);
+            this.bzp.WrapText = false;
+            // 
+            // bzq
+            // 
+            this.bzq.Anchor = System.Windows.Forms.AnchorStyles.Top;
+            this.bzq.Location = new System.Drawing.Point(-342, 87);
+            this.bzq.MaskInput = "";
+            this.bzq.Name = global::A.W.A(176871);
+            this.bzq.Size = new System.Drawing.Size(58, 24);
+            this.bzq.TabIndex = 156;
+            this.bzq.Tag = global::A.W.A(173017);
+            // 
+            // bzr
+            // 
+            this.bzr.Location = new System.Drawing.Point(0, 92);
+            this.bzr.Name = global::A.W.A(176954);
+            this.bzr.Size = new System.Drawing.Size(86, 19);
+            this.bzr.TabIndex = 157;
+            this.bzr.Tag = global::A.W.A(173017);
+            this.bzr.Text = global::A.W.A(177039);
+            this.bzr.WrapText = false;
+            // 
+            // bzj
+            // 
+            this.bzj.Location = new System.Drawing.Point(0, 55);
+            this.bzj.Name = global::A.W.A(177138);
+            this.bzj.Size = new System.Drawing.Size(86, 19);
+            this.bzj.TabIndex = 153;
+            this.bzj.Tag = global::A.W.A(173017);
+            this.bzj.Text = global::A.W.A(177227);
+            this.bzj.WrapText = false;
+            // 
+            // bzi
+            // 
+            this.bzi.Anchor = System.Windows.Forms.AnchorStyles.Top;
+            this.bzi.Location = new System.Drawing.Point(-342, 50);
+            this.bzi.Name = global::A.W.A(177330);
+            this.bzi.Size = new System.Drawing.Size(58, 24);
+            this.bzi.TabIndex = 152;
+            this.bzi.Tag = global::A.W.A(173017);
+            // 
+            // bzv
+            // 
+            UAQ.TextHAlignAsString = global::A.W.A(2655);
+            this.bzv.Appearance = UAQ;
+            this.bzv.Location = new System.Drawing.Point(0, 14);
+            this.bzv.Name = global::A.W.A(177417);
+            this.bzv.Size = new System.Drawing.Size(115, 24);
+            this.bzv.TabIndex = 7;
+            this.bzv.Tag = global::A.W.A(173017);
+            this.bzv.Text = global::A.W.A(177508);
+            this.bzv.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
+            this.bzv.Click += new System.EventHandler(this.FB);
+            // 
+            // bzu
+            // 
+            this.bzu.Anchor = System.Windows.Forms.AnchorStyles.Top;
+            this.bzu.Location = new System.Drawing.Point(-342, 14);
+            this.bzu.Name = global::A.W.A(177613);
+            this.bzu.Size = new System.Drawing.Size(58, 24);
+            this.bzu.TabIndex = 8;
+            this.bzu.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.X);
+            // 
+            // bzb
+            // 
+            this.bzb.AutoScroll = true;
+            this.bzb.BackColor = System.Drawing.SystemColors.Control;
+            this.bzb.Controls.Add(this.bzm);
+            this.bzb.Controls.Add(this.bzn);
+            this.bzb.Controls.Add(this.bzk);
+            this.bzb.Controls.Add(this.bzl);
+            this.bzb.Controls.Add(this.bzg);
+            this.bzb.Controls.Add(this.bzh);
+            this.bzb.Controls.Add(this.bzs);
+            this.bzb.Controls.Add(this.bzt);
+            this.bzb.Controls.Add(this.bzf);
+            this.bzb.Controls.Add(this.bze);
+            this.bzb.Dock = System.Windows.Forms.DockStyle.Left;
+            this.bzb.Location = new System.Drawing.Point(0, 0);
+            this.bzb.Name = global::A.W.A(177702);
+            this.bzb.Size = new System.Drawing.Size(240, 312);
+            this.bzb.TabIndex = 0;
+            // 
+            // bzm
+            // 
+            this.bzm.Anchor = System.Windows.Forms.AnchorStyles.Top;
+            this.bzm.Location = new System.Drawing.Point(-642, 123);
+            this.bzm.MaskInput = "";
+            this.bzm.Name = global::A.W.A(177745);
+            this.bzm.Size = new System.Drawing.Size(107, 24);
+            this.bzm.TabIndex = 154;
+            this.bzm.Tag = global::A.W.A(173017);
+            // 
+            // bzn
+            // 
+            this.bzn.Location = new System.Drawing.Point(0, 129);
+            this.bzn.Name = global::A.W.A(177826);
+            this.bzn.Size = new System.Drawing.Size(144, 19);
+            this.bzn.TabIndex = 155;
+            this.bzn.Tag = global::A.W.A(173017);
+            this.bzn.Text = global::A.W.A(177909);
+            this.bzn.WrapText = false;
+            // 
+            // bzk
+            // 
+            this.bzk.Anchor = System.Windows.Forms.AnchorStyles.Top;
+            this.bzk.Location = new System.Drawing.Point(-642, 83);
+            this.bzk.MaskInput = "";
+            this.bzk.Name = global::A.W.A(178006);
+            this.bzk.Size = new System.Drawing.Size(107, 24);
+            this.bzk.TabIndex = 152;
+            this.bzk.Tag = global::A.W.A(173017);
+            // 
+            // bzl
+            // 
+            this.bzl.Location = new System.Drawing.Point(0, 92);
+            this.bzl.Name = global::A.W.A(178085);
+            this.bzl.Size = new System.Drawing.Size(58, 19);
+            this.bzl.TabIndex = 153;
+            this.bzl.Tag = global::A.W.A(173017);
+            this.bzl.Text = global::A.W.A(178166);
+            this.bzl.WrapText = false;
+            // 
+            // bzg
+            // 
+            this.bzg.Anchor = System.Windows.Forms.AnchorStyles.Top;
+            this.bzg.Location = new System.Drawing.Point(-642, 50);
+            this.bzg.Name = global::A.W.A(178261);
+            this.bzg.Size = new System.Drawing.Size(107, 24);
+            this.bzg.TabIndex = 150;
+            this.bzg.Tag = global::A.W.A(173017);
+            // 
+            // bzh
+            // 
+            this.bzh.Location = new System.Drawing.Point(0, 55);
+            this.bzh.Name = global::A.W.A(178338);
+            this.bzh.Size = new System.Drawing.Size(58, 19);
+            this.bzh.TabIndex = 151;
+            this.bzh.Tag = global::A.W.A(173017);
+            this.bzh.Text = global::A.W.A(178417);
+            this.bzh.WrapText = false;
+            // 
+            // bzs
+            // 
+            this.bzs.Anchor = System.Windows.Forms.AnchorStyles.Top;
+            this.bzs.Location = new System.Drawing.Point(-642, 14);
+            this.bzs.Name = global::A.W.A(178510);
+            this.bzs.Size = new System.Drawing.Size(115, 24);
+            this.bzs.TabIndex = 6;
+            this.bzs.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.W);
+            this.bzs.ValueChanged += new System.EventHandler(this.CB);
+            // 
+            // bzt
+            // 
+            UAR.TextHAlignAsString = global::A.W.A(2655);
+            this.bzt.Appearance = UAR;
+            this.bzt.Location = new System.Drawing.Point(0, 14);
+            this.bzt.Name = global::A.W.A(178597);
+            this.bzt.Size = new System.Drawing.Size(119, 24);
+            this.bzt.TabIndex = 5;
+            this.bzt.Tag = global::A.W.A(173017);
+            this.bzt.Text = global::A.W.A(178686);
+            this.bzt.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
+            this.bzt.Click += new System.EventHandler(this.EB);
+            // 
+            // bzf
+            // 
+            this.bzf.AcceptsReturn = true;
+            this.bzf.Anchor = System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Bottom | System.Windows.Forms.AnchorStyles.Left;
+            this.bzf.Location = new System.Drawing.Point(0, 186);
+            this.bzf.Multiline = true;
+            this.bzf.Name = global::A.W.A(178789);
+            this.bzf.Scrollbars = System.Windows.Forms.ScrollBars.Vertical;
+            this.bzf.Size = new System.Drawing.Size(144, 120);
+            this.bzf.TabIndex = 132;
+            this.bzf.Tag = global::A.W.A(173017);
+            // 
+            // bze
+            // 
+            this.bze.Anchor = System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Left | System.Windows.Forms.AnchorStyles.Right;
+            this.bze.Location = new System.Drawing.Point(0, 166);
+            this.bze.Name = global::A.W.A(178858);
+            this.bze.Size = new System.Drawing.Size(0, 19);
+            this.bze.TabIndex = 133;
+            this.bze.Tag = global::A.W.A(7011);
+            this.bze.Text = global::A.W.A(178929);
+            this.bze.WrapText = false;
+            // 
+            // bwk
+            // 
+            this.bwk.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle;
+            this.bwk.Controls.Add(this.byz);
+            this.bwk.Dock = System.Windows.Forms.DockStyle.Top;
+            this.bwk.Location = new System.Drawing.Point(212, 1091);
+            this.bwk.Name = global::A.W.A(179014);
+            this.bwk.Size = new System.Drawing.Size(802, 33);
+            this.bwk.TabIndex = 10;
+            this.bwk.Visible = false;
+            // 
+            // byz
+            // 
+            this.byz.Cursor = System.Windows.Forms.Cursors.Default;
+            UAS.FontData.BoldAsString = global::A.W.A(34306);
+            UAS.TextHAlignAsString = global::A.W.A(2655);
+            this.byz.DisplayLayout.CaptionAppearance = UAS;
+            this.byz.Dock = System.Windows.Forms.DockStyle.Fill;
+            this.byz.Location = new System.Drawing.Point(0, 0);
+            this.byz.Name = global::A.W.A(34799);
+            this.byz.Size = new System.Drawing.Size(800, 31);
+            this.byz.TabIndex = 3;
+            this.byz.Text = global::A.W.A(19854);
+            this.byz.AfterCellUpdate += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.H);
+            this.byz.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.E);
+            this.byz.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this.E);
+            this.byz.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.I);
+            this.byz.BeforeRowInsert += new Infragistics.Win.UltraWinGrid.BeforeRowInsertEventHandler(this.E);
+            this.byz.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this.E);
+            this.byz.Enter += new System.EventHandler(this.TB);
+            // 
+            // bwl
+            // 
+            this.bwl.Controls.Add(this.cae);
+            this.bwl.Controls.Add(this.cad);
+            this.bwl.Dock = System.Windows.Forms.DockStyle.Top;
+            this.bwl.Location = new System.Drawing.Point(212, 1124);
+            this.bwl.Name = global::A.W.A(179047);
+            this.bwl.Size = new System.Drawing.Size(802, 24);
+            this.bwl.TabIndex = 11;
+            this.bwl.Visible = false;
+            // 
+            // cae
+            // 
+            this.cae.Cursor = System.Windows.Forms.Cursors.Default;
+            UAT.FontData.BoldAsString = global::A.W.A(34306);
+            UAT.TextHAlignAsString = global::A.W.A(2655);
+            this.cae.DisplayLayout.CaptionAppearance = UAT;
+            this.cae.Dock = System.Windows.Forms.DockStyle.Fill;
+            this.cae.Location = new System.Drawing.Point(0, 83);
+            this.cae.Name = global::A.W.A(179062);
+            this.cae.Size = new System.Drawing.Size(802, 0);
+            this.cae.TabIndex = 4;
+            this.cae.Text = global::A.W.A(179081);
+            this.cae.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.G);
+            this.cae.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this.H);
+            this.cae.AfterRowsDeleted += new System.EventHandler(this.OB);
+            this.cae.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.M);
+            this.cae.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this.H);
+            // 
+            // cad
+            // 
+            this.cad.Controls.Add(this.caf);
+            this.cad.Controls.Add(this.cag);
+            this.cad.Dock = System.Windows.Forms.DockStyle.Top;
+            this.cad.Location = new System.Drawing.Point(0, 0);
+            this.cad.Name = global::A.W.A(179138);
+            this.cad.Size = new System.Drawing.Size(802, 83);
+            this.cad.TabIndex = 0;
+            // 
+            // caf
+            // 
+            this.caf.Anchor = System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Left | System.Windows.Forms.AnchorStyles.Right;
+            UAV.Image = ((object)(global::A.B.New16));
+            UAU.Appearance = UAV;
+            this.caf.ButtonsLeft.Add(UAU);
+            this.caf.Location = new System.Drawing.Point(10, 28);
+            this.caf.Name = global::A.W.A(179159);
+            this.caf.Size = new System.Drawing.Size(449, 24);
+            this.caf.TabIndex = 8;
+            this.caf.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.NB);
+            this.caf.EditorButtonClick += new Infragistics.Win.UltraWinEditors.EditorButtonEventHandler(this.A);
+            // 
+            // cag
+            // 
+            this.cag.Anchor = System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Left | System.Windows.Forms.AnchorStyles.Right;
+            UAW.TextHAlignAsString = global::A.W.A(2655);
+            this.cag.Appearance = UAW;
+            this.cag.Location = new System.Drawing.Point(0, 0);
+            this.cag.Name = global::A.W.A(148291);
+            this.cag.Size = new System.Drawing.Size(459, 28);
+            this.cag.TabIndex = 7;
+            this.cag.Tag = global::A.W.A(7011);
+            this.cag.Text = global::A.W.A(179200);
+            this.cag.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
+            this.cag.Click += new System.EventHandler(this.PB);
+            // 
+            // bwm
+            // 
+            this.bwm.Controls.Add(this.byw);
+            this.bwm.Dock = System.Windows.Forms.DockStyle.Top;
+            this.bwm.Location = new System.Drawing.Point(212, 1148);
+            this.bwm.Name = global::A.W.A(179269);
+            this.bwm.Size = new System.Drawing.Size(802, 28);
+            this.bwm.TabIndex = 12;
+            this.bwm.Visible = false;
+            // 
+            // byw
+            // 
+            this.byw.Cursor = System.Windows.Forms.Cursors.Default;
+            UAX.FontData.BoldAsString = global::A.W.A(34306);
+            UAX.TextHAlignAsString = global::A.W.A(2655);
+            this.byw.DisplayLayout.CaptionAppearance = UAX;
+            this.byw.Dock = System.Windows.Forms.DockStyle.Fill;
+            this.byw.Location = new System.Drawing.Point(0, 0);
+            this.byw.Name = global::A.W.A(179288);
+            this.byw.Size = new System.Drawing.Size(802, 28);
+            this.byw.TabIndex = 1;
+            this.byw.Text = global::A.W.A(58889);
+            this.byw.AfterCellUpdate += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.E);
+            this.byw.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.C);
+            this.byw.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this.C);
+            this.byw.AfterRowsDeleted += new System.EventHandler(this.JB);
+            this.byw.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.C);
+            this.byw.BeforeAutoSizeEdit += new Infragistics.Win.UltraWinGrid.CancelableAutoSizeEditEventHandler(this.C);
+            this.byw.BeforeRowInsert += new Infragistics.Win.UltraWinGrid.BeforeRowInsertEventHandler(this.C);
+            this.byw.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this.C);
+            this.byw.Enter += new System.EventHandler(this.UB);
+            // 
+            // bwn
+            // 
+            this.bwn.AutoScroll = true;
+            this.bwn.Controls.Add(this.caj);
+            this.bwn.Controls.Add(this.byu);
+            this.bwn.Controls.Add(this.byv);
+            this.bwn.Controls.Add(this.bys);
+            this.bwn.Controls.Add(this.byt);
+            this.bwn.Dock = System.Windows.Forms.DockStyle.Top;
+            this.bwn.Location = new System.Drawing.Point(212, 1176);
+            this.bwn.Name = global::A.W.A(179309);
+            this.bwn.Size = new System.Drawing.Size(802, 267);
+            this.bwn.TabIndex = 13;
+            this.bwn.Visible = false;
+            // 
+            // caj
+            // 
+            this.caj.Anchor = System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Bottom | System.Windows.Forms.AnchorStyles.Left | System.Windows.Forms.AnchorStyles.Right;
+            this.caj.BorderStyle = Infragistics.Win.UIElementBorderStyle.Etched;
+            this.caj.Location = new System.Drawing.Point(19, 65);
+            this.caj.Multiline = true;
+            this.caj.Name = global::A.W.A(179324);
+            this.caj.ReadOnly = true;
+            this.caj.Scrollbars = System.Windows.Forms.ScrollBars.Vertical;
+            this.caj.Size = new System.Drawing.Size(773, 197);
+            this.caj.TabIndex = 154;
+            // 
+            // byu
+            // 
+            this.byu.Location = new System.Drawing.Point(19, 37);
+            this.byu.Name = global::A.W.A(179353);
+            this.byu.Size = new System.Drawing.Size(288, 24);
+            this.byu.TabIndex = 153;
+            this.byu.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.U);
+            // 
+            // byv
+            // 
+            UAY.TextHAlignAsString = global::A.W.A(2655);
+            this.byv.Appearance = UAY;
+            this.byv.ButtonStyle = Infragistics.Win.UIElementButtonStyle.ButtonSoft;
+            this.byv.Location = new System.Drawing.Point(19, 9);
+            this.byv.Name = global::A.W.A(179418);
+            this.byv.Size = new System.Drawing.Size(279, 28);
+            this.byv.TabIndex = 152;
+            this.byv.Tag = global::A.W.A(7011);
+            this.byv.Text = global::A.W.A(179485);
+            this.byv.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
+            this.byv.Click += new System.EventHandler(this.BB);
+            // 
+            // bys
+            // 
+            this.bys.Anchor = System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Left | System.Windows.Forms.AnchorStyles.Right;
+            this.bys.AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
+            this.bys.LimitToList = true;
+            this.bys.Location = new System.Drawing.Point(326, 37);
+            this.bys.Name = global::A.W.A(179526);
+            this.bys.Size = new System.Drawing.Size(466, 24);
+            this.bys.TabIndex = 151;
+            this.bys.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.R);
+            this.bys.SelectionChanged += new System.EventHandler(this.Z);
+            // 
+            // byt
+            // 
+            this.byt.Anchor = System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Left | System.Windows.Forms.AnchorStyles.Right;
+            UAZ.TextHAlignAsString = global::A.W.A(2655);
+            this.byt.Appearance = UAZ;
+            this.byt.ButtonStyle = Infragistics.Win.UIElementButtonStyle.ButtonSoft;
+            this.byt.Location = new System.Drawing.Point(326, 9);
+            this.byt.Name = global::A.W.A(179569);
+            this.byt.Size = new System.Drawing.Size(456, 28);
+            this.byt.TabIndex = 150;
+            this.byt.Tag = global::A.W.A(7011);
+            this.byt.Text = global::A.W.A(179588);
+            this.byt.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
+            this.byt.Click += new System.EventHandler(this.AB);
+            // 
+            // bwo
+            // 
+            this.bwo.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle;
+            this.bwo.Controls.Add(this.cat);
+            this.bwo.Controls.Add(this.bxy);
+            this.bwo.Controls.Add(this.bxx);
+            this.bwo.Controls.Add(this.bxw);
+            this.bwo.Controls.Add(this.bxv);
+            this.bwo.Controls.Add(this.bxu);
+            this.bwo.Controls.Add(this.bxt);
+            this.bwo.Controls.Add(this.bxs);
+            this.bwo.Controls.Add(this.bxr);
+            this.bwo.Controls.Add(this.bxq);
+            this.bwo.Dock = System.Windows.Forms.DockStyle.Left;
+            this.bwo.Location = new System.Drawing.Point(0, 594);
+            this.bwo.Name = global::A.W.A(179607);
+            this.bwo.Size = new System.Drawing.Size(202, 301);
+            this.bwo.TabIndex = 14;
+            this.bwo.SizeChanged += new System.EventHandler(this.D);
+            // 
+            // cat
+            // 
+            UBA.TextHAlignAsString = global::A.W.A(2655);
+            this.cat.Appearance = UBA;
+            this.cat.ButtonStyle = Infragistics.Win.UIElementButtonStyle.WindowsVistaButton;
+            this.cat.Location = new System.Drawing.Point(-1, 249);
+            this.cat.Name = global::A.W.A(179634);
+            this.cat.Size = new System.Drawing.Size(201, 27);
+            this.cat.TabIndex = 9;
+            this.cat.Text = global::A.W.A(59001);
+            this.cat.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
+            this.cat.Click += new System.EventHandler(this.L);
+            // 
+            // bxy
+            // 
+            UBB.TextHAlignAsString = global::A.W.A(2655);
+            this.bxy.Appearance = UBB;
+            this.bxy.ButtonStyle = Infragistics.Win.UIElementButtonStyle.Office2003ToolbarButton;
+            this.bxy.Location = new System.Drawing.Point(0, 222);
+            this.bxy.Name = global::A.W.A(179659);
+            this.bxy.Size = new System.Drawing.Size(202, 27);
+            this.bxy.TabIndex = 8;
+            this.bxy.Text = global::A.W.A(59223);
+            this.bxy.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
+            this.bxy.Visible = false;
+            this.bxy.Click += new System.EventHandler(this.N);
+            // 
+            // bxx
+            // 
+            UBC.TextHAlignAsString = global::A.W.A(2655);
+            this.bxx.Appearance = UBC;
+            this.bxx.ButtonStyle = Infragistics.Win.UIElementButtonStyle.Office2003ToolbarButton;
+            this.bxx.Location = new System.Drawing.Point(0, 194);
+            this.bxx.Name = global::A.W.A(179698);
+            this.bxx.Size = new System.Drawing.Size(202, 26);
+            this.bxx.TabIndex = 7;
+            this.bxx.Text = global::A.W.A(179741);
+            this.bxx.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
+            this.bxx.Click += new System.EventHandler(this.M);
+            // 
+            // bxw
+            // 
+            UBD.TextHAlignAsString = global::A.W.A(2655);
+            this.bxw.Appearance = UBD;
+            this.bxw.ButtonStyle = Infragistics.Win.UIElementButtonStyle.Office2003ToolbarButton;
+            this.bxw.Location = new System.Drawing.Point(0, 166);
+            this.bxw.Name = global::A.W.A(179816);
+            this.bxw.Size = new System.Drawing.Size(202, 27);
+            this.bxw.TabIndex = 6;
+            this.bxw.Text = global::A.W.A(59109);
+            this.bxw.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
+            this.bxw.Click += new System.EventHandler(this.K);
+            // 
+            // bxv
+            // 
+            UBE.TextHAlignAsString = global::A.W.A(2655);
+            this.bxv.Appearance = UBE;
+            this.bxv.ButtonStyle = Infragistics.Win.UIElementButtonStyle.Office2003ToolbarButton;
+            this.bxv.Location = new System.Drawing.Point(0, 138);
+            this.bxv.Name = global::A.W.A(179847);
+            this.bxv.Size = new System.Drawing.Size(202, 27);
+            this.bxv.TabIndex = 5;
+            this.bxv.Text = global::A.W.A(179081);
+            this.bxv.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
+            this.bxv.Click += new System.EventHandler(this.J);
+            // 
+            // bxu
+            // 
+            UBF.TextHAlignAsString = global::A.W.A(2655);
+            this.bxu.Appearance = UBF;
+            this.bxu.ButtonStyle = Infragistics.Win.UIElementButtonStyle.Office2003ToolbarButton;
+            this.bxu.Location = new System.Drawing.Point(0, 111);
+            this.bxu.Name = global::A.W.A(179872);
+            this.bxu.Size = new System.Drawing.Size(202, 26);
+            this.bxu.TabIndex = 4;
+            this.bxu.Text = global::A.W.A(19854);
+            this.bxu.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
+            this.bxu.Click += new System.EventHandler(this.I);
+            // 
+            // bxt
+            // 
+            UBG.TextHAlignAsString = global::A.W.A(2655);
+            this.bxt.Appearance = UBG;
+            this.bxt.ButtonStyle = Infragistics.Win.UIElementButtonStyle.Office2003ToolbarButton;
+            this.bxt.Location = new System.Drawing.Point(0, 83);
+            this.bxt.Name = global::A.W.A(179915);
+            this.bxt.Size = new System.Drawing.Size(202, 27);
+            this.bxt.TabIndex = 3;
+            this.bxt.Text = global::A.W.A(58889);
+            this.bxt.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
+            this.bxt.Click += new System.EventHandler(this.H);
+            // 
+            // bxs
+            // 
+            UBH.TextHAlignAsString = global::A.W.A(2655);
+            this.bxs.Appearance = UBH;
+            this.bxs.ButtonStyle = Infragistics.Win.UIElementButtonStyle.Office2003ToolbarButton;
+            this.bxs.Location = new System.Drawing.Point(0, 55);
+            this.bxs.Name = global::A.W.A(179944);
+            this.bxs.Size = new System.Drawing.Size(202, 27);
+            this.bxs.TabIndex = 2;
+            this.bxs.Text = global::A.W.A(34482);
+            this.bxs.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
+            this.bxs.Click += new System.EventHandler(this.G);
+            // 
+            // bxr
+            // 
+            UBI.TextHAlignAsString = global::A.W.A(2655);
+            this.bxr.Appearance = UBI;
+            this.bxr.ButtonStyle = Infragistics.Win.UIElementButtonStyle.Office2003ToolbarButton;
+            this.bxr.Location = new System.Drawing.Point(0, 28);
+            this.bxr.Name = global::A.W.A(179969);
+            this.bxr.Size = new System.Drawing.Size(202, 26);
+            this.bxr.TabIndex = 1;
+            this.bxr.Text = global::A.W.A(179588);
+            this.bxr.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
+            this.bxr.Click += new System.EventHandler(this.F);
+            // 
+            // bxq
+            // 
+            UBJ.TextHAlignAsString = global::A.W.A(2655);
+            this.bxq.Appearance = UBJ;
+            this.bxq.ButtonStyle = Infragistics.Win.UIElementButtonStyle.Office2003ToolbarButton;
+            this.bxq.Location = new System.Drawing.Point(0, 0);
+            this.bxq.Name = global::A.W.A(179992);
+            this.bxq.Size = new System.Drawing.Size(202, 27);
+            this.bxq.TabIndex = 0;
+            this.bxq.Text = global::A.W.A(34740);
+            this.bxq.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
+            this.bxq.Click += new System.EventHandler(this.E);
+            // 
+            // bxo
+            // 
+            this.bxo.Controls.Add(this.cac);
+            this.bxo.Dock = System.Windows.Forms.DockStyle.Top;
+            this.bxo.Location = new System.Drawing.Point(212, 1443);
+            this.bxo.Name = global::A.W.A(180019);
+            this.bxo.Size = new System.Drawing.Size(802, 64);
+            this.bxo.TabIndex = 15;
+            this.bxo.Visible = false;
+            // 
+            // cac
+            // 
+            this.cac.Cursor = System.Windows.Forms.Cursors.Default;
+            UFA.FontData.BoldAsString = global::A.W.A(34306);
+            this.cac.DisplayLayout.CaptionAppearance = UFA;
+            this.cac.Dock = System.Windows.Forms.DockStyle.Fill;
+            this.cac.Location = new System.Drawing.Point(0, 0);
+            this.cac.Name = global::A.W.A(7338);
+            this.cac.Size = new System.Drawing.Size(802, 64);
+            this.cac.TabIndex = 1;
+            this.cac.Tag = global::A.W.A(7011);
+            this.cac.Text = global::A.W.A(7359);
+            this.cac.AfterCellUpdate += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.L);
+            this.cac.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this.G);
+            this.cac.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this.G);
+            // 
+            // bxz
+            // 
+            this.bxz.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D;
+            this.bxz.Location = new System.Drawing.Point(202, 594);
+            this.bxz.MinSize = 50;
+            this.bxz.Name = global::A.W.A(49019);
+            this.bxz.Size = new System.Drawing.Size(10, 301);
+            this.bxz.TabIndex = 16;
+            this.bxz.TabStop = false;
+            // 
+            // bya
+            // 
+            this.bya.Controls.Add(this.cau);
+            this.bya.Controls.Add(this.bxo);
+            this.bya.Controls.Add(this.bwn);
+            this.bya.Controls.Add(this.bwm);
+            this.bya.Controls.Add(this.bwl);
+            this.bya.Controls.Add(this.bwk);
+            this.bya.Controls.Add(this.bwj);
+            this.bya.Controls.Add(this.bwi);
+            this.bya.Controls.Add(this.bwh);
+            this.bya.Controls.Add(this.bwg);
+            this.bya.Controls.Add(this.bxz);
+            this.bya.Controls.Add(this.bwo);
+            this.bya.Controls.Add(this.bwf);
+            this.bya.Controls.Add(this.bwe);
+            this.bya.Controls.Add(this.bwd);
+            this.bya.Controls.Add(this.bwc);
+            this.bya.Controls.Add(this.bwb);
+            this.bya.Cursor = System.Windows.Forms.Cursors.Default;
+            this.bya.Dock = System.Windows.Forms.DockStyle.Fill;
+            this.bya.Location = new System.Drawing.Point(0, 129);
+            this.bya.Name = global::A.W.A(180076);
+            this.bya.Size = new System.Drawing.Size(1014, 895);
+            this.bya.TabIndex = 0;
+            // 
+            // cau
+            // 
+            this.cau.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle;
+            this.cau.Controls.Add(this.cav);
+            this.cau.Dock = System.Windows.Forms.DockStyle.Top;
+            this.cau.Location = new System.Drawing.Point(212, 1507);
+            this.cau.Name = global::A.W.A(180125);
+            this.cau.Size = new System.Drawing.Size(802, 74);
+            this.cau.TabIndex = 17;
+            this.cau.Visible = false;
+            // 
+            // cav
+            // 
+            this.cav.Cursor = System.Windows.Forms.Cursors.Default;
+            UFB.FontData.BoldAsString = global::A.W.A(34306);
+            UFB.TextHAlignAsString = global::A.W.A(2655);
+            this.cav.DisplayLayout.CaptionAppearance = UFB;
+            this.cav.DisplayLayout.GroupByBox.Hidden = true;
+            this.cav.Dock = System.Windows.Forms.DockStyle.Fill;
+            this.cav.Location = new System.Drawing.Point(0, 0);
+            this.cav.Name = global::A.W.A(180140);
+            this.cav.Size = new System.Drawing.Size(800, 72);
+            this.cav.TabIndex = 4;
+            this.cav.Text = global::A.W.A(59001);
+            this.cav.AfterCellUpdate += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.O);
+            this.cav.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.I);
+            this.cav.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this.I);
+            this.cav.AfterRowsDeleted += new System.EventHandler(this.AC);
+            this.cav.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.P);
+            this.cav.BeforeAutoSizeEdit += new Infragistics.Win.UltraWinGrid.CancelableAutoSizeEditEventHandler(this.E);
+            this.cav.BeforeRowInsert += new Infragistics.Win.UltraWinGrid.BeforeRowInsertEventHandler(this.G);
+            this.cav.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this.I);
+            // 
+            // byg
+            // 
+            this.byg.ContainerControl = this;
+            // 
+            // cbt
+            // 
+            this.cbt.ContainingControl = this;
+            this.cbt.DisplayStyle = Infragistics.Win.ToolTipDisplayStyle.Office2007;
+            // 
+            // byb
+            // 
+            this.byb.AccessibleRole = System.Windows.Forms.AccessibleRole.Grouping;
+            this.byb.BackColor = System.Drawing.SystemColors.Control;
+            this.byb.DockedPosition = Infragistics.Win.UltraWinToolbars.DockedPosition.Left;
+            this.byb.ForeColor = System.Drawing.SystemColors.ControlText;
+            this.byb.Location = new System.Drawing.Point(0, 129);
+            this.byb.Name = global::A.W.A(180157);
+            this.byb.Size = new System.Drawing.Size(0, 895);
+            this.byb.ToolbarsManager = this.byf;
+            // 
+            // byc
+            // 
+            this.byc.AccessibleRole = System.Windows.Forms.AccessibleRole.Grouping;
+            this.byc.BackColor = System.Drawing.SystemColors.Control;
+            this.byc.DockedPosition = Infragistics.Win.UltraWinToolbars.DockedPosition.Right;
+            this.byc.ForeColor = System.Drawing.SystemColors.ControlText;
+            this.byc.Location = new System.Drawing.Point(1014, 129);
+            this.byc.Name = global::A.W.A(180234);
+            this.byc.Size = new System.Drawing.Size(0, 895);
+            this.byc.ToolbarsManager = this.byf;
+            // 
+            // byd
+            // 
+            this.byd.AccessibleRole = System.Windows.Forms.AccessibleRole.Grouping;
+            this.byd.BackColor = System.Drawing.SystemColors.Control;
+            this.byd.DockedPosition = Infragistics.Win.UltraWinToolbars.DockedPosition.Top;
+            this.byd.ForeColor = System.Drawing.SystemColors.ControlText;
+            this.byd.Location = new System.Drawing.Point(0, 0);
+            this.byd.Name = global::A.W.A(180313);
+            this.byd.Size = new System.Drawing.Size(1014, 129);
+            this.byd.ToolbarsManager = this.byf;
+            // 
+            // bye
+            // 
+            this.bye.AccessibleRole = System.Windows.Forms.AccessibleRole.Grouping;
+            this.bye.BackColor = System.Drawing.SystemColors.Control;
+            this.bye.DockedPosition = Infragistics.Win.UltraWinToolbars.DockedPosition.Bottom;
+            this.bye.ForeColor = System.Drawing.SystemColors.ControlText;
+            this.bye.Location = new System.Drawing.Point(0, 1024);
+            this.bye.Name = global::A.W.A(180388);
+            this.bye.Size = new System.Drawing.Size(1014, 0);
+            this.bye.ToolbarsManager = this.byf;
+            // 
+            // byf
+            // 
+            this.byf.DesignerFlags = 1;
+            this.byf.DockWithinContainer = this;
+            this.byf.DockWithinContainerBaseType = typeof(System.Windows.Forms.Form);
+            this.byf.SettingsKey = global::A.W.A(180469);
+            this.byf.ShowFullMenusDelay = 500;
+            UBK.DockedColumn = 0;
+            UBK.DockedRow = 2;
+            UBK.NonInheritedTools.AddRange(new Infragistics.Win.UltraWinToolbars.ToolBase[] {
+            UBL,
+            UBM,
+            UBN,
+            UBO,
+            UBP,
+            UBQ,
+            UBR,
+            UBS,
+            UBT,
+            UBU,
+            UBV,
+            UBW,
+            UBX});
+            UBK.Settings.AllowCustomize = Infragistics.Win.DefaultableBoolean.False;
+            UBK.Settings.AllowFloating = Infragistics.Win.DefaultableBoolean.False;
+            UBK.Settings.AllowHiding = Infragistics.Win.DefaultableBoolean.False;
+            UBK.Text = global::A.W.A(31590);
+            UBY.DockedColumn = 0;
+            UBY.DockedRow = 1;
+            UCF.InstanceProps.RecentlyUsed = false;
+            UBY.NonInheritedTools.AddRange(new Infragistics.Win.UltraWinToolbars.ToolBase[] {
+            UBZ,
+            UCA,
+            UCB,
+            UCC,
+            UCD,
+            UCE,
+            UCF});
+            UBY.Settings.AllowCustomize = Infragistics.Win.DefaultableBoolean.False;
+            UBY.Settings.AllowFloating = Infragistics.Win.DefaultableBoolean.False;
+            UBY.Settings.AllowHiding = Infragistics.Win.DefaultableBoolean.False;
+            UBY.Text = global::A.W.A(31698);
+            UCG.DockedColumn = 1;
+            UCG.DockedRow = 1;
+            UCG.NonInheritedTools.AddRange(new Infragistics.Win.UltraWinToolbars.ToolBase[] {
+            UCH});
+            UCG.Settings.AllowCustomize = Infragistics.Win.DefaultableBoolean.False;
+            UCG.Settings.AllowFloating = Infragistics.Win.DefaultableBoolean.False;
+            UCG.Settings.AllowHiding = Infragistics.Win.DefaultableBoolean.False;
+            UCG.Text = global::A.W.A(31906);
+            UCI.DockedColumn = 2;
+            UCI.DockedRow = 1;
+            UCI.FloatingSize = new System.Drawing.Size(135, 38);
+            UCI.NonInheritedTools.AddRange(new Infragistics.Win.UltraWinToolbars.ToolBase[] {
+            UCJ,
+            UCK});
+            UCI.Text = global::A.W.A(31994);
+            UCL.DockedColumn = 1;
+            UCL.DockedRow = 0;
+            UCL.FloatingSize = new System.Drawing.Size(97, 20);
+            UCL.NonInheritedTools.AddRange(new Infragistics.Win.UltraWinToolbars.ToolBase[] {
+            UCM});
+            UCL.Text = global::A.W.A(32148);
+            UCN.DockedColumn = 0;
+            UCN.DockedRow = 0;
+            UCN.NonInheritedTools.AddRange(new Infragistics.Win.UltraWinToolbars.ToolBase[] {
+            UCO});
+            UCN.Text = global::A.W.A(32201);
+            this.byf.Toolbars.AddRange(new Infragistics.Win.UltraWinToolbars.UltraToolbar[] {
+            UBK,
+            UBY,
+            UCG,
+            UCI,
+            UCL,
+            UCN});
+            this.byf.ToolbarSettings.AllowCustomize = Infragistics.Win.DefaultableBoolean.False;
+            UCP.SharedPropsInternal.AccessibleDescription = global::A.W.A(7513);
+            UCQ.Image = ((object)(global::A.B.SaveExit32));
+            UCP.SharedPropsInternal.AppearancesLarge.Appearance = UCQ;
+            UCR.Image = ((object)(global::A.B.SaveExit16));
+            UCP.SharedPropsInternal.AppearancesSmall.Appearance = UCR;
+            UCP.SharedPropsInternal.Caption = global::A.W.A(4730);
+            UCT.Image = ((object)(global::A.B.Documents32));
+            UCS.SharedPropsInternal.AppearancesLarge.Appearance = UCT;
+            UCU.Image = ((object)(global::A.B.Documents16));
+            UCS.SharedPropsInternal.AppearancesSmall.Appearance = UCU;
+            UCS.SharedPropsInternal.Caption = global::A.W.A(4777);
+            UCW.Image = ((object)(global::A.B.RecordHistory32));
+            UCV.SharedPropsInternal.AppearancesLarge.Appearance = UCW;
+            UCX.Image = ((object)(global::A.B.RecordHistory16));
+            UCV.SharedPropsInternal.AppearancesSmall.Appearance = UCX;
+            UCV.SharedPropsInternal.Caption = global::A.W.A(1468);
+            UCY.SharedPropsInternal.Caption = global::A.W.A(5012);
+            UCY.SharedPropsInternal.DisplayStyle = Infragistics.Win.UltraWinToolbars.ToolDisplayStyle.TextOnlyAlways;
+            UCZ.SharedPropsInternal.Caption = global::A.W.A(5090);
+            UCZ.SharedPropsInternal.DisplayStyle = Infragistics.Win.UltraWinToolbars.ToolDisplayStyle.TextOnlyAlways;
+            UDB.Image = ((object)(global::A.B.ClientNotes32));
+            UDA.SharedPropsInternal.AppearancesLarge.Appearance = UDB;
+            UDC.Image = ((object)(global::A.B.ClientNotes16));
+            UDA.SharedPropsInternal.AppearancesSmall.Appearance = UDC;
+            UDA.SharedPropsInternal.Caption = global::A.W.A(4920);
+            UDE.Image = ((object)(global::A.B.Contract32));
+            UDD.SharedPropsInternal.AppearancesLarge.Appearance = UDE;
+            UDF.Image = ((object)(global::A.B.Contract16));
+            UDD.SharedPropsInternal.AppearancesSmall.Appearance = UDF;
+            UDD.SharedPropsInternal.Caption = global::A.W.A(7021);
+            UDH.Image = ((object)(global::A.B.Delete32));
+            UDG.SharedPropsInternal.AppearancesLarge.Appearance = UDH;
+            UDI.Image = ((object)(global::A.B.Delete16));
+            UDG.SharedPropsInternal.AppearancesSmall.Appearance = UDI;
+            UDG.SharedPropsInternal.Caption = global::A.W.A(5049);
+            UDJ.SharedPropsInternal.Caption = global::A.W.A(31633);
+            UDJ.SharedPropsInternal.DisplayStyle = Infragistics.Win.UltraWinToolbars.ToolDisplayStyle.TextOnlyAlways;
+            UDL.Image = ((object)(global::A.B.PartToUsed32));
+            UDK.SharedPropsInternal.AppearancesLarge.Appearance = UDL;
+            UDM.Image = ((object)(global::A.B.PartToUsed16));
+            UDK.SharedPropsInternal.AppearancesSmall.Appearance = UDM;
+            UDK.SharedPropsInternal.Caption = global::A.W.A(32043);
+            UDK.SharedPropsInternal.DisplayStyle = Infragistics.Win.UltraWinToolbars.ToolDisplayStyle.ImageOnlyOnToolbars;
+            UDO.Image = ((object)(global::A.B.WorkorderTypes32));
+            UDN.SharedPropsInternal.AppearancesLarge.Appearance = UDO;
+            UDP.Image = ((object)(global::A.B.WorkorderTypes16));
+            UDN.SharedPropsInternal.AppearancesSmall.Appearance = UDP;
+            UDN.SharedPropsInternal.Caption = global::A.W.A(31739);
+            UDR.Image = ((object)(global::A.B.WorkorderStatuses32));
+            UDQ.SharedPropsInternal.AppearancesLarge.Appearance = UDR;
+            UDS.Image = ((object)(global::A.B.WorkorderStatuses16));
+            UDQ.SharedPropsInternal.AppearancesSmall.Appearance = UDS;
+            UDQ.SharedPropsInternal.Caption = global::A.W.A(31802);
+            UDU.Image = ((object)(global::A.B.Priorities32));
+            UDT.SharedPropsInternal.AppearancesLarge.Appearance = UDU;
+            UDV.Image = ((object)(global::A.B.Priorities16));
+            UDT.SharedPropsInternal.AppearancesSmall.Appearance = UDV;
+            UDT.SharedPropsInternal.Caption = global::A.W.A(31861);
+            UDX.Image = ((object)(global::A.B.Rates32));
+            UDW.SharedPropsInternal.AppearancesLarge.Appearance = UDX;
+            UDY.Image = ((object)(global::A.B.Rates16));
+            UDW.SharedPropsInternal.AppearancesSmall.Appearance = UDY;
+            UDW.SharedPropsInternal.Caption = global::A.W.A(31957);
+            UEA.Image = ((object)(global::A.B.WOItemMove32));
+            UDZ.SharedPropsInternal.AppearancesLarge.Appearance = UEA;
+            UEB.Image = ((object)(global::A.B.WOItemMove16));
+            UDZ.SharedPropsInternal.AppearancesSmall.Appearance = UEB;
+            UDZ.SharedPropsInternal.Caption = global::A.W.A(172690);
+            UED.Image = ((object)(global::A.B.UnitMeterReading32));
+            UEC.SharedPropsInternal.AppearancesLarge.Appearance = UED;
+            UEE.Image = ((object)(global::A.B.UnitMeterReading16));
+            UEC.SharedPropsInternal.AppearancesSmall.Appearance = UEE;
+            UEC.SharedPropsInternal.Caption = global::A.W.A(172868);
+            UEG.Image = ((object)(global::A.B.ConvertScheduledUserToLabor32));
+            UEF.SharedPropsInternal.AppearancesLarge.Appearance = UEG;
+            UEH.Image = ((object)(global::A.B.ConvertScheduledUserToLabor16));
+            UEF.SharedPropsInternal.AppearancesSmall.Appearance = UEH;
+            UEF.SharedPropsInternal.Caption = global::A.W.A(32268);
+            UEJ.Image = ((object)(global::A.B.WOItemCopy32));
+            UEI.SharedPropsInternal.AppearancesLarge.Appearance = UEJ;
+            UEK.Image = ((object)(global::A.B.WOItemCopy16));
+            UEI.SharedPropsInternal.AppearancesSmall.Appearance = UEK;
+            UEI.SharedPropsInternal.Caption = global::A.W.A(172779);
+            UEM.Image = ((object)(global::A.B.Print32));
+            UEL.SharedPropsInternal.AppearancesLarge.Appearance = UEM;
+            UEN.Image = ((object)(global::A.B.Print16));
+            UEL.SharedPropsInternal.AppearancesSmall.Appearance = UEN;
+            UEL.SharedPropsInternal.Caption = global::A.W.A(4691);
+            UEL.SharedPropsInternal.DisplayStyle = Infragistics.Win.UltraWinToolbars.ToolDisplayStyle.ImageAndText;
+            UEL.Tools.AddRange(new Infragistics.Win.UltraWinToolbars.ToolBase[] {
+            UEO});
+            UEP.DisplayCheckmark = false;
+            UEP.SharedPropsInternal.Caption = global::A.W.A(5176);
+            UER.Image = ((object)(global::A.B.FollowUp32));
+            UEQ.SharedPropsInternal.AppearancesLarge.Appearance = UER;
+            UES.Image = ((object)(global::A.B.FollowUp16));
+            UEQ.SharedPropsInternal.AppearancesSmall.Appearance = UES;
+            UEQ.SharedPropsInternal.Caption = global::A.W.A(4855);
+            UEQ.SharedPropsInternal.DisplayStyle = Infragistics.Win.UltraWinToolbars.ToolDisplayStyle.ImageAndText;
+            UEU.Image = ((object)(global::A.B.Wiki32));
+            UET.SharedPropsInternal.AppearancesLarge.Appearance = UEU;
+            UEV.Image = ((object)(global::A.B.Wiki16));
+            UET.SharedPropsInternal.AppearancesSmall.Appearance = UEV;
+            UET.SharedPropsInternal.Caption = global::A.W.A(4828);
+            UEX.Image = ((object)(global::A.B.GenerateUnit32));
+            UEW.SharedPropsInternal.AppearancesLarge.Appearance = UEX;
+            UEY.Image = ((object)(global::A.B.GenerateUnit16));
+            UEW.SharedPropsInternal.AppearancesSmall.Appearance = UEY;
+            UEW.SharedPropsInternal.Caption = global::A.W.A(172929);
+            UEZ.SharedPropsInternal.Caption = global::A.W.A(172643);
+            UEZ.SharedPropsInternal.DisplayStyle = Infragistics.Win.UltraWinToolbars.ToolDisplayStyle.TextOnlyAlways;
+            this.byf.Tools.AddRange(new Infragistics.Win.UltraWinToolbars.ToolBase[] {
+            UCP,
+            UCS,
+            UCV,
+            UCY,
+            UCZ,
+            UDA,
+            UDD,
+            UDG,
+            UDJ,
+            UDK,
+            UDN,
+            UDQ,
+            UDT,
+            UDW,
+            UDZ,
+            UEC,
+            UEF,
+            UEI,
+            UEL,
+            UEP,
+            UEQ,
+            UET,
+            UEW,
+            UEZ});
+            this.byf.UseLargeImagesOnToolbar = true;
+            this.byf.ToolClick += new Infragistics.Win.UltraWinToolbars.ToolClickEventHandler(this.A);
+            // 
+            // WorkorderForm
+            // 
+            this.AllowDrop = true;
+            this.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Inherit;
+            this.AutoScroll = true;
+            this.ClientSize = new System.Drawing.Size(1014, 1024);
+            this.Controls.Add(this.bya);
+            this.Controls.Add(this.byb);
+            this.Controls.Add(this.byc);
+            this.Controls.Add(this.bye);
+            this.Controls.Add(this.byd);
+            this.cbs.SetHelpKeyword(this, "");
+            this.cbs.SetHelpNavigator(this, System.Windows.Forms.HelpNavigator.Topic);
+            this.MinimumSize = new System.Drawing.Size(614, 591);
+            this.Name = global::A.W.A(180516);
+            this.cbs.SetShowHelp(this, true);
+            this.Closing += new System.ComponentModel.CancelEventHandler(this.A);
+            this.Load += new System.EventHandler(this.A);
+            this.SizeChanged += new System.EventHandler(this.C);
+            this.DragDrop += new System.Windows.Forms.DragEventHandler(this.B);
+            this.DragEnter += new System.Windows.Forms.DragEventHandler(this.A);
+            this.bwb.ResumeLayout(false);
+            this.bwr.ResumeLayout(false);
+            this.bwr.PerformLayout();
+            ((System.ComponentModel.ISupportInitialize)(this.cbq)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.bwy)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.bwu)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.bxe)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.byx)).EndInit();
+            this.bwq.ResumeLayout(false);
+            this.bwq.PerformLayout();
+            ((System.ComponentModel.ISupportInitialize)(this.bxa)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.bxc)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.bwx)).EndInit();
+            this.bwp.ResumeLayout(false);
+            this.bwp.PerformLayout();
+            ((System.ComponentModel.ISupportInitialize)(this.cce)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.cbu)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.cbx)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.bws)).EndInit();
+            this.bwc.ResumeLayout(false);
+            this.bxh.ResumeLayout(false);
+            ((System.ComponentModel.ISupportInitialize)(this.ccd)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.cai)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.cah)).EndInit();
+            this.bxg.ResumeLayout(false);
+            this.bxg.PerformLayout();
+            ((System.ComponentModel.ISupportInitialize)(this.bxm)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.bxl)).EndInit();
+            this.bxf.ResumeLayout(false);
+            this.bxf.PerformLayout();
+            ((System.ComponentModel.ISupportInitialize)(this.cas)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.bxi)).EndInit();
+            this.bwd.ResumeLayout(false);
+            this.byl.ResumeLayout(false);
+            this.byl.PerformLayout();
+            ((System.ComponentModel.ISupportInitialize)(this.byp)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.byo)).EndInit();
+            this.byk.ResumeLayout(false);
+            this.byk.PerformLayout();
+            ((System.ComponentModel.ISupportInitialize)(this.byn)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.bym)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.caw)).EndInit();
+            this.byj.ResumeLayout(false);
+            this.byj.PerformLayout();
+            ((System.ComponentModel.ISupportInitialize)(this.byq)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.byi)).EndInit();
+            this.bwe.ResumeLayout(false);
+            this.caz.ResumeLayout(false);
+            this.caz.PerformLayout();
+            ((System.ComponentModel.ISupportInitialize)(this.cbm)).EndInit();
+            this.cbo.ResumeLayout(false);
+            this.cbo.PerformLayout();
+            ((System.ComponentModel.ISupportInitialize)(this.cbl)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.cbj)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.cbh)).EndInit();
+            this.cay.ResumeLayout(false);
+            this.cay.PerformLayout();
+            ((System.ComponentModel.ISupportInitialize)(this.cbg)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.cbe)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.cbf)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.cbb)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.cbc)).EndInit();
+            this.bwf.ResumeLayout(false);
+            ((System.ComponentModel.ISupportInitialize)(this.bxp)).EndInit();
+            this.bwg.ResumeLayout(false);
+            ((System.ComponentModel.ISupportInitialize)(this.byr)).EndInit();
+            this.bwh.ResumeLayout(false);
+            ((System.ComponentModel.ISupportInitialize)(this.caq)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.byy)).EndInit();
+            this.ccc.ResumeLayout(false);
+            this.ccc.PerformLayout();
+            this.bwi.ResumeLayout(false);
+            ((System.ComponentModel.ISupportInitialize)(this.bza)).EndInit();
+            this.bwj.ResumeLayout(false);
+            this.bzd.ResumeLayout(false);
+            this.bzd.PerformLayout();
+            ((System.ComponentModel.ISupportInitialize)(this.cab)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.bzz)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.bzx)).EndInit();
+            this.bzc.ResumeLayout(false);
+            this.bzc.PerformLayout();
+            ((System.ComponentModel.ISupportInitialize)(this.bzo)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.bzq)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.bzi)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.bzu)).EndInit();
+            this.bzb.ResumeLayout(false);
+            this.bzb.PerformLayout();
+            ((System.ComponentModel.ISupportInitialize)(this.bzm)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.bzk)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.bzg)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.bzs)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.bzf)).EndInit();
+            this.bwk.ResumeLayout(false);
+            ((System.ComponentModel.ISupportInitialize)(this.byz)).EndInit();
+            this.bwl.ResumeLayout(false);
+            ((System.ComponentModel.ISupportInitialize)(this.cae)).EndInit();
+            this.cad.ResumeLayout(false);
+            this.cad.PerformLayout();
+            ((System.ComponentModel.ISupportInitialize)(this.caf)).EndInit();
+            this.bwm.ResumeLayout(false);
+            ((System.ComponentModel.ISupportInitialize)(this.byw)).EndInit();
+            this.bwn.ResumeLayout(false);
+            this.bwn.PerformLayout();
+            ((System.ComponentModel.ISupportInitialize)(this.caj)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.byu)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.bys)).EndInit();
+            this.bwo.ResumeLayout(false);
+            this.bxo.ResumeLayout(false);
+            ((System.ComponentModel.ISupportInitialize)(this.cac)).EndInit();
+            this.bya.ResumeLayout(false);
+            this.cau.ResumeLayout(false);
+            ((System.ComponentModel.ISupportInitialize)(this.cav)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.byg)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.byf)).EndInit();
+            this.ResumeLayout(false);
+
+        }
+        #endregion
+    }
+}

@@ -1,0 +1,679 @@
+using System;
+using System.Collections.Generic;
+using System.ComponentModel;
+using System.Drawing;
+using System.Windows.Forms;
+using CSLA;
+using Infragistics;
+using Infragistics.Win.UltraWinGrid;
+using Infragistics.Win;
+using Infragistics.Win.UltraWinEditors;
+using Infragistics.Win.UltraWinTabControl;
+using Infragistics.Win.UltraWinToolbars;
+using GARRATO.Profile;
+using GARRATO.GarroNex.BLL;
+
+namespace GarroNex
+{
+	public partial class WorkorderFormLite : Form
+	{
+		/// <summary>
+		/// Custom accessors keep the handlers in the ph delegate field. Combine and Remove with a
+		/// null delegate are harmless, so adding the first handler or removing one that was never
+		/// added does not throw.
+		/// </summary>
+		public event WorkorderUpdated WorkorderUpdated
+		{
+			add
+			{
+				this.ph = (WorkorderUpdated)Delegate.Combine(this.ph, value);
+			}
+			remove
+			{
+				this.ph = (WorkorderUpdated)Delegate.Remove(this.ph, value);
+			}
+		}
+		/// <summary>
+		/// specify tab to switch to at load
+		/// </summary>
+		public RootObjectTypes GoTo
+		{
+			set
+			{
+				qf = value;
+			}
+			get
+			{
+				return qf;
+			}
+		}
+
+		/// <summary>
+		/// Specifies a partiular workorder item to select when form loads 
+		/// </summary>
+		public System.Guid GoToWorkorderItemID
+		{
+			set
+			{
+				qg = value;
+			}
+			get
+			{
+				return qg;
+			}
+		}
+
+		/// <summary>
+		/// Specifies a particular subitem of the agreed workorder item to select when form loads
+		/// </summary>
+		/// <remarks></remarks>
+		public System.Guid GoToWorkorderItemSubItemID
+		{
+			set
+			{
+				qh = value;
+			}
+			get
+			{
+				return qh;
+			}
+		}
+
+		/// <summary>
+		/// WorkorderToEdit is the workorder business object we are editing
+		/// </summary>
+		public Workorder WorkorderToEdit
+		{
+			set
+			{
+				qi = value;
+			}
+			get
+			{
+				return qi;
+			}
+		}
+
+		public bool ChangesMade
+		{
+			get
+			{
+				return qj;
+			}
+		}
+
+		private void WorkorderFormLite_Load(object sender, System.EventArgs e)
+		{
+			om.HelpNamespace = Util.BaseHelpUrl + global::A.W.A(35250);
+			Cursor.Current = Cursors.WaitCursor;
+			this.Visible = false;
+
+			//***************************************
+			//RIGHTS CHECK - IMPORTANT!
+			//check here and exit if this person doesn't have sufficient rights with rights warning message
+			if ((int)qi.Rights < 2)
+			{
+				System.Windows.Forms.DialogResult r = MessageBox.Show(string.Format(Util.btl.GetLocalizedText(global::A.W.A(7897)), Util.btl.GetLocalizedText(global::A.W.A(35291))));
+				this.Close();
+				return;
+			}
+
+			//physically insert a labor item into the first workorderitem if the workorder is open and it has none
+			if (!qi.Closed && qi.WorkorderItems[0].Labors.Count == 0)
+			{
+				// The labor line is added with zero quantity and no start or stop dates. That
+				// gives the lite form a row to edit without recording any time.
+				GARRATO.GarroNex.BLL.WorkorderItemLabor woli = qi.WorkorderItems[0].Labors.Add(qi.WorkorderItems[0]);
+				woli.UserID = GARRATO.GarroNex.BLL.User.LiteUserID;
+				woli.ServiceRateQuantity = 0;
+				woli.ServiceStartDate = null;
+				woli.ServiceStopDate = null;
+			}
+
+			//now physically insert a scheduled user into first workorderitem if it does not have one and wo is open
+			if (!qi.Closed && qi.WorkorderItems[0].ScheduledUsers.Count == 0)
+			{
+				GARRATO.GarroNex.BLL.WorkorderItemScheduledUser wisu = qi.WorkorderItems[0].ScheduledUsers.Add(qi.WorkorderItems[0]);
+				wisu.UserID = GARRATO.GarroNex.BLL.User.LiteUserID;
+			}
+
+			// pi is taken here, after the default labor and scheduled user rows are inserted, so
+			// it reflects those rows.
+			pi = qi.BankableResolved();
+
+			po = new Infragistics.Win.ControlContainerEditor();
+			po.EditingControl = oh;
+
+			// qe tracks the work order item currently selected. It starts on the first item, or
+			// null when there are none.
+			if (qi.WorkorderItems.Count > 0)
+				qe = qi.WorkorderItems[0];
+			else
+				qe = null;
+
+			// Lookup lists must be loaded before the customization and binding steps below, which
+			// use them for the editors.
+			LoadLookupLists();
+
+			int tabindex = 0;
+			Util.LoadFormCustomization(global::A.W.A(35332), this, oe, false, ref tabindex);
+
+			//plugin menu item
+			Util.PluginInsertMenu(oe, new Util.PluginMenuOptionData(true, qi.RootObjectType, qi, null));
+			Util.ShowAllInsertMenu(oe, new GARRATO.GarroNex.BLL.TypeAndID(GARRATO.GarroNex.BLL.RootObjectTypes.Client, qi.ClientID), this);
+			Util.LocalizeHelperInsertMenu(oe, this);
+
+			//translate language if needed
+			Util.Localize(this);
+			// The toolbar with that one key docks in column 0. Every other toolbar goes to column
+			// 1 on the same row, so that toolbar always sits first.
+			foreach (Infragistics.Win.UltraWinToolbars.UltraToolbar mToolbar in this.oe.Toolbars)
+			{
+				if (mToolbar.Key == global::A.W.A(31590))
+				{
+					mToolbar.DockedColumn = 0;
+					mToolbar.DockedRow = 0;
+					continue;
+				}
+
+				mToolbar.DockedColumn = 1;
+				mToolbar.DockedRow = 0;
+			}
+
+			J();
+			BindData();
+			N();
+
+			Cursor.Current = Cursors.Default;
+
+			// The form stays hidden until binding and layout are done, then becomes visible.
+			// SetGridHeight and the row selection run after it is shown.
+			W();
+			L();
+			this.Visible = true;
+			SetGridHeight();
+			//select first row in workorderitems grid
+			SelectDefaultWorkorderItemSubitem();
+
+			// Passing null sender and args is fine because the resize handler reads neither. It
+			// applies the fixed panel heights once at load.
+			WorkorderFormLite_Resize(null, null);
+
+			//show client pop-up notes
+			string clientnotes;
+			// Pop-up notes are fetched only when a client is set, and shown only when the text is
+			// not empty.
+			if (qi.ClientID != Guid.Empty)
+			{
+				clientnotes = GARRATO.GarroNex.BLL.ClientPopUpNotesFetcher.GetNotes(qi.ClientID);
+				if (clientnotes != "")
+				{
+					System.Windows.Forms.DialogResult r = MessageBox.Show(clientnotes, Util.btl.GetLocalizedText(global::A.W.A(8173)), MessageBoxButtons.OK, MessageBoxIcon.Information);
+				}
+			}
+
+			new global::A.S(this).A(global::A.S.R.B);
+
+			// Subscriptions depend on which main-window views exist. The schedule view is only
+			// told about service work orders.
+			if (Util.btm != null && Util.btm.frmMainGrid != null)
+				this.WorkorderUpdated += Util.btm.frmMainGrid.w_WorkorderUpdated;
+
+			if (qi.IsServiceWorkorder && Util.btm != null && Util.btm.frmMainSchedule != null)
+				this.WorkorderUpdated += Util.btm.frmMainSchedule.w_WorkorderUpdated;
+
+			// J runs on every idle tick while the form is open. Closing removes it so the closed
+			// form no longer receives the event.
+			System.Windows.Forms.Application.Idle += new EventHandler(J);
+		}
+
+		private void WorkorderFormLite_Closing(object sender, System.ComponentModel.CancelEventArgs e)
+		{
+			// When pk is false, the save prompt decides the outcome. A false result cancels the
+			// close and skips saving layouts and customization.
+			if (!pk && !this.A(RecordActionType.PromptToSave))
+			{
+				e.Cancel = true;
+				return;
+			}
+			// A new EventHandler(J) removes the handler added at load, because delegate equality
+			// compares the target and the method.
+			System.Windows.Forms.Application.Idle -= new EventHandler(J);
+
+			W();
+			this.SaveGridLayouts();
+			Util.SaveFormCustomization(global::A.W.A(35332), this, oe, false);
+		}
+
+		private void SaveGridLayouts()
+		{
+			Util.SaveGridLayout(global::A.W.A(35367), "", "", ny);
+			// The sub-grids are saved only when their flags are set. The first grid is always
+			// saved.
+			if (qk)
+				Util.SaveGridLayout(global::A.W.A(35404), "", "", pc);
+			if (ql)
+				Util.SaveGridLayout(global::A.W.A(35441), "", "", ox);
+			if (qm)
+				Util.SaveGridLayout(global::A.W.A(35478), "", "", pd);
+		}
+
+		#region "ResolveToolbarImage"
+		/// <summary>
+		/// Return an image of the appropriate size if
+		/// only the name of the image is provided
+		/// </summary>
+		/// <param name="imageName"></param>
+		/// <param name="Size"></param>
+		/// <returns></returns>
+		/// <remarks></remarks>
+		private Image ResolveToolbarImage(string imageName, int Size, bool incomplete)
+		{
+			Image toolImage = null;
+			// A null name, an unmatched name or a size other than 16, 24 or 32 leaves toolImage
+			// null. Util.ImageIncomplete is still called with that null when incomplete is true.
+			if (imageName != null)
+			{
+				if (imageName == global::A.W.A(35533))
+				{
+					switch (Size)
+					{
+						case 16:
+							toolImage = global::A.B.Labor16;
+							break;
+						case 24:
+							toolImage = global::A.B.Labor24;
+							break;
+						case 32:
+							toolImage = global::A.B.Labor32;
+							break;
+					}
+				}
+				else if (imageName == global::A.W.A(35562))
+				{
+					switch (Size)
+					{
+						case 16:
+							toolImage = global::A.B.Unit16;
+							break;
+						case 24:
+							toolImage = global::A.B.Unit24;
+							break;
+						case 32:
+							toolImage = global::A.B.Unit32;
+							break;
+					}
+				}
+				else if (imageName == global::A.W.A(35571))
+				{
+					switch (Size)
+					{
+						case 16:
+							toolImage = global::A.B.Part16;
+							break;
+						case 24:
+							toolImage = global::A.B.Part24;
+							break;
+						case 32:
+							toolImage = global::A.B.Part32;
+							break;
+					}
+				}
+				else if (imageName == global::A.W.A(35580))
+				{
+					switch (Size)
+					{
+						case 16:
+							toolImage = global::A.B.Travel16;
+							break;
+						case 24:
+							toolImage = global::A.B.Travel24;
+							break;
+						case 32:
+							toolImage = global::A.B.Travel32;
+							break;
+					}
+				}
+				else if (imageName == global::A.W.A(35611))
+				{
+					switch (Size)
+					{
+						case 16:
+							toolImage = global::A.B.ScheduledUser16;
+							break;
+						case 24:
+							toolImage = global::A.B.ScheduledUser24;
+							break;
+						case 32:
+							toolImage = global::A.B.ScheduledUser32;
+							break;
+					}
+				}
+				else if (imageName == global::A.W.A(35648))
+				{
+					switch (Size)
+					{
+						case 16:
+							toolImage = global::A.B.Task16;
+							break;
+						case 24:
+							toolImage = global::A.B.Task24;
+							break;
+						case 32:
+							toolImage = global::A.B.Task32;
+							break;
+					}
+				}
+				else if (imageName == global::A.W.A(35675))
+				{
+					switch (Size)
+					{
+						case 16:
+							toolImage = global::A.B.MiscExpense16;
+							break;
+						case 24:
+							toolImage = global::A.B.MiscExpense24;
+							break;
+						case 32:
+							toolImage = global::A.B.MiscExpense32;
+							break;
+					}
+				}
+				else if (imageName == global::A.W.A(35710))
+				{
+					switch (Size)
+					{
+						case 16:
+							toolImage = global::A.B.Loan16;
+							break;
+						case 24:
+							toolImage = global::A.B.Loan24;
+							break;
+						case 32:
+							toolImage = global::A.B.Loan32;
+							break;
+					}
+				}
+				else if (imageName == global::A.W.A(35745))
+				{
+					switch (Size)
+					{
+						case 16:
+							toolImage = global::A.B.OutsideService16;
+							break;
+						case 24:
+							toolImage = global::A.B.OutsideService24;
+							break;
+						case 32:
+							toolImage = global::A.B.OutsideService32;
+							break;
+					}
+				}
+				else if (imageName == global::A.W.A(35778))
+				{
+					switch (Size)
+					{
+						case 16:
+							toolImage = global::A.B.CustomFields16;
+							break;
+						case 24:
+							toolImage = global::A.B.CustomFields24;
+							break;
+						case 32:
+							toolImage = global::A.B.CustomFields32;
+							break;
+					}
+				}
+			}
+			if (incomplete)
+				return Util.ImageIncomplete(toolImage);
+			else
+				return toolImage;
+		}
+		#endregion
+
+		#region "ShowPanel"
+		// Loads the appropriate panel and ensures it is correctly selected
+		private void ShowPanel(ref System.Windows.Forms.Panel newPanel)
+		{
+			// Showing the panel that is already current does nothing, so its toolbar is not
+			// hidden.
+			if (qc != null && (object)qc == (object)newPanel)
+				return;
+
+			// qn holds the key of a toolbar shown with the current panel. It is hidden and cleared
+			// before switching, so only one panel toolbar is ever visible.
+			if (qn != "")
+			{
+				oe.Toolbars[qn].Visible = false;
+				qn = "";
+			}
+
+			if (qc != null)
+				qc.Visible = false;
+
+			newPanel.Dock = DockStyle.Fill;
+			newPanel.Visible = true;
+
+			qc = newPanel;
+		}
+		#endregion
+
+		#region "BindData"
+		private void BindData()
+		{
+			// qd is true while binding runs, to mark changes made by loading fields rather than by
+			// the user. The broken-rules call at the end happens while it is still true.
+			qd = true;
+
+			qi.GetBrokenRulesCollection().ListChanged += new ListChangedEventHandler(BrokenRules_ListChanged);
+
+			SetNameAndAddress();
+
+			Util.BindField(nl, global::A.W.A(3803), qi, global::A.W.A(35809));
+			Util.BindField(nm, global::A.W.A(3803), qi, global::A.W.A(35824));
+			Util.BindField(ok, global::A.W.A(3803), qi, global::A.W.A(35871));
+			Util.BindField(ni, global::A.W.A(3803), qi, global::A.W.A(35918));
+			Util.BindField(no, global::A.W.A(3974), qi, global::A.W.A(35957));
+			Util.BindField(nq, global::A.W.A(4041), qi, global::A.W.A(35996));
+
+			oi.Checked = qi.ServiceCompleted;
+
+			oj.Checked = qi.Closed;
+
+			//max lengths
+			nl.MaxLength = 255;
+			ni.MaxLength = 255;
+			nm.MaxLength = 255;
+			ok.MaxLength = 255;
+			op.MaxLength = 255;
+
+			// The template fields are bound only for templates, matching SetNameAndAddress, which
+			// writes to a different label for templates.
+			if (qi.IsTemplate)
+			{
+				Util.BindField(op, global::A.W.A(3803), qi, global::A.W.A(36009));
+				Util.BindField(ot, global::A.W.A(3974), qi, global::A.W.A(8786));
+			}
+
+			switch (qi.WorkorderType)
+			{
+				case GARRATO.GarroNex.BLL.WorkorderTypes.Service:
+					// The report tool is shown only with that right at level 2 or higher, and the
+					// report list is filled only in that case.
+					if (AyaBizUtils.Right(global::A.W.A(8012)) >= 2)
+					{
+						oe.Tools[global::A.W.A(4691)].SharedProps.Visible = true;
+						Util.ReportFillList(oe.Tools[global::A.W.A(5176)], GARRATO.GarroNex.BLL.WorkorderServiceList.ReportKey, GARRATO.GarroNex.BLL.WorkorderServiceDetailedReportData.ReportKey);
+					}
+					else
+						oe.Tools[global::A.W.A(4691)].SharedProps.Visible = false;
+
+					nb.Visible = true;
+					this.Icon = global::A.B.ServiceWorkorder16icon;
+
+					Util.BindField(pf, global::A.W.A(3974), qi.WorkorderService, global::A.W.A(36048));
+					Util.BindField(nw, global::A.W.A(3803), qi.WorkorderService, global::A.W.A(36071));
+					Util.BindField(nu, global::A.W.A(3974), qi.WorkorderService, global::A.W.A(36098));
+
+					break;
+			}
+
+			// MaxBandDepth of 1 keeps the grids to a single band, so child collections do not show
+			// up as nested rows.
+			ny.DisplayLayout.MaxBandDepth = 1;
+			pc.DisplayLayout.MaxBandDepth = 1;
+
+			//bind and populate the workorderitems grid with data
+			Util.BindField(ny, global::A.W.A(11671), qi, global::A.W.A(36133));
+
+			Util.BindField(og, global::A.W.A(4041), qi, global::A.W.A(4056));
+
+			// One manual call shows the initial broken-rule state, because ListChanged fires only
+			// on later changes.
+			BrokenRules_ListChanged(null, null);
+
+			qd = false;
+		}
+		#endregion
+
+		private void BrokenRules_ListChanged(object sender, ListChangedEventArgs e)
+		{
+			Util.BrokenRuleFeedback(this, qi, of);
+		}
+
+		private void SetNameAndAddress()
+		{
+			if (qi.IsTemplate)
+			{
+				os.Text = qi.NameAndAddress;
+				return;
+			}
+			ng.Text = qi.NameAndAddress;
+		}
+
+		#region "LoadLookupLists"
+		private void LoadLookupLists()
+		{
+			pq = PriorityPickList.GetList();
+
+			pr = UnitPickList.GetListByClient(qi.ClientID);
+
+			// Templates offer all active rates. Other work orders use GetList(true).
+			if (qi.IsTemplate)
+				ps = RatePickList.GetListAllActiveRates();
+			else
+				ps = RatePickList.GetList(true);
+
+			T();
+
+			pu = UserListScheduleable.GetList();
+			pv = UserPickList.GetList(false);
+			// Passing the codes already selected keeps them in the list, so existing values still
+			// display.
+			pw = GARRATO.GarroNex.BLL.TaxCodeList.GetList(qi.ListOfTaxCodesSelected());
+			px = VendorPickList.GetList();
+
+			py = TaskPickList.GetList();
+
+			pz = LoanItemPickList.GetList(true);
+
+			qa = PartWarehousePickList.GetActiveOnlyListWithExceptions(qi.ListOfPartWarehousesSelected());
+
+			qb = WorkorderItemTypePickList.GetList();
+
+		}
+		#endregion
+
+		#region "WorkorderFormLite_Resize"
+		private void WorkorderFormLite_Resize(System.Object sender, System.EventArgs e)
+		{
+			if (this.WindowState == FormWindowState.Minimized)
+				return;
+			na.Height = 106;
+			nb.Height = 66;
+
+			SetGridHeight();
+		}
+		#endregion
+
+		#region "SetGridHeight"
+		private void SetGridHeight()
+		{
+
+		}
+		#endregion
+
+		private void SelectWorkorderItem(string workorderItemID)
+		{
+			// Rebinding the three sub-grids to the chosen item keeps them in step with qe.
+			qe = qi.WorkorderItems[workorderItemID];
+
+			Util.BindField(pc, global::A.W.A(11671), qe, global::A.W.A(36162));
+			Util.BindField(ox, global::A.W.A(11671), qe, global::A.W.A(36175));
+			Util.BindField(pd, global::A.W.A(11671), qe, global::A.W.A(36186));
+
+			X();
+		}
+
+		/// <summary>
+		/// Select the row that corresponds to the provided WorkorderItemID
+		/// </summary>
+		private void SelectDefaultWorkorderItemSubitem()
+		{
+			// For a work order target only the first item row is activated. This assumes the grid
+			// has at least one row.
+			if (qf == RootObjectTypes.Workorder)
+			{
+				ny.Rows[0].Activate();
+				return;
+			}
+
+			//activate the appropriate row and set the subitem grid appropriately
+			bool found = false;
+			if (qg != System.Guid.Empty)
+			{
+				//find the appropriate row and click it
+				foreach (UltraGridRow gridRow in ny.Rows)
+				{
+					if ((System.Guid)(gridRow.Cells[global::A.W.A(9769)].Value) == qg)
+					{
+						gridRow.Activate();
+						found = true;
+						break;
+					}
+				}
+			}
+			// When no matching item ID is found, the first row is activated, so an item is always
+			// selected.
+			if (found == false)
+				ny.Rows[0].Activate();
+
+			//if no subitem is required then we're all set with workorder item setup
+			//so exit
+			if (qf != RootObjectTypes.WorkorderItemLabor)
+				return;
+
+			ShowPanel(ref ow);
+			ox.Focus();
+
+			found = false;
+			//Then select a subitem within the agreed item
+			if (qh != System.Guid.Empty)
+			{
+				foreach (UltraGridRow gridRow in ox.Rows)
+				{
+					if ((System.Guid)(gridRow.Cells[global::A.W.A(9769)].Value) == qh)
+					{
+						gridRow.Activate();
+						found = true;
+						break;
+					}
+				}
+			}
+			// The Count check lets an item with no labor rows open without an error.
+			if (found == false && ox.Rows.Count > 0)
+				ox.Rows[0].Activate();
+		}
+	}
+}

@@ -1,0 +1,52 @@
+using System;
+using System.Reflection;
+using Microsoft.VisualBasic.ApplicationServices;
+using System.Windows.Forms;
+
+
+namespace GarroNex
+{
+	public class clsMain
+	{
+		//Logging only
+		private static readonly log4net.ILog
+							 log = log4net.LogManager.GetLogger(MethodBase.GetCurrentMethod().DeclaringType);
+
+
+		[STAThread]
+		private static void Main(string[] args)
+		{
+			Application.EnableVisualStyles();
+			//native controls work better for ctl text & proper print output of text.
+			Application.SetCompatibleTextRenderingDefault(false);
+			// Run blocks until the application exits.
+			try
+			{
+				MyApp App = new MyApp();
+				App.Run(args);
+			}
+			catch (NullReferenceException)
+			{
+				//do nothing, fires on exit of wizard app regardless
+			}
+			catch (ObjectDisposedException)
+			{
+				//do nothing, as above
+			}
+		}
+		public class MyApp : WindowsFormsApplicationBase
+		{
+			public MyApp()
+			{
+			}
+
+			protected override void OnCreateSplashScreen()
+			{
+				// Milliseconds; the splash stays at least three seconds even if startup finishes
+				// sooner.
+				this.MinimumSplashScreenDisplayTime = 3000;
+				this.SplashScreen = new Splish();
+			}
+		}
+	}
+}

@@ -1,0 +1,47 @@
+using System;
+
+namespace GARRATO.GarroNex.BLL
+{
+	/// <summary>
+	/// A string that is for display only, used for relative datetime lists in grid filters
+	/// </summary>
+	/// <remarks>
+	/// </remarks>
+	[Serializable()]
+	public class GridRelativeTimeCellItem
+	{
+		private string mDisplay;
+
+		public GridRelativeTimeCellItem(string Display)
+		{
+			mDisplay = Display;
+		}
+
+		public override int GetHashCode()
+		{
+			return mDisplay.GetHashCode();
+		}
+
+		public override bool Equals(object obj)
+		{
+			return ((GridRelativeTimeCellItem) obj).Display == this.Display;
+		}
+
+		public override string ToString()
+		{
+			return mDisplay;
+		}
+
+		/// <summary>
+		/// The string displayed in the UI (name of the object)
+		/// </summary>
+		/// <value></value>
+		/// <returns></returns>
+		/// <remarks>
+		/// </remarks>
+		public string Display
+		{
+			get {return mDisplay;}
+		}
+	}
+}

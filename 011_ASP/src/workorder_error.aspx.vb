@@ -1,0 +1,16 @@
+Partial Public Class HandleError
+    Inherits System.Web.UI.Page
+
+    Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+        Server.ClearError()
+        Dim x As Exception = Application("LastException")
+        Application.Remove("LastException")
+        If x IsNot Nothing Then
+            litError.Text = x.Message
+            litStack.Text = x.StackTrace.Replace(vbCrLf, "</BR>")
+
+        End If
+
+    End Sub
+
+End Class

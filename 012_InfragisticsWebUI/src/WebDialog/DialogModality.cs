@@ -1,0 +1,9 @@
+namespace Infragistics.WebUI.WebDialog
+{
+	public enum DialogModality
+	{
+		SingleInstanceModal = 1,
+		SingleInstanceModeless = 2,
+		MultiInstanceModeless = 4,
+	}
+}

@@ -1,0 +1,7 @@
+namespace Infragistics.WebUI.WebSchedule
+{
+	public interface IDataFetch
+	{
+		void Fetch(DataContext context);
+	}
+}
