@@ -1,0 +1,22 @@
+#!/bin/bash
+# Builds every part in the solution and runs all tests under Mono.
+# Prints the tests' counts as a closing line "N passed, N failed"; exits non-zero when a build or a test fails.
+set -o pipefail
+cd "$(dirname "$0")/.."
+export MONO_IOMAP=all
+dotnet build GarroNex.sln -v q -nologo || exit 1
+runner=$(ls ~/.nuget/packages/xunit.runner.console/*/tools/net48/xunit.console.exe | tail -1)
+total=0; failed=0; rc=0
+for dll in Tests/bin/GarroNex.Tests.dll; do
+  [ -f "$dll" ] || continue
+  out=$(mono "$runner" "$dll" -noshadow 2>&1); r=$?
+  echo "$out"
+  line=$(echo "$out" | grep -E "Total: [0-9]+" | tail -1)
+  t=$(echo "$line" | sed -E 's/.*Total: ([0-9]+).*/\1/'); f=$(echo "$line" | sed -E 's/.*Failed: ([0-9]+).*/\1/')
+  e=$(echo "$line" | sed -E 's/.*Errors: ([0-9]+).*/\1/')
+  [ -n "$line" ] || { t=0; f=1; }
+  total=$((total + t)); failed=$((failed + f + e))
+  [ $r -eq 0 ] || rc=1
+done
+echo "$((total - failed)) passed, $failed failed"
+[ $total -gt 0 ] && [ $failed -eq 0 ] && [ $rc -eq 0 ]
