@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Text;
 using GARRATO.Data;
+using CSLA;
 using CSLA.Data;
 using System.Data;
 

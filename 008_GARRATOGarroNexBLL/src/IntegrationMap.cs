@@ -1,7 +1,6 @@
 using System;
 using CSLA;
 using GARRATO.Data;
-using GARRATO.GarroNex.Util;
 using System.Data;
 using GARRATO.Profile;
 using System.Security;

@@ -2,7 +2,7 @@ using System;
 using System.Data;
 using System.ComponentModel;
 using System.Text;
-using CSLA.Core.BindableBase;
+using CSLA.Core;
 using CSLA;
 using CSLA.Data;
 using System.Security;

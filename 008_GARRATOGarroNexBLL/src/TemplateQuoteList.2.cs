@@ -8,7 +8,6 @@ using GARRATO.Data;
 
 namespace GARRATO.GarroNex.BLL
 {
-    [Serializable()]
     public partial class TemplateQuoteList : ReadOnlyCollectionBase
     {
         [Serializable()]

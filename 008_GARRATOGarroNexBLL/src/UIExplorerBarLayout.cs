@@ -3,7 +3,6 @@ using CSLA;
 using CSLA.Data;
 using GARRATO.Data;
 using System.IO;
-using Garronex.Util;
 using System.Data;
 using System.Data.SqlClient;
 

@@ -4,7 +4,6 @@ using CSLA.Data;
 using GARRATO.Data;
 using System.Data;
 using System.Collections.Generic;
-using GARRATO.Log;
 namespace GARRATO.GarroNex.BLL
 {
 	[Serializable()]

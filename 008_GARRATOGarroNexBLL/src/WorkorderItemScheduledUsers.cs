@@ -6,7 +6,6 @@ using CSLA;
 using CSLA.Core;
 using CSLA.Data;
 using GARRATO.Data;
-using GARRATO.GarroNex.BLL.ComponentModel;
 
 namespace GARRATO.GarroNex.BLL
 {

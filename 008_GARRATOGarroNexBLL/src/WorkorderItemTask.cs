@@ -5,7 +5,6 @@ using CSLA.Data;
 using System.Data;
 using System.Data.SqlClient;
 using GARRATO.Data;
-using GARRATO.GarroNex.BLL.ComponentModel;
 
 
 namespace GARRATO.GarroNex.BLL

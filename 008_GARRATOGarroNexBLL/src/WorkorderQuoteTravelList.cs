@@ -8,8 +8,6 @@ using CSLA;
 using GARRATO.Data;
 using CSLA.Data;
 using GARRATO.Data.Exceptions;
-using GARRATO.GarroNex.BLL.Localization;
-using GARRATO.GarroNex.BLL.ConnectedUi;
 
 
 

@@ -2,7 +2,6 @@ using System;
 using CSLA;
 using CSLA.Data;
 using GARRATO.Data;
-using Garronex.Util;
 using System.Collections.Generic;
 using System.Text;
 using System.Data;

@@ -4,7 +4,6 @@ using CSLA;
 using CSLA.Security;
 using CSLA.Server;
 using GARRATO.Data;
-using Garronex.Util;
 using System.ComponentModel;
 namespace GARRATO.GarroNex.BLL
 {
