@@ -55,7 +55,7 @@ namespace GARRATO.GarroNex.BLL
             {
 
                 string sSQL = string.Empty;
-                if (DBUtil.DB.DBType == GARRATO.Data.DataBaseType.MySQL5)
+                if (DBUtil.DB.DBType == GARRATO.Data.DataBaseType.FireBird)
                 {
                     sSQL = "SELECT AID FROM ACLIENT WHERE (Upper(ANAME) = Upper(@ANAME))";                    
                 }

@@ -59,13 +59,13 @@ namespace GARRATO.GarroNex.BLL
             try
             {
                 DataBaseType dbt = DBUtil.DB.DBType;
-                if (dbt == DataBaseType.SqlServer)
+                if (dbt == DataBaseType.MSSQL)
                 {
                     VersionSql = "select SERVERPROPERTY('PRODUCTVERSION')";
                     mDBServerType = "MSSQL";
                     mVersion = Convert.ToString(DBUtil.GetScalarFromSQLString(VersionSql));
                 }            
-                else if (dbt == DataBaseType.Firebird)
+                else if (dbt == DataBaseType.FireBird)
                 {
                     VersionSql = "SELECT rdb$get_context('SYSTEM', 'ENGINE_VERSION') from rdb$database";
                     mDBServerType = "FireBird";

@@ -483,7 +483,7 @@ namespace GARRATO.GarroNex.BLL
                     case DataBaseType.FireBird:
                         DBUtil.DB.ExecuteNonQuery(CommandType.Text, "DELETE FROM " + sTable);
                         break;
-                    case DataBaseType.SQLServer:
+                    case DataBaseType.MSSQL:
                         DBUtil.DB.ExecuteNonQuery(CommandType.Text, "TRUNCATE TABLE " + sTable);
                         break;
                     default:

@@ -56,7 +56,7 @@ namespace GARRATO.GarroNex.BLL
             {
                 //try to find this HeadOffice by this name
                 string strSQL = String.Empty;
-                if (DBUtil.DB.DBType == GARRATO.Data.DataBaseType.Firebird)
+                if (DBUtil.DB.DBType == GARRATO.Data.DataBaseType.FireBird)
                 {
                     strSQL = @"SELECT AID FROM AHEADOFFICE WHERE (Upper(ANAME) = Upper(@ANAME))";
                 }

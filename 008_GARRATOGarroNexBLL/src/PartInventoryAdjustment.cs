@@ -428,7 +428,7 @@ namespace GARRATO.GarroNex.BLL
 							DBUtil.DB.ExecuteNonQuery(System.Data.CommandType.Text,sql);
 						}
 						break;
-					case GARRATO.Data.DataBaseType.TSql:
+					case GARRATO.Data.DataBaseType.MSSQL:
 						{
 							//fix for db issue, only way is to reinitialize it
 							string sql =  "DBCC CHECKIDENT (aPartInventoryAdjustment, RESEED, " + this._newStartID.ToString() + ")";

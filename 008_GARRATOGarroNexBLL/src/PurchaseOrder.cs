@@ -1080,7 +1080,7 @@ namespace GARRATO.GarroNex.BLL
                         string sql = "SET Generator GEN_APONUMBER TO " + _newStartID.ToString();
                         DBUtil.DB.ExecuteNonQuery(CommandType.Text, sql);
                         break;
-                    case DataBaseType.MSSqlServer:
+                    case DataBaseType.MSSQL:
                         sql = "DBCC CHECKIDENT (aPurchaseOrder, RESEED, " + _newStartID.ToString() + ")";
                         DBUtil.DB.ExecuteNonQuery(CommandType.Text, sql);
                         break;

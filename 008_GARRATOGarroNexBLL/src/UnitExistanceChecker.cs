@@ -49,7 +49,7 @@ namespace GARRATO.GarroNex.BLL
             if (!string.IsNullOrEmpty(crit.SerialNumber))
             {
                 string SQL = string.Empty;
-                if (DBUtil.DB.DBType == Data.DataBaseType.Firebird)
+                if (DBUtil.DB.DBType == Data.DataBaseType.FireBird)
                     SQL = "SELECT AID FROM AUNIT WHERE (Upper(ASERIAL) = Upper(@SERIAL))";
                 else
                     SQL = "SELECT AID FROM AUNIT WHERE (ASERIAL = @SERIAL)";

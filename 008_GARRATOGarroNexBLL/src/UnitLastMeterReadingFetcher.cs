@@ -46,10 +46,10 @@ namespace GARRATO.GarroNex.BLL
             Criteria crit = (Criteria)Criteria;
             switch (DBUtil.DB.DBType)
             {
-                case Data.DataBaseType.Firebird:
+                case Data.DataBaseType.FireBird:
                     _Meter = DBUtil.ScalarToLong(DBUtil.GetScalarFromSQLString("SELECT FIRST 1 aMeter FROM aUnitMeterReading WHERE (aUnitMeterReading.aUnitID = @ID) ORDER BY aCreated DESC ", crit.ID));
                     break;
-                case Data.DataBaseType.SQLServer:
+                case Data.DataBaseType.MSSQL:
                     _Meter = DBUtil.ScalarToLong(DBUtil.GetScalarFromSQLString("SELECT TOP 1 aMeter FROM aUnitMeterReading WHERE (aUnitMeterReading.aUnitID = @ID) ORDER BY aCreated DESC ", crit.ID));
                     break;
                 default:

@@ -156,7 +156,7 @@ namespace GARRATO.GarroNex.BLL
                 dr = DBUtil.GetReaderFromSQLString("SELECT AUSER.aID AS AUSERID, AUSER.AACTIVE AS AUSERACTIVE, aFirstName, aLastName,  aInitials,  aEmployeeNumber, aRegionID, aDispatchZoneID,  aScheduleBackColor, AREGION.ANAME AS AREGIONNAME " +
                     "  FROM aUser " +
                     "  LEFT OUTER JOIN AREGION ON (AUSER.AREGIONID=AREGION.AID) " +
-                    " WHERE  (aUserType = " + ((int)UserTypes.Full).ToString() + ") ORDER BY ALASTNAME, AFIRSTNAME ");
+                    " WHERE  (aUserType = " + ((int)UserTypes.Schedulable).ToString() + ") ORDER BY ALASTNAME, AFIRSTNAME ");
                 //get current user region info
                 bool bCurrentUserIsInDefaultRegion = User.CurrentUserIsInDefaultRegion;
                 Guid currentUserRegionID = User.CurrentUserRegionID;

@@ -672,7 +672,7 @@ namespace GARRATO.GarroNex.BLL
 
                 switch (DBUtil.DB.DBType)
                 {
-                    case DataBaseType.Firebird:
+                    case DataBaseType.FireBird:
                         {
                             //NOTE: FOR FIREBIRD TO BE SAFE HERE WITH CONCURRENCY ISSUES THERE IS A LOCK TABLE (AIDGEN) ADDED BY THE INSTALLER
                             //THAT IS WRITTEN TO ON ANY OP THAT PULLS AN AID SO THAT THIS OP WILL END UP IN SERIES
@@ -680,7 +680,7 @@ namespace GARRATO.GarroNex.BLL
                             DBUtil.DB.ExecuteNonQuery(CommandType.Text, fbCommand);
                             break;
                         }
-                    case DataBaseType.SQLServer:
+                    case DataBaseType.MSSQL:
                         {
                             string msCommand = "DBCC CHECKIDENT (aWorkorderQuote, RESEED, " + _newStartID.ToString() + ")";
                             DBUtil.DB.ExecuteNonQuery(CommandType.Text, msCommand);

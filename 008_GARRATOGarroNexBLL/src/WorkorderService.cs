@@ -73,13 +73,13 @@ namespace GARRATO.GarroNex.BLL
 
 				switch (DBUtil.DB.DBType)
 				{
-					case GARRATO.Data.DataBaseType.InterbaseSQL:
+					case GARRATO.Data.DataBaseType.FireBird:
 						if (_newStartID != 0) _newStartID--;
 						string sql1 = "SET Generator GEN_ASERVICENUMBER TO " + _newStartID.ToString();
 						DBUtil.DB.ExecuteNonQuery(System.Data.CommandType.Text, sql1);
 						break;
 
-					case GARRATO.Data.DataBaseType.SQLServer:
+					case GARRATO.Data.DataBaseType.MSSQL:
 						if (_newStartID != 0) _newStartID--;
 						string sql2 = "DBCC CHECKIDENT (aWorkorderService, RESEED, " + _newStartID.ToString() + ")";
 						DBUtil.DB.ExecuteNonQuery(System.Data.CommandType.Text, sql2);
