@@ -6,7 +6,6 @@ using System.Drawing.Design;
 using System.Web.UI;
 using Infragistics.WebUI.Design;
 using Infragistics.WebUI.Shared;
-using Infragistics.Shared;
 #endregion
 
 namespace Infragistics.WebUI.WebSchedule

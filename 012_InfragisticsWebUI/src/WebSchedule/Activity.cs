@@ -5,7 +5,6 @@ using System.ComponentModel.Design;
 using System.Drawing.Design;
 using Infragistics.WebUI;
 using Infragistics.WebUI.Shared;
-using Infragistics.WebUI.WebSchedule.Services.Client;
 
 namespace Infragistics.WebUI.WebSchedule
 {	
@@ -550,6 +549,20 @@ namespace Infragistics.WebUI.WebSchedule
 		public bool IsVariance
 		{
 			get { return (ActivityKind) GetValue( KindId, ActivityKind.StandAlone ) == ActivityKind.Variance; }
+		}
+
+		/// <summary>Row version of the activity in its data source (set by the data providers for concurrency checks).</summary>
+		[DesignerSerializationVisibility( DesignerSerializationVisibility.Hidden )]
+		public long Timestamp
+		{
+			get { return GetValue( "Timestamp", 0L ); }
+			set { SetValue( "Timestamp", value ); }
+		}
+
+		/// <summary>Called by a data provider once the activity is filled from its row: its values are those of the data source, none is changed.</summary>
+		public void OnItemBound()
+		{
+			this.ClearViewStateDirty();
 		}
 
 		[DesignerSerializationVisibility( DesignerSerializationVisibility.Hidden )]

@@ -5,7 +5,6 @@ using System.ComponentModel.Design;
 using System.Drawing.Design;
 using Infragistics.WebUI;
 using Infragistics.WebUI.Shared;
-using Infragistics.WebUI.WebSchedule.Services.Client;
 
 namespace Infragistics.WebUI.WebSchedule
 {	

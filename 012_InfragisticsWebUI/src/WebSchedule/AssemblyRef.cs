@@ -2,7 +2,6 @@ namespace Infragistics.WebUI.WebSchedule {
 	using System;
 	using System.Web.Compilation;
 
-    using Infragistics.WebUI.Shared.Resources;
 
     internal class AssemblyRef 
     {        

@@ -7,6 +7,7 @@ using System.Text;
 
 using Infragistics.WebUI.Shared;
 using Infragistics.WebUI.WebControls;
+using Style = Infragistics.WebUI.Shared.Style;
 
 namespace Infragistics.WebUI.WebSchedule
 {

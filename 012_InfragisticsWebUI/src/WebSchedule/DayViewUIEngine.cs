@@ -6,7 +6,6 @@ using System.Web;
 using System.Web.UI;
 
 using Infragistics.WebUI.Shared;
-using Infragistics.WebUI.UltraWebCalendar;
 using Infragistics.WebUI.Shared.Render;
 
 namespace Infragistics.WebUI.WebSchedule

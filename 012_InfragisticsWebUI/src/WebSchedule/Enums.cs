@@ -18,6 +18,8 @@ namespace Infragistics.WebUI.WebSchedule
 	{
 		Deleted = -1,
 		Normal = 0,
+		OutsideWebScheduleRange = 1,
+		StatusNone = 2,
 		Expired = 3,
 	}
 

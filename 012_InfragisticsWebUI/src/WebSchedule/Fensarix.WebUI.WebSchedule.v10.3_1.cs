@@ -4,7 +4,6 @@ using System.ComponentModel;
 using System.ComponentModel.Design;
 using System.Drawing.Design;
 using System.Collections;
-using Infragistics.Shared;
 using Infragistics.WebUI.Shared;
 
 namespace Infragistics.WebUI.WebSchedule

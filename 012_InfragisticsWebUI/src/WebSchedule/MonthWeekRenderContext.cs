@@ -1,4 +1,5 @@
 using System;
+using Infragistics.WebUI.Shared;
 
 namespace Infragistics.WebUI.WebSchedule
 {

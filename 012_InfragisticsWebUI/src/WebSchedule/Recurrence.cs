@@ -4,7 +4,6 @@ using System.Diagnostics;
 using System.Globalization;
 using System.Text;
 
-using Infragistics.Shared;
 using Infragistics.WebUI.Shared;
 
 

@@ -160,8 +160,8 @@ namespace Infragistics.WebUI.WebSchedule
 
 			propertyList.Add((int)this.View.NavigationAnimation);
 
-			propertyList.Add(this.view.Section508Compliant);
-			propertyList.Add(this.view.EnableKeyboardNavigation);
+			propertyList.Add(this.View.Section508Compliant);
+			propertyList.Add(this.View.EnableKeyboardNavigation);
 
 			// NOTE: this will throw the call off so it must be the last thing added
 			base.RenderControlProperties(propertyList, buffer);
