@@ -749,12 +749,12 @@ namespace GarroNex
             {
                 if (_CopiedAddress.AddressType == AddressTypes.Postal)
                 {
-                    ultraToolbarsManager1.Tools["CopyAddress"].SharedProps.Caption = Util.btl.GetLocalizedText("HandlePositionResource1.Text");
+                    ultraToolbarsManager1.Tools["CopyAddress"].SharedProps.Caption = Util._ControlText.GetLocalizedText("HandlePositionResource1.Text");
 
                 }
                 else
                 {
-                    ultraToolbarsManager1.Tools["CopyAddress"].SharedProps.Caption = Util.btl.GetLocalizedText("MapResource1.Text");
+                    ultraToolbarsManager1.Tools["CopyAddress"].SharedProps.Caption = Util._ControlText.GetLocalizedText("MapResource1.Text");
                 }
             }
             this.Visible = true;
@@ -822,7 +822,7 @@ namespace GarroNex
 			// Any change in the broken-rules list refreshes the error icons. The direct call at
 			// the end of this method shows the rules that are already broken at load time.
 			_address.GetBrokenRulesCollection().ListChanged+=new System.ComponentModel.ListChangedEventHandler(_Address_ListChanged);
-            this.Text = Util.btl.GetLocalizedText("EditAddress");
+            this.Text = Util._ControlText.GetLocalizedText("EditAddress");
             Util.BindField(this.ultraTextEditor1, "Text", _address, "Street");
             Util.BindField(this.addressStateTypeComboBox, "Text", _address, "StateType");
             Util.BindField(this.addressCityTypeComboBox, "Text", _address, "CityType");
@@ -872,10 +872,10 @@ namespace GarroNex
         private void InitializeComboBoxes()
         {
             //地理座标，纬度半球及经度半球的值初始化
-            ultraComboEditor1.Items.Add(LatitudeHemisphere.North, Util.btl.GetLocalizedText("NorthLatitudeHemisphere"));
-            ultraComboEditor1.Items.Add(LatitudeHemisphere.South, Util.btl.GetLocalizedText("SouthLatitudeHemisphere"));
-            ValueListItem valueListItem1 = ultraComboEditor2.Items.Add(LongitudeHemisphere.East, Util.btl.GetLocalizedText("EastLongitudeHemisphere"));
-            ValueListItem valueListItem2 = ultraComboEditor2.Items.Add(LongitudeHemisphere.West, Util.btl.GetLocalizedText("WestLongitudeHemisphere"));
+            ultraComboEditor1.Items.Add(LatitudeHemisphere.North, Util._ControlText.GetLocalizedText("NorthLatitudeHemisphere"));
+            ultraComboEditor1.Items.Add(LatitudeHemisphere.South, Util._ControlText.GetLocalizedText("SouthLatitudeHemisphere"));
+            ValueListItem valueListItem1 = ultraComboEditor2.Items.Add(LongitudeHemisphere.East, Util._ControlText.GetLocalizedText("EastLongitudeHemisphere"));
+            ValueListItem valueListItem2 = ultraComboEditor2.Items.Add(LongitudeHemisphere.West, Util._ControlText.GetLocalizedText("WestLongitudeHemisphere"));
 
             this.addressStateTypeComboBox.DataSource = AddressFieldPickList.GetList(AddressFieldPickList.AddressField.State);
             this.addressStateTypeComboBox.DisplayMember = "Name";

@@ -207,7 +207,7 @@ namespace GarroNex
             gridNotes.Text = "";
             containerEditor = new Infragistics.Win.ControlContainerEditor();
             containerEditor.EditingControl = datePicker;
-            this.Text = Util.btl.GetLocalizedText("Client notes");
+            this.Text = Util._ControlText.GetLocalizedText("Client notes");
             // ClientID must be set before the form loads; otherwise the notes are fetched for
             // Guid.Empty.
             clientNotes = ClientNotes.GetItems(clientId);
@@ -232,7 +232,7 @@ namespace GarroNex
             Util.Localize(this);
             // The title is set again after Util.Localize so the client's name stays in the
             // caption.
-            this.Text = Util.btl.GetLocalizedText("Client notes") + " [" + AyaBizUtils.GetBizObjectName("GarroNex.BLL.Clients", clientId) + "]";
+            this.Text = Util._ControlText.GetLocalizedText("Client notes") + " [" + AyaBizUtils.GetBizObjectName("GarroNex.BLL.Clients", clientId) + "]";
 
             // Opens the form at one note when the caller has set ClientNoteIdToDisplay. If no row
             // has that ID, nothing is selected.
@@ -370,8 +370,8 @@ namespace GarroNex
             Util.LocalizeGrid(gridNotes);
             Util.SetTextColumnsNullable(gridNotes);
 
-            gridNotes.DisplayLayout.Bands[0].Columns["ClientNoteTypeID"].Header.Caption = Util.btl.GetLocalizedText("type");
-            gridNotes.DisplayLayout.Bands[0].Columns["RevisedDate"].Header.Caption = Util.btl.GetLocalizedText("date");
+            gridNotes.DisplayLayout.Bands[0].Columns["ClientNoteTypeID"].Header.Caption = Util._ControlText.GetLocalizedText("type");
+            gridNotes.DisplayLayout.Bands[0].Columns["RevisedDate"].Header.Caption = Util._ControlText.GetLocalizedText("date");
 
         }
 

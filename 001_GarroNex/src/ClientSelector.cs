@@ -116,7 +116,7 @@ namespace GarroNex
 			// 
 			this.butCancel.Anchor = ((System.Windows.Forms.AnchorStyles)((System.Windows.Forms.AnchorStyles.Bottom | System.Windows.Forms.AnchorStyles.Left)));
 			this.butCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel;
-			this.butCancel.Image = global::GARRATO.Program.GarroNex.Properties.Resources.Cancel24;
+			this.butCancel.Image = global::GarroNex.Properties.Resources.Cancel24;
 			this.butCancel.Location = new System.Drawing.Point(8, 276);
 			this.butCancel.Name = "butCancel";
 			this.butCancel.Size = new System.Drawing.Size(75, 35);
@@ -127,7 +127,7 @@ namespace GarroNex
 			// 
 			this.butOK.Anchor = ((System.Windows.Forms.AnchorStyles)((System.Windows.Forms.AnchorStyles.Bottom | System.Windows.Forms.AnchorStyles.Left)));
 			this.butOK.DialogResult = System.Windows.Forms.DialogResult.OK;
-			this.butOK.Image = global::GARRATO.Program.GarroNex.Properties.Resources.OK24;
+			this.butOK.Image = global::GarroNex.Properties.Resources.OK24;
 			this.butOK.Location = new System.Drawing.Point(337, 276);
 			this.butOK.Name = "butOK";
 			this.butOK.Size = new System.Drawing.Size(75, 35);
@@ -158,7 +158,7 @@ namespace GarroNex
 			// 
 			// butFind
 			// 
-			this.butFind.Image = global::GARRATO.Program.GarroNex.Properties.Resources.SearchDatabase16;
+			this.butFind.Image = global::GarroNex.Properties.Resources.SearchDatabase16;
 			this.butFind.Location = new System.Drawing.Point(383, 101);
 			this.butFind.Name = "butFind";
 			this.butFind.Size = new System.Drawing.Size(28, 26);
@@ -177,7 +177,7 @@ namespace GarroNex
 			// butRefresh
 			// 
 			this.butRefresh.Anchor = ((System.Windows.Forms.AnchorStyles)((System.Windows.Forms.AnchorStyles.Bottom | System.Windows.Forms.AnchorStyles.Left)));
-			this.butRefresh.Image = global::GARRATO.Program.GarroNex.Properties.Resources.Refresh24;
+			this.butRefresh.Image = global::GarroNex.Properties.Resources.Refresh24;
 			this.butRefresh.Location = new System.Drawing.Point(179, 277);
 			this.butRefresh.Name = "butRefresh";
 			this.butRefresh.Size = new System.Drawing.Size(75, 34);
@@ -222,7 +222,7 @@ namespace GarroNex
 		#region UI
 		private void ClientSelector_Load(object sender, System.EventArgs e)
 		{
-			this.Icon = global::GARRATO.Program.GarroNex.Properties.Resources.Client16icon;
+			this.Icon = global::GarroNex.Properties.Resources.Client16icon;
 			
 			switch(m_UsageType )
 			{

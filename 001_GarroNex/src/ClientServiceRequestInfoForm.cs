@@ -61,7 +61,7 @@ namespace GarroNex
             //Security check
             if (AyaBizUtils.Right(Const.ClientServiceRequestObjectName) < 2)
             {
-                MessageBox.Show(String.Format(Util.btl.GetLocalizedText("Security access deny message {0}"), Util.btl.GetLocalizedText(Const.ClientServiceRequestObjectName)));
+                MessageBox.Show(String.Format(Util._ControlText.GetLocalizedText("Security access deny message {0}"), Util._ControlText.GetLocalizedText(Const.ClientServiceRequestObjectName)));
                 Close();
                 return;
             }
@@ -500,15 +500,15 @@ namespace GarroNex
             StringBuilder sbHeading = new StringBuilder();
             // Builds one line of the form "Reported by…:client on:created status:status", with
             // each label text localized.
-            sbHeading.Append(Util.btl.GetLocalizedText("Reported by {0}"));
+            sbHeading.Append(Util._ControlText.GetLocalizedText("Reported by {0}"));
             sbHeading.Append(":");  //label
             sbHeading.Append(NameFetcher.GetItem(RootObjectTypes.Client, Const.NameColumn, ClientServiceRequestToEdit.ClientID).RecordName);//Client name
             sbHeading.Append(" ");
-            sbHeading.Append(Util.btl.GetLocalizedText("on"));
+            sbHeading.Append(Util._ControlText.GetLocalizedText("on"));
             sbHeading.Append(":");  //label
             sbHeading.Append(this.ClientServiceRequestToEdit.Created);
             sbHeading.Append(" ");
-            sbHeading.Append(Util.btl.GetLocalizedText("status"));
+            sbHeading.Append(Util._ControlText.GetLocalizedText("status"));
             sbHeading.Append(":");  //label
             // The enum is passed as its int value and mapped to a display name.
             sbHeading.Append(Util.GetNonBizName(nameof(ClientServiceRequestStatus),(int)ClientServiceRequestToEdit.Status));

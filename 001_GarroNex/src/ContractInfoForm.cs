@@ -500,7 +500,7 @@ namespace GarroNex
             //Right Check
             if (AyaBizUtils.Right("QUOTE") <= 1)
             {
-                System.Windows.Forms.DialogResult result = MessageBox.Show(String.Format(Util.btl.GetLocalizedText("sys err - insufficient rights"), Util.btl.GetLocalizedText("Rates")));
+                System.Windows.Forms.DialogResult result = MessageBox.Show(String.Format(Util._ControlText.GetLocalizedText("sys err - insufficient rights"), Util._ControlText.GetLocalizedText("Rates")));
                 this.Close();
                 return;
             }

@@ -95,9 +95,9 @@ namespace GarroNex
 			this.m_tbManager.ToolbarSettings.AllowCustomize = Infragistics.Win.DefaultableBoolean.False;
 			this.m_tbManager.ToolbarSettings.AllowFloating = Infragistics.Win.DefaultableBoolean.False;
 			this.m_tbManager.ToolbarSettings.AllowHiding = Infragistics.Win.DefaultableBoolean.False;
-			appearance209.Image = GarroNex.Images.Refresh32;
+			appearance209.Image = global::GarroNex.Properties.Resources.Refresh32;
 			buttonTool2.SharedPropsInternal.AppearancesLarge.Appearance = appearance209;
-			appearance210.Image = GarroNex.Images.Refresh16;
+			appearance210.Image = global::GarroNex.Properties.Resources.Refresh16;
 			buttonTool2.SharedPropsInternal.AppearancesSmall.Appearance = appearance210;
 			buttonTool2.SharedPropsInternal.Caption = "Refresh";
 			buttonTool2.SharedPropsInternal.DisplayStyle = Infragistics.Win.UltraWinToolbars.ToolDisplayStyle.ImageOnlyOnToolbars;

@@ -97,7 +97,7 @@ namespace GarroNex
             // The localized "LocationNone" text is passed to the business layer as it stands. Each
             // panel below is shown only when its list exists, and a grid is bound only when its
             // panel is shown.
-            myData = GARRATO.GarroNex.BLL.DashBoardInfo.Get(Util.btl.GetLocalizedText("LocationNone"));
+            myData = GARRATO.GarroNex.BLL.DashBoardInfo.Get(Util._ControlText.GetLocalizedText("LocationNone"));
 
             //Set top label
             label10.Text = myData.CurrentCompanyOrRegionName;
@@ -397,23 +397,23 @@ namespace GarroNex
                     case "CompNotAssigned":
                     case "CompOverdueServiceRates":
                     case "CompScheduled":
-                        Util.btm.ForceNavPaneTreesUpdate();
+                        Util._MainForm.ForceNavPaneTreesUpdate();
                         // The navigation trees are updated before the criteria are substituted and
                         // the node is selected, so the selection lands on a current tree.
-                        Util.bth["WorkorderServiceList"].SubstituteCriteria = myData.ListCriteria[myGridCalling.Tag.ToString()];
-                        Util.btm.SelectServiceNodeToLoad("Service", "WorkorderServiceListNode", true);
-                        Util.btm.UltraExplorerBar1.SelectedGroup = Util.btm.UltraExplorerBar1.Groups["Service"];
-                        Util.btm.MainServiceTree.Nodes["ServiceRecords"].Nodes["Workorders"].Nodes["WorkorderServiceListNode"].Selected = true;
+                        Util._GridLayouts["WorkorderServiceList"].SubstituteCriteria = myData.ListCriteria[myGridCalling.Tag.ToString()];
+                        Util._MainForm.SelectServiceNodeToLoad("Service", "WorkorderServiceListNode", true);
+                        Util._MainForm.UltraExplorerBar1.SelectedGroup = Util._MainForm.UltraExplorerBar1.Groups["Service"];
+                        Util._MainForm.MainServiceTree.Nodes["ServiceRecords"].Nodes["Workorders"].Nodes["WorkorderServiceListNode"].Selected = true;
                         break;
                     case "CompNewServiceRequests":
-                        Util.bth["ClientServiceRequestList"].SubstituteCriteria = myData.ListCriteria[myGridCalling.Tag.ToString()];
-                        Util.btm.SelectServiceNodeToLoad("Clients", "Site new service requests", true);
-                        Util.btm.UltraExplorerBar1.SelectedGroup = Util.btm.UltraExplorerBar1.Groups["Clients"];
+                        Util._GridLayouts["ClientServiceRequestList"].SubstituteCriteria = myData.ListCriteria[myGridCalling.Tag.ToString()];
+                        Util._MainForm.SelectServiceNodeToLoad("Clients", "Site new service requests", true);
+                        Util._MainForm.UltraExplorerBar1.SelectedGroup = Util._MainForm.UltraExplorerBar1.Groups["Clients"];
                         break;
                     case "Memos":
-                        Util.bth["MemoList"].SubstituteCriteria = myData.ListCriteria[myGridCalling.Tag.ToString()];
-                        Util.btm.SelectServiceNodeToLoad("Memo", "New memos sent to last job role/department", true);
-                        Util.btm.UltraExplorerBar1.SelectedGroup = Util.btm.UltraExplorerBar1.Groups["Memo"];
+                        Util._GridLayouts["MemoList"].SubstituteCriteria = myData.ListCriteria[myGridCalling.Tag.ToString()];
+                        Util._MainForm.SelectServiceNodeToLoad("Memo", "New memos sent to last job role/department", true);
+                        Util._MainForm.UltraExplorerBar1.SelectedGroup = Util._MainForm.UltraExplorerBar1.Groups["Memo"];
                         break;
                 }// myGridCalling.tag
                 return;

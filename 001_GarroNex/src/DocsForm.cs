@@ -312,8 +312,8 @@ namespace GarroNex
             
 			Util.SetTextColumnsNullable(ultraGridForFormInfo);
 
-            ultraGridForFormInfo.DisplayLayout.Bands[0].Columns[global::A.W.A(9844)].Header.Caption = Util.btl.GetLocalizedText(global::A.W.A(9859));
-            ultraGridForFormInfo.DisplayLayout.Bands[0].Columns[global::A.W.A(9829)].Header.Caption = Util.btl.GetLocalizedText(global::A.W.A(9900));
+            ultraGridForFormInfo.DisplayLayout.Bands[0].Columns[global::A.W.A(9844)].Header.Caption = Util._ControlText.GetLocalizedText(global::A.W.A(9859));
+            ultraGridForFormInfo.DisplayLayout.Bands[0].Columns[global::A.W.A(9829)].Header.Caption = Util._ControlText.GetLocalizedText(global::A.W.A(9900));
 
 		}
 

@@ -36,7 +36,7 @@ namespace GarroNex
                 if (e.Exception.StackTrace.IndexOf(A.W.A(66466)) != -1) return;
 
                 //don't report an InvalidOperationException unless flagged to
-                if (!adn && e.Exception is System.InvalidOperationException)
+                if (!btnEditFilter && e.Exception is System.InvalidOperationException)
                     return;
 
                 // Messages without this marker are ordinary errors. Messages with it are treated
@@ -44,7 +44,7 @@ namespace GarroNex
                 // and the application always exits.
                 if (e.Exception.Message.IndexOf(A.W.A(66563)) == -1)
                 {
-                    ade.Fatal(A.W.A(66578), e.Exception);
+                    _log.Fatal(A.W.A(66578), e.Exception);
                     // The inner exception is taken because, for a TargetInvocationException, the
                     // outer message only says that an invoked member threw.
                     if (e.Exception is TargetInvocationException)
@@ -55,7 +55,7 @@ namespace GarroNex
                 else
                 {
                     strErrorMessage = e.Exception.Message;
-                    ade.Fatal(strErrorMessage);
+                    _log.Fatal(strErrorMessage);
                     ExceptionDialog ed = new ExceptionDialog(strErrorMessage, true);
                     DialogResult dr = ed.ShowDialog();
                     Application.Exit();
@@ -68,12 +68,12 @@ namespace GarroNex
                 DialogResult res = exceptionDialog.ShowDialog();
                 if (res == DialogResult.Abort)
                 {
-                    ade.Warn(A.W.A(66617));
+                    _log.Warn(A.W.A(66617));
                     Application.Exit();
                 }
                 else
                 {
-                    ade.Warn(A.W.A(66716));
+                    _log.Warn(A.W.A(66716));
                 }
             }//eo try
             catch
@@ -99,12 +99,12 @@ namespace GarroNex
         #region OnLoad and OnClosing
         private void Form1_Load(object sender, System.EventArgs e)
         {
-            this.acw.HelpNamespace = Util.BaseHelpUrl + A.W.A(66816);
+            this.helpProvider.HelpNamespace = Util.BaseHelpUrl + A.W.A(66816);
 
             // The form stays hidden until a login succeeds. It is shown again only near the end of
             // Login.
             Hide();
-            acx.Cursor = System.Windows.Forms.Cursors.Default;
+            statusStrip.Cursor = System.Windows.Forms.Cursors.Default;
 
             //Handle Exceptions in WinForms
             Application.ThreadException += new ThreadExceptionEventHandler(Application_ThreadException);
@@ -118,7 +118,7 @@ namespace GarroNex
 
             //Check for plugins and insert any that provide the main form a menu
             if (System.Threading.Thread.CurrentPrincipal.Identity.IsAuthenticated)
-                Util.PluginInsertMenu(abq, new Util.PluginMenuOptionData(true, RootObjectTypes.Unknown, null, null));
+                Util.PluginInsertMenu(toolbarsManager, new Util.PluginMenuOptionData(true, RootObjectTypes.Nothing, null, null));
 
             //check to see what's passed in command line for a garronex uri
             if (System.Threading.Thread.CurrentPrincipal.Identity.IsAuthenticated)
@@ -137,7 +137,7 @@ namespace GarroNex
 
         private void OnApplicationExit(object sender, EventArgs e)
         {
-            ade.Info(A.W.A(66839));
+            _log.Info(A.W.A(66839));
         }
 
 
@@ -153,7 +153,7 @@ namespace GarroNex
                 return;
             }
             //Tell the plugins to remove their menu items
-            Util.PluginRemoveMenu(abq);
+            Util.PluginRemoveMenu(toolbarsManager);
 
             // Logout must run before SaveStateAndLogout. Logout only closes windows while the
             // principal is still authenticated, and SaveStateAndLogout clears that principal.
@@ -166,29 +166,29 @@ namespace GarroNex
             {
                 if (System.Threading.Thread.CurrentPrincipal.Identity.IsAuthenticated)
                 {
-                    ade.Info(System.Threading.Thread.CurrentPrincipal.Identity.Name + A.W.A(66888));
+                    _log.Info(System.Threading.Thread.CurrentPrincipal.Identity.Name + A.W.A(66888));
 
                     // Unsaved global settings trigger this group selection before the windows are
                     // closed.
                     if (Util.GlobalSettings.IsDirty)
                         SelectAndPrepGroup(A.W.A(57518), A.W.A(64219));
 
-                    if (this.adi != null) { this.adi.Close(); this.adi = null; }
+                    if (this.CurrentGlobalSettingsForm != null) { this.CurrentGlobalSettingsForm.Close(); this.CurrentGlobalSettingsForm = null; }
                     if (frmMainSchedule != null)
                     {
                         // The scheduler control is detached before its host form is closed.
-                        this.acn.SchedulerControl = null;
+                        this.dateNavigator.SchedulerControl = null;
                         frmMainSchedule.Close();
                         frmMainSchedule = null;
                     }
-                    if (this.adf != null) { this.adf.Close(); this.adf = null; }
-                    if (this.adg != null) { this.adg.Close(); this.adg = null; }
-                    if (null != this.adh) { this.adh.Close(); this.adh = null; }
-                    if (null != this.adj) { this.adj.Close(); this.adj = null; }
-                    if (null != this.adk) { this.adk.Close(); this.adk = null; }
-                    if (null != this.adl) { this.adl.Close(); this.adl = null; }
+                    if (this.CurrentNotifySubscriptionsForm != null) { this.CurrentNotifySubscriptionsForm.Close(); this.CurrentNotifySubscriptionsForm = null; }
+                    if (this.CurrentRegionsForm != null) { this.CurrentRegionsForm.Close(); this.CurrentRegionsForm = null; }
+                    if (null != this.CurrentLocalesForm) { this.CurrentLocalesForm.Close(); this.CurrentLocalesForm = null; }
+                    if (null != this.CurrentSecurityGroupsForm) { this.CurrentSecurityGroupsForm.Close(); this.CurrentSecurityGroupsForm = null; }
+                    if (null != this.CurrentNotifyDeliveryLogsForm) { this.CurrentNotifyDeliveryLogsForm.Close(); this.CurrentNotifyDeliveryLogsForm = null; }
+                    if (null != this.CurrentCustomizableObjectsForm) { this.CurrentCustomizableObjectsForm.Close(); this.CurrentCustomizableObjectsForm = null; }
                     if (null != frmMainGrid) { frmMainGrid.Close();frmMainGrid = null; }
-                    if (null != adm) {adm.Close();adm = null;}
+                    if (null != CurrentDashboardForm) {CurrentDashboardForm.Close();CurrentDashboardForm = null;}
 
                 }
             }
@@ -236,7 +236,7 @@ namespace GarroNex
                 Status("");
                 if (System.Threading.Thread.CurrentPrincipal.Identity.IsAuthenticated)
                 {
-                    ade.Info(System.Threading.Thread.CurrentPrincipal.Identity.Name + A.W.A(66986));
+                    _log.Info(System.Threading.Thread.CurrentPrincipal.Identity.Name + A.W.A(66986));
 
                     //user object for various settings in login process
                     User u = User.GetItem(((CSLA.Security.BusinessPrincipal)System.Threading.Thread.CurrentPrincipal).ID);
@@ -244,7 +244,7 @@ namespace GarroNex
                     //CLIENT OR HEADOFFICE MAY NOT LOG IN AT ALL
                     if (u.IsClientOrHeadOfficeAccount)
                     {
-                        ade.Info(System.Threading.Thread.CurrentPrincipal.Identity.Name + A.W.A(67007));
+                        _log.Info(System.Threading.Thread.CurrentPrincipal.Identity.Name + A.W.A(67007));
                         DialogResult dr = MessageBox.Show(A.W.A(67110));
                         Application.Exit();
                         return;
@@ -257,7 +257,7 @@ namespace GarroNex
                     Util.CurrentUserDefaultPartWarehouseID = u.DefaultWarehouseID;
                     Util.CurrentUserIsAdminType = u.UserType == UserTypes.Administrator;
                     //Load CURRENT USER'S default language from localization:
-                    Util.btl = LocalizedTextTable.Load(u.DefaultLanguage);
+                    Util._ControlText = LocalizedTextTable.Load(u.DefaultLanguage);
 
                     //refresh the global settings from the actual db in case they were modified in another session
                     AyaBizUtils.GlobalSettings = null;
@@ -266,12 +266,12 @@ namespace GarroNex
                     Util.RegionalSettings = GARRATO.GarroNex.BLL.Region.GetItem(u.RegionID);
                     AyaBizUtils.RegionalSettings = Util.RegionalSettings;
 
-                    ade.Info(A.W.A(67395) + Util.FullSettingsInfo(u));
+                    _log.Info(A.W.A(67395) + Util.FullSettingsInfo(u));
                     Util.LoadPluginsEx();
 
-                    Util.bti = UIUserFormSettings.GetItems(User.CurrentThreadUserID);
-                    Util.btj = UIUserFormSettings.GetItems(User.AdministratorID);
-                    Util.bth = UIUserGridLastViews.GetItems(User.CurrentThreadUserID);
+                    Util._FormSettings = UIUserFormSettings.GetItems(User.CurrentThreadUserID);
+                    Util._FormSettingsDefault = UIUserFormSettings.GetItems(User.AdministratorID);
+                    Util._GridLayouts = UIUserGridLastViews.GetItems(User.CurrentThreadUserID);
 
                     UIExplorerBarLayout b = UIExplorerBarLayout.GetItem(A.W.A(67418), User.CurrentThreadUserID);
                     // Holding Shift during login skips the saved layout, which gives a way back
@@ -282,32 +282,32 @@ namespace GarroNex
                         {
                             // A layout that fails to load is ignored, and the default explorer bar
                             // stays in place.
-                            this.abw.LoadFromBinary(b.GetExplorerBarLayoutContent());
+                            this.explorerBar.LoadFromBinary(b.GetExplorerBarLayoutContent());
                         }
                         catch { }
-                        this.abw.ViewStyle = Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarViewStyle.Office2007;
-                        acp.DockAreas[0].Size = new System.Drawing.Size(b.SplitPosition1, acp.DockAreas[0].Size.Height);
+                        this.explorerBar.ViewStyle = Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarViewStyle.Office2007;
+                        dockManager.DockAreas[0].Size = new System.Drawing.Size(b.SplitPosition1, dockManager.DockAreas[0].Size.Height);
                         int explorerBarDrawing = b.SplitPosition1;
                         // The flyout width is never less than 60; for example, a saved width of 40
                         // becomes 60. The dock area above uses the saved value unclamped.
                         if (explorerBarDrawing < 60)
                             explorerBarDrawing = 60;
 
-                        DockableControlPane pnTest = acp.ControlPanes[0] as DockableControlPane;
+                        DockableControlPane pnTest = dockManager.ControlPanes[0] as DockableControlPane;
                         pnTest.FlyoutSize = new Size(explorerBarDrawing, pnTest.FlyoutSize.Height);
-                        acb.Height = b.SplitPosition2;
+                        calendarPanel.Height = b.SplitPosition2;
                     }
 
-                    Util.LoadFormCustomization(A.W.A(67427), this, abq, false);
+                    Util.LoadFormCustomization(A.W.A(67427), this, toolbarsManager, false);
                     Util.LocalizeInfragistics();
 
                     Status("");
 
                     //Finalize menu insertion: Insert help menu to main form menu
-                    Util.LocalizeHelperInsertMenu(abq, this);
+                    Util.LocalizeHelperInsertMenu(toolbarsManager, this);
                     //Localize form elements
                     Util.Localize(this);
-                    Util.Localize(acp);
+                    Util.Localize(dockManager);
 
                     // This runs after localization and menu setup, so any message shown uses the
                     // loaded language.
@@ -320,8 +320,8 @@ namespace GarroNex
                     //display a warning if schema is out of date and shut down
                     if (CheckSchemaIsCurrent()) { Close(); return; }
 
-                    if (abw.Groups[A.W.A(20152)].Visible)
-                        abw.Groups[A.W.A(20152)].Text = System.Threading.Thread.CurrentPrincipal.Identity.Name;
+                    if (explorerBar.Groups[A.W.A(20152)].Visible)
+                        explorerBar.Groups[A.W.A(20152)].Text = System.Threading.Thread.CurrentPrincipal.Identity.Name;
 
                     string lastViewGroup = "";
                     string lastViewTreeNode = "";
@@ -338,12 +338,12 @@ namespace GarroNex
                     // selecting it fails.
                     if (String.IsNullOrEmpty(lastViewGroup) || !SelectAndPrepGroup(lastViewGroup, lastViewTreeNode))
                     {
-                        for (int i = 0; i < this.abw.Groups.Count; i++)
+                        for (int i = 0; i < this.explorerBar.Groups.Count; i++)
                         {
-                            if (this.abw.Groups[i].Visible)
+                            if (this.explorerBar.Groups[i].Visible)
                             {
-                                this.abw.SelectedGroup = this.abw.Groups[i];
-                                SelectAndPrepGroup(this.abw.SelectedGroup.Key, "");
+                                this.explorerBar.SelectedGroup = this.explorerBar.Groups[i];
+                                SelectAndPrepGroup(this.explorerBar.SelectedGroup.Key, "");
                                 break;
                             }
 
@@ -353,14 +353,14 @@ namespace GarroNex
                     {
                         try
                         {
-                            this.abw.SelectedGroup = this.abw.Groups[lastViewGroup];
+                            this.explorerBar.SelectedGroup = this.explorerBar.Groups[lastViewGroup];
 
                             //Expand the group so the node can be selected
                             if (lastViewGroup == A.W.A(19821) || lastViewGroup == A.W.A(57311) || lastViewGroup == A.W.A(57342))
                             {
 
                                 //the contained control of the appropriate explorer bar group is the tree view
-                                UltraTree MyTree = (UltraTree)this.abw.Groups[lastViewGroup].Container.Controls[0];
+                                UltraTree MyTree = (UltraTree)this.explorerBar.Groups[lastViewGroup].Container.Controls[0];
                                 MyTree.ExpandAll();
 
                                 // An empty saved node falls back to the first node of the tree.
@@ -378,9 +378,9 @@ namespace GarroNex
                                     if (lastViewLastChild != "")
                                     {
                                         //disable item click events while the checked item is restored
-                                        this.abw.EventManager.SetEnabled(Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarEventIds.ItemClicked, false);
-                                        this.abw.SelectedGroup.Items[lastViewLastChild].Checked = true;
-                                        this.abw.EventManager.SetEnabled(Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarEventIds.ItemClicked, true);
+                                        this.explorerBar.EventManager.SetEnabled(Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarEventIds.ItemClicked, false);
+                                        this.explorerBar.SelectedGroup.Items[lastViewLastChild].Checked = true;
+                                        this.explorerBar.EventManager.SetEnabled(Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarEventIds.ItemClicked, true);
                                     }
                                 }
 
@@ -388,7 +388,7 @@ namespace GarroNex
                         }
                         catch (System.ArgumentException ex)
                         {
-                            ade.Error(A.W.A(67447)
+                            _log.Error(A.W.A(67447)
                                 + lastViewGroup + A.W.A(67585) + lastViewTreeNode + A.W.A(67616), ex);
                         }
                     }
@@ -400,25 +400,25 @@ namespace GarroNex
                     // Lite, ticking every 500 ms.
                     if (!User.IsAdmin && !AyaBizUtils.Lite)
                     {
-                        acf.Enabled = true;
-                        acf.Interval = 500;
-                        acf.Start();
+                        startupTimer.Enabled = true;
+                        startupTimer.Interval = 500;
+                        startupTimer.Start();
                     }
 
 
                     if (AyaBizUtils.OverrideTimeZone)
-                        adb.Font = new System.Drawing.Font(this.adb.Font, System.Drawing.FontStyle.Bold);
+                        statusRightLabel.Font = new System.Drawing.Font(this.statusRightLabel.Font, System.Drawing.FontStyle.Bold);
                     else
-                        adb.Font = new System.Drawing.Font(this.adb.Font, System.Drawing.FontStyle.Regular);
+                        statusRightLabel.Font = new System.Drawing.Font(this.statusRightLabel.Font, System.Drawing.FontStyle.Regular);
 
-                    ada.Enabled = true;
+                    titleBarTimer.Enabled = true;
 
                     // A non-empty status text is logged, shown to the user, and then a specific
                     // group is opened.
                     String s = AyaBizUtils.stat;
                     if (s != "")
                     {
-                        ade.Info(s);
+                        _log.Info(s);
                         DialogResult dr1 = System.Windows.Forms.MessageBox.Show(s);
                         SelectAndPrepGroup(A.W.A(57518), A.W.A(64503));
                     }
@@ -435,7 +435,7 @@ namespace GarroNex
                         Close();
                     else
                     {
-                        ade.Info(A.W.A(67628));
+                        _log.Info(A.W.A(67628));
                         MessageBox.Show(A.W.A(67711), "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                         //Do another login loop
                         Login();
@@ -467,24 +467,24 @@ namespace GarroNex
                 {
                     if (User.AdministratorID != User.CurrentThreadUserID)
                     {
-                        ade.Info(msgReplaceMeGlobalSettingNotValid + A.W.A(68242));
+                        _log.Info(msgReplaceMeGlobalSettingNotValid + A.W.A(68242));
                         DialogResult dr = System.Windows.Forms.MessageBox.Show(msgReplaceMeGlobalSettingNotValid + A.W.A(68398));
                         Application.Exit();
                         return true;
                     }
                 }
 
-                ade.Info(msgReplaceMeGlobalSettingNotValid + A.W.A(68602));
+                _log.Info(msgReplaceMeGlobalSettingNotValid + A.W.A(68602));
                 DialogResult res = System.Windows.Forms.MessageBox.Show(msgReplaceMeGlobalSettingNotValid + A.W.A(68663), "", MessageBoxButtons.OKCancel, MessageBoxIcon.Exclamation);
                 if (res == DialogResult.OK)
                 {
-                    ade.Info(A.W.A(68758));
+                    _log.Info(A.W.A(68758));
                     GlobalxForm gf = new GlobalxForm(true);
                     DialogResult dlgResult = gf.ShowDialog();
                 }
                 else
                 {
-                    ade.Info(A.W.A(68831));
+                    _log.Info(A.W.A(68831));
                 }
                 Application.Exit();
                 return true;
@@ -494,9 +494,9 @@ namespace GarroNex
 
         private bool CheckSchemaIsCurrent()
         {
-            // The result is kept in ado so that SaveStateAndLogout saves nothing while the schema
+            // The result is kept in suppressRightAutoHideForm so that SaveStateAndLogout saves nothing while the schema
             // is outdated.
-            this.ado = AyaBizUtils.SchemaOutdated;
+            this.suppressRightAutoHideForm = AyaBizUtils.SchemaOutdated;
             if (AyaBizUtils.SchemaOutdated)
             {
                 // Lite updates the schema without asking and then exits, so the next start runs
@@ -514,18 +514,18 @@ namespace GarroNex
                 // and the program exits.
                 if (User.AdministratorID != User.CurrentThreadUserID)
                 {
-                    ade.Info(msgReplaceMeSchemaOutOfDate + A.W.A(68242));
+                    _log.Info(msgReplaceMeSchemaOutOfDate + A.W.A(68242));
                     DialogResult dr = System.Windows.Forms.MessageBox.Show(msgReplaceMeSchemaOutOfDate + A.W.A(69290));
                     Application.Exit();
                     return true;
                 }
                 else
                 {
-                    ade.Info(msgReplaceMeSchemaOutOfDate + A.W.A(69480));
+                    _log.Info(msgReplaceMeSchemaOutOfDate + A.W.A(69480));
                     DialogResult dr = System.Windows.Forms.MessageBox.Show(msgReplaceMeSchemaOutOfDate + A.W.A(69579), "", MessageBoxButtons.OKCancel, MessageBoxIcon.Exclamation);
                     if (dr == DialogResult.OK)
                     {
-                        ade.Info(A.W.A(69813));
+                        _log.Info(A.W.A(69813));
                         // The program exits after the update whatever the result, so the next
                         // start runs the schema check again.
                         Boolean bAns = AyaBizUtils.UpdateSchema();
@@ -535,7 +535,7 @@ namespace GarroNex
                     }
                     else
                     {
-                        ade.Info(A.W.A(68831));
+                        _log.Info(A.W.A(68831));
                         Application.Exit();
                         return true;
                     }
@@ -564,11 +564,11 @@ namespace GarroNex
                 // The layout is written to memory and then stored on the layout record together
                 // with the two splitter sizes.
                 System.IO.MemoryStream Stream = new System.IO.MemoryStream();
-                this.abw.SaveAsBinary(Stream);
+                this.explorerBar.SaveAsBinary(Stream);
                 b.SetExplorerBarLayoutContent(Stream);
-                DockableControlPane pnTest = this.acp.ControlPanes[0] as DockableControlPane;
+                DockableControlPane pnTest = this.dockManager.ControlPanes[0] as DockableControlPane;
                 b.SplitPosition1 = pnTest.FlyoutSize.Width;
-                b.SplitPosition2 = this.acb.Height;
+                b.SplitPosition2 = this.calendarPanel.Height;
                 b.Save();
             }
         }
@@ -577,31 +577,31 @@ namespace GarroNex
         {
             // The timers are stopped and the list is cleared before the authentication check, so
             // this happens even when no one is signed in.
-            acf.Enabled = false;
-            ada.Enabled = false;
-            if (ads != null)
-                ads.Clear();
+            startupTimer.Enabled = false;
+            titleBarTimer.Enabled = false;
+            if (popUpIdList != null)
+                popUpIdList.Clear();
 
             // Nothing is saved or logged without an authenticated user, so repeat calls from Login
             // and Closing do nothing after the first.
             if (System.Threading.Thread.CurrentPrincipal == null || !System.Threading.Thread.CurrentPrincipal.Identity.IsAuthenticated)
                 return;
 
-            ade.Info(System.Threading.Thread.CurrentPrincipal.Identity.Name + A.W.A(70279));
+            _log.Info(System.Threading.Thread.CurrentPrincipal.Identity.Name + A.W.A(70279));
 
             //don't save anything if the schema is out of date
-            if (ado)
+            if (suppressRightAutoHideForm)
                 return;
 
             savePersistedGUI();
-            Util.SaveFormCustomization(A.W.A(67427), this, abq, false);
+            Util.SaveFormCustomization(A.W.A(67427), this, toolbarsManager, false);
 
             User u = User.GetItem(((CSLA.Security.BusinessPrincipal)System.Threading.Thread.CurrentPrincipal).ID);
             // This writes LastView in the group, separator, node format that Login parses.
-            u.LastView = adp + A.W.A(67444) + adq;
+            u.LastView = SecurityGroupToView + A.W.A(67444) + SecurityGroupToViewDesc;
             u.Save();
-            Util.bti.Save();
-            Util.bth.Save();
+            Util._FormSettings.Save();
+            Util._GridLayouts.Save();
             AyaBizUtils.MRU.Save();
 
             Util.UnloadPluginsEx();
@@ -613,8 +613,8 @@ namespace GarroNex
             Util.GlobalSettings = null;
             Util.RegionalSettings = null;
             Status("");
-            adp = "";
-            adq = "";
+            SecurityGroupToView = "";
+            SecurityGroupToViewDesc = "";
         }
         #endregion SAVING GUI STATE AND ANY OTHER SETTINGS AS PROGRAM IS SHUT DOWN
 
@@ -631,11 +631,11 @@ namespace GarroNex
         {
             //left message
             if (System.Threading.Thread.CurrentPrincipal.Identity.IsAuthenticated)
-                this.acy.Text = System.Threading.Thread.CurrentPrincipal.Identity.Name;
+                this.statusLeftLabel.Text = System.Threading.Thread.CurrentPrincipal.Identity.Name;
             else
-                this.acy.Text = "";
+                this.statusLeftLabel.Text = "";
             //last item message
-            this.acz.Text = Text;
+            this.statusMiddleLabel.Text = Text;
         }//eoproc
         #endregion Status handling for wall status messages
     }//eoclass

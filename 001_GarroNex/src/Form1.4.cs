@@ -11,48 +11,48 @@ namespace GarroNex
         /// <summary>
         /// Shows the screen for a side-bar group and item in the main area, creating it on first
         /// use and reusing it afterwards. Returns false only for an unknown group key; in that case
-        /// adp and adq already hold the new keys, so the same pair asked again with useCache true
+        /// SecurityGroupToView and SecurityGroupToViewDesc already hold the new keys, so the same pair asked again with useCache true
         /// returns true without showing anything. A null groupKey also ends in the default branch.
         /// </summary>
-        internal bool A(string groupKey, string itemKey, bool useCache)
+        internal bool SelectServiceNodeToLoad(string groupKey, string itemKey, bool useCache)
         {
             // With useCache false the last-shown keys are cleared, so the early return below
             // cannot fire and the screen is rebuilt even when the same group and item are picked
             // again.
             if (!useCache)
             {
-                adp = "";
-                adq = "";
+                SecurityGroupToView = "";
+                SecurityGroupToViewDesc = "";
             }
             // Picking the same group and item twice in a row with useCache true is a no-op that
             // still reports success.
-            if (groupKey == adp && itemKey == adq)
+            if (groupKey == SecurityGroupToView && itemKey == SecurityGroupToViewDesc)
             {
                 return true;
             }
             // The keys are stored before the switch runs, so a later branch that fails or does
             // nothing still counts as the current selection for the early return above.
-            adp = groupKey;
-            adq = itemKey;
+            SecurityGroupToView = groupKey;
+            SecurityGroupToViewDesc = itemKey;
             // Cursor.Current is left as set here; the method never restores it.
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor;
             // Holds the screen that was showing before this call so it can be hidden once the new
             // one is visible.
-            System.Windows.Forms.Form c = abz;
+            System.Windows.Forms.Form c = ActiveSubForm;
             // The shared grid screen is created once and serves every list-based item. It takes
-            // the dock and size of abx and is hosted inside it as a child control rather than as a
+            // the dock and size of clientFillPanel and is hosted inside it as a child control rather than as a
             // separate window, which is why TopLevel must be false before Parent is set.
             if (frmMainGrid == null)
             {
                 frmMainGrid = new MainGrid();
-                frmMainGrid.Dock = abx.Dock;
-                frmMainGrid.Size = abx.Size;
+                frmMainGrid.Dock = clientFillPanel.Dock;
+                frmMainGrid.Size = clientFillPanel.Size;
                 frmMainGrid.TopLevel = false;
-                frmMainGrid.Parent = abx;
+                frmMainGrid.Parent = clientFillPanel;
             }
             // Every branch that fills in a missing item key reads the group that is currently
             // selected in this bar, not the groupKey argument. The two are assumed to match.
-            var explorerBar = abw;
+            var explorerBar = this.explorerBar;
             switch (groupKey ?? "")
             {
                 case var groupCase0 when groupCase0 == "GarroNex_0":
@@ -79,41 +79,41 @@ namespace GarroNex
                             }
                         }
 
-                        // An item key that matches no case leaves abz unchanged. The call still
+                        // An item key that matches no case leaves ActiveSubForm unchanged. The call still
                         // goes on to update the title and return true.
                         switch (itemKey ?? "")
                         {
                             case var case1 when case1 == "GarroNex_0":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("GenSchedule", useCache);
                                     break;
                                 }
 
                             case var case2 when case2 == "ExplorerBarItem_1":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("GenAppointment", useCache);
                                     break;
                                 }
 
                             case var case3 when case3 == "ExplorerBarItem_2":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("GenSchedulePreAppointments", useCache);
                                     break;
                                 }
 
                             case var case4 when case4 == "ExplorerBarItem_3":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("GenCalendarEvent", useCache);
                                     break;
                                 }
 
                             case var case5 when case5 == "ExplorerBarItem_4":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("GenUnit", useCache);
                                     break;
                                 }
@@ -143,63 +143,63 @@ namespace GarroNex
                         {
                             case var case6 when case6 == "ExplorerBarItem_0":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("GenWorkorder", useCache);
                                     break;
                                 }
 
                             case var case7 when case7 == "ExplorerBarItem_1":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("GenWorkorderQuote", useCache);
                                     break;
                                 }
 
                             case var case8 when case8 == "ExplorerBarItem_2":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("GenWorkorderItem", useCache);
                                     break;
                                 }
 
                             case var case9 when case9 == "ExplorerBarItem_3":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("GenWorkorderCategory", useCache);
                                     break;
                                 }
 
                             case var case10 when case10 == "ExplorerBarItem_4":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("GenWorkorderStatus", useCache);
                                     break;
                                 }
 
                             case var case11 when case11 == "ExplorerBarItem_5":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("GenWorkorderType", useCache);
                                     break;
                                 }
 
                             case var case12 when case12 == "ExplorerBarItem_6":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("GenPartsRequest", useCache);
                                     break;
                                 }
 
                             case var case13 when case13 == "ExplorerBarItem_7":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("GenPartsRequestStatus", useCache);
                                     break;
                                 }
 
                             case var case14 when case14 == "ExplorerBarItem_8":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("GenProject", useCache);
                                     break;
                                 }
@@ -229,63 +229,63 @@ namespace GarroNex
                         {
                             case var case15 when case15 == "ExplorerBarItem_0":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("GenCustomer", useCache);
                                     break;
                                 }
 
                             case var case16 when case16 == "ExplorerBarItem_1":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("GenCustomerServiceHistory", useCache);
                                     break;
                                 }
 
                             case var case17 when case17 == "ExplorerBarItem_2":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("GenContract", useCache);
                                     break;
                                 }
 
                             case var case18 when case18 == "ExplorerBarItem_3":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("GenContractAlert", useCache);
                                     break;
                                 }
 
                             case var case19 when case19 == "ExplorerBarItem_4":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("GenWarranty", useCache);
                                     break;
                                 }
 
                             case var case20 when case20 == "ExplorerBarItem_5":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("GenCustomerGroup", useCache);
                                     break;
                                 }
 
                             case var case21 when case21 == "ExplorerBarItem_6":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("GenCustomerRating", useCache);
                                     break;
                                 }
 
                             case var case22 when case22 == "ExplorerBarItem_7":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("GenCustomerType", useCache);
                                     break;
                                 }
 
                             case var case23 when case23 == "ExplorerBarItem_8":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("GenCustomerAlert", useCache);
                                     break;
                                 }
@@ -293,7 +293,7 @@ namespace GarroNex
                             // ExplorerBarItem_6 and ExplorerBarItem_9 both open the same list.
                             case var case24 when case24 == "ExplorerBarItem_9":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("GenCustomerRating", useCache);
                                     break;
                                 }
@@ -323,49 +323,49 @@ namespace GarroNex
                         {
                             case var case25 when case25 == "ExplorerBarItem_0":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("GenInventory", useCache);
                                     break;
                                 }
 
                             case var case26 when case26 == "ExplorerBarItem_1":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("GenInventoryInout", useCache);
                                     break;
                                 }
 
                             case var case27 when case27 == "ExplorerBarItem_2":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("GenVendor", useCache);
                                     break;
                                 }
 
                             case var case28 when case28 == "ExplorerBarItem_3":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("GenInventoryManufacturer", useCache);
                                     break;
                                 }
 
                             case var case29 when case29 == "ExplorerBarItem_4":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("GenInventoryVendorLink", useCache);
                                     break;
                                 }
 
                             case var case30 when case30 == "ExplorerBarItem_5":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("GenInventoryCategory", useCache);
                                     break;
                                 }
 
                             case var case31 when case31 == "ExplorerBarItem_6":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("GenPartsInventoryCategory", useCache);
                                     break;
                                 }
@@ -373,7 +373,7 @@ namespace GarroNex
                             // ExplorerBarItem_6 and ExplorerBarItem_7 both open the same list.
                             case var case32 when case32 == "ExplorerBarItem_7":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("GenPartsInventoryCategory", useCache);
                                     break;
                                 }
@@ -403,56 +403,56 @@ namespace GarroNex
                         {
                             case var case33 when case33 == "ExplorerBarItem_0":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("GenUser", useCache);
                                     break;
                                 }
 
                             case var case34 when case34 == "ExplorerBarItem_1":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("GenGroup", useCache);
                                     break;
                                 }
 
                             case var case35 when case35 == "ExplorerBarItem_2":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("GenTrade", useCache);
                                     break;
                                 }
 
                             case var case36 when case36 == "ExplorerBarItem_3":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("GenTechnician", useCache);
                                     break;
                                 }
 
                             case var case37 when case37 == "ExplorerBarItem_4":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("GenTechnicianPayrate", useCache);
                                     break;
                                 }
 
                             case var case38 when case38 == "ExplorerBarItem_5":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("GenTechnicianTitle", useCache);
                                     break;
                                 }
 
                             case var case39 when case39 == "ExplorerBarItem_6":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("GenTechnicianSchedule", useCache);
                                     break;
                                 }
 
                             case var case40 when case40 == "ExplorerBarItem_7":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("GenTechCommission", useCache);
                                     break;
                                 }
@@ -462,22 +462,22 @@ namespace GarroNex
                     }
 
                 // This group always shows the schedule view, whatever the item key. The date
-                // navigator acn is rebound to that view's scheduler on every visit, not only when
+                // navigator dateNavigator is rebound to that view's scheduler on every visit, not only when
                 // the view is first created.
                 case var groupCase5 when groupCase5 == "glCust":
                     {
                         if (frmMainSchedule is null)
                         {
                             frmMainSchedule = new ScheduleFormEx();
-                            frmMainSchedule.Dock = abx.Dock;
-                            frmMainSchedule.Size = abx.Size;
+                            frmMainSchedule.Dock = clientFillPanel.Dock;
+                            frmMainSchedule.Size = clientFillPanel.Size;
                             frmMainSchedule.TopLevel = false;
-                            frmMainSchedule.Parent = abx;
+                            frmMainSchedule.Parent = clientFillPanel;
                         }
 
-                        abz = frmMainSchedule;
-                        acn.SchedulerControl = frmMainSchedule.ScheduleControl;
-                        frmMainSchedule.DateNav = acn;
+                        ActiveSubForm = frmMainSchedule;
+                        dateNavigator.SchedulerControl = frmMainSchedule.ScheduleControl;
+                        frmMainSchedule.DateNav = dateNavigator;
                         break;
                     }
 
@@ -502,21 +502,21 @@ namespace GarroNex
                         {
                             case var case41 when case41 == "glHR":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("GenCustomer", useCache);
                                     break;
                                 }
 
                             case var case42 when case42 == "ExplorerBarItem_0":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("GenInventory", useCache);
                                     break;
                                 }
 
                             case var case43 when case43 == "ExplorerBarItem_1":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("GenVendor", useCache);
                                     break;
                                 }
@@ -546,7 +546,7 @@ namespace GarroNex
                         {
                             case var case49 when case49 == "glCalendar":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("GenCalendarEvent", useCache);
                                     break;
                                 }
@@ -558,7 +558,7 @@ namespace GarroNex
                 // This group ignores the item key and always shows the same list.
                 case var groupCase8 when groupCase8 == "glNotify":
                     {
-                        abz = frmMainGrid;
+                        ActiveSubForm = frmMainGrid;
                         frmMainGrid.ShowList("glNotification", useCache);
                         break;
                     }
@@ -584,48 +584,48 @@ namespace GarroNex
                         {
                             case var case50 when case50 == "ExplorerBarItem_9":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("GarroNex_0", useCache);
                                     break;
                                 }
 
-                            // The same delivery-log form adk is shared with the administration
+                            // The same delivery-log form CurrentNotifyDeliveryLogsForm is shared with the administration
                             // group. AdminMode is set on every visit because the other group may
                             // have left it in the other mode.
                             case var case51 when case51 == "NotifySubscriptions":
                                 {
-                                    if (adf is null)
+                                    if (CurrentNotifySubscriptionsForm is null)
                                     {
-                                        adf = new NotifySubscriptionsForm();
-                                        adf.Dock = abx.Dock;
-                                        adf.Size = abx.Size;
-                                        adf.TopLevel = false;
-                                        adf.Parent = (System.Windows.Forms.Control)abx;
+                                        CurrentNotifySubscriptionsForm = new NotifySubscriptionsForm();
+                                        CurrentNotifySubscriptionsForm.Dock = clientFillPanel.Dock;
+                                        CurrentNotifySubscriptionsForm.Size = clientFillPanel.Size;
+                                        CurrentNotifySubscriptionsForm.TopLevel = false;
+                                        CurrentNotifySubscriptionsForm.Parent = (System.Windows.Forms.Control)clientFillPanel;
                                     }
 
-                                    abz = adf;
+                                    ActiveSubForm = CurrentNotifySubscriptionsForm;
                                     break;
                                 }
 
                             case var case52 when case52 == "NotifyDeliveryLog":
                                 {
-                                    if (adk is null)
+                                    if (CurrentNotifyDeliveryLogsForm is null)
                                     {
-                                        adk = new NotifyDeliveryLogsForm();
-                                        adk.Dock = abx.Dock;
-                                        adk.Size = abx.Size;
-                                        adk.TopLevel = false;
-                                        adk.Parent = (System.Windows.Forms.Control)abx;
+                                        CurrentNotifyDeliveryLogsForm = new NotifyDeliveryLogsForm();
+                                        CurrentNotifyDeliveryLogsForm.Dock = clientFillPanel.Dock;
+                                        CurrentNotifyDeliveryLogsForm.Size = clientFillPanel.Size;
+                                        CurrentNotifyDeliveryLogsForm.TopLevel = false;
+                                        CurrentNotifyDeliveryLogsForm.Parent = (System.Windows.Forms.Control)clientFillPanel;
                                     }
 
-                                    abz = adk;
-                                    adk.AdminMode = false;
+                                    ActiveSubForm = CurrentNotifyDeliveryLogsForm;
+                                    CurrentNotifyDeliveryLogsForm.AdminMode = false;
                                     break;
                                 }
 
                             case var case53 when case53 == "ExplorerBarItem_8":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("glAcctgAccts", useCache);
                                     break;
                                 }
@@ -672,120 +672,120 @@ namespace GarroNex
                                     // The settings form receives Util.GlobalSettings only when it
                                     // is first created. Later visits show the same form without
                                     // handing the settings to it again.
-                                    if (adi is null)
+                                    if (CurrentGlobalSettingsForm is null)
                                     {
-                                        adi = new GlobalSettingsForm();
-                                        adi.GlobalSettingToEdit = Util.GlobalSettings;
-                                        adi.Dock = abx.Dock;
-                                        adi.Size = abx.Size;
-                                        adi.TopLevel = false;
-                                        adi.Parent = (System.Windows.Forms.Control)abx;
+                                        CurrentGlobalSettingsForm = new GlobalSettingsForm();
+                                        CurrentGlobalSettingsForm.GlobalSettingToEdit = Util.GlobalSettings;
+                                        CurrentGlobalSettingsForm.Dock = clientFillPanel.Dock;
+                                        CurrentGlobalSettingsForm.Size = clientFillPanel.Size;
+                                        CurrentGlobalSettingsForm.TopLevel = false;
+                                        CurrentGlobalSettingsForm.Parent = (System.Windows.Forms.Control)clientFillPanel;
                                     }
 
-                                    abz = adi;
+                                    ActiveSubForm = CurrentGlobalSettingsForm;
                                     break;
                                 }
 
                             case var case55 when case55 == "ExplorerBarItem_0":
                                 {
-                                    if (adg is null)
+                                    if (CurrentRegionsForm is null)
                                     {
-                                        adg = new RegionsForm();
-                                        adg.Dock = abx.Dock;
-                                        adg.Size = abx.Size;
-                                        adg.TopLevel = false;
-                                        adg.Parent = (System.Windows.Forms.Control)abx;
+                                        CurrentRegionsForm = new RegionsForm();
+                                        CurrentRegionsForm.Dock = clientFillPanel.Dock;
+                                        CurrentRegionsForm.Size = clientFillPanel.Size;
+                                        CurrentRegionsForm.TopLevel = false;
+                                        CurrentRegionsForm.Parent = (System.Windows.Forms.Control)clientFillPanel;
                                     }
 
-                                    abz = adg;
+                                    ActiveSubForm = CurrentRegionsForm;
                                     break;
                                 }
 
                             case var case56 when case56 == "ExplorerBarItem_1":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("glSecTrades", useCache);
                                     break;
                                 }
 
                             case var case57 when case57 == "ExplorerBarItem_9":
                                 {
-                                    if (adh is null)
+                                    if (CurrentLocalesForm is null)
                                     {
-                                        adh = new LocalesForm();
-                                        adh.Dock = abx.Dock;
-                                        adh.Size = abx.Size;
-                                        adh.TopLevel = false;
-                                        adh.Parent = (System.Windows.Forms.Control)abx;
+                                        CurrentLocalesForm = new LocalesForm();
+                                        CurrentLocalesForm.Dock = clientFillPanel.Dock;
+                                        CurrentLocalesForm.Size = clientFillPanel.Size;
+                                        CurrentLocalesForm.TopLevel = false;
+                                        CurrentLocalesForm.Parent = (System.Windows.Forms.Control)clientFillPanel;
                                     }
 
-                                    abz = adh;
+                                    ActiveSubForm = CurrentLocalesForm;
                                     break;
                                 }
 
                             case var case58 when case58 == "ExplorerBarItem_7":
                                 {
-                                    if (adl is null)
+                                    if (CurrentCustomizableObjectsForm is null)
                                     {
-                                        adl = new CustomizableObjectsForm();
-                                        adl.Dock = abx.Dock;
-                                        adl.Size = abx.Size;
-                                        adl.TopLevel = false;
-                                        adl.Parent = (System.Windows.Forms.Control)abx;
+                                        CurrentCustomizableObjectsForm = new CustomizableObjectsForm();
+                                        CurrentCustomizableObjectsForm.Dock = clientFillPanel.Dock;
+                                        CurrentCustomizableObjectsForm.Size = clientFillPanel.Size;
+                                        CurrentCustomizableObjectsForm.TopLevel = false;
+                                        CurrentCustomizableObjectsForm.Parent = (System.Windows.Forms.Control)clientFillPanel;
                                     }
 
-                                    abz = adl;
+                                    ActiveSubForm = CurrentCustomizableObjectsForm;
                                     break;
                                 }
 
                             case var case59 when case59 == "ExplorerBarItem_5":
                                 {
-                                    if (adj is null)
+                                    if (CurrentSecurityGroupsForm is null)
                                     {
-                                        adj = new SecurityGroupsForm();
-                                        adj.Dock = abx.Dock;
-                                        adj.Size = abx.Size;
-                                        adj.TopLevel = false;
-                                        adj.Parent = (System.Windows.Forms.Control)abx;
+                                        CurrentSecurityGroupsForm = new SecurityGroupsForm();
+                                        CurrentSecurityGroupsForm.Dock = clientFillPanel.Dock;
+                                        CurrentSecurityGroupsForm.Size = clientFillPanel.Size;
+                                        CurrentSecurityGroupsForm.TopLevel = false;
+                                        CurrentSecurityGroupsForm.Parent = (System.Windows.Forms.Control)clientFillPanel;
                                     }
 
-                                    abz = adj;
+                                    ActiveSubForm = CurrentSecurityGroupsForm;
                                     break;
                                 }
 
                             case var case60 when case60 == "ExplorerBarItem_6":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("glSecGroups", useCache);
                                     break;
                                 }
 
                             case var case61 when case61 == "NotifyDeliveryLog":
                                 {
-                                    if (adk is null)
+                                    if (CurrentNotifyDeliveryLogsForm is null)
                                     {
-                                        adk = new NotifyDeliveryLogsForm();
-                                        adk.Dock = abx.Dock;
-                                        adk.Size = abx.Size;
-                                        adk.TopLevel = false;
-                                        adk.Parent = (System.Windows.Forms.Control)abx;
+                                        CurrentNotifyDeliveryLogsForm = new NotifyDeliveryLogsForm();
+                                        CurrentNotifyDeliveryLogsForm.Dock = clientFillPanel.Dock;
+                                        CurrentNotifyDeliveryLogsForm.Size = clientFillPanel.Size;
+                                        CurrentNotifyDeliveryLogsForm.TopLevel = false;
+                                        CurrentNotifyDeliveryLogsForm.Parent = (System.Windows.Forms.Control)clientFillPanel;
                                     }
 
-                                    abz = adk;
-                                    adk.AdminMode = true;
+                                    ActiveSubForm = CurrentNotifyDeliveryLogsForm;
+                                    CurrentNotifyDeliveryLogsForm.AdminMode = true;
                                     break;
                                 }
 
                             case var case62 when case62 == "NotifySubscriptions":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("glLogsActivity", useCache);
                                     break;
                                 }
 
                             case var case63 when case63 == "ExplorerBarItem_8":
                                 {
-                                    abz = frmMainGrid;
+                                    ActiveSubForm = frmMainGrid;
                                     frmMainGrid.ShowList("glAdmRestoreLog", useCache);
                                     break;
                                 }
@@ -796,16 +796,16 @@ namespace GarroNex
 
                 case var groupCase11 when groupCase11 == "glCRM":
                     {
-                        if (adm is null)
+                        if (CurrentDashboardForm is null)
                         {
-                            adm = new DashboardForm();
-                            adm.Dock = abx.Dock;
-                            adm.Size = abx.Size;
-                            adm.TopLevel = false;
-                            adm.Parent = (System.Windows.Forms.Control)abx;
+                            CurrentDashboardForm = new DashboardForm();
+                            CurrentDashboardForm.Dock = clientFillPanel.Dock;
+                            CurrentDashboardForm.Size = clientFillPanel.Size;
+                            CurrentDashboardForm.TopLevel = false;
+                            CurrentDashboardForm.Parent = (System.Windows.Forms.Control)clientFillPanel;
                         }
 
-                        abz = adm;
+                        ActiveSubForm = CurrentDashboardForm;
                         break;
                     }
 
@@ -820,7 +820,7 @@ namespace GarroNex
             // thread's user instead.
             if (groupKey != "GarroNex_1")
             {
-                Text = Util.btl.GetLocalizedText(groupKey.Replace("Option", "")) + " - GarroNex_0";
+                Text = Util._ControlText.GetLocalizedText(groupKey.Replace("Option", "")) + " - GarroNex_0";
             }
             else
             {
@@ -829,30 +829,30 @@ namespace GarroNex
 
             // The new screen is made visible before the old one is hidden, so the main area is not
             // left empty in between. When the two are the same object, nothing is toggled.
-            if (ReferenceEquals(abz, c) == false)
+            if (ReferenceEquals(ActiveSubForm, c) == false)
             {
-                abz.Visible = true;
+                ActiveSubForm.Visible = true;
                 if (c is object)
                 {
                     c.Visible = false;
                 }
                 else
                 {
-                    c = abz;
+                    c = ActiveSubForm;
                 }
             }
 
             // ActiveMdiChildManager is cleared only when the grid is the screen in front. It is
             // left as it is for every other screen.
-            if (ReferenceEquals(abz, frmMainGrid))
+            if (ReferenceEquals(ActiveSubForm, frmMainGrid))
             {
-                abq.ActiveMdiChildManager = null;
+                toolbarsManager.ActiveMdiChildManager = null;
             }
 
             // If a flyout pane is open, it is closed so the newly shown screen is not covered.
-            if (acp.FlyoutPane is object)
+            if (dockManager.FlyoutPane is object)
             {
-                acp.FlyIn();
+                dockManager.FlyIn();
             }
 
             return true;

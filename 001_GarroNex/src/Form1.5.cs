@@ -20,23 +20,23 @@ namespace GarroNex {
         /// later calls return at once.
         /// </summary>
         public void ForceNavPaneTreesUpdate() {
-            if (adr)
+            if (busy)
                 return;
             // Each of these three groups must hold an UltraTree as its first control; the cast
             // throws otherwise.
-            var tree = (Infragistics.Win.UltraWinTree.UltraTree)abw.Groups[global::A.W.A(19821)].Container.Controls[0];
+            var tree = (Infragistics.Win.UltraWinTree.UltraTree)explorerBar.Groups[global::A.W.A(19821)].Container.Controls[0];
             tree.ExpandAll();
-            tree = (Infragistics.Win.UltraWinTree.UltraTree)abw.Groups[global::A.W.A(57311)].Container.Controls[0];
+            tree = (Infragistics.Win.UltraWinTree.UltraTree)explorerBar.Groups[global::A.W.A(57311)].Container.Controls[0];
             tree.ExpandAll();
-            tree = (Infragistics.Win.UltraWinTree.UltraTree)abw.Groups[global::A.W.A(57342)].Container.Controls[0];
+            tree = (Infragistics.Win.UltraWinTree.UltraTree)explorerBar.Groups[global::A.W.A(57342)].Container.Controls[0];
             tree.ExpandAll();
-            adr = true;
+            busy = true;
         }
         private void OnNavGroupChanged(object sender, Infragistics.Win.UltraWinExplorerBar.GroupEventArgs e) {
             // The three tree-based groups take their selection from the tree. Every other group
             // takes it from its checked item, or loads nothing if no item is checked.
             if (e.Group.Key == global::A.W.A(19821) || e.Group.Key == global::A.W.A(57311) || e.Group.Key == global::A.W.A(57342)) {
-                var tree = (Infragistics.Win.UltraWinTree.UltraTree)abw.Groups[e.Group.Key].Container.Controls[0];
+                var tree = (Infragistics.Win.UltraWinTree.UltraTree)explorerBar.Groups[e.Group.Key].Container.Controls[0];
                 tree.ExpandAll();
                 //nothing selected? Then select the first one.
                 if (tree.SelectedNodes.Count < 1) {
@@ -47,25 +47,25 @@ namespace GarroNex {
                     return;
                 }
                 //load the stuff
-                C(e.Group.Key, tree.SelectedNodes[0].Key);
+                SelectAndPrepGroup(e.Group.Key, tree.SelectedNodes[0].Key);
                 return;
             }
             foreach (Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarItem item in e.Group.Items) {
                 if (item.Checked) {
-                    C(e.Group.Key, item.Key);
+                    SelectAndPrepGroup(e.Group.Key, item.Key);
                     return;
                 }
             }
             //load nothing
-            C(e.Group.Key, "");
+            SelectAndPrepGroup(e.Group.Key, "");
         }
 		/// <summary>
 		/// Title of the current navigation selection
 		/// </summary>
 		private string GetNavigationTitle(){
 			// The title falls back to the fixed string when no group is selected.
-			if (abw.SelectedGroup == null) return global::A.W.A(39771);
-			var group = abw.SelectedGroup;
+			if (explorerBar.SelectedGroup == null) return global::A.W.A(39771);
+			var group = explorerBar.SelectedGroup;
 			var title = group.Text;
 			if (group.Key == global::A.W.A(19821) || group.Key == global::A.W.A(57311) || group.Key == global::A.W.A(57342)) {
 				var tree = (Infragistics.Win.UltraWinTree.UltraTree)group.Container.Controls[0];
@@ -75,9 +75,9 @@ namespace GarroNex {
 					title += global::A.W.A(9762) + tree.Nodes[0].Text;
 			}
 			else if(group.Key==global::A.W.A(34836)){
-				// This group's title carries the selection start and end of acn, joined by the
+				// This group's title carries the selection start and end of dateNavigator, joined by the
 				// same separator the other groups use.
-				title = title + global::A.W.A(13449) + acn.SelectionStart.ToString() + global::A.W.A(9762) + acn.SelectionEnd.ToString();
+				title = title + global::A.W.A(13449) + dateNavigator.SelectionStart.ToString() + global::A.W.A(9762) + dateNavigator.SelectionEnd.ToString();
 			}else{
 				foreach(var item in group.Items){
 					if(item.Checked){
@@ -101,7 +101,7 @@ namespace GarroNex {
         }
         private void OnNavItemCheckStateChanged(object sender, Infragistics.Win.UltraWinExplorerBar.ItemEventArgs e) {
             if (e.Item.Checked) {
-                C(e.Item.Group.Key, e.Item.Key);
+                SelectAndPrepGroup(e.Item.Group.Key, e.Item.Key);
             }
         }
         private void OnFirstNavTreeAfterSelect(object sender, Infragistics.Win.UltraWinTree.SelectEventArgs e) {
@@ -109,17 +109,17 @@ namespace GarroNex {
             // content. NewSelections must hold at least one node.
             if (!e.NewSelections[0].Selected)
                 return;
-            C(global::A.W.A(19821), e.NewSelections[0].Key);
+            SelectAndPrepGroup(global::A.W.A(19821), e.NewSelections[0].Key);
         }
         private void OnSecondNavTreeAfterSelect(object sender, Infragistics.Win.UltraWinTree.SelectEventArgs e) {
             if (!e.NewSelections[0].Selected)
                 return;
-            C(global::A.W.A(57311), e.NewSelections[0].Key);
+            SelectAndPrepGroup(global::A.W.A(57311), e.NewSelections[0].Key);
         }
         private void OnThirdNavTreeAfterSelect(object sender, Infragistics.Win.UltraWinTree.SelectEventArgs e) {
             if (!e.NewSelections[0].Selected)
                 return;
-            C(global::A.W.A(57342), e.NewSelections[0].Key);
+            SelectAndPrepGroup(global::A.W.A(57342), e.NewSelections[0].Key);
         }
 		#endregion
 		#region OnUpdateTimer
@@ -131,7 +131,7 @@ namespace GarroNex {
             // The timer is stopped for the whole pass so a slow generation or delivery run cannot
             // overlap the next tick; it is restarted only at the end, so an exception thrown here
             // leaves it stopped.
-            acf.Stop();
+            startupTimer.Stop();
             if (AyaBizUtils.GarroNexConnectionSetting.SingleUserConnection) {
                 try {
                     AyaBizUtils.TG = true;
@@ -157,26 +157,26 @@ namespace GarroNex {
             }
             // After the first tick the period is reset to 300000 ms, so later passes run every
             // five minutes whatever the starting interval was.
-            acf.Interval = 300000d; //5 minutes
+            startupTimer.Interval = 300000d; //5 minutes
             // Nothing is rebuilt while the alert window with this key is still open, so one alert
             // is never stacked on top of another.
-            if (!adc.IsOpen(global::A.W.A(74172))) {
+            if (!desktopAlert.IsOpen(global::A.W.A(74172))) {
                 if (Util.GlobalSettings != null) {
                     if (Util.GlobalSettings.UseNotification) {
                         // The set of notification IDs already announced lives across ticks; only
                         // IDs missing from it count as new and trigger an alert.
-                        if (ads == null)
-                            ads = new List<Guid>();
-                        adt = NotifyPopUpList.GetList();
-                        if (adt.Count > 0) {
+                        if (popUpIdList == null)
+                            popUpIdList = new List<Guid>();
+                        notifyPopUpList = NotifyPopUpList.GetList();
+                        if (notifyPopUpList.Count > 0) {
                             ShowNotificationTool(true);
                             bool hasNew = false;
                             StringBuilder message = new StringBuilder();
                             message.Append(global::A.W.A(74197));
                             int shown = 0;
-                            foreach (NotifyPopUpList.NotifyPopUpListInfo info in adt) {
-                                if (!ads.Contains(info.ID)) {
-                                    ads.Add(info.ID);
+                            foreach (NotifyPopUpList.NotifyPopUpListInfo info in notifyPopUpList) {
+                                if (!popUpIdList.Contains(info.ID)) {
+                                    popUpIdList.Add(info.ID);
                                     hasNew = true;
                                     message.Append(global::A.W.A(74208));
                                     message.Append(info.LT_Notify_Label_NotificationMessage);
@@ -188,7 +188,7 @@ namespace GarroNex {
                                     // with 10 pending and 6 new, the tail reports 5 more.
                                     if (shown > 5) {
                                         message.Append(global::A.W.A(74224));
-                                        message.Append((adt.Count - 5).ToString());
+                                        message.Append((notifyPopUpList.Count - 5).ToString());
                                         message.Append(global::A.W.A(74261));
                                         break;
                                     }
@@ -205,22 +205,22 @@ namespace GarroNex {
                                 adc_WindowInfo.Pinned = false;
                                 adc_WindowInfo.Text = message.ToString();
                                 adc_WindowInfo.Key = global::A.W.A(74172);
-                                adc.AllowMove = Infragistics.Win.DefaultableBoolean.False;
-                                adc.MultipleWindowDisplayStyle = Infragistics.Win.Misc.MultipleWindowDisplayStyle.Tiled;
-                                adc.AutoClose = Infragistics.Win.DefaultableBoolean.True;
-                                adc.AutoCloseDelay = 5000;
-                                adc.AnimationStyleShow = Infragistics.Win.Misc.AnimationStyle.Scroll;
-                                adc.AnimationStyleAutoClose = Infragistics.Win.Misc.AnimationStyle.Scroll;
-                                adc.TreatCaptionAsLink = Infragistics.Win.DefaultableBoolean.False;
-                                adc.TreatFooterTextAsLink = Infragistics.Win.DefaultableBoolean.False;
-                                adc.Show(adc_WindowInfo);
+                                desktopAlert.AllowMove = Infragistics.Win.DefaultableBoolean.False;
+                                desktopAlert.MultipleWindowDisplayStyle = Infragistics.Win.Misc.MultipleWindowDisplayStyle.Tiled;
+                                desktopAlert.AutoClose = Infragistics.Win.DefaultableBoolean.True;
+                                desktopAlert.AutoCloseDelay = 5000;
+                                desktopAlert.AnimationStyleShow = Infragistics.Win.Misc.AnimationStyle.Scroll;
+                                desktopAlert.AnimationStyleAutoClose = Infragistics.Win.Misc.AnimationStyle.Scroll;
+                                desktopAlert.TreatCaptionAsLink = Infragistics.Win.DefaultableBoolean.False;
+                                desktopAlert.TreatFooterTextAsLink = Infragistics.Win.DefaultableBoolean.False;
+                                desktopAlert.Show(adc_WindowInfo);
                             }
                         }
                         else {
                             ShowNotificationTool(false);
                             // Once the pending list is empty the seen set is cleared, so a
                             // notification with a recurring ID will be announced again.
-                            ads.Clear();
+                            popUpIdList.Clear();
                         }
                     }
                 }
@@ -228,14 +228,14 @@ namespace GarroNex {
             // The cursor is restored only on this path; an exception above skips this line and the
             // restart below.
             System.Windows.Forms.Cursor.Current = Cursors.Default;
-            acf.Start();
+            startupTimer.Start();
         }
         private void OnDesktopAlertLinkClicked(object sender, Infragistics.Win.Misc.DesktopAlertLinkClickedEventArgs e) {
             ShowNotificationPopUp();
         }
         private void ShowNotificationTool(bool show) {
-            abq.Tools[global::A.W.A(57261)].SharedProps.Enabled = show;
-            abq.Tools[global::A.W.A(57261)].SharedProps.Visible = show;
+            toolbarsManager.Tools[global::A.W.A(57261)].SharedProps.Enabled = show;
+            toolbarsManager.Tools[global::A.W.A(57261)].SharedProps.Visible = show;
         }
         /// <summary>
         /// Show the notification pop up window
@@ -244,12 +244,12 @@ namespace GarroNex {
             // The desktop alert is closed before the modal popup opens, so the two never show the
             // same list at once. The popup shows the list from the last timer pass, which may be
             // null if no pass has fetched one yet.
-            var isOpen = adc.IsOpen(global::A.W.A(74172));
+            var isOpen = desktopAlert.IsOpen(global::A.W.A(74172));
             if (isOpen) {
-                var adc_WindowInfo = adc.GetWindowInfo(global::A.W.A(74172));
+                var adc_WindowInfo = desktopAlert.GetWindowInfo(global::A.W.A(74172));
                 adc_WindowInfo.Close();
             }
-            var popUp = new PopUp(adt);
+            var popUp = new PopUp(notifyPopUpList);
             popUp.ShowDialog();
         }
         #endregion
@@ -257,29 +257,29 @@ namespace GarroNex {
         private void OnSearchEditorButtonClick(object sender, Infragistics.Win.UltraWinEditors.EditorButtonEventArgs e) {
             Cursor.Current = Cursors.WaitCursor;
             System.Guid workorderID = System.Guid.Empty;
-            string caption = Util.btl.GetLocalizedText(global::A.W.A(36365));
+            string caption = Util._ControlText.GetLocalizedText(global::A.W.A(36365));
             WorkorderTypes workorderType = WorkorderTypes.Service;
             string buttonKey = e.Button.Key;
             if (buttonKey == global::A.W.A(56922)) {
-                workorderType = WorkorderTypes.PM;
-                caption = Util.btl.GetLocalizedText(global::A.W.A(36467));
+                workorderType = WorkorderTypes.PreventiveMaintenance;
+                caption = Util._ControlText.GetLocalizedText(global::A.W.A(36467));
             }
             else if (buttonKey == global::A.W.A(56933)) {
                 workorderType = WorkorderTypes.Quote;
-                caption = Util.btl.GetLocalizedText(global::A.W.A(36402));
+                caption = Util._ControlText.GetLocalizedText(global::A.W.A(36402));
             }
             // The typed text is looked up within the chosen type only, so a service number is not
             // found from the PM or quote button. Any button with another key searches service work
             // orders.
-            workorderID = WorkorderInternalIDFetcher.GetItem(acm.Text, workorderType);
+            workorderID = WorkorderInternalIDFetcher.GetItem(filterEditor.Text, workorderType);
             // A work order outside the user's region gets the same "not found" message as a
             // missing one, so its existence is not revealed.
-            if (workorderID != System.Guid.Empty && AyaBizUtils.InYourRegion(ObjectRegionIDFetcher.ObjectRegion(new TypeAndID(RootObjectTypes.WorkOrder, workorderID)))) {
-                Util.EditRecord(RootObjectTypes.WorkOrder, workorderID);
+            if (workorderID != System.Guid.Empty && AyaBizUtils.InYourRegion(ObjectRegionIDFetcher.ObjectRegion(new TypeAndID(RootObjectTypes.Workorder, workorderID)))) {
+                Util.EditRecord(RootObjectTypes.Workorder, workorderID);
             }
             else {
                 MessageBox.Show(
-                    string.Format(Util.btl.GetLocalizedText(global::A.W.A(51667)), acm.Text),
+                    string.Format(Util._ControlText.GetLocalizedText(global::A.W.A(51667)), filterEditor.Text),
                     caption,
                     MessageBoxButtons.OK,
                     MessageBoxIcon.Asterisk
@@ -291,16 +291,16 @@ namespace GarroNex {
             if (e.KeyCode == Keys.Return) {
                 Cursor.Current = Cursors.WaitCursor;
                 Guid workorderID = Guid.Empty;
-                string caption = Util.btl.GetLocalizedText(global::A.W.A(36365));
+                string caption = Util._ControlText.GetLocalizedText(global::A.W.A(36365));
                 WorkorderTypes workorderType = WorkorderTypes.Service;
                 // The Enter key always searches service work orders, with no PM or quote choice.
-                workorderID = WorkorderInternalIDFetcher.GetItem(acm.Text, workorderType);
-                if (workorderID != System.Guid.Empty && AyaBizUtils.InYourRegion(ObjectRegionIDFetcher.ObjectRegion(new TypeAndID(RootObjectTypes.WorkOrder, workorderID)))) {
-                    Util.EditRecord(RootObjectTypes.WorkOrder, workorderID);
+                workorderID = WorkorderInternalIDFetcher.GetItem(filterEditor.Text, workorderType);
+                if (workorderID != System.Guid.Empty && AyaBizUtils.InYourRegion(ObjectRegionIDFetcher.ObjectRegion(new TypeAndID(RootObjectTypes.Workorder, workorderID)))) {
+                    Util.EditRecord(RootObjectTypes.Workorder, workorderID);
                 }
                 else {
                     MessageBox.Show(
-                        string.Format(Util.btl.GetLocalizedText(global::A.W.A(51667)), acm.Text),
+                        string.Format(Util._ControlText.GetLocalizedText(global::A.W.A(51667)), filterEditor.Text),
                         caption,
                         MessageBoxButtons.OK,
                         MessageBoxIcon.Asterisk
@@ -310,7 +310,7 @@ namespace GarroNex {
         }
         //keep the nav pane flyout at least 60 pixels wide so its header stays legible
         private void OnDockPanesResized(object sender, PanesEventArgs e) {
-            var pane = acp.ControlPanes[0];
+            var pane = dockManager.ControlPanes[0];
             int width;
             width = e.Panes[0].ActualSize.Width;
             // The flyout width copies the width of the first resized pane but never drops below 60
@@ -332,9 +332,9 @@ namespace GarroNex {
                 Close();
             }
             else if (key == global::A.W.A(57164)) {
-                B();
+                Logout();
 
-                C();
+                Login();
             }
             else if (key == global::A.W.A(20094)
                 || key == global::A.W.A(19821)
@@ -347,8 +347,8 @@ namespace GarroNex {
                 || key == global::A.W.A(57518)) {
                 // Toolbar shortcuts to a group select it and load it with an empty item key, the
                 // same way as a group with nothing checked.
-                abw.SelectedGroup = abw.Groups[key];
-                C(key, "");
+                explorerBar.SelectedGroup = explorerBar.Groups[key];
+                SelectAndPrepGroup(key, "");
             }
             else if (key == global::A.W.A(57616)) {
                 var ART4_General_Delivery_Zones = new GenericListForm() {
@@ -509,7 +509,7 @@ namespace GarroNex {
                 AyaBizUtils.GarroNexConnectionSetting.TrialLiteFlip();
                 // The connection setting is flipped first and then the form closes, so the change
                 // applies the next time the application starts.
-                E();
+                SaveStateAndLogout();
                 Close();
             }
             else if (key == global::A.W.A(58529)) {

@@ -40,14 +40,14 @@ namespace GarroNex
 				_ = frm.ShowDialog();
 			}
 			// Set after any warning dialog has closed, so it stays false while one is open.
-			adn = true;
+			btnEditFilter = true;
 		}
 		#endregion
 
 		private void tmrTime_Tick(object sender, EventArgs e)
 		{
 
-			adb.Text = DBUtil.CurrentWorkingDateTime.ToString();
+			statusRightLabel.Text = DBUtil.CurrentWorkingDateTime.ToString();
 		}
 		protected override bool ProcessCmdKey(ref Message msg, Keys keyData)
 		{
@@ -70,11 +70,11 @@ namespace GarroNex
 						WorkorderTypes wot = default(WorkorderTypes);
 						if (Util.HotKeys(keyData) == HotKeyAction.NewWorkorder)
 						{
-							wot = WorkorderTypes.WorkOrder;
+							wot = WorkorderTypes.Service;
 						}
 						if (Util.HotKeys(keyData) == HotKeyAction.NewPreventiveMaintenance)
 						{
-							wot = WorkorderTypes.Prevmaint;
+							wot = WorkorderTypes.PreventiveMaintenance;
 						}
 						if (Util.HotKeys(keyData) == HotKeyAction.NewQuote)
 						{
@@ -82,7 +82,7 @@ namespace GarroNex
 						}
 						// The Lite edition only creates work orders, so quote and maintenance
 						// hotkeys are swallowed here.
-						if (AyaBizUtils.Lite && wot != WorkorderTypes.WorkOrder)
+						if (AyaBizUtils.Lite && wot != WorkorderTypes.Service)
 						{
 							return true;
 						}
@@ -105,13 +105,13 @@ namespace GarroNex
 								switch (Util.HotKeys(keyData))
 								{
 									case HotKeyAction.NewWorkorder:
-										woItem = Workorder.NewItem(WorkorderTypes.WorkOrder);
+										woItem = Workorder.NewItem(WorkorderTypes.Service);
 										break;
 									case HotKeyAction.NewQuote:
 										woItem = Workorder.NewItem(WorkorderTypes.Quote);
 										break;
 									case HotKeyAction.NewPreventiveMaintenance:
-										woItem = Workorder.NewItem(WorkorderTypes.Prevmaint);
+										woItem = Workorder.NewItem(WorkorderTypes.PreventiveMaintenance);
 										break;
 								}
 							}
@@ -149,7 +149,7 @@ namespace GarroNex
 						}
 						return true;
 					case HotKeyAction.NewClient:
-						var newClient = Util.EditRecord(RootObjectTypes.Customer, AyaBizUtils.NewObjectGuid);
+						var newClient = Util.EditRecord(RootObjectTypes.Client, AyaBizUtils.NewObjectGuid);
 						return true;
 					case HotKeyAction.NewUnit:
 						// Units are not available in the Lite edition.

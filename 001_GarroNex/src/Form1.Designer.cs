@@ -379,7 +379,7 @@ namespace GarroNex
             this.explorerTree1.Size = new System.Drawing.Size(232, 108);
             this.explorerTree1.TabIndex = 0;
             this.explorerTree1.UseFlatMode = Infragistics.Win.DefaultableBoolean.True;
-            this.explorerTree1.AfterSelect += new Infragistics.Win.UltraWinTree.AfterNodeSelectEventHandler(this.explorerTree1_AfterSelect);
+            this.explorerTree1.AfterSelect += new Infragistics.Win.UltraWinTree.AfterNodeSelectEventHandler(this.OnFirstNavTreeAfterSelect);
             // 
             // explorerContainer2
             // 
@@ -456,7 +456,7 @@ namespace GarroNex
             this.explorerTree2.ShowRootLines = false;
             this.explorerTree2.Size = new System.Drawing.Size(232, 108);
             this.explorerTree2.TabIndex = 1;
-            this.explorerTree2.AfterSelect += new Infragistics.Win.UltraWinTree.AfterNodeSelectEventHandler(this.explorerTree2_AfterSelect);
+            this.explorerTree2.AfterSelect += new Infragistics.Win.UltraWinTree.AfterNodeSelectEventHandler(this.OnSecondNavTreeAfterSelect);
             // 
             // explorerContainer3
             // 
@@ -532,7 +532,7 @@ namespace GarroNex
             this.explorerTree3.Size = new System.Drawing.Size(232, 107);
             this.explorerTree3.TabIndex = 1;
             this.explorerTree3.UseFlatMode = Infragistics.Win.DefaultableBoolean.True;
-            this.explorerTree3.AfterSelect += new Infragistics.Win.UltraWinTree.AfterNodeSelectEventHandler(this.explorerTree3_AfterSelect);
+            this.explorerTree3.AfterSelect += new Infragistics.Win.UltraWinTree.AfterNodeSelectEventHandler(this.OnThirdNavTreeAfterSelect);
             // 
             // calendarContainer
             // 
@@ -897,9 +897,9 @@ namespace GarroNex
             this.explorerBar.TabIndex = 4;
             this.explorerBar.UseFlatMode = Infragistics.Win.DefaultableBoolean.True;
             this.explorerBar.UseLargeGroupHeaderImages = Infragistics.Win.DefaultableBoolean.True;
-            this.explorerBar.GroupClick += new Infragistics.Win.UltraWinExplorerBar.GroupClickEventHandler(this.explorerBar_GroupClick);
-            this.explorerBar.ItemCheckStateChanging += new Infragistics.Win.UltraWinExplorerBar.ItemCheckStateChangingEventHandler(this.explorerBar_ItemCheckStateChanging);
-            this.explorerBar.ItemCheckStateChanged += new Infragistics.Win.UltraWinExplorerBar.ItemCheckStateChangedEventHandler(this.explorerBar_ItemCheckStateChanged);
+            this.explorerBar.GroupClick += new Infragistics.Win.UltraWinExplorerBar.GroupClickEventHandler(this.OnNavGroupChanged);
+            this.explorerBar.ItemCheckStateChanging += new Infragistics.Win.UltraWinExplorerBar.ItemCheckStateChangingEventHandler(this.OnNavItemChanging);
+            this.explorerBar.ItemCheckStateChanged += new Infragistics.Win.UltraWinExplorerBar.ItemCheckStateChangedEventHandler(this.OnNavItemCheckStateChanged);
             // 
             // filterEditor
             // 
@@ -923,8 +923,8 @@ namespace GarroNex
             this.filterEditor.Size = new System.Drawing.Size(130, 24);
             this.filterEditor.TabIndex = 0;
             this.filterEditor.Visible = false;
-            this.filterEditor.EditorButtonClick += new Infragistics.Win.UltraWinEditors.EditorButtonEventHandler(this.filterEditor_EditorButtonClick);
-            this.filterEditor.KeyUp += new System.Windows.Forms.KeyEventHandler(this.filterEditor_KeyUp);
+            this.filterEditor.EditorButtonClick += new Infragistics.Win.UltraWinEditors.EditorButtonEventHandler(this.OnSearchEditorButtonClick);
+            this.filterEditor.KeyUp += new System.Windows.Forms.KeyEventHandler(this.OnSearchKeyDown);
             // 
             // clientAreaPanel
             // 
@@ -957,7 +957,7 @@ namespace GarroNex
             this.startupTimer.AutoReset = false;
             this.startupTimer.Interval = 500D;
             this.startupTimer.SynchronizingObject = this;
-            this.startupTimer.Elapsed += new System.Timers.ElapsedEventHandler(this.startupTimer_Elapsed);
+            this.startupTimer.Elapsed += new System.Timers.ElapsedEventHandler(this.OnUpdateTimerElapsed);
             // 
             // dockManager
             // 
@@ -982,8 +982,8 @@ namespace GarroNex
             this.dockManager.ShowCloseButton = false;
             this.dockManager.ShowDisabledButtons = false;
             this.dockManager.UseDefaultContextMenus = false;
-            this.dockManager.AfterSplitterDrag += new Infragistics.Win.UltraWinDock.PanesEventHandler(this.dockManager_AfterSplitterDrag);
-            this.dockManager.AfterHideFlyout += new Infragistics.Win.UltraWinDock.ControlPaneEventHandler(this.dockManager_AfterHideFlyout);
+            this.dockManager.AfterSplitterDrag += new Infragistics.Win.UltraWinDock.PanesEventHandler(this.OnDockPanesResized);
+            this.dockManager.AfterHideFlyout += new Infragistics.Win.UltraWinDock.ControlPaneEventHandler(this.OnDockPaneDisplayed);
             // 
             // unpinnedTabAreaLeft
             // 
@@ -1259,8 +1259,8 @@ namespace GarroNex
             buttonTool54,
             buttonTool55,
             buttonTool56});
-            this.toolbarsManager.BeforeToolDropdown += new Infragistics.Win.UltraWinToolbars.BeforeToolDropdownEventHandler(this.toolbarsManager_BeforeToolDropdown);
-            this.toolbarsManager.ToolClick += new Infragistics.Win.UltraWinToolbars.ToolClickEventHandler(this.toolbarsManager_ToolClick);
+            this.toolbarsManager.BeforeToolDropdown += new Infragistics.Win.UltraWinToolbars.BeforeToolDropdownEventHandler(this.OnToolbarBeforeToolDropdown);
+            this.toolbarsManager.ToolClick += new Infragistics.Win.UltraWinToolbars.ToolClickEventHandler(this.OnToolbarToolClick);
             // 
             // toolbarsDockAreaRight
             // 
@@ -1332,11 +1332,11 @@ namespace GarroNex
             // titleBarTimer
             // 
             this.titleBarTimer.Interval = 1000;
-            this.titleBarTimer.Tick += new System.EventHandler(this.titleBarTimer_Tick);
+            this.titleBarTimer.Tick += new System.EventHandler(this.tmrTime_Tick);
             // 
             // desktopAlert
             // 
-            this.desktopAlert.DesktopAlertLinkClicked += new Infragistics.Win.Misc.DesktopAlertLinkClickedHandler(this.desktopAlert_DesktopAlertLinkClicked);
+            this.desktopAlert.DesktopAlertLinkClicked += new Infragistics.Win.Misc.DesktopAlertLinkClickedHandler(this.OnDesktopAlertLinkClicked);
             // 
             // Form1
             // 
@@ -1360,9 +1360,9 @@ namespace GarroNex
             this.helpProvider.SetShowHelp(this, true);
             this.Text = "GarroNex";
             this.Closing += new System.ComponentModel.CancelEventHandler(this.Form1_Closing);
-            this.Deactivate += new System.EventHandler(this.Form1_Deactivate);
+            this.Deactivate += new System.EventHandler(this.OnIgnoredEvent);
             this.Load += new System.EventHandler(this.Form1_Load);
-            this.Shown += new System.EventHandler(this.Form1_Shown);
+            this.Shown += new System.EventHandler(this.ProcessInitOptions);
             this.explorerContainer1.ResumeLayout(false);
             ((System.ComponentModel.ISupportInitialize)(this.explorerTree1)).EndInit();
             this.explorerContainer2.ResumeLayout(false);

@@ -29,45 +29,45 @@ namespace GarroNex
         private static bool btnEditFilter = false;
 
         public bool LicenseRequired = false;
-        private Infragistics.Win.UltraWinToolbars.UltraToolbarsManager ultraToolbarsManager1;
-        private Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea _UltraToolbarsDockArea_Left;
-        private Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea _UltraToolbarsDockArea_Right;
-        private Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea _UltraToolbarsDockArea_Bottom;
-        private Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea _UltraToolbarsDockArea_Top;
-        private System.Windows.Forms.Panel pnLeftSide;
-        private Infragistics.Win.UltraWinExplorerBar.UltraExplorerBar _UltraExplorerBar1;
-        private System.Windows.Forms.Panel pnTop;
+        private Infragistics.Win.UltraWinToolbars.UltraToolbarsManager toolbarsManager;
+        private Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea toolbarsDockAreaLeft;
+        private Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea toolbarsDockAreaRight;
+        private Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea toolbarsDockAreaBottom;
+        private Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea toolbarsDockAreaTop;
+        private System.Windows.Forms.Panel clientAreaPanel;
+        private Infragistics.Win.UltraWinExplorerBar.UltraExplorerBar explorerBar;
+        private System.Windows.Forms.Panel clientFillPanel;
         private System.ComponentModel.IContainer components;
         private Form ActiveSubForm;
-        private Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarContainerControl UltraExplorerBar1_ContainerControl1;
-        private System.Windows.Forms.Panel FormHolder;
-        private System.Windows.Forms.Panel pnCenter;
-        private System.Windows.Forms.Splitter Splitter1;
-        private System.Windows.Forms.ImageList SmallIcons;
-        private System.Timers.Timer tm;
-        private Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarContainerControl customerUEBC;
-        private Infragistics.Win.UltraWinTree.UltraTree _MainServiceTree;
-        private Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarContainerControl paymentUEBC;
-        private Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarContainerControl serviceUEBC;
-        private Infragistics.Win.UltraWinTree.UltraTree _MainQuoteTree;
-        private Infragistics.Win.UltraWinTree.UltraTree _MainPMTree;
-        private Infragistics.Win.UltraWinEditors.UltraTextEditor ultraTextBoxSearch;
-        private MyDateNavigator myDateNavigator1;
-        private Infragistics.Win.UltraWinDock.AutoHideControl autoHideControl1;
-        private Infragistics.Win.UltraWinDock.UltraDockManager ultraDockManager1;
-        private Infragistics.Win.UltraWinDock.WindowDockingArea windowDockingArea1;
-        private Infragistics.Win.UltraWinDock.DockableWindow dockableWindow1;
-        private Infragistics.Win.UltraWinDock.UnpinnedTabArea unpinnedTabArea1;
-        private Infragistics.Win.UltraWinDock.UnpinnedTabArea unpinnedTabArea2;
-        private Infragistics.Win.UltraWinDock.UnpinnedTabArea unpinnedTabArea3;
-        private Infragistics.Win.UltraWinDock.UnpinnedTabArea unpinnedTabArea4;
-        private System.Windows.Forms.HelpProvider hp;
-        private StatusStrip statusStrip1;
-        private ToolStripStatusLabel toolStripStatusConnectionLabel;
-        private ToolStripStatusLabel toolStripStatusUserLabel;
-        private Timer timer1;
-        private ToolStripStatusLabel toolStripNextReminderLabel;
-        private Infragistics.Win.Misc.UltraDesktopAlert ultraDesktopAlert1;
+        private Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarContainerControl calendarContainer;
+        private System.Windows.Forms.Panel calendarPanel;
+        private System.Windows.Forms.Panel calendarFillPanel;
+        private System.Windows.Forms.Splitter calendarSplitter;
+        private System.Windows.Forms.ImageList smallIcons;
+        private System.Timers.Timer startupTimer;
+        private Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarContainerControl explorerContainer1;
+        private Infragistics.Win.UltraWinTree.UltraTree explorerTree1;
+        private Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarContainerControl explorerContainer2;
+        private Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarContainerControl explorerContainer3;
+        private Infragistics.Win.UltraWinTree.UltraTree explorerTree2;
+        private Infragistics.Win.UltraWinTree.UltraTree explorerTree3;
+        private Infragistics.Win.UltraWinEditors.UltraTextEditor filterEditor;
+        private MyDateNavigator dateNavigator;
+        private Infragistics.Win.UltraWinDock.AutoHideControl autoHideControl;
+        private Infragistics.Win.UltraWinDock.UltraDockManager dockManager;
+        private Infragistics.Win.UltraWinDock.WindowDockingArea windowDockingArea;
+        private Infragistics.Win.UltraWinDock.DockableWindow dockableWindow;
+        private Infragistics.Win.UltraWinDock.UnpinnedTabArea unpinnedTabAreaLeft;
+        private Infragistics.Win.UltraWinDock.UnpinnedTabArea unpinnedTabAreaTop;
+        private Infragistics.Win.UltraWinDock.UnpinnedTabArea unpinnedTabAreaRight;
+        private Infragistics.Win.UltraWinDock.UnpinnedTabArea unpinnedTabAreaBottom;
+        private System.Windows.Forms.HelpProvider helpProvider;
+        private StatusStrip statusStrip;
+        private ToolStripStatusLabel statusLeftLabel;
+        private ToolStripStatusLabel statusMiddleLabel;
+        private Timer titleBarTimer;
+        private ToolStripStatusLabel statusRightLabel;
+        private Infragistics.Win.Misc.UltraDesktopAlert desktopAlert;
         private NotifySubscriptionsForm CurrentNotifySubscriptionsForm;
         private RegionsForm CurrentRegionsForm;
         private LocalesForm CurrentLocalesForm;
@@ -118,7 +118,7 @@ namespace GarroNex
         {
             get
             {
-                return _UltraExplorerBar1;
+                return explorerBar;
             }
         }
 
@@ -132,7 +132,7 @@ namespace GarroNex
         {
             get
             {
-                return _MainServiceTree;
+                return explorerTree1;
             }
         }
 
@@ -145,7 +145,7 @@ namespace GarroNex
         {
             get
             {
-                return _MainQuoteTree;
+                return explorerTree2;
             }
         }
 
@@ -156,7 +156,7 @@ namespace GarroNex
         {
             get
             {
-                return _MainPMTree;
+                return explorerTree3;
             }
         }
 

@@ -211,7 +211,7 @@ namespace GarroNex
 			//get this forms security level
 			if (securityLevel < SecurityLevelTypes.ReadOnly)
 			{
-				MessageBox.Show(string.Format(Util.btl.GetLocalizedText("Your current login does not permit the use of the {0} object."), bizObjectKey));
+				MessageBox.Show(string.Format(Util._ControlText.GetLocalizedText("Your current login does not permit the use of the {0} object."), bizObjectKey));
 				Close();
 				return;
 			}
@@ -325,7 +325,7 @@ namespace GarroNex
 		private void GenerateColorColumn(bool generateColumn) //true=generate color column, false=just generate formatter to convert int to argb for display purposes
 		{
 			if(generateColumn)//Color column in grid, editable, used with stocklocation and others which have a detail color value
-				((UltraGridBase)grid).DisplayLayout.Bands[0].Columns.Add(A.W.A(78050),Util.btl.GetLocalizedText("Color"));
+				((UltraGridBase)grid).DisplayLayout.Bands[0].Columns.Add(A.W.A(78050),Util._ControlText.GetLocalizedText("Color"));
 
 			((UltraGridBase)grid).DisplayLayout.Bands[0].Columns[A.W.A(78050)].DataType=typeof(System.Drawing.Color);
 			foreach(UltraGridRow ugr in ((UltraGridBase)grid).Rows)
@@ -433,7 +433,7 @@ namespace GarroNex
 					Util.ReportFillList(toolbarsManager.Tools[A.W.A(5176)],bizObjectKey,"");
 				}
 
-				this.Text=Util.btl.GetLocalizedText(bizObjectKey);
+				this.Text=Util._ControlText.GetLocalizedText(bizObjectKey);
 
 				//Load saved grid layout profile if any
 				//load any saved column layout for this grid
@@ -490,7 +490,7 @@ namespace GarroNex
 
 				//rename the color column appropriately for user
 				if(((UltraGridBase)grid).DisplayLayout.Bands[0].Columns.Exists(A.W.A(78050)))
-					((UltraGridBase)grid).DisplayLayout.Bands[0].Columns[A.W.A(78050)].Header.Caption=Util.btl.GetLocalizedText(A.W.A(78073));
+					((UltraGridBase)grid).DisplayLayout.Bands[0].Columns[A.W.A(78050)].Header.Caption=Util._ControlText.GetLocalizedText(A.W.A(78073));
 
 				Util.SetTextColumnsNullable(grid);
 

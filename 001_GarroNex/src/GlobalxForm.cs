@@ -196,7 +196,7 @@ namespace GarroNex
 
         private void GlobalxForm_Load(object sender, System.EventArgs e)
 		{
-            this.Icon = GARRATO.WinForm.Resources.Icons.GarroNex5;
+            this.Icon = global::GarroNex.Properties.Resources.GarroNex5;
 
             Util.Localize(this);
 

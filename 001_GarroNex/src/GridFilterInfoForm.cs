@@ -332,8 +332,8 @@ namespace GarroNex
             // more allows editing and 4 also allows delete.
             if (AyaBizUtils.Right(Globals.GridFilterTablename) < 2)
             {
-                DialogResult result = MessageBox.Show(string.Format(Util.btl.GetLocalizedText("NotPermittedAction"),
-                        Util.btl.GetLocalizedText(Globals.GridFilterTablename)));
+                DialogResult result = MessageBox.Show(string.Format(Util._ControlText.GetLocalizedText("NotPermittedAction"),
+                        Util._ControlText.GetLocalizedText(Globals.GridFilterTablename)));
 
                 // Close during Load also runs the Closing handler; mGridFilter must already be
                 // set, since that handler reads IsDirty.

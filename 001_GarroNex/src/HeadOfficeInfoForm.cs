@@ -1111,7 +1111,7 @@ namespace GarroNex
             //Check to make sure we're allowed to view this record
             if (AyaBizUtils.Right("HeadOffice.Rights") < 2)
             {
-                System.Windows.Forms.DialogResult dr = MessageBox.Show(String.Format(Util.btl.GetLocalizedText("AccessDeniedMessage"), Util.btl.GetLocalizedText("ATtPlanningHeaderOffice Caption")));
+                System.Windows.Forms.DialogResult dr = MessageBox.Show(String.Format(Util._ControlText.GetLocalizedText("AccessDeniedMessage"), Util._ControlText.GetLocalizedText("ATtPlanningHeaderOffice Caption")));
                 this.Close();
                 return;
             }
@@ -1359,22 +1359,22 @@ namespace GarroNex
             switch (strName)
             {
                 case "viewEditPanelButton":
-                    btn_togo.Text = Util.btl.GetLocalizedText("btcap_web");
+                    btn_togo.Text = Util._ControlText.GetLocalizedText("btcap_web");
                     ebce_gotoaddress.Visible = true;
                     ebce_mailtoaddress.Visible = false;
                     break;
                 case "viewGridPanelButton":
-                    btn_togo.Text = Util.btl.GetLocalizedText("btcap_emai");
+                    btn_togo.Text = Util._ControlText.GetLocalizedText("btcap_emai");
                     ebce_gotoaddress.Visible = false;
                     ebce_mailtoaddress.Visible = true;
                     break;
                 case "rightPanelButton":
-                    btn_notes.Text = Util.btl.GetLocalizedText("CBOXP_RightBackstageText");
+                    btn_notes.Text = Util._ControlText.GetLocalizedText("CBOXP_RightBackstageText");
                     ebce_notes.Visible = true;
                     ebce_technotes.Visible = false;
                     break;
                 case "bottomPanelButton":
-                    btn_notes.Text = Util.btl.GetLocalizedText("ATtbtn_lookup Text");
+                    btn_notes.Text = Util._ControlText.GetLocalizedText("ATtbtn_lookup Text");
                     ebce_notes.Visible = false;
                     ebce_technotes.Visible = true;
                     break;

@@ -619,7 +619,7 @@ namespace GarroNex
 			//Bail if user rights won't allow access to this form
 			if(AyaBizUtils.Right("Object.LoanItem")<2)
 			{
-                System.Windows.Forms.DialogResult dlgResult = MessageBox.Show(string.Format(Util.btl.GetLocalizedText("Error.Security.NotAuthorizedToRetrieve"), Util.btl.GetLocalizedText("O.LoanItem")));//you do not have the right to %1%
+                System.Windows.Forms.DialogResult dlgResult = MessageBox.Show(string.Format(Util._ControlText.GetLocalizedText("Error.Security.NotAuthorizedToRetrieve"), Util._ControlText.GetLocalizedText("O.LoanItem")));//you do not have the right to %1%
 				Close();
 				return;
 			}

@@ -115,9 +115,9 @@ namespace GarroNex
             this.ultraToolbarsManager.ToolbarSettings.AllowFloating = Infragistics.Win.DefaultableBoolean.False;
             this.ultraToolbarsManager.ToolbarSettings.AllowHiding = Infragistics.Win.DefaultableBoolean.False;
             buttonTool7.SharedPropsInternal.AccessibleDescription = "Save";
-            appearance26.Image = global::GarroNex.Res.R.SaveExit32;
+            appearance26.Image = global::GarroNex.Properties.Resources.SaveExit32;
             buttonTool7.SharedPropsInternal.AppearancesLarge.Appearance = appearance26;
-            appearance27.Image = global::GarroNex.Res.R.SaveExit16;
+            appearance27.Image = global::GarroNex.Properties.Resources.SaveExit16;
             buttonTool7.SharedPropsInternal.AppearancesSmall.Appearance = appearance27;
             buttonTool7.SharedPropsInternal.Caption = "Save";
             buttonTool8.SharedPropsInternal.Caption = "File";
@@ -126,9 +126,9 @@ namespace GarroNex
             buttonTool9.SharedPropsInternal.DisplayStyle = Infragistics.Win.UltraWinToolbars.ToolDisplayStyle.ImageOnlyOnToolbars;
             buttonTool10.SharedPropsInternal.Caption = "Find";
             buttonTool10.SharedPropsInternal.DisplayStyle = Infragistics.Win.UltraWinToolbars.ToolDisplayStyle.ImageOnlyOnToolbars;
-            appearance28.Image = global::GarroNex.Res.R.Delete32;
+            appearance28.Image = global::GarroNex.Properties.Resources.Delete32;
             buttonTool11.SharedPropsInternal.AppearancesLarge.Appearance = appearance28;
-            appearance29.Image = global::GarroNex.Res.R.Delete16;
+            appearance29.Image = global::GarroNex.Properties.Resources.Delete16;
             buttonTool11.SharedPropsInternal.AppearancesSmall.Appearance = appearance29;
             buttonTool11.SharedPropsInternal.Caption = "Delete";
             buttonTool12.SharedPropsInternal.Caption = "Help";
@@ -235,12 +235,12 @@ namespace GarroNex
 			//-----------------------------------------------------------------------------
 			//hide form for now
 			this.Visible=false;
-			this.Icon=Res.R.Localization16icon;
+			this.Icon=global::GarroNex.Properties.Resources.Localization16icon;
 			//-----------------------------------------------------------------------------
 			//check access rights
 			if(AyaBizUtils.Right("Object.Localization")<2)
 			{
-				System.Windows.Forms.DialogResult nResult=System.Windows.Forms.MessageBox.Show(String.Format(Util.btl.GetLocalizedText("NOT AUTHORIZED FOR XXX CONTACT ADMIN"),Util.btl.GetLocalizedText("MODULENAME_LOCALIZATION")));
+				System.Windows.Forms.DialogResult nResult=System.Windows.Forms.MessageBox.Show(String.Format(Util._ControlText.GetLocalizedText("NOT AUTHORIZED FOR XXX CONTACT ADMIN"),Util._ControlText.GetLocalizedText("MODULENAME_LOCALIZATION")));
 				Close();
 				return;
 			}
@@ -257,7 +257,7 @@ namespace GarroNex
 			// carries the same Locale value, so row 0 names the whole locale used by title,
 			// delete, export and the default check.
 			_LocaleName=UltraGrid.Rows[0].Cells["Locale"].Value.ToString();
-			this.Text=Util.btl.GetLocalizedText("LOCALIZATION CODE")+": "+_LocaleName;
+			this.Text=Util._ControlText.GetLocalizedText("LOCALIZATION CODE")+": "+_LocaleName;
 			this.UltraGrid.Text=this.Text;
 		
 			//customize form
@@ -333,7 +333,7 @@ namespace GarroNex
 						break;
 						//prompt for file name
 						saveFileDialog.FileName = _LocaleName;
-						saveFileDialog.Filter = Util.btl.GetLocalizedText("XML FILES") + @" (*.xml)|*.xml";
+						saveFileDialog.Filter = Util._ControlText.GetLocalizedText("XML FILES") + @" (*.xml)|*.xml";
 						saveFileDialog.RestoreDirectory = true;
 						saveFileDialog.FilterIndex=1;
 						System.Windows.Forms.DialogResult result = saveFileDialog.ShowDialog();
@@ -623,8 +623,8 @@ namespace GarroNex
 			this.UltraGrid.DisplayLayout.Bands[0].Columns["EN"].MaxLength=255;
 			
 
-			UltraGrid.DisplayLayout.Bands[0].Columns["Description"].Header.Caption=Util.btl.GetLocalizedText("DESCRIPTION");
-			UltraGrid.DisplayLayout.Bands[0].Columns["EN"].Header.Caption=Util.btl.GetLocalizedText("STRING");
+			UltraGrid.DisplayLayout.Bands[0].Columns["Description"].Header.Caption=Util._ControlText.GetLocalizedText("DESCRIPTION");
+			UltraGrid.DisplayLayout.Bands[0].Columns["EN"].Header.Caption=Util._ControlText.GetLocalizedText("STRING");
 		
 			
 

@@ -186,7 +186,7 @@ namespace GarroNex
 			RefreshData(false);
 			//Special button
             ultraGrid.DisplayLayout.Bands[0].Columns["SPECIAL"].Style = ColumnStyle.Button;
-            ultraGrid.DisplayLayout.Bands[0].Columns["SPECIAL"].Header.Caption = Util.btl.GetLocalizedText("Edit");
+            ultraGrid.DisplayLayout.Bands[0].Columns["SPECIAL"].Header.Caption = Util._ControlText.GetLocalizedText("Edit");
             ((ToolsCollectionBase)this.toolbarsManager.Tools)["ButtonImport"].SharedProps.Visible = GARRATO.GarroNex.BLL.AyaBizUtils.Right("LOCALE") > 2;
 			Util.GridStyler(this.ultraGrid);
 		}
@@ -195,7 +195,7 @@ namespace GarroNex
 			System.Windows.Forms.Cursor.Current = Cursors.WaitCursor;
 			ultraGrid.DataSource = GARRATO.GarroNex.BLL.LocaleList.GetList();
 			// The caption counts only rows that pass the grid filter, for example "Locales  (5 )".
-			this.ultraGrid.Text = Util.btl.GetLocalizedText("Locales") + "  (" + this.ultraGrid.Rows.FilteredInRowCount.ToString() + " )";
+			this.ultraGrid.Text = Util._ControlText.GetLocalizedText("Locales") + "  (" + this.ultraGrid.Rows.FilteredInRowCount.ToString() + " )";
 			this.ultraGrid.EndUpdate();
 			System.Windows.Forms.Cursor.Current = Cursors.Default;
 		}
@@ -236,7 +236,7 @@ namespace GarroNex
 					RefreshData(false);
 					break;
                 case "ButtonImport":
-					this.XMLOpenFileDialog.Filter = Util.btl.GetLocalizedText("Adobe PDF") + "|*.xml";
+					this.XMLOpenFileDialog.Filter = Util._ControlText.GetLocalizedText("Adobe PDF") + "|*.xml";
                     if (this.XMLOpenFileDialog.ShowDialog() != DialogResult.OK)
 						return;
 					// When the import fails, the user is told and the grid keeps its current rows.

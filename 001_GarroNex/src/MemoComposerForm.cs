@@ -135,9 +135,9 @@ namespace GarroNex
 			this.ultraToolbarMgr.ToolbarSettings.AllowFloating = Infragistics.Win.DefaultableBoolean.False;
 			this.ultraToolbarMgr.ToolbarSettings.AllowHiding = Infragistics.Win.DefaultableBoolean.False;
 			_Edit.SharedPropsInternal.AccessibleDescription = "Save and Exit";
-			_Edit_Appearance.Image = global::GarroNex.Resource.SaveExit32;
+			_Edit_Appearance.Image = global::GarroNex.Properties.Resources.SaveExit32;
 			_Edit.SharedPropsInternal.AppearancesLarge.Appearance = _Edit_Appearance;
-			_Edit_Appearance1.Image = global::GarroNex.Resource.SaveExit16;
+			_Edit_Appearance1.Image = global::GarroNex.Properties.Resources.SaveExit16;
 			_Edit.SharedPropsInternal.AppearancesSmall.Appearance = _Edit_Appearance1;
 			_Edit.SharedPropsInternal.Caption = "SaveAndExit";
 			this.ultraToolbarMgr.Tools.AddRange(new Infragistics.Win.UltraWinToolbars.ToolBase[] {
@@ -315,7 +315,7 @@ namespace GarroNex
             // The form stays hidden while rights, data and localization are set up, and Visible is
             // restored at the end.
             this.Visible = false;
-            this.Icon = global::GarroNex.Resource.Memo16icon;
+            this.Icon = global::GarroNex.Properties.Resources.Memo16icon;
             // A rights value below 2 refuses the form. Close inside Load ends the form before any
             // setup runs, so the steps below can assume access was granted.
             int cnt = GARRATO.GarroNex.BLL.AyaBizUtils.Right("Object.Memo");

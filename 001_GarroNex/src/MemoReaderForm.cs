@@ -250,8 +250,8 @@ public class MemoReaderForm : System.Windows.Forms.Form {
       // here still lets Closing save the layout.
       if(AyaBizUtils.Right("bizmemo")<(int)SecurityLevelTypes.ReadOnly){
         DialogResult t=MessageBox.Show(
-          string.Format(Util.btl.GetLocalizedText("AccessDenyMsg1"),
-          Util.btl.GetLocalizedText("TitleMemo")));
+          string.Format(Util._ControlText.GetLocalizedText("AccessDenyMsg1"),
+          Util._ControlText.GetLocalizedText("TitleMemo")));
         Close();
         return;
       }else{

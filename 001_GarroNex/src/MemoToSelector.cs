@@ -237,9 +237,9 @@ namespace GarroNex
             this.UltraGrid1.DisplayLayout.Bands[0].Columns[global::A.W.A(99602)].Hidden = true;
             this.UltraGrid1.DisplayLayout.Bands[0].Columns[global::A.W.A(99585)].Hidden = true;
             this.UltraGrid1.DisplayLayout.Bands[0].ColHeadersVisible = true;
-            this.UltraGrid1.DisplayLayout.Bands[0].Columns[global::A.W.A(99625)].Header.Caption = Util.btl.GetLocalizedText(global::A.W.A(100730));
-            this.UltraGrid1.DisplayLayout.Bands[0].Columns[global::A.W.A(99644)].Header.Caption = Util.btl.GetLocalizedText(global::A.W.A(100743));
-            this.UltraGrid1.DisplayLayout.Bands[0].Columns[global::A.W.A(99671)].Header.Caption = Util.btl.GetLocalizedText(global::A.W.A(100782));
+            this.UltraGrid1.DisplayLayout.Bands[0].Columns[global::A.W.A(99625)].Header.Caption = Util._ControlText.GetLocalizedText(global::A.W.A(100730));
+            this.UltraGrid1.DisplayLayout.Bands[0].Columns[global::A.W.A(99644)].Header.Caption = Util._ControlText.GetLocalizedText(global::A.W.A(100743));
+            this.UltraGrid1.DisplayLayout.Bands[0].Columns[global::A.W.A(99671)].Header.Caption = Util._ControlText.GetLocalizedText(global::A.W.A(100782));
 
             Util.Localize(this);
             // Rows are matched against grid rows, so this must run after the DataSource is bound

@@ -87,7 +87,7 @@ namespace GarroNex
             // The raw type key is hidden; only its localized copy in NDMTYPE_TL is meant to be
             // seen.
             ugData.DisplayLayout.Bands[0].Columns["NDMTYPE"].Hidden = true;
-            ugData.DisplayLayout.Bands[0].Columns["NDMTYPE_TL"].Header.Caption = Util.btl.GetLocalizedText("PropertyNHotQueMessageType");
+            ugData.DisplayLayout.Bands[0].Columns["NDMTYPE_TL"].Header.Caption = Util._ControlText.GetLocalizedText("PropertyNHotQueMessageType");
             ugData.DisplayLayout.Override.AllowRowFiltering = DefaultableBoolean.True;
             ugData.DisplayLayout.Bands[0].Columns["DETAIL"].CellMultiLine = DefaultableBoolean.True;
             ugData.DisplayLayout.Bands[0].Columns["DETAIL"].AutoSizeEdit = DefaultableBoolean.True;   
@@ -170,7 +170,7 @@ namespace GarroNex
 			//get list
             ugData.DataSource = NotifyDeliveryLogList.GetList(_AdminMode);
             // The caption count is rows passing the current filter, not the full list size.
-            ugData.Text = Util.btl.GetLocalizedText("FormNotifySendList") +  " " + ugData.Rows.FilteredInRowCount.ToString() + " ";
+            ugData.Text = Util._ControlText.GetLocalizedText("FormNotifySendList") +  " " + ugData.Rows.FilteredInRowCount.ToString() + " ";
 
             // The grid counts as filtered when fewer rows pass the filter than the list holds, for
             // example 40 shown out of 120.
@@ -188,7 +188,7 @@ namespace GarroNex
         {
             // Each row fills the added column by localizing the NDMTYPE cell, which is cast to
             // string. The key stays in its hidden column while users see the translated text.
-            e.Row.Cells["NDMTYPE_TL"].Value = Util.btl.GetLocalizedText((string)e.Row.Cells["NDMTYPE"].Value);
+            e.Row.Cells["NDMTYPE_TL"].Value = Util._ControlText.GetLocalizedText((string)e.Row.Cells["NDMTYPE"].Value);
         }//eoe
 
         /// <summary>
@@ -199,10 +199,10 @@ namespace GarroNex
             // Clearing first keeps a repeated call from adding a second "NewStatus" list.
             ugData.DisplayLayout.ValueLists.Clear();
             Infragistics.Win.ValueList vlist = ugData.DisplayLayout.ValueLists.Add("NewStatus");
-            vlist.ValueListItems.Add(NotifyDeliveryMethods.Print, Util.btl.GetLocalizedText("PrinterName"));
-            vlist.ValueListItems.Add(NotifyDeliveryMethods.Queue, Util.btl.GetLocalizedText("NotifyQueueQueue"));
-            vlist.ValueListItems.Add(NotifyDeliveryMethods.Larms, Util.btl.GetLocalizedText("NotifyQueueLarms"));
-            vlist.ValueListItems.Add(NotifyDeliveryMethods.Email, Util.btl.GetLocalizedText("GlobalCommonEmail"));
+            vlist.ValueListItems.Add(NotifyDeliveryMethods.Print, Util._ControlText.GetLocalizedText("PrinterName"));
+            vlist.ValueListItems.Add(NotifyDeliveryMethods.Queue, Util._ControlText.GetLocalizedText("NotifyQueueQueue"));
+            vlist.ValueListItems.Add(NotifyDeliveryMethods.Larms, Util._ControlText.GetLocalizedText("NotifyQueueLarms"));
+            vlist.ValueListItems.Add(NotifyDeliveryMethods.Email, Util._ControlText.GetLocalizedText("GlobalCommonEmail"));
             // DELIVERY shows the localized name of each delivery method instead of its stored
             // value.
             ugData.DisplayLayout.Bands[0].Columns["DELIVERY"].ValueList = ugData.DisplayLayout.ValueLists["NewStatus"];

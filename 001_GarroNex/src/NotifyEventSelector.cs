@@ -377,7 +377,7 @@ namespace GarroNex
 				if ((bool)r[global::A.W.A(105598)] == true)
 					continue;
 
-				string name = Util.btl.GetLocalizedText((string)r[global::A.W.A(105615)]);
+				string name = Util._ControlText.GetLocalizedText((string)r[global::A.W.A(105615)]);
 				ecReport.Items.Add((Guid)r[global::A.W.A(9769)], name);
 			}
 

@@ -438,7 +438,7 @@ namespace GarroNex
             // no other setup runs.
             if (AyaBizUtils.Right(GarroNex.ROIndex.NOTIFY) < (int)RightsType.ReadOnly)
             {
-                System.Windows.Forms.MessageBox.Show(string.Format(Util.btl.GetLocalizedText("TextMsg_Error_NoRightsForAction"), Util.btl.GetLocalizedText("RootObjectType_" + RootObjectTypes.NotifySubscription.ToString() + "_plural")));
+                System.Windows.Forms.MessageBox.Show(string.Format(Util._ControlText.GetLocalizedText("TextMsg_Error_NoRightsForAction"), Util._ControlText.GetLocalizedText("RootObjectType_" + RootObjectTypes.NotifySubscription.ToString() + "_plural")));
                 Close();
                 return;
             }
@@ -453,7 +453,7 @@ namespace GarroNex
             SetupGrid();
 
             //Set event description
-            _UltraTextEditorName.Text = Util.btl.GetLocalizedText(_subscriptionToEdit.EventDescriptionLocalizedTextKey);
+            _UltraTextEditorName.Text = Util._ControlText.GetLocalizedText(_subscriptionToEdit.EventDescriptionLocalizedTextKey);
 
             //Setup permissions and states
             AdjustStateAndPermissions();
@@ -678,11 +678,11 @@ namespace GarroNex
         private void SetupComboBoxes()
         {
             //Days/hours/minutes/months/weeks for the frequency selector
-            Infragistics.Win.ValueListItem vli =_ComboItem.Items.Add(AyaUnitsOfTime.Days, Util.btl.GetLocalizedText("NotifySubscriptionInfoForm_UnitsOfTimeDays"));
-            _ComboItem.Items.Add(AyaUnitsOfTime.Hours, Util.btl.GetLocalizedText("NotifySubscriptionInfoForm_UnitsOfTimeHours"));
-            _ComboItem.Items.Add(AyaUnitsOfTime.Minutes, Util.btl.GetLocalizedText("NotifySubscriptionInfoForm_UnitsOfTimeMinutes"));
-            Infragistics.Win.ValueListItem vliMonths = _ComboItem.Items.Add(AyaUnitsOfTime.Months, Util.btl.GetLocalizedText("NotifySubscriptionInfoForm_UnitsOfTimeMonths"));
-            Infragistics.Win.ValueListItem vliWeeks = _ComboItem.Items.Add(AyaUnitsOfTime.Weeks, Util.btl.GetLocalizedText("NotifySubscriptionInfoForm_UnitsOfTimeWeeks"));
+            Infragistics.Win.ValueListItem vli =_ComboItem.Items.Add(AyaUnitsOfTime.Days, Util._ControlText.GetLocalizedText("NotifySubscriptionInfoForm_UnitsOfTimeDays"));
+            _ComboItem.Items.Add(AyaUnitsOfTime.Hours, Util._ControlText.GetLocalizedText("NotifySubscriptionInfoForm_UnitsOfTimeHours"));
+            _ComboItem.Items.Add(AyaUnitsOfTime.Minutes, Util._ControlText.GetLocalizedText("NotifySubscriptionInfoForm_UnitsOfTimeMinutes"));
+            Infragistics.Win.ValueListItem vliMonths = _ComboItem.Items.Add(AyaUnitsOfTime.Months, Util._ControlText.GetLocalizedText("NotifySubscriptionInfoForm_UnitsOfTimeMonths"));
+            Infragistics.Win.ValueListItem vliWeeks = _ComboItem.Items.Add(AyaUnitsOfTime.Weeks, Util._ControlText.GetLocalizedText("NotifySubscriptionInfoForm_UnitsOfTimeWeeks"));
             // The status list is only loaded for work-order status events. The current GuidValue
             // is passed so the stored status is included in the list.
             if (_subscriptionToEdit.IsWorkorderStatusEvent)
@@ -842,8 +842,8 @@ namespace GarroNex
             Util.GridHideEditableBizObjectInternalFields(_GridDetail);
             // ID is hidden after the generic pass because that helper does not cover it.
             _GridDetail.DisplayLayout.Bands[0].Columns["ID"].Hidden = true;
-            _GridDetail.DisplayLayout.Bands[0].Columns["NotifyDeliverySettingID"].Header.Caption = Util.btl.GetLocalizedText(RootObjectTypes.NotifyDeliverySetting);
-            _GridDetail.DisplayLayout.Bands[0].AddButtonCaption = Util.btl.GetLocalizedText("NotifySubscriptionInfoForm_NewDeliveryMethodToolTip");
+            _GridDetail.DisplayLayout.Bands[0].Columns["NotifyDeliverySettingID"].Header.Caption = Util._ControlText.GetLocalizedText(RootObjectTypes.NotifyDeliverySetting);
+            _GridDetail.DisplayLayout.Bands[0].AddButtonCaption = Util._ControlText.GetLocalizedText("NotifySubscriptionInfoForm_NewDeliveryMethodToolTip");
             _GridDetail.DisplayLayout.AddNewBox.Style = Infragistics.Win.UltraWinGrid.AddNewBoxStyle.Compact;
 
             // Also populates the NotifyDeliverySettingID value list. The column would otherwise

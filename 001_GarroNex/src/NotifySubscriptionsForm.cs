@@ -260,7 +260,7 @@ namespace GarroNex
             // The date column uses the hidden date picker as its cell editor. The picker itself
             // stays invisible on the form.
             thegrid.DisplayLayout.Bands[0].Columns["DATETIMEVALUE"].EditorComponent = this.TheDateTime;
-            thegrid.DisplayLayout.Bands[0].Columns[Constants.nameVALUE].Header.Caption = Util.btl.GetLocalizedText("FORM_NOTIFY_SUBSCRIPTION_VARIABLE_NAME");                                     
+            thegrid.DisplayLayout.Bands[0].Columns[Constants.nameVALUE].Header.Caption = Util._ControlText.GetLocalizedText("FORM_NOTIFY_SUBSCRIPTION_VARIABLE_NAME");                                     
             this.thegrid.DisplayLayout.Override.AllowRowFiltering = Infragistics.Win.DefaultableBoolean.False;
             Util.Localize(this);
             Util.LocalizeGrid(thegrid);
@@ -316,11 +316,11 @@ namespace GarroNex
             // needs a Guid in the modifier column, or the unboxing cast fails.
             if((string)e.Row.Cells[Constants.FIELD_EVENTTYPE].Value == Constants.CREATESUBSCRIPTION)
             {
-                e.Row.Cells[Constants.nameVALUE].Value = Util.btl.GetLocalizedText((string)e.Row.Cells[Constants.FIELD_EVENTTYPE].Value) + " " + NameFetcher.GetItem(Constants.NAMEFETCHERTABLE, "name", (Guid)e.Row.Cells[Constants.FIELD_MODIFIERID].Value).RecordName + Constants.MAILON;
+                e.Row.Cells[Constants.nameVALUE].Value = Util._ControlText.GetLocalizedText((string)e.Row.Cells[Constants.FIELD_EVENTTYPE].Value) + " " + NameFetcher.GetItem(Constants.NAMEFETCHERTABLE, "name", (Guid)e.Row.Cells[Constants.FIELD_MODIFIERID].Value).RecordName + Constants.MAILON;
             }
             else
             {
-                e.Row.Cells[Constants.nameVALUE].Value = Util.btl.GetLocalizedText((string)e.Row.Cells[Constants.FIELD_EVENTTYPE].Value);
+                e.Row.Cells[Constants.nameVALUE].Value = Util._ControlText.GetLocalizedText((string)e.Row.Cells[Constants.FIELD_EVENTTYPE].Value);
             }        
        }
         #endregion

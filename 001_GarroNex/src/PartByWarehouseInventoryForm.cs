@@ -117,9 +117,9 @@ public class PartByWarehouseInventoryForm : System.Windows.Forms.Form
         this._toolbars.ToolbarSettings.AllowFloating = Infragistics.Win.DefaultableBoolean.False;
         this._toolbars.ToolbarSettings.AllowHiding = Infragistics.Win.DefaultableBoolean.False;
         buttonTool4.SharedPropsInternal.AccessibleDescription = "Save and close";
-        appearance1.Image = Resource.SaveExit32;
+        appearance1.Image = global::GarroNex.Properties.Resources.SaveExit32;
         buttonTool4.SharedPropsInternal.AppearancesLarge.Appearance = appearance1;
-        appearance2.Image = Resource.SaveExit16;
+        appearance2.Image = global::GarroNex.Properties.Resources.SaveExit16;
         buttonTool4.SharedPropsInternal.AppearancesSmall.Appearance = appearance2;
         buttonTool4.SharedPropsInternal.Caption = "save-exit";
         buttonTool5.SharedPropsInternal.Caption = "save-stay";
@@ -225,12 +225,12 @@ public class PartByWarehouseInventoryForm : System.Windows.Forms.Form
         //Hide the form until it's loaded and ready
         this.Visible = false;
 
-        this.Icon = Resource.Part16icon;
+        this.Icon = global::GarroNex.Properties.Resources.Part16icon;
 
         // check user rights.
         if (AyaBizUtils.Right("iv") < (int)GARRATO.GarroNex.BLL.AWRight.ReadOnly)
         {
-            DialogResult dr = MessageBox.Show(String.Format(Util.btl.GetLocalizedText("@9326"),Util.btl.GetLocalizedText("@9347")));
+            DialogResult dr = MessageBox.Show(String.Format(Util._ControlText.GetLocalizedText("@9326"),Util._ControlText.GetLocalizedText("@9347")));
             this.Close();
             return;
         }
@@ -242,7 +242,7 @@ public class PartByWarehouseInventoryForm : System.Windows.Forms.Form
         //assign our grid layout(s) from the user profile
         Populate_Grid();
 
-        this.Text = Util.btl.GetLocalizedText("@9571") + "  " + _PartNameToDisplay;
+        this.Text = Util._ControlText.GetLocalizedText("@9571") + "  " + _PartNameToDisplay;
 
         //load this form's (header part of edit) ui customization
         Util.LoadFormCustomization("iv", this, _toolbars, false);
@@ -432,7 +432,7 @@ public class PartByWarehouseInventoryForm : System.Windows.Forms.Form
 
 
          //DYNAMIC columns captions
-        _grid.DisplayLayout.Bands[0].Columns["name"].Header.Caption = Util.btl.GetLocalizedText("@8952"); //Warehouse
+        _grid.DisplayLayout.Bands[0].Columns["name"].Header.Caption = Util._ControlText.GetLocalizedText("@8952"); //Warehouse
 
              
         //SetField which user can change/set 

@@ -238,56 +238,56 @@ namespace GarroNex
             this.tbrMgr_Docked.ToolbarSettings.AllowFloating = Infragistics.Win.DefaultableBoolean.False;
             this.tbrMgr_Docked.ToolbarSettings.AllowHiding = Infragistics.Win.DefaultableBoolean.False;
             ButtonToolOK.SharedPropsInternal.AccessibleDescription = "F2";
-            appearance1.Image = global::GarroNex.AyaImages.SaveExit32;
+            appearance1.Image = global::GarroNex.Properties.Resources.SaveExit32;
             ButtonToolOK.SharedPropsInternal.AppearancesLarge.Appearance = appearance1;
-            appearance2.Image = global::GarroNex.AyaImages.SaveExit16;
+            appearance2.Image = global::GarroNex.Properties.Resources.SaveExit16;
             ButtonToolOK.SharedPropsInternal.AppearancesSmall.Appearance = appearance2;
             ButtonToolOK.SharedPropsInternal.Caption = "ButtonToolOK";
-            appearance3.Image = global::GarroNex.AyaImages.Documents32;
+            appearance3.Image = global::GarroNex.Properties.Resources.Documents32;
             ButtonToolInfo.SharedPropsInternal.AppearancesLarge.Appearance = appearance3;
-            appearance4.Image = global::GarroNex.AyaImages.Documents16;
+            appearance4.Image = global::GarroNex.Properties.Resources.Documents16;
             ButtonToolInfo.SharedPropsInternal.AppearancesSmall.Appearance = appearance4;
             ButtonToolInfo.SharedPropsInternal.Caption = "ButtonToolInfo";
-            appearance5.Image = global::GarroNex.AyaImages.RecordHistory32;
+            appearance5.Image = global::GarroNex.Properties.Resources.RecordHistory32;
             ButtonToolHistory.SharedPropsInternal.AppearancesLarge.Appearance = appearance5;
-            appearance6.Image = global::GarroNex.AyaImages.RecordHistory16;
+            appearance6.Image = global::GarroNex.Properties.Resources.RecordHistory16;
             ButtonToolHistory.SharedPropsInternal.AppearancesSmall.Appearance = appearance6;
             ButtonToolHistory.SharedPropsInternal.Caption = "ButtonToolHistory";
             ButtonToolSave.SharedPropsInternal.Caption = "ButtonToolSave";
             ButtonToolSave.SharedPropsInternal.DisplayStyle = Infragistics.Win.UltraWinToolbars.ToolDisplayStyle.TextOnlyAlways;
-            appearance7.Image = global::GarroNex.AyaImages.SaveNew32;
+            appearance7.Image = global::GarroNex.Properties.Resources.SaveNew32;
             NewButtonTool.SharedPropsInternal.AppearancesLarge.Appearance = appearance7;
-            appearance8.Image = global::GarroNex.AyaImages.SaveNew16;
+            appearance8.Image = global::GarroNex.Properties.Resources.SaveNew16;
             NewButtonTool.SharedPropsInternal.AppearancesSmall.Appearance = appearance8;
             NewButtonTool.SharedPropsInternal.Caption = "NewButtonTool";
             ButtonToolCancel.SharedPropsInternal.Caption = "ButtonToolCancel";
             ButtonToolCancel.SharedPropsInternal.DisplayStyle = Infragistics.Win.UltraWinToolbars.ToolDisplayStyle.TextOnlyAlways;
-            appearance9.Image = global::GarroNex.AyaImages.PartInventory32;
+            appearance9.Image = global::GarroNex.Properties.Resources.PartInventory32;
             PartInventoryTool.SharedPropsInternal.AppearancesLarge.Appearance = appearance9;
-            appearance10.Image = global::GarroNex.AyaImages.PartInventory16;
+            appearance10.Image = global::GarroNex.Properties.Resources.PartInventory16;
             PartInventoryTool.SharedPropsInternal.AppearancesSmall.Appearance = appearance10;
             PartInventoryTool.SharedPropsInternal.Caption = "PartInventoryTool";
-            appearance11.Image = global::GarroNex.AyaImages.Print32;
+            appearance11.Image = global::GarroNex.Properties.Resources.Print32;
             ReportsTool.SharedPropsInternal.AppearancesLarge.Appearance = appearance11;
-            appearance12.Image = global::GarroNex.AyaImages.Print16;
+            appearance12.Image = global::GarroNex.Properties.Resources.Print16;
             ReportsTool.SharedPropsInternal.AppearancesSmall.Appearance = appearance12;
             ReportsTool.SharedPropsInternal.Caption = "ReportsTool";
             ReportsTool.SharedPropsInternal.DisplayStyle = Infragistics.Win.UltraWinToolbars.ToolDisplayStyle.ImageAndText;
             ReportsTool.Tools.AddRange(new Infragistics.Win.UltraWinToolbars.ToolBase[] {
             listTool2});
-            appearance13.Image = global::GarroNex.AyaImages.Duplicate32;
+            appearance13.Image = global::GarroNex.Properties.Resources.Duplicate32;
             DuplicateTool.SharedPropsInternal.AppearancesLarge.Appearance = appearance13;
-            appearance14.Image = global::GarroNex.AyaImages.Duplicate16;
+            appearance14.Image = global::GarroNex.Properties.Resources.Duplicate16;
             DuplicateTool.SharedPropsInternal.AppearancesSmall.Appearance = appearance14;
             DuplicateTool.SharedPropsInternal.Caption = "DuplicateTool";
-            appearance15.Image = global::GarroNex.AyaImages.Delete32;
+            appearance15.Image = global::GarroNex.Properties.Resources.Delete32;
             ButtonToolDelete.SharedPropsInternal.AppearancesLarge.Appearance = appearance15;
-            appearance16.Image = global::GarroNex.AyaImages.Delete16;
+            appearance16.Image = global::GarroNex.Properties.Resources.Delete16;
             ButtonToolDelete.SharedPropsInternal.AppearancesSmall.Appearance = appearance16;
             ButtonToolDelete.SharedPropsInternal.Caption = "ButtonToolDelete";
-            appearance17.Image = global::GarroNex.AyaImages.Wiki32;
+            appearance17.Image = global::GarroNex.Properties.Resources.Wiki32;
             ButtonToolWiki.SharedPropsInternal.AppearancesLarge.Appearance = appearance17;
-            appearance18.Image = global::GarroNex.AyaImages.Wiki16;
+            appearance18.Image = global::GarroNex.Properties.Resources.Wiki16;
             ButtonToolWiki.SharedPropsInternal.AppearancesSmall.Appearance = appearance18;
             ButtonToolWiki.SharedPropsInternal.Caption = "ButtonToolWiki";
             this.tbrMgr_Docked.Tools.AddRange(new Infragistics.Win.UltraWinToolbars.ToolBase[] {
@@ -806,13 +806,13 @@ namespace GarroNex
 			this.hpAya.HelpNamespace = Util.BaseHelpUrl + "/Part/PartInfoForm.htm";
 			System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor ;
 			this.Visible = false ;
-			this.Icon = global::GarroNex.AyaImages.Part16icon ;
+			this.Icon = global::GarroNex.Properties.Resources.Part16icon ;
 
 			// Access levels below 2 cannot use this editor at all; the form shows a message and
 			// closes before any binding takes place.
 			if(AyaBizUtils.Right(AyaBizUtils.GlobalDataAccessLevelKey) < 2)
 			{
-				System.Windows.Forms.DialogResult r = System.Windows.Forms.MessageBox.Show(string.Format(Util.btl.GetLocalizedText("{0} - Permission - your access level does not allow editing these records.  You will not be able to make any changes"),Util.btl.GetLocalizedText("Common records")));
+				System.Windows.Forms.DialogResult r = System.Windows.Forms.MessageBox.Show(string.Format(Util._ControlText.GetLocalizedText("{0} - Permission - your access level does not allow editing these records.  You will not be able to make any changes"),Util._ControlText.GetLocalizedText("Common records")));
 				this.Close(); 
 				return;
 			}

@@ -111,10 +111,10 @@ namespace GarroNex
                 this.ultraGridlist.DisplayLayout.Bands[0].Columns.Add("_DeleteButton", "");
             this.ultraGridlist.DisplayLayout.Bands[0].Columns["_DeleteButton"].Header.Caption = "";
             this.ultraGridlist.DisplayLayout.Bands[0].Columns["_DeleteButton"].Style = Infragistics.Win.UltraWinGrid.ColumnStyle.Button;
-            this.ultraGridlist.DisplayLayout.Bands[0].Columns["_DeleteButton"].CellButtonAppearance.Image = Images.Delete16;
+            this.ultraGridlist.DisplayLayout.Bands[0].Columns["_DeleteButton"].CellButtonAppearance.Image = global::GarroNex.Properties.Resources.Delete16;
             this.ultraGridlist.DisplayLayout.Bands[0].Columns["_DeleteButton"].CellButtonAppearance.ImageHAlign = Infragistics.Win.HAlign.Center;
             this.ultraGridlist.DisplayLayout.Bands[0].Columns["_DeleteButton"].CellButtonAppearance.ImageVAlign = Infragistics.Win.VAlign.Middle;
-            this.ultraGridlist.DisplayLayout.Bands[0].Columns["_DeleteButton"].Header.Appearance.Image = Images.Delete16;
+            this.ultraGridlist.DisplayLayout.Bands[0].Columns["_DeleteButton"].Header.Appearance.Image = global::GarroNex.Properties.Resources.Delete16;
             this.ultraGridlist.DisplayLayout.Bands[0].Columns["_DeleteButton"].Header.Appearance.ImageHAlign = Infragistics.Win.HAlign.Center;
             // Equal width, MinWidth and MaxWidth pin the button column at 24 pixels so resizing
             // cannot hide or stretch the icon.

@@ -541,7 +541,7 @@ namespace GarroNex
             //Check right and get out if no rights
             if (AyaBizUtils.Right(RightsId.CreateEditDeleteCustomers) < 2)
                 {
-                MessageBox.Show(String.Format(Util.btl.GetLocalizedText("$Error_NoRight"), Util.btl.GetLocalizedText(DocForms.ProjectInfoForm)));
+                MessageBox.Show(String.Format(Util._ControlText.GetLocalizedText("$Error_NoRight"), Util._ControlText.GetLocalizedText(DocForms.ProjectInfoForm)));
                 Close();
                 return;
                 }

@@ -773,7 +773,7 @@ namespace GarroNex
             //Fail safe, close if no rights at all
             if (AyaBizUtils.Right("Object.PurchaseOrder") < SECURITY_READONLY)
             {
-                MessageBox.Show(string.Format(Util.btl.GetLocalizedText("Error.Security.NotAuthorizedToRetrieve"), Util.btl.GetLocalizedText("O.PurchaseOrder")));
+                MessageBox.Show(string.Format(Util._ControlText.GetLocalizedText("Error.Security.NotAuthorizedToRetrieve"), Util._ControlText.GetLocalizedText("O.PurchaseOrder")));
                 this.Close(); return;
             }
 
@@ -906,7 +906,7 @@ namespace GarroNex
                     saveSomething(RecordActionType.DeleteAndExit);
                     break;
                 case "ToolbarTool_ForceClosed":
-                    DialogResult result = MessageBox.Show(Util.btl.GetLocalizedText("PurchaseOrder.Label.ConfirmOrdered"), "Purchase order", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button2);
+                    DialogResult result = MessageBox.Show(Util._ControlText.GetLocalizedText("PurchaseOrder.Label.ConfirmOrdered"), "Purchase order", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button2);
                     if (result == DialogResult.Yes)
                     {
                         //Force control update from grid first
@@ -1070,7 +1070,7 @@ namespace GarroNex
             switch (this.purchaseOrder.Status)
             {
             case PurchaseOrderStatus.ClosedFullReceived:
-                labStatus.Text = Util.btl.GetLocalizedText("PurchaseOrderStatus.ClosedFullReceived");
+                labStatus.Text = Util._ControlText.GetLocalizedText("PurchaseOrderStatus.ClosedFullReceived");
                 setReadOnlyState(true, false);
                 this.mainFormToolbarManager.Tools["ToolbarTool_MakeRequests"].SharedProps.Visible = false;
                 this.mainFormToolbarManager.Tools["ToolbarTool_MakeWorkorderItemRequests"].SharedProps.Visible = false;
@@ -1079,7 +1079,7 @@ namespace GarroNex
                 break;
 
             case PurchaseOrderStatus.ClosedNoneReceived:
-                labStatus.Text = Util.btl.GetLocalizedText("PurchaseOrderStatus.ClosedNoneReceived");
+                labStatus.Text = Util._ControlText.GetLocalizedText("PurchaseOrderStatus.ClosedNoneReceived");
                 setReadOnlyState(true, false);
                 // Closed orders can be reopened through the force closed check box by users with
                 // more than read-only rights.
@@ -1090,7 +1090,7 @@ namespace GarroNex
                 break;
 
             case PurchaseOrderStatus.ClosedPartialReceived:
-                labStatus.Text = Util.btl.GetLocalizedText("PurchaseOrderStatus.ClosedPartialReceived");
+                labStatus.Text = Util._ControlText.GetLocalizedText("PurchaseOrderStatus.ClosedPartialReceived");
                 setReadOnlyState(true, false);
                 this.mainFormToolbarManager.Tools["ControlContainerTool_ForceClosed"].SharedProps.Visible = AyaBizUtils.Right("Object.PurchaseOrder") > SECURITY_READONLY;
                 this.mainFormToolbarManager.Tools["ToolbarTool_ForceClosed"].SharedProps.Visible = false;
@@ -1099,7 +1099,7 @@ namespace GarroNex
                 break;
 
             case PurchaseOrderStatus.OpenNotYetOrdered:
-                labStatus.Text = Util.btl.GetLocalizedText("PurchaseOrderStatus.OpenNotYetOrdered");
+                labStatus.Text = Util._ControlText.GetLocalizedText("PurchaseOrderStatus.OpenNotYetOrdered");
                 this.mainFormToolbarManager.Tools["ControlContainerTool_ForceClosed"].SharedProps.Visible = false;
                 // Only orders not yet ordered offer the confirm ordered tool. The request tools
                 // are not offered for drop ship orders.
@@ -1113,7 +1113,7 @@ namespace GarroNex
                 break;
 
             case PurchaseOrderStatus.OpenNoneReceived:
-                labStatus.Text = Util.btl.GetLocalizedText("PurchaseOrderStatus.OpenNoneReceived");
+                labStatus.Text = Util._ControlText.GetLocalizedText("PurchaseOrderStatus.OpenNoneReceived");
                 setReadOnlyState(true, false);
                 // After ordering, users with edit rights can still change notes, dates, drop ship
                 // client, project and custom fields, but not the order items.
@@ -1138,7 +1138,7 @@ namespace GarroNex
                 break;
 
             case PurchaseOrderStatus.OpenPartialReceived:
-                labStatus.Text = Util.btl.GetLocalizedText("PurchaseOrderStatus.OpenPartialReceived");
+                labStatus.Text = Util._ControlText.GetLocalizedText("PurchaseOrderStatus.OpenPartialReceived");
                 setReadOnlyState(true, false);
                 this.mainFormToolbarManager.Tools["ControlContainerTool_ForceClosed"].SharedProps.Visible = AyaBizUtils.Right("Object.PurchaseOrder") > SECURITY_READONLY;
                 this.mainFormToolbarManager.Tools["ToolbarTool_ForceClosed"].SharedProps.Visible = false;
@@ -1151,11 +1151,11 @@ namespace GarroNex
             // shown as the title.
             if (0 != this.purchaseOrder.PONumber)
             {
-                this.Text = Util.btl.GetLocalizedText("PurchaseOrder.Label.PONumber") + " #" + this.purchaseOrder.PONumber.ToString();
+                this.Text = Util._ControlText.GetLocalizedText("PurchaseOrder.Label.PONumber") + " #" + this.purchaseOrder.PONumber.ToString();
             }
             else
             {
-                this.Text = Util.btl.GetLocalizedText("O.PurchaseOrder");
+                this.Text = Util._ControlText.GetLocalizedText("O.PurchaseOrder");
             }
 
             // The vendor can only be changed while the order has no items, because the part list
@@ -1636,9 +1636,9 @@ namespace GarroNex
             band.Columns["QuantityOrdered"].Format = "g29";
             band.Columns["QuantityReceived"].Format = "g29";
 
-            band.Columns["PartWarehouseID"].Header.Caption = Util.btl.GetLocalizedText("O.PartWarehouse");
-            band.Columns["PartID"].Header.Caption = Util.btl.GetLocalizedText("O.Part");
-            band.Columns["TaxCodeID"].Header.Caption = Util.btl.GetLocalizedText("O.TaxCode");
+            band.Columns["PartWarehouseID"].Header.Caption = Util._ControlText.GetLocalizedText("O.PartWarehouse");
+            band.Columns["PartID"].Header.Caption = Util._ControlText.GetLocalizedText("O.Part");
+            band.Columns["TaxCodeID"].Header.Caption = Util._ControlText.GetLocalizedText("O.TaxCode");
             band.Columns["PurchaseOrderCost"].Format = "c";
             band.Columns["PurchaseOrderCost"].CellAppearance.TextHAlign = HAlign.Right;
 
@@ -1663,11 +1663,11 @@ namespace GarroNex
             UltraGridBand band = this.gridParts.DisplayLayout.Bands[0];
             if (band.Columns.Exists(key))
             {
-                band.Columns[key].Header.Caption = Util.btl.GetLocalizedText(captionKey);
+                band.Columns[key].Header.Caption = Util._ControlText.GetLocalizedText(captionKey);
             }
             else
             {
-                band.Columns.Add(key, Util.btl.GetLocalizedText(captionKey));
+                band.Columns.Add(key, Util._ControlText.GetLocalizedText(captionKey));
             }
             band.Columns[key].DataType = dataType;
             if (currency)

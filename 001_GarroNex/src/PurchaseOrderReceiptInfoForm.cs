@@ -415,7 +415,7 @@ namespace GarroNex
       if(AyaBizUtils.Right(GARRATO.GarroNex.BLL.RootObjectTypes.PurchaseOrderReceipt)<2)
       {
         // The form is closed before any data binding happens when access is refused.
-        DialogResult Res =  MessageBox.Show(string.Format(Util.btl.GetLocalizedText("Permission error on {0} - you do not have rights to open this record"), Util.btl.GetLocalizedText("Purchase orders")));
+        DialogResult Res =  MessageBox.Show(string.Format(Util._ControlText.GetLocalizedText("Permission error on {0} - you do not have rights to open this record"), Util._ControlText.GetLocalizedText("Purchase orders")));
         Close();
         return;
       }
@@ -917,7 +917,7 @@ namespace GarroNex
         //Reject the update operation for the cell.
         if(e.Cancel == true)
         {
-          DialogResult dRes = MessageBox.Show(Util.btl.GetLocalizedText("Invalid Number"));
+          DialogResult dRes = MessageBox.Show(Util._ControlText.GetLocalizedText("Invalid Number"));
           return;
         }
         else
@@ -1040,15 +1040,15 @@ namespace GarroNex
 
       //column value overrides
       this.ultraGridItems.DisplayLayout.Bands[0].Columns["QuantityReceived"].Format = "g29";
-      (this.ultraGridItems.DisplayLayout.Bands[0].Columns["PartWarehouseID"].Header).Caption = Util.btl.GetLocalizedText("Warehouse");
+      (this.ultraGridItems.DisplayLayout.Bands[0].Columns["PartWarehouseID"].Header).Caption = Util._ControlText.GetLocalizedText("Warehouse");
       this.ultraGridItems.DisplayLayout.Bands[1].Columns["AdjustmentID"].Hidden = true;
       this.ultraGridItems.DisplayLayout.Bands[1].Columns["DateConsumed"].Hidden = true;
 
       //add the part display column
       if(this.ultraGridItems.DisplayLayout.Bands[0].Columns.Exists("PartDisplayValue"))
-        (this.ultraGridItems.DisplayLayout.Bands[0].Columns["PartDisplayValue"].Header).Caption = Util.btl.GetLocalizedText("Part");
+        (this.ultraGridItems.DisplayLayout.Bands[0].Columns["PartDisplayValue"].Header).Caption = Util._ControlText.GetLocalizedText("Part");
       else
-        this.ultraGridItems.DisplayLayout.Bands[0].Columns.Add("PartDisplayValue", Util.btl.GetLocalizedText("Part"));
+        this.ultraGridItems.DisplayLayout.Bands[0].Columns.Add("PartDisplayValue", Util._ControlText.GetLocalizedText("Part"));
 
       this.ultraGridItems.DisplayLayout.Bands[0].Columns["PartDisplayValue"].DataType = typeof(GARRATO.GarroNex.BLL.GridNameValueCellItem);
       this.ultraGridItems.DisplayLayout.Bands[0].Columns["PartDisplayValue"].Style = Infragistics.Win.UltraWinGrid.ColumnStyle.Button;

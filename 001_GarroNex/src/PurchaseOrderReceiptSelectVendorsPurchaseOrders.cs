@@ -132,12 +132,12 @@ namespace GarroNex
       // only its caption is refreshed.
       if (this.grdData.DisplayLayout.Bands[0].Columns.Exists(global::A.W.A(99585)))
       {
-        this.grdData.DisplayLayout.Bands[0].Columns[global::A.W.A(99585)].Header.Caption = Util.btl.GetLocalizedText(global::A.W.A(122449));
+        this.grdData.DisplayLayout.Bands[0].Columns[global::A.W.A(99585)].Header.Caption = Util._ControlText.GetLocalizedText(global::A.W.A(122449));
       }
       else
       {
 
-        UltraGridColumn chkCol = this.grdData.DisplayLayout.Bands[0].Columns.Add(global::A.W.A(99585), Util.btl.GetLocalizedText(global::A.W.A(122449)));
+        UltraGridColumn chkCol = this.grdData.DisplayLayout.Bands[0].Columns.Add(global::A.W.A(99585), Util._ControlText.GetLocalizedText(global::A.W.A(122449)));
       }
       // Forcing bool here means a tick reads as a bool value in Closing; unticked cells may be
       // null, which Closing counts as not ticked.

@@ -203,14 +203,14 @@ namespace GarroNex
 			// Load Form and Data - set customizations
 			if (AyaBizUtils.Right(RootObjectTypes.Rate) < 2)
 			{
-				MessageBox.Show(string.Format(Util.btl.GetLocalizedText("NotAuthorized"), Util.btl.GetLocalizedText("froog_rate_list_name_singular")));
+				MessageBox.Show(string.Format(Util._ControlText.GetLocalizedText("NotAuthorized"), Util._ControlText.GetLocalizedText("froog_rate_list_name_singular")));
 				// Close during Load leaves bizCollection null, so Closing will reach its IsDirty
 				// check with no collection.
 				Close();
 				return;
 			}
 			grid.Text = "";
-			this.Text = Util.btl.GetLocalizedText("froog_rate_list_name");
+			this.Text = Util._ControlText.GetLocalizedText("froog_rate_list_name");
 			bizCollection = Rates.GetItems(true);
 			grid.DataSource = bizCollection;
 
@@ -360,8 +360,8 @@ namespace GarroNex
 			// Rate type uses 0 for no selection, next to the RateTypes values, as this column is
 			// not Guid-keyed.
 			valueList.ValueListItems.Add(0, Util.NoSelectionString); 
-			valueList.ValueListItems.Add(RateTypes.Regular, Util.btl.GetLocalizedText("RateType.Regular"));  
-			valueList.ValueListItems.Add(RateTypes.Overtime, Util.btl.GetLocalizedText("RateType.Overtime")); 
+			valueList.ValueListItems.Add(RateTypes.Regular, Util._ControlText.GetLocalizedText("RateType.Regular"));  
+			valueList.ValueListItems.Add(RateTypes.Overtime, Util._ControlText.GetLocalizedText("RateType.Overtime")); 
 			grid.DisplayLayout.Bands[0].Columns["RateType"].ValueList =
 				grid.DisplayLayout.ValueLists["RateTypeList"];
 			grid.DisplayLayout.Bands[0].Columns["RateType"].Style =

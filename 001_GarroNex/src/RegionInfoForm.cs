@@ -883,7 +883,7 @@ namespace GarroNex
 			//escape out if no rights yo
 			if(GARRATO.GarroNex.BLL.AyaBizUtils.Right("Object.Region") < 2)
 			{
-				System.Windows.Forms.MessageBox.Show(string.Format(Util.btl.GetLocalizedText("STRERRORRIGHTVIEWFORM01"), Util.btl.GetLocalizedText("FORMTITLEREGION")));
+				System.Windows.Forms.MessageBox.Show(string.Format(Util._ControlText.GetLocalizedText("STRERRORRIGHTVIEWFORM01"), Util._ControlText.GetLocalizedText("FORMTITLEREGION")));
 				// Returning here skips hooking Application.Idle; the Closing handler still removes
 				// the handler, which does no harm when it was never added.
 				this.Close();return;
@@ -1065,7 +1065,7 @@ namespace GarroNex
 					if (Region.ID==new Guid("00000000-0000-0000-0000-000000000000"))
 					{
 						//Prompt no cant do no good
-						System.Windows.Forms.DialogResult dr=System.Windows.Forms.MessageBox.Show(string.Format(Util.btl.GetLocalizedText("STRERRCANTDElETESPECIAL"), Util.btl.GetLocalizedText("FORMTITLEREGION")));
+						System.Windows.Forms.DialogResult dr=System.Windows.Forms.MessageBox.Show(string.Format(Util._ControlText.GetLocalizedText("STRERRCANTDElETESPECIAL"), Util._ControlText.GetLocalizedText("FORMTITLEREGION")));
 						return false;
 					}
 						
@@ -1316,12 +1316,12 @@ namespace GarroNex
 			// NotSet comes first and uses the shared no-selection text, so a region without a
 			// quote notify status still shows a readable choice.
 			ECBXNotifyStatus.Items.Add(GARRATO.GarroNex.BLL.WorkorderQuoteStatusTypes.NotSet, Util.NoSelectionString);
-			ECBXNotifyStatus.Items.Add(GARRATO.GarroNex.BLL.WorkorderQuoteStatusTypes.Pending, Util.btl.GetLocalizedText("WORKORDERQUOTESTATUSLBLOWINGINQUOTE"));
-			ECBXNotifyStatus.Items.Add(GARRATO.GarroNex.BLL.WorkorderQuoteStatusTypes.Canceled, Util.btl.GetLocalizedText("WORKORDERQUOTESTATUSLBLCANCELED"));
-			ECBXNotifyStatus.Items.Add(GARRATO.GarroNex.BLL.WorkorderQuoteStatusTypes.Closed, Util.btl.GetLocalizedText("WORKORDERQUOTESTATUSLBLCLOSED"));
-			ECBXNotifyStatus.Items.Add(GARRATO.GarroNex.BLL.WorkorderQuoteStatusTypes.Created, Util.btl.GetLocalizedText("WORKORDERQUOTESTATUSLBLCREATED"));
-			ECBXNotifyStatus.Items.Add(GARRATO.GarroNex.BLL.WorkorderQuoteStatusTypes.Lost, Util.btl.GetLocalizedText("WORKORDERQUOTESTATUSLBLLOST"));
-			ECBXNotifyStatus.Items.Add(GARRATO.GarroNex.BLL.WorkorderQuoteStatusTypes.Won, Util.btl.GetLocalizedText("WORKORDERQUOTESTATUSLBLWON"));
+			ECBXNotifyStatus.Items.Add(GARRATO.GarroNex.BLL.WorkorderQuoteStatusTypes.Pending, Util._ControlText.GetLocalizedText("WORKORDERQUOTESTATUSLBLOWINGINQUOTE"));
+			ECBXNotifyStatus.Items.Add(GARRATO.GarroNex.BLL.WorkorderQuoteStatusTypes.Canceled, Util._ControlText.GetLocalizedText("WORKORDERQUOTESTATUSLBLCANCELED"));
+			ECBXNotifyStatus.Items.Add(GARRATO.GarroNex.BLL.WorkorderQuoteStatusTypes.Closed, Util._ControlText.GetLocalizedText("WORKORDERQUOTESTATUSLBLCLOSED"));
+			ECBXNotifyStatus.Items.Add(GARRATO.GarroNex.BLL.WorkorderQuoteStatusTypes.Created, Util._ControlText.GetLocalizedText("WORKORDERQUOTESTATUSLBLCREATED"));
+			ECBXNotifyStatus.Items.Add(GARRATO.GarroNex.BLL.WorkorderQuoteStatusTypes.Lost, Util._ControlText.GetLocalizedText("WORKORDERQUOTESTATUSLBLLOST"));
+			ECBXNotifyStatus.Items.Add(GARRATO.GarroNex.BLL.WorkorderQuoteStatusTypes.Won, Util._ControlText.GetLocalizedText("WORKORDERQUOTESTATUSLBLWON"));
 
 		}
 
@@ -1331,7 +1331,7 @@ namespace GarroNex
 		{
 			// The stored value is the bare token, e.g. "<<WorkorderDueDate>>", which is what gets
 			// inserted into text; the shown text adds " = " and the localized name.
-			this.ECBXNotifyTemplate.Items.Add("<<" + StringKey + ">>", "<<" + StringKey + ">> = " + Util.btl.GetLocalizedText(StringKey));
+			this.ECBXNotifyTemplate.Items.Add("<<" + StringKey + ">>", "<<" + StringKey + ">> = " + Util._ControlText.GetLocalizedText(StringKey));
 		}
 
 		private void ECBXServiceReport_NeedMoreData()
@@ -1435,17 +1435,17 @@ namespace GarroNex
 				c.Hidden=true;
 			}
 			//Notify date
-			this.UltraWinGrid.DisplayLayout.Bands[0].Columns["UpdateDate"].Header.Caption=Util.btl.GetLocalizedText("STRCMN_TIMESTAMP");
+			this.UltraWinGrid.DisplayLayout.Bands[0].Columns["UpdateDate"].Header.Caption=Util._ControlText.GetLocalizedText("STRCMN_TIMESTAMP");
 			this.UltraWinGrid.DisplayLayout.Bands[0].Columns["UpdateDate"].Hidden=false;
 			//Email subject
-			this.UltraWinGrid.DisplayLayout.Bands[0].Columns["EmailSubject"].Header.Caption=Util.btl.GetLocalizedText("STRSUBJECT");
+			this.UltraWinGrid.DisplayLayout.Bands[0].Columns["EmailSubject"].Header.Caption=Util._ControlText.GetLocalizedText("STRSUBJECT");
 			this.UltraWinGrid.DisplayLayout.Bands[0].Columns["EmailSubject"].Hidden=false;
 
 			//Status
-			this.UltraWinGrid.DisplayLayout.Bands[0].Columns["WorkorderStatus"].Header.Caption=Util.btl.GetLocalizedText("TABWORKORDER");
+			this.UltraWinGrid.DisplayLayout.Bands[0].Columns["WorkorderStatus"].Header.Caption=Util._ControlText.GetLocalizedText("TABWORKORDER");
 			this.UltraWinGrid.DisplayLayout.Bands[0].Columns["WorkorderStatus"].Hidden=false;
 			//Report
-			this.UltraWinGrid.DisplayLayout.Bands[0].Columns["ReportID"].Header.Caption=Util.btl.GetLocalizedText("REPORTTITLE");
+			this.UltraWinGrid.DisplayLayout.Bands[0].Columns["ReportID"].Header.Caption=Util._ControlText.GetLocalizedText("REPORTTITLE");
 			this.UltraWinGrid.DisplayLayout.Bands[0].Columns["ReportID"].Hidden=false;
 
 			this.UltraWinGrid.DisplayLayout.Bands[0].Columns["EmailSubject"].CellMultiLine=Infragistics.Win.DefaultableBoolean.True;

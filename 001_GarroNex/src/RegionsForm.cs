@@ -242,7 +242,7 @@ namespace GarroNex
             // entered in the grid is never applied by this form; textFilterApplied reports back
             // whether the sort/filter XML included one.
             ultraGrid.DataSource = RegionList.GetList(Util.GetGridSortAndFilterXML(ultraGrid.DisplayLayout.Bands[0], enableFilter, ref textFilterApplied));
-            ultraGrid.Text = Util.btl.GetLocalizedText("RECORDS");
+            ultraGrid.Text = Util._ControlText.GetLocalizedText("RECORDS");
 
             Util.SetGridFilteredStyle(ultraGrid, textFilterApplied);
 

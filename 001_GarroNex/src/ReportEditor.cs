@@ -56,7 +56,7 @@ namespace GarroNex
             //disallow without sufficient rights
             if (AyaBizUtils.Right("BUILDER") < 3)
                 {
-                DialogResult t = MessageBox.Show(String.Format(Util.btl.GetLocalizedText("Error_InsufRgtsDisplay"), Util.btl.GetLocalizedText("btnBuilder")));
+                DialogResult t = MessageBox.Show(String.Format(Util._ControlText.GetLocalizedText("Error_InsufRgtsDisplay"), Util._ControlText.GetLocalizedText("btnBuilder")));
                 this.Close();
                 return;
                 }
@@ -410,7 +410,7 @@ namespace GarroNex
                 return;
                 }
             ReportDesignerSaveAsDialog d = new ReportDesignerSaveAsDialog();
-            d.SelectedName = Util.btl.GetLocalizedText("CopyOf") + " " + wo.Name;
+            d.SelectedName = Util._ControlText.GetLocalizedText("CopyOf") + " " + wo.Name;
             d.ReportKey = wo.ReportKey;
             DialogResult Response = d.ShowDialog();
             if (Response == DialogResult.Cancel)

@@ -157,7 +157,7 @@ namespace GarroNex
 
 		private void ReportEditorForm_Load(object sender, EventArgs e)
 		{
-            this.Icon = Images.ReportTemplate16icon;
+            this.Icon = global::GarroNex.Properties.Resources.ReportTemplate16icon;
 
 
             // A right below 3 on template reports closes the form before any report is loaded.
@@ -165,7 +165,7 @@ namespace GarroNex
             // check runs against a report that was never loaded.
             if (AyaBizUtils.Right(AyaBizUtils.GlobalTemplateReportKeyName) < 3)
             {
-                DialogResult test = MessageBox.Show(string.Format(Util.btl.GetLocalizedText("ModuleRightsErrorMessageFormatString_1"), Util.btl.GetLocalizedText("Template Report")));
+                DialogResult test = MessageBox.Show(string.Format(Util._ControlText.GetLocalizedText("ModuleRightsErrorMessageFormatString_1"), Util._ControlText.GetLocalizedText("Template Report")));
                 this.Close();
                 return;
             }
@@ -392,7 +392,7 @@ namespace GarroNex
                 return;
 
 			ReportDesignerSaveAsDialog saveAsDlg = new ReportDesignerSaveAsDialog();
-            saveAsDlg.SelectedName = Util.btl.GetLocalizedText("Copy of") + " " + this.myReport.Name;
+            saveAsDlg.SelectedName = Util._ControlText.GetLocalizedText("Copy of") + " " + this.myReport.Name;
 			saveAsDlg.ReportKey = myReport.ReportKey;
 			DialogResult result = saveAsDlg.ShowDialog();
 			//If user hits cancel then stop now.
@@ -937,7 +937,7 @@ namespace GarroNex
 			// barButtonItemDelete
 			// 
 			this.barButtonItemDelete.Caption = "";
-			this.barButtonItemDelete.Glyph = Images.Delete16;
+			this.barButtonItemDelete.Glyph = global::GarroNex.Properties.Resources.Delete16;
 			this.barButtonItemDelete.Id = 75;
 			this.barButtonItemDelete.Name = "barButtonItemDelete";
 			this.barButtonItemDelete.ItemClick += new DevExpress.XtraBars.ItemClickEventHandler(this.barButtonItemDelete_ItemClick);

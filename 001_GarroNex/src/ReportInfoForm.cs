@@ -336,7 +336,7 @@ namespace GarroNex
 					return;
 
 				_saveLayout.FileName = _reportToEdit.Name;
-				_saveLayout.Filter = Util.btl.GetLocalizedText(A.W.A(97024)) + A.W.A(97083);
+				_saveLayout.Filter = Util._ControlText.GetLocalizedText(A.W.A(97024)) + A.W.A(97083);
 				_saveLayout.RestoreDirectory = true;
 				_saveLayout.FilterIndex = 1;
 				if (_saveLayout.ShowDialog() == DialogResult.OK)
@@ -480,7 +480,7 @@ namespace GarroNex
 			// loaded.
 			if (AyaBizUtils.Right(A.W.A(8012)) < RIGHT_READONLY)
 			{
-				DialogResult result = System.Windows.Forms.MessageBox.Show(string.Format(Util.btl.GetLocalizedText(A.W.A(51166)), Util.btl.GetLocalizedText(A.W.A(20629))));
+				DialogResult result = System.Windows.Forms.MessageBox.Show(string.Format(Util._ControlText.GetLocalizedText(A.W.A(51166)), Util._ControlText.GetLocalizedText(A.W.A(20629))));
 				this.Close();
 				return;
 			}

@@ -505,7 +505,7 @@ namespace GarroNex
             {
                 // Users below Read are turned away before FillCombo, which would otherwise
                 // dereference bRecord and load lists they may not be allowed to see.
-                MessageBox.Show(string.Format(Util.btl.GetLocalizedText("CSNoAccessFormatString"), Util.btl.GetLocalizedText("CTSchedulingNote")));
+                MessageBox.Show(string.Format(Util._ControlText.GetLocalizedText("CSNoAccessFormatString"), Util._ControlText.GetLocalizedText("CTSchedulingNote")));
                 this.Close();
                 return;
             }
@@ -542,7 +542,7 @@ namespace GarroNex
             {
                 // A non-empty FollowID marks a marker tied to another record. The same test hides
                 // Save and New and Duplicate, and trims the source list in FillCombo.
-                this.Text = Util.btl.GetLocalizedText("CTScheduleMarkerFollowingAppointmentText");
+                this.Text = Util._ControlText.GetLocalizedText("CTScheduleMarkerFollowingAppointmentText");
             }
 
             // Register for Idle events so we can enable/disable the duplicate button
@@ -1115,7 +1115,7 @@ namespace GarroNex
             {
                 // The global entry and the company entries are offered only for markers that do
                 // not follow another record.
-                sourceObjectComboBox.Items.Add(new TypeAndID(RootObjectTypes.CompanyGlobalScheduleMarker, ScheduleMarker.ScheduleMarkerGlobalSourceID), Util.btl.GetLocalizedText("CTGlobal"));
+                sourceObjectComboBox.Items.Add(new TypeAndID(RootObjectTypes.CompanyGlobalScheduleMarker, ScheduleMarker.ScheduleMarkerGlobalSourceID), Util._ControlText.GetLocalizedText("CTGlobal"));
 
                 //Fill with company marker list first
                 GenericNVList gnv = GenericNVList.GetList("CompanyProperty", "Name", "LocalizationID", true, false, true);
@@ -1123,7 +1123,7 @@ namespace GarroNex
                 {
                     // The list keys are GUID strings. A key that cannot be parsed as a GUID throws
                     // here and aborts form loading.
-                    sourceObjectComboBox.Items.Add(new TypeAndID(RootObjectTypes.Company, new Guid(((System.Collections.DictionaryEntry)gnv.BindableList[i]).Key.ToString())), Util.btl.GetLocalizedText("CTCompany") + ": " + ((System.Collections.DictionaryEntry)gnv.BindableList[i]).Value.ToString());
+                    sourceObjectComboBox.Items.Add(new TypeAndID(RootObjectTypes.Company, new Guid(((System.Collections.DictionaryEntry)gnv.BindableList[i]).Key.ToString())), Util._ControlText.GetLocalizedText("CTCompany") + ": " + ((System.Collections.DictionaryEntry)gnv.BindableList[i]).Value.ToString());
                 }
             }
 
@@ -1133,7 +1133,7 @@ namespace GarroNex
             {
                 if (u.Active)
                 {
-                    sourceObjectComboBox.Items.Add(new TypeAndID(RootObjectTypes.User, u.ID), Util.btl.GetLocalizedText("CTUser") + ": " + u.Name(Util.GlobalSettings.DefaultScheduleableUserNameDisplayFormat));
+                    sourceObjectComboBox.Items.Add(new TypeAndID(RootObjectTypes.User, u.ID), Util._ControlText.GetLocalizedText("CTUser") + ": " + u.Name(Util.GlobalSettings.DefaultScheduleableUserNameDisplayFormat));
                 }
             }
             //...if it's not selected then add it
@@ -1148,7 +1148,7 @@ namespace GarroNex
                         if (!u.Active)
                         {
                             //but if it's selected and it's inactive add it as a disabled item
-                            ValueListItem vli = sourceObjectComboBox.Items.Add(new TypeAndID(RootObjectTypes.User, u.ID), Util.btl.GetLocalizedText("CTUser") + ": " + u.Name(Util.GlobalSettings.DefaultScheduleableUserNameDisplayFormat));
+                            ValueListItem vli = sourceObjectComboBox.Items.Add(new TypeAndID(RootObjectTypes.User, u.ID), Util._ControlText.GetLocalizedText("CTUser") + ": " + u.Name(Util.GlobalSettings.DefaultScheduleableUserNameDisplayFormat));
                             vli.Appearance.ForeColor = SystemColors.GrayText;
                         }
                         break;
@@ -1166,7 +1166,7 @@ namespace GarroNex
                 {
                     if (dz.Active)
                     {
-                        sourceObjectComboBox.Items.Add(new TypeAndID(RootObjectTypes.DispatchZone, dz.ID), Util.btl.GetLocalizedText("CTDispatchZone") + ": " + dz.Name);
+                        sourceObjectComboBox.Items.Add(new TypeAndID(RootObjectTypes.DispatchZone, dz.ID), Util._ControlText.GetLocalizedText("CTDispatchZone") + ": " + dz.Name);
                     }
                 }
                 //if it's not in the enabled list then add it in grayed mode so it's available to be saved (never remove from the currently assigned)
@@ -1179,7 +1179,7 @@ namespace GarroNex
                             if (!dz.Active)
                             {
                                 //but if it's selected and it's inactive add it as a disabled item
-                                ValueListItem vli = sourceObjectComboBox.Items.Add(new TypeAndID(RootObjectTypes.DispatchZone, dz.ID), Util.btl.GetLocalizedText("CTDispatchZone") + ": " + dz.Name);
+                                ValueListItem vli = sourceObjectComboBox.Items.Add(new TypeAndID(RootObjectTypes.DispatchZone, dz.ID), Util._ControlText.GetLocalizedText("CTDispatchZone") + ": " + dz.Name);
                                 vli.Appearance.ForeColor = SystemColors.GrayText;
                             }
                             break;
@@ -1194,7 +1194,7 @@ namespace GarroNex
                 {
                     if (ug.Active)
                     {
-                        sourceObjectComboBox.Items.Add(new TypeAndID(RootObjectTypes.UserGroup, ug.ID), Util.btl.GetLocalizedText("CTScheduleableUserGroup") + ": " + ug.Name);
+                        sourceObjectComboBox.Items.Add(new TypeAndID(RootObjectTypes.UserGroup, ug.ID), Util._ControlText.GetLocalizedText("CTScheduleableUserGroup") + ": " + ug.Name);
                     }
                 }
                 //if it's not in the enabled list then add it in grayed mode so it's available to be saved (never remove from the currently assigned
@@ -1207,7 +1207,7 @@ namespace GarroNex
                             if (!ug.Active)
                             {
                                 //but if it's selected and it's inactive add it as a disabled item
-                                ValueListItem vli = sourceObjectComboBox.Items.Add(new TypeAndID(RootObjectTypes.UserGroup, ug.ID), Util.btl.GetLocalizedText("CTScheduleableUserGroup") + ": " + ug.Name);
+                                ValueListItem vli = sourceObjectComboBox.Items.Add(new TypeAndID(RootObjectTypes.UserGroup, ug.ID), Util._ControlText.GetLocalizedText("CTScheduleableUserGroup") + ": " + ug.Name);
                                 vli.Appearance.ForeColor = SystemColors.GrayText;
                             }
                             break;

@@ -268,7 +268,7 @@ namespace GarroNex
 			//Check the rights of the current user
 			if (AyaBizUtils.Right("Object.SecurityGroup") < 2)
 			{
-				DialogResult dr = MessageBox.Show(String.Format(Util.btl.GetLocalizedText(@"You do not have sufficient rights to view {0} data."), Util.btl.GetLocalizedText(@"User Security Group")));
+				DialogResult dr = MessageBox.Show(String.Format(Util._ControlText.GetLocalizedText(@"You do not have sufficient rights to view {0} data."), Util._ControlText.GetLocalizedText(@"User Security Group")));
 				Close();
 				return;
 			}
@@ -545,7 +545,7 @@ namespace GarroNex
                     // returned, so a Delete click leaves the form open.
                     if(this.bizSecurityGroup.ID == new System.Guid("B7723A34-73A2-4cd3-8368-14484E335345"))//predefined group guid
                     {
-						DialogResult drInUse = MessageBox.Show(String.Format(Util.btl.GetLocalizedText(@"You can't delete the {0} security group"), Util.btl.GetLocalizedText(@"User Security Group")));
+						DialogResult drInUse = MessageBox.Show(String.Format(Util._ControlText.GetLocalizedText(@"You can't delete the {0} security group"), Util._ControlText.GetLocalizedText(@"User Security Group")));
                         return false;
                     }
 
@@ -746,11 +746,11 @@ namespace GarroNex
 			// This avoids a duplicate column key.
 			if (UltraGrid1.DisplayLayout.Bands[0].Columns.Exists("ObjectName") == true)
             {
-				UltraGrid1.DisplayLayout.Bands[0].Columns["ObjectName"].Header.Caption = Util.btl.GetLocalizedText(@"System Object");
+				UltraGrid1.DisplayLayout.Bands[0].Columns["ObjectName"].Header.Caption = Util._ControlText.GetLocalizedText(@"System Object");
             }
             else
             {
-				UltraGrid1.DisplayLayout.Bands[0].Columns.Add("ObjectName",Util.btl.GetLocalizedText(@"System Object"));
+				UltraGrid1.DisplayLayout.Bands[0].Columns.Add("ObjectName",Util._ControlText.GetLocalizedText(@"System Object"));
             }
 
 			//Basic setup
@@ -761,10 +761,10 @@ namespace GarroNex
             //Setup valuelist and convert the enum to a localized value
             Infragistics.Win.ValueList vlTemp = UltraGrid1.DisplayLayout.ValueLists.Add(@"System Right Level");
 
-            vlTemp.ValueListItems.Add(SecurityLevelTypes.NoAccess, Util.btl.GetLocalizedText(@"No Access"));
-            vlTemp.ValueListItems.Add(SecurityLevelTypes.View, Util.btl.GetLocalizedText(@"View Only"));
-            vlTemp.ValueListItems.Add(SecurityLevelTypes.Edit, Util.btl.GetLocalizedText(@"Edit"));
-            vlTemp.ValueListItems.Add(SecurityLevelTypes.FullAccess, Util.btl.GetLocalizedText(@"Full Access"));
+            vlTemp.ValueListItems.Add(SecurityLevelTypes.NoAccess, Util._ControlText.GetLocalizedText(@"No Access"));
+            vlTemp.ValueListItems.Add(SecurityLevelTypes.View, Util._ControlText.GetLocalizedText(@"View Only"));
+            vlTemp.ValueListItems.Add(SecurityLevelTypes.Edit, Util._ControlText.GetLocalizedText(@"Edit"));
+            vlTemp.ValueListItems.Add(SecurityLevelTypes.FullAccess, Util._ControlText.GetLocalizedText(@"Full Access"));
 
             UltraGrid1.DisplayLayout.Bands[0].Columns["SecurityLevel"].ValueList = UltraGrid1.DisplayLayout.ValueLists[@"System Right Level"];
             UltraGrid1.DisplayLayout.Bands[0].Columns["SecurityLevel"].Style = Infragistics.Win.UltraWinGrid.ColumnStyle.DropDownValidate;
@@ -775,7 +775,7 @@ namespace GarroNex
         private void UltraGrid1_InitializeRow(object sender, Infragistics.Win.UltraWinGrid.InitializeRowEventArgs e)
         {
             //Display the right string text so translation works.
-            e.Row.Cells["ObjectName"].Value = Util.btl.GetLocalizedText(((string)(e.Row.Cells["RightString"].Value)).Replace("ObjectName", "")); 
+            e.Row.Cells["ObjectName"].Value = Util._ControlText.GetLocalizedText(((string)(e.Row.Cells["RightString"].Value)).Replace("ObjectName", "")); 
         }
         #endregion
 
@@ -791,10 +791,10 @@ namespace GarroNex
 			// levels.
 			cb.ValueList.ValueListItems.Clear();
 
-			cb.ValueList.ValueListItems.Add(SecurityLevelTypes.NoAccess, Util.btl.GetLocalizedText(@"No Access"));
-			cb.ValueList.ValueListItems.Add(SecurityLevelTypes.View, Util.btl.GetLocalizedText(@"View Only"));
-			cb.ValueList.ValueListItems.Add(SecurityLevelTypes.Edit, Util.btl.GetLocalizedText(@"Edit"));
-			cb.ValueList.ValueListItems.Add(SecurityLevelTypes.FullAccess, Util.btl.GetLocalizedText(@"Full Access"));
+			cb.ValueList.ValueListItems.Add(SecurityLevelTypes.NoAccess, Util._ControlText.GetLocalizedText(@"No Access"));
+			cb.ValueList.ValueListItems.Add(SecurityLevelTypes.View, Util._ControlText.GetLocalizedText(@"View Only"));
+			cb.ValueList.ValueListItems.Add(SecurityLevelTypes.Edit, Util._ControlText.GetLocalizedText(@"Edit"));
+			cb.ValueList.ValueListItems.Add(SecurityLevelTypes.FullAccess, Util._ControlText.GetLocalizedText(@"Full Access"));
 
 			cb.SelectedIndex = 0;
 		}

@@ -96,15 +96,15 @@ namespace GarroNex
             this.ultraToolbarsManager.ToolbarSettings.AllowCustomize = Infragistics.Win.DefaultableBoolean.False;
             this.ultraToolbarsManager.ToolbarSettings.AllowFloating = Infragistics.Win.DefaultableBoolean.False;
             this.ultraToolbarsManager.ToolbarSettings.AllowHiding = Infragistics.Win.DefaultableBoolean.False;
-            appearance1.Image = global::GarroNex.Resources.Refresh32;
+            appearance1.Image = global::GarroNex.Properties.Resources.Refresh32;
             buttonToolRefresh2.SharedPropsInternal.AppearancesLarge.Appearance = appearance1;
-            appearance2.Image = global::GarroNex.Resources.Refresh16;
+            appearance2.Image = global::GarroNex.Properties.Resources.Refresh16;
             buttonToolRefresh2.SharedPropsInternal.AppearancesSmall.Appearance = appearance2;
             buttonToolRefresh2.SharedPropsInternal.Caption = "RefreshButton";
             buttonToolRefresh2.SharedPropsInternal.DisplayStyle = Infragistics.Win.UltraWinToolbars.ToolDisplayStyle.ImageOnlyOnToolbars;
-            appearance7.Image = global::GarroNex.Resources.New32;
+            appearance7.Image = global::GarroNex.Properties.Resources.New32;
             buttonToolNew2.SharedPropsInternal.AppearancesLarge.Appearance = appearance7;
-            appearance8.Image = global::GarroNex.Resources.New16;
+            appearance8.Image = global::GarroNex.Properties.Resources.New16;
             buttonToolNew2.SharedPropsInternal.AppearancesSmall.Appearance = appearance8;
             buttonToolNew2.SharedPropsInternal.Caption = "NewButton";
             buttonToolNew2.SharedPropsInternal.DisplayStyle = Infragistics.Win.UltraWinToolbars.ToolDisplayStyle.ImageOnlyOnToolbars;
@@ -226,7 +226,7 @@ namespace GarroNex
             ultraGrid1.DataSource = SecurityGroupList.GetList(Util.GetGridSortAndFilterXML(ultraGrid1.DisplayLayout.Bands[0], doFilter, ref iAmIstrue));
 
             // The caption counts filtered-in rows, for example "Security Groups - 5 items".
-            this.ultraGrid1.Text = Util.btl.GetLocalizedText("Security Groups") + " - " + this.ultraGrid1.Rows.FilteredInRowCount.ToString() + " items";
+            this.ultraGrid1.Text = Util._ControlText.GetLocalizedText("Security Groups") + " - " + this.ultraGrid1.Rows.FilteredInRowCount.ToString() + " items";
 
             Util.SetGridFilteredStyle(ultraGrid1, iAmIstrue);
             // Closes the BeginUpdate that callers issue before calling RefreshData, so the grid

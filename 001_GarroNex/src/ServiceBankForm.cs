@@ -250,7 +250,7 @@ namespace GarroNex
 			if(AyaBizUtils.Right(global::A.W.A(136391)) < 2)
 			{
 				DialogResult noRightsResult;
-				noRightsResult = MessageBox.Show(string.Format(Util.btl.GetLocalizedText(global::A.W.A(7897)), Util.btl.GetLocalizedText(global::A.W.A(136428))));
+				noRightsResult = MessageBox.Show(string.Format(Util._ControlText.GetLocalizedText(global::A.W.A(7897)), Util._ControlText.GetLocalizedText(global::A.W.A(136428))));
 				this.Close();
 				return;
 			}
@@ -391,7 +391,7 @@ namespace GarroNex
 			grid.DataSource = ServiceBankList.GetList( mObjectType,mObjectID,Util.GetGridSortAndFilterXML(grid.DisplayLayout.Bands[0],sortChanged,ref tClauseApplied));
 			// The caption shows the filtered-in row count, so it must be set after DataSource is
 			// replaced.
-			grid.Text = Util.btl.GetLocalizedText(global::A.W.A(136996)) + global::A.W.A(54417) + grid.Rows.FilteredInRowCount.ToString() + global::A.W.A(355);
+			grid.Text = Util._ControlText.GetLocalizedText(global::A.W.A(136996)) + global::A.W.A(54417) + grid.Rows.FilteredInRowCount.ToString() + global::A.W.A(355);
 			Util.SetGridFilteredStyle(grid, tClauseApplied);
 			grid.EndUpdate();
 			Cursor.Current = Cursors.Default;

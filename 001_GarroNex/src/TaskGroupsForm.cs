@@ -432,7 +432,7 @@ namespace GarroNex
       // ResetTaskGroupFormField and SetupBindings read it.
       if (AyaBizUtils.Right(A.W.A(137851)) < 2)
       {
-        MessageBox.Show(string.Format(Util.btl.GetLocalizedText(A.W.A(7897)), Util.btl.GetLocalizedText(A.W.A(137884))));
+        MessageBox.Show(string.Format(Util._ControlText.GetLocalizedText(A.W.A(7897)), Util._ControlText.GetLocalizedText(A.W.A(137884))));
         this.Close();
         return;
       }
@@ -462,7 +462,7 @@ namespace GarroNex
 
       // An unbound button column; clicking a cell moves one task and clicking its header moves all
       // (see AvailableGrid_MouseDown).
-      UltraGridColumn AddSelectedTaskToTaskGroupButton = AvailableGrid.DisplayLayout.Bands[0].Columns.Add(A.W.A(131470), Util.btl.GetLocalizedText(A.W.A(131477)));
+      UltraGridColumn AddSelectedTaskToTaskGroupButton = AvailableGrid.DisplayLayout.Bands[0].Columns.Add(A.W.A(131470), Util._ControlText.GetLocalizedText(A.W.A(131477)));
       AvailableGrid.DisplayLayout.Bands[0].Columns[A.W.A(131470)].Header.Caption = "";
       AvailableGrid.DisplayLayout.Bands[0].Columns[A.W.A(131470)].Style = ColumnStyle.Button;
       AvailableGrid.DisplayLayout.Bands[0].Columns[A.W.A(131470)].CellButtonAppearance.Image = A.B.GreenRightArrow16;

@@ -118,9 +118,9 @@ namespace GarroNex
             this.ultraToolbarsManager1.ToolbarSettings.AllowFloating = Infragistics.Win.DefaultableBoolean.False;
             this.ultraToolbarsManager1.ToolbarSettings.AllowHiding = Infragistics.Win.DefaultableBoolean.False;
             listTool1.DisplayCheckmark = false;
-            appearance1.Image = global::GarroNex.Util.Resources.Print32;
+            appearance1.Image = global::GarroNex.Properties.Resources.Print32;
             popupMenuTool2.SharedPropsInternal.AppearancesLarge.Appearance = appearance1;
-            appearance2.Image = global::GarroNex.Util.Resources.Print16;
+            appearance2.Image = global::GarroNex.Properties.Resources.Print16;
             popupMenuTool2.SharedPropsInternal.AppearancesSmall.Appearance = appearance2;
             popupMenuTool2.SharedPropsInternal.Caption = "BANK_BUTTON_Reports";
             popupMenuTool2.SharedPropsInternal.DisplayStyle = Infragistics.Win.UltraWinToolbars.ToolDisplayStyle.ImageAndText;
@@ -204,9 +204,9 @@ namespace GarroNex
             #region 加载
 
             this.helpProvider1.HelpNamespace = Util.BaseHelpUrl + "IxnoViaGarroNex_UsersGuideTheTaskBar_mnuO1SeT.htm";
-            this.Icon = Util.Resources.TaxCodes16icon;
+            this.Icon = global::GarroNex.Properties.Resources.TaxCodes16icon;
             this.ultraGrid1.Text = "";
-            this.Text = Util.btl.GetLocalizedText("Tax code maintenance");
+            this.Text = Util._ControlText.GetLocalizedText("Tax code maintenance");
             // The grid binds directly to the fetched collection, so edits in the grid change
             // TaxCodesVariable itself, and that collection is what Closing saves.
             TaxCodesVariable = TaxCodes.GetItems();
@@ -398,7 +398,7 @@ namespace GarroNex
                     e.Cancel = true; //canceling this because we will delete it when saving changes
                     //before being *asked* if we want to commit the changes or not.
                     //(This allows a delete to be undone until the user commits their work when closing the window)
-                    MessageBox.Show(string.Format(Util.btl.GetLocalizedText("RecordIsBeingMarkedForDeletion"), Util.btl.GetLocalizedText("BANK")), "", MessageBoxButtons.OK, MessageBoxIcon.Error);
+                    MessageBox.Show(string.Format(Util._ControlText.GetLocalizedText("RecordIsBeingMarkedForDeletion"), Util._ControlText.GetLocalizedText("BANK")), "", MessageBoxButtons.OK, MessageBoxIcon.Error);
                 }
             }
         }

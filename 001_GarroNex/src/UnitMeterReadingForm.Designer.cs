@@ -256,7 +256,7 @@ namespace GarroNex
 			if(AyaBizUtils.Right(global::A.W.A(141974))<2)
 			{
 				
-				DialogResult ans=MessageBox.Show(string.Format(Util.btl.GetLocalizedText(global::A.W.A(7897)),Util.btl.GetLocalizedText(global::A.W.A(142021))));
+				DialogResult ans=MessageBox.Show(string.Format(Util._ControlText.GetLocalizedText(global::A.W.A(7897)),Util._ControlText.GetLocalizedText(global::A.W.A(142021))));
 				Close();
 				return;
 			}
@@ -362,7 +362,7 @@ namespace GarroNex
          gridMain.DataSource=UnitMeterReadingList.GetList(_UnitID,Util.GetGridSortAndFilterXML(gridMain.DisplayLayout.Bands[0],SortAndFilterChangedOnly,ref bIsFiltered));
 			//finally mark the grid's caption according to the number of
 			//items returned for the result
-			this.gridMain.Text=Util.btl.GetLocalizedText(global::A.W.A(142231)) + global::A.W.A(54417) + gridMain.Rows.FilteredInRowCount.ToString() + global::A.W.A(355);
+			this.gridMain.Text=Util._ControlText.GetLocalizedText(global::A.W.A(142231)) + global::A.W.A(54417) + gridMain.Rows.FilteredInRowCount.ToString() + global::A.W.A(355);
 
 			//'mark the grid if it is filtered
 			Util.SetGridFilteredStyle(gridMain,bIsFiltered);

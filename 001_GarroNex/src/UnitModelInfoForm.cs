@@ -1018,7 +1018,7 @@ namespace GarroNex
 			// Rights levels: below 2 gives no access and closes the form, below 3 is read-only, 3
 			// or more may edit, and 4 may also delete.
 			if(AyaBizUtils.Right("Object.UnitModel")<2)
-			{ MessageBox.Show(string.Format(Util.btl.GetLocalizedText("Error.Security.NotAuthorized"),Util.btl.GetLocalizedText("Unit model object"))); Close(); return;}
+			{ MessageBox.Show(string.Format(Util._ControlText.GetLocalizedText("Error.Security.NotAuthorized"),Util._ControlText.GetLocalizedText("Unit model object"))); Close(); return;}
 			LoadListBoxes();//do first obviously since the record binding cannot occur without this already loaded!
 			BindRecord();
 

@@ -78,7 +78,7 @@ namespace GarroNex
             | System.Windows.Forms.AnchorStyles.Right)));
             this.ultraComboEditor_ServiceWorkOrder.AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
             editorButton1.Appearance = appearance1;
-            appearance1.Image = Resource.New16;
+            appearance1.Image = global::GarroNex.Properties.Resources.New16;
             this.ultraComboEditor_ServiceWorkOrder.ButtonsLeft.Add(editorButton1);
             this.ultraComboEditor_ServiceWorkOrder.Location = new System.Drawing.Point(0, 28);
             this.ultraComboEditor_ServiceWorkOrder.MaxDropDownItems = 25;
@@ -133,12 +133,12 @@ namespace GarroNex
 
         private void OnLoad(object sender, System.EventArgs e)
         {
-            Icon = Resource.UserCertificate16icon;
+            Icon = global::GarroNex.Properties.Resources.UserCertificate16icon;
             // A USER right below 2 closes the form before anything is bound. The remaining setup
             // then never runs.
             if (AyaBizUtils.Right(Modules.USER) < 2)
             {
-                System.Windows.Forms.DialogResult result = System.Windows.Forms.MessageBox.Show(string.Format(Util.btl.GetLocalizedText(Messages.DONOTHAVERIGHTSTOACCESSTHISFUNCTION), Util.btl.GetLocalizedText("certifications")));
+                System.Windows.Forms.DialogResult result = System.Windows.Forms.MessageBox.Show(string.Format(Util._ControlText.GetLocalizedText(Messages.DONOTHAVERIGHTSTOACCESSTHISFUNCTION), Util._ControlText.GetLocalizedText("certifications")));
                 Close();
                 return;
             }
@@ -164,7 +164,7 @@ namespace GarroNex
 
             grd.DisplayLayout.Override.AllowUpdate = Infragistics.Win.DefaultableBoolean.True;
             GarroNex.Util.Localize(this);
-            grd.DisplayLayout.Bands[0].Columns[UserCertificationAssigned.FIELD_NAME_UserCertificationName].Header.Caption = Util.btl.GetLocalizedText("Certification");
+            grd.DisplayLayout.Bands[0].Columns[UserCertificationAssigned.FIELD_NAME_UserCertificationName].Header.Caption = Util._ControlText.GetLocalizedText("Certification");
             // This fills the add combo before saved form customisation is applied.
             ReBuildCertifications();
             

@@ -12,7 +12,7 @@ using System.Drawing;
 using Microsoft.Win32;
 
 //CSLA stuff
-using Csla;
+using CSLA;
 
 //Infragistics stuff
 using Infragistics.Win.UltraWinGrid;
@@ -414,7 +414,7 @@ namespace GarroNex
                     //Return the first description attribute that mathces
                     if (attributes[0].Description.StartsWith(global::A.W.A(73687)))
                     {
-                        return btl.GetLocalizedText(attributes[0].Description.Replace(global::A.W.A(73687), ""));//parse the localized text using the current language
+                        return _ControlText.GetLocalizedText(attributes[0].Description.Replace(global::A.W.A(73687), ""));//parse the localized text using the current language
                     }
                     else
                     {
@@ -434,7 +434,7 @@ namespace GarroNex
                 {
                     if (attributes[0].Description.StartsWith(global::A.W.A(73687)))
                     {
-                        return btl.GetLocalizedText(attributes[0].Description.Replace(global::A.W.A(73687), ""));//parse the localized text using the current language
+                        return _ControlText.GetLocalizedText(attributes[0].Description.Replace(global::A.W.A(73687), ""));//parse the localized text using the current language
                     }
                     else
                     {
@@ -465,7 +465,7 @@ namespace GarroNex
                     {
                         if (attributes[0].Description.StartsWith(global::A.W.A(73687)))
                         {
-                            if (btl.GetLocalizedText(attributes[0].Description.Replace(global::A.W.A(73687), "")) == description)
+                            if (_ControlText.GetLocalizedText(attributes[0].Description.Replace(global::A.W.A(73687), "")) == description)
                             {
                                 // The argument is ignored for static enum fields; the member value
                                 // is returned.

@@ -40,16 +40,16 @@ namespace GarroNex
         /// 调用字典，动态翻译控件
         public static void Localize(UltraExplorerBar Bar)
         {
-            Bar.ViewStyle = btn;
-            Bar.UseOsThemes = btp;
+            Bar.ViewStyle = _eBarStyle;
+            Bar.UseOsThemes = _tButtonUseTheme;
 
             foreach (UltraExplorerBarGroup group in Bar.Groups)
             {
                 // Only groups and items whose keys carry the prefix are translated. The prefix is
                 // removed to form the lookup key, and all other text is left unchanged.
-                if (group.Key.StartsWith(A.W.A(73687)))
+                if (group.Key.StartsWith(global::A.W.A(73687)))
                 {
-                    group.Text = btl.GetLocalizedText(group.Key.Replace(A.W.A(73687), ""));
+                    group.Text = _ControlText.GetLocalizedText(group.Key.Replace(global::A.W.A(73687), ""));
                 }
 
                 // Control-container groups hold child controls instead of items, so the method
@@ -65,10 +65,10 @@ namespace GarroNex
                 {
                     foreach (UltraExplorerBarItem item in group.Items)
                     {
-                        if (item.Key.StartsWith(A.W.A(73687)))
+                        if (item.Key.StartsWith(global::A.W.A(73687)))
                         {
                             item.Text =
-                                btl.GetLocalizedText(item.Key.Replace(A.W.A(73687), ""));
+                                _ControlText.GetLocalizedText(item.Key.Replace(global::A.W.A(73687), ""));
                         }
                     }
                 }
@@ -82,9 +82,9 @@ namespace GarroNex
             // where it carries the prefix.
             foreach (UltraTreeNode node in t.Nodes)
             {
-                if (node.Text.StartsWith(A.W.A(73687)))
+                if (node.Text.StartsWith(global::A.W.A(73687)))
                 {
-                    node.Text = btl.GetLocalizedText(node.Text.Replace(A.W.A(73687), ""));
+                    node.Text = _ControlText.GetLocalizedText(node.Text.Replace(global::A.W.A(73687), ""));
                 }
 
                 Localize(node);
@@ -99,7 +99,7 @@ namespace GarroNex
         {
             try
             {
-                PropertyInfo pi = BizObject.GetType().GetProperty(A.W.A(92107));
+                PropertyInfo pi = BizObject.GetType().GetProperty(global::A.W.A(92107));
                 if (pi == null)
                     return BizObject.ToString();
 
@@ -115,9 +115,9 @@ namespace GarroNex
             }
             catch (NullReferenceException ex)
             {
-                btg.Error(A.W.A(149192), ex);
+                log.Error(global::A.W.A(149192), ex);
 
-                DialogResult result = MessageBox.Show(A.W.A(149235) + ex.Message);
+                DialogResult result = MessageBox.Show(global::A.W.A(149235) + ex.Message);
             }
             return BizObject.ToString();
         }
@@ -129,62 +129,62 @@ namespace GarroNex
             ResourceCustomizer RC = Infragistics.Win.UltraWinGrid.Resources.Customizer;
 
             // 翻译grid中的提示文本
-            RC.SetCustomizedString(A.W.A(149280), btl.GetLocalizedText(A.W.A(149349)));
-            RC.SetCustomizedString(A.W.A(149434), btl.GetLocalizedText(A.W.A(149483)));
-            RC.SetCustomizedString(A.W.A(149548), btl.GetLocalizedText(A.W.A(149605)));
-            RC.SetCustomizedString(A.W.A(149678), btl.GetLocalizedText(A.W.A(149735)));
-            RC.SetCustomizedString(A.W.A(149808), btl.GetLocalizedText(A.W.A(149875)));
-            RC.SetCustomizedString(A.W.A(149958), btl.GetLocalizedText(A.W.A(150007)));
-            RC.SetCustomizedString(A.W.A(150072), btl.GetLocalizedText(A.W.A(150119)));
-            RC.SetCustomizedString(A.W.A(150182), btl.GetLocalizedText(A.W.A(150233)));
-            RC.SetCustomizedString(A.W.A(150300), btl.GetLocalizedText(A.W.A(150351)));
-            RC.SetCustomizedString(A.W.A(150418), btl.GetLocalizedText(A.W.A(150475)));
-            RC.SetCustomizedString(A.W.A(150548), btl.GetLocalizedText(A.W.A(150619)));
-            RC.SetCustomizedString(A.W.A(150706), btl.GetLocalizedText(A.W.A(150779)));
-            RC.SetCustomizedString(A.W.A(150868), btl.GetLocalizedText(A.W.A(150921)));
-            RC.SetCustomizedString(A.W.A(150990), btl.GetLocalizedText(A.W.A(54502)));
-            RC.SetCustomizedString(A.W.A(151039), btl.GetLocalizedText(A.W.A(151094)));
-            RC.SetCustomizedString(A.W.A(151165), btl.GetLocalizedText(A.W.A(151220)));
-            RC.SetCustomizedString(A.W.A(151291), btl.GetLocalizedText(A.W.A(151338)));
-            RC.SetCustomizedString(A.W.A(151401), btl.GetLocalizedText(A.W.A(151458)));
-            RC.SetCustomizedString(A.W.A(151531), btl.GetLocalizedText(A.W.A(151606)));
-            RC.SetCustomizedString(A.W.A(151697), btl.GetLocalizedText(A.W.A(151748)));
-            RC.SetCustomizedString(A.W.A(151815), btl.GetLocalizedText(A.W.A(151884)));
-            RC.SetCustomizedString(A.W.A(151969), btl.GetLocalizedText(A.W.A(152012)));
-            RC.SetCustomizedString(A.W.A(152071), btl.GetLocalizedText(A.W.A(152116)));
-            RC.SetCustomizedString(A.W.A(152177), btl.GetLocalizedText(A.W.A(152238)));
-            RC.SetCustomizedString(A.W.A(152315), btl.GetLocalizedText(A.W.A(152368)));
-            RC.SetCustomizedString(A.W.A(152437), btl.GetLocalizedText(A.W.A(152476)));
-            RC.SetCustomizedString(A.W.A(152531), btl.GetLocalizedText(A.W.A(152584)));
-            RC.SetCustomizedString(A.W.A(152653), btl.GetLocalizedText(A.W.A(152696)));
-            RC.SetCustomizedString(A.W.A(152739), btl.GetLocalizedText(A.W.A(152696)));
+            RC.SetCustomizedString(global::A.W.A(149280), _ControlText.GetLocalizedText(global::A.W.A(149349)));
+            RC.SetCustomizedString(global::A.W.A(149434), _ControlText.GetLocalizedText(global::A.W.A(149483)));
+            RC.SetCustomizedString(global::A.W.A(149548), _ControlText.GetLocalizedText(global::A.W.A(149605)));
+            RC.SetCustomizedString(global::A.W.A(149678), _ControlText.GetLocalizedText(global::A.W.A(149735)));
+            RC.SetCustomizedString(global::A.W.A(149808), _ControlText.GetLocalizedText(global::A.W.A(149875)));
+            RC.SetCustomizedString(global::A.W.A(149958), _ControlText.GetLocalizedText(global::A.W.A(150007)));
+            RC.SetCustomizedString(global::A.W.A(150072), _ControlText.GetLocalizedText(global::A.W.A(150119)));
+            RC.SetCustomizedString(global::A.W.A(150182), _ControlText.GetLocalizedText(global::A.W.A(150233)));
+            RC.SetCustomizedString(global::A.W.A(150300), _ControlText.GetLocalizedText(global::A.W.A(150351)));
+            RC.SetCustomizedString(global::A.W.A(150418), _ControlText.GetLocalizedText(global::A.W.A(150475)));
+            RC.SetCustomizedString(global::A.W.A(150548), _ControlText.GetLocalizedText(global::A.W.A(150619)));
+            RC.SetCustomizedString(global::A.W.A(150706), _ControlText.GetLocalizedText(global::A.W.A(150779)));
+            RC.SetCustomizedString(global::A.W.A(150868), _ControlText.GetLocalizedText(global::A.W.A(150921)));
+            RC.SetCustomizedString(global::A.W.A(150990), _ControlText.GetLocalizedText(global::A.W.A(54502)));
+            RC.SetCustomizedString(global::A.W.A(151039), _ControlText.GetLocalizedText(global::A.W.A(151094)));
+            RC.SetCustomizedString(global::A.W.A(151165), _ControlText.GetLocalizedText(global::A.W.A(151220)));
+            RC.SetCustomizedString(global::A.W.A(151291), _ControlText.GetLocalizedText(global::A.W.A(151338)));
+            RC.SetCustomizedString(global::A.W.A(151401), _ControlText.GetLocalizedText(global::A.W.A(151458)));
+            RC.SetCustomizedString(global::A.W.A(151531), _ControlText.GetLocalizedText(global::A.W.A(151606)));
+            RC.SetCustomizedString(global::A.W.A(151697), _ControlText.GetLocalizedText(global::A.W.A(151748)));
+            RC.SetCustomizedString(global::A.W.A(151815), _ControlText.GetLocalizedText(global::A.W.A(151884)));
+            RC.SetCustomizedString(global::A.W.A(151969), _ControlText.GetLocalizedText(global::A.W.A(152012)));
+            RC.SetCustomizedString(global::A.W.A(152071), _ControlText.GetLocalizedText(global::A.W.A(152116)));
+            RC.SetCustomizedString(global::A.W.A(152177), _ControlText.GetLocalizedText(global::A.W.A(152238)));
+            RC.SetCustomizedString(global::A.W.A(152315), _ControlText.GetLocalizedText(global::A.W.A(152368)));
+            RC.SetCustomizedString(global::A.W.A(152437), _ControlText.GetLocalizedText(global::A.W.A(152476)));
+            RC.SetCustomizedString(global::A.W.A(152531), _ControlText.GetLocalizedText(global::A.W.A(152584)));
+            RC.SetCustomizedString(global::A.W.A(152653), _ControlText.GetLocalizedText(global::A.W.A(152696)));
+            RC.SetCustomizedString(global::A.W.A(152739), _ControlText.GetLocalizedText(global::A.W.A(152696)));
 
             //====================FOR Infragistics.Win.UltraWinToolbars====================
             RC = Infragistics.Win.UltraWinToolbars.Resources.Customizer;
 
             // 翻译toolbar中的提示文本
-            RC.SetCustomizedString(A.W.A(152788), btl.GetLocalizedText(A.W.A(152821)));
-            RC.SetCustomizedString(A.W.A(152876), btl.GetLocalizedText(A.W.A(152895)));
-            RC.SetCustomizedString(A.W.A(152936), btl.GetLocalizedText(A.W.A(152961)));
-            RC.SetCustomizedString(A.W.A(153008), btl.GetLocalizedText(A.W.A(153047)));
-            RC.SetCustomizedString(A.W.A(153108), btl.GetLocalizedText(A.W.A(153157)));
-            RC.SetCustomizedString(A.W.A(153228), btl.GetLocalizedText(A.W.A(153273)));
-            RC.SetCustomizedString(A.W.A(153340), btl.GetLocalizedText(A.W.A(153405)));
-            RC.SetCustomizedString(A.W.A(153492), btl.GetLocalizedText(A.W.A(153545)));
-            RC.SetCustomizedString(A.W.A(153620), btl.GetLocalizedText(A.W.A(153657)));
-            RC.SetCustomizedString(A.W.A(153716), btl.GetLocalizedText(A.W.A(153753)));
-            RC.SetCustomizedString(A.W.A(153812), btl.GetLocalizedText(A.W.A(153875)));
-            RC.SetCustomizedString(A.W.A(153960), btl.GetLocalizedText(A.W.A(154049)));
-            RC.SetCustomizedString(A.W.A(154160), btl.GetLocalizedText(A.W.A(154231)));
-            RC.SetCustomizedString(A.W.A(154324), btl.GetLocalizedText(A.W.A(154415)));
-            RC.SetCustomizedString(A.W.A(154528), btl.GetLocalizedText(A.W.A(154593)));
-            RC.SetCustomizedString(A.W.A(154680), btl.GetLocalizedText(A.W.A(154723)));
-            RC.SetCustomizedString(A.W.A(154788), btl.GetLocalizedText(A.W.A(154855)));
-            RC.SetCustomizedString(A.W.A(154944), btl.GetLocalizedText(A.W.A(155017)));
-            RC.SetCustomizedString(A.W.A(155112), btl.GetLocalizedText(A.W.A(155193)));
-            RC.SetCustomizedString(A.W.A(155296), btl.GetLocalizedText(A.W.A(155385)));
-            RC.SetCustomizedString(A.W.A(155496), btl.GetLocalizedText(A.W.A(155577)));
-            RC.SetCustomizedString(A.W.A(155680), btl.GetLocalizedText(A.W.A(155737)));
+            RC.SetCustomizedString(global::A.W.A(152788), _ControlText.GetLocalizedText(global::A.W.A(152821)));
+            RC.SetCustomizedString(global::A.W.A(152876), _ControlText.GetLocalizedText(global::A.W.A(152895)));
+            RC.SetCustomizedString(global::A.W.A(152936), _ControlText.GetLocalizedText(global::A.W.A(152961)));
+            RC.SetCustomizedString(global::A.W.A(153008), _ControlText.GetLocalizedText(global::A.W.A(153047)));
+            RC.SetCustomizedString(global::A.W.A(153108), _ControlText.GetLocalizedText(global::A.W.A(153157)));
+            RC.SetCustomizedString(global::A.W.A(153228), _ControlText.GetLocalizedText(global::A.W.A(153273)));
+            RC.SetCustomizedString(global::A.W.A(153340), _ControlText.GetLocalizedText(global::A.W.A(153405)));
+            RC.SetCustomizedString(global::A.W.A(153492), _ControlText.GetLocalizedText(global::A.W.A(153545)));
+            RC.SetCustomizedString(global::A.W.A(153620), _ControlText.GetLocalizedText(global::A.W.A(153657)));
+            RC.SetCustomizedString(global::A.W.A(153716), _ControlText.GetLocalizedText(global::A.W.A(153753)));
+            RC.SetCustomizedString(global::A.W.A(153812), _ControlText.GetLocalizedText(global::A.W.A(153875)));
+            RC.SetCustomizedString(global::A.W.A(153960), _ControlText.GetLocalizedText(global::A.W.A(154049)));
+            RC.SetCustomizedString(global::A.W.A(154160), _ControlText.GetLocalizedText(global::A.W.A(154231)));
+            RC.SetCustomizedString(global::A.W.A(154324), _ControlText.GetLocalizedText(global::A.W.A(154415)));
+            RC.SetCustomizedString(global::A.W.A(154528), _ControlText.GetLocalizedText(global::A.W.A(154593)));
+            RC.SetCustomizedString(global::A.W.A(154680), _ControlText.GetLocalizedText(global::A.W.A(154723)));
+            RC.SetCustomizedString(global::A.W.A(154788), _ControlText.GetLocalizedText(global::A.W.A(154855)));
+            RC.SetCustomizedString(global::A.W.A(154944), _ControlText.GetLocalizedText(global::A.W.A(155017)));
+            RC.SetCustomizedString(global::A.W.A(155112), _ControlText.GetLocalizedText(global::A.W.A(155193)));
+            RC.SetCustomizedString(global::A.W.A(155296), _ControlText.GetLocalizedText(global::A.W.A(155385)));
+            RC.SetCustomizedString(global::A.W.A(155496), _ControlText.GetLocalizedText(global::A.W.A(155577)));
+            RC.SetCustomizedString(global::A.W.A(155680), _ControlText.GetLocalizedText(global::A.W.A(155737)));
 
         }
 
@@ -201,9 +201,9 @@ namespace GarroNex
             String TimeMask = TempDTE.CalcDefaultTimeMask(CI);
 
             if (CI.DateTimeFormat.ShortTimePattern != CI.DateTimeFormat.LongTimePattern)
-                TimeMask = A.W.A(155816);
+                TimeMask = global::A.W.A(155816);
 
-            return DateMask + A.W.A(21020) + TimeMask;
+            return DateMask + global::A.W.A(21020) + TimeMask;
         }
 
         #endregion
@@ -222,7 +222,7 @@ namespace GarroNex
 
             // The indexer is used without checking for the key, so this relies on the key already
             // being present in the view table.
-            bth[GridKey].ViewXML = GetGridSortAndFilterXML(Grid.DisplayLayout.Bands[0], false, ref  Dummy);
+            _GridLayouts[GridKey].ViewXML = GetGridSortAndFilterXML(Grid.DisplayLayout.Bands[0], false, ref  Dummy);
         }
 
         // 恢复Grid的布局状态
@@ -231,7 +231,7 @@ namespace GarroNex
             // When the key is already in the in-memory view table, the stored column order is
             // replayed and the persisted layout record is never read; the else branch loads the
             // persisted layout instead.
-            if (bth.Contains(GridKey))
+            if (_GridLayouts.Contains(GridKey))
             {
                 Int32 i = 0;
 
@@ -242,9 +242,9 @@ namespace GarroNex
                     column.Hidden = true;
 
                 // 逐条进行处理
-                foreach (DataRow row in bth[GridKey].ViewOrder.Rows)
+                foreach (DataRow row in _GridLayouts[GridKey].ViewOrder.Rows)
                 {
-                    String columnName = row[A.W.A(96005)].ToString();
+                    String columnName = row[global::A.W.A(96005)].ToString();
                     UltraGridColumn column;
 
                     // 检查当前列是否存在
@@ -271,11 +271,11 @@ namespace GarroNex
                     {
                         // One grid key is excluded from sorting here; its first column keeps
                         // whatever sort state it already had.
-                        if (GridKey != A.W.A(155837))
+                        if (GridKey != global::A.W.A(155837))
                         {
                             // 如果是0 即代表当前进行的是第一列
                             // 根据排序模式对第一列进行排序
-                            if (row[A.W.A(96010)].ToString() == A.W.A(96019))
+                            if (row[global::A.W.A(96010)].ToString() == global::A.W.A(96019))
                             {
                                 // 进行降序排列
                                 column.SortIndicator = SortIndicator.Descending;
@@ -291,9 +291,9 @@ namespace GarroNex
                     // 将列的位置进行同步
                     column.Header.VisiblePosition = i++;
                     // 将列的宽度进行同步
-                    column.Width = Convert.ToInt32(row[A.W.A(96028)]);
+                    column.Width = Convert.ToInt32(row[global::A.W.A(96028)]);
                     // 将列是否可动结果进行同步
-                    column.Header.Fixed = (row[A.W.A(96039)].ToString() == A.W.A(96046) ? true : false);
+                    column.Header.Fixed = (row[global::A.W.A(96039)].ToString() == global::A.W.A(96046) ? true : false);
                 }
             }
             else
@@ -353,8 +353,8 @@ namespace GarroNex
                 }
                 catch (Exception ex)
                 {
-                    btg.Error(A.W.A(155874), ex);
-                    DialogResult result = MessageBox.Show(A.W.A(155905) + ex.Message);
+                    log.Error(global::A.W.A(155874), ex);
+                    DialogResult result = MessageBox.Show(global::A.W.A(155905) + ex.Message);
                 }
             }
 
@@ -368,7 +368,7 @@ namespace GarroNex
         {
             Boolean Dummy = false;
 
-            bth[GridKey].ViewXML = GetGridSortAndFilterXML(Grid.DisplayLayout.Bands[1], false, ref  Dummy);
+            _GridLayouts[GridKey].ViewXML = GetGridSortAndFilterXML(Grid.DisplayLayout.Bands[1], false, ref  Dummy);
         }
 
         // 恢复Grid的布局状态
@@ -377,7 +377,7 @@ namespace GarroNex
             // This mirrors FetchGridLayout for the child band at index 1, but it has no fallback
             // to a persisted layout and does not restore fixed headers. It throws if the grid has
             // fewer than two bands.
-            if (bth.Contains(GridKey))
+            if (_GridLayouts.Contains(GridKey))
             {
                 Int32 i = 0;
 
@@ -388,9 +388,9 @@ namespace GarroNex
                     column.Hidden = true;
 
                 // 逐条进行处理
-                foreach (DataRow row in bth[GridKey].ViewOrder.Rows)
+                foreach (DataRow row in _GridLayouts[GridKey].ViewOrder.Rows)
                 {
-                    String columnName = row[A.W.A(96005)].ToString();
+                    String columnName = row[global::A.W.A(96005)].ToString();
                     UltraGridColumn column;
 
                     // 检查当前列是否存在
@@ -413,7 +413,7 @@ namespace GarroNex
                     {
                         // 如果是0 即代表当前进行的是第一列
                         // 根据排序模式对第一列进行排序
-                        if (row[A.W.A(96010)].ToString() == A.W.A(96019))
+                        if (row[global::A.W.A(96010)].ToString() == global::A.W.A(96019))
                         {
                             // 进行降序排列
                             column.SortIndicator = SortIndicator.Descending;
@@ -428,7 +428,7 @@ namespace GarroNex
                     // 将列的位置进行同步
                     column.Header.VisiblePosition = i++;
                     // 将列的宽度进行同步
-                    column.Width = Convert.ToInt32(row[A.W.A(96028)]);
+                    column.Width = Convert.ToInt32(row[global::A.W.A(96028)]);
 
                 }
             }
@@ -445,7 +445,7 @@ namespace GarroNex
 
                 // The filtered label is appended to Grid.Text. Calling this twice with true
                 // appends it twice, and calling it with false does not remove it.
-                Grid.Text += A.W.A(21020) + btl.GetLocalizedText(A.W.A(155956));
+                Grid.Text += global::A.W.A(21020) + _ControlText.GetLocalizedText(global::A.W.A(155956));
             }
             else
             {
@@ -534,8 +534,8 @@ namespace GarroNex
         {
             // A key containing the first marker but not the second short-circuits to a fixed name
             // without using reflection.
-            if (c.Key.IndexOf(A.W.A(155991)) != -1 && c.Key.IndexOf(A.W.A(156018)) == -1)
-                return A.W.A(20583);
+            if (c.Key.IndexOf(global::A.W.A(155991)) != -1 && c.Key.IndexOf(global::A.W.A(156018)) == -1)
+                return global::A.W.A(20583);
 
             // 获取当前表单类型
             if (c.PropertyDescriptor == null)
@@ -558,8 +558,8 @@ namespace GarroNex
         // 获取对应的值列名
         public static String GetSqlValueColumnNameAttribute(Infragistics.Win.UltraWinGrid.UltraGridColumn c)
         {
-            if (c.Key.IndexOf(A.W.A(155991)) != -1 && c.Key.IndexOf(A.W.A(156018)) == -1)
-                return A.W.A(20583);
+            if (c.Key.IndexOf(global::A.W.A(155991)) != -1 && c.Key.IndexOf(global::A.W.A(156018)) == -1)
+                return global::A.W.A(20583);
 
             // 获取当前表单类型
             if (c.PropertyDescriptor == null)

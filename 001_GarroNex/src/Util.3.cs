@@ -182,7 +182,7 @@ namespace GarroNex
 								if (condition.CompareValue.GetType() == typeof(UltraGridColumn))
 								{
 									//a column reference can't be used as a filter value
-									string msg = String.Format(btl.GetLocalizedText("gridFilterInvalidConditionMessageX"), ((UltraGridColumn)condition.CompareValue).Header.Caption);
+									string msg = String.Format(_ControlText.GetLocalizedText("gridFilterInvalidConditionMessageX"), ((UltraGridColumn)condition.CompareValue).Header.Caption);
 									MessageBox.Show(msg);
 									filter.FilterConditions.Remove(condition);
 									continue;
@@ -353,7 +353,7 @@ namespace GarroNex
                                             // The grid shows localized enum text. That text is
                                             // mapped back to its key and converted, and when no
                                             // key is found the shown text is sent as is.
-                                            string key = btl.GetLocalizedTextKey(condition.Column.DataType.Name, condition.CompareValue.ToString());
+                                            string key = _ControlText.GetLocalizedTextKey(condition.Column.DataType.Name, condition.CompareValue.ToString());
                                             if (key != "")
                                                 aWriter.WriteAttributeString("v", (AyaEnumConverter.Convert(key)).ToString());
                                             else
@@ -391,7 +391,7 @@ namespace GarroNex
 			{
 				// The original exception is logged here. The caller gets a new exception that
 				// carries only its message.
-				btg.Error("Util.DumpGridSettings", e);
+				log.Error("Util.DumpGridSettings", e);
 				throw new System.Exception("Internal error: " + e.Message);
 			}
 		}

@@ -75,76 +75,76 @@ namespace GarroNex
                 // the operator is always Custom. The label beside it is localized text, so
                 // renaming a token does not change what the user sees.
                 fThisWeek.FilterConditions.Add(new LetSQLDoItFilterCondition(e.Column, FilterComparisionOperator.Custom, "Thisweek"));
-                ValueListItem vThisWeek = e.ValueList.ValueListItems.Insert(0, fThisWeek, "SQL Filter: " + Util.btl.GetLocalizedText("This_week") + "");
+                ValueListItem vThisWeek = e.ValueList.ValueListItems.Insert(0, fThisWeek, "SQL Filter: " + Util._ControlText.GetLocalizedText("This_week") + "");
 
                 ColumnFilter fLastWeek = new ColumnFilter(e.Column, FilterLogicalOperator.And);
                 fLastWeek.FilterConditions.Add(new LetSQLDoItFilterCondition(e.Column, FilterComparisionOperator.Custom, "Lastweek"));
-                ValueListItem vLastWeek = e.ValueList.ValueListItems.Insert(0, fLastWeek, "SQL Filter: " + Util.btl.GetLocalizedText("Last_week") + "");
+                ValueListItem vLastWeek = e.ValueList.ValueListItems.Insert(0, fLastWeek, "SQL Filter: " + Util._ControlText.GetLocalizedText("Last_week") + "");
 
                 ColumnFilter fLast15Days = new ColumnFilter(e.Column, FilterLogicalOperator.And);
                 fLast15Days.FilterConditions.Add(new LetSQLDoItFilterCondition(e.Column, FilterComparisionOperator.Custom, "Rel1"));
-                e.ValueList.ValueListItems.Insert(0, fLast15Days, "SQL Filter: " + Util.btl.GetLocalizedText("15_days") + "");
+                e.ValueList.ValueListItems.Insert(0, fLast15Days, "SQL Filter: " + Util._ControlText.GetLocalizedText("15_days") + "");
 
                 ColumnFilter f15DaysNext = new ColumnFilter(e.Column, FilterLogicalOperator.And);
                 f15DaysNext.FilterConditions.Add(new LetSQLDoItFilterCondition(e.Column, FilterComparisionOperator.Custom, "Rel5"));
-                ValueListItem v1DaysNext = e.ValueList.ValueListItems.Insert(0, f15DaysNext, "SQL Filter: " + Util.btl.GetLocalizedText("Last_15_days") + "");
+                ValueListItem v1DaysNext = e.ValueList.ValueListItems.Insert(0, f15DaysNext, "SQL Filter: " + Util._ControlText.GetLocalizedText("Last_15_days") + "");
 
                 ColumnFilter fLast90Days = new ColumnFilter(e.Column, FilterLogicalOperator.And);
                 fLast90Days.FilterConditions.Add(new LetSQLDoItFilterCondition(e.Column, FilterComparisionOperator.Custom, "NTLast90Days"));
-                e.ValueList.ValueListItems.Insert(0, fLast90Days, "SQL Filter: " + Util.btl.GetLocalizedText("Last_90_days") + "");
+                e.ValueList.ValueListItems.Insert(0, fLast90Days, "SQL Filter: " + Util._ControlText.GetLocalizedText("Last_90_days") + "");
 
 
                 ColumnFilter fNextYear = new ColumnFilter(e.Column, FilterLogicalOperator.And);
                 fNextYear.FilterConditions.Add(new LetSQLDoItFilterCondition(e.Column, FilterComparisionOperator.Custom, "NextYear"));
-                e.ValueList.ValueListItems.Insert(0, fNextYear, "SQL Filter: " + Util.btl.GetLocalizedText("Next_year") + "");
+                e.ValueList.ValueListItems.Insert(0, fNextYear, "SQL Filter: " + Util._ControlText.GetLocalizedText("Next_year") + "");
 
 
                 ColumnFilter fThisYear = new ColumnFilter(e.Column, FilterLogicalOperator.And);
                 fThisYear.FilterConditions.Add(new LetSQLDoItFilterCondition(e.Column, FilterComparisionOperator.Custom, "Thisyear"));
-                ValueListItem vThisYear = e.ValueList.ValueListItems.Insert(0, fThisYear, "SQL Filter: " + Util.btl.GetLocalizedText("This_year") + "");
+                ValueListItem vThisYear = e.ValueList.ValueListItems.Insert(0, fThisYear, "SQL Filter: " + Util._ControlText.GetLocalizedText("This_year") + "");
 
                 ColumnFilter fLastYear = new ColumnFilter(e.Column, FilterLogicalOperator.And);
                 fLastYear.FilterConditions.Add(new LetSQLDoItFilterCondition(e.Column, FilterComparisionOperator.Custom, "Lastyear"));
-                e.ValueList.ValueListItems.Insert(0, fLastYear, "SQL Filter: " + Util.btl.GetLocalizedText("Last_year") + "");
+                e.ValueList.ValueListItems.Insert(0, fLastYear, "SQL Filter: " + Util._ControlText.GetLocalizedText("Last_year") + "");
 
 
                 ColumnFilter fNextQuarter = new ColumnFilter(e.Column, FilterLogicalOperator.And);
                 fNextQuarter.FilterConditions.Add(new LetSQLDoItFilterCondition(e.Column, FilterComparisionOperator.Custom, "NextQuarter"));
-                e.ValueList.ValueListItems.Insert(0, fNextQuarter, "SQL Filter: " + Util.btl.GetLocalizedText("Next_quarter") + "");
+                e.ValueList.ValueListItems.Insert(0, fNextQuarter, "SQL Filter: " + Util._ControlText.GetLocalizedText("Next_quarter") + "");
 
                 ColumnFilter fThisQuarter = new ColumnFilter(e.Column, FilterLogicalOperator.And);
                 fThisQuarter.FilterConditions.Add(new LetSQLDoItFilterCondition(e.Column, FilterComparisionOperator.Custom, "Thisquarter"));
-                e.ValueList.ValueListItems.Insert(0, fThisQuarter, "SQL Filter: " + Util.btl.GetLocalizedText("This_quarter") + "");
+                e.ValueList.ValueListItems.Insert(0, fThisQuarter, "SQL Filter: " + Util._ControlText.GetLocalizedText("This_quarter") + "");
 
                 ColumnFilter fLastQuarter = new ColumnFilter(e.Column, FilterLogicalOperator.And);
                 fLastQuarter.FilterConditions.Add(new LetSQLDoItFilterCondition(e.Column, FilterComparisionOperator.Custom, "Lastquarter"));
-                e.ValueList.ValueListItems.Insert(0, fLastQuarter, "SQL Filter: " + Util.btl.GetLocalizedText("Last_quarter") + "");
+                e.ValueList.ValueListItems.Insert(0, fLastQuarter, "SQL Filter: " + Util._ControlText.GetLocalizedText("Last_quarter") + "");
 
                 ColumnFilter fnextmonth = new ColumnFilter(e.Column, FilterLogicalOperator.And);
                 fnextmonth.FilterConditions.Add(new LetSQLDoItFilterCondition(e.Column, FilterComparisionOperator.Custom, "Nextmonth"));
-                e.ValueList.ValueListItems.Insert(0, fnextmonth, "SQL Filter: " + Util.btl.GetLocalizedText("next_month") + "");
+                e.ValueList.ValueListItems.Insert(0, fnextmonth, "SQL Filter: " + Util._ControlText.GetLocalizedText("next_month") + "");
 
 
                 ColumnFilter fThisMonth = new ColumnFilter(e.Column, FilterLogicalOperator.And);
                 fThisMonth.FilterConditions.Add(new LetSQLDoItFilterCondition(e.Column, FilterComparisionOperator.Custom, "Thismonth"));
-                ValueListItem vThisMonth = e.ValueList.ValueListItems.Insert(0, fThisMonth, "SQL Filter: " + Util.btl.GetLocalizedText("This_month") + "");
+                ValueListItem vThisMonth = e.ValueList.ValueListItems.Insert(0, fThisMonth, "SQL Filter: " + Util._ControlText.GetLocalizedText("This_month") + "");
 
                 ColumnFilter fLastMonth = new ColumnFilter(e.Column, FilterLogicalOperator.And);
                 fLastMonth.FilterConditions.Add(new LetSQLDoItFilterCondition(e.Column, FilterComparisionOperator.Custom, "Lastmonth"));
-                e.ValueList.ValueListItems.Insert(0, fLastMonth, "SQL Filter: " + Util.btl.GetLocalizedText("Last_month") + "");
+                e.ValueList.ValueListItems.Insert(0, fLastMonth, "SQL Filter: " + Util._ControlText.GetLocalizedText("Last_month") + "");
 
 
                 ColumnFilter fTomorrow = new ColumnFilter(e.Column, FilterLogicalOperator.And);
                 fTomorrow.FilterConditions.Add(new LetSQLDoItFilterCondition(e.Column, FilterComparisionOperator.Custom, "Tomorrow"));
-                e.ValueList.ValueListItems.Insert(0, fTomorrow, "SQL Filter: " + Util.btl.GetLocalizedText("Tomorrow") + "");
+                e.ValueList.ValueListItems.Insert(0, fTomorrow, "SQL Filter: " + Util._ControlText.GetLocalizedText("Tomorrow") + "");
 
                 ColumnFilter fToday = new ColumnFilter(e.Column, FilterLogicalOperator.And);
                 fToday.FilterConditions.Add(new LetSQLDoItFilterCondition(e.Column, FilterComparisionOperator.Custom, "Today"));
-                ValueListItem vToday = e.ValueList.ValueListItems.Insert(0, fToday, "SQL Filter: " + Util.btl.GetLocalizedText("Today") + "");
+                ValueListItem vToday = e.ValueList.ValueListItems.Insert(0, fToday, "SQL Filter: " + Util._ControlText.GetLocalizedText("Today") + "");
 
                 ColumnFilter fYesterday = new ColumnFilter(e.Column, FilterLogicalOperator.And);
                 fYesterday.FilterConditions.Add(new LetSQLDoItFilterCondition(e.Column, FilterComparisionOperator.Custom, "Yesterday"));
-                ValueListItem vYesterday = e.ValueList.ValueListItems.Insert(0, fYesterday, "SQL Filter: " + Util.btl.GetLocalizedText("Yesterday") + "");
+                ValueListItem vYesterday = e.ValueList.ValueListItems.Insert(0, fYesterday, "SQL Filter: " + Util._ControlText.GetLocalizedText("Yesterday") + "");
 
             }
             else if (e.Column.DataType == typeof(decimal) || e.Column.DataType == typeof(int) || e.Column.DataType == typeof(long))
@@ -237,9 +237,9 @@ namespace GarroNex
             // gives an empty array and just the localized key.
             object[] LocalizedOjbectArray = new object[brokenRuleDataItem.GetLength(0) - 1];
             for (int i = 1; i < brokenRuleDataItem.GetLength(0); i++)
-                LocalizedOjbectArray[i - 1] = btl.GetLocalizedText(brokenRuleDataItem[i]);
+                LocalizedOjbectArray[i - 1] = _ControlText.GetLocalizedText(brokenRuleDataItem[i]);
 
-            return String.Format(btl.GetLocalizedText(brokenRuleDataItem[0]), LocalizedOjbectArray);
+            return String.Format(_ControlText.GetLocalizedText(brokenRuleDataItem[0]), LocalizedOjbectArray);
 
 
         }
@@ -335,7 +335,7 @@ namespace GarroNex
         {
             // Button3 is Cancel, so pressing Enter or Escape backs out without saving or
             // discarding.
-            DialogResult res = MessageBox.Show(btl.GetLocalizedText("UnsavedChangesPromptAreYouSure"), "", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button3);
+            DialogResult res = MessageBox.Show(_ControlText.GetLocalizedText("UnsavedChangesPromptAreYouSure"), "", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button3);
             return res;
         }
 
@@ -343,7 +343,7 @@ namespace GarroNex
         {
             // The default is No, so a reflex Enter keeps the current edits rather than reverting
             // them.
-            DialogResult res = MessageBox.Show(btl.GetLocalizedText("BrokenRulesRevertToPreviousValues"), "", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button2);
+            DialogResult res = MessageBox.Show(_ControlText.GetLocalizedText("BrokenRulesRevertToPreviousValues"), "", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button2);
             return res;
         }
         /// <summary>
@@ -353,7 +353,7 @@ namespace GarroNex
         public static DialogResult PromptForDelete()
         {
             // The default is Cancel, so nothing is deleted unless Yes is chosen on purpose.
-            DialogResult res = MessageBox.Show(btl.GetLocalizedText("PromptforDelete"), "", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button3);
+            DialogResult res = MessageBox.Show(_ControlText.GetLocalizedText("PromptforDelete"), "", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button3);
             return res;
         }
 
@@ -364,7 +364,7 @@ namespace GarroNex
         /// <returns></returns>
         public static DialogResult PromptForDeleteWorkorder()
         {
-            DialogResult res = MessageBox.Show(btl.GetLocalizedText("WorkorderPromptforDelete"), "", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button3);
+            DialogResult res = MessageBox.Show(_ControlText.GetLocalizedText("WorkorderPromptforDelete"), "", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button3);
             return res;
         }
 
@@ -376,7 +376,7 @@ namespace GarroNex
         public static DialogResult PromptYesNoCancelFromLocaleKey(string LocaleKey)
         {
             // The default is the third button (Cancel), the same as the other three-way prompts.
-            DialogResult res = MessageBox.Show(btl.GetLocalizedText(LocaleKey), "", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button3);
+            DialogResult res = MessageBox.Show(_ControlText.GetLocalizedText(LocaleKey), "", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button3);
             return res;
         }
 
@@ -388,7 +388,7 @@ namespace GarroNex
         public static DialogResult PromptYesNoFromLocaleKey(string LocaleKey)
         {
             // The default is No, so the caller must treat only Yes as consent.
-            DialogResult res = MessageBox.Show(btl.GetLocalizedText(LocaleKey), "", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button2);
+            DialogResult res = MessageBox.Show(_ControlText.GetLocalizedText(LocaleKey), "", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button2);
             return res;
         }
 
@@ -400,13 +400,13 @@ namespace GarroNex
         public static void PromptWithIconOKOnlyFromLocaleKey(string LocaleKey, MessageBoxIcon ic)
         {
             // The caption is always empty, so the localized text has to carry the whole message.
-            MessageBox.Show(btl.GetLocalizedText(LocaleKey), "", MessageBoxButtons.OK, ic);
+            MessageBox.Show(_ControlText.GetLocalizedText(LocaleKey), "", MessageBoxButtons.OK, ic);
         }
 
         public static void PromptWithIconOKOnlyFromLocaleKey(string LocaleKey, string sExtraInfo, MessageBoxIcon ic)
         {
             // The localized text is a format string, and sExtraInfo fills its {0}.
-            DialogResult res = MessageBox.Show(String.Format(btl.GetLocalizedText(LocaleKey), sExtraInfo), "", MessageBoxButtons.OK, ic);
+            DialogResult res = MessageBox.Show(String.Format(_ControlText.GetLocalizedText(LocaleKey), sExtraInfo), "", MessageBoxButtons.OK, ic);
         }
 
         /// <summary>
@@ -414,12 +414,12 @@ namespace GarroNex
         /// </summary>
         public static void PromptAdministratorOnly()
         {
-            MessageBox.Show(btl.GetLocalizedText("AdministratorOnly"), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
+            MessageBox.Show(_ControlText.GetLocalizedText("AdministratorOnly"), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
         }
 
         public static void PromptRestricted()
         {
-            DialogResult res = MessageBox.Show(btl.GetLocalizedText("RestrictedDatabase"), "", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+            DialogResult res = MessageBox.Show(_ControlText.GetLocalizedText("RestrictedDatabase"), "", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
         }
 
         /// <summary>

@@ -137,7 +137,7 @@ namespace GarroNex
 				{
 					// A non-Guid value is logged and treated as no existing record, so the list is
 					// still rebuilt with nothing preselected.
-					btg.Error(global::A.W.A(158623), icex);
+					log.Error(global::A.W.A(158623), icex);
 					existingrecord = Guid.Empty;
 
 				}
@@ -176,7 +176,7 @@ namespace GarroNex
 					{
 
 
-						btg.Error(global::A.W.A(158863) + ObjectName + global::A.W.A(159015) + SelectRecord.ToString() + global::A.W.A(159024), ex);
+						log.Error(global::A.W.A(158863) + ObjectName + global::A.W.A(159015) + SelectRecord.ToString() + global::A.W.A(159024), ex);
 
 
 					}
@@ -364,7 +364,7 @@ namespace GarroNex
 
 				// The hidden field name column is the key used later to find the business object
 				// property by reflection; the description is localized.
-				table.Rows.Add(new object[] { ocfitem.FieldName, ocfitem.FieldType, btl.GetLocalizedText(sObject + global::A.W.A(159124) + ocfitem.FieldName), null });
+				table.Rows.Add(new object[] { ocfitem.FieldName, ocfitem.FieldType, _ControlText.GetLocalizedText(sObject + global::A.W.A(159124) + ocfitem.FieldName), null });
 
 			}
 
@@ -500,7 +500,7 @@ namespace GarroNex
 			}
 			catch (System.NullReferenceException nre)
 			{
-				btg.Error(global::A.W.A(159139), nre);
+				log.Error(global::A.W.A(159139), nre);
 
 				DialogResult sysdia = MessageBox.Show(global::A.W.A(159176) + nre.Message);
 			}
@@ -536,7 +536,7 @@ namespace GarroNex
 			}
 			catch (System.NullReferenceException nre)
 			{
-				btg.Error(global::A.W.A(159215), nre);
+				log.Error(global::A.W.A(159215), nre);
 
 				DialogResult sysdia = MessageBox.Show(global::A.W.A(159256) + nre.Message);
 
@@ -570,7 +570,7 @@ namespace GarroNex
             if (nvi.Value == Guid.Empty)
             { return false; }
 
-            if (nvi.RootObjectType == RootObjectTypes.NotAnAyaType)
+            if (nvi.RootObjectType == RootObjectTypes.Nothing)
             {
                 return false;
             }
@@ -604,7 +604,7 @@ namespace GarroNex
                 // The list object must derive from BusinessBase or the cast throws.
                 if (!((BusinessBase)e.Row.ListObject).IsValid)
                 {
-                    e.Row.RowSelectorAppearance.Image = btk;
+                    e.Row.RowSelectorAppearance.Image = _ErrorIcon;
                 }
                 else
                 {
@@ -653,7 +653,7 @@ namespace GarroNex
 
 					foreach (string s in brarr)
 					{
-						sbBrokenRulesText.Append(A(s));
+						sbBrokenRulesText.Append(BrokenRuleMsg(s));
 					}
 
 

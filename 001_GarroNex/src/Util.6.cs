@@ -162,31 +162,31 @@ namespace GarroNex
             {
                 case RootObjectTypes.Client:
                     #region CLIENT
-                    ConTextMenu.Settings.SideStripText = btl.GetLocalizedText("Actions");
+                    ConTextMenu.Settings.SideStripText = _ControlText.GetLocalizedText("Actions");
                     ConTextMenu.Settings.SideStripWidth = 12;
                     ConTextMenu.Settings.IsSideStripVisible = DefaultableBoolean.True;
                     // Each button's Tag carries the record type and ID; the click handler reads
                     // the Tag to know which record to act on.
                     ButtonTool mvToolWView = new ButtonTool("WorkOrderInsertView");
                     mvToolWView.SharedProps.AppearancesLarge.Appearance.Image = GarroNex.Properties.Resources.ServiceWorkorder32;
-                    mvToolWView.SharedProps.Caption = btl.GetLocalizedText("Work order");
+                    mvToolWView.SharedProps.Caption = _ControlText.GetLocalizedText("Work order");
                     mvToolWView.SharedProps.Tag = new TypeAndID(ObjectType, ID);
                     ButtonTool mvToolQView = new ButtonTool("QuoteInsertView");
                     mvToolQView.SharedProps.AppearancesLarge.Appearance.Image = GarroNex.Properties.Resources.Quote32;
-                    mvToolQView.SharedProps.Caption = btl.GetLocalizedText("Quote");
+                    mvToolQView.SharedProps.Caption = _ControlText.GetLocalizedText("Quote");
                     mvToolQView.SharedProps.Tag = new TypeAndID(ObjectType, ID);
                     ButtonTool mvToolPMView = new ButtonTool("PMInsertView");
                     mvToolPMView.SharedProps.AppearancesLarge.Appearance.Image = GarroNex.Properties.Resources.PreventiveMaintenance32;
-                    mvToolPMView.SharedProps.Caption = btl.GetLocalizedText("Preventive maintenance");
+                    mvToolPMView.SharedProps.Caption = _ControlText.GetLocalizedText("Preventive maintenance");
                     mvToolPMView.SharedProps.Tag = new TypeAndID(ObjectType, ID);
 
                     ButtonTool mvToolNotesView = new ButtonTool("ClientNotes");
                     mvToolNotesView.SharedProps.AppearancesLarge.Appearance.Image = GarroNex.Properties.Resources.ClientNotes32;
-                    mvToolNotesView.SharedProps.Caption = btl.GetLocalizedText("Client notes");
+                    mvToolNotesView.SharedProps.Caption = _ControlText.GetLocalizedText("Client notes");
                     mvToolNotesView.SharedProps.Tag = new TypeAndID(ObjectType, ID);
 
                     ButtonTool mvToolTriggerView = new ButtonTool("InfoLinkTriggerView");
-                    mvToolTriggerView.SharedProps.Caption = btl.GetLocalizedText("Info Link");
+                    mvToolTriggerView.SharedProps.Caption = _ControlText.GetLocalizedText("Info Link");
                     mvToolTriggerView.SharedProps.Tag = new TypeAndID(ObjectType, ID);
 
 
@@ -226,19 +226,19 @@ namespace GarroNex
                 // client notes entries.
                 case RootObjectTypes.Unit:
                     #region UNIT
-                    ConTextMenu.Settings.SideStripText = btl.GetLocalizedText("Asset");
+                    ConTextMenu.Settings.SideStripText = _ControlText.GetLocalizedText("Asset");
                     ConTextMenu.Settings.SideStripWidth = 24;
                     ConTextMenu.Settings.IsSideStripVisible = DefaultableBoolean.True;
                     ButtonTool mvToolQWView = new ButtonTool("WorkOrderInsertView");
                     mvToolQWView.SharedProps.AppearancesLarge.Appearance.Image = GarroNex.Properties.Resources.ServiceWorkorder32;
-                    mvToolQWView.SharedProps.Caption = btl.GetLocalizedText("Work order");
+                    mvToolQWView.SharedProps.Caption = _ControlText.GetLocalizedText("Work order");
                     mvToolQWView.SharedProps.Tag = new TypeAndID(ObjectType, ID);
                     ButtonTool mvToolQPMView = new ButtonTool("PMInsertView");
                     mvToolQPMView.SharedProps.AppearancesLarge.Appearance.Image = GarroNex.Properties.Resources.PreventiveMaintenance32;
-                    mvToolQPMView.SharedProps.Caption = btl.GetLocalizedText("Preventive maintenance");
+                    mvToolQPMView.SharedProps.Caption = _ControlText.GetLocalizedText("Preventive maintenance");
                     mvToolQPMView.SharedProps.Tag = new TypeAndID(ObjectType, ID);
                     ButtonTool mvToolQTriggerView = new ButtonTool("InfoLinkTriggerView");
-                    mvToolQTriggerView.SharedProps.Caption = btl.GetLocalizedText("Info Link");
+                    mvToolQTriggerView.SharedProps.Caption = _ControlText.GetLocalizedText("Info Link");
                     mvToolQTriggerView.SharedProps.Tag = new TypeAndID(ObjectType, ID);
 
 
@@ -260,13 +260,13 @@ namespace GarroNex
                     #endregion
                     break;
                 // Service bins get only the Info Link entry, plus the copy link entry below.
-                case RootObjectTypes.ServiceBin:
+                case RootObjectTypes.LoanItem:
                     #region SERVICEBIN
-                    ConTextMenu.Settings.SideStripText = btl.GetLocalizedText("Service bin");
+                    ConTextMenu.Settings.SideStripText = _ControlText.GetLocalizedText("Service bin");
                     ConTextMenu.Settings.SideStripWidth = 24;
                     ConTextMenu.Settings.IsSideStripVisible = DefaultableBoolean.True;
                     ButtonTool mvToolSBTrigger = new ButtonTool("InfoLinkTriggerView");
-                    mvToolSBTrigger.SharedProps.Caption = btl.GetLocalizedText("Info Link");
+                    mvToolSBTrigger.SharedProps.Caption = _ControlText.GetLocalizedText("Info Link");
                     mvToolSBTrigger.SharedProps.Tag = new TypeAndID(ObjectType, ID);
 
 
@@ -361,12 +361,12 @@ namespace GarroNex
                             sbWin.Append(@")]]></Link>");
                             // The criteria is wrapped in a Link element with a CDATA section, so
                             // the SQL text is carried as-is and needs no XML escaping.
-                            bth["WorkorderItemList"].SubstituteCriteria = sbWin.ToString();
-                            btm.A("Workorders", "Workorders", true);
-                            btm.UltraExplorerBar1.SelectedGroup = btm.UltraExplorerBar1.Groups["Workorders"];
+                            _GridLayouts["WorkorderItemList"].SubstituteCriteria = sbWin.ToString();
+                            _MainForm.SelectServiceNodeToLoad("Workorders", "Workorders", true);
+                            _MainForm.UltraExplorerBar1.SelectedGroup = _MainForm.UltraExplorerBar1.Groups["Workorders"];
                             // The explorer group and tree node are selected by name; renaming
                             // those nodes breaks this navigation.
-                            btm.MainServiceTree.Nodes["Workorders"].Selected=true;
+                            _MainForm.MainServiceTree.Nodes["Workorders"].Selected=true;
                             break;
                         case RootObjectTypes.Unit:
                             System.Text.StringBuilder sbUnitTrigger = new System.Text.StringBuilder();
@@ -380,12 +380,12 @@ namespace GarroNex
                             sbUnitTrigger.Append(tScribeKey.ID.ToString().ToUpper());
                             sbUnitTrigger.Append(@"'");
                             sbUnitTrigger.Append(@")]]></Link>");
-                            bth["UnitWorkorderItemList"].SubstituteCriteria = sbUnitTrigger.ToString();
-                            btm.A("Workorders","Units", true);
-                            btm.UltraExplorerBar1.SelectedGroup = btm.UltraExplorerBar1.Groups["Workorders"];
-                            btm.MainServiceTree.Nodes["Workorders"].Nodes["Units"].Selected = true;
+                            _GridLayouts["UnitWorkorderItemList"].SubstituteCriteria = sbUnitTrigger.ToString();
+                            _MainForm.SelectServiceNodeToLoad("Workorders","Units", true);
+                            _MainForm.UltraExplorerBar1.SelectedGroup = _MainForm.UltraExplorerBar1.Groups["Workorders"];
+                            _MainForm.MainServiceTree.Nodes["Workorders"].Nodes["Units"].Selected = true;
                             break;
-                        case RootObjectTypes.ServiceBin:
+                        case RootObjectTypes.LoanItem:
                             System.Text.StringBuilder sbSbTrigger = new System.Text.StringBuilder();
                             sbSbTrigger.Append(@"<Link><![CDATA[ AND WORKORDER.ID IN (");
                             sbSbTrigger.Append(@"SELECT nfi.A FROM NeuralNodeItem nfi INNER JOIN  NeuralNode nf ON  nfi.NeuralNodeID = nf.ID ");
@@ -397,12 +397,12 @@ namespace GarroNex
                             sbSbTrigger.Append(tScribeKey.ID.ToString().ToUpper());
                             sbSbTrigger.Append(@"'");
                             sbSbTrigger.Append(@")]]></Link>");
-                            bth["ServiceBinWorkorderItemList"].SubstituteCriteria = sbSbTrigger.ToString();
-                            btm.A("Workorders", "Service bins", true);
-                            btm.UltraExplorerBar1.SelectedGroup = btm.UltraExplorerBar1.Groups["Workorders"];
+                            _GridLayouts["ServiceBinWorkorderItemList"].SubstituteCriteria = sbSbTrigger.ToString();
+                            _MainForm.SelectServiceNodeToLoad("Workorders", "Service bins", true);
+                            _MainForm.UltraExplorerBar1.SelectedGroup = _MainForm.UltraExplorerBar1.Groups["Workorders"];
                             // The Service bins node sits under Units in the tree, so the full path
                             // has to be walked.
-                            btm.MainServiceTree.Nodes["Workorders"].Nodes["Units"].Nodes["Service bins"].Selected = true;
+                            _MainForm.MainServiceTree.Nodes["Workorders"].Nodes["Units"].Nodes["Service bins"].Selected = true;
                             break;
                     }
                     break;
@@ -489,7 +489,7 @@ namespace GarroNex
             {
                 WorkorderFormLite f = new WorkorderFormLite();
                 f.WorkorderToEdit = myWorkOrder;
-                f.GoTo = RootObjectTypes.WorkOrderItem;
+                f.GoTo = RootObjectTypes.WorkorderItem;
                 // The Lite form is modal and is disposed after it closes; the full form below is
                 // shown modeless.
                 System.Windows.Forms.DialogResult dr = f.ShowDialog();
@@ -499,7 +499,7 @@ namespace GarroNex
             {
                 GarroNex.WorkorderForm f = new GarroNex.WorkorderForm();
                 f.WorkorderToEdit = myWorkOrder;
-                f.GoTo = RootObjectTypes.WorkOrderItem;
+                f.GoTo = RootObjectTypes.WorkorderItem;
                 f.Show();
             }
             #endregion

@@ -118,7 +118,7 @@ namespace GarroNex
 				global::A.W.A(160749),
 				What
 			});
-			btg.Error(global::A.W.A(160780) + Where + global::A.W.A(13449) + What);
+			log.Error(global::A.W.A(160780) + Where + global::A.W.A(13449) + What);
 			CopyableMessageBox box = new CopyableMessageBox(message);
 			box.ShowDialog();
 			box.Dispose();
@@ -138,9 +138,9 @@ namespace GarroNex
 				{
 					if (error.Number == 335544466)
 					{
-						if (btg.IsDebugEnabled)
-							btg.Debug(global::A.W.A(160835), fbException);
-						message = btl.GetLocalizedText(global::A.W.A(160858)) + global::A.W.A(160915) + fbException.Message;
+						if (log.IsDebugEnabled)
+							log.Debug(global::A.W.A(160835), fbException);
+						message = _ControlText.GetLocalizedText(global::A.W.A(160858)) + global::A.W.A(160915) + fbException.Message;
 						handled = true;
 						break;
 					}
@@ -153,8 +153,8 @@ namespace GarroNex
 				SqlException sqlException = (SqlException)ex.InnerException;
 				if (sqlException.Number != 547)
 					throw sqlException;
-				btg.Warn(global::A.W.A(161008), sqlException);
-				message = btl.GetLocalizedText(global::A.W.A(160858)) + global::A.W.A(160915) + sqlException.Message;
+				log.Warn(global::A.W.A(161008), sqlException);
+				message = _ControlText.GetLocalizedText(global::A.W.A(160858)) + global::A.W.A(160915) + sqlException.Message;
 			}
 			else
 			{
@@ -193,10 +193,10 @@ namespace GarroNex
 			}
 			catch (Exception e)
 			{
-				btg.Error(global::A.W.A(161048), e);
+				log.Error(global::A.W.A(161048), e);
 				Error(global::A.W.A(161073), string.Concat(new string[]
 				{
-					btl.GetLocalizedText(global::A.W.A(161108)),
+					_ControlText.GetLocalizedText(global::A.W.A(161108)),
 					global::A.W.A(161161),
 					e.Message,
 					global::A.W.A(335),
@@ -224,10 +224,10 @@ namespace GarroNex
 			}
 			catch (Exception e)
 			{
-				btg.Error(global::A.W.A(161222), e);
+				log.Error(global::A.W.A(161222), e);
 				Error(global::A.W.A(161243), string.Concat(new string[]
 				{
-					btl.GetLocalizedText(global::A.W.A(161274)),
+					_ControlText.GetLocalizedText(global::A.W.A(161274)),
 					global::A.W.A(161161),
 					e.Message,
 					global::A.W.A(335),
@@ -279,8 +279,8 @@ namespace GarroNex
 			}
 			catch (Exception e)
 			{
-				btg.Error(global::A.W.A(161323), e);
-				MessageBox.Show(e.Message, btl.GetLocalizedText(global::A.W.A(161354)));
+				log.Error(global::A.W.A(161323), e);
+				MessageBox.Show(e.Message, _ControlText.GetLocalizedText(global::A.W.A(161354)));
 			}
 		}
 
@@ -319,13 +319,13 @@ namespace GarroNex
 			{
 				if (ReportKeySummary != "")
 				{
-					ListToolItem summaryItem = list.ListToolItems.Insert(list.ListToolItems.Count, global::A.W.A(161438), btl.GetLocalizedText(global::A.W.A(161459)));
+					ListToolItem summaryItem = list.ListToolItems.Insert(list.ListToolItems.Count, global::A.W.A(161438), _ControlText.GetLocalizedText(global::A.W.A(161459)));
 					summaryItem.Appearance.FontData.Italic = DefaultableBoolean.True;
 					summaryItem.Tag = 1;
 				}
 				if (ReportKeyDetailed != "")
 				{
-					ListToolItem detailedItem = list.ListToolItems.Insert(list.ListToolItems.Count, global::A.W.A(161518), btl.GetLocalizedText(global::A.W.A(161541)));
+					ListToolItem detailedItem = list.ListToolItems.Insert(list.ListToolItems.Count, global::A.W.A(161518), _ControlText.GetLocalizedText(global::A.W.A(161541)));
 					detailedItem.Appearance.FontData.Italic = DefaultableBoolean.True;
 				}
 			}
@@ -349,7 +349,7 @@ namespace GarroNex
 				dataSet = new ReportDataSet();
 				adapter.Fill(dataSet, DataSource);
 			}
-			dataSet.LocaleTextTable = btl;
+			dataSet.LocaleTextTable = _ControlText;
 			dataSet.DisplayName = ReportKey;
 
 			bool design = (Control.ModifierKeys & Keys.Shift) != 0;
@@ -360,7 +360,7 @@ namespace GarroNex
 			if (item.Key.StartsWith(global::A.W.A(161602)))
 			{
 				ReportDesignerSaveAsDialog dialog = new ReportDesignerSaveAsDialog();
-				dialog.SelectedName = btl.GetLocalizedText(global::A.W.A(20629));
+				dialog.SelectedName = _ControlText.GetLocalizedText(global::A.W.A(20629));
 				dialog.ReportKey = ReportKey;
 				if (dialog.ShowDialog() == DialogResult.Cancel)
 				{
@@ -414,7 +414,7 @@ namespace GarroNex
 		public static void LocalizeReportControl(XRControl c)
 		{
 			if (c.Text.StartsWith(global::A.W.A(161609)))
-				c.Text = btl.GetLocalizedText(c.Text.Replace(global::A.W.A(73687), ""));
+				c.Text = _ControlText.GetLocalizedText(c.Text.Replace(global::A.W.A(73687), ""));
 
 			foreach (XRControl child in c.Controls)
 				LocalizeReportControl(child);

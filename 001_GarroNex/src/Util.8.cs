@@ -28,8 +28,8 @@ namespace GarroNex
         /// </summary>
         public static void LoadPluginsEx()
         {
-            if (btt == null)
-                btt = new List<IGarroNexPlugin>();
+            if (GarroNexPlugins == null)
+                GarroNexPlugins = new List<IGarroNexPlugin>();
 
             // Closes and clears any plugins already loaded so a repeated call does not create
             // duplicate instances.
@@ -40,19 +40,19 @@ namespace GarroNex
             {
                 tstbase = System.IO.Path.GetDirectoryName(
                     Application.ExecutablePath
-                    ) + System.IO.Path.DirectorySeparatorChar + A.W.A(164356) + System.IO.Path.DirectorySeparatorChar;
+                    ) + System.IO.Path.DirectorySeparatorChar + global::A.W.A(164356) + System.IO.Path.DirectorySeparatorChar;
 
 
                 Assembly objtst;
-                string[] tstplugins = System.IO.Directory.GetFiles(tstbase, A.W.A(164371), System.IO.SearchOption.AllDirectories);
+                string[] tstplugins = System.IO.Directory.GetFiles(tstbase, global::A.W.A(164371), System.IO.SearchOption.AllDirectories);
                 System.Text.StringBuilder sberrors = new System.Text.StringBuilder();
                 if (tstplugins.Length == 0)
                 {
-                    debugLog(A.W.A(164382) + tstbase);
+                    debugLog(global::A.W.A(164382) + tstbase);
                     return;
                 }
 
-                debugLog(A.W.A(164481));
+                debugLog(global::A.W.A(164481));
                 foreach (string p in tstplugins)
                     debugLog(p);
 
@@ -76,15 +76,15 @@ namespace GarroNex
                                 // this type.
                                 if (result.PluginID == Guid.Empty)
                                 {
-                                    sberrors.Append(A.W.A(164621) + f + A.W.A(164644));
+                                    sberrors.Append(global::A.W.A(164621) + f + global::A.W.A(164644));
                                     break;
                                 }
                                 if (string.IsNullOrEmpty(result.PluginName))
                                 {
-                                    sberrors.Append(A.W.A(164621) + f + A.W.A(164778));
+                                    sberrors.Append(global::A.W.A(164621) + f + global::A.W.A(164778));
                                     break;
                                 }
-                                btt.Add(result);  //actual instance added to list here
+                                GarroNexPlugins.Add(result);  //actual instance added to list here
                             }
                         }
                     }
@@ -96,16 +96,16 @@ namespace GarroNex
                         if (ex2 != null)
                         {
                             Exception[] CustomLoaderExceptions = ex2.LoaderExceptions;
-                            sberrors.AppendLine(A.W.A(164916) + f + A.W.A(335) + ex.Message);
-                            sberrors.AppendLine(A.W.A(164971));
+                            sberrors.AppendLine(global::A.W.A(164916) + f + global::A.W.A(335) + ex.Message);
+                            sberrors.AppendLine(global::A.W.A(164971));
                             for (int i = 0; i < CustomLoaderExceptions.Length; i++)
                             {
-                                sberrors.AppendLine(A.W.A(165012) + f + A.W.A(335) + CustomLoaderExceptions[i].Message);
+                                sberrors.AppendLine(global::A.W.A(165012) + f + global::A.W.A(335) + CustomLoaderExceptions[i].Message);
                             }
                         }
                         else
                         {
-                            sberrors.AppendLine(A.W.A(164916) + f + A.W.A(335) + ex.Message);
+                            sberrors.AppendLine(global::A.W.A(164916) + f + global::A.W.A(335) + ex.Message);
                         }
                     }
                 }
@@ -119,7 +119,7 @@ namespace GarroNex
             {
                 // Reached for a missing plugin folder as well, since Directory.GetFiles throws
                 // when the directory does not exist; startup then continues with no plugins.
-                Error(A.W.A(165047), ex.Message);
+                Error(global::A.W.A(165047), ex.Message);
             }
 
 
@@ -127,49 +127,49 @@ namespace GarroNex
             List<IGarroNexPlugin> removeplugins = new List<IGarroNexPlugin>();
             // A plugin whose Initialize throws is logged but not added to removeplugins, so it
             // stays in the list without a resource manager.
-            foreach (IGarroNexPlugin pi in btt)
+            foreach (IGarroNexPlugin pi in GarroNexPlugins)
             {
                 try
                 {
-                    if (pi.Initialize(Assembly.GetExecutingAssembly().GetName().Version, btl))
+                    if (pi.Initialize(Assembly.GetExecutingAssembly().GetName().Version, _ControlText))
                         //Pass the garronex resources to the plugin for display of localized text
-                        pi.GarroNexResourceManager = A.B.ResourceManager;
+                        pi.GarroNexResourceManager = global::A.B.ResourceManager;
                     else
                     {
-                        debugLog(A.W.A(164621) + pi.PluginName + A.W.A(165110));
+                        debugLog(global::A.W.A(164621) + pi.PluginName + global::A.W.A(165110));
                         removeplugins.Add(pi);
                     }
                 }
                 catch (Exception ex)
                 {
-                    debugLog(A.W.A(164621) + pi.PluginName + A.W.A(165187) + ex.Message);
+                    debugLog(global::A.W.A(164621) + pi.PluginName + global::A.W.A(165187) + ex.Message);
                 }
             }
             // Removal happens after the loop because changing the list while iterating it with
             // foreach throws.
             foreach (IGarroNexPlugin pi in removeplugins)
-                btt.Remove(pi);
+                GarroNexPlugins.Remove(pi);
 
 
             // Sorting by name sets the order of menu entries and of command matching; a null
             // PluginName on a plugin that passed the load check would throw here.
-            btt.Sort(delegate(IGarroNexPlugin o1, IGarroNexPlugin o2)
+            GarroNexPlugins.Sort(delegate(IGarroNexPlugin o1, IGarroNexPlugin o2)
             {
                 return o1.PluginName.CompareTo(o2.PluginName);
             });
 
 
-            if (btt.Count > 0)
+            if (GarroNexPlugins.Count > 0)
             {
                 pluginsLoaded = true;
-                debugLog(A.W.A(165335));
-                foreach (IGarroNexPlugin pg in btt)
+                debugLog(global::A.W.A(165335));
+                foreach (IGarroNexPlugin pg in GarroNexPlugins)
                 {
-                    debugLog(A.W.A(165438) + pg.PluginName + A.W.A(165451) + pg.PluginVersion + A.W.A(165472) + pg.PluginID);
+                    debugLog(global::A.W.A(165438) + pg.PluginName + global::A.W.A(165451) + pg.PluginVersion + global::A.W.A(165472) + pg.PluginID);
                 }
             }
             else
-                debugLog(A.W.A(165483));
+                debugLog(global::A.W.A(165483));
 
         }
         public static void UnloadPluginsEx()
@@ -177,29 +177,29 @@ namespace GarroNex
             // Cleared first so menus stop being built from the list while plugins are being
             // closed.
             pluginsLoaded = false;
-            if (btt != null && btt.Count > 0)
+            if (GarroNexPlugins != null && GarroNexPlugins.Count > 0)
             {
                 StringBuilder sberrors = new StringBuilder();
-                foreach (IGarroNexPlugin p in btt)
+                foreach (IGarroNexPlugin p in GarroNexPlugins)
                 {
                     try
                     {
                         p.Close();
-                        debugLog(A.W.A(165548) + p.PluginName);
+                        debugLog(global::A.W.A(165548) + p.PluginName);
                     }
                     catch (System.Exception ex)
                     {
-                        debugLog(A.W.A(165611) + p.PluginName);
-                        sberrors.Append(A.W.A(165698) + p.PluginName + A.W.A(335) + ex.Message);
+                        debugLog(global::A.W.A(165611) + p.PluginName);
+                        sberrors.Append(global::A.W.A(165698) + p.PluginName + global::A.W.A(335) + ex.Message);
                     }
                 }
                 if (sberrors.Length > 0)
                 {
-                    Error(A.W.A(165755), sberrors.ToString());
+                    Error(global::A.W.A(165755), sberrors.ToString());
                 }
                 // The list is cleared even when some Close calls failed, so no plugin is closed
                 // twice.
-                btt.Clear();
+                GarroNexPlugins.Clear();
             }
         }
 
@@ -214,15 +214,15 @@ namespace GarroNex
             PluginRemoveMenu(t);
 
             //Add the main menu object with all plugin items and the command info for the plugin
-            PopupMenuTool mParentMenu = new PopupMenuTool(A.W.A(165822));
-            mParentMenu.SharedProps.AppearancesLarge.Appearance.Image = A.B.Plugin32;
-            mParentMenu.SharedProps.AppearancesSmall.Appearance.Image = A.B.Plugin16;
+            PopupMenuTool mParentMenu = new PopupMenuTool(global::A.W.A(165822));
+            mParentMenu.SharedProps.AppearancesLarge.Appearance.Image = global::A.B.Plugin32;
+            mParentMenu.SharedProps.AppearancesSmall.Appearance.Image = global::A.B.Plugin16;
             mParentMenu.SharedProps.DisplayStyle = ToolDisplayStyle.ImageAndText;
             mParentMenu.SharedProps.Tag = pmod;
 
 
             //Add plugin contents to menu
-            foreach (IGarroNexPlugin pi in btt)
+            foreach (IGarroNexPlugin pi in GarroNexPlugins)
             {
 
                 bool bDisplayPluginCommands = false;
@@ -239,8 +239,8 @@ namespace GarroNex
                 if (!bDisplayPluginCommands)
                     continue;
 
-                debugLog(A.W.A(165845) + pi.PluginName);
-                ButtonTool mPI = new ButtonTool(A.W.A(165908) + pi.PluginID.ToString());
+                debugLog(global::A.W.A(165845) + pi.PluginName);
+                ButtonTool mPI = new ButtonTool(global::A.W.A(165908) + pi.PluginID.ToString());
                 mPI.SharedProps.Caption = pi.PluginName;
                 mPI.SharedProps.DisplayStyle = ToolDisplayStyle.TextOnlyAlways;
                 mPI.SharedProps.AppearancesSmall.Appearance.Image = pi.PluginSmallIcon;
@@ -271,7 +271,7 @@ namespace GarroNex
                     PopupMenuTool tmoe = null;
                     foreach (ToolBase tb in t.Tools)
                     {
-                        if (tb.Key == A.W.A(159469))//Move ext for shortcuts too
+                        if (tb.Key == global::A.W.A(159469))//Move ext for shortcuts too
                         {
                             tmoe = (PopupMenuTool)tb;
                             break;
@@ -290,7 +290,7 @@ namespace GarroNex
             // Plugins cannot run while the trial has expired or the account is locked out.
             if (AyaBizUtils.TrialExpired || AyaBizUtils.LockedOut)
             {
-                DialogResult wtfdr = System.Windows.Forms.MessageBox.Show(/*No trial exe*/A.W.A(165923));
+                DialogResult wtfdr = System.Windows.Forms.MessageBox.Show(/*No trial exe*/global::A.W.A(165923));
                 return;
             }
             #endregion
@@ -298,13 +298,13 @@ namespace GarroNex
             // Taken at click time so the popup opens where the user clicked.
             Point p = System.Windows.Forms.Cursor.Position;
 
-            PopupMenuTool pmtl = new PopupMenuTool(A.W.A(166034));
+            PopupMenuTool pmtl = new PopupMenuTool(global::A.W.A(166034));
             // A separate manager holds the popup, so the option keys never collide with tools on
             // the form's own manager.
             UltraToolbarsManager t = new UltraToolbarsManager();
             t.Tools.Add(pmtl);
 
-            PluginMenuOptionData pmod = (PluginMenuOptionData)e.Tool.ToolbarsManager.Tools[A.W.A(165822)].SharedProps.Tag;
+            PluginMenuOptionData pmod = (PluginMenuOptionData)e.Tool.ToolbarsManager.Tools[global::A.W.A(165822)].SharedProps.Tag;
             pmtl.SharedProps.Tag = pmod;
 
             //Add plugin contents to sub menu
@@ -319,7 +319,7 @@ namespace GarroNex
             // Key is the plugin's ButtonTool key split on '|': index 1 must be the PluginID GUID
             // written by PluginInsertMenu; new Guid throws FormatException if it is not.
             Guid tst = new Guid(keyarr[1]); //0 is "plugin" string ID 1 is the guid
-            foreach (IGarroNexPlugin pluginitem in btt)
+            foreach (IGarroNexPlugin pluginitem in GarroNexPlugins)
             {
                 if (pluginitem.PluginID == tst)
                 {
@@ -344,7 +344,7 @@ namespace GarroNex
             {
                 if (cmditems.Count < 1)
                     return;
-                debugLog(A.W.A(166073) + thepi.PluginName);
+                debugLog(global::A.W.A(166073) + thepi.PluginName);
 
                 foreach (GarroNexPluginMenuItem cmditem in cmditems)
                 {
@@ -358,11 +358,11 @@ namespace GarroNex
                     // The plugin's ToString() is part of the key and is matched later by a
                     // case-insensitive compare, so it must not contain '|' or the option click
                     // will find the wrong part count and do nothing.
-                    string strOptionKey = A.W.A(166148) + thepi.ToString() + A.W.A(166179) + cmditem.CommandKey.Replace('|', ' ') + A.W.A(166179) + thepi.PluginID;//Make sure the ToString method doesn't mess this up
+                    string strOptionKey = global::A.W.A(166148) + thepi.ToString() + global::A.W.A(166179) + cmditem.CommandKey.Replace('|', ' ') + global::A.W.A(166179) + thepi.PluginID;//Make sure the ToString method doesn't mess this up
                     ButtonTool mi = new ButtonTool(strOptionKey);
                     mi.ToolClick += new Infragistics.Win.UltraWinToolbars.ToolClickEventHandler(PluginMenuOptionClick);
                     mi.SharedProps.Caption = cmditem.Display;
-                    debugLog(A.W.A(166182) + cmditem.Display + A.W.A(166237) + mi.Key); ;
+                    debugLog(global::A.W.A(166182) + cmditem.Display + global::A.W.A(166237) + mi.Key); ;
 
                     if (cmditem.MenuItemSmallImage != null)
                         mi.SharedProps.AppearancesSmall.Appearance.Image = cmditem.MenuItemSmallImage;
@@ -376,7 +376,7 @@ namespace GarroNex
                 // The popup needs the same container as the calling manager to be shown over the
                 // form.
                 t.DockWithinContainer = e.Tool.ToolbarsManager.DockWithinContainer;
-                t.ShowPopup(A.W.A(166034), p);
+                t.ShowPopup(global::A.W.A(166034), p);
             }
         }
 
@@ -390,7 +390,7 @@ namespace GarroNex
             {
                 while (ToolsEnumerator.MoveNext())
                 {
-                    if (!ToolsEnumerator.Current.Key.StartsWith(A.W.A(166258)))//pluginMenu key string constant in vars
+                    if (!ToolsEnumerator.Current.Key.StartsWith(global::A.W.A(166258)))//pluginMenu key string constant in vars
                         continue;
                     int i = removelist.Add(ToolsEnumerator.Current);
                 }
@@ -407,10 +407,10 @@ namespace GarroNex
         private static void PluginMenuOptionClick(Object sender, Infragistics.Win.UltraWinToolbars.ToolClickEventArgs e)
         {
 
-            if (!e.Tool.Key.StartsWith(A.W.A(166148)))//OptionPluginTag constant in vars
+            if (!e.Tool.Key.StartsWith(global::A.W.A(166148)))//OptionPluginTag constant in vars
                 return;
 
-            PluginMenuOptionData pmod = (PluginMenuOptionData)e.Tool.ToolbarsManager.Tools[A.W.A(166034)].SharedProps.Tag;//plugin contextmenu key string constant in vars
+            PluginMenuOptionData pmod = (PluginMenuOptionData)e.Tool.ToolbarsManager.Tools[global::A.W.A(166034)].SharedProps.Tag;//plugin contextmenu key string constant in vars
             string[] keyarr = e.Tool.Key.Split(new char[] { '|' });
             // Option keys carry exactly four '|' parts, with index 1 the plugin's ToString() and
             // index 2 the command key; any other shape is ignored. Pipes in the command key are
@@ -429,13 +429,13 @@ namespace GarroNex
             AyaBizUtils.AllowAutomaticMRUOnUpdate = false;
             AyaBizUtils.AllowAutomaticClosedWorkorderStatus = false;
 
-            foreach (IGarroNexPlugin pi in btt)
+            foreach (IGarroNexPlugin pi in GarroNexPlugins)
             {
                 // Matches on ToString() rather than PluginID, so two plugins with the same
                 // ToString() result send the command to whichever sorts first by name.
                 if (pi.ToString().Equals(keyarr[1], StringComparison.InvariantCultureIgnoreCase))
                 {
-                    debugLog(A.W.A(166271) + e.Tool.Key);
+                    debugLog(global::A.W.A(166271) + e.Tool.Key);
 
                     //Send selections
                     if (pmod.bIsSingleObject)
@@ -478,30 +478,30 @@ namespace GarroNex
         /// </summary>
         public static string PluginsList()
         {
-            if (btt == null)
+            if (GarroNexPlugins == null)
                 return String.Empty;
 
-            if (btt.Count < 1)
-                return A.W.A(166310);
+            if (GarroNexPlugins.Count < 1)
+                return global::A.W.A(166310);
 
             StringBuilder sb = new StringBuilder();
-            sb.AppendLine(A.W.A(166347));
+            sb.AppendLine(global::A.W.A(166347));
 
             string tstname = string.Empty;
-            foreach (IGarroNexPlugin pi in btt)
+            foreach (IGarroNexPlugin pi in GarroNexPlugins)
             {
-                sb.Append(A.W.A(162551));
+                sb.Append(global::A.W.A(162551));
                 try
                 {
                     tstname = pi.PluginName;
                     // Each plugin's text is read inside a try, so one faulty plugin shows only its
                     // name and does not stop the listing.
-                    sb.AppendLine(pi.About.Replace(A.W.A(335), A.W.A(21020)) + A.W.A(166380) + pi.PluginVersion);
+                    sb.AppendLine(pi.About.Replace(global::A.W.A(335), global::A.W.A(21020)) + global::A.W.A(166380) + pi.PluginVersion);
                 }
                 catch (Exception ex)
                 {
                     ex.ToString();
-                    sb.AppendLine(tstname + A.W.A(166385));
+                    sb.AppendLine(tstname + global::A.W.A(166385));
                 }
             }
 
@@ -536,9 +536,9 @@ namespace GarroNex
             {
                 // The Lite edition uses a different help base address.
                 if (AyaBizUtils.Lite)
-                    return A.W.A(166440);
+                    return global::A.W.A(166440);
 
-                return A.W.A(166529);
+                return global::A.W.A(166529);
             }
         }
 
@@ -551,29 +551,29 @@ namespace GarroNex
             //and linked object grids like client notes
 
             //First clear any delete button column if already shown
-            if (Grid.DisplayLayout.Bands[0].Columns.Exists(A.W.A(37621)))
+            if (Grid.DisplayLayout.Bands[0].Columns.Exists(global::A.W.A(37621)))
             {
-                Grid.DisplayLayout.Bands[0].Columns.Remove(A.W.A(37621));
+                Grid.DisplayLayout.Bands[0].Columns.Remove(global::A.W.A(37621));
             }
 
 
             //Now add the delete buttons
-            UltraGridColumn btnCol = Grid.DisplayLayout.Bands[0].Columns.Add(A.W.A(37621), "");
-            Grid.DisplayLayout.Bands[0].Columns[A.W.A(37621)].Hidden = false;
-            Grid.DisplayLayout.Bands[0].Columns[A.W.A(37621)].Header.Caption = "";
-            Grid.DisplayLayout.Bands[0].Columns[A.W.A(37621)].Style = ColumnStyle.Button;
+            UltraGridColumn btnCol = Grid.DisplayLayout.Bands[0].Columns.Add(global::A.W.A(37621), "");
+            Grid.DisplayLayout.Bands[0].Columns[global::A.W.A(37621)].Hidden = false;
+            Grid.DisplayLayout.Bands[0].Columns[global::A.W.A(37621)].Header.Caption = "";
+            Grid.DisplayLayout.Bands[0].Columns[global::A.W.A(37621)].Style = Infragistics.Win.UltraWinGrid.ColumnStyle.Button;
 
-            Grid.DisplayLayout.Bands[0].Columns[A.W.A(37621)].CellButtonAppearance.Image = A.B.Delete16;
-            Grid.DisplayLayout.Bands[0].Columns[A.W.A(37621)].CellButtonAppearance.ImageHAlign = Infragistics.Win.HAlign.Center;
-            Grid.DisplayLayout.Bands[0].Columns[A.W.A(37621)].CellButtonAppearance.ImageVAlign = Infragistics.Win.VAlign.Middle;
-            Grid.DisplayLayout.Bands[0].Columns[A.W.A(37621)].Header.Appearance.Image = A.B.Delete16;
-            Grid.DisplayLayout.Bands[0].Columns[A.W.A(37621)].Header.Appearance.ImageHAlign = Infragistics.Win.HAlign.Center;
+            Grid.DisplayLayout.Bands[0].Columns[global::A.W.A(37621)].CellButtonAppearance.Image = global::A.B.Delete16;
+            Grid.DisplayLayout.Bands[0].Columns[global::A.W.A(37621)].CellButtonAppearance.ImageHAlign = Infragistics.Win.HAlign.Center;
+            Grid.DisplayLayout.Bands[0].Columns[global::A.W.A(37621)].CellButtonAppearance.ImageVAlign = Infragistics.Win.VAlign.Middle;
+            Grid.DisplayLayout.Bands[0].Columns[global::A.W.A(37621)].Header.Appearance.Image = global::A.B.Delete16;
+            Grid.DisplayLayout.Bands[0].Columns[global::A.W.A(37621)].Header.Appearance.ImageHAlign = Infragistics.Win.HAlign.Center;
 
             // Width, MinWidth and MaxWidth are all 24 so the column is fixed to the 16-pixel icon
             // plus padding and cannot be resized.
-            Grid.DisplayLayout.Bands[0].Columns[A.W.A(37621)].Width = 24;
-            Grid.DisplayLayout.Bands[0].Columns[A.W.A(37621)].MinWidth = 24;
-            Grid.DisplayLayout.Bands[0].Columns[A.W.A(37621)].MaxWidth = 24;
+            Grid.DisplayLayout.Bands[0].Columns[global::A.W.A(37621)].Width = 24;
+            Grid.DisplayLayout.Bands[0].Columns[global::A.W.A(37621)].MinWidth = 24;
+            Grid.DisplayLayout.Bands[0].Columns[global::A.W.A(37621)].MaxWidth = 24;
             // Lets the band delete rows, so the button can remove rows from the grid.
             Grid.DisplayLayout.Override.AllowDelete = DefaultableBoolean.True;
         }

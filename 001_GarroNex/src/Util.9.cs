@@ -35,7 +35,7 @@ namespace GarroNex
 
             popupTool = new PopupMenuTool("ShowAllSpecialMenu");
             popupTool.SharedProps.Tag = theForm;
-            popupTool.SharedProps.Caption = CurrentLT.GetLocalizedText("Show All");
+            popupTool.SharedProps.Caption = _ControlText.GetLocalizedText("Show All");
             popupTool.SharedProps.DisplayStyle = ToolDisplayStyle.ImageAndText;
 
             ShowAllInsertMenuItem(T, popupTool, "SHOW_ALL_SERVICE", sourceTid);
@@ -69,7 +69,7 @@ namespace GarroNex
             // The "ShowAllLocalize" prefix is the one ShowAllRemoveMenu matches when it clears
             // these buttons.
             b = new ButtonTool("ShowAllLocalize" + menuName);
-            b.SharedProps.Caption = CurrentLT.GetLocalizedText(menuName);
+            b.SharedProps.Caption = _ControlText.GetLocalizedText(menuName);
             b.SharedProps.DisplayStyle = ToolDisplayStyle.ImageAndText;
             // The click handler reads the source type and ID from this tag.
             b.SharedProps.Tag = sourceTid;
@@ -100,13 +100,13 @@ namespace GarroNex
                     // Guid.ToString() gives lowercase hex in 8-4-4-4-12 form, so ToUpper turns
                     // every letter to uppercase before it goes into the criteria text.
                     sCriteria = "SOLDTOCUSTOMERID='" + tid.ID.ToString().ToUpper()+"'";
-                    MAIN.ForceNavPaneTreesUpdate();
-                    MAIN.UltraExplorerBar1.SelectedGroup = MAIN.UltraExplorerBar1.Groups["Service"];
+                    _MainForm.ForceNavPaneTreesUpdate();
+                    _MainForm.UltraExplorerBar1.SelectedGroup = _MainForm.UltraExplorerBar1.Groups["Service"];
                     // The substitute criteria is always set before SetSelectedNavPaneTree, so it
                     // is in place when that call runs.
-                    GridLastViews["Service Orders"].SubstituteCriteria = sCriteria;
-                    MAIN.SetSelectedNavPaneTree("Service", "navMainServiceTree", true);
-                    MAIN.MainServiceTree.Nodes["navMainServiceTree"].Selected = true;
+                    _GridLayouts["Service Orders"].SubstituteCriteria = sCriteria;
+                    _MainForm.SelectServiceNodeToLoad("Service", "navMainServiceTree", true);
+                    _MainForm.MainServiceTree.Nodes["navMainServiceTree"].Selected = true;
                 }
                 else if (tid.RootObjectType == BLL.RootObjectTypes.Unit)
                 {
@@ -122,22 +122,22 @@ namespace GarroNex
                     sb.Append(tid.ID.ToString().ToUpper());
                     sb.Append("'");
                     sb.Append(")");
-                    MAIN.ForceNavPaneTreesUpdate();
-                    GridLastViews["Workorders All"].SubstituteCriteria = sb.ToString();
+                    _MainForm.ForceNavPaneTreesUpdate();
+                    _GridLayouts["Workorders All"].SubstituteCriteria = sb.ToString();
                     bool ret;
-                    ret = MAIN.SetSelectedNavPaneTree("Service", "navMainUnits", true);
-                    MAIN.UltraExplorerBar1.SelectedGroup = MAIN.UltraExplorerBar1.Groups["Service"];
-                    MAIN.MainServiceTree.Nodes["navMainServiceTree"].Nodes["navMainWorkorder"].Nodes["navMainUnits"].Selected = true;
+                    ret = _MainForm.SelectServiceNodeToLoad("Service", "navMainUnits", true);
+                    _MainForm.UltraExplorerBar1.SelectedGroup = _MainForm.UltraExplorerBar1.Groups["Service"];
+                    _MainForm.MainServiceTree.Nodes["navMainServiceTree"].Nodes["navMainWorkorder"].Nodes["navMainUnits"].Selected = true;
                 }
                 else
                 {
                     sCriteria = "UNITID='" + tid.ID.ToString().ToUpper() + "'";
-                    MAIN.ForceNavPaneTreesUpdate();
-                    GridLastViews["Workorders All"].SubstituteCriteria = sCriteria;
+                    _MainForm.ForceNavPaneTreesUpdate();
+                    _GridLayouts["Workorders All"].SubstituteCriteria = sCriteria;
                     bool x;
-                    x = MAIN.SetSelectedNavPaneTree("Service", "navMainWorkorder", true);
-                    MAIN.UltraExplorerBar1.SelectedGroup = MAIN.UltraExplorerBar1.Groups["Service"];
-                    MAIN.MainServiceTree.Nodes["navMainServiceTree"].Nodes["navMainWorkorder"].Selected = true;
+                    x = _MainForm.SelectServiceNodeToLoad("Service", "navMainWorkorder", true);
+                    _MainForm.UltraExplorerBar1.SelectedGroup = _MainForm.UltraExplorerBar1.Groups["Service"];
+                    _MainForm.MainServiceTree.Nodes["navMainServiceTree"].Nodes["navMainWorkorder"].Selected = true;
                 }
             }
             else if (e.Tool.Key.Contains("SHOW_ALL_QUOTES"))
@@ -145,21 +145,21 @@ namespace GarroNex
                 if (tid.RootObjectType == BLL.RootObjectTypes.Client)
                 {
                     sCriteria = "SOLDTOCUSTOMERID='" + tid.ID.ToString().ToUpper() + "'";
-                    MAIN.ForceNavPaneTreesUpdate();
-                    MAIN.UltraExplorerBar1.SelectedGroup = MAIN.UltraExplorerBar1.Groups["Quotes"];
-                    GridLastViews["Quotes"].SubstituteCriteria = sCriteria;
-                    MAIN.SetSelectedNavPaneTree("Quotes", "navMainQuotes", true);
-                    MAIN.MainQuoteTree.Nodes["navMainQuotes"].Selected = true;
+                    _MainForm.ForceNavPaneTreesUpdate();
+                    _MainForm.UltraExplorerBar1.SelectedGroup = _MainForm.UltraExplorerBar1.Groups["Quotes"];
+                    _GridLayouts["Quotes"].SubstituteCriteria = sCriteria;
+                    _MainForm.SelectServiceNodeToLoad("Quotes", "navMainQuotes", true);
+                    _MainForm.MainQuoteTree.Nodes["navMainQuotes"].Selected = true;
                 }
                 else
                 {
                     sCriteria = "UNITID='" + tid.ID.ToString().ToUpper() + "'";
-                    MAIN.ForceNavPaneTreesUpdate();
-                    GridLastViews["Unit Quotes"].SubstituteCriteria = sCriteria;
+                    _MainForm.ForceNavPaneTreesUpdate();
+                    _GridLayouts["Unit Quotes"].SubstituteCriteria = sCriteria;
                     bool ret;
-                    ret = MAIN.SetSelectedNavPaneTree("Quotes", "navMainUnitQuotes", true);
-                    MAIN.UltraExplorerBar1.SelectedGroup = MAIN.UltraExplorerBar1.Groups["Quotes"];
-                    MAIN.MainQuoteTree.Nodes["navMainQuotes"].Nodes["navMainUnitQuotes"].Selected = true;
+                    ret = _MainForm.SelectServiceNodeToLoad("Quotes", "navMainUnitQuotes", true);
+                    _MainForm.UltraExplorerBar1.SelectedGroup = _MainForm.UltraExplorerBar1.Groups["Quotes"];
+                    _MainForm.MainQuoteTree.Nodes["navMainQuotes"].Nodes["navMainUnitQuotes"].Selected = true;
                 }
             }
             else if (e.Tool.Key.Contains("SHOW_ALL_PM"))
@@ -167,22 +167,22 @@ namespace GarroNex
                 if (tid.RootObjectType == BLL.RootObjectTypes.Client)
                 {
                     sCriteria = "SOLDTOCUSTOMERID='" + tid.ID.ToString().ToUpper() + "'";
-                    MAIN.ForceNavPaneTreesUpdate();
-                    MAIN.UltraExplorerBar1.SelectedGroup = MAIN.UltraExplorerBar1.Groups["PM"];
-                    GridLastViews["PMs"].SubstituteCriteria = sCriteria;
+                    _MainForm.ForceNavPaneTreesUpdate();
+                    _MainForm.UltraExplorerBar1.SelectedGroup = _MainForm.UltraExplorerBar1.Groups["PM"];
+                    _GridLayouts["PMs"].SubstituteCriteria = sCriteria;
                     bool ret;
-                    ret = MAIN.SetSelectedNavPaneTree("PM", "navMainPMs", true);
-                    MAIN.MainPMTree.Nodes["navMainPMs"].Selected = true;
+                    ret = _MainForm.SelectServiceNodeToLoad("PM", "navMainPMs", true);
+                    _MainForm.MainPMTree.Nodes["navMainPMs"].Selected = true;
                 }
                 else
                 {
                     sCriteria = "UNITID='" + tid.ID.ToString().ToUpper() + "'";
-                    MAIN.ForceNavPaneTreesUpdate();
-                    GridLastViews["UnitPMs"].SubstituteCriteria = sCriteria;
+                    _MainForm.ForceNavPaneTreesUpdate();
+                    _GridLayouts["UnitPMs"].SubstituteCriteria = sCriteria;
                     bool x;
-                    x = MAIN.SetSelectedNavPaneTree("PM", "navMainUnitPMs", true);
-                    MAIN.UltraExplorerBar1.SelectedGroup = MAIN.UltraExplorerBar1.Groups["PM"];
-                    MAIN.MainPMTree.Nodes["navMainPMs"].Nodes["navMainUnitPMs"].Selected = true;
+                    x = _MainForm.SelectServiceNodeToLoad("PM", "navMainUnitPMs", true);
+                    _MainForm.UltraExplorerBar1.SelectedGroup = _MainForm.UltraExplorerBar1.Groups["PM"];
+                    _MainForm.MainPMTree.Nodes["navMainPMs"].Nodes["navMainUnitPMs"].Selected = true;
                 }
             }
             else if (e.Tool.Key.Contains("SHOW_ALL_INVENTORY"))
@@ -190,15 +190,15 @@ namespace GarroNex
                 if (tid.RootObjectType == BLL.RootObjectTypes.Client)
                 {
                     sCriteria = "WORKORDERITEM.WORKORDERID='" + tid.ID.ToString().ToUpper() + "'";
-                    MAIN.UltraExplorerBar1.SelectedGroup = MAIN.UltraExplorerBar1.Groups["Inventory"];
+                    _MainForm.UltraExplorerBar1.SelectedGroup = _MainForm.UltraExplorerBar1.Groups["Inventory"];
                     // The check-state event is switched off while the item is checked, so its
                     // handler does not run. It is switched back on right after.
-                    MAIN.UltraExplorerBar1.EventManager.SetEnabled(Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarEventIds.ItemCheckStateChanged, false);
-                    MAIN.UltraExplorerBar1.SelectedGroup.Items["Inventory"].Checked = true;
-                    MAIN.UltraExplorerBar1.EventManager.SetEnabled(Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarEventIds.ItemCheckStateChanged, true);
-                    GridLastViews["Inventory by Workorder"].SubstituteCriteria = sCriteria;
+                    _MainForm.UltraExplorerBar1.EventManager.SetEnabled(Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarEventIds.ItemCheckStateChanged, false);
+                    _MainForm.UltraExplorerBar1.SelectedGroup.Items["Inventory"].Checked = true;
+                    _MainForm.UltraExplorerBar1.EventManager.SetEnabled(Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarEventIds.ItemCheckStateChanged, true);
+                    _GridLayouts["Inventory by Workorder"].SubstituteCriteria = sCriteria;
                     bool ret;
-                    ret = MAIN.SetSelectedNavPaneTree("Inventory", "Inventory", true);
+                    ret = _MainForm.SelectServiceNodeToLoad("Inventory", "Inventory", true);
                 }
             }
 
@@ -268,7 +268,7 @@ namespace GarroNex
             //Create an instance of the button
             ButtonTool b;
             b = new ButtonTool("LocalizeHelperTool");
-            b.SharedProps.Caption = CurrentLT.GetLocalizedText("Localization");
+            b.SharedProps.Caption = _ControlText.GetLocalizedText("Localization");
             b.SharedProps.DisplayStyle = ToolDisplayStyle.ImageAndText;
             // The form name is used as the dictionary key when the button is clicked.
             b.SharedProps.Tag = theForm.Name;

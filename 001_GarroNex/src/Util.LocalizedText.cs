@@ -38,7 +38,7 @@ namespace GarroNex
             this.helpProvider1.HelpNamespace = Util.BaseHelpUrl + @"LocalizationHelp.html";
 
             this.Icon = A.B.Localization16icon;
-            Text = Util.btl.GetLocalizedText(@"222－GarroNex Localization Helper") + " v" + User.CurrentUserLanguage;
+            Text = Util._ControlText.GetLocalizedText(@"222－GarroNex Localization Helper") + " v" + User.CurrentUserLanguage;
 
             dataGridView1.DataSource = liLocalizeHelperItem;
             dataGridView1.Columns["previous"].DefaultCellStyle.ForeColor = SystemColors.GrayText;
@@ -78,7 +78,7 @@ namespace GarroNex
                     }
                 }
                 lts.Save();
-                Util.btl = LocalizedTextTable.Load(this.CurrentLanguage);
+                Util._ControlText = LocalizedTextTable.Load(this.CurrentLanguage);
             }
         }
 
@@ -157,7 +157,7 @@ namespace GarroNex
             public LocalizeHelperItem(string Key)
             {
                 this.key = Key;
-                this.previous = this.current = Util.btl.GetLocalizedText(Key);
+                this.previous = this.current = Util._ControlText.GetLocalizedText(Key);
             }
 
             [Browsable(false)]

@@ -15,7 +15,6 @@ using System.Data.SqlTypes;
 using log4net;
 
 using GARRATO.GarroNex.BLL;
-using GARRATO.UI;
 
 using Infragistics.Win;
 using Infragistics.Win.UltraWinGrid;

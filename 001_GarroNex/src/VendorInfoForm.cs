@@ -937,7 +937,7 @@ namespace GarroNex
 			// binding touches _Vendor.
 			if (AyaBizUtils.Right(Globals.sVendors) < SecurityLevels.ReadOnly)
 			{
-				MessageBox.Show(string.Format(Util.btl.GetLocalizedText("Sorry you do not have the required privilege to access $1"), Util.btl.GetLocalizedText("Vendors")));
+				MessageBox.Show(string.Format(Util._ControlText.GetLocalizedText("Sorry you do not have the required privilege to access $1"), Util._ControlText.GetLocalizedText("Vendors")));
 				this.Close();
 				return;
 			}
@@ -1091,28 +1091,28 @@ namespace GarroNex
 			{
 				case "toolViewMode":
 					{
-						ultraDropDownButton1.Text = Util.btl.GetLocalizedText("Edit web address");
+						ultraDropDownButton1.Text = Util._ControlText.GetLocalizedText("Edit web address");
 						txtGoToAddress.Visible = true;
 						this.txtGoToAddressText.Visible = false;
 						break;
 					}
 				case "toolDesignMode":
 					{
-						ultraDropDownButton1.Text = Util.btl.GetLocalizedText("Show website");
+						ultraDropDownButton1.Text = Util._ControlText.GetLocalizedText("Show website");
 						txtGoToAddress.Visible = false;
 						this.txtGoToAddressText.Visible = true;
 						break;
 					}
 				case "toolShowEmptyValues":
 					{
-						ultraDropDownButton2.Text = Util.btl.GetLocalizedText("Edit email address");
+						ultraDropDownButton2.Text = Util._ControlText.GetLocalizedText("Edit email address");
 						this.txtMailToAddress.Visible = true;
 						this.txtNotes.Visible = false;
 						break;
 					}
 				case "toolPanelToLeft":
 					{
-						ultraDropDownButton2.Text = Util.btl.GetLocalizedText("Show email address");
+						ultraDropDownButton2.Text = Util._ControlText.GetLocalizedText("Show email address");
 						this.txtMailToAddress.Visible = false;
 						this.txtNotes.Visible = true;
 						break;
@@ -1544,36 +1544,36 @@ namespace GarroNex
 			{
 				case VendorTypes.Unknown:
 					{
-						cboType.Items.Add(VendorTypes.Supplier, Util.btl.GetLocalizedText("Supplier"));
-						cboType.Items.Add(VendorTypes.Dealer, Util.btl.GetLocalizedText("Dealer"));
-						cboType.Items.Add(VendorTypes.Manufacturer, Util.btl.GetLocalizedText("Manufacturer"));
-						cboType.Items.Add(VendorTypes.Sales, Util.btl.GetLocalizedText("Sales"));
-						cboType.Items.Add(VendorTypes.Other, Util.btl.GetLocalizedText("Other"));
+						cboType.Items.Add(VendorTypes.Supplier, Util._ControlText.GetLocalizedText("Supplier"));
+						cboType.Items.Add(VendorTypes.Dealer, Util._ControlText.GetLocalizedText("Dealer"));
+						cboType.Items.Add(VendorTypes.Manufacturer, Util._ControlText.GetLocalizedText("Manufacturer"));
+						cboType.Items.Add(VendorTypes.Sales, Util._ControlText.GetLocalizedText("Sales"));
+						cboType.Items.Add(VendorTypes.Other, Util._ControlText.GetLocalizedText("Other"));
 						break;
 					}
 				case VendorTypes.Supplier:
 					{
-						cboType.Items.Add(VendorTypes.Supplier, Util.btl.GetLocalizedText("Supplier"));
+						cboType.Items.Add(VendorTypes.Supplier, Util._ControlText.GetLocalizedText("Supplier"));
 						break;
 					}
 				case VendorTypes.Dealer:
 					{
-						cboType.Items.Add(VendorTypes.Dealer, Util.btl.GetLocalizedText("Dealer"));
+						cboType.Items.Add(VendorTypes.Dealer, Util._ControlText.GetLocalizedText("Dealer"));
 						break;
 					}
 				case VendorTypes.Manufacturer:
 					{
-						cboType.Items.Add(VendorTypes.Manufacturer, Util.btl.GetLocalizedText("Manufacturer"));
+						cboType.Items.Add(VendorTypes.Manufacturer, Util._ControlText.GetLocalizedText("Manufacturer"));
 						break;
 					}
 				case VendorTypes.Sales:
 					{
-						cboType.Items.Add(VendorTypes.Sales, Util.btl.GetLocalizedText("Sales"));
+						cboType.Items.Add(VendorTypes.Sales, Util._ControlText.GetLocalizedText("Sales"));
 						break;
 					}
 				case VendorTypes.Other:
 					{
-						cboType.Items.Add(VendorTypes.Other, Util.btl.GetLocalizedText("Other"));
+						cboType.Items.Add(VendorTypes.Other, Util._ControlText.GetLocalizedText("Other"));
 						break;
 					}
 

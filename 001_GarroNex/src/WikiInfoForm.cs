@@ -867,7 +867,7 @@ namespace GarroNex
                     //close the form 
                     if (!GARRATO.GarroNex.BLL.WikiPage.ShowWikiLink(_Page.ExactRootObjectType, _Page.RootObjectID))
                     {
-                        DialogResult R = MessageBox.Show(string.Format(Util.btl.GetLocalizedText(A.W.A(51166)), Util.btl.GetLocalizedText(A.W.A(51239))));
+                        DialogResult R = MessageBox.Show(string.Format(Util._ControlText.GetLocalizedText(A.W.A(51166)), Util._ControlText.GetLocalizedText(A.W.A(51239))));
                         this.Close();
                         return;
                     }
@@ -877,7 +877,7 @@ namespace GarroNex
 
                 EnableControlsAccordingToRights();
 
-                this.Text = Util.btl.GetLocalizedText(A.W.A(51239)) + A.W.A(9762) + GARRATO.GarroNex.BLL.NameFetcher.GetItem(new TypeAndID(_Page.ExactRootObjectType, _Page.RootObjectID)).RecordName;
+                this.Text = Util._ControlText.GetLocalizedText(A.W.A(51239)) + A.W.A(9762) + GARRATO.GarroNex.BLL.NameFetcher.GetItem(new TypeAndID(_Page.ExactRootObjectType, _Page.RootObjectID)).RecordName;
 
                 // After load, links are formatted at once. Modified is cleared afterwards so the
                 // conversion and link marking do not count as user edits.
@@ -1713,7 +1713,7 @@ namespace GarroNex
                 Match m = AyaBizUtils.rxAyaWOLinks.Match(e.LinkText);
                 Cursor.Current = Cursors.WaitCursor;
                 Guid guid = Guid.Empty;
-                String WOLabel = Util.btl.GetLocalizedText(A.W.A(36365));
+                String WOLabel = Util._ControlText.GetLocalizedText(A.W.A(36365));
                 WorkorderTypes WOtype = WorkorderTypes.WorkOrder;
                 // Group 1 chooses the work-order type and group 2 holds the visible number.
                 // Anything not listed is treated as an ordinary work order.
@@ -1721,12 +1721,12 @@ namespace GarroNex
                 if (WOURLMarker == A.W.A(51647))
                 {
                     WOtype = WorkorderTypes.Estimate;
-                    WOLabel = Util.btl.GetLocalizedText(A.W.A(36467));
+                    WOLabel = Util._ControlText.GetLocalizedText(A.W.A(36467));
                 }
                 else if (WOURLMarker == A.W.A(51660))
                 {
                     WOtype = WorkorderTypes.InternalMaintenance;
-                    WOLabel = Util.btl.GetLocalizedText(A.W.A(36402));
+                    WOLabel = Util._ControlText.GetLocalizedText(A.W.A(36402));
                 }
 
                 guid = WorkorderInternalIDFetcher.GetItem(m.Groups[2].Value, WOtype);
@@ -1743,7 +1743,7 @@ namespace GarroNex
 
                 //If there was an error or the searched for URL digit
                 //wasn't found as a WO then report the error.
-                MessageBox.Show(string.Format(Util.btl.GetLocalizedText(A.W.A(51667)), m.Groups[2].Value), WOLabel, MessageBoxButtons.OK, MessageBoxIcon.Information);
+                MessageBox.Show(string.Format(Util._ControlText.GetLocalizedText(A.W.A(51667)), m.Groups[2].Value), WOLabel, MessageBoxButtons.OK, MessageBoxIcon.Information);
             }
             else
             {

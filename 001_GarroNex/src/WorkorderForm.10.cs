@@ -43,13 +43,13 @@ namespace GarroNex
 			caq.DisplayLayout.Bands[0].Columns["Received"].CellActivation = Activation.NoEdit;
 			caq.DisplayLayout.Bands[0].Columns["Closed"].Hidden = false;
 
-			caq.DisplayLayout.Bands[0].Columns["Description"].Header.Caption = Util.btl.GetLocalizedText("WorkorderItemPartRequest.Label.Description");
+			caq.DisplayLayout.Bands[0].Columns["Description"].Header.Caption = Util._ControlText.GetLocalizedText("WorkorderItemPartRequest.Label.Description");
 			caq.DisplayLayout.Bands[0].Columns["Description"].Hidden = false;
 			caq.DisplayLayout.Bands[0].Columns["Description"].CellActivation = Activation.NoEdit;
-			caq.DisplayLayout.Bands[0].Columns["Notes"].Header.Caption = Util.btl.GetLocalizedText("WorkorderItemPartRequest.Label.Notes");
+			caq.DisplayLayout.Bands[0].Columns["Notes"].Header.Caption = Util._ControlText.GetLocalizedText("WorkorderItemPartRequest.Label.Notes");
 			caq.DisplayLayout.Bands[0].Columns["Notes"].Hidden = false;
 			caq.DisplayLayout.Bands[0].Columns["Notes"].CellActivation = Activation.NoEdit;
-			caq.DisplayLayout.Bands[0].Columns["Edit"].Header.Caption = Util.btl.GetLocalizedText("UI.Command.Edit");
+			caq.DisplayLayout.Bands[0].Columns["Edit"].Header.Caption = Util._ControlText.GetLocalizedText("UI.Command.Edit");
 			caq.DisplayLayout.Bands[0].Columns["Edit"].Hidden = false;
 			caq.DisplayLayout.Bands[0].Columns["Edit"].Style = ColumnStyle.Button;
 
@@ -309,13 +309,13 @@ namespace GarroNex
 
 			//value list Rate
 			ValueList rates = cav.DisplayLayout.ValueLists.Add("LoanItemRates");
-			rates.ValueListItems.Add((object)GARRATO.GarroNex.BLL.LoanItemRates.None, Util.btl.GetLocalizedText("LoanItem.Label.RateNone"));
-			rates.ValueListItems.Add((object)GARRATO.GarroNex.BLL.LoanItemRates.Hours, Util.btl.GetLocalizedText("LoanItem.Label.RateHour"));
-			rates.ValueListItems.Add((object)GARRATO.GarroNex.BLL.LoanItemRates.HalfDays, Util.btl.GetLocalizedText("LoanItem.Label.RateHalfDay"));
-			rates.ValueListItems.Add((object)GARRATO.GarroNex.BLL.LoanItemRates.Days, Util.btl.GetLocalizedText("LoanItem.Label.RateDay"));
-			rates.ValueListItems.Add((object)GARRATO.GarroNex.BLL.LoanItemRates.Weeks, Util.btl.GetLocalizedText("LoanItem.Label.RateWeek"));
-			rates.ValueListItems.Add((object)GARRATO.GarroNex.BLL.LoanItemRates.Months, Util.btl.GetLocalizedText("LoanItem.Label.RateMonth"));
-			rates.ValueListItems.Add((object)GARRATO.GarroNex.BLL.LoanItemRates.Years, Util.btl.GetLocalizedText("LoanItem.Label.RateYear"));
+			rates.ValueListItems.Add((object)GARRATO.GarroNex.BLL.LoanItemRates.None, Util._ControlText.GetLocalizedText("LoanItem.Label.RateNone"));
+			rates.ValueListItems.Add((object)GARRATO.GarroNex.BLL.LoanItemRates.Hours, Util._ControlText.GetLocalizedText("LoanItem.Label.RateHour"));
+			rates.ValueListItems.Add((object)GARRATO.GarroNex.BLL.LoanItemRates.HalfDays, Util._ControlText.GetLocalizedText("LoanItem.Label.RateHalfDay"));
+			rates.ValueListItems.Add((object)GARRATO.GarroNex.BLL.LoanItemRates.Days, Util._ControlText.GetLocalizedText("LoanItem.Label.RateDay"));
+			rates.ValueListItems.Add((object)GARRATO.GarroNex.BLL.LoanItemRates.Weeks, Util._ControlText.GetLocalizedText("LoanItem.Label.RateWeek"));
+			rates.ValueListItems.Add((object)GARRATO.GarroNex.BLL.LoanItemRates.Months, Util._ControlText.GetLocalizedText("LoanItem.Label.RateMonth"));
+			rates.ValueListItems.Add((object)GARRATO.GarroNex.BLL.LoanItemRates.Years, Util._ControlText.GetLocalizedText("LoanItem.Label.RateYear"));
 			cav.DisplayLayout.Bands[0].Columns["Rate"].ValueList = (IValueList)cav.DisplayLayout.ValueLists["LoanItemRates"];
 			cav.DisplayLayout.Bands[0].Columns["Rate"].Style = ColumnStyle.DropDownValidate;
 			cav.DisplayLayout.Bands[0].Columns["Rate"].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;

@@ -417,7 +417,7 @@ namespace GarroNex
 			// does not decide where they appear.
 			if(includeQuotes)
 			{
-				string quoteDecorator = Util.btl.GetLocalizedText(A.W.A(36467));
+				string quoteDecorator = Util._ControlText.GetLocalizedText(A.W.A(36467));
 				this.quoteList = GARRATO.GarroNex.BLL.WorkorderQuotePickList.GetListByClient(clientID);
 				foreach(GARRATO.GarroNex.BLL.WorkorderQuotePickList.WorkorderQuotePickListInfo info in this.quoteList)
 				{

@@ -331,23 +331,23 @@ namespace GarroNex
               Util.FillGZComboBoxWithNameIDList(global::A.W.A(36327), cbm, true, cdn.WorkorderPreventiveMaintenance.WorkorderStatusID, false);
               // These unit lists are built with Add each time, so calling this twice would list
               // every unit twice. cbb has no Hours entry, while cbe has one.
-              Infragistics.Win.ValueListItem iDays = cbb.Items.Add(AyaUnitsOfTime.Days, Util.btl.GetLocalizedText(global::A.W.A(92798)));
-              Infragistics.Win.ValueListItem iWeeks = cbb.Items.Add(AyaUnitsOfTime.Weeks, Util.btl.GetLocalizedText(global::A.W.A(92845)));
-              cbb.Items.Add(AyaUnitsOfTime.Months, Util.btl.GetLocalizedText(global::A.W.A(92890)));
-              Infragistics.Win.ValueListItem iYears = cbb.Items.Add(AyaUnitsOfTime.Years, Util.btl.GetLocalizedText(global::A.W.A(92939)));
-              Infragistics.Win.ValueListItem iHours = cbe.Items.Add(AyaUnitsOfTime.Hours, Util.btl.GetLocalizedText(global::A.W.A(92747)));
-              cbe.Items.Add(AyaUnitsOfTime.Days, Util.btl.GetLocalizedText(global::A.W.A(92798)));
-              cbe.Items.Add(AyaUnitsOfTime.Weeks, Util.btl.GetLocalizedText(global::A.W.A(92845)));
-              Infragistics.Win.ValueListItem iMonths = cbe.Items.Add(AyaUnitsOfTime.Months, Util.btl.GetLocalizedText(global::A.W.A(92890)));
-              Infragistics.Win.ValueListItem iyears = cbe.Items.Add(AyaUnitsOfTime.Years, Util.btl.GetLocalizedText(global::A.W.A(92939)));
-              Infragistics.Win.ValueListItem iSun = cbh.Items.Add(AyaDayOfWeek.Sun, Util.btl.GetLocalizedText(global::A.W.A(92402)));
-              Infragistics.Win.ValueListItem Imon = cbh.Items.Add(AyaDayOfWeek.Mon, Util.btl.GetLocalizedText(global::A.W.A(92435)));
-              Infragistics.Win.ValueListItem iTue = cbh.Items.Add(AyaDayOfWeek.Tue, Util.btl.GetLocalizedText(global::A.W.A(92474)));
-              Infragistics.Win.ValueListItem iWed = cbh.Items.Add(AyaDayOfWeek.Wed, Util.btl.GetLocalizedText(global::A.W.A(92515)));
-              Infragistics.Win.ValueListItem iThur = cbh.Items.Add(AyaDayOfWeek.Thur, Util.btl.GetLocalizedText(global::A.W.A(92560)));
-              Infragistics.Win.ValueListItem iFri = cbh.Items.Add(AyaDayOfWeek.Fri, Util.btl.GetLocalizedText(global::A.W.A(92603)));
-              Infragistics.Win.ValueListItem iSat = cbh.Items.Add(AyaDayOfWeek.Sat, Util.btl.GetLocalizedText(global::A.W.A(92642)));
-              Infragistics.Win.ValueListItem iMNth = cbh.Items.Add(AyaDayOfWeek.Mnth, Util.btl.GetLocalizedText(global::A.W.A(92685)));
+              Infragistics.Win.ValueListItem iDays = cbb.Items.Add(AyaUnitsOfTime.Days, Util._ControlText.GetLocalizedText(global::A.W.A(92798)));
+              Infragistics.Win.ValueListItem iWeeks = cbb.Items.Add(AyaUnitsOfTime.Weeks, Util._ControlText.GetLocalizedText(global::A.W.A(92845)));
+              cbb.Items.Add(AyaUnitsOfTime.Months, Util._ControlText.GetLocalizedText(global::A.W.A(92890)));
+              Infragistics.Win.ValueListItem iYears = cbb.Items.Add(AyaUnitsOfTime.Years, Util._ControlText.GetLocalizedText(global::A.W.A(92939)));
+              Infragistics.Win.ValueListItem iHours = cbe.Items.Add(AyaUnitsOfTime.Hours, Util._ControlText.GetLocalizedText(global::A.W.A(92747)));
+              cbe.Items.Add(AyaUnitsOfTime.Days, Util._ControlText.GetLocalizedText(global::A.W.A(92798)));
+              cbe.Items.Add(AyaUnitsOfTime.Weeks, Util._ControlText.GetLocalizedText(global::A.W.A(92845)));
+              Infragistics.Win.ValueListItem iMonths = cbe.Items.Add(AyaUnitsOfTime.Months, Util._ControlText.GetLocalizedText(global::A.W.A(92890)));
+              Infragistics.Win.ValueListItem iyears = cbe.Items.Add(AyaUnitsOfTime.Years, Util._ControlText.GetLocalizedText(global::A.W.A(92939)));
+              Infragistics.Win.ValueListItem iSun = cbh.Items.Add(AyaDayOfWeek.Sun, Util._ControlText.GetLocalizedText(global::A.W.A(92402)));
+              Infragistics.Win.ValueListItem Imon = cbh.Items.Add(AyaDayOfWeek.Mon, Util._ControlText.GetLocalizedText(global::A.W.A(92435)));
+              Infragistics.Win.ValueListItem iTue = cbh.Items.Add(AyaDayOfWeek.Tue, Util._ControlText.GetLocalizedText(global::A.W.A(92474)));
+              Infragistics.Win.ValueListItem iWed = cbh.Items.Add(AyaDayOfWeek.Wed, Util._ControlText.GetLocalizedText(global::A.W.A(92515)));
+              Infragistics.Win.ValueListItem iThur = cbh.Items.Add(AyaDayOfWeek.Thur, Util._ControlText.GetLocalizedText(global::A.W.A(92560)));
+              Infragistics.Win.ValueListItem iFri = cbh.Items.Add(AyaDayOfWeek.Fri, Util._ControlText.GetLocalizedText(global::A.W.A(92603)));
+              Infragistics.Win.ValueListItem iSat = cbh.Items.Add(AyaDayOfWeek.Sat, Util._ControlText.GetLocalizedText(global::A.W.A(92642)));
+              Infragistics.Win.ValueListItem iMNth = cbh.Items.Add(AyaDayOfWeek.Mnth, Util._ControlText.GetLocalizedText(global::A.W.A(92685)));
               break;
 
             case WorkorderTypes.Quote:
@@ -364,12 +364,12 @@ namespace GarroNex
               
               // Quote statuses are added in a fixed order and the enum value is stored as each
               // item's data value.
-              Infragistics.Win.ValueListItem iWaiting = caw.Items.Add(WorkorderQuoteStatusTypes.Awaiting, Util.btl.GetLocalizedText(global::A.W.A(95065)));
-              caw.Items.Add(WorkorderQuoteStatusTypes.Converted, Util.btl.GetLocalizedText(global::A.W.A(95144)));
-              Infragistics.Win.ValueListItem iWon = caw.Items.Add(WorkorderQuoteStatusTypes.Won, Util.btl.GetLocalizedText(global::A.W.A(95229)));
-              Infragistics.Win.ValueListItem iLost = caw.Items.Add(WorkorderQuoteStatusTypes.Lost, Util.btl.GetLocalizedText(global::A.W.A(95314)));
-              Infragistics.Win.ValueListItem iPending = caw.Items.Add(WorkorderQuoteStatusTypes.Pending, Util.btl.GetLocalizedText(global::A.W.A(95397)));
-              Infragistics.Win.ValueListItem iExpired = caw.Items.Add(WorkorderQuoteStatusTypes.Expired, Util.btl.GetLocalizedText(global::A.W.A(95468)));
+              Infragistics.Win.ValueListItem iWaiting = caw.Items.Add(WorkorderQuoteStatusTypes.Awaiting, Util._ControlText.GetLocalizedText(global::A.W.A(95065)));
+              caw.Items.Add(WorkorderQuoteStatusTypes.Converted, Util._ControlText.GetLocalizedText(global::A.W.A(95144)));
+              Infragistics.Win.ValueListItem iWon = caw.Items.Add(WorkorderQuoteStatusTypes.Won, Util._ControlText.GetLocalizedText(global::A.W.A(95229)));
+              Infragistics.Win.ValueListItem iLost = caw.Items.Add(WorkorderQuoteStatusTypes.Lost, Util._ControlText.GetLocalizedText(global::A.W.A(95314)));
+              Infragistics.Win.ValueListItem iPending = caw.Items.Add(WorkorderQuoteStatusTypes.Pending, Util._ControlText.GetLocalizedText(global::A.W.A(95397)));
+              Infragistics.Win.ValueListItem iExpired = caw.Items.Add(WorkorderQuoteStatusTypes.Expired, Util._ControlText.GetLocalizedText(global::A.W.A(95468)));
               break;
           }
         }

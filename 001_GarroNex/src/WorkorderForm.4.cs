@@ -50,7 +50,7 @@ namespace GarroNex
         {
             if (((GARRATO.GarroNex.BLL.WorkorderItem)e.Rows[0].ListObject).HasPartRequestsOnOrder)
             {
-                MessageBox.Show(Util.btl.GetLocalizedText("WorkorderItem.Label.Error.HasPartRequestsOnOrder"), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
+                MessageBox.Show(Util._ControlText.GetLocalizedText("WorkorderItem.Label.Error.HasPartRequestsOnOrder"), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
                 e.Cancel = true;
                 return;
             }
@@ -58,7 +58,7 @@ namespace GarroNex
             //a workorder must keep at least one item
             if (bxp.Rows.Count < 2)
             {
-                string sMessage = Util.btl.GetLocalizedText("WorkorderItem.Label.Error.LastItem");
+                string sMessage = Util._ControlText.GetLocalizedText("WorkorderItem.Label.Error.LastItem");
                 MessageBox.Show(sMessage, "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
                 e.Cancel = true;
                 return;
@@ -374,7 +374,7 @@ namespace GarroNex
                 if ((Guid)e.Row.Cells["ServiceBankID"].Value == Guid.Empty)
                 {
                     //not banked yet
-                    e.Row.Cells["_linkbankimage"].Appearance.Image = Resource.BankedServiceNew16;
+                    e.Row.Cells["_linkbankimage"].Appearance.Image = global::GarroNex.Properties.Resources.BankedServiceNew16;
                     // The bank button becomes usable only on a saved row with no unsaved changes.
                     // New or changed rows get NoEdit.
                     if (!((CSLA.BusinessBase)e.Row.ListObject).IsDirty && !((CSLA.BusinessBase)e.Row.ListObject).IsNew)
@@ -419,7 +419,7 @@ namespace GarroNex
                 grid.DisplayLayout.Bands[0].Columns.Add("_linkbankimage", "");
                 grid.DisplayLayout.Bands[0].Columns["_linkbankimage"].Header.Caption = "";
                 grid.DisplayLayout.Bands[0].Columns["_linkbankimage"].Style = Infragistics.Win.UltraWinGrid.ColumnStyle.Button;
-                grid.DisplayLayout.Bands[0].Columns["_linkbankimage"].Header.Appearance.Image = Resource.BankedServiceNew16;
+                grid.DisplayLayout.Bands[0].Columns["_linkbankimage"].Header.Appearance.Image = global::GarroNex.Properties.Resources.BankedServiceNew16;
                 grid.DisplayLayout.Bands[0].Columns["_linkbankimage"].Header.Appearance.ImageHAlign = HAlign.Center;
                 // Width, MinWidth and MaxWidth are all 24, so the icon column cannot be resized.
                 grid.DisplayLayout.Bands[0].Columns["_linkbankimage"].Width = 24;

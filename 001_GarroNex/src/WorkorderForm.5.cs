@@ -77,7 +77,7 @@ namespace GarroNex
 
 				// The item's hours and the rate charge are banked against the suggested bank, with
 				// the service number as the description.
-				cdj.Labors[e.Cell.Row.Cells[UltraGridUtil.grcID].Value.ToString()].ApplyToServiceBank(suggestedbank, currency, Util.btl.GetLocalizedText("on service") + " #" + cdn.WorkorderService.ServiceNumber.ToString());
+				cdj.Labors[e.Cell.Row.Cells[UltraGridUtil.grcID].Value.ToString()].ApplyToServiceBank(suggestedbank, currency, Util._ControlText.GetLocalizedText("on service") + " #" + cdn.WorkorderService.ServiceNumber.ToString());
 				//set it up
 				e.Cell.Row.Activation = Activation.ActivateOnly;
 				e.Cell.Activation = Activation.NoEdit;
@@ -146,7 +146,7 @@ namespace GarroNex
 				if (BankServicePrompt(suggestedbank, expense, (decimal)e.Cell.Row.Cells[UltraGridUtil.grthours].Value) != DialogResult.Yes)
 					return;
 				// Travel rows are found in cdj.Travels by the id stored in the row's id cell.
-				cdj.Travels[e.Cell.Row.Cells[UltraGridUtil.grcID].Value.ToString()].ApplyToServiceBank(suggestedbank, expense, Util.btl.GetLocalizedText("on service") + " #" + cdn.WorkorderService.ServiceNumber.ToString());
+				cdj.Travels[e.Cell.Row.Cells[UltraGridUtil.grcID].Value.ToString()].ApplyToServiceBank(suggestedbank, expense, Util._ControlText.GetLocalizedText("on service") + " #" + cdn.WorkorderService.ServiceNumber.ToString());
 				//set it up
 				e.Cell.Row.Activation = Activation.ActivateOnly;
 				e.Cell.Activation = Activation.NoEdit;
@@ -172,7 +172,7 @@ namespace GarroNex
 			ServiceBankCurrentBalanceFetcher sbfb = ServiceBankCurrentBalanceFetcher.GetItem(tid.ID, tid.RootObjectType);
 			// The third argument is passed as 1; the charge and hours are what get shown as the
 			// proposed change to the balance.
-			string desc = sbfb.DisplayProposedBalances(currency, hours, 1) + Environment.NewLine + Environment.NewLine + Util.btl.GetLocalizedText("bank service prompt");
+			string desc = sbfb.DisplayProposedBalances(currency, hours, 1) + Environment.NewLine + Environment.NewLine + Util._ControlText.GetLocalizedText("bank service prompt");
 
 			MessageBoxIcon iconmboxIcon = MessageBoxIcon.Asterisk;
 			// The proposed balance text marks a problem with "!!!", so the icon turns to a warning
@@ -414,7 +414,7 @@ namespace GarroNex
 				if ((System.Guid)e.Row.Cells[UltraGridUtil.grcbanktransactionid].Value == System.Guid.Empty)
 				{
 					//Not banked yet, only saved items can be banked
-					e.Row.Cells[UltraGridUtil.grcst].Appearance.Image = Resource.BankedServiceNew16;
+					e.Row.Cells[UltraGridUtil.grcst].Appearance.Image = global::GarroNex.Properties.Resources.BankedServiceNew16;
 					// Banking is offered only for rows already saved; new or edited rows keep the
 					// bank button disabled until they are saved.
 					if (!((CSLA.BusinessBase)e.Row.ListObject).IsDirty && !((CSLA.BusinessBase)e.Row.ListObject).IsNew)

@@ -67,11 +67,11 @@ namespace GarroNex
                 byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("600F57296C8A324ECBF7B5FB")].CellActivation = Activation.NoEdit;
                 if (cdn.FromQuoteID != Guid.Empty)
                 {
-                    byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("600F57296C8A324ECBF7B5FB")].Header.Caption = Util.btl.GetLocalizedText(GarroNex.Util.A.L("8482714017D6D4Af2BC66CD86CC9ECFC"));
+                    byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("600F57296C8A324ECBF7B5FB")].Header.Caption = Util._ControlText.GetLocalizedText(GarroNex.Util.A.L("8482714017D6D4Af2BC66CD86CC9ECFC"));
                 }
                 else
                 {
-                    byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("600F57296C8A324ECBF7B5FB")].Header.Caption = Util.btl.GetLocalizedText(GarroNex.Util.A.L("F1C48469F9C33C1E2D3B6E3D44749D47"));
+                    byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("600F57296C8A324ECBF7B5FB")].Header.Caption = Util._ControlText.GetLocalizedText(GarroNex.Util.A.L("F1C48469F9C33C1E2D3B6E3D44749D47"));
                 }
             }
             byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("5FEDA913E84265A52DB00A53")].Hidden = false;
@@ -98,13 +98,13 @@ namespace GarroNex
             //unbound column for entering a part by its UPC
             if (byy.DisplayLayout.Bands[0].Columns.Exists(GarroNex.Util.A.L("D830B8771FDE5D8E09CA158A")))
             {
-                byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("D830B8771FDE5D8E09CA158A")].Header.Caption = Util.btl.GetLocalizedText(GarroNex.Util.A.L("D7224B33BA1C4E84030F72AF"));
+                byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("D830B8771FDE5D8E09CA158A")].Header.Caption = Util._ControlText.GetLocalizedText(GarroNex.Util.A.L("D7224B33BA1C4E84030F72AF"));
             }
             else
             {
                 // The scan column is unbound. It is added only when absent because the layout can
                 // be restored with it already present, and adding a key twice would fail.
-                Infragistics.Win.UltraWinGrid.UltraGridColumn parentcolumn = byy.DisplayLayout.Bands[0].Columns.Add(GarroNex.Util.A.L("D830B8771FDE5D8E09CA158A"), Util.btl.GetLocalizedText(GarroNex.Util.A.L("D7224B33BA1C4E84030F72AF")));
+                Infragistics.Win.UltraWinGrid.UltraGridColumn parentcolumn = byy.DisplayLayout.Bands[0].Columns.Add(GarroNex.Util.A.L("D830B8771FDE5D8E09CA158A"), Util._ControlText.GetLocalizedText(GarroNex.Util.A.L("D7224B33BA1C4E84030F72AF")));
             }
             byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("D830B8771FDE5D8E09CA158A")].DataType = typeof(string);
             byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("D830B8771FDE5D8E09CA158A")].Hidden = false;
@@ -420,7 +420,7 @@ namespace GarroNex
 
                     if (!foundItem)
                     {
-                        System.Windows.Forms.DialogResult dlgResult = MessageBox.Show(Util.btl.GetLocalizedText(GarroNex.Util.A.L("DA89010D1640F31FB85028FAA41078FB"))); //Messagebox text could not locate part in database with this UPC
+                        System.Windows.Forms.DialogResult dlgResult = MessageBox.Show(Util._ControlText.GetLocalizedText(GarroNex.Util.A.L("DA89010D1640F31FB85028FAA41078FB"))); //Messagebox text could not locate part in database with this UPC
                     }
                 }
                 return;

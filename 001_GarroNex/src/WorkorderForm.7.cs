@@ -107,7 +107,7 @@ namespace GarroNex
 			// No is the default button, so pressing Enter returns false and the caller sets the
 			// quantity to zero.
 			if (System.Windows.Forms.MessageBox.Show(
-				string.Format(GarroNex.Util.btl.GetLocalizedText("Only {0} items are available. Commit remaining {1} to be ordered or place on backorder?"), qoh, qtyCommitted),
+				string.Format(GarroNex.Util._ControlText.GetLocalizedText("Only {0} items are available. Commit remaining {1} to be ordered or place on backorder?"), qoh, qtyCommitted),
 				"",
 				System.Windows.Forms.MessageBoxButtons.YesNo,
 				System.Windows.Forms.MessageBoxIcon.Warning,

@@ -295,9 +295,9 @@
           tasksugrid.DisplayLayout.Bands[0].Columns["WorkorderItemTaskCompletionType"].ValueList=null;	//forget it's there to clear it
           ValueList uvlistcompletiontype = new ValueList();
           // The three completion types are the only values the drop-down accepts.
-          uvlistcompletiontype.ValueListItems.Add(WorkorderItemTaskCompletionTypes.NotCompleted, Util.btl.GetLocalizedText("WFTasksGridCompTypeNotCompleted"));
-          uvlistcompletiontype.ValueListItems.Add(WorkorderItemTaskCompletionTypes.CompletedAsRequested, Util.btl.GetLocalizedText("WFTasksGridCompTypeCompletedAsReq"));
-          uvlistcompletiontype.ValueListItems.Add(WorkorderItemTaskCompletionTypes.CompletedAsNotRequested, Util.btl.GetLocalizedText("WFTasksGridCompTypeCompletedAsNotReq"));
+          uvlistcompletiontype.ValueListItems.Add(WorkorderItemTaskCompletionTypes.NotCompleted, Util._ControlText.GetLocalizedText("WFTasksGridCompTypeNotCompleted"));
+          uvlistcompletiontype.ValueListItems.Add(WorkorderItemTaskCompletionTypes.CompletedAsRequested, Util._ControlText.GetLocalizedText("WFTasksGridCompTypeCompletedAsReq"));
+          uvlistcompletiontype.ValueListItems.Add(WorkorderItemTaskCompletionTypes.CompletedAsNotRequested, Util._ControlText.GetLocalizedText("WFTasksGridCompTypeCompletedAsNotReq"));
           uvlistcompletiontype.SortStyle = ValueListSortStyle.Ascending;
           tasksugrid.DisplayLayout.Bands[0].Columns["WorkorderItemTaskCompletionType"].ValueList = uvlistcompletiontype;
           tasksugrid.DisplayLayout.Bands[0].Columns["WorkorderItemTaskCompletionType"].Style = ColumnStyle.DropDownValidate; 

@@ -49,7 +49,7 @@ namespace GarroNex
                 // the report; the user is told and nothing prints.
                 if (cdn.IsDirty)
                 {//raise a warning about fact that there are changes
-                    DialogResult dr = MessageBox.Show(Util.btl.GetLocalizedText(global::A.W.A(38462)), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
+                    DialogResult dr = MessageBox.Show(Util._ControlText.GetLocalizedText(global::A.W.A(38462)), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
                     return;
                 }
 
@@ -222,7 +222,7 @@ namespace GarroNex
                 if (cdn.HasPartRequestsOnOrder)
                 {
                     //raise a warning 
-                    DialogResult dr = MessageBox.Show(Util.btl.GetLocalizedText(global::A.W.A(37447)), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
+                    DialogResult dr = MessageBox.Show(Util._ControlText.GetLocalizedText(global::A.W.A(37447)), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
                     // Deletion is refused while part requests are on order, matching the rule on
                     // the service-completed and closed boxes.
                     return;
@@ -380,7 +380,7 @@ namespace GarroNex
                 if (cdn.IsDirty || !cdn.IsValid)
                 {
                     MessageBox.Show(
-                        Util.btl.GetLocalizedText(global::A.W.A(38462)), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
+                        Util._ControlText.GetLocalizedText(global::A.W.A(38462)), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
                     return;
                 }
 
@@ -388,7 +388,7 @@ namespace GarroNex
                 if (bxp.Rows.Count < 2)
                 {
                     MessageBox.Show(
-                        Util.btl.GetLocalizedText(global::A.W.A(37530)), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
+                        Util._ControlText.GetLocalizedText(global::A.W.A(37530)), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
                     return;
                 }
 
@@ -417,7 +417,7 @@ namespace GarroNex
                 if (cdn.IsDirty || !cdn.IsValid)
                 {
                     MessageBox.Show(
-                        Util.btl.GetLocalizedText(global::A.W.A(38462)), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
+                        Util._ControlText.GetLocalizedText(global::A.W.A(38462)), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
                     return;
                 }
 
@@ -589,7 +589,7 @@ namespace GarroNex
                 cah.Checked = !cah.Checked;//tick it back off
                 cdi = false;
 
-                DialogResult dr = MessageBox.Show(Util.btl.GetLocalizedText(global::A.W.A(37447)), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
+                DialogResult dr = MessageBox.Show(Util._ControlText.GetLocalizedText(global::A.W.A(37447)), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
                 return;
 
             }
@@ -600,7 +600,7 @@ namespace GarroNex
                 cah.Checked = !cah.Checked;//tick it back off
                 cdi = false;
 
-                DialogResult dr = MessageBox.Show(Util.btl.GetLocalizedText(global::A.W.A(38630)), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
+                DialogResult dr = MessageBox.Show(Util._ControlText.GetLocalizedText(global::A.W.A(38630)), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
                 return;
 
             }
@@ -612,7 +612,7 @@ namespace GarroNex
                     cah.Checked = !cah.Checked;//tick it back off
                     cdi = false;
 
-                    DialogResult dr = MessageBox.Show(Util.btl.GetLocalizedText(global::A.W.A(38717)), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
+                    DialogResult dr = MessageBox.Show(Util._ControlText.GetLocalizedText(global::A.W.A(38717)), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
                     return;
                 }
             }
@@ -681,7 +681,7 @@ namespace GarroNex
             {
                 cdi = true;
                 cai.Checked = !cai.Checked;//tick it back off
-                cdi = false; DialogResult dr = MessageBox.Show(Util.btl.GetLocalizedText(global::A.W.A(38717)), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
+                cdi = false; DialogResult dr = MessageBox.Show(Util._ControlText.GetLocalizedText(global::A.W.A(38717)), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
                 return;
             }
             if (cdn.HasPartRequestsOnOrder)
@@ -689,7 +689,7 @@ namespace GarroNex
                 cdi = true;
                 cai.Checked = !cai.Checked;//tick it back off
                 cdi = false;
-                MessageBox.Show(Util.btl.GetLocalizedText(global::A.W.A(37447)), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
+                MessageBox.Show(Util._ControlText.GetLocalizedText(global::A.W.A(37447)), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
                 return;
             }
             if (cdn.HasPartRequestsUnOrdered)
@@ -697,7 +697,7 @@ namespace GarroNex
                 cdi = true;
                 cai.Checked = !cai.Checked;//tick it back off
                 cdi = false;
-                DialogResult dr = MessageBox.Show(Util.btl.GetLocalizedText(global::A.W.A(38630)), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
+                DialogResult dr = MessageBox.Show(Util._ControlText.GetLocalizedText(global::A.W.A(38630)), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
                 return;
             }
             //If complete is checked then 

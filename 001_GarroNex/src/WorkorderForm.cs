@@ -42,7 +42,7 @@ namespace GarroNex
 			//As is the case with all forma we close if user has no rights
 			if ((int)cdn.Rights < (int)SecurityLevelTypes.ModifyOn)
 			{
-				DialogResult dr = MessageBox.Show(string.Format(Util.btl.GetLocalizedText("AUserRightsAddNoModifyAccess"), Util.btl.GetLocalizedText("Workorder")));
+				DialogResult dr = MessageBox.Show(string.Format(Util._ControlText.GetLocalizedText("AUserRightsAddNoModifyAccess"), Util._ControlText.GetLocalizedText("Workorder")));
 				Close();
 				return;
 			}
@@ -157,7 +157,7 @@ namespace GarroNex
 				//We can't very well tell the user that they have pop up notes on clients if the fetch comes back empty
 				if (s != "")
 				{
-					DialogResult dr=MessageBox.Show(s, Util.btl.GetLocalizedText("WindowTitleClientNote1"), MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+					DialogResult dr=MessageBox.Show(s, Util._ControlText.GetLocalizedText("WindowTitleClientNote1"), MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
 				}
 			}
                         
@@ -166,13 +166,13 @@ namespace GarroNex
             int screenErrIdx = new FormScreenFitter(this).Fit(FormScreenFitter.FitMode.MoveOnScreen);
 
             // The parent handlers are attached only when the main grid or schedule window exists.
-            if (Util.btm != null && Util.btm.frmMainGrid != null)
-                this.WorkorderUpdated += new WorkorderUpdated(Util.btm.frmMainGrid.w_WorkorderUpdated);
+            if (Util._MainForm != null && Util._MainForm.frmMainGrid != null)
+                this.WorkorderUpdated += new WorkorderUpdated(Util._MainForm.frmMainGrid.w_WorkorderUpdated);
 
-            if (cdn.IsServiceWorkorder && Util.btm != null && Util.btm.frmMainSchedule != null)
+            if (cdn.IsServiceWorkorder && Util._MainForm != null && Util._MainForm.frmMainSchedule != null)
             {
                 //Update the main schedule workorder box if this workorder becomes part of the schedule
-                this.WorkorderUpdated += new WorkorderUpdated(Util.btm.frmMainSchedule.w_WorkorderUpdated);
+                this.WorkorderUpdated += new WorkorderUpdated(Util._MainForm.frmMainSchedule.w_WorkorderUpdated);
             }
 
 			//Back color

@@ -113,7 +113,7 @@ namespace GarroNex
 			//check here and exit if this person doesn't have sufficient rights with rights warning message
 			if ((int)qi.Rights < 2)
 			{
-				System.Windows.Forms.DialogResult r = MessageBox.Show(string.Format(Util.btl.GetLocalizedText(global::A.W.A(7897)), Util.btl.GetLocalizedText(global::A.W.A(35291))));
+				System.Windows.Forms.DialogResult r = MessageBox.Show(string.Format(Util._ControlText.GetLocalizedText(global::A.W.A(7897)), Util._ControlText.GetLocalizedText(global::A.W.A(35291))));
 				this.Close();
 				return;
 			}
@@ -208,7 +208,7 @@ namespace GarroNex
 				clientnotes = GARRATO.GarroNex.BLL.ClientPopUpNotesFetcher.GetNotes(qi.ClientID);
 				if (clientnotes != "")
 				{
-					System.Windows.Forms.DialogResult r = MessageBox.Show(clientnotes, Util.btl.GetLocalizedText(global::A.W.A(8173)), MessageBoxButtons.OK, MessageBoxIcon.Information);
+					System.Windows.Forms.DialogResult r = MessageBox.Show(clientnotes, Util._ControlText.GetLocalizedText(global::A.W.A(8173)), MessageBoxButtons.OK, MessageBoxIcon.Information);
 				}
 			}
 
@@ -216,11 +216,11 @@ namespace GarroNex
 
 			// Subscriptions depend on which main-window views exist. The schedule view is only
 			// told about service work orders.
-			if (Util.btm != null && Util.btm.frmMainGrid != null)
-				this.WorkorderUpdated += Util.btm.frmMainGrid.w_WorkorderUpdated;
+			if (Util._MainForm != null && Util._MainForm.frmMainGrid != null)
+				this.WorkorderUpdated += Util._MainForm.frmMainGrid.w_WorkorderUpdated;
 
-			if (qi.IsServiceWorkorder && Util.btm != null && Util.btm.frmMainSchedule != null)
-				this.WorkorderUpdated += Util.btm.frmMainSchedule.w_WorkorderUpdated;
+			if (qi.IsServiceWorkorder && Util._MainForm != null && Util._MainForm.frmMainSchedule != null)
+				this.WorkorderUpdated += Util._MainForm.frmMainSchedule.w_WorkorderUpdated;
 
 			// J runs on every idle tick while the form is open. Closing removes it so the closed
 			// form no longer receives the event.

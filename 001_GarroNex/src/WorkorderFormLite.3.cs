@@ -151,45 +151,45 @@ namespace GarroNex
 						// When the order has a number, the title is the localized type name
 						// followed by a separator and the number. A zero number means none has
 						// been assigned yet, so only the type name is shown.
-						this.Text = Util.btl.GetLocalizedText(global::A.W.A(36365)) + global::A.W.A(21020) + this.qi.WorkorderService.ServiceNumber.ToString();
+						this.Text = Util._ControlText.GetLocalizedText(global::A.W.A(36365)) + global::A.W.A(21020) + this.qi.WorkorderService.ServiceNumber.ToString();
 						break;
 					}
-					this.Text = Util.btl.GetLocalizedText(global::A.W.A(36365));
+					this.Text = Util._ControlText.GetLocalizedText(global::A.W.A(36365));
 					break;
 				case WorkorderTypes.PreventiveMaintenance:
 					if (this.qi.WorkorderPreventiveMaintenance.PreventiveMaintenanceNumber != 0) {
-						this.Text = Util.btl.GetLocalizedText(global::A.W.A(36402)) + global::A.W.A(21020) + this.qi.WorkorderPreventiveMaintenance.PreventiveMaintenanceNumber.ToString();
+						this.Text = Util._ControlText.GetLocalizedText(global::A.W.A(36402)) + global::A.W.A(21020) + this.qi.WorkorderPreventiveMaintenance.PreventiveMaintenanceNumber.ToString();
 						break;
 					}
-					this.Text = Util.btl.GetLocalizedText(global::A.W.A(36402));
+					this.Text = Util._ControlText.GetLocalizedText(global::A.W.A(36402));
 					break;
 				case WorkorderTypes.Quote:
 					if (this.qi.WorkorderQuote.QuoteNumber != 0) {
-						this.Text = Util.btl.GetLocalizedText(global::A.W.A(36467)) + global::A.W.A(21020) + this.qi.WorkorderQuote.QuoteNumber.ToString();
+						this.Text = Util._ControlText.GetLocalizedText(global::A.W.A(36467)) + global::A.W.A(21020) + this.qi.WorkorderQuote.QuoteNumber.ToString();
 						break;
 					}
-					this.Text = Util.btl.GetLocalizedText(global::A.W.A(36467));
+					this.Text = Util._ControlText.GetLocalizedText(global::A.W.A(36467));
 					break;
 				case WorkorderTypes.ServiceTemplate:
 					if (this.qi.WorkorderService.ServiceNumber != 0) {
-						this.Text = Util.btl.GetLocalizedText(global::A.W.A(36500)) + global::A.W.A(21020) + this.qi.WorkorderService.ServiceNumber.ToString();
+						this.Text = Util._ControlText.GetLocalizedText(global::A.W.A(36500)) + global::A.W.A(21020) + this.qi.WorkorderService.ServiceNumber.ToString();
 						break;
 					}
-					this.Text = Util.btl.GetLocalizedText(global::A.W.A(36500));
+					this.Text = Util._ControlText.GetLocalizedText(global::A.W.A(36500));
 					break;
 				case WorkorderTypes.PreventiveMaintenanceTemplate:
 					if (this.qi.WorkorderPreventiveMaintenance.PreventiveMaintenanceNumber != 0) {
-						this.Text = Util.btl.GetLocalizedText(global::A.W.A(36553)) + global::A.W.A(21020) + this.qi.WorkorderPreventiveMaintenance.PreventiveMaintenanceNumber.ToString();
+						this.Text = Util._ControlText.GetLocalizedText(global::A.W.A(36553)) + global::A.W.A(21020) + this.qi.WorkorderPreventiveMaintenance.PreventiveMaintenanceNumber.ToString();
 						break;
 					}
-					this.Text = Util.btl.GetLocalizedText(global::A.W.A(36553));
+					this.Text = Util._ControlText.GetLocalizedText(global::A.W.A(36553));
 					break;
 				case WorkorderTypes.QuoteTemplate:
 					if (this.qi.WorkorderQuote.QuoteNumber != 0) {
-						this.Text = Util.btl.GetLocalizedText(global::A.W.A(36634)) + global::A.W.A(21020) + this.qi.WorkorderQuote.QuoteNumber.ToString();
+						this.Text = Util._ControlText.GetLocalizedText(global::A.W.A(36634)) + global::A.W.A(21020) + this.qi.WorkorderQuote.QuoteNumber.ToString();
 						break;
 					}
-					this.Text = Util.btl.GetLocalizedText(global::A.W.A(36634));
+					this.Text = Util._ControlText.GetLocalizedText(global::A.W.A(36634));
 					break;
 			}
 			this.oe.Tools[global::A.W.A(32043)].SharedProps.Visible = (this.qi.IsServiceWorkorder==true && AyaBizUtils.Lite==false);

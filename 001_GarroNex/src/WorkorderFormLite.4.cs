@@ -297,7 +297,7 @@ namespace GarroNex
             // are not looked at here.
             if (((WorkorderItem)e.Rows[0].ListObject).HasPartRequestsOnOrder)
             {
-                System.Windows.Forms.DialogResult result = MessageBox.Show(Util.btl.GetLocalizedText("You cannot delete a service that has part requests on order for it"), "", MessageBoxButtons.OK, MessageBoxIcon.Error);
+                System.Windows.Forms.DialogResult result = MessageBox.Show(Util._ControlText.GetLocalizedText("You cannot delete a service that has part requests on order for it"), "", MessageBoxButtons.OK, MessageBoxIcon.Error);
                 e.Cancel = true;
                 return;
             }
@@ -305,7 +305,7 @@ namespace GarroNex
             //Disallow removing the last item
             if (ny.Rows.Count < 2)
             {
-                string st = Util.btl.GetLocalizedText("You cannot remove all services in a work order");
+                string st = Util._ControlText.GetLocalizedText("You cannot remove all services in a work order");
                 MessageBox.Show(st, "", MessageBoxButtons.OK, MessageBoxIcon.Error);
                 e.Cancel = true;
                 return;

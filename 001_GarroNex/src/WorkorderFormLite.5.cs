@@ -255,9 +255,9 @@ namespace GarroNex
             _uSubItem.DisplayLayout.Bands[0].Columns["ExtendedPrice"].CellAppearance.TextHAlign = HAlign.Right;
             //count col is just used as a counter per row in grid
             if (_uSubItem.DisplayLayout.Bands[0].Columns.Exists("RowCounter"))
-                _uSubItem.DisplayLayout.Bands[0].Columns["RowCounter"].Header.Caption = Util.btl.GetLocalizedText("Count");
+                _uSubItem.DisplayLayout.Bands[0].Columns["RowCounter"].Header.Caption = Util._ControlText.GetLocalizedText("Count");
             else
-                _uSubItem.DisplayLayout.Bands[0].Columns.Add("RowCounter", Util.btl.GetLocalizedText("Count"));
+                _uSubItem.DisplayLayout.Bands[0].Columns.Add("RowCounter", Util._ControlText.GetLocalizedText("Count"));
             // RowCounter is an unbound column, so its type is set explicitly to hold the per-row
             // count as text.
             _uSubItem.DisplayLayout.Bands[0].Columns["RowCounter"].DataType = typeof(System.String);

@@ -111,7 +111,7 @@ namespace GarroNex
                 // The message appears only after every part has been checked without a match, and
                 // the handler stops either way.
                 if (!found)
-                    MessageBox.Show(Util.btl.GetLocalizedText(global::A.W.A(38087)));
+                    MessageBox.Show(Util._ControlText.GetLocalizedText(global::A.W.A(38087)));
                 return;
             }
 
@@ -269,7 +269,7 @@ namespace GarroNex
             // the default, so Enter declines.
             decimal shortfall = quantityRequired - quantityOnHand;
             DialogResult result = MessageBox.Show(
-                string.Format(Util.btl.GetLocalizedText(global::A.W.A(38193)), quantityOnHand, shortfall),
+                string.Format(Util._ControlText.GetLocalizedText(global::A.W.A(38193)), quantityOnHand, shortfall),
                 "", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button2);
             return result == DialogResult.Yes;
         }

@@ -37,7 +37,7 @@ namespace GarroNex
                         if (qi.IsDirty)
                         {
                             //Tell user to save first!
-                            MessageBox.Show(Util.btl.GetLocalizedText("The work order must be saved first before you can print"), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
+                            MessageBox.Show(Util._ControlText.GetLocalizedText("The work order must be saved first before you can print"), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
                             return;
                         }
                         // No cursor reset follows in this handler.
@@ -152,7 +152,7 @@ namespace GarroNex
                     // handles both the delete and closing the form.
                     if (qi.HasPartRequestsOnOrder)
                     {
-                        string s = Util.btl.GetLocalizedText("Cannot delete while there are part requests on order.");
+                        string s = Util._ControlText.GetLocalizedText("Cannot delete while there are part requests on order.");
                         DialogResult result = MessageBox.Show(s, "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
                     }
                     else
@@ -355,7 +355,7 @@ namespace GarroNex
                     qd = true;
                     oi.Checked = !oi.Checked;
                     qd = wasUpdating;
-                    string s = Util.btl.GetLocalizedText("Cannot delete while there are part requests on order.");
+                    string s = Util._ControlText.GetLocalizedText("Cannot delete while there are part requests on order.");
                     MessageBox.Show(s, "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
                     return;
                 }
@@ -370,7 +370,7 @@ namespace GarroNex
                     qd = wasUpdating;
                     DialogResult result =
                         MessageBox.Show(
-                        		Util.btl.GetLocalizedText("Cannot complete while there are open part requests awaiting ordering."), 
+                        		Util._ControlText.GetLocalizedText("Cannot complete while there are open part requests awaiting ordering."), 
                         		"", 
                         		MessageBoxButtons.OK, 
                         		MessageBoxIcon.Hand);
@@ -387,7 +387,7 @@ namespace GarroNex
                     qd = wasUpdating;
                     DialogResult result =
                         MessageBox.Show(
-                        		Util.btl.GetLocalizedText("Cannot complete while there are outstanding loan items."), 
+                        		Util._ControlText.GetLocalizedText("Cannot complete while there are outstanding loan items."), 
                         		"", 
                         		MessageBoxButtons.OK, 
                         		MessageBoxIcon.Hand);
@@ -469,7 +469,7 @@ namespace GarroNex
                 qd = wasUpdating;
                 DialogResult result =
                     MessageBox.Show
-                    	(Util.btl.GetLocalizedText("Cannot complete while there are outstanding loan items."), 
+                    	(Util._ControlText.GetLocalizedText("Cannot complete while there are outstanding loan items."), 
                     	"", 
                     	MessageBoxButtons.OK, 
                     	MessageBoxIcon.Hand);
@@ -482,7 +482,7 @@ namespace GarroNex
                 oj.Checked = !oj.Checked;
                 qd = wasUpdating;
                 DialogResult result =                    
-                	MessageBox.Show(Util.btl.GetLocalizedText("Cannot delete while there are part requests on order."),
+                	MessageBox.Show(Util._ControlText.GetLocalizedText("Cannot delete while there are part requests on order."),
                 	                "",
                 	                MessageBoxButtons.OK,
                 	                MessageBoxIcon.Hand);
@@ -496,7 +496,7 @@ namespace GarroNex
                 qd = wasUpdating;
                 DialogResult result =
                     MessageBox.Show(
-                    	Util.btl.GetLocalizedText("Cannot complete while there are open part requests awaiting ordering."),
+                    	Util._ControlText.GetLocalizedText("Cannot complete while there are open part requests awaiting ordering."),
                     	"", 
                     	MessageBoxButtons.OK, 
                     	MessageBoxIcon.Hand);

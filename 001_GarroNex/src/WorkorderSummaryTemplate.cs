@@ -180,7 +180,7 @@ namespace GarroNex
         {
             // The item value is the bare token, e.g. "$$UNIT_TAG$$"; the displayed text adds the
             // localized description after it.
-            ValueListItem v = this.cboSubstitutions.Items.Add("$$" + descriptor + "$$", "$$" + descriptor + "$$   " + Util.btl.GetLocalizedText(descriptor));
+            ValueListItem v = this.cboSubstitutions.Items.Add("$$" + descriptor + "$$", "$$" + descriptor + "$$   " + Util._ControlText.GetLocalizedText(descriptor));
         }
 
         public string WorkorderSummaryTemplateToEdit

@@ -40,6 +40,11 @@ namespace GarroNex
 			{
 			}
 
+			protected override void OnCreateMainForm()
+			{
+				this.MainForm = new Form1();
+			}
+
 			protected override void OnCreateSplashScreen()
 			{
 				// Milliseconds; the splash stays at least three seconds even if startup finishes

@@ -226,7 +226,7 @@ namespace GarroNex
             // binding the real list afterwards keeps those settings.
             LoadDataForm();
             this.ultraGridMain.DataSource = _restockParts;
-            this.Text = Util.btl.GetLocalizedText("Parts Required by Vendor") + " - " + this._vendorName;
+            this.Text = Util._ControlText.GetLocalizedText("Parts Required by Vendor") + " - " + this._vendorName;
             Util.LoadFormCustomization("PartRestockRequiredByVendorForm", this, ultraToolbarsManager1, false);
             Util.LocalizeHelperInsertMenu(this.ultraToolbarsManager1, this);
             Util.Localize(this);
@@ -362,22 +362,22 @@ namespace GarroNex
             // set again in both cases.
             if (this.ultraGridMain.DisplayLayout.Bands[0].Columns.Exists("AddPart"))
             {
-                this.ultraGridMain.DisplayLayout.Bands[0].Columns["AddPart"].Header.Caption = Util.btl.GetLocalizedText("Add Item to PO");
+                this.ultraGridMain.DisplayLayout.Bands[0].Columns["AddPart"].Header.Caption = Util._ControlText.GetLocalizedText("Add Item to PO");
             }
             else
             {
-                Infragistics.Win.UltraWinGrid.UltraGridColumn gc = this.ultraGridMain.DisplayLayout.Bands[0].Columns.Add("AddPart", Util.btl.GetLocalizedText("Add Item to PO"));
+                Infragistics.Win.UltraWinGrid.UltraGridColumn gc = this.ultraGridMain.DisplayLayout.Bands[0].Columns.Add("AddPart", Util._ControlText.GetLocalizedText("Add Item to PO"));
             }
             this.ultraGridMain.DisplayLayout.Bands[0].Columns["AddPart"].DataType = typeof(bool);
             this.ultraGridMain.DisplayLayout.Bands[0].Columns["AddPart"].Style = Infragistics.Win.UltraWinGrid.ColumnStyle.CheckBox;
 
             if (this.ultraGridMain.DisplayLayout.Bands[0].Columns.Exists("Warehouse2"))
             {
-                this.ultraGridMain.DisplayLayout.Bands[0].Columns["Warehouse2"].Header.Caption = Util.btl.GetLocalizedText("Quantity to Purchase");
+                this.ultraGridMain.DisplayLayout.Bands[0].Columns["Warehouse2"].Header.Caption = Util._ControlText.GetLocalizedText("Quantity to Purchase");
             }
             else
             {
-                Infragistics.Win.UltraWinGrid.UltraGridColumn gc = this.ultraGridMain.DisplayLayout.Bands[0].Columns.Add("Warehouse2", Util.btl.GetLocalizedText("Quantity to Purchase"));
+                Infragistics.Win.UltraWinGrid.UltraGridColumn gc = this.ultraGridMain.DisplayLayout.Bands[0].Columns.Add("Warehouse2", Util._ControlText.GetLocalizedText("Quantity to Purchase"));
             }
             this.ultraGridMain.DisplayLayout.Bands[0].Columns["Warehouse2"].DataType = typeof(decimal);
             this.ultraGridMain.DisplayLayout.Bands[0].Columns["Warehouse2"].Style = Infragistics.Win.UltraWinGrid.ColumnStyle.Default;

@@ -211,7 +211,7 @@ namespace GarroNex
             // on the next line.
             SetDataSources();
             grid.DataSource = this.partWorkorderItemRequestToEdit;
-            this.Text = Util.btl.GetLocalizedText("PART_VENDOR_REQUEST") + " - " + this.vendorNameToDisplay;
+            this.Text = Util._ControlText.GetLocalizedText("PART_VENDOR_REQUEST") + " - " + this.vendorNameToDisplay;
             Util.LoadFormCustomization("PartWorkorderItemRequestByVendor", this, MainToolbarsManager, false);
             Util.LocalizeHelperInsertMenu(MainToolbarsManager, this);
             Util.Localize(this);//translate the caption text and tooltips
@@ -354,11 +354,11 @@ namespace GarroNex
             // would fail because a column key already exists.
             if (grid.DisplayLayout.Bands[0].Columns.Exists("Apply"))
             {
-                grid.DisplayLayout.Bands[0].Columns["Apply"].Header.Caption = Util.btl.GetLocalizedText("APPLY");
+                grid.DisplayLayout.Bands[0].Columns["Apply"].Header.Caption = Util._ControlText.GetLocalizedText("APPLY");
             }
             else
             {
-                grid.DisplayLayout.Bands[0].Columns.Add("Apply", Util.btl.GetLocalizedText("APPLY"));
+                grid.DisplayLayout.Bands[0].Columns.Add("Apply", Util._ControlText.GetLocalizedText("APPLY"));
             }
             // The type and checkbox style are set on every load, whether the column was restored
             // or just added, so the bool cast in the save handler holds.
@@ -367,11 +367,11 @@ namespace GarroNex
 
             if (grid.DisplayLayout.Bands[0].Columns.Exists("QuantityOrdered"))
             {
-                grid.DisplayLayout.Bands[0].Columns["QuantityOrdered"].Header.Caption = Util.btl.GetLocalizedText("QTY_TO_ORDER");
+                grid.DisplayLayout.Bands[0].Columns["QuantityOrdered"].Header.Caption = Util._ControlText.GetLocalizedText("QTY_TO_ORDER");
             }
             else
             {
-                grid.DisplayLayout.Bands[0].Columns.Add("QuantityOrdered", Util.btl.GetLocalizedText("QTY_TO_ORDER"));
+                grid.DisplayLayout.Bands[0].Columns.Add("QuantityOrdered", Util._ControlText.GetLocalizedText("QTY_TO_ORDER"));
             }
             grid.DisplayLayout.Bands[0].Columns["QuantityOrdered"].DataType = typeof(decimal);
             grid.DisplayLayout.Bands[0].Columns["QuantityOrdered"].Style = Infragistics.Win.UltraWinGrid.ColumnStyle.Default;
@@ -380,7 +380,7 @@ namespace GarroNex
             // 1,234.500.
             grid.DisplayLayout.Bands[0].Columns["QuantityOrdered"].Format = "#,##0.000";
 
-            grid.DisplayLayout.Bands[0].Columns["PartDescriptor"].Header.Caption = Util.btl.GetLocalizedText("NAME");
+            grid.DisplayLayout.Bands[0].Columns["PartDescriptor"].Header.Caption = Util._ControlText.GetLocalizedText("NAME");
         }
     }
 }

@@ -20,45 +20,45 @@ namespace GARRATO.GarroNex.BLL
             switch (LocalizedTextKey)
             {
                 case "PurchaseOrder.Label.PurchaseOrderStatus.ClosedFullReceived":
-                    return (int)PurchaseOrderStatusTypes.Closed_FullyReceived;
+                    return (int)PurchaseOrderStatus.ClosedFullReceived;
                 case "PurchaseOrder.Label.PurchaseOrderStatus.ClosedNoneReceived":
-                    return (int)PurchaseOrderStatusTypes.Closed_NoneReceived;
+                    return (int)PurchaseOrderStatus.ClosedNoneReceived;
                 case "PurchaseOrder.Label.PurchaseOrderStatus.ClosedPartialReceived":
-                    return (int)PurchaseOrderStatusTypes.Closed_PartiallyReceived;
+                    return (int)PurchaseOrderStatus.ClosedPartialReceived;
                 case "PurchaseOrder.Label.PurchaseOrderStatus.OpenNotYetOrdered":
-                    return (int)PurchaseOrderStatusTypes.Open_NotYetOrdered;
+                    return (int)PurchaseOrderStatus.OpenNotYetOrdered;
                 case "PurchaseOrder.Label.PurchaseOrderStatus.OpenOrdered":
-                    return (int)PurchaseOrderStatusTypes.Open_Ordered;
+                    return (int)PurchaseOrderStatus.OpenOrdered;
                 case "PurchaseOrder.Label.PurchaseOrderStatus.OpenPartialReceived":
-                    return (int)PurchaseOrderStatusTypes.Open_PartiallyReceived;
+                    return (int)PurchaseOrderStatus.OpenPartialReceived;
 
                 case "UI.Label.Day.Any":
-                    return (int)AyaDays.Any;
+                    return (int)AyaDayOfWeek.AnyDayOfWeek;
                 case "UI.Label.Day.Monday":
-                    return (int)AyaDays.Monday;
+                    return (int)AyaDayOfWeek.Monday;
                 case "UI.Label.Day.Tuesday":
-                    return (int)AyaDays.Tuesday;
+                    return (int)AyaDayOfWeek.Tuesday;
                 case "UI.Label.Day.Wednesday":
-                    return (int)AyaDays.Wednesday;
+                    return (int)AyaDayOfWeek.Wednesday;
                 case "UI.Label.Day.Thursday":
-                    return (int)AyaDays.Thursday;
+                    return (int)AyaDayOfWeek.Thursday;
                 case "UI.Label.Day.Friday":
-                    return (int)AyaDays.Friday;
+                    return (int)AyaDayOfWeek.Friday;
                 case "UI.Label.Day.Saturday":
-                    return (int)AyaDays.Saturday;
+                    return (int)AyaDayOfWeek.Saturday;
                 case "UI.Label.Day.Sunday":
-                    return (int)AyaDays.Sunday;
+                    return (int)AyaDayOfWeek.Sunday;
 
                 case "UI.Label.TimeSpan.Minutes":
-                    return (int)TimeSpans.Minutes;
+                    return (int)AyaUnitsOfTime.Minutes;
                 case "UI.Label.TimeSpan.Hours":
-                    return (int)TimeSpans.Hours;
+                    return (int)AyaUnitsOfTime.Hours;
                 case "UI.Label.TimeSpan.Days":
-                    return (int)TimeSpans.Days;
+                    return (int)AyaUnitsOfTime.Days;
                 case "UI.Label.TimeSpan.Months":
-                    return (int)TimeSpans.Months;
+                    return (int)AyaUnitsOfTime.Months;
                 case "UI.Label.TimeSpan.Years":
-                    return (int)TimeSpans.Years;
+                    return (int)AyaUnitsOfTime.Years;
 
 
                 case "Vendor.Label.VendorType.Manufacturer":
@@ -101,7 +101,7 @@ namespace GARRATO.GarroNex.BLL
                 case "UserTypes.Label.HeadOffice":
                     return (int)UserTypes.HeadOffice;
                 case "UserTypes.Label.UTILITY":
-                    return (int)UserTypes.UTILITY;
+                    return (int)UserTypes.Utility;
 
                 //AyaWorkorderQuote
 
@@ -121,19 +121,19 @@ namespace GARRATO.GarroNex.BLL
 
                 //LoanItem
                 case "LoanItem.Label.RateNone":
-                    return (int)LoanItemRateTypes.None;
+                    return (int)LoanItemRates.None;
                 case "LoanItem.Label.RateHour":
-                    return (int)LoanItemRateTypes.Hourly;
+                    return (int)LoanItemRates.Hours;
                 case "LoanItem.Label.RateHalfDay":
-                    return (int)LoanItemRateTypes.HalfDay;
+                    return (int)LoanItemRates.HalfDays;
                 case "LoanItem.Label.RateDay":
-                    return (int)LoanItemRateTypes.Daily;
+                    return (int)LoanItemRates.Days;
                 case "LoanItem.Label.RateWeek":
-                    return (int)LoanItemRateTypes.Weekly;
+                    return (int)LoanItemRates.Weeks;
                 case "LoanItem.Label.RateMonth":
-                    return (int)LoanItemRateTypes.Monthly;
+                    return (int)LoanItemRates.Months;
                 case "LoanItem.Label.RateYear":
-                    return (int)LoanItemRateTypes.Yearly;
+                    return (int)LoanItemRates.Years;
 
                 default:
 

@@ -1730,9 +1730,9 @@ namespace GARRATO.GarroNex.BLL
             if (AyaBizUtils.GlobalSettings.UseNotification && mContractExpiryChanged)
             {
                 if (mContractExpires.IsEmpty)
-                    NotifyEvent.RemoveSpecificEventForObject(mID, NotificationEventTypes.Client_ContractExpire);
+                    NotifyEvent.RemoveSpecificEventForObject(mID, (int)ClientEvent.ContractExpire);
                 else
-                    NotifyEvent.AddOrUpdateEvent(RootObjectTypes.Client, mID, NotificationEventTypes.Client_ContractExpire, Guid.Empty, mContractExpires, Guid.Empty);
+                    NotifyEvent.AddOrUpdateEvent(RootObjectTypes.Client, mID, (int)ClientEvent.ContractExpire, Guid.Empty, mContractExpires, Guid.Empty);
             }
 
 

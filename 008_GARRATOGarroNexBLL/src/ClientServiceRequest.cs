@@ -255,7 +255,7 @@ namespace GARRATO.GarroNex.BLL
 
         public static SearchResult GetSearchResult(Guid ID, string[] searchTerms)
         {
-            if (AyaBizUtils.Right("Object.ClientServiceRequest") < (int)AccessLevels.ReadOnly)
+            if (AyaBizUtils.Right("Object.ClientServiceRequest") < (int)SecurityLevelTypes.ReadOnly)
                 return new SearchResult();
             SearchResult oResult = new SearchResult();
             StringBuilder text = new StringBuilder();
@@ -394,7 +394,7 @@ namespace GARRATO.GarroNex.BLL
             if (clientID == Guid.Empty)
                 throw new ApplicationException("CLIENT ID NOT VALID");
 
-            if (AyaBizUtils.Right("Object.ClientServiceRequest") > (int)AccessLevels.ReadOnly)
+            if (AyaBizUtils.Right("Object.ClientServiceRequest") > (int)SecurityLevelTypes.ReadOnly)
                 return new ClientServiceRequest() { mClientID = clientID };
             else
                 throw new System.Security.SecurityException(String.Format(LocalizedTextTable.GetLocalizedTextDirect("Error.Security.NotAuthorizedToCreate"), LocalizedTextTable.GetLocalizedTextDirect("O.ClientServiceRequest")));
@@ -409,7 +409,7 @@ namespace GARRATO.GarroNex.BLL
         }
         public static ClientServiceRequest GetItemMRU(Guid _ID, bool TrackMRU)
         {
-            if (AyaBizUtils.Right("Object.ClientServiceRequest") > (int)AccessLevels.NoAccess)
+            if (AyaBizUtils.Right("Object.ClientServiceRequest") > (int)SecurityLevelTypes.NoAccess)
                 return (ClientServiceRequest)DataPortal.Fetch(new Criteria(_ID, TrackMRU));
             else
                 throw new System.Security.SecurityException(String.Format(LocalizedTextTable.GetLocalizedTextDirect("Error.Security.NotAuthorizedToRetrieve"), LocalizedTextTable.GetLocalizedTextDirect("O.ClientServiceRequest")));
@@ -417,7 +417,7 @@ namespace GARRATO.GarroNex.BLL
         }
         public static void DeleteItem(Guid _ID)
         {
-            if (AyaBizUtils.Right("Object.ClientServiceRequest") > (int)AccessLevels.ReadOnly + 1)
+            if (AyaBizUtils.Right("Object.ClientServiceRequest") > (int)SecurityLevelTypes.ReadOnly + 1)
                 DataPortal.Delete(new Criteria(_ID, true));
             else
                 throw new System.Security.SecurityException(String.Format(LocalizedTextTable.GetLocalizedTextDirect("Error.Security.NotAuthorizedToDelete"), LocalizedTextTable.GetLocalizedTextDirect("O.ClientServiceRequest")));
@@ -491,7 +491,7 @@ namespace GARRATO.GarroNex.BLL
             MarkOld();
             if (crit.TrackMRU && AyaBizUtils.AllowAutomaticMRUOnUpdate)
                 AyaBizUtils.MRU.Add(RootObjectTypes.ClientServiceRequest, mID);
-            bReadOnly = (AyaBizUtils.Right("Object.ClientServiceRequest") <= (int)AccessLevels.ReadOnly);
+            bReadOnly = (AyaBizUtils.Right("Object.ClientServiceRequest") <= (int)SecurityLevelTypes.ReadOnly);
             if (!bReadOnly)
             {
                 if (mStatus == ClientServiceRequestStatus.Accepted || mStatus == ClientServiceRequestStatus.Closed)
@@ -590,9 +590,9 @@ namespace GARRATO.GarroNex.BLL
                 if (AyaBizUtils.GlobalSettings.UseNotification)
                 {
                 	if(mStatus == ClientServiceRequestStatus.Accepted || mStatus == ClientServiceRequestStatus.Declined)
-                		NotifyEvent.RemoveSpecificEventForObject(mID, NotifyEventType.ClientServiceRequestCreated);
+                		NotifyEvent.RemoveSpecificEventForObject(mID, (int)ClientServiceRequestEvent.Created);
                 	else
-                    	NotifyEvent.AddOrUpdateEvent(RootObjectTypes.ClientServiceRequest, mID, NotifyEventType.ClientServiceRequestCreated);
+                    	NotifyEvent.AddOrUpdateEvent(RootObjectTypes.ClientServiceRequest, mID, (int)ClientServiceRequestEvent.Created);
                 	
                 	
                 	if(mStatus == ClientServiceRequestStatus.Accepted)

@@ -26,7 +26,7 @@ namespace GARRATO.GarroNex.BLL
             public object LT_WorkorderService_Label_ServiceDate { get { return mServiceDate.DBValue; } }
             [Display(DisplayType.TrueFalse)]
             public bool LT_Workorder_Label_Closed { get { return mClosed; } }
-            [SqlColumnName("aWorkorder.ACLIENTREF")]
+            [SqlColumnName("aWorkorder.aCustomerReferenceNumber")]
             [Display(DisplayType.Text)]
             public string LT_Workorder_Label_CustomerReferenceNumber { get { return mClientRef; } }
             [Display(DisplayType.Text)]

@@ -347,7 +347,7 @@ namespace GARRATO.GarroNex.BLL
             }
 
             //If user doesn't have enough right then bail, internal search can search needless info and reject it here
-            if (AyaBizUtils.Right("Object." + sr.AncestorRootObjectType.ToString()) < (int)AccessLevels.Read)
+            if (AyaBizUtils.Right("Object." + sr.AncestorRootObjectType.ToString()) < (int)SecurityLevelTypes.ReadOnly)
                 return new SearchResult();
 
             ExtractAndRank er = new ExtractAndRank();
@@ -382,7 +382,7 @@ namespace GARRATO.GarroNex.BLL
         #region NewItem, GetItem
         internal static ContactPhone NewItem(Contact obj)
         {
-            if (AyaBizUtils.Right(obj.RootObjectType) > (int)AccessLevels.Read)
+            if (AyaBizUtils.Right(obj.RootObjectType) > (int)SecurityLevelTypes.ReadOnly)
             {
                 ContactPhone C = new ContactPhone();
 
@@ -399,7 +399,7 @@ namespace GARRATO.GarroNex.BLL
         internal static ContactPhone GetItem(SafeDataReader dr, RootObjectTypes RootObject)
         {
 
-            if (AyaBizUtils.Right(RootObject) > (int)AccessLevels.None)
+            if (AyaBizUtils.Right(RootObject) > (int)SecurityLevelTypes.NoAccess)
             {
                 ContactPhone t = new ContactPhone();
                 t.Fetch(dr, RootObject);
@@ -424,7 +424,7 @@ namespace GARRATO.GarroNex.BLL
             mPhoneExtension = dr.GetString("aPhoneExtension");
             mPhoneNumber = dr.GetString("aPhoneNumber");
 
-            bReadOnly = (AyaBizUtils.Right(RootObject) < (int)AccessLevels.ReadWrite);
+            bReadOnly = (AyaBizUtils.Right(RootObject) < (int)SecurityLevelTypes.ReadWrite);
             MarkOld();
         }
         #endregion

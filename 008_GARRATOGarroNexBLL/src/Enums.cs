@@ -235,6 +235,10 @@ namespace GARRATO.GarroNex.BLL
         WorkorderItemUnit = 79,
         [Description("LT:ScheduleMarker.Label.FollowUp")]
         FollowUp = 80,
+        IntegrationModule = 81,
+        All = 82,
+        [Description("LT:O.Maintenance")]
+        Maintenance = 83,
     }
 
 

@@ -147,6 +147,14 @@ namespace GARRATO.GarroNex.BLL
       return LocalizedTextFetcher.GetItemForSpecificLocale(Key, Locale).Text;
     } //GetLocalizedTextDirect   
 
+    /// <summary>
+    /// Localized text of an enum value (its LT: description key)
+    /// </summary>
+    internal static string md(Enum Item)
+    {
+      return EnumDescConverter.GetEnumDescription(Item);
+    }
+
 
 
     #region Data Access

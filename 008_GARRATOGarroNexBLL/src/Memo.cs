@@ -497,7 +497,7 @@ namespace GARRATO.GarroNex.BLL
                 //Add/Update notify event if appropriate
                 if (AyaBizUtils.GlobalSettings.UseNotification)
                 {
-                    NotifyEvent.AddOrUpdateEvent(RootObjectTypes.Memo, mID, NotifyActionTypes.Create, mToID, new SmartDate(), Guid.Empty);
+                    NotifyEvent.AddOrUpdateEvent(RootObjectTypes.Memo, mID, (int)MemoEvent.Created, mToID, new SmartDate(), Guid.Empty);
                 }
 
                 //NOTE: no concurrency value update

@@ -191,7 +191,7 @@ namespace GARRATO.GarroNex.BLL
                 item._RootObjectID = dr.GetGuid("aRootObjectID");
                 item._RootObjectType = (RootObjectTypes)dr.GetInt16("aRootObjectType");
                 //skip memo delivery of a new memo since the memo itself is saved
-                if (item.RootObjectType == RootObjectTypes.Memo && item.EventType == (int)NotifyEventTypes.NewObject && deliverySetting.DeliveryMethod == NotifyDeliveryMethods.Memo)
+                if (item.RootObjectType == RootObjectTypes.Memo && item.EventType == (int)MemoEvent.Created && deliverySetting.DeliveryMethod == NotifyDeliveryMethods.Memo)
                     continue;
 
                 //Build Message and subject
@@ -202,7 +202,7 @@ namespace GARRATO.GarroNex.BLL
                 NotifyMessageRequestData msgReq = new NotifyMessageRequestData(item.RootObjectType, item.EventType,
                                                                                 item.RootObjectID, userLanguage, deliverySetting.MaxCharacters, deliverySetting.MessageFormat, item._GuidValue, userOffset);
                 //See if message info has been cached first
-                if (msgReq.RootObject == RootObjectTypes.User && msgReq.EventType == (int)NotifyEventTypes.UserInitiated)
+                if (msgReq.RootObject == RootObjectTypes.User && msgReq.EventType == (int)UserEvent.QuickNotification)
                 {//This is a quick notify user notification, get the saved message
                     //<SUBJECT>the subject here</SUBJECT>\r\nThe message here.  
                     string html = dr.GetString("ASAVEDMESSAGE");

@@ -158,27 +158,27 @@ namespace GARRATO.GarroNex.BLL
             {
                 case "vendor:manufacturer":
                     {
-                        strSQL = "SELECT AID, ANAME FROM AVENDOR WHERE AVENDORTYPE=" + ((int)VendorType.Manufacturer).ToString() + " AND " + whereTerm;
+                        strSQL = "SELECT AID, ANAME FROM AVENDOR WHERE AVENDORTYPE=" + ((int)VendorTypes.Manufacturer).ToString() + " AND " + whereTerm;
                         break;
                     }
                 case "vendor:shipper":
                     {
-                        strSQL = "SELECT AID, ANAME FROM AVENDOR WHERE AVENDORTYPE=" + ((int)VendorType.Shipper).ToString() + " AND " + whereTerm;
+                        strSQL = "SELECT AID, ANAME FROM AVENDOR WHERE AVENDORTYPE=" + ((int)VendorTypes.Shipper).ToString() + " AND " + whereTerm;
                         break;
                     }
                 case "vendor:subcontractor":
                     {
-                        strSQL = "SELECT AID, ANAME FROM AVENDOR WHERE AVENDORTYPE=" + ((int)VendorType.Subcontractor).ToString() + " AND " + whereTerm;
+                        strSQL = "SELECT AID, ANAME FROM AVENDOR WHERE AVENDORTYPE=" + ((int)VendorTypes.SubContractor).ToString() + " AND " + whereTerm;
                         break;
                     }
                 case "vendor:thirdpartyrepair":
                     {
-                        strSQL = "SELECT AID, ANAME FROM AVENDOR WHERE AVENDORTYPE=" + ((int)VendorType.ThirdPartyRepair).ToString() + " AND " + whereTerm;
+                        strSQL = "SELECT AID, ANAME FROM AVENDOR WHERE AVENDORTYPE=" + ((int)VendorTypes.ThirdPartyRepair).ToString() + " AND " + whereTerm;
                         break;
                     }
                 case "vendor:wholesaler":
                     {
-                        strSQL = "SELECT AID, ANAME FROM AVENDOR WHERE AVENDORTYPE=" + ((int)VendorType.Wholesaler).ToString() + " AND " + whereTerm;
+                        strSQL = "SELECT AID, ANAME FROM AVENDOR WHERE AVENDORTYPE=" + ((int)VendorTypes.Wholesaler).ToString() + " AND " + whereTerm;
                         break;
                     }
 

@@ -248,7 +248,7 @@ namespace GARRATO.GarroNex.BLL
 
                 default:
                     //KEY LIST for everything else, using the generic view and sproc 
-                    PickListAutoComplete.PickListAutoCompleteInfoList o = PickListAutoComplete.GetList(searchTerm, key, activeOnly, regional);
+                    PickListAutoComplete o = PickListAutoComplete.GetList(searchTerm, key, activeOnly, regional);
                     foreach (PickListAutoComplete.PickListAutoCompleteInfo i in o)
                     {
                         retList.Add(i.ID, i.Name);

@@ -353,7 +353,7 @@ namespace GARRATO.GarroNex.BLL
                         if (!drTempPo1.Read())
                         {
                             drTempPo1.Close();
-                            cmdTempPo2.AddInParameter("@NewStatus", DbType.Int16, (int)PurchaseOrderStatus.Complete);
+                            cmdTempPo2.AddInParameter("@NewStatus", DbType.Int16, (int)PurchaseOrderStatus.ClosedFullReceived);
                             DBUtil.DB.ExecuteNonQuery(cmdTempPo2, tx);
                         }
                         else if (drTempPo1.GetInt16("aStatus") < (int)PurchaseOrderStatus.OpenPartialReceived)

@@ -685,15 +685,15 @@ namespace GARRATO.GarroNex.BLL
 				//DELETE
 				if(!this.IsNew)
 				{
-					DBCommandWrapper cmd=DBUtil.GetCommandFromSQL("DELETE FROM aScheduleMarker WHERE aID = @ID;");
-					cmd.AddInParameter("@ID",DbType.Guid, this.mID);
+					DBCommandWrapper cmdDelete=DBUtil.GetCommandFromSQL("DELETE FROM aScheduleMarker WHERE aID = @ID;");
+					cmdDelete.AddInParameter("@ID",DbType.Guid, this.mID);
 					using (IDbConnection cn=DBUtil.DB.GetConnection())
 					{
 						cn.Open();
 						IDbTransaction tr=cn.BeginTransaction();
 						try
 						{
-							DBUtil.DB.ExecuteNonQuery(cmd,tr); 
+							DBUtil.DB.ExecuteNonQuery(cmdDelete,tr); 
 							DBUtil.RemoveKeywords(tr,RootObjectTypes.ScheduleMarker,this.mID);
 							tr.Commit();
 						}
@@ -774,8 +774,8 @@ namespace GARRATO.GarroNex.BLL
 			{
 				if(!this.IsNew)
 					NotifyEvent.RemoveAllEventsForObject(this.mID);
-				bool NewEventIsInteresting=NotifyEventOfInterestFetcher.IsEventInteresting(RootObjectTypes.ScheduleMarker,NotifyEventTypes.Created,Guid.Empty);//Guid.Empty=any
-				bool StartDateRequiredEventIsInteresting=NotifyEventOfInterestFetcher.IsEventInteresting(RootObjectTypes.ScheduleMarker,NotifyEventTypes.StartDateApproaching,Guid.Empty);//Guid.Empty=any
+				bool NewEventIsInteresting=NotifyEventOfInterestFetcher.IsEventInteresting(RootObjectTypes.ScheduleMarker,(int)ScheduleMarkerEvent.Created,Guid.Empty);//Guid.Empty=any
+				bool StartDateRequiredEventIsInteresting=NotifyEventOfInterestFetcher.IsEventInteresting(RootObjectTypes.ScheduleMarker,(int)ScheduleMarkerEvent.PendingAlert,Guid.Empty);//Guid.Empty=any
 				
 				if(NewEventIsInteresting | StartDateRequiredEventIsInteresting)
 				{
@@ -784,9 +784,9 @@ namespace GARRATO.GarroNex.BLL
 					for(int i=0;i<users.Count;i++)
 					{
 						if(NewEventIsInteresting)
-						 	NotifyEvent.AddOrUpdateEvent(RootObjectTypes.ScheduleMarker,this.mID,NotifyEventTypes.Created,(Guid)users[i],new SmartDate(),Guid.Empty);
+						 	NotifyEvent.AddOrUpdateEvent(RootObjectTypes.ScheduleMarker,this.mID,(int)ScheduleMarkerEvent.Created,(Guid)users[i],new SmartDate(),Guid.Empty);
 						if(StartDateRequiredEventIsInteresting)
-							NotifyEvent.AddOrUpdateEvent(RootObjectTypes.ScheduleMarker,this.mID,NotifyEventTypes.StartDateApproaching,(Guid)users[i],this.mStartDate,Guid.Empty);
+							NotifyEvent.AddOrUpdateEvent(RootObjectTypes.ScheduleMarker,this.mID,(int)ScheduleMarkerEvent.PendingAlert,(Guid)users[i],this.mStartDate,Guid.Empty);
 					}
 					
 				}  

@@ -312,7 +312,7 @@ namespace GARRATO.GarroNex.BLL
                                 RootObjectTypes oFT = (RootObjectTypes)dr.GetInt16("AFOLLOWTYPE");
                                 Guid oFId = dr.GetGuid("AFOLLOWID");
                                 ri.mFollowObject = "";//blank it if no followObject
-                                if (oFId != Guid.Empty && oFT != RootObjectTypes.Unknown)
+                                if (oFId != Guid.Empty && oFT != RootObjectTypes.Nothing)
                                     ri.mFollowObject = NameFetcher.GetItem(oFT, oFId).RecordName;
 
                                 ri.mARGB = dr.GetInt32("AARGB");

@@ -424,13 +424,13 @@ namespace GARRATO.GarroNex.BLL
             string notifyMessagePortion = "";
             switch (d.EventType)
             {
-                case (short)NotificationEventType.BankCurrencyRunoutSoon:
+                case (short)ServiceBankEvent.CurrencyBalanceZero:
                     notifyMessagePortion = LocalizedTextTable.GetLocalizedTextDirect("ServiceBank.Label.Event.CurrencyBalanceZero", d.Language);
                     break;
-                case (short)NotificationEventType.BankHoursRunoutSoon:
+                case (short)ServiceBankEvent.HoursBalanceZero:
                     notifyMessagePortion = LocalizedTextTable.GetLocalizedTextDirect("ServiceBank.Label.Event.HoursBalanceZero", d.Language);
                     break;
-                case (short)NotificationEventType.BankIncidentsRunoutSoon:
+                case (short)ServiceBankEvent.IncidentsBalanceZero:
                     notifyMessagePortion = LocalizedTextTable.GetLocalizedTextDirect("ServiceBank.Label.Event.IncidentsBalanceZero", d.Language);
                     break;
                 default:
@@ -619,15 +619,15 @@ namespace GARRATO.GarroNex.BLL
                     {
                         if (prevIncidentBalance > 0 && newIncidentBalance <= 0)
                         {
-                            NotifyEvent.AddOrUpdateEvent(RootObjectTypes.ServiceBank, mID, (short)NotificationEventType.BankIncidentsRunoutSoon, Guid.Empty, new SmartDate(), Guid.Empty);
+                            NotifyEvent.AddOrUpdateEvent(RootObjectTypes.ServiceBank, mID, (short)ServiceBankEvent.IncidentsBalanceZero, Guid.Empty, new SmartDate(), Guid.Empty);
                         }
                         if (prevCurrencyBalance > 0 && newCurrencyBalance <= 0)
                         {
-                            NotifyEvent.AddOrUpdateEvent(RootObjectTypes.ServiceBank, mID, (short)NotificationEventType.BankCurrencyRunoutSoon, Guid.Empty, new SmartDate(), Guid.Empty);
+                            NotifyEvent.AddOrUpdateEvent(RootObjectTypes.ServiceBank, mID, (short)ServiceBankEvent.CurrencyBalanceZero, Guid.Empty, new SmartDate(), Guid.Empty);
                         }
                         if (prevHourBalance > 0 && newHourBalance <= 0)
                         {
-                            NotifyEvent.AddOrUpdateEvent(RootObjectTypes.ServiceBank, mID, (short)NotificationEventType.BankHoursRunoutSoon, Guid.Empty, new SmartDate(), Guid.Empty);
+                            NotifyEvent.AddOrUpdateEvent(RootObjectTypes.ServiceBank, mID, (short)ServiceBankEvent.HoursBalanceZero, Guid.Empty, new SmartDate(), Guid.Empty);
                         }
                     }
                     #endregion

@@ -1830,9 +1830,9 @@ namespace GARRATO.GarroNex.BLL
 				if (!this.IsNew)
 				{
 					// delete
-					DBCommandWrapper oCommand = DBUtil.GetCommandFromSQL("DELETE FROM aUnit WHERE aID = @ID;");
+					DBCommandWrapper oCommandDelete = DBUtil.GetCommandFromSQL("DELETE FROM aUnit WHERE aID = @ID;");
 					// 
-					oCommand.AddInParameter("@ID", DbType.Guid, mID);
+					oCommandDelete.AddInParameter("@ID", DbType.Guid, mID);
 
 					//Address
 					DBCommandWrapper oCommand2 = DBUtil.GetCommandFromSQL("DELETE FROM AADDRESS WHERE aRootObjectID = @ID;");
@@ -1857,7 +1857,7 @@ namespace GARRATO.GarroNex.BLL
 							// Execute the command in a transaction
 							DBUtil.DB.ExecuteNonQuery(oCommand3, txn);
 							DBUtil.DB.ExecuteNonQuery(oCommand4, txn);
-							DBUtil.DB.ExecuteNonQuery(oCommand, txn);
+							DBUtil.DB.ExecuteNonQuery(oCommandDelete, txn);
 							DBUtil.DB.ExecuteNonQuery(oCommand2, txn);
 							//Remove keyword references
 							DBUtil.RemoveKeywords(txn, RootObjectTypes.Unit, mID);

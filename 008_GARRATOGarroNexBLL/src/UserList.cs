@@ -320,7 +320,7 @@ namespace GARRATO.GarroNex.BLL
                 dr = DBUtil.GetReaderFromSQLString(SQL);
                 while (dr.Read())
                 {
-                    if (dr.GetInt16("aUserType") != (Int16)UserTypes.GarroNexWeb)//we dont' include GarroNexWeb users in this view, there are other ways to get to this info (via email pipe setup, business logic etc)
+                    if (dr.GetInt16("aUserType") != (Int16)UserTypes.Utility)//we dont' include GarroNexWeb users in this view, there are other ways to get to this info (via email pipe setup, business logic etc)
                     {
                         UserListInfo newUserListInfo = new UserListInfo();
                         //support for recordActiveMarker column

@@ -587,7 +587,7 @@ namespace GARRATO.GarroNex.BLL
 	#region SearchResult
 		public static SearchResult GetSearchResult(Guid ID, System.String[] searchTerms)
 		{
-			if (AyaBizUtils.Right("Object.Vendor") < AccessLevels.ReadCreate)
+			if (AyaBizUtils.Right("Object.Vendor") < (int)SecurityLevelTypes.ReadOnly)
 				return new SearchResult();
 		
 			//Create a Rank object and return it		
@@ -687,7 +687,7 @@ namespace GARRATO.GarroNex.BLL
 		#region Factory Methods
 		public static Vendor NewItem()
 		{			
-			if (AyaBizUtils.Right("Object.Vendor") > AccessLevels.ReadCreate)
+			if (AyaBizUtils.Right("Object.Vendor") > (int)SecurityLevelTypes.ReadOnly)
 			{
 				Vendor myObj = new Vendor();				
 				//add address children
@@ -725,7 +725,7 @@ namespace GARRATO.GarroNex.BLL
 				return Vendor.NewItem();
 			}
 					
-			if (AyaBizUtils.Right("Object.Vendor") > AccessLevels.ReadOnly)
+			if (AyaBizUtils.Right("Object.Vendor") > (int)SecurityLevelTypes.NoAccess)
 			{							
 				return (Vendor)DataPortal.Fetch(new Criteria(_ID, TrackMRU));			
 			}
@@ -738,7 +738,7 @@ namespace GARRATO.GarroNex.BLL
 
 		public static void DeleteItem(Guid _ID)
 		{						
-			if (AyaBizUtils.Right("Object.Vendor") > AccessLevels.ReadCreateModify)
+			if (AyaBizUtils.Right("Object.Vendor") > (int)SecurityLevelTypes.ReadWrite)
 			{			
 				DataPortal.Delete(new Criteria(_ID, true));
 			}
@@ -865,7 +865,7 @@ namespace GARRATO.GarroNex.BLL
 				AyaBizUtils.MRU.Add(RootObjectTypes.Vendor, crit.ID);
 
 			//Update security settings for current user
-			bReadOnly = (AyaBizUtils.Right("Object.Vendor") < AccessLevels.ReadCreateModify);
+			bReadOnly = (AyaBizUtils.Right("Object.Vendor") < (int)SecurityLevelTypes.ReadWrite);
 		}
     #endregion
     #region Data Access - Insert / Update

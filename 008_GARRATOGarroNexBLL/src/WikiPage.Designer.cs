@@ -825,9 +825,9 @@ namespace GARRATO.GarroNex.BLL
             if (tid.RootObjectType == RootObjectTypes.WorkorderItem ||
                 tid.RootObjectType == RootObjectTypes.WorkorderService ||
                 tid.RootObjectType == RootObjectTypes.WorkorderPreventiveMaintenance ||
-                tid.RootObjectType == RootObjectTypes.Quote ||
-                tid.RootObjectType == RootObjectTypes.PreventiveMaintenance ||
-                tid.RootObjectType == RootObjectTypes.kQuote)
+                tid.RootObjectType == RootObjectTypes.WorkorderQuote ||
+                tid.RootObjectType == RootObjectTypes.WorkorderPreventiveMaintenanceTemplate ||
+                tid.RootObjectType == RootObjectTypes.WorkorderQuoteTemplate)
             {
                 typ = tid.RootObjectType;
                 tid = new TypeAndID(RootObjectTypes.Workorder, tid.ID);
@@ -882,9 +882,9 @@ namespace GARRATO.GarroNex.BLL
             if (DestTypeAndId.RootObjectType == RootObjectTypes.WorkorderItem ||
                 DestTypeAndId.RootObjectType == RootObjectTypes.WorkorderService ||
                 DestTypeAndId.RootObjectType == RootObjectTypes.WorkorderPreventiveMaintenance ||
-                DestTypeAndId.RootObjectType == RootObjectTypes.Quote ||
-                DestTypeAndId.RootObjectType == RootObjectTypes.PreventiveMaintenance ||
-                DestTypeAndId.RootObjectType == RootObjectTypes.kQuote)
+                DestTypeAndId.RootObjectType == RootObjectTypes.WorkorderQuote ||
+                DestTypeAndId.RootObjectType == RootObjectTypes.WorkorderPreventiveMaintenanceTemplate ||
+                DestTypeAndId.RootObjectType == RootObjectTypes.WorkorderQuoteTemplate)
             {
                 typ = DestTypeAndId.RootObjectType;
                 DestTypeAndId = new TypeAndID(RootObjectTypes.Workorder, DestTypeAndId.ID);

@@ -96,7 +96,7 @@ public class WorkorderItemLabor : BusinessBase
     public void ApplyToServiceBankAuto(Workorder w)//Auto apply (fast method)
     {
         TypeAndID tid = w.BankableResolved(mWorkorderItemID);
-        if (tid == null || tid.RootObjectType == RootObjectTypes.NONE)
+        if (tid == null || tid.RootObjectType == RootObjectTypes.Nothing)
         {//Can't bank it
             return;
         }

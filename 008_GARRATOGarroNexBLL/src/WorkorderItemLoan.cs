@@ -298,7 +298,7 @@ namespace GARRATO.GarroNex.BLL
 
         public static SearchResult GetSearchResult(Guid ID, string[] searchTerms)
         {
-            if ((int)Workorder.RightsToWorkorder(WorkorderIDFetcher.GetWorkorderByRelative(RootObjectTypes.WorkorderItemLoan, ID)) < (int)BLL.AuthLevels.Read)
+            if ((int)Workorder.RightsToWorkorder(WorkorderIDFetcher.GetWorkorderByRelative(RootObjectTypes.WorkorderItemLoan, ID)) < (int)SecurityLevelTypes.ReadOnly)
             {
                 return new SearchResult();
             }
@@ -380,7 +380,7 @@ namespace GARRATO.GarroNex.BLL
         /////////////////////////////////////////////////////////////////
         internal static WorkorderItemLoan NewItem(WorkorderItem obj)
         {
-            if (AyaBizUtils.IsGenerator || ((int)obj.mHeaderRights > (int)AuthLevels.Read && AyaBizUtils.Right("Object.WorkorderItemLoan") > (int)AuthLevels.Read))
+            if (AyaBizUtils.IsGenerator || ((int)obj.mHeaderRights > (int)SecurityLevelTypes.ReadOnly && AyaBizUtils.Right("Object.WorkorderItemLoan") > (int)SecurityLevelTypes.ReadOnly))
             {
                 WorkorderItemLoan returnObject = new WorkorderItemLoan();
                 returnObject.mWorkorderItemID = obj.ID;
@@ -390,7 +390,7 @@ namespace GARRATO.GarroNex.BLL
         }
         internal static WorkorderItemLoan GetItem(SafeDataReader dr, WorkorderItem obj)
         {
-            if ((int)obj.mHeaderRights > (int)AuthLevels.NoAccess && AyaBizUtils.Right("Object.WorkorderItemLoan") > (int)AuthLevels.NoAccess)
+            if ((int)obj.mHeaderRights > (int)SecurityLevelTypes.NoAccess && AyaBizUtils.Right("Object.WorkorderItemLoan") > (int)SecurityLevelTypes.NoAccess)
             {
                 WorkorderItemLoan returnObject = new WorkorderItemLoan();
                 returnObject.Fetch(dr);
@@ -417,7 +417,7 @@ namespace GARRATO.GarroNex.BLL
             LoanItemID = dr.GetGuid("aLoanItemID");
             mQuantity = dr.GetDecimal("aQuantity");
             mRate = (LoanItemRates)dr.GetInt16("aRate");
-            bReadOnly = AyaBizUtils.Right("Object.WorkorderItemLoan") < (int)AuthLevels.Modify;
+            bReadOnly = AyaBizUtils.Right("Object.WorkorderItemLoan") < (int)SecurityLevelTypes.ReadWrite;
             MarkOld();
         }
         internal void Update(WorkorderItem obj, IDbTransaction tr)
@@ -432,11 +432,11 @@ namespace GARRATO.GarroNex.BLL
                 if (!IsNew)
                 {
                     //set any item that might contain this to default guid
-                    DBCommandWrapper cmdResetParent = DBUtil.GetCommandFromSQL(
+                    DBCommandWrapper cmdResetParentDelete = DBUtil.GetCommandFromSQL(
                       "UPDATE aLoanItem SET aCurrentWorkorderItemLoan=@GUIDEMPTY WHERE aCurrentWorkorderItemLoan=@CurrentWOILoanID");
-                    cmdResetParent.AddInParameter("@CurrentWOILoanID", DbType.Guid, mID);
-                    cmdResetParent.AddInParameter("@GUIDEMPTY", DbType.Guid, Guid.Empty);
-                    DBUtil.DB.ExecuteNonQuery(cmdResetParent, tr);
+                    cmdResetParentDelete.AddInParameter("@CurrentWOILoanID", DbType.Guid, mID);
+                    cmdResetParentDelete.AddInParameter("@GUIDEMPTY", DbType.Guid, Guid.Empty);
+                    DBUtil.DB.ExecuteNonQuery(cmdResetParentDelete, tr);
 
                     DBCommandWrapper cmd = DBUtil.GetCommandFromSQL(
                       "DELETE FROM aWorkorderItemLoan " +
@@ -594,7 +594,7 @@ namespace GARRATO.GarroNex.BLL
         {
             foreach (WorkorderItemLoan obj in List)
             {
-                if (!RO) RO = AyaBizUtils.Right("Object.WorkorderItemLoan") < (int)AuthLevels.Modify;
+                if (!RO) RO = AyaBizUtils.Right("Object.WorkorderItemLoan") < (int)SecurityLevelTypes.ReadWrite;
                 obj.SetReadOnly(RO);
             }
         }
@@ -638,7 +638,7 @@ namespace GARRATO.GarroNex.BLL
         internal static WorkorderItemLoans GetItems(WorkorderItem obj)
         {//Get/Fetch
             WorkorderItemLoans returnObject = new WorkorderItemLoans();
-            if (AyaBizUtils.Right(RootObjectTypes.WorkorderItemLoan) > (int)AuthLevels.NoAccess)
+            if (AyaBizUtils.Right(RootObjectTypes.WorkorderItemLoan) > (int)SecurityLevelTypes.NoAccess)
                 returnObject.Fetch(obj);
             return returnObject;
         }

@@ -435,7 +435,7 @@ namespace GARRATO.GarroNex.BLL
             //RIGHTS: To access this they need rights to the workorder it's embedded in
             //RootObjectID = Workorder ID
             if (Workorder.RightsToWorkorder(WorkorderIDFetcher.GetWorkorderByRelative(RootObjectTypes.WorkorderItemPart, ID)
-                ) < (int)RightsLevels.ReadOnly)
+                ) < (int)SecurityLevelTypes.ReadOnly)
                 return new SearchResult();
 
 
@@ -500,7 +500,7 @@ namespace GARRATO.GarroNex.BLL
         //--- INTERNAL FACTORY METHODS 
         internal static WorkorderItemPart NewItem(WorkorderItem obj)
         {
-            if (!AyaBizUtils.IsGenerator && ((int)obj.mHeaderRights < (int)RightsLevels.ReadWrite || AyaBizUtils.Right("Object.WorkorderItemPart") < (int)RightsLevels.ReadWrite))
+            if (!AyaBizUtils.IsGenerator && ((int)obj.mHeaderRights < (int)SecurityLevelTypes.ReadWrite || AyaBizUtils.Right("Object.WorkorderItemPart") < (int)SecurityLevelTypes.ReadWrite))
                 //INSUFFICIENT Rights to NEW
                 throw new System.Security.SecurityException(string.Format(
                 /*Error.Security.NotAuthorizedToCreate=You are not authorized to create new {0} data*/
@@ -516,7 +516,7 @@ namespace GARRATO.GarroNex.BLL
 
         internal static WorkorderItemPart GetItem(SafeDataReader dr, WorkorderTypes type, WorkorderItem obj)
         {
-            if ((int)obj.mHeaderRights < (int)RightsLevels.ReadOnly || AyaBizUtils.Right("Object.WorkorderItemPart") < (int)RightsLevels.ReadOnly)
+            if ((int)obj.mHeaderRights < (int)SecurityLevelTypes.ReadOnly || AyaBizUtils.Right("Object.WorkorderItemPart") < (int)SecurityLevelTypes.ReadOnly)
                 //INSUFFICIENT Rights to get
                 throw new System.Security.SecurityException(string.Format(
                 /*Error.Security.NotAuthorizedToRetrieve=You are not authorized to retrieve {0} data*/
@@ -552,7 +552,7 @@ namespace GARRATO.GarroNex.BLL
             mQuantityReserved = dr.GetDecimal("aQuantityReserved");
 
             //set read only if no rights due to insufficient rights
-            bReadOnly = AyaBizUtils.Right("Object.WorkorderItemPart") < (int)RightsLevels.ReadWrite;
+            bReadOnly = AyaBizUtils.Right("Object.WorkorderItemPart") < (int)SecurityLevelTypes.ReadWrite;
 
             //This is set after insert transaction is complete and cost deducted
             //via the update command and that's the only way to change it

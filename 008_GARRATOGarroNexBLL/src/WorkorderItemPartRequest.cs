@@ -609,7 +609,7 @@ namespace GARRATO.GarroNex.BLL
                 if (AyaBizUtils.GlobalSettings.UseNotification)
                 {
                     //Recipients are - from createdby
-                    NotifyEvent.AddOrUpdateEvent(RootObjectTypes.WorkorderItemPartRequest, _WorkorderItemPartRequestID, NotifyEventType.Update, creator, new SmartDate(), Guid.Empty);
+                    NotifyEvent.AddOrUpdateEvent(RootObjectTypes.WorkorderItemPartRequest, _WorkorderItemPartRequestID, (int)WorkorderItemPartRequestEvent.PartsReceived, creator, new SmartDate(), Guid.Empty);
                     //Scheduled users for the event
                     dr = DBUtil.GetReaderFromSQLString(@"SELECT AUSERID FROM AWORKORDERITEMSCHEDULEDUSER WHERE AWORKORDERITEMID = @ID", WorkorderItemID);
                     System.Collections.ArrayList alreadyNotified = new System.Collections.ArrayList();
@@ -625,7 +625,7 @@ namespace GARRATO.GarroNex.BLL
                     //at this point any duplicates have been removed
                     foreach (object recid in alreadyNotified)
                     {
-                        NotifyEvent.AddOrUpdateEvent(RootObjectTypes.WorkorderItemPartRequest, _WorkorderItemPartRequestID, NotifyEventType.Update, (Guid)recid, new SmartDate(), Guid.Empty);
+                        NotifyEvent.AddOrUpdateEvent(RootObjectTypes.WorkorderItemPartRequest, _WorkorderItemPartRequestID, (int)WorkorderItemPartRequestEvent.PartsReceived, (Guid)recid, new SmartDate(), Guid.Empty);
                     }
                 }
 

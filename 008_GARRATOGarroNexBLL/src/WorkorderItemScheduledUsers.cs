@@ -145,7 +145,7 @@ namespace GARRATO.GarroNex.BLL
             {
                 //if not already RO and if within this collection's RO
                 if (!RO)
-                    RO = AyaBizUtils.Right("Object.WorkorderItemScheduledUser") < Auth.Permission.ReadWrite;
+                    RO = AyaBizUtils.Right("Object.WorkorderItemScheduledUser") < (int)SecurityLevelTypes.ReadWrite;
                 w.SetReadOnly(RO);
             }
         }
@@ -235,7 +235,7 @@ namespace GARRATO.GarroNex.BLL
         internal static WorkorderItemScheduledUsers GetItems(WorkorderItem obj)
         {
             WorkorderItemScheduledUsers tkpc = new WorkorderItemScheduledUsers();
-            if (AyaBizUtils.Right(RootObjectTypes.WorkorderItemScheduledUser) > Auth.Permission.None)
+            if (AyaBizUtils.Right(RootObjectTypes.WorkorderItemScheduledUser) > (int)SecurityLevelTypes.NoAccess)
                 tkpc.Fetch(obj);
             return tkpc;
         }

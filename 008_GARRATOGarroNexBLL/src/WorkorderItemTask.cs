@@ -216,7 +216,7 @@ namespace GARRATO.GarroNex.BLL
         internal static WorkorderItemTask NewItem(WorkorderItem obj)
         {
 
-            if (AyaBizUtils.IsGenerator || (obj.mHeaderRights > Auth.Permission.ReadOnly && AyaBizUtils.Right("Object.WorkorderItemTask") > Auth.Permission.ReadOnly))
+            if (AyaBizUtils.IsGenerator || (obj.mHeaderRights > SecurityLevelTypes.ReadOnly && AyaBizUtils.Right("Object.WorkorderItemTask") > (int)SecurityLevelTypes.ReadOnly))
             {
                 return new WorkorderItemTask() { mWorkorderItemID = obj.ID };
             }
@@ -233,7 +233,7 @@ namespace GARRATO.GarroNex.BLL
         internal static WorkorderItemTask GetItem(SafeDataReader dr, WorkorderItem obj)
         {
             //MainBase is authorized for read, if parent passed write that but row is RO, use RO
-            if (obj.mHeaderRights > Auth.Permission.None && AyaBizUtils.Right("Object.WorkorderItemTask") > Auth.Permission.None)
+            if (obj.mHeaderRights > SecurityLevelTypes.NoAccess && AyaBizUtils.Right("Object.WorkorderItemTask") > (int)SecurityLevelTypes.NoAccess)
             {
                 WorkorderItemTask ret = new WorkorderItemTask();
                 ret.Fetch(dr);
@@ -263,7 +263,7 @@ namespace GARRATO.GarroNex.BLL
             //as per Csla, this is a child object so no locking here
 
             //now check security
-            bReadOnly = (AyaBizUtils.Right("Object.WorkorderItemTask") < Auth.Permission.ReadWrite);
+            bReadOnly = (AyaBizUtils.Right("Object.WorkorderItemTask") < (int)SecurityLevelTypes.ReadWrite);
 
             //Now it's an old object
             MarkOld();

@@ -137,7 +137,7 @@ namespace GARRATO.GarroNex.BLL
             {
                 //if not already RO and if within this collection's RO
                 if (!RO)
-                    RO = AyaBizUtils.Right("Object.WorkorderItemTask") < Auth.Permission.ReadWrite;
+                    RO = AyaBizUtils.Right("Object.WorkorderItemTask") < (int)SecurityLevelTypes.ReadWrite;
                 w.SetReadOnly(RO);
             }
         }
@@ -223,7 +223,7 @@ namespace GARRATO.GarroNex.BLL
         internal static WorkorderItemTasks GetItems(WorkorderItem obj)
         {
             WorkorderItemTasks tkpc = new WorkorderItemTasks();
-            if (AyaBizUtils.Right(RootObjectTypes.WorkorderItemTask) > Auth.Permission.None)
+            if (AyaBizUtils.Right(RootObjectTypes.WorkorderItemTask) > (int)SecurityLevelTypes.NoAccess)
                 tkpc.Fetch(obj);
             return tkpc;
         }

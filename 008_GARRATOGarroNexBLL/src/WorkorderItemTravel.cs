@@ -359,7 +359,7 @@ namespace GARRATO.GarroNex.BLL
             public void ApplyToServiceBankAuto(Workorder w)
             {
                 TypeAndID tid = w.BankableResolved(mWorkorderItemID);
-                if (tid == null || tid.RootObjectType == RootObjectTypes.Nullo) return;
+                if (tid == null || tid.RootObjectType == RootObjectTypes.Nothing) return;
 
                 //no rate or no rate entered?
                 if (this.mTravelRateID == System.Guid.Empty) return;

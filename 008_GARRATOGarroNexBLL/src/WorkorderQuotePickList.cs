@@ -1,7 +1,7 @@
 using System;
 using System.Data;
 using CSLA.Data;
-using DBUtil = GARRATO.GarroNex.BLL.DBUtilities;
+using DBUtil = GARRATO.GarroNex.BLL.DBUtil;
 using CSLA;
 
 namespace GARRATO.GarroNex.BLL

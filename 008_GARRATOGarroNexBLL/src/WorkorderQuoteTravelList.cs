@@ -7,7 +7,6 @@ using System.Data;
 using CSLA;
 using GARRATO.Data;
 using CSLA.Data;
-using GARRATO.Data.Exceptions;
 
 
 

@@ -435,7 +435,7 @@ namespace GARRATO.GarroNex.BLL
 		/// <summary>
 		/// Root object type this list is based on
 		/// </summary>
-		public static GARRATO.GarroNex.DAL.RootObjectTypes BaseObjectType
+		public static RootObjectTypes BaseObjectType
 		{
 			get
 			{

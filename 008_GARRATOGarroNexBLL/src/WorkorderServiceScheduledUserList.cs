@@ -465,7 +465,7 @@ namespace GARRATO.GarroNex.BLL
 #region Fetch
                 protected override void DataPortal_Fetch(object Criteria)
                 {
-                    LocalizedTextTable ltt;
+                    string ltt;
                     ltt = LocalizedTextTable.GetLocalizedTextDirect("WorkorderItemTask.Label.CompletionType.Complete");
                     ltt = LocalizedTextTable.GetLocalizedTextDirect("WorkorderItemTask.Label.CompletionType.Incomplete");
                     ltt = LocalizedTextTable.GetLocalizedTextDirect("WorkorderItemTask.Label.CompletionType.NotApplicable");

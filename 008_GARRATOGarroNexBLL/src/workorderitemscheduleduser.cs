@@ -393,10 +393,10 @@ namespace GARRATO.GarroNex.BLL
             //first part of the subject user is going to see on their device
             switch(d.EventType)
             {
-                case NotifyEventTypes.CreatedOrUpdated:
+                case (int)WorkorderItemScheduledUserEvent.CreatedUpdated:
                     msg=LocalizedTextTable.GetLocalizedTextDirect("WorkorderItemScheduledUser.Label.Event.CreatedUpdated", d.Language);
                     break;
-                case NotifyEventTypes.PendingAlert:
+                case (int)WorkorderItemScheduledUserEvent.PendingAlert:
                     msg=LocalizedTextTable.GetLocalizedTextDirect("WorkorderItemScheduledUser.Label.Event.PendingAlert", d.Language);
                     break;
 
@@ -563,9 +563,9 @@ namespace GARRATO.GarroNex.BLL
                 //so the logic below handles it all
                 if(mUserID!=System.Guid.Empty)
                 {
-                    NotifyEvent.AddOrUpdateEvent(RootObjectTypes.WorkorderItemScheduledUser, mID , NotifyEventTypes.CreatedOrUpdated, mUserID, new CSLA.SmartDate(), System.Guid.Empty);
+                    NotifyEvent.AddOrUpdateEvent(RootObjectTypes.WorkorderItemScheduledUser, mID , (int)WorkorderItemScheduledUserEvent.CreatedUpdated, mUserID, new CSLA.SmartDate(), System.Guid.Empty);
                     if(!mStartDate.IsEmpty)
-                        NotifyEvent.AddOrUpdateEvent(RootObjectTypes.WorkorderItemScheduledUser, mID , NotifyEventTypes.PendingAlert, mUserID, mStartDate, System.Guid.Empty);
+                        NotifyEvent.AddOrUpdateEvent(RootObjectTypes.WorkorderItemScheduledUser, mID , (int)WorkorderItemScheduledUserEvent.PendingAlert, mUserID, mStartDate, System.Guid.Empty);
                 }
             }
         }//eof method

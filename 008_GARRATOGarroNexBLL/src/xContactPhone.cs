@@ -358,7 +358,7 @@ namespace GARRATO.GarroNex.BLL
         internal static xContactPhone NewItem(xContact obj)
         {
             //Permission cascade check
-            if (AyaBizUtils.Right(obj.RootObjectType) > UserRightLevels.ReadOnly)
+            if (AyaBizUtils.Right(obj.RootObjectType) > (int)SecurityLevelTypes.ReadOnly)
             {
                 xContactPhone thisObject = new xContactPhone();
                 thisObject.mContactID = obj.ID;
@@ -374,7 +374,7 @@ namespace GARRATO.GarroNex.BLL
         internal static xContactPhone GetItem(CSLA.Data.SafeDataReader dr, RootObjectTypes RootObject)
         {
             //permission cascade check
-            if (AyaBizUtils.Right(RootObject) > UserRightLevels.None)
+            if (AyaBizUtils.Right(RootObject) > (int)SecurityLevelTypes.NoAccess)
             {
                 xContactPhone thisObject = new xContactPhone();
                 thisObject.Fetch(dr,RootObject);
@@ -399,7 +399,7 @@ namespace GARRATO.GarroNex.BLL
             mPhoneDefault = dr.GetBoolean("aPhoneDefault");
             mPhoneExtension = dr.GetString("aPhoneExtension");
             mPhoneNumber = dr.GetString("aPhoneNumber");
-            bReadOnly = AyaBizUtils.Right(RootObject) < UserRightLevels.Modify;
+            bReadOnly = AyaBizUtils.Right(RootObject) < (int)SecurityLevelTypes.ReadWrite;
             //tell business framework that this is old
             MarkOld();
         }

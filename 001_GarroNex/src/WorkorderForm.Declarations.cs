@@ -1,0 +1,236 @@
+using System;
+using System.Collections.Generic;
+using System.Windows.Forms;
+using GARRATO.GarroNex.BLL;
+
+namespace GarroNex
+{
+    // The form's constructor, Dispose and field declarations, which no file of the form held.
+    // Control fields take the types their designer method A() creates them with; the other
+    // fields take the types the form's code assigns and reads.
+    public partial class WorkorderForm : System.Windows.Forms.Form
+    {
+        #region Designer controls
+        private System.ComponentModel.IContainer ccf;
+        private System.Windows.Forms.Panel bwb;
+        private System.Windows.Forms.Panel bwc;
+        private System.Windows.Forms.Panel bwd;
+        private System.Windows.Forms.Panel bwe;
+        private System.Windows.Forms.Panel bwf;
+        private System.Windows.Forms.Panel bwg;
+        private System.Windows.Forms.Panel bwh;
+        private System.Windows.Forms.Panel bwi;
+        private System.Windows.Forms.Panel bwj;
+        private System.Windows.Forms.Panel bwk;
+        private System.Windows.Forms.Panel bwl;
+        private System.Windows.Forms.Panel bwm;
+        private System.Windows.Forms.Panel bwn;
+        private System.Windows.Forms.Panel bwo;
+        private System.Windows.Forms.Panel bwp;
+        private System.Windows.Forms.Panel bwq;
+        private System.Windows.Forms.Panel bwr;
+        private Infragistics.Win.UltraWinEditors.UltraTextEditor bws;
+        private Infragistics.Win.Misc.UltraButton bwt;
+        private Infragistics.Win.UltraWinEditors.UltraTextEditor bwu;
+        private Infragistics.Win.Misc.UltraLabel bwv;
+        private Infragistics.Win.Misc.UltraLabel bww;
+        private Infragistics.Win.UltraWinEditors.UltraTextEditor bwx;
+        private Infragistics.Win.UltraWinEditors.UltraTextEditor bwy;
+        private Infragistics.Win.Misc.UltraLabel bwz;
+        private GARRATO.WinForm.Controls.GZUltraComboEditor bxa;
+        private Infragistics.Win.Misc.UltraButton bxb;
+        private GARRATO.WinForm.Controls.GZUltraComboEditor bxc;
+        private Infragistics.Win.Misc.UltraButton bxd;
+        private Infragistics.Win.UltraWinEditors.UltraCheckEditor bxe;
+        private System.Windows.Forms.Panel bxf;
+        private System.Windows.Forms.Panel bxg;
+        private System.Windows.Forms.Panel bxh;
+        private GARRATO.WinForm.Controls.GZUltraComboEditor bxi;
+        private Infragistics.Win.Misc.UltraButton bxj;
+        private Infragistics.Win.Misc.UltraLabel bxk;
+        private GARRATO.WinForm.Controls.GZDateTimePicker bxl;
+        private Infragistics.Win.UltraWinEditors.UltraTextEditor bxm;
+        private Infragistics.Win.Misc.UltraLabel bxn;
+        private System.Windows.Forms.Panel bxo;
+        private Infragistics.Win.UltraWinGrid.UltraGrid bxp;
+        private Infragistics.Win.Misc.UltraButton bxq;
+        private Infragistics.Win.Misc.UltraButton bxr;
+        private Infragistics.Win.Misc.UltraButton bxs;
+        private Infragistics.Win.Misc.UltraButton bxt;
+        private Infragistics.Win.Misc.UltraButton bxu;
+        private Infragistics.Win.Misc.UltraButton bxv;
+        private Infragistics.Win.Misc.UltraButton bxw;
+        private Infragistics.Win.Misc.UltraButton bxx;
+        private Infragistics.Win.Misc.UltraButton bxy;
+        private System.Windows.Forms.Splitter bxz;
+        private System.Windows.Forms.Panel bya;
+        private Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea byb;
+        private Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea byc;
+        private Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea byd;
+        private Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea bye;
+        private Infragistics.Win.UltraWinToolbars.UltraToolbarsManager byf;
+        private System.Windows.Forms.ErrorProvider byg;
+        private System.Windows.Forms.CheckBox byh;
+        private Infragistics.Win.UltraWinEditors.UltraTextEditor byi;
+        private System.Windows.Forms.Panel byj;
+        private System.Windows.Forms.Panel byk;
+        private System.Windows.Forms.Panel byl;
+        private GARRATO.WinForm.Controls.GZDateTimePicker bym;
+        private GARRATO.WinForm.Controls.GZDateTimePicker byn;
+        private GARRATO.WinForm.Controls.GZDateTimePicker byo;
+        private GARRATO.WinForm.Controls.GZDateTimePicker byp;
+        private GARRATO.WinForm.Controls.GZUltraComboEditor byq;
+        private Infragistics.Win.UltraWinGrid.UltraGrid byr;
+        private GARRATO.WinForm.Controls.GZUltraComboEditor bys;
+        private Infragistics.Win.Misc.UltraButton byt;
+        private GARRATO.WinForm.Controls.GZUltraComboEditor byu;
+        private Infragistics.Win.Misc.UltraButton byv;
+        private Infragistics.Win.UltraWinGrid.UltraGrid byw;
+        private GARRATO.WinForm.Controls.GZDateTimePicker byx;
+        private Infragistics.Win.UltraWinGrid.UltraGrid byy;
+        private Infragistics.Win.UltraWinGrid.UltraGrid byz;
+        private Infragistics.Win.UltraWinGrid.UltraGrid bza;
+        private System.Windows.Forms.Panel bzb;
+        private System.Windows.Forms.Panel bzc;
+        private System.Windows.Forms.Panel bzd;
+        private Infragistics.Win.Misc.UltraLabel bze;
+        private Infragistics.Win.UltraWinEditors.UltraTextEditor bzf;
+        private Infragistics.Win.UltraWinEditors.UltraTextEditor bzg;
+        private Infragistics.Win.Misc.UltraLabel bzh;
+        private Infragistics.Win.UltraWinEditors.UltraTextEditor bzi;
+        private Infragistics.Win.Misc.UltraLabel bzj;
+        private Infragistics.Win.UltraWinEditors.UltraCurrencyEditor bzk;
+        private Infragistics.Win.Misc.UltraLabel bzl;
+        private Infragistics.Win.UltraWinEditors.UltraCurrencyEditor bzm;
+        private Infragistics.Win.Misc.UltraLabel bzn;
+        private Infragistics.Win.UltraWinEditors.UltraCurrencyEditor bzo;
+        private Infragistics.Win.Misc.UltraLabel bzp;
+        private Infragistics.Win.UltraWinEditors.UltraCurrencyEditor bzq;
+        private Infragistics.Win.Misc.UltraLabel bzr;
+        private GARRATO.WinForm.Controls.GZUltraComboEditor bzs;
+        private Infragistics.Win.Misc.UltraButton bzt;
+        private GARRATO.WinForm.Controls.GZUltraComboEditor bzu;
+        private Infragistics.Win.Misc.UltraButton bzv;
+        private Infragistics.Win.Misc.UltraLabel bzw;
+        private GARRATO.WinForm.Controls.GZDateTimePicker bzx;
+        private Infragistics.Win.Misc.UltraLabel bzy;
+        private GARRATO.WinForm.Controls.GZDateTimePicker bzz;
+        private Infragistics.Win.Misc.UltraLabel caa;
+        private GARRATO.WinForm.Controls.GZDateTimePicker cab;
+        private Infragistics.Win.UltraWinGrid.UltraGrid cac;
+        private System.Windows.Forms.Panel cad;
+        private Infragistics.Win.UltraWinGrid.UltraGrid cae;
+        private GARRATO.WinForm.Controls.GZUltraComboEditor caf;
+        private Infragistics.Win.Misc.UltraButton cag;
+        private Infragistics.Win.UltraWinEditors.UltraCheckEditor cah;
+        private Infragistics.Win.UltraWinEditors.UltraCheckEditor cai;
+        private Infragistics.Win.UltraWinEditors.UltraTextEditor caj;
+        private Infragistics.Win.Misc.UltraLabel cak;
+        private Infragistics.Win.Misc.UltraLabel cal;
+        private Infragistics.Win.Misc.UltraLabel cam;
+        private Infragistics.Win.Misc.UltraLabel can;
+        private Infragistics.Win.Misc.UltraLabel cao;
+        private Infragistics.Win.Misc.UltraLabel cap;
+        private Infragistics.Win.UltraWinGrid.UltraGrid caq;
+        private Infragistics.Win.Misc.UltraLabel car;
+        private GARRATO.WinForm.Controls.GZDateTimePicker cas;
+        private Infragistics.Win.Misc.UltraButton cat;
+        private System.Windows.Forms.Panel cau;
+        private Infragistics.Win.UltraWinGrid.UltraGrid cav;
+        private GARRATO.WinForm.Controls.GZUltraComboEditor caw;
+        private Infragistics.Win.Misc.UltraLabel cax;
+        private System.Windows.Forms.Panel cay;
+        private System.Windows.Forms.Panel caz;
+        private Infragistics.Win.Misc.UltraLabel cba;
+        private Infragistics.Win.UltraWinEditors.UltraComboEditor cbb;
+        private Infragistics.Win.UltraWinEditors.UltraNumericEditor cbc;
+        private Infragistics.Win.Misc.UltraLabel cbd;
+        private Infragistics.Win.UltraWinEditors.UltraComboEditor cbe;
+        private Infragistics.Win.UltraWinEditors.UltraNumericEditor cbf;
+        private Infragistics.Win.UltraWinEditors.UltraCheckEditor cbg;
+        private Infragistics.Win.UltraWinEditors.UltraComboEditor cbh;
+        private Infragistics.Win.Misc.UltraLabel cbi;
+        private GARRATO.WinForm.Controls.GZDateTimePicker cbj;
+        private Infragistics.Win.Misc.UltraLabel cbk;
+        private GARRATO.WinForm.Controls.GZDateTimePicker cbl;
+        private GARRATO.WinForm.Controls.GZUltraComboEditor cbm;
+        private Infragistics.Win.Misc.UltraButton cbn;
+        private System.Windows.Forms.Panel cbo;
+        private Infragistics.Win.Misc.UltraLabel cbp;
+        private Infragistics.Win.UltraWinEditors.UltraTextEditor cbq;
+        private Infragistics.Win.Misc.UltraLabel cbr;
+        private System.Windows.Forms.HelpProvider cbs;
+        private Infragistics.Win.UltraWinToolTip.UltraToolTipManager cbt;
+        private Infragistics.Win.UltraWinEditors.UltraTextEditor cbu;
+        private Infragistics.Win.Misc.UltraLabel cbv;
+        private Infragistics.Win.Misc.UltraLabel cbw;
+        private GARRATO.WinForm.Controls.GZUltraComboEditor cbx;
+        private Infragistics.Win.Misc.UltraLabel cby;
+        private System.Windows.Forms.Label cbz;
+        private System.Windows.Forms.Button cca;
+        private System.Windows.Forms.Button ccb;
+        private System.Windows.Forms.Panel ccc;
+        private Infragistics.Win.UltraWinEditors.UltraCheckEditor ccd;
+        private Infragistics.Win.UltraWinEditors.UltraCheckEditor cce;
+        #endregion
+
+        #region Form state
+        private TypeAndID cch;                               // bankable object the work order resolves to
+        private ToolTip cci = new ToolTip();                 // broken-rules tooltip of the grids
+        private bool ccj;                                    // closing without the save prompt
+        private bool ccl;
+        private bool ccm;                                    // bindings done
+        private Infragistics.Win.ControlContainerEditor ccn; // date editor of the loan grid
+        private bool cco;
+        private string ccr = "";                             // database key of the hidden controls
+        private bool ccs;                                    // hide/unhide buttons are showing
+        private List<Button> cct;                            // hide/unhide buttons
+        private PriorityPickList ccu;
+        private UnitPickList ccv;
+        private RatePickList ccw;
+        private PartPickList ccx;
+        private UserListScheduleable ccy;
+        private UserPickList ccz;
+        private TaxCodeList cda;
+        private VendorPickList cdb;
+        private TaskPickList cdc;
+        private LoanItemPickList cdd;
+        private PartWarehousePickList cde;
+        private WorkorderItemTypePickList cdf;
+        private List<Guid> cdg;                              // warehouses the user may use
+        private System.Windows.Forms.Panel cdh;
+        private bool cdi;                                    // blocks re-entry of the checkbox handlers
+        private WorkorderItem cdj;                           // the work order item being edited
+        private RootObjectTypes cdk = RootObjectTypes.Workorder;
+        private Guid cdl = Guid.Empty;
+        private Guid cdm = Guid.Empty;
+        private Workorder cdn;                               // the work order being edited
+        private bool cdo;                                    // changes made
+        private bool cdt;                                    // layout of each grid done once
+        private string cdu;                                  // bank balance tooltip
+        private bool cdv;
+        private bool cdw;
+        private bool cdx;
+        private bool cdy;
+        private bool cdz;
+        private bool cea;
+        private string ceb = "";                             // key of the visible context toolbar
+        private bool cec;
+        private bool ced;
+        #endregion
+
+        public WorkorderForm()
+        {
+            A();
+        }
+
+        protected override void Dispose(bool disposing)
+        {
+            if (disposing && ccf != null)
+            {
+                ccf.Dispose();
+            }
+            base.Dispose(disposing);
+        }
+    }
+}
