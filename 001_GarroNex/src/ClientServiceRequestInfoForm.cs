@@ -548,7 +548,7 @@ namespace GarroNex
             HotKeyAction hka = Util.HotKeys(keyData);
             switch (hka)
             {
-                case HotKeyAction.Escape:
+                case HotKeyAction.CloseForm:
                     Close();
                     return true;
 

@@ -1069,7 +1069,7 @@ namespace GarroNex
             switch (hka)
             {
                 #region esc
-                case HotKeyAction.Esc:
+                case HotKeyAction.CloseForm:
                     this.Close();
                     return true;
                 #endregion

@@ -748,7 +748,7 @@ namespace GarroNex
 
             switch (Util.HotKeys(keyData))
             {
-                case HotKeyAction.ESCKEY:
+                case HotKeyAction.CloseForm:
                     //Close this form;
                     Close();
                     return true;

@@ -1842,7 +1842,7 @@ namespace GarroNex
             HotKeyAction hka = Util.HotKeys(keyData);
             switch (hka)
             {
-                case HotKeyAction.Close:
+                case HotKeyAction.CloseForm:
                     //special handling for close()
                     Close();
                     return true;

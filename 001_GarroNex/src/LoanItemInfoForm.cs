@@ -1108,7 +1108,7 @@ namespace GarroNex
 
             switch (Util.HotKeys(keyData))
             {
-                case HotKeyAction.Close:
+                case HotKeyAction.CloseForm:
                     Close();
                     return true;
                 default:

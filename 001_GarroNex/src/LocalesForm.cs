@@ -5,6 +5,8 @@ using System.Windows.Forms;
 
 using Infragistics.Win;
 using Infragistics.Win.UltraWinGrid;
+using ColumnStyle = Infragistics.Win.UltraWinGrid.ColumnStyle;
+using Resources = GarroNex.Properties.Resources;
 using Infragistics.Win.UltraWinToolbars;
 using System.Collections.Generic;
 using GARRATO.GarroNex.BLL;

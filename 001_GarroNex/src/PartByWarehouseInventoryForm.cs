@@ -6,6 +6,7 @@ using System.Windows.Forms;
 
 using Infragistics.Win;
 using Infragistics.Win.UltraWinGrid;
+using ColumnStyle = Infragistics.Win.UltraWinGrid.ColumnStyle;
 using Infragistics.Win.UltraWinToolbars;
 
 using GARRATO.GarroNex.BLL;
@@ -540,7 +541,7 @@ public class PartByWarehouseInventoryForm : System.Windows.Forms.Form
 
         switch (Util.HotKeys(keyData))
         {
-            case HotKeyAction.Close:
+            case HotKeyAction.CloseForm:
                 this.Close();
                 return true;
         }

@@ -1706,7 +1706,7 @@ namespace GarroNex
 			{
 				#region case Close (escape)
 				//Close (escape)
-				case HotKeyAction.Cancel:
+				case HotKeyAction.CloseForm:
 					// Closing here runs the same save prompt as the Cancel tool.
 					Close();
 					return true;

@@ -1108,7 +1108,7 @@ namespace GarroNex
             HotKeyAction ha = Util.HotKeys(keyData);
             switch (ha)
                 {
-                case HotKeyAction.Cancel:
+                case HotKeyAction.CloseForm:
                     {
                     // Cancel goes through Close, so the Closing handler still prompts to save
                     // unsaved changes.

@@ -2055,7 +2055,7 @@ namespace GarroNex
             {
                 return base.ProcessCmdKey(ref msg, keyData);
             }
-            if (Util.HotKeys(keyData) == HotKeyAction.EscapeKey)
+            if (Util.HotKeys(keyData) == HotKeyAction.CloseForm)
             {
                 this.Close();
                 return true;

@@ -1115,7 +1115,7 @@ namespace GarroNex
       // normal handling.
       if(Control.ModifierKeys != Keys.None)
       {
-        if(Util.HotKeys(keyData) == HotKeyAction.Close)
+        if(Util.HotKeys(keyData) == HotKeyAction.CloseForm)
         {
           Close();
           return true;

@@ -7,6 +7,7 @@ using System.Windows.Forms;
 using GARRATO.GarroNex.BLL;
 using Infragistics.Win;
 using Infragistics.Win.UltraWinGrid;
+using ColumnStyle = Infragistics.Win.UltraWinGrid.ColumnStyle;
 using CSLA;
 namespace GarroNex
 {

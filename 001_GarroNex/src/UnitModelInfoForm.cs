@@ -1420,7 +1420,7 @@ namespace GarroNex
             HotKeyAction act = Util.HotKeys(keyData);
             switch (act)
             {
-                case HotKeyAction.Close:
+                case HotKeyAction.CloseForm:
                     Close();
                     // Returning true marks the key as handled.
                     return true;//key was "consumed" so other processing doesn't process it

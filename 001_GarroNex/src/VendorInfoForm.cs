@@ -1687,7 +1687,7 @@ namespace GarroNex
 
 			switch (Util.HotKeys(keyData))
 			{
-				case HotKeyAction.Escape:
+				case HotKeyAction.CloseForm:
 					{
 						Close();
 						return true;

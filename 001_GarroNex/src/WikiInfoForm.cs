@@ -6,6 +6,7 @@ using System.Windows.Forms;
 using System.IO;
 using Infragistics.Win;
 using Infragistics.Win.UltraWinGrid;
+using ColumnStyle = Infragistics.Win.UltraWinGrid.ColumnStyle;
 using System.Drawing;
 
 using GARRATO.GarroNex.BLL;

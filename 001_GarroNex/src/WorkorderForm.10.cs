@@ -3,6 +3,7 @@ using System.Drawing;
 using System.Windows.Forms;
 using Infragistics.Win;
 using Infragistics.Win.UltraWinGrid;
+using ColumnStyle = Infragistics.Win.UltraWinGrid.ColumnStyle;
 using GARRATO.GarroNex.BLL;
 
 namespace GarroNex
@@ -96,7 +97,7 @@ namespace GarroNex
 
 			//COULD be some on the workorder that are deactivated and don't exist in the picklist, so must loop through them to add them to make sure they are preserved
 			//when saved again
-			foreach (GARRATO.GarroNex.BLL.WorkorderItem wi in cdn.WorkorderItems)
+			foreach (GARRATO.GarroNex.BLL.WorkorderItem wi in workorder.WorkorderItems)
 			{
 				foreach (GARRATO.GarroNex.BLL.WorkorderItemPart p in wi.Parts)
 				{
@@ -118,7 +119,7 @@ namespace GarroNex
 
 			Util.SetTextColumnsNullable(caq);
 
-			Util.SetAccessOnGrid(!cdn.IsWorkorderItemChildEditable(RootObjectTypes.WorkorderItemPartRequest), caq, !cdn.IsWorkorderItemChildDeletable(RootObjectTypes.WorkorderItemPartRequest));
+			Util.SetAccessOnGrid(!workorder.IsWorkorderItemChildEditable(RootObjectTypes.WorkorderItemPartRequest), caq, !workorder.IsWorkorderItemChildDeletable(RootObjectTypes.WorkorderItemPartRequest));
 			// Set last so that a failure partway through lets the next layout event run the setup
 			// again.
 			cec = true;
@@ -176,7 +177,7 @@ namespace GarroNex
 		{
 			// All three must hold. A change to any of them needs this method run again to take
 			// effect.
-			if (cdn.IsServiceWorkorder && Util.GlobalSettings.UseInventory && cdj.PartRequests.Count > 0)
+			if (workorder.IsServiceWorkorder && Util.GlobalSettings.UseInventory && currentWorkorderItem.PartRequests.Count > 0)
 			{
 				caq.Visible = true;
 				// byy is docked Top with a fixed height while the request grid takes the remaining
@@ -201,7 +202,7 @@ namespace GarroNex
 
 		private void myDragDropHandler(object sender, System.Windows.Forms.DragEventArgs e)
 		{
-			Util.DragDrop(e, cdn.Docs, RootObjectTypes.Workorder, cdn.ID, cdn.RootObjectType);
+			Util.DragDrop(e, workorder.Docs, RootObjectTypes.Workorder, workorder.ID, workorder.RootObjectType);
 		}
 		#endregion
 
@@ -212,8 +213,8 @@ namespace GarroNex
 			if (ced || cav.DisplayLayout.Bands[0].Columns.Count == 0)
 				return;
 
-			bool deletable = cdn.IsWorkorderItemChildDeletable(RootObjectTypes.WorkorderItemLoan);
-			bool editable = cdn.IsWorkorderItemChildEditable(RootObjectTypes.WorkorderItemLoan);
+			bool deletable = workorder.IsWorkorderItemChildDeletable(RootObjectTypes.WorkorderItemLoan);
+			bool editable = workorder.IsWorkorderItemChildEditable(RootObjectTypes.WorkorderItemLoan);
 
 			cav.DisplayLayout.Override.HeaderClickAction = HeaderClickAction.SortMulti;
 			cav.DisplayLayout.Override.AllowAddNew = AllowAddNew.FixedAddRowOnTop;
@@ -271,7 +272,7 @@ namespace GarroNex
 			v.SortStyle = ValueListSortStyle.Ascending;
 
 			//Loan items already on the workorder must be in the list too
-			foreach (GARRATO.GarroNex.BLL.WorkorderItem wi in cdn.WorkorderItems)
+			foreach (GARRATO.GarroNex.BLL.WorkorderItem wi in workorder.WorkorderItems)
 			{
 				foreach (GARRATO.GarroNex.BLL.WorkorderItemLoan loan in wi.Loans)
 				{
@@ -295,7 +296,7 @@ namespace GarroNex
 			cav.DisplayLayout.Bands[0].Columns["TaxCodeID"].ValueList = (IValueList)null;
 			ValueList taxCodes = new ValueList();
 			taxCodes.ValueListItems.Add((object)Guid.Empty, Util.NoSelectionString);
-			foreach (GARRATO.GarroNex.BLL.TaxCodeList.TaxCodeListInfo tc in cda)
+			foreach (GARRATO.GarroNex.BLL.TaxCodeList.TaxCodeListInfo tc in taxcodecache)
 			{
 				var vi = taxCodes.ValueListItems.Add(tc.ID, tc.Name);
 				// Inactive tax codes stay selectable but greyed, so existing rows keep their code.
@@ -331,13 +332,13 @@ namespace GarroNex
 
 		private void myLoanGridBeforeRowInsertHandler(object sender, BeforeRowInsertEventArgs e)
 		{
-			if (cdn.Closed || cdn.ServiceCompleted)
+			if (workorder.Closed || workorder.ServiceCompleted)
 				return;
 
 			// The loan is added to the business object and the grid's own insert is cancelled, so
 			// the new row comes only from the bound Loans collection. On a closed or
 			// service-completed workorder the grid's insert goes ahead unchanged.
-			cdj.Loans.Add(cdj);
+			currentWorkorderItem.Loans.Add(currentWorkorderItem);
 			e.Cancel = true;
 			// Marks the form dirty so the new loan is saved.
 			ccm = true;

@@ -32,14 +32,14 @@ namespace GarroNex
 		//------------------------------------
 		private void E_MouseEnterElement(object sender, Infragistics.Win.UIElementEventArgs e)
 		{
-			// cci is the tooltip used to show the broken rules for the cell under the mouse.
-			Util.GridShowBrokenRulesToolTip(e, cci);
+			// toolTip1 is the tooltip used to show the broken rules for the cell under the mouse.
+			Util.GridShowBrokenRulesToolTip(e, toolTip1);
 		}
 		//------------------------------------
 		private void E_ClickCell(object sender, Infragistics.Win.UltraWinGrid.CellEventArgs e)
 		{
 			//delete row clicked?
-			if(e.Cell.Column.Key == A.W.A(37621))
+			if(e.Cell.Column.Key == global::A.W.A(37621))
 				this.cav.DisplayLayout.ActiveRow.Delete();
 		}
         //--------------------------------------------------------------
@@ -52,7 +52,7 @@ namespace GarroNex
             switch (Util.HotKeys(keyData))
             {
                 // The Save hotkey only closes this form; it does not save anything itself.
-                case HotKeyAction.Save:
+                case HotKeyAction.CloseForm:
                     this.Close();
                     return true;
                 //-----------

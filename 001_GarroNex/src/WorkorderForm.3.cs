@@ -12,35 +12,35 @@ namespace GarroNex
 
         private void BindWorkorderItem(string workorderItemId)
         {
-            // The indexer finds the item by the ID string. Everything below binds to cdj or to its
-            // OutsideService, so cdj must be set first.
-            cdj = cdn.WorkorderItems[workorderItemId];
-            Util.BindField(byr, global::A.W.A(11671), cdj, global::A.W.A(36162));
-			Util.BindField(byw, global::A.W.A(11671), cdj, global::A.W.A(181386));
-			Util.BindField(byy, global::A.W.A(11671), cdj, global::A.W.A(36175));
-			Util.BindField(caq, global::A.W.A(11671), cdj, global::A.W.A(181401));
-			Util.BindField(byz, global::A.W.A(11671), cdj, global::A.W.A(36186));
-			Util.BindField(bza, global::A.W.A(11671), cdj, global::A.W.A(181426));
-			Util.BindField(cae, global::A.W.A(11671), cdj, global::A.W.A(137991));
-			Util.BindField(cav, global::A.W.A(11671), cdj, global::A.W.A(181443));
+            // The indexer finds the item by the ID string. Everything below binds to currentWorkorderItem or to its
+            // OutsideService, so currentWorkorderItem must be set first.
+            currentWorkorderItem = workorder.WorkorderItems[workorderItemId];
+            Util.BindField(byr, global::A.W.A(11671), currentWorkorderItem, global::A.W.A(36162));
+			Util.BindField(byw, global::A.W.A(11671), currentWorkorderItem, global::A.W.A(181386));
+			Util.BindField(byy, global::A.W.A(11671), currentWorkorderItem, global::A.W.A(36175));
+			Util.BindField(caq, global::A.W.A(11671), currentWorkorderItem, global::A.W.A(181401));
+			Util.BindField(byz, global::A.W.A(11671), currentWorkorderItem, global::A.W.A(36186));
+			Util.BindField(ultraGrid1, global::A.W.A(11671), currentWorkorderItem, global::A.W.A(181426));
+			Util.BindField(tasksugrid, global::A.W.A(11671), currentWorkorderItem, global::A.W.A(137991));
+			Util.BindField(cav, global::A.W.A(11671), currentWorkorderItem, global::A.W.A(181443));
 			Q();
 
-			Util.BindField(bys, global::A.W.A(3974), cdj, global::A.W.A(13436));
-			Util.BindField(byu, global::A.W.A(3974), cdj, global::A.W.A(36762));
+			Util.BindField(bys, global::A.W.A(3974), currentWorkorderItem, global::A.W.A(13436));
+			Util.BindField(byu, global::A.W.A(3974), currentWorkorderItem, global::A.W.A(36762));
 			V();
 
-			Util.BindField(bzs, global::A.W.A(3974), cdj.OutsideService, global::A.W.A(181454));
-			Util.BindField(bzu, global::A.W.A(3974), cdj.OutsideService, global::A.W.A(181483));
-			Util.BindField(bzg, global::A.W.A(3803), cdj.OutsideService, global::A.W.A(181514));
-			Util.BindField(bzi, global::A.W.A(3803), cdj.OutsideService, global::A.W.A(181533));
-			Util.BindField(bzf, global::A.W.A(3803), cdj.OutsideService, global::A.W.A(8544));
-			Util.BindField(bzk, global::A.W.A(3974), cdj.OutsideService, global::A.W.A(181562));
-			Util.BindField(bzm, global::A.W.A(3974), cdj.OutsideService, global::A.W.A(181583));
-			Util.BindField(bzq, global::A.W.A(3974), cdj.OutsideService, global::A.W.A(181606));
-			Util.BindField(bzo, global::A.W.A(3974), cdj.OutsideService, global::A.W.A(181631));
-			Util.BindField(bzx, global::A.W.A(3974), cdj.OutsideService, global::A.W.A(181658));
-			Util.BindField(bzz, global::A.W.A(3974), cdj.OutsideService, global::A.W.A(181675));
-			Util.BindField(cab, global::A.W.A(3974), cdj.OutsideService, global::A.W.A(181690));
+			Util.BindField(bzs, global::A.W.A(3974), currentWorkorderItem.OutsideService, global::A.W.A(181454));
+			Util.BindField(bzu, global::A.W.A(3974), currentWorkorderItem.OutsideService, global::A.W.A(181483));
+			Util.BindField(bzg, global::A.W.A(3803), currentWorkorderItem.OutsideService, global::A.W.A(181514));
+			Util.BindField(bzi, global::A.W.A(3803), currentWorkorderItem.OutsideService, global::A.W.A(181533));
+			Util.BindField(bzf, global::A.W.A(3803), currentWorkorderItem.OutsideService, global::A.W.A(8544));
+			Util.BindField(bzk, global::A.W.A(3974), currentWorkorderItem.OutsideService, global::A.W.A(181562));
+			Util.BindField(bzm, global::A.W.A(3974), currentWorkorderItem.OutsideService, global::A.W.A(181583));
+			Util.BindField(bzq, global::A.W.A(3974), currentWorkorderItem.OutsideService, global::A.W.A(181606));
+			Util.BindField(bzo, global::A.W.A(3974), currentWorkorderItem.OutsideService, global::A.W.A(181631));
+			Util.BindField(bzx, global::A.W.A(3974), currentWorkorderItem.OutsideService, global::A.W.A(181658));
+			Util.BindField(bzz, global::A.W.A(3974), currentWorkorderItem.OutsideService, global::A.W.A(181675));
+			Util.BindField(cab, global::A.W.A(3974), currentWorkorderItem.OutsideService, global::A.W.A(181690));
 			KB();
 			S();
 			T();
@@ -81,7 +81,7 @@ namespace GarroNex
 		    switch (cdk)
 		    {
 		      case RootObjectTypes.Part:
-		        A(bwg);
+		        SetPanelVisible(bwg);
 		        byr.Focus();
 		        found = false;
 		        if (cdm != System.Guid.Empty)
@@ -102,7 +102,7 @@ namespace GarroNex
 		        break;
 
 		      case RootObjectTypes.WorkorderItem:
-		        A(bwk);
+		        SetPanelVisible(bwk);
 		        byz.Focus();
 		        found = false;
 		        if (cdm != System.Guid.Empty)
@@ -123,7 +123,7 @@ namespace GarroNex
 		        break;
 
 		      case RootObjectTypes.PartRequest:
-			    A(cau);
+			    SetPanelVisible(cau);
 			    cav.Focus();
 			    found = false;
 		        if (cdm != System.Guid.Empty)
@@ -146,7 +146,7 @@ namespace GarroNex
 		      case RootObjectTypes.Message:
 		        // Messages run HB before the page is shown. The other cases do not.
 		        HB();
-		        A(bwh);
+		        SetPanelVisible(bwh);
 		        byy.Focus();
 		        found = false;
 		        if (cdm != System.Guid.Empty)
@@ -167,12 +167,12 @@ namespace GarroNex
 		        break;
 
 		      case RootObjectTypes.OutsideService:
-		        A(bwi);
-		        bza.Focus();
+		        SetPanelVisible(aPanel1);
+		        ultraGrid1.Focus();
 		        found = false;
 		        if (cdm != System.Guid.Empty)
 		        {
-		          foreach (UltraGridRow row in bza.Rows)
+		          foreach (UltraGridRow row in ultraGrid1.Rows)
 		          {
 		            if ((System.Guid)row.Cells[global::A.W.A(9769)].Value == cdm)
 		            {
@@ -183,18 +183,18 @@ namespace GarroNex
 		          }
 		        }
 		        if (found) break;
-		        if (bza.Rows.Count <= 0) break;
-		        bza.Rows[0].Activate();
+		        if (ultraGrid1.Rows.Count <= 0) break;
+		        ultraGrid1.Rows[0].Activate();
 		        break;
 
 		      // The order itself and tasks only switch pages and have no row to find.
 		      case RootObjectTypes.Workorder:
-		        A(bwn);
+		        SetPanelVisible(bwn);
 		        bys.Focus();
 		        break;
 
 		      case RootObjectTypes.Task:
-		        A(bwj);
+		        SetPanelVisible(bwj);
 		        break;
 		    }
         }
@@ -249,18 +249,18 @@ namespace GarroNex
 		{
 			get
 			{
-				return cdn;
+				return workorder;
 			}
 			set
 			{
-				cdn = value;
+				workorder = value;
 			}
 		}
 		public bool ChangesMade
 		{
 			get
 			{
-				return cdo;
+				return m_ChangesMade;
 			}
 		}
 
@@ -303,7 +303,7 @@ namespace GarroNex
             if (item.Type == UserTypes.PublicUser ||
               item.Type == UserTypes.ExternalUser ||
               item.Type == UserTypes.API ||
-              (item.Active == false && item.ID!=cdn.WorkorderQuote.PreparedByID))
+              (item.Active == false && item.ID!=workorder.WorkorderQuote.PreparedByID))
               continue;
             Infragistics.Win.ValueListItem nli = byq.Items.Add(item.ID, item.Name);
           }
@@ -314,21 +314,21 @@ namespace GarroNex
         {
           // The true argument with the current ID seems to make sure the order's saved value is in
           // the list. Fill methods that pass false and Guid.Empty are used for a plain reload.
-          Util.FillGZComboBoxWithNameIDList(global::A.W.A(36292), bxc, true, cdn.WorkorderCategoryID, false);
-          Util.FillGZComboBoxWithNameIDList(global::A.W.A(117285), bxa, true, cdn.ProjectID, true);
+          Util.FillGZComboBoxWithNameIDList(global::A.W.A(36292), bxc, true, workorder.WorkorderCategoryID, false);
+          Util.FillGZComboBoxWithNameIDList(global::A.W.A(117285), bxa, true, workorder.ProjectID, true);
           // The region list is filled only for templates.
-          if (cdn.IsTemplate)
-            Util.FillGZComboBoxWithNameIDList(global::A.W.A(9116), cbx, true, cdn.RegionID, true);
-          switch (cdn.WorkorderType)
+          if (workorder.IsTemplate)
+            Util.FillGZComboBoxWithNameIDList(global::A.W.A(9116), cbx, true, workorder.RegionID, true);
+          switch (workorder.WorkorderType)
           {
             case WorkorderTypes.Unscheduled:
             case WorkorderTypes.WorkorderTemplate:
-              Util.FillGZComboBoxWithNameIDList(global::A.W.A(36327), bxi, true, cdn.WorkorderService.WorkorderStatusID, false);
+              Util.FillGZComboBoxWithNameIDList(global::A.W.A(36327), bxi, true, workorder.WorkorderService.WorkorderStatusID, false);
               break;
 
             case WorkorderTypes.Preventivemaintenance:
             case WorkorderTypes.PreventivemaintenanceTemplate:
-              Util.FillGZComboBoxWithNameIDList(global::A.W.A(36327), cbm, true, cdn.WorkorderPreventiveMaintenance.WorkorderStatusID, false);
+              Util.FillGZComboBoxWithNameIDList(global::A.W.A(36327), cbm, true, workorder.WorkorderPreventiveMaintenance.WorkorderStatusID, false);
               // These unit lists are built with Add each time, so calling this twice would list
               // every unit twice. cbb has no Hours entry, while cbe has one.
               Infragistics.Win.ValueListItem iDays = cbb.Items.Add(AyaUnitsOfTime.Days, Util._ControlText.GetLocalizedText(global::A.W.A(92798)));
@@ -352,12 +352,12 @@ namespace GarroNex
 
             case WorkorderTypes.Quote:
             case WorkorderTypes.QuoteTemplate:
-              if (cdn.WorkorderQuote.PreparedByID != System.Guid.Empty)
+              if (workorder.WorkorderQuote.PreparedByID != System.Guid.Empty)
               {
                 // This looks up the preparer's name in ccz by the ID's string form, so it expects
                 // that user to be in ccz. The item is added and selected here, so a saved preparer
                 // still shows when FillPreparedByList is not called.
-                Infragistics.Win.ValueListItem nli1 = byq.Items.Add(cdn.WorkorderQuote.PreparedByID, ccz[cdn.WorkorderQuote.PreparedByID.ToString()].Name);
+                Infragistics.Win.ValueListItem nli1 = byq.Items.Add(workorder.WorkorderQuote.PreparedByID, ccz[workorder.WorkorderQuote.PreparedByID.ToString()].Name);
                 byq.SelectedItem = nli1;
              
               }        
@@ -380,10 +380,10 @@ namespace GarroNex
         private void ClientInfo_Click(object sender, System.EventArgs e)
         {
             // Without a client there is nothing to show, so no form opens.
-            if (cdn.ClientID == System.Guid.Empty)
+            if (workorder.ClientID == System.Guid.Empty)
 				return;
 			ClientInfoForm frm = new ClientInfoForm();
-			frm.ClientToEdit = Client.GetItem(cdn.ClientID);
+			frm.ClientToEdit = Client.GetItem(workorder.ClientID);
 			frm.Visible = false;
 			frm.ShowDialog();
         }
@@ -409,9 +409,9 @@ namespace GarroNex
 	            // The ID is cleared before the list is refilled and set again afterwards. Going
 	            // through empty makes the property really change, so the combo picks up the edited
 	            // or newly created project, even if its ID was already selected.
-	            cdn.ProjectID = System.Guid.Empty;
+	            workorder.ProjectID = System.Guid.Empty;
 		        Util.FillGZComboBoxWithNameIDList(global::A.W.A(117285), bxa, false, System.Guid.Empty, true);
-			    cdn.ProjectID = frm.ProjectToEdit.ID;
+			    workorder.ProjectID = frm.ProjectToEdit.ID;
               }
         }
 
@@ -427,9 +427,9 @@ namespace GarroNex
 		    {
 			    // Like the project editor: the category goes to empty while the list is refilled,
 			    // then is set to the record picked in the list form.
-			    cdn.WorkorderCategoryID = System.Guid.Empty;
+			    workorder.WorkorderCategoryID = System.Guid.Empty;
 			    Util.FillGZComboBoxWithNameIDList(global::A.W.A(36292), bxc, false, System.Guid.Empty, false);
-			    cdn.WorkorderCategoryID = (System.Guid)frm.SelectedRecordID;
+			    workorder.WorkorderCategoryID = (System.Guid)frm.SelectedRecordID;
 		    }
         }
 
@@ -445,9 +445,9 @@ namespace GarroNex
               {
                 // The status is cleared while the list reloads, then set to the row picked in the
                 // list form.
-                cdn.WorkorderService.WorkorderStatusID = System.Guid.Empty;
+                workorder.WorkorderService.WorkorderStatusID = System.Guid.Empty;
                 Util.FillGZComboBoxWithNameIDList(global::A.W.A(36327), bxi, false, System.Guid.Empty, false);
-                cdn.WorkorderService.WorkorderStatusID = (System.Guid)frm.SelectedRecordID;
+                workorder.WorkorderService.WorkorderStatusID = (System.Guid)frm.SelectedRecordID;
               }
         }
 
@@ -463,9 +463,9 @@ namespace GarroNex
               {
                 // The same clear, refill and reselect as for the service status, but for the
                 // preventive maintenance status and its combo cbm.
-                cdn.WorkorderPreventiveMaintenance.WorkorderStatusID = System.Guid.Empty;
+                workorder.WorkorderPreventiveMaintenance.WorkorderStatusID = System.Guid.Empty;
                 Util.FillGZComboBoxWithNameIDList(global::A.W.A(36327), cbm, false, System.Guid.Empty, false);
-                cdn.WorkorderPreventiveMaintenance.WorkorderStatusID = (System.Guid)frm.SelectedRecordID;
+                workorder.WorkorderPreventiveMaintenance.WorkorderStatusID = (System.Guid)frm.SelectedRecordID;
               }
         }
 
@@ -473,7 +473,7 @@ namespace GarroNex
         {
             // Templates do not change their header height. Grow and shrink each move by 80 pixels,
             // so they must run in pairs or the panels drift.
-            if (cdn.IsTemplate)
+            if (workorder.IsTemplate)
 				return;
               bws.Height += 80;
               bwb.Height += 80;
@@ -481,7 +481,7 @@ namespace GarroNex
 
         private void ShrinkHeaderPanels(object sender, System.EventArgs e)
         {
-            if (cdn.IsTemplate)
+            if (workorder.IsTemplate)
 				return;
               bws.Height -= 80;
               bwb.Height -= 80;

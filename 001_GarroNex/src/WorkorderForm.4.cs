@@ -34,12 +34,12 @@ namespace GarroNex
         {
             // A closed or service-completed workorder returns without setting Cancel, so the grid
             // goes on with its default insert.
-            if (cdn.Closed || cdn.ServiceCompleted)
+            if (workorder.Closed || workorder.ServiceCompleted)
             {
                 return;
             }
 
-            GARRATO.GarroNex.BLL.WorkorderItem oNewItem = cdn.WorkorderItems.Add(cdn);
+            GARRATO.GarroNex.BLL.WorkorderItem oNewItem = workorder.WorkorderItems.Add(workorder);
             // The item is added to the business collection directly, so the grid's own insert is
             // cancelled to keep it from adding a second row.
             e.Cancel = true;
@@ -80,7 +80,7 @@ namespace GarroNex
 
         void gridItems_MouseEnterElement(object sender, UIElementEventArgs e)
         {
-            Util.GridShowBrokenRulesToolTip(e, cci);
+            Util.GridShowBrokenRulesToolTip(e, toolTip1);
         }
 
         void gridItems_ClickCellButton(object sender, CellEventArgs e)
@@ -151,8 +151,8 @@ namespace GarroNex
                 return;
             }
 
-            bool bEditable = cdn.IsWorkorderItemChildEditable(GARRATO.GarroNex.BLL.RootObjectTypes.WorkorderItemLabor);
-            bool bDeletable = cdn.IsWorkorderItemChildDeletable(GARRATO.GarroNex.BLL.RootObjectTypes.WorkorderItemLabor);
+            bool bEditable = workorder.IsWorkorderItemChildEditable(GARRATO.GarroNex.BLL.RootObjectTypes.WorkorderItemLabor);
+            bool bDeletable = workorder.IsWorkorderItemChildDeletable(GARRATO.GarroNex.BLL.RootObjectTypes.WorkorderItemLabor);
 
             byr.DisplayLayout.Override.HeaderClickAction = HeaderClickAction.SortSingle;
             byr.DisplayLayout.Override.AllowAddNew = AllowAddNew.FixedAddRowOnTop;
@@ -185,11 +185,11 @@ namespace GarroNex
             byr.DisplayLayout.Bands[0].Columns["Taxable1"].Hidden = false;
 
             // Templates hide the second and third tax columns.
-            byr.DisplayLayout.Bands[0].Columns["Taxable2"].Hidden = cdn.IsTemplate;
+            byr.DisplayLayout.Bands[0].Columns["Taxable2"].Hidden = workorder.IsTemplate;
 
             if (bEditable) byr.DisplayLayout.Bands[0].Columns["Taxable2"].Editor = ccn;
 
-            byr.DisplayLayout.Bands[0].Columns["Taxable3"].Hidden = cdn.IsTemplate;
+            byr.DisplayLayout.Bands[0].Columns["Taxable3"].Hidden = workorder.IsTemplate;
 
             if (bEditable) byr.DisplayLayout.Bands[0].Columns["Taxable3"].Editor = ccn;
 
@@ -207,7 +207,7 @@ namespace GarroNex
 
             byr.DisplayLayout.Bands[0].Columns["InsertDate"].Format = Util.GlobalSettings.DefaultDateTimeFormatGridView; 
             byr.DisplayLayout.Bands[0].Columns["UpdateDate"].Format = Util.GlobalSettings.DefaultDateTimeFormatGridView; 
-            if (cdn.WorkorderType == GARRATO.GarroNex.BLL.WorkorderTypes.Service)
+            if (workorder.WorkorderType == GARRATO.GarroNex.BLL.WorkorderTypes.Service)
             {
                 // The cached balance text is cleared, so ShowBankColumn fetches the balance again.
                 cdu = null;
@@ -226,7 +226,7 @@ namespace GarroNex
             ValueList oVUser = new ValueList();
             // Guid.Empty is the first entry and stands for no selection.
             oVUser.ValueListItems.Add(Guid.Empty, Util.NoSelectionString);
-            foreach (GARRATO.GarroNex.BLL.UserListScheduleable.UserListScheduleableInfo oLabor in ccy)
+            foreach (GARRATO.GarroNex.BLL.UserListScheduleable.UserListScheduleableInfo oLabor in usercache)
             {
                 if (oLabor.Active)
                 {
@@ -240,17 +240,17 @@ namespace GarroNex
 
             //look for additional users currently attached to the labor entries on this workorder that are not in the
             //user pick list above
-            foreach (GARRATO.GarroNex.BLL.WorkorderItem oWI in cdn.WorkorderItems)
+            foreach (GARRATO.GarroNex.BLL.WorkorderItem oWI in workorder.WorkorderItems)
             {
                 // A user already assigned to labor but not in the list above, for example an
                 // inactive one, is added greyed so the cell still shows a name. A user ID that is
-                // not in ccy at all gets no entry.
+                // not in usercache at all gets no entry.
                 foreach (GARRATO.GarroNex.BLL.WorkorderItemLabor oLabor in oWI.Labors)
                 {
                     if (oVUser.FindByDataValue(oLabor.UserID) == null)
                     {
                         //find it in the user list
-                        foreach (GARRATO.GarroNex.BLL.UserListScheduleable.UserListScheduleableInfo oExtra in ccy)
+                        foreach (GARRATO.GarroNex.BLL.UserListScheduleable.UserListScheduleableInfo oExtra in usercache)
                         {
                             if (oExtra.ID == oLabor.UserID)
                             {
@@ -274,7 +274,7 @@ namespace GarroNex
             oVTax1.ValueListItems.Add(Guid.Empty, Util.NoSelectionString);
             // All tax codes are listed, including inactive ones, which are greyed. The user list
             // instead leaves out inactive users.
-            foreach (GARRATO.GarroNex.BLL.TaxCodeList.TaxCodeListInfo oTax in cda)
+            foreach (GARRATO.GarroNex.BLL.TaxCodeList.TaxCodeListInfo oTax in taxcodecache)
             {
                 ValueListItem vli = oVTax1.ValueListItems.Add(oTax.ID, oTax.Name);
                 if (!oTax.Active) vli.Appearance.ForeColor = System.Drawing.SystemColors.GrayText;
@@ -312,7 +312,7 @@ namespace GarroNex
             oVRate.SortStyle = ValueListSortStyle.Ascending;
 
             //rates already used on this workorder but not in the list above are shown greyed out
-            foreach (GARRATO.GarroNex.BLL.WorkorderItem oWI in cdn.WorkorderItems)
+            foreach (GARRATO.GarroNex.BLL.WorkorderItem oWI in workorder.WorkorderItems)
             {
                 foreach (GARRATO.GarroNex.BLL.WorkorderItemLabor oLabor in oWI.Labors)
                 {
@@ -348,12 +348,12 @@ namespace GarroNex
         {
             // A closed or service-completed workorder returns without setting Cancel, so the grid
             // goes on with its default insert.
-            if (cdn.Closed || cdn.ServiceCompleted)
+            if (workorder.Closed || workorder.ServiceCompleted)
             {
                 return;
             }
 
-            GARRATO.GarroNex.BLL.WorkorderItemLabor oNewLabor = cdj.Labors.Add(cdj);
+            GARRATO.GarroNex.BLL.WorkorderItemLabor oNewLabor = currentWorkorderItem.Labors.Add(currentWorkorderItem);
             // The labor entry is added to the collection directly, so the grid's own insert is
             // cancelled to avoid a duplicate row.
             e.Cancel = true;
@@ -401,7 +401,7 @@ namespace GarroNex
 
         void gridLabor_MouseEnterElement(object sender, UIElementEventArgs e)
         {
-            Util.GridShowBrokenRulesToolTip(e, cci);
+            Util.GridShowBrokenRulesToolTip(e, toolTip1);
         }
 
         void gridLabor_AfterRowEvent(object sender, RowEventArgs e)

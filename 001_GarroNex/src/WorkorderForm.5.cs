@@ -5,6 +5,7 @@ using System.Drawing;
 using GARRATO.GarroNex.BLL;
 using GARRATO.WinForm.Controls;
 using Infragistics.Win.UltraWinGrid;
+using ColumnStyle = Infragistics.Win.UltraWinGrid.ColumnStyle;
 using Infragistics.Win;
 namespace GarroNex
 {
@@ -38,10 +39,10 @@ namespace GarroNex
 				//Use unit ID if unit is set and unit is banked then use this as the default suggested bank
 				TypeAndID suggestedbank = null;
 				// A unit with banking on takes priority over the client bank held in cch.
-				if (cdj.UnitID != System.Guid.Empty)
+				if (currentWorkorderItem.UnitID != System.Guid.Empty)
 				{
-					if (ccv[cdj.UnitID].UsesBanking)
-						suggestedbank = new TypeAndID(RootObjectTypes.Unit, cdj.UnitID);
+					if (ccv[currentWorkorderItem.UnitID].UsesBanking)
+						suggestedbank = new TypeAndID(RootObjectTypes.Unit, currentWorkorderItem.UnitID);
 				}
 				//Current suggested bank is client or what's already set as bank
 				if (suggestedbank == null)
@@ -68,7 +69,7 @@ namespace GarroNex
 					e.Cell.Activation = Activation.NoEdit;
 					// Linking the existing bank id instead of banking again keeps the item from
 					// being charged to the bank a second time.
-					cdj.Labors[e.Cell.Row.Cells[UltraGridUtil.grcID].Value.ToString()].ApplyServiceBankID(bankID);
+					currentWorkorderItem.Labors[e.Cell.Row.Cells[UltraGridUtil.grcID].Value.ToString()].ApplyServiceBankID(bankID);
 					return;
 				}
 				// Yes is the only answer that banks; No and Cancel both leave the item untouched.
@@ -77,7 +78,7 @@ namespace GarroNex
 
 				// The item's hours and the rate charge are banked against the suggested bank, with
 				// the service number as the description.
-				cdj.Labors[e.Cell.Row.Cells[UltraGridUtil.grcID].Value.ToString()].ApplyToServiceBank(suggestedbank, currency, Util._ControlText.GetLocalizedText("on service") + " #" + cdn.WorkorderService.ServiceNumber.ToString());
+				currentWorkorderItem.Labors[e.Cell.Row.Cells[UltraGridUtil.grcID].Value.ToString()].ApplyToServiceBank(suggestedbank, currency, Util._ControlText.GetLocalizedText("on service") + " #" + workorder.WorkorderService.ServiceNumber.ToString());
 				//set it up
 				e.Cell.Row.Activation = Activation.ActivateOnly;
 				e.Cell.Activation = Activation.NoEdit;
@@ -114,10 +115,10 @@ namespace GarroNex
 				//Use unit ID if unit is set and unit is banked then use this as the default suggested bank
 				TypeAndID suggestedbank = null;
 
-				if (cdj.UnitID != System.Guid.Empty)
+				if (currentWorkorderItem.UnitID != System.Guid.Empty)
 				{
-					if (ccv[cdj.UnitID].UsesBanking)
-						suggestedbank = new TypeAndID(RootObjectTypes.Unit, cdj.UnitID);
+					if (ccv[currentWorkorderItem.UnitID].UsesBanking)
+						suggestedbank = new TypeAndID(RootObjectTypes.Unit, currentWorkorderItem.UnitID);
 				}
 				//Current suggested bank is client or what's already set as bank
 				if (suggestedbank == null)
@@ -137,7 +138,7 @@ namespace GarroNex
 				{
 					e.Cell.Row.Activation = Activation.ActivateOnly;
 					e.Cell.Activation = Activation.NoEdit;
-					cdj.Travels[e.Cell.Row.Cells[UltraGridUtil.grcID].Value.ToString()].ApplyServiceBankID(bankID);
+					currentWorkorderItem.Travels[e.Cell.Row.Cells[UltraGridUtil.grcID].Value.ToString()].ApplyServiceBankID(bankID);
 					return;
 				}
 
@@ -145,8 +146,8 @@ namespace GarroNex
 				// what gets banked.
 				if (BankServicePrompt(suggestedbank, expense, (decimal)e.Cell.Row.Cells[UltraGridUtil.grthours].Value) != DialogResult.Yes)
 					return;
-				// Travel rows are found in cdj.Travels by the id stored in the row's id cell.
-				cdj.Travels[e.Cell.Row.Cells[UltraGridUtil.grcID].Value.ToString()].ApplyToServiceBank(suggestedbank, expense, Util._ControlText.GetLocalizedText("on service") + " #" + cdn.WorkorderService.ServiceNumber.ToString());
+				// Travel rows are found in currentWorkorderItem.Travels by the id stored in the row's id cell.
+				currentWorkorderItem.Travels[e.Cell.Row.Cells[UltraGridUtil.grcID].Value.ToString()].ApplyToServiceBank(suggestedbank, expense, Util._ControlText.GetLocalizedText("on service") + " #" + workorder.WorkorderService.ServiceNumber.ToString());
 				//set it up
 				e.Cell.Row.Activation = Activation.ActivateOnly;
 				e.Cell.Activation = Activation.NoEdit;
@@ -192,8 +193,8 @@ namespace GarroNex
 			// A grid with no columns yet has nothing to set up.
 			if (cdv || byw.DisplayLayout.Bands[0].Columns.Count == 0)
 				return;
-			bool iscancel = cdn.IsWorkorderItemChildDeletable(RootObjectTypes.WorkorderItemTravel);
-			bool isedit = cdn.IsWorkorderItemChildEditable(RootObjectTypes.WorkorderItemTravel);
+			bool iscancel = workorder.IsWorkorderItemChildDeletable(RootObjectTypes.WorkorderItemTravel);
+			bool isedit = workorder.IsWorkorderItemChildEditable(RootObjectTypes.WorkorderItemTravel);
 
 			byw.DisplayLayout.Override.HeaderClickAction = HeaderClickAction.SortMulti;
 			byw.DisplayLayout.Override.AllowAddNew = AllowAddNew.FixedAddRowOnTop;
@@ -219,11 +220,11 @@ namespace GarroNex
 			byw.DisplayLayout.Bands[0].Columns[UltraGridUtil.grtuser].Hidden = false;
 
 			// Templates have no real service, so the service type columns stay hidden for them.
-			byw.DisplayLayout.Bands[0].Columns[UltraGridUtil.grserviceType].Hidden = cdn.IsTemplate;
+			byw.DisplayLayout.Bands[0].Columns[UltraGridUtil.grserviceType].Hidden = workorder.IsTemplate;
 			if (isedit)
 				byw.DisplayLayout.Bands[0].Columns[UltraGridUtil.grserviceType].Editor = ccn;
 
-			byw.DisplayLayout.Bands[0].Columns[UltraGridUtil.grserviceTypeID].Hidden = cdn.IsTemplate;
+			byw.DisplayLayout.Bands[0].Columns[UltraGridUtil.grserviceTypeID].Hidden = workorder.IsTemplate;
 
 			if (isedit)
 				byw.DisplayLayout.Bands[0].Columns[UltraGridUtil.grserviceTypeID].Editor = ccn;
@@ -248,7 +249,7 @@ namespace GarroNex
 			byw.DisplayLayout.Bands[0].Columns[UltraGridUtil.grtExpense].Format = UltraGridUtil.gridNumberFormatString;
 
 			// Warranty work orders clear cdu and rebuild the numeric editors for this grid.
-			if (cdn.WorkorderType == WorkorderTypes.Warranty)
+			if (workorder.WorkorderType == WorkorderTypes.Warranty)
 			{
 				cdu = null;
 				ResetForNewNumericEditors(byw);
@@ -280,7 +281,7 @@ namespace GarroNex
 			rateList.SortStyle = ValueListSortStyle.Ascending;
 
 			//Add inactive travel rates in use
-			foreach (WorkorderItem item in cdn.WorkorderItems)
+			foreach (WorkorderItem item in workorder.WorkorderItems)
 			{
 				foreach (WorkorderItemTravel titem in item.Travels)
 				{
@@ -305,7 +306,7 @@ namespace GarroNex
 			userList = new Infragistics.Win.ValueList();
 			ValueListItem userNullItem = userList.ValueListItems.Add(System.Guid.Empty, Util.NoSelectionString);
 
-			foreach (UserListScheduleable.UserListScheduleableInfo userInfo in ccy)
+			foreach (UserListScheduleable.UserListScheduleableInfo userInfo in usercache)
 			{
 				if (userInfo.Active)
 					userList.ValueListItems.Add(userInfo.ID, userInfo.Name(Util.GlobalSettings.DefaultScheduleableUserNameDisplayFormat));
@@ -313,16 +314,16 @@ namespace GarroNex
 			userList.SortStyle = ValueListSortStyle.Ascending;
 
 			//Add inactive users in use
-			foreach (WorkorderItem item in cdn.WorkorderItems)
+			foreach (WorkorderItem item in workorder.WorkorderItems)
 			{
 				foreach (WorkorderItemTravel titem in item.Travels)
 				{
 					ValueListItem itmfound = userList.FindByDataValue(titem.UserID);
 					if (itmfound != null)
 						continue;
-					// Inactive users assigned to a travel are found again in ccy and added in gray
+					// Inactive users assigned to a travel are found again in usercache and added in gray
 					// so the existing assignment still displays.
-					foreach (UserListScheduleable.UserListScheduleableInfo userInfo in ccy)
+					foreach (UserListScheduleable.UserListScheduleableInfo userInfo in usercache)
 					{
 						if (userInfo.ID == titem.UserID)
 						{
@@ -345,7 +346,7 @@ namespace GarroNex
 
 			// All tax codes are listed, inactive ones in gray, so codes already in use still
 			// display.
-			foreach (TaxCodeList.TaxCodeListInfo taxCodeInfo in cda)
+			foreach (TaxCodeList.TaxCodeListInfo taxCodeInfo in taxcodecache)
 			{
 				ValueListItem item = taxCodeList.ValueListItems.Add(taxCodeInfo.ID, taxCodeInfo.Name);
 				if (!taxCodeInfo.Active)
@@ -376,12 +377,12 @@ namespace GarroNex
 			//since .net2.0 if you use fastitemsource and scrollbounds there's no way for native processing to spot the last row
 			//as there is no row collection so the click is caught here and used to create a new travel
 
-			if (cdn.Closed || cdn.ServiceCompleted)
+			if (workorder.Closed || workorder.ServiceCompleted)
 				return;
 
 			// The new travel is added straight to the item's collection and the grid's own insert
 			// is cancelled, which would otherwise add a second row.
-			WorkorderItemTravel new_travel = cdj.Travels.Add(cdj);
+			WorkorderItemTravel new_travel = currentWorkorderItem.Travels.Add(currentWorkorderItem);
 			e.Cancel = true;
 
 			// Marks the form as changed so the new row is treated as unsaved.
@@ -438,7 +439,7 @@ namespace GarroNex
 
 		private void byw_MouseEnterElement(object sender, UIElementEventArgs e)
 		{
-			Util.GridShowBrokenRulesToolTip(e, cci);
+			Util.GridShowBrokenRulesToolTip(e, toolTip1);
 		}
 		#endregion
 		#endregion

@@ -3,6 +3,7 @@ using System.Windows.Forms;
 using GARRATO.GarroNex.BLL;
 using GARRATO.WinForm.Controls;
 using Infragistics.Win.UltraWinGrid;
+using ColumnStyle = Infragistics.Win.UltraWinGrid.ColumnStyle;
 using System.Drawing;
 using Infragistics.Win;
 using Infragistics.Win.UltraWinEditors;
@@ -48,7 +49,7 @@ namespace GarroNex
 
             // The warehouse and serial columns appear only on service orders with inventory turned
             // on. The cell change logic relies on the same condition.
-            if (Util.GlobalSettings.UseInventory && cdn.IsServiceWorkorder)
+            if (Util.GlobalSettings.UseInventory && workorder.IsServiceWorkorder)
             {
                 byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("5D83518C2726899DC75194D7")].Hidden = false;
                 byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("5F9A7EDE7EFCA499F7C78F41")].Hidden = false;
@@ -57,7 +58,7 @@ namespace GarroNex
                 byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("5F9A7EDE7EFCA499F7C78F41")].CellActivation = Activation.AllowEdit;
             }
 
-            if (cdn.HasReservedParts)
+            if (workorder.HasReservedParts)
             {
                 byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("600F57296C8A324ECBF7B5FB")].Hidden = false;
                 // Put first so the reserved quantity is the leftmost column whenever reserved
@@ -65,7 +66,7 @@ namespace GarroNex
                 byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("600F57296C8A324ECBF7B5FB")].Header.VisiblePosition = 0;
                 byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("600F57296C8A324ECBF7B5FB")].Format = GarroNex.Util.A.L("26E8A50309BFFF50E7");
                 byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("600F57296C8A324ECBF7B5FB")].CellActivation = Activation.NoEdit;
-                if (cdn.FromQuoteID != Guid.Empty)
+                if (workorder.FromQuoteID != Guid.Empty)
                 {
                     byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("600F57296C8A324ECBF7B5FB")].Header.Caption = Util._ControlText.GetLocalizedText(GarroNex.Util.A.L("8482714017D6D4Af2BC66CD86CC9ECFC"));
                 }
@@ -82,7 +83,7 @@ namespace GarroNex
             byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("F702F1BA89317635BF23BD59")].Hidden = false;
             byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("F702F1BA89317635BF23BD59")].Format = GarroNex.Util.A.L("26E8A50309BFFF50E7");
 
-            if (cdn.IsServiceWorkorder)
+            if (workorder.IsServiceWorkorder)
             {
                 byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("67EED9E5419E4764D1C53A0F")].Hidden = false;
             }
@@ -156,7 +157,7 @@ namespace GarroNex
             //tax code dropdown
             Infragistics.Win.ValueList valueList_TaxCode = new Infragistics.Win.ValueList();
             Infragistics.Win.ValueListItem vliNothing = valueList_TaxCode.ValueListItems.Add(System.Guid.Empty, Util.NoSelectionString);
-            foreach (TaxCodeList.TaxCodeListInfo tcli in cda)
+            foreach (TaxCodeList.TaxCodeListInfo tcli in taxcodecache)
             {
                 Infragistics.Win.ValueListItem vli = valueList_TaxCode.ValueListItems.Add(tcli.ID, tcli.Name);
                 if (!tcli.Active)
@@ -177,7 +178,7 @@ namespace GarroNex
 
             // The first argument makes the grid read-only when parts are not editable, and the
             // last blocks deletes separately.
-            Util.SetAccessOnGrid(!cdn.IsWorkorderItemChildEditable(RootObjectTypes.WorkorderItemPart), byy, !cdn.IsWorkorderItemChildDeletable(RootObjectTypes.WorkorderItemPart));
+            Util.SetAccessOnGrid(!workorder.IsWorkorderItemChildEditable(RootObjectTypes.WorkorderItemPart), byy, !workorder.IsWorkorderItemChildDeletable(RootObjectTypes.WorkorderItemPart));
 
             cdw = true;
         }
@@ -188,11 +189,11 @@ namespace GarroNex
         private void PartsGrid_BeforeRowInsert(object sender, Infragistics.Win.UltraWinGrid.BeforeRowInsertEventArgs e)
         {
             // No part row is created on closed or service-completed orders.
-            if (cdn.Closed || cdn.ServiceCompleted)
+            if (workorder.Closed || workorder.ServiceCompleted)
             {
                 return;
             }
-            WorkorderItemPart woip = cdj.Parts.Add(cdj);
+            WorkorderItemPart woip = currentWorkorderItem.Parts.Add(currentWorkorderItem);
             //Default to user pref warehouse part usage if set and user has access
             if (Util.CurrentUserDefaultPartWarehouseID != System.Guid.Empty && woip.PartWarehouseID != Util.CurrentUserDefaultPartWarehouseID)
             {
@@ -271,7 +272,7 @@ namespace GarroNex
             valueList3.SortStyle = ValueListSortStyle.Ascending;
 
             //Might need to add some extras in in case a part in this service was set active=false after the service was created and thus is missing in the list
-            foreach (WorkorderItem woi in cdn.WorkorderItems)
+            foreach (WorkorderItem woi in workorder.WorkorderItems)
             {
                 foreach (WorkorderItemPart woip in woi.Parts)
                 {
@@ -349,7 +350,7 @@ namespace GarroNex
                                 e.Cell.Row.Cells[GarroNex.Util.A.L("F702F1BA89317635BF23BD59")].Value = new decimal(1.0);
                                 e.Cell.Row.Cells[GarroNex.Util.A.L("B14C42C644E31DE53785112F")].Value = ppli.Retail;
                                 //Serial number dropdown if service
-                                if (cdn.IsServiceWorkorder && Util.GlobalSettings.UseInventory && ppli.TrackSerialNumber)
+                                if (workorder.IsServiceWorkorder && Util.GlobalSettings.UseInventory && ppli.TrackSerialNumber)
                                 {
                                     e.Cell.Row.Cells[GarroNex.Util.A.L("5F9A7EDE7EFCA499F7C78F41")].Hidden = false;
                                     //make the dropdown valuelist with this part's serial numbers in this warehouse
@@ -369,7 +370,7 @@ namespace GarroNex
                                     e.Cell.Row.Cells[GarroNex.Util.A.L("5F9A7EDE7EFCA499F7C78F41")].Hidden = true;
                                 }
 
-                                if (cdn.IsServiceWorkorder && Util.GlobalSettings.UseInventory)
+                                if (workorder.IsServiceWorkorder && Util.GlobalSettings.UseInventory)
                                 {
                                     //offer to request the part if there is none on hand
                                     try
@@ -385,7 +386,7 @@ namespace GarroNex
                                             // moves one unit of this row's item to a request.
                                             if (ConfirmPartRequest(new decimal(0), new decimal(1)))
                                             {
-                                                cdj.MovePartToRequest((Guid)e.Cell.Row.Cells[GarroNex.Util.A.L("F0F5E881E77C03CA4041B046")].Value, 1);
+                                                currentWorkorderItem.MovePartToRequest((Guid)e.Cell.Row.Cells[GarroNex.Util.A.L("F0F5E881E77C03CA4041B046")].Value, 1);
                                                 RefreshPartRequests();
                                             }
                                             else
@@ -398,7 +399,7 @@ namespace GarroNex
                                     {
                                         if (ConfirmPartRequest(new decimal(0), new decimal(1)))
                                         {
-                                            cdj.MovePartToRequest((Guid)e.Cell.Row.Cells[GarroNex.Util.A.L("F0F5E881E77C03CA4041B046")].Value, 1);
+                                            currentWorkorderItem.MovePartToRequest((Guid)e.Cell.Row.Cells[GarroNex.Util.A.L("F0F5E881E77C03CA4041B046")].Value, 1);
                                             RefreshPartRequests();
                                         }
                                         else
@@ -437,12 +438,12 @@ namespace GarroNex
                 {
                     e.Cell.Row.Cells[GarroNex.Util.A.L("F702F1BA89317635BF23BD59")].Value = new decimal(1.0);
                 }
-                Contract contractDefault = cdn.ContractResolved();
+                Contract contractDefault = workorder.ContractResolved();
                 if (contractDefault != null)
                 {
                     // The contract's parts discount replaces any discount on the row whenever a
                     // contract resolves. With no contract, the existing discount stays.
-                    e.Cell.Row.Cells[GarroNex.Util.A.L("7E7CE022D46A86B7C9AC13E3")].Value = cdn.ContractResolved().DiscountParts;
+                    e.Cell.Row.Cells[GarroNex.Util.A.L("7E7CE022D46A86B7C9AC13E3")].Value = workorder.ContractResolved().DiscountParts;
                 }
                 // Throws if the picked part ID is not in the cached part list. That is why the
                 // dropdown only offers IDs from that list plus parts already on the order.
@@ -464,7 +465,7 @@ namespace GarroNex
             }
 
             //warehouse changed on a row with a part selected
-            if (cdn.IsServiceWorkorder && Util.GlobalSettings.UseInventory)
+            if (workorder.IsServiceWorkorder && Util.GlobalSettings.UseInventory)
             {
                 // A warehouse change on a row that already has a part recomputes price and totals
                 // and returns, so the quantity and serial rules below do not run for that edit.
@@ -478,7 +479,7 @@ namespace GarroNex
             }
 
             //If it's a service and using inventory then enforce serialization
-            if (cdn.IsServiceWorkorder && Util.GlobalSettings.UseInventory)
+            if (workorder.IsServiceWorkorder && Util.GlobalSettings.UseInventory)
             {
                 if (GarroNex.Util.A.L("F702F1BA89317635BF23BD59") == e.Cell.Column.Key)
                 {

@@ -20,7 +20,7 @@ namespace GarroNex
 		private void _gridPart_BeforeCellDeactivateQOHTest_for_services(Infragistics.Win.UltraWinGrid.CellEventArgs e, decimal qtyRequested)
 		{
 			// Stock is only checked on service work orders with inventory turned on.
-			if(!cdn.IsServiceWorkorder || !GarroNex.Util.GlobalSettings.UseInventory)  return;
+			if(!workorder.IsServiceWorkorder || !GarroNex.Util.GlobalSettings.UseInventory)  return;
 			// The Rate cell holds the warehouse ID for part rows; an empty warehouse skips the
 			// stock check entirely.
 			Guid warehouseID = (Guid)(e.Cell.Row.Cells["Rate"].Value);
@@ -42,7 +42,7 @@ namespace GarroNex
 					{
 						// Only the shortfall is moved to a parts request, so the row keeps what is
 						// on hand; e.g. 3 on hand and 5 requested moves 2 and leaves 3 on the row.
-						cdj.MovePartToRequest((Guid)e.Cell.Row.Cells["ID"].Value, qtyRequested - qoh);
+						currentWorkorderItem.MovePartToRequest((Guid)e.Cell.Row.Cells["ID"].Value, qtyRequested - qoh);
 						SetQuantityCellMessage();
 					}
 				}
@@ -53,7 +53,7 @@ namespace GarroNex
 				// quantity is offered for the parts request instead of only the shortfall.
 				if (ShowOverCommitmentWarning(0,qtyRequested))
 				{
-					cdj.MovePartToRequest((Guid)e.Cell.Row.Cells["ID"].Value, qtyRequested);
+					currentWorkorderItem.MovePartToRequest((Guid)e.Cell.Row.Cells["ID"].Value, qtyRequested);
 					SetQuantityCellMessage();
 				}
 				else
@@ -76,7 +76,7 @@ namespace GarroNex
 			//default hide the serial column
 			row.Cells["SerialNumber"].Hidden = true;
 			//if this isn't a service workorder then no more processing is required
-			if (!cdn.IsServiceWorkorder) return;
+			if (!workorder.IsServiceWorkorder) return;
 			//if we are not using inventory then no more processing is required
 			if (!GarroNex.Util.GlobalSettings.UseInventory) return;
 			//if it's not a serialized part then no more processing is required
@@ -90,7 +90,7 @@ namespace GarroNex
 			{
 				// Serials already picked on this work order are left out so the same serial cannot
 				// be chosen twice; the row's own current pick is dropped too.
-				if (!cdn.HasSerialNumberSelected(serial.ID))
+				if (!workorder.HasSerialNumberSelected(serial.ID))
 					valueList.ValueListItems.Add(serial.ID, serial.SerialNumber);
 			}
             valueList.SortStyle = Infragistics.Win.ValueListSortStyle.Ascending;
@@ -182,7 +182,7 @@ namespace GarroNex
 		}
 		private void _gridPart_MouseMove_ErrorTooltip(object sender, Infragistics.Win.UIElementEventArgs e)
 		{
-			Util.GridShowBrokenRulesToolTip(e, cci);
+			Util.GridShowBrokenRulesToolTip(e, toolTip1);
 		}
 		private void _gridPart_AfterCellActivate_F2_Delete_Row_Handler(object sender, Infragistics.Win.UltraWinGrid.CellEventArgs e)
 		{
@@ -202,8 +202,8 @@ namespace GarroNex
 			if(cdy) return;
 			if(byz.DisplayLayout.Bands[0].Columns.Count == 0)return;//often this event will fire twice and then throw an error if this test is not done
 			//methods set rights so that filtered workorders are readonly
-			bool userCanDelete = cdn.IsWorkorderItemChildDeletable(RootObjectTypes.WorkorderItem);
-			bool userCanEdit = cdn.IsWorkorderItemChildEditable(RootObjectTypes.WorkorderItem);
+			bool userCanDelete = workorder.IsWorkorderItemChildDeletable(RootObjectTypes.WorkorderItem);
+			bool userCanEdit = workorder.IsWorkorderItemChildEditable(RootObjectTypes.WorkorderItem);
 			//allow header sort
 			byz.DisplayLayout.Override.HeaderClickAction =
 				Infragistics.Win.UltraWinGrid.HeaderClickAction.SortMulti;
@@ -230,10 +230,10 @@ namespace GarroNex
 			byz.DisplayLayout.Bands[0].Columns["ServiceRateID"].Hidden = false;
 			
 			//setup notes
-			byz.DisplayLayout.Bands[0].Columns["Note"].Hidden = cdn.IsTemplate;
+			byz.DisplayLayout.Bands[0].Columns["Note"].Hidden = workorder.IsTemplate;
 			if (userCanEdit)
 				byz.DisplayLayout.Bands[0].Columns["Note"].Editor = ccn;
-			byz.DisplayLayout.Bands[0].Columns["DriveTimeString"].Hidden = cdn.IsTemplate;
+			byz.DisplayLayout.Bands[0].Columns["DriveTimeString"].Hidden = workorder.IsTemplate;
 			if (userCanEdit)
 				byz.DisplayLayout.Bands[0].Columns["DriveTimeString"].Editor = ccn;
 			//setup mileage
@@ -256,7 +256,7 @@ namespace GarroNex
 			// text.
 			valueList1.ValueListItems.Add(Guid.Empty, Util.NoSelectionString);
 			//add user items
-			foreach (UserListScheduleable.UserListScheduleableInfo userListInfo in ccy)
+			foreach (UserListScheduleable.UserListScheduleableInfo userListInfo in usercache)
 			{
 				// Inactive users are left out of the list so they cannot be newly picked.
 				if (!userListInfo.Active)
@@ -266,7 +266,7 @@ namespace GarroNex
             valueList1.SortStyle = Infragistics.Win.ValueListSortStyle.Ascending;
 
 			//add missing items
-			foreach (WorkorderItem item in cdn.WorkorderItems)
+			foreach (WorkorderItem item in workorder.WorkorderItems)
 			{
 				foreach (WorkorderItemScheduledUser schedUser in item.ScheduledUsers)
 				{
@@ -274,7 +274,7 @@ namespace GarroNex
 					// as inactive ones, are added in grey so existing rows still show a name.
 					if (valueList1.FindByDataValue(schedUser.UserID) != null)
 						continue;
-					foreach (UserListScheduleable.UserListScheduleableInfo userInfo in ccy)
+					foreach (UserListScheduleable.UserListScheduleableInfo userInfo in usercache)
 					{
 						if (userInfo.ID == schedUser.UserID)
 						{
@@ -317,7 +317,7 @@ namespace GarroNex
             valueList2.SortStyle = Infragistics.Win.ValueListSortStyle.Ascending;
 
 			//add missing items
-			foreach (WorkorderItem item in cdn.WorkorderItems)
+			foreach (WorkorderItem item in workorder.WorkorderItems)
 			{
 				foreach (WorkorderItemScheduledUser schedUser in item.ScheduledUsers)
 				{
@@ -340,11 +340,11 @@ namespace GarroNex
 		{
 			// Nothing is added on a closed or service-completed work order, and the grid insert
 			// still goes ahead.
-			if (cdn.Closed || cdn.ServiceCompleted)
+			if (workorder.Closed || workorder.ServiceCompleted)
 				return;
 			// The new scheduled user is added to the business object, and the grid row insert is
 			// then cancelled so the grid does not add a second row.
-			WorkorderItemScheduledUser itemSchedUser = cdj.ScheduledUsers.Add(cdj);
+			WorkorderItemScheduledUser itemSchedUser = currentWorkorderItem.ScheduledUsers.Add(currentWorkorderItem);
 			e.Cancel = true;
 		}
 		private void _gridSchedule_InitializeRow_SetRowAccess(object sender, Infragistics.Win.UltraWinGrid.InitializeRowEventArgs e)
@@ -353,7 +353,7 @@ namespace GarroNex
 		}
 		private void _gridSchedule_MouseMove_ErrorTooltip(object sender, Infragistics.Win.UIElementEventArgs e)
 		{
-			Util.GridShowBrokenRulesToolTip(e, cci);
+			Util.GridShowBrokenRulesToolTip(e, toolTip1);
 		}
 		private void _gridSchedule_AfterCellActivate_F2_Delete_Row_Handler(object sender, Infragistics.Win.UltraWinGrid.CellEventArgs e)
 		{

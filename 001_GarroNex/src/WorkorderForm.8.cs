@@ -96,7 +96,7 @@
   				}
   				uvlist1.SortStyle = ValueListSortStyle.Ascending;
   
-  				foreach(WorkorderItem wochecki in wo.WorkorderItems)
+  				foreach(WorkorderItem wochecki in workorder.WorkorderItems)
   				{
   					foreach(WorkorderItemLabor wourow in wochecki.Labors)
   					{
@@ -161,7 +161,7 @@
   
   				// The first and third arguments are negated, so they are true when editing or
   				// deleting expense rows is not allowed.
-  				Util.SetAccessOnGrid(!wo.IsWorkorderItemChildEditable(RootObjectTypes.WorkorderItemMiscExpense),ultraGrid1,!wo.IsWorkorderItemChildDeletable(RootObjectTypes.WorkorderItemMiscExpense) );
+  				Util.SetAccessOnGrid(!workorder.IsWorkorderItemChildEditable(RootObjectTypes.WorkorderItemMiscExpense),ultraGrid1,!workorder.IsWorkorderItemChildDeletable(RootObjectTypes.WorkorderItemMiscExpense) );
   
   
   
@@ -173,12 +173,12 @@
   		{
   		  // On a closed or service-completed workorder the grid's own insert goes ahead without a
   		  // call to Expenses.Add.
-  		  if(wo.Closed)			return;
-                  if(wo.ServiceCompleted)          return;
+  		  if(workorder.Closed)			return;
+                  if(workorder.ServiceCompleted)          return;
   	  			// The grid's own add is cancelled and the row is created through the business
   	  			// collection, which then supplies the grid's row.
   	  			e.Cancel=true;	//Prevent grid default behavior that screws up when using business rules, because CSLA insists on managing the rows.
-  	  			WorkorderItemMiscExpense test = wod.Expenses.Add(wod );
+  	  			WorkorderItemMiscExpense test = currentWorkorderItem.Expenses.Add(currentWorkorderItem );
   				
   	  			m_ChangesMade=true;
   		}
@@ -230,7 +230,7 @@
   				if(m_hasAssignedCustomFields)
   				{
   						btnSortCustomFields.Visible = true;
-  						Util.GridFromCustomFields(wod, ultraGridCustomFields);
+  						Util.GridFromCustomFields(currentWorkorderItem, ultraGridCustomFields);
   						// Column index 2 is resized to fit all rows' content; this relies on the
   						// grid layout Util.PrepareCustomFieldsGrid builds.
   						ultraGridCustomFields.DisplayLayout.Bands[0].Columns[2].PerformAutoResize(Infragistics.Win.UltraWinGrid.PerformAutoSizeType.AllRowsInBand);
@@ -247,7 +247,7 @@
   		private void ultraGridCustomFields_AfterCellUpdate(object sender, Infragistics.Win.UltraWinGrid.CellEventArgs e)
   		{
   			//do it on post
-  			Util.GridToCustomFields(wod,ultraGridCustomFields);
+  			Util.GridToCustomFields(currentWorkorderItem,ultraGridCustomFields);
   		}
   
   		private void ultraGridCustomFields_InitializeRow(object sender, Infragistics.Win.UltraWinGrid.InitializeRowEventArgs e)
@@ -295,9 +295,9 @@
           tasksugrid.DisplayLayout.Bands[0].Columns["WorkorderItemTaskCompletionType"].ValueList=null;	//forget it's there to clear it
           ValueList uvlistcompletiontype = new ValueList();
           // The three completion types are the only values the drop-down accepts.
-          uvlistcompletiontype.ValueListItems.Add(WorkorderItemTaskCompletionTypes.NotCompleted, Util._ControlText.GetLocalizedText("WFTasksGridCompTypeNotCompleted"));
-          uvlistcompletiontype.ValueListItems.Add(WorkorderItemTaskCompletionTypes.CompletedAsRequested, Util._ControlText.GetLocalizedText("WFTasksGridCompTypeCompletedAsReq"));
-          uvlistcompletiontype.ValueListItems.Add(WorkorderItemTaskCompletionTypes.CompletedAsNotRequested, Util._ControlText.GetLocalizedText("WFTasksGridCompTypeCompletedAsNotReq"));
+          uvlistcompletiontype.ValueListItems.Add(WorkorderItemTaskCompletionTypes.Incomplete, Util._ControlText.GetLocalizedText("WFTasksGridCompTypeNotCompleted"));
+          uvlistcompletiontype.ValueListItems.Add(WorkorderItemTaskCompletionTypes.Complete, Util._ControlText.GetLocalizedText("WFTasksGridCompTypeCompletedAsReq"));
+          uvlistcompletiontype.ValueListItems.Add(WorkorderItemTaskCompletionTypes.NotApplicable, Util._ControlText.GetLocalizedText("WFTasksGridCompTypeCompletedAsNotReq"));
           uvlistcompletiontype.SortStyle = ValueListSortStyle.Ascending;
           tasksugrid.DisplayLayout.Bands[0].Columns["WorkorderItemTaskCompletionType"].ValueList = uvlistcompletiontype;
           tasksugrid.DisplayLayout.Bands[0].Columns["WorkorderItemTaskCompletionType"].Style = ColumnStyle.DropDownValidate; 
@@ -312,7 +312,7 @@
   
           Util.SetTextColumnsNullable(tasksugrid);
   
-  				Util.SetAccessOnGrid(!wo.IsWorkorderItemChildEditable(RootObjectTypes.WorkorderItemTask),tasksugrid,!wo.IsWorkorderItemChildDeletable(RootObjectTypes.WorkorderItemTask ) );
+  				Util.SetAccessOnGrid(!workorder.IsWorkorderItemChildEditable(RootObjectTypes.WorkorderItemTask),tasksugrid,!workorder.IsWorkorderItemChildDeletable(RootObjectTypes.WorkorderItemTask ) );
   
          
           //8-1 CSLA 2 caused not-so-big-but-just-ugly bug: had to add this line otherwise upon creating a new task row the error glyphs would remain the same until edited
@@ -340,7 +340,7 @@
   				uvlisttaskid.SortStyle = ValueListSortStyle.Ascending;
   				
   				//Set all the value list entries for the tasks beloning to the workorder so that they're enabled for selecting
-  				foreach(WorkorderItem wochecki in wo.WorkorderItems)
+  				foreach(WorkorderItem wochecki in workorder.WorkorderItems)
   				{
   					foreach(WorkorderItemTask wourow in wochecki.Tasks)
   					{
@@ -368,17 +368,17 @@
   		//20-3 HIGHLIGHT
   			switch ((WorkorderItemTaskCompletionTypes)e.Row.Cells["WorkorderItemTaskCompletionType"].Value)
   			{
-  				case (WorkorderItemTaskCompletionTypes.CompletedAsRequested):
+  				case (WorkorderItemTaskCompletionTypes.Complete):
   					e.Row.Appearance.BackColor = System.Drawing.SystemColors.Window;
   					e.Row.Appearance.ForeColor = System.Drawing.SystemColors.ControlText;
                       break;
-  				case (WorkorderItemTaskCompletionTypes.NotCompleted):
+  				case (WorkorderItemTaskCompletionTypes.Incomplete):
   					// Not-completed rows use the highlight colours so outstanding tasks stand out;
   					// tasks completed as not requested are grayed.
   					e.Row.Appearance.BackColor = System.Drawing.SystemColors.Highlight;
                       e.Row.Appearance.ForeColor = System.Drawing.SystemColors.HighlightText;
                       break;
-  				case (WorkorderItemTaskCompletionTypes.CompletedAsNotRequested):
+  				case (WorkorderItemTaskCompletionTypes.NotApplicable):
   					e.Row.Appearance.BackColor = System.Drawing.SystemColors.Window;
   					e.Row.Appearance.ForeColor = System.Drawing.SystemColors.GrayText;
   					break;					 
@@ -402,15 +402,15 @@
   			//20-3 HIGHLIGHT
   			    switch ((WorkorderItemTaskCompletionTypes)row.Cells["WorkorderItemTaskCompletionType"].Value)
   				{
-  					case (WorkorderItemTaskCompletionTypes.CompletedAsRequested):
+  					case (WorkorderItemTaskCompletionTypes.Complete):
   						row.Appearance.BackColor = System.Drawing.SystemColors.Window;
   						row.Appearance.ForeColor = System.Drawing.SystemColors.ControlText;
   						break;
-  					case (WorkorderItemTaskCompletionTypes.NotCompleted):
+  					case (WorkorderItemTaskCompletionTypes.Incomplete):
   						row.Appearance.BackColor = System.Drawing.SystemColors.Highlight;
   						row.Appearance.ForeColor = System.Drawing.SystemColors.HighlightText;
   						break;
-  					case (WorkorderItemTaskCompletionTypes.CompletedAsNotRequested):
+  					case (WorkorderItemTaskCompletionTypes.NotApplicable):
   						row.Appearance.BackColor = System.Drawing.SystemColors.Window;
   						row.Appearance.ForeColor = System.Drawing.SystemColors.GrayText;
   						break;					 
@@ -499,12 +499,12 @@
   				    if(tgt.Active)
   				    {
   					    //6-1 Don't use grid insert because the business rule stuff screws up the grid templateadd stuff
-  					    WorkorderItemTask wrowt = wod.Tasks.Add(wod );
+  					    WorkorderItemTask wrowt = currentWorkorderItem.Tasks.Add(currentWorkorderItem );
   					    wrowt.TaskID=tgt.TaskID;
   					    wrowt.TaskGroupID = tg.ID;
   					    // Each added task starts as not completed, so it is drawn with the
   					    // highlight colours.
-  					    wrowt.WorkorderItemTaskCompletionType=WorkorderItemTaskCompletionTypes.NotCompleted;
+  					    wrowt.WorkorderItemTaskCompletionType=WorkorderItemTaskCompletionTypes.Incomplete;
   				    }
   			    }
   			}

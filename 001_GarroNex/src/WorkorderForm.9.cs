@@ -36,7 +36,7 @@ namespace GarroNex
             {
                 //Save and exit
 
-                this.A(RecordActionType.SaveAndExit);
+                this.RecordUpdate(RecordActionType.SaveAndExit);
             }
             else if (key == global::A.W.A(5176))
             {
@@ -47,7 +47,7 @@ namespace GarroNex
 
                 // Printing runs from the saved record by ID, so unsaved edits would not appear in
                 // the report; the user is told and nothing prints.
-                if (cdn.IsDirty)
+                if (workorder.IsDirty)
                 {//raise a warning about fact that there are changes
                     DialogResult dr = MessageBox.Show(Util._ControlText.GetLocalizedText(global::A.W.A(38462)), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
                     return;
@@ -59,7 +59,7 @@ namespace GarroNex
 
                 // Only Service, PM and Quote work orders can print; any other type leaves the
                 // print tool inert.
-                switch (cdn.WorkorderType)
+                switch (workorder.WorkorderType)
                 {
                     case WorkorderTypes.Service:
                         {
@@ -70,7 +70,7 @@ namespace GarroNex
                                 Util.ReportHandleToolClick(
                                     e.Tool,
                                     WorkorderServiceList.ReportKey,
-                                    WorkorderServiceList.GetListForSingleItem(cdn.ID));
+                                    WorkorderServiceList.GetListForSingleItem(workorder.ID));
 
                             }
                             else
@@ -78,13 +78,13 @@ namespace GarroNex
                                 Util.ReportHandleToolClick(
                                     e.Tool,
                                     WorkorderServiceDetailedReportData.ReportKey,
-                                    WorkorderServiceDetailedReportData.GetItem(cdn.ID));
+                                    WorkorderServiceDetailedReportData.GetItem(workorder.ID));
                             }
 
                             // Rebuilds the print menu after each print so both the summary and
                             // detailed report lists stay offered.
                             Util.ReportFillList(
-                                byf.Tools[global::A.W.A(5176)],
+                                utmGarroNex.Tools[global::A.W.A(5176)],
                                 WorkorderServiceList.ReportKey,
                                 WorkorderServiceDetailedReportData.ReportKey);
 
@@ -97,7 +97,7 @@ namespace GarroNex
                                 Util.ReportHandleToolClick(
                                     e.Tool,
                                     WorkorderPMList.ReportKey,
-                                    WorkorderPMList.GetListForSingleItem(cdn.ID));
+                                    WorkorderPMList.GetListForSingleItem(workorder.ID));
 
                             }
                             else
@@ -105,10 +105,10 @@ namespace GarroNex
                                 Util.ReportHandleToolClick(
                                     e.Tool,
                                     WorkorderPMDetailedReportData.ReportKey,
-                                    WorkorderPMDetailedReportData.GetItem(cdn.ID));
+                                    WorkorderPMDetailedReportData.GetItem(workorder.ID));
                             }
                             Util.ReportFillList(
-                                byf.Tools[global::A.W.A(5176)],
+                                utmGarroNex.Tools[global::A.W.A(5176)],
                                 WorkorderPMList.ReportKey,
                                 WorkorderPMDetailedReportData.ReportKey);
 
@@ -121,19 +121,19 @@ namespace GarroNex
                                 Util.ReportHandleToolClick(
                                     e.Tool,
                                     WorkorderQuoteList.ReportKey,
-                                    WorkorderQuoteList.GetListForSingleItem(cdn.ID));
+                                    WorkorderQuoteList.GetListForSingleItem(workorder.ID));
                             }
                             else
                             {
                                 Util.ReportHandleToolClick(
                                     e.Tool,
                                     WorkorderQuoteDetailedReportData.ReportKey,
-                                    WorkorderQuoteDetailedReportData.GetItem(cdn.ID));
+                                    WorkorderQuoteDetailedReportData.GetItem(workorder.ID));
                             }
 
 
                             Util.ReportFillList(
-                                byf.Tools[global::A.W.A(5176)],
+                                utmGarroNex.Tools[global::A.W.A(5176)],
                                 WorkorderQuoteList.ReportKey,
                                 WorkorderQuoteDetailedReportData.ReportKey);
 
@@ -150,12 +150,12 @@ namespace GarroNex
                 DocsForm df = new DocsForm();
                 // The docs form edits the work order's own Docs collection, so its changes land in
                 // this record rather than a copy.
-                df.DocsToEdit = cdn.Docs;
-                df.RootObjectID = cdn.ID;
+                df.DocsToEdit = workorder.Docs;
+                df.RootObjectID = workorder.ID;
                 df.RootObjectType = RootObjectTypes.Workorder;
                 // RootObjectType stays Workorder for linking, while ExactObjectType carries the
                 // work order's own subtype.
-                df.ExactObjectType = cdn.RootObjectType;
+                df.ExactObjectType = workorder.RootObjectType;
                 df.ShowDialog();
             }
             else if (key == global::A.W.A(1468))
@@ -167,21 +167,21 @@ namespace GarroNex
                 if (s == global::A.W.A(31590))
                 {
                     //workorder history
-                    RecordHistoryForm form = new RecordHistoryForm(cdn.Creator, cdn.Modifier, cdn.Created, cdn.Modified);
+                    RecordHistoryForm form = new RecordHistoryForm(workorder.Creator, workorder.Modifier, workorder.Created, workorder.Modified);
                     form.ShowDialog();
                     form.Dispose();
                 }
                 else if (s == global::A.W.A(31698))
                 {
                     //Item Info
-                    RecordHistoryForm form = new RecordHistoryForm(cdj.Creator, cdj.Modifier, cdj.Created, cdj.Modified);
+                    RecordHistoryForm form = new RecordHistoryForm(currentWorkorderItem.Creator, currentWorkorderItem.Modifier, currentWorkorderItem.Created, currentWorkorderItem.Modified);
                     form.ShowDialog();
                 }
             }
             else if (key == global::A.W.A(5012))
             {
                 //ref - SAVE
-                this.A(RecordActionType.SaveOnly);
+                this.RecordUpdate(RecordActionType.SaveOnly);
 
                 // Only when going through the data portal is the save followed by a repaint and a
                 // re-sort of these grids.
@@ -194,7 +194,7 @@ namespace GarroNex
                     Util.FlipFlopSort(byr);
                     Util.FlipFlopSort(byw);
                     Util.FlipFlopSort(byz);
-                    Util.FlipFlopSort(bza);
+                    Util.FlipFlopSort(ultraGrid1);
                     Util.FlipFlopSort(cav);
                 }
             }
@@ -206,20 +206,20 @@ namespace GarroNex
             else if (key == global::A.W.A(4920))
             {
                 //Client notes
-                if (cdn.ClientID == System.Guid.Empty)
+                if (workorder.ClientID == System.Guid.Empty)
                     return;
 
                 // Reached only when a client is set; with an empty client ID the button does
                 // nothing.
                 ClientNotesForm fClientNotes = new ClientNotesForm();
-                fClientNotes.ClientID = cdn.ClientID;
+                fClientNotes.ClientID = workorder.ClientID;
                 fClientNotes.ShowDialog();
             }
             else if (key == global::A.W.A(5049))
             {
                 //Delete
 
-                if (cdn.HasPartRequestsOnOrder)
+                if (workorder.HasPartRequestsOnOrder)
                 {
                     //raise a warning 
                     DialogResult dr = MessageBox.Show(Util._ControlText.GetLocalizedText(global::A.W.A(37447)), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
@@ -229,13 +229,13 @@ namespace GarroNex
                 }
 
 
-                this.A(RecordActionType.DeleteAndExit);
+                this.RecordUpdate(RecordActionType.DeleteAndExit);
             }
             else if (key == global::A.W.A(7021))
             {
                 //Contract info
                 ContractInfoForm cif = new ContractInfoForm();
-                cif.ContractToEdit = cdn.ContractResolved();
+                cif.ContractToEdit = workorder.ContractResolved();
                 DialogResult dr = cif.ShowDialog();
             }
             else if (key == global::A.W.A(31633))
@@ -286,13 +286,13 @@ namespace GarroNex
             {
                 //done
 
-                switch (cdn.WorkorderType)
+                switch (workorder.WorkorderType)
                 {
                     case WorkorderTypes.Service:
                         {
                             // Marks every part on the current item as used; only Service work
                             // orders do this, other types ignore the button.
-                            cdj.SetAllPartsToUsedInService();
+                            currentWorkorderItem.SetAllPartsToUsedInService();
                             // Repaints the parts grid so the changed used state shows without a
                             // reload.
                             byy.Invalidate();
@@ -308,13 +308,13 @@ namespace GarroNex
                 {
                     // Templates list every active rate, since they have no client contract to
                     // limit the choice.
-                    if (cdn.IsTemplate)
+                    if (workorder.IsTemplate)
                     {
                         ccw = RatePickList.GetListAllActiveRates();//don't exclude any rates
                     }
                     else
                     {
-                        Contract contr = cdn.ContractResolved();
+                        Contract contr = workorder.ContractResolved();
                         if (contr == null)
                         {
                             // Without a contract the general rate list is used; with one the list
@@ -323,7 +323,7 @@ namespace GarroNex
                         }
                         else
                         {
-                            ccw = RatePickList.GetListWithContract(cdn.ContractIDResolved());
+                            ccw = RatePickList.GetListWithContract(workorder.ContractIDResolved());
                         }
                     }
 
@@ -377,7 +377,7 @@ namespace GarroNex
             {//Move workorder item
                 // Moving and copying act on the stored record by ID, so the work order must be
                 // saved and valid first.
-                if (cdn.IsDirty || !cdn.IsValid)
+                if (workorder.IsDirty || !workorder.IsValid)
                 {
                     MessageBox.Show(
                         Util._ControlText.GetLocalizedText(global::A.W.A(38462)), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
@@ -393,11 +393,11 @@ namespace GarroNex
                 }
 
                 WorkorderSelector fWOS = new WorkorderSelector();
-                fWOS.ClientID = cdn.ClientID;
+                fWOS.ClientID = workorder.ClientID;
                 // Hides the current work order from the picker so an item cannot be moved into the
                 // order it is already on.
-                fWOS.DoNotShowWorkorderID = cdn.ID;//hide the current one so you don't move it into itself
-                if (cdn.WorkorderType == WorkorderTypes.Quote)
+                fWOS.DoNotShowWorkorderID = workorder.ID;//hide the current one so you don't move it into itself
+                if (workorder.WorkorderType == WorkorderTypes.Quote)
                 {
                     fWOS.IncludeQuotes = true;//show quotes also
                 }
@@ -410,11 +410,11 @@ namespace GarroNex
                     return;
                 }
 
-                cdn.MoveWorkorderItem(fWOS.SelectedWorkorderID, cdj.ID);
+                workorder.MoveWorkorderItem(fWOS.SelectedWorkorderID, currentWorkorderItem.ID);
             }
             else if (key == global::A.W.A(172779))
             {//Copy workorder item
-                if (cdn.IsDirty || !cdn.IsValid)
+                if (workorder.IsDirty || !workorder.IsValid)
                 {
                     MessageBox.Show(
                         Util._ControlText.GetLocalizedText(global::A.W.A(38462)), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
@@ -422,9 +422,9 @@ namespace GarroNex
                 }
 
                 WorkorderSelector fWOS = new WorkorderSelector();
-                fWOS.ClientID = cdn.ClientID;
-                fWOS.DoNotShowWorkorderID = cdn.ID;//hide the current one so you don't copy it into itself
-                if (cdn.WorkorderType == WorkorderTypes.Quote)
+                fWOS.ClientID = workorder.ClientID;
+                fWOS.DoNotShowWorkorderID = workorder.ID;//hide the current one so you don't copy it into itself
+                if (workorder.WorkorderType == WorkorderTypes.Quote)
                 {
                     fWOS.IncludeQuotes = true;//show quotes also
                 }
@@ -438,14 +438,14 @@ namespace GarroNex
 
                 // Unlike Move, Copy keeps the source item, so there is no check on how many items
                 // remain.
-                Workorder.CopyWorkorderItem(fWOS.SelectedWorkorderID, cdn.ID, cdj.ID);
+                Workorder.CopyWorkorderItem(fWOS.SelectedWorkorderID, workorder.ID, currentWorkorderItem.ID);
             }
             else if (key == global::A.W.A(172868))
             {//Record unit meter reading
 
                 UnitMeterReadingForm fUMR = new UnitMeterReadingForm();
-                fUMR.UnitID = cdj.UnitID;
-                fUMR.WorkorderItemID = cdj.ID;
+                fUMR.UnitID = currentWorkorderItem.UnitID;
+                fUMR.WorkorderItemID = currentWorkorderItem.ID;
                 DialogResult dr = fUMR.ShowDialog();
             }
             else if (key == global::A.W.A(32268))
@@ -457,7 +457,7 @@ namespace GarroNex
                 UltraGridRow ugr = byz.ActiveRow;
                 if (ugr == null) return;
 
-                Guid newid = cdn.CreateLaborFromScheduledUser(cdj.ID, (System.Guid)ugr.Cells[global::A.W.A(9769)].Value);
+                Guid newid = workorder.CreateLaborFromScheduledUser(currentWorkorderItem.ID, (System.Guid)ugr.Cells[global::A.W.A(9769)].Value);
                 // An empty ID means no labor record was created, so nothing is opened.
                 if (newid == Guid.Empty)
                 {
@@ -467,21 +467,21 @@ namespace GarroNex
                 // These three fields say which record to open next: a Labor entry under the
                 // current item, with the new ID. I() then acts on them.
                 cdk = RootObjectTypes.Labor;
-                cdl = cdj.ID;
+                cdl = currentWorkorderItem.ID;
                 cdm = newid;
                 I();
             }
             else if (key == global::A.W.A(4855))
             {//New Follow Up
 
-                FollowUpSelector fup = new FollowUpSelector(cdn.FollowTypeAndID);
+                FollowUpSelector fup = new FollowUpSelector(workorder.FollowTypeAndID);
                 DialogResult dr = fup.ShowDialog();
                 fup.Dispose();
             }
             else if (key == global::A.W.A(4828))
             {//Wiki Browse
 
-                Util.OpenWikiPage(cdn.RootObjectType, cdn.ID, false);
+                Util.OpenWikiPage(workorder.RootObjectType, workorder.ID, false);
             }
             else if (key == global::A.W.A(172929))
             {//new unit from part
@@ -490,7 +490,7 @@ namespace GarroNex
                 if (ugr == null) return;
 
                 // A null unit means none could be generated from this part, so no editor opens.
-                Unit u = cdn.GenerateUnitFromPart((Guid)ugr.Cells[global::A.W.A(9769)].Value);
+                Unit u = workorder.GenerateUnitFromPart((Guid)ugr.Cells[global::A.W.A(9769)].Value);
                 if (u == null)
                 {
                     return;
@@ -502,12 +502,12 @@ namespace GarroNex
                 f.Dispose();
                 // Reloads the client's unit list so the newly created unit can be picked, then
                 // rebinds through Q().
-                ccv = UnitPickList.GetListByClient(cdn.ClientID);
+                ccv = UnitPickList.GetListByClient(workorder.ClientID);
                 Q();
             }
             else if (key == global::A.W.A(172643))
             {//Toggle focus                        
-                A(!ccs);
+                ToggleHiding(!ccs);
             }
         }
 
@@ -531,7 +531,7 @@ namespace GarroNex
             ShowContextToolbar(global::A.W.A(31994));
             // The unit-from-part tool is enabled or disabled each time the parts area is entered,
             // so it tracks the work order's current state.
-            byf.Tools[global::A.W.A(172929)].SharedProps.Enabled = cdn.CanGenerateUnit;
+            utmGarroNex.Tools[global::A.W.A(172929)].SharedProps.Enabled = workorder.CanGenerateUnit;
         }
 
         private void DetailAreaB_Enter(Object sender, System.EventArgs e)
@@ -545,24 +545,24 @@ namespace GarroNex
         }
 
         /// <summary>
-        /// Only one context toolbar is shown at a time. ceb holds the key of the visible one, and
+        /// Only one context toolbar is shown at a time. tbChecklistToolbarTarget holds the key of the visible one, and
         /// "" means none is shown yet.
         /// </summary>
         private void ShowContextToolbar(string key)
         {
             // Re-entering the same area keeps the current toolbar and avoids a hide/show flicker.
-            if (key == ceb) return;
-            if (ceb != "")
+            if (key == tbChecklistToolbarTarget) return;
+            if (tbChecklistToolbarTarget != "")
             {
-                byf.Toolbars[ceb].Visible = false;
+                utmGarroNex.Toolbars[tbChecklistToolbarTarget].Visible = false;
             }
-            ceb = key;
-            byf.Toolbars[ceb].Visible = true;
+            tbChecklistToolbarTarget = key;
+            utmGarroNex.Toolbars[tbChecklistToolbarTarget].Visible = true;
         }
 
         private void HideContextToolbars()
         {
-            foreach (UltraToolbar ut in byf.Toolbars)
+            foreach (UltraToolbar ut in utmGarroNex.Toolbars)
             {
                 // Hides every toolbar except the main one keyed 31590, which stays visible.
                 if (ut.Key != global::A.W.A(31590)) ut.Visible = false;
@@ -583,7 +583,7 @@ namespace GarroNex
 
             // Completion is refused while part requests are on order or unordered, or loan items
             // are outstanding. The box is unticked and a message explains why.
-            if (cdn.HasPartRequestsOnOrder && cah.Checked)
+            if (workorder.HasPartRequestsOnOrder && cah.Checked)
             {
                 cdi = true;
                 cah.Checked = !cah.Checked;//tick it back off
@@ -594,7 +594,7 @@ namespace GarroNex
 
             }
 
-            if (cdn.HasPartRequestsUnOrdered && cah.Checked)
+            if (workorder.HasPartRequestsUnOrdered && cah.Checked)
             {
                 cdi = true;
                 cah.Checked = !cah.Checked;//tick it back off
@@ -604,7 +604,7 @@ namespace GarroNex
                 return;
 
             }
-            if (cdn.HasOutstandingLoanItems)
+            if (workorder.HasOutstandingLoanItems)
             {
                 if (cah.Checked)
                 {
@@ -619,11 +619,11 @@ namespace GarroNex
 
             //If complete is checked then 
             //If all parts are used
-            if (((CSLA.BusinessBase)cdn).IsValid)
+            if (((CSLA.BusinessBase)workorder).IsValid)
             {
                 // When not every part is used, the user must answer Yes to mark them all used; any
                 // other answer undoes the tick.
-                if (!cdn.AllPartsUsed)
+                if (!workorder.AllPartsUsed)
                 {
                     DialogResult dr__ = Util.PromptYesNoCancelFromLocaleKey(global::A.W.A(38802));
                     if (dr__ != DialogResult.Yes)
@@ -633,15 +633,15 @@ namespace GarroNex
                         cdi = false;
                         return;
                     }
-                    cdn.SetAllPartsUsed();
+                    workorder.SetAllPartsUsed();
                 }
                 System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor;
-                cdn.ServiceCompleted = cah.Checked;
+                workorder.ServiceCompleted = cah.Checked;
                 // The control bxm becomes editable only once service is completed.
-                bxm.ReadOnly = !cdn.ServiceCompleted;
+                bxm.ReadOnly = !workorder.ServiceCompleted;
                 // The save happens at once, so ticking the box commits the whole work order, not
                 // just the flag.
-                this.A(RecordActionType.SaveOnly);
+                this.RecordUpdate(RecordActionType.SaveOnly);
                 Z();
             }
         }
@@ -657,8 +657,8 @@ namespace GarroNex
             if (!ccd.Checked)
             {
                 cdi = true;
-                Workorder.Reopen(cdn.ID);
-                cdn.Closed = false;
+                Workorder.Reopen(workorder.ID);
+                workorder.Closed = false;
                 //Refresh items to reflect actual state and visibility
                 cai.Checked = false;
                 ccd.Visible = false;
@@ -675,16 +675,16 @@ namespace GarroNex
             if (cdi) return;
 
             // The status is captured before closing so N() runs only if closing changed it.
-            System.Guid originalStatusID = cdn.WorkorderService.WorkorderStatusID;
+            System.Guid originalStatusID = workorder.WorkorderService.WorkorderStatusID;
 
-            if (cdn.HasOutstandingLoanItems)
+            if (workorder.HasOutstandingLoanItems)
             {
                 cdi = true;
                 cai.Checked = !cai.Checked;//tick it back off
                 cdi = false; DialogResult dr = MessageBox.Show(Util._ControlText.GetLocalizedText(global::A.W.A(38717)), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
                 return;
             }
-            if (cdn.HasPartRequestsOnOrder)
+            if (workorder.HasPartRequestsOnOrder)
             {
                 cdi = true;
                 cai.Checked = !cai.Checked;//tick it back off
@@ -692,7 +692,7 @@ namespace GarroNex
                 MessageBox.Show(Util._ControlText.GetLocalizedText(global::A.W.A(37447)), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
                 return;
             }
-            if (cdn.HasPartRequestsUnOrdered)
+            if (workorder.HasPartRequestsUnOrdered)
             {
                 cdi = true;
                 cai.Checked = !cai.Checked;//tick it back off
@@ -702,9 +702,9 @@ namespace GarroNex
             }
             //If complete is checked then 
             //If all parts are used
-            if (((CSLA.BusinessBase)cdn).IsValid && !cdn.Closed)
+            if (((CSLA.BusinessBase)workorder).IsValid && !workorder.Closed)
             {
-                if (!cdn.AllPartsUsed)
+                if (!workorder.AllPartsUsed)
                 {
                     DialogResult dr__ = Util.PromptYesNoCancelFromLocaleKey(global::A.W.A(38802));
                     if (dr__ != DialogResult.Yes)
@@ -714,14 +714,14 @@ namespace GarroNex
                         cdi = false;
                         return;
                     }
-                    cdn.SetAllPartsUsed();
+                    workorder.SetAllPartsUsed();
                 }
                 System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor;
                 // Closing always marks service completed as well, whatever state the
                 // service-completed box was in.
-                cdn.ServiceCompleted = true;
-                cdn.Closed = cai.Checked;
-                if (originalStatusID != cdn.WorkorderService.WorkorderStatusID)
+                workorder.ServiceCompleted = true;
+                workorder.Closed = cai.Checked;
+                if (originalStatusID != workorder.WorkorderService.WorkorderStatusID)
                 {
                     N();
                 }
@@ -730,7 +730,7 @@ namespace GarroNex
                 cdi = true;
                 ccd.Checked = cai.Checked;
                 cdi = false;
-                this.A(RecordActionType.SaveOnly);
+                this.RecordUpdate(RecordActionType.SaveOnly);
                 Z();
             }
         }

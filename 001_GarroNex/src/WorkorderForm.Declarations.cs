@@ -19,7 +19,7 @@ namespace GarroNex
         private System.Windows.Forms.Panel bwf;
         private System.Windows.Forms.Panel bwg;
         private System.Windows.Forms.Panel bwh;
-        private System.Windows.Forms.Panel bwi;
+        private System.Windows.Forms.Panel aPanel1;
         private System.Windows.Forms.Panel bwj;
         private System.Windows.Forms.Panel bwk;
         private System.Windows.Forms.Panel bwl;
@@ -61,14 +61,14 @@ namespace GarroNex
         private Infragistics.Win.Misc.UltraButton bxv;
         private Infragistics.Win.Misc.UltraButton bxw;
         private Infragistics.Win.Misc.UltraButton bxx;
-        private Infragistics.Win.Misc.UltraButton bxy;
+        private Infragistics.Win.Misc.UltraButton btnSortCustomFields;
         private System.Windows.Forms.Splitter bxz;
         private System.Windows.Forms.Panel bya;
         private Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea byb;
         private Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea byc;
         private Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea byd;
         private Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea bye;
-        private Infragistics.Win.UltraWinToolbars.UltraToolbarsManager byf;
+        private Infragistics.Win.UltraWinToolbars.UltraToolbarsManager utmGarroNex;
         private System.Windows.Forms.ErrorProvider byg;
         private System.Windows.Forms.CheckBox byh;
         private Infragistics.Win.UltraWinEditors.UltraTextEditor byi;
@@ -89,7 +89,7 @@ namespace GarroNex
         private GARRATO.WinForm.Controls.GZDateTimePicker byx;
         private Infragistics.Win.UltraWinGrid.UltraGrid byy;
         private Infragistics.Win.UltraWinGrid.UltraGrid byz;
-        private Infragistics.Win.UltraWinGrid.UltraGrid bza;
+        private Infragistics.Win.UltraWinGrid.UltraGrid ultraGrid1;
         private System.Windows.Forms.Panel bzb;
         private System.Windows.Forms.Panel bzc;
         private System.Windows.Forms.Panel bzd;
@@ -117,10 +117,10 @@ namespace GarroNex
         private GARRATO.WinForm.Controls.GZDateTimePicker bzz;
         private Infragistics.Win.Misc.UltraLabel caa;
         private GARRATO.WinForm.Controls.GZDateTimePicker cab;
-        private Infragistics.Win.UltraWinGrid.UltraGrid cac;
+        private Infragistics.Win.UltraWinGrid.UltraGrid ultraGridCustomFields;
         private System.Windows.Forms.Panel cad;
-        private Infragistics.Win.UltraWinGrid.UltraGrid cae;
-        private GARRATO.WinForm.Controls.GZUltraComboEditor caf;
+        private Infragistics.Win.UltraWinGrid.UltraGrid tasksugrid;
+        private GARRATO.WinForm.Controls.GZUltraComboEditor cmbTaskGroup;
         private Infragistics.Win.Misc.UltraButton cag;
         private Infragistics.Win.UltraWinEditors.UltraCheckEditor cah;
         private Infragistics.Win.UltraWinEditors.UltraCheckEditor cai;
@@ -176,7 +176,7 @@ namespace GarroNex
 
         #region Form state
         private TypeAndID cch;                               // bankable object the work order resolves to
-        private ToolTip cci = new ToolTip();                 // broken-rules tooltip of the grids
+        private ToolTip toolTip1 = new ToolTip();                 // broken-rules tooltip of the grids
         private bool ccj;                                    // closing without the save prompt
         private bool ccl;
         private bool ccm;                                    // bindings done
@@ -189,33 +189,34 @@ namespace GarroNex
         private UnitPickList ccv;
         private RatePickList ccw;
         private PartPickList ccx;
-        private UserListScheduleable ccy;
+        private UserListScheduleable usercache;
         private UserPickList ccz;
-        private TaxCodeList cda;
+        private TaxCodeList taxcodecache;
         private VendorPickList cdb;
-        private TaskPickList cdc;
+        private TaskPickList taskcache;
         private LoanItemPickList cdd;
         private PartWarehousePickList cde;
         private WorkorderItemTypePickList cdf;
         private List<Guid> cdg;                              // warehouses the user may use
         private System.Windows.Forms.Panel cdh;
         private bool cdi;                                    // blocks re-entry of the checkbox handlers
-        private WorkorderItem cdj;                           // the work order item being edited
+        private WorkorderItem currentWorkorderItem;                           // the work order item being edited
         private RootObjectTypes cdk = RootObjectTypes.Workorder;
         private Guid cdl = Guid.Empty;
         private Guid cdm = Guid.Empty;
-        private Workorder cdn;                               // the work order being edited
-        private bool cdo;                                    // changes made
+        private Workorder workorder;                               // the work order being edited
+        private bool m_ChangesMade;                                    // changes made
         private bool cdt;                                    // layout of each grid done once
         private string cdu;                                  // bank balance tooltip
         private bool cdv;
         private bool cdw;
         private bool cdx;
         private bool cdy;
-        private bool cdz;
-        private bool cea;
-        private string ceb = "";                             // key of the visible context toolbar
+        private bool m_expensesLayoutCompleted;
+        private bool m_tasksLayoutCompleted;
+        private string tbChecklistToolbarTarget = "";                             // key of the visible context toolbar
         private bool cec;
+        private bool m_hasAssignedCustomFields;              // the custom fields grid has fields to show
         private bool ced;
         #endregion
 

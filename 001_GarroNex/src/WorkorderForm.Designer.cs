@@ -231,8 +231,8 @@ namespace GarroNex
             cbz = new System.Windows.Forms.Label();
             ccb = new System.Windows.Forms.Button();
             cca = new System.Windows.Forms.Button();
-            bwi = new System.Windows.Forms.Panel();
-            bza = new Infragistics.Win.UltraWinGrid.UltraGrid();
+            aPanel1 = new System.Windows.Forms.Panel();
+            ultraGrid1 = new Infragistics.Win.UltraWinGrid.UltraGrid();
             bwj = new System.Windows.Forms.Panel();
             bzd = new System.Windows.Forms.Panel();
             caa = new Infragistics.Win.Misc.UltraLabel();
@@ -264,9 +264,9 @@ namespace GarroNex
             bwk = new System.Windows.Forms.Panel();
             byz = new Infragistics.Win.UltraWinGrid.UltraGrid();
             bwl = new System.Windows.Forms.Panel();
-            cae = new Infragistics.Win.UltraWinGrid.UltraGrid();
+            tasksugrid = new Infragistics.Win.UltraWinGrid.UltraGrid();
             cad = new System.Windows.Forms.Panel();
-            caf = new GARRATO.WinForm.Controls.GZUltraComboEditor();
+            cmbTaskGroup = new GARRATO.WinForm.Controls.GZUltraComboEditor();
             cag = new Infragistics.Win.Misc.UltraButton();
             bwm = new System.Windows.Forms.Panel();
             byw = new Infragistics.Win.UltraWinGrid.UltraGrid();
@@ -278,7 +278,7 @@ namespace GarroNex
             byt = new Infragistics.Win.Misc.UltraButton();
             bwo = new System.Windows.Forms.Panel();
             cat = new Infragistics.Win.Misc.UltraButton();
-            bxy = new Infragistics.Win.Misc.UltraButton();
+            btnSortCustomFields = new Infragistics.Win.Misc.UltraButton();
             bxx = new Infragistics.Win.Misc.UltraButton();
             bxw = new Infragistics.Win.Misc.UltraButton();
             bxv = new Infragistics.Win.Misc.UltraButton();
@@ -288,7 +288,7 @@ namespace GarroNex
             bxr = new Infragistics.Win.Misc.UltraButton();
             bxq = new Infragistics.Win.Misc.UltraButton();
             bxo = new System.Windows.Forms.Panel();
-            cac = new Infragistics.Win.UltraWinGrid.UltraGrid();
+            ultraGridCustomFields = new Infragistics.Win.UltraWinGrid.UltraGrid();
             bxz = new System.Windows.Forms.Splitter();
             bya = new System.Windows.Forms.Panel();
             cau = new System.Windows.Forms.Panel();
@@ -300,7 +300,7 @@ namespace GarroNex
             byc = new Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea();
             byd = new Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea();
             bye = new Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea();
-            byf = new Infragistics.Win.UltraWinToolbars.UltraToolbarsManager(ccf);
+            utmGarroNex = new Infragistics.Win.UltraWinToolbars.UltraToolbarsManager(ccf);
             this.bwb.SuspendLayout();
             this.bwr.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cbq)).BeginInit();
@@ -360,8 +360,8 @@ namespace GarroNex
             ((System.ComponentModel.ISupportInitialize)(this.caq)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.byy)).BeginInit();
             this.ccc.SuspendLayout();
-            this.bwi.SuspendLayout();
-            ((System.ComponentModel.ISupportInitialize)(this.bza)).BeginInit();
+            this.aPanel1.SuspendLayout();
+            ((System.ComponentModel.ISupportInitialize)(this.ultraGrid1)).BeginInit();
             this.bwj.SuspendLayout();
             this.bzd.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cab)).BeginInit();
@@ -381,9 +381,9 @@ namespace GarroNex
             this.bwk.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.byz)).BeginInit();
             this.bwl.SuspendLayout();
-            ((System.ComponentModel.ISupportInitialize)(this.cae)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.tasksugrid)).BeginInit();
             this.cad.SuspendLayout();
-            ((System.ComponentModel.ISupportInitialize)(this.caf)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.cmbTaskGroup)).BeginInit();
             this.bwm.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.byw)).BeginInit();
             this.bwn.SuspendLayout();
@@ -392,12 +392,12 @@ namespace GarroNex
             ((System.ComponentModel.ISupportInitialize)(this.bys)).BeginInit();
             this.bwo.SuspendLayout();
             this.bxo.SuspendLayout();
-            ((System.ComponentModel.ISupportInitialize)(this.cac)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.ultraGridCustomFields)).BeginInit();
             this.bya.SuspendLayout();
             this.cau.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cav)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.byg)).BeginInit();
-            ((System.ComponentModel.ISupportInitialize)(this.byf)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.utmGarroNex)).BeginInit();
             this.SuspendLayout();
             // 
             // bwb
@@ -410,7 +410,7 @@ namespace GarroNex
             this.bwb.Name = global::A.W.A(32377);
             this.bwb.Size = new System.Drawing.Size(1014, 131);
             this.bwb.TabIndex = 0;
-            this.bwb.SizeChanged += new System.EventHandler(this.V);
+            this.bwb.SizeChanged += new System.EventHandler(this.HeaderPanel_Resize);
             // 
             // bwr
             // 
@@ -531,7 +531,7 @@ namespace GarroNex
             this.bxa.Size = new System.Drawing.Size(105, 24);
             this.bxa.TabIndex = 1;
             this.bxa.Tag = global::A.W.A(125684);
-            this.bxa.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.L);
+            this.bxa.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.FillProjectList);
             // 
             // bxb
             // 
@@ -545,7 +545,7 @@ namespace GarroNex
             this.bxb.Text = global::A.W.A(117542);
             this.bxb.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
             this.bxb.WrapText = false;
-            this.bxb.Click += new System.EventHandler(this.P);
+            this.bxb.Click += new System.EventHandler(this.ProjectEdit_Click);
             // 
             // bxc
             // 
@@ -555,7 +555,7 @@ namespace GarroNex
             this.bxc.Size = new System.Drawing.Size(105, 24);
             this.bxc.TabIndex = 3;
             this.bxc.Tag = global::A.W.A(125684);
-            this.bxc.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.J);
+            this.bxc.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.FillCategoryList);
             // 
             // bxd
             // 
@@ -569,7 +569,7 @@ namespace GarroNex
             this.bxd.Text = global::A.W.A(33155);
             this.bxd.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
             this.bxd.WrapText = false;
-            this.bxd.Click += new System.EventHandler(this.Q);
+            this.bxd.Click += new System.EventHandler(this.CategoryList_Click);
             // 
             // bwx
             // 
@@ -643,7 +643,7 @@ namespace GarroNex
             this.cbx.Size = new System.Drawing.Size(80, 24);
             this.cbx.TabIndex = 156;
             this.cbx.Visible = false;
-            this.cbx.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.M);
+            this.cbx.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.FillRegionList);
             // 
             // cby
             // 
@@ -697,8 +697,8 @@ namespace GarroNex
             this.bws.Scrollbars = System.Windows.Forms.ScrollBars.Vertical;
             this.bws.Size = new System.Drawing.Size(273, 74);
             this.bws.TabIndex = 147;
-            this.bws.Enter += new System.EventHandler(this.T);
-            this.bws.Leave += new System.EventHandler(this.U);
+            this.bws.Enter += new System.EventHandler(this.GrowHeaderPanels);
+            this.bws.Leave += new System.EventHandler(this.ShrinkHeaderPanels);
             // 
             // bwt
             // 
@@ -714,7 +714,7 @@ namespace GarroNex
             this.bwt.Text = global::A.W.A(10396);
             this.bwt.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
             this.bwt.WrapText = false;
-            this.bwt.Click += new System.EventHandler(this.O);
+            this.bwt.Click += new System.EventHandler(this.ClientInfo_Click);
             // 
             // bwc
             // 
@@ -727,7 +727,7 @@ namespace GarroNex
             this.bwc.Size = new System.Drawing.Size(1014, 82);
             this.bwc.TabIndex = 2;
             this.bwc.Visible = false;
-            this.bwc.SizeChanged += new System.EventHandler(this.W);
+            this.bwc.SizeChanged += new System.EventHandler(this.ServicePanel_Resize);
             // 
             // bxh
             // 
@@ -754,7 +754,7 @@ namespace GarroNex
             this.ccd.TabStop = false;
             this.ccd.Tag = global::A.W.A(173017);
             this.ccd.Text = global::A.W.A(33658);
-            this.ccd.CheckedChanged += new System.EventHandler(this.WB);
+            this.ccd.CheckedChanged += new System.EventHandler(this.ClosedReadOnly_CheckedChanged);
             // 
             // cai
             // 
@@ -767,7 +767,7 @@ namespace GarroNex
             this.cai.TabStop = false;
             this.cai.Tag = global::A.W.A(173017);
             this.cai.Text = global::A.W.A(33658);
-            this.cai.CheckedChanged += new System.EventHandler(this.XB);
+            this.cai.CheckedChanged += new System.EventHandler(this.Closed_CheckedChanged);
             // 
             // cah
             // 
@@ -779,7 +779,7 @@ namespace GarroNex
             this.cah.TabIndex = 153;
             this.cah.Tag = global::A.W.A(125684);
             this.cah.Text = global::A.W.A(33763);
-            this.cah.CheckedChanged += new System.EventHandler(this.VB);
+            this.cah.CheckedChanged += new System.EventHandler(this.ServiceCompleted_CheckedChanged);
             // 
             // bxg
             // 
@@ -877,7 +877,7 @@ namespace GarroNex
             this.bxi.Size = new System.Drawing.Size(105, 24);
             this.bxi.TabIndex = 0;
             this.bxi.Tag = global::A.W.A(125684);
-            this.bxi.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.N);
+            this.bxi.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.FillServiceStatusList);
             // 
             // bxj
             // 
@@ -891,7 +891,7 @@ namespace GarroNex
             this.bxj.Text = global::A.W.A(34250);
             this.bxj.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
             this.bxj.WrapText = false;
-            this.bxj.Click += new System.EventHandler(this.R);
+            this.bxj.Click += new System.EventHandler(this.ServiceStatusList_Click);
             // 
             // bwd
             // 
@@ -904,7 +904,7 @@ namespace GarroNex
             this.bwd.Size = new System.Drawing.Size(1014, 136);
             this.bwd.TabIndex = 3;
             this.bwd.Visible = false;
-            this.bwd.SizeChanged += new System.EventHandler(this.X);
+            this.bwd.SizeChanged += new System.EventHandler(this.QuotePanel_Resize);
             // 
             // byl
             // 
@@ -1075,7 +1075,7 @@ namespace GarroNex
             this.byq.Size = new System.Drawing.Size(48, 24);
             this.byq.TabIndex = 149;
             this.byq.Tag = global::A.W.A(125684);
-            this.byq.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.O);
+            this.byq.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.FillPreparedByList);
             // 
             // cap
             // 
@@ -1141,7 +1141,7 @@ namespace GarroNex
             this.cbm.SortStyle = Infragistics.Win.ValueListSortStyle.Ascending;
             this.cbm.TabIndex = 2;
             this.cbm.Tag = global::A.W.A(125684);
-            this.cbm.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.K);
+            this.cbm.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.FillPMStatusList);
             // 
             // cbn
             // 
@@ -1155,7 +1155,7 @@ namespace GarroNex
             this.cbn.Text = global::A.W.A(34250);
             this.cbn.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
             this.cbn.WrapText = false;
-            this.cbn.Click += new System.EventHandler(this.S);
+            this.cbn.Click += new System.EventHandler(this.PMStatusList_Click);
             // 
             // cbo
             // 
@@ -1337,17 +1337,17 @@ namespace GarroNex
             this.bxp.TabIndex = 0;
             this.bxp.Text = global::A.W.A(175490);
             this.bxp.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.A);
-            this.bxp.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this.A);
-            this.bxp.AfterRowsDeleted += new System.EventHandler(this.HB);
+            this.bxp.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this.E_InitializeRow);
+            this.bxp.AfterRowsDeleted += new System.EventHandler(this.gridItems_ActivateFirstRow);
             this.bxp.AfterRowResize += new Infragistics.Win.UltraWinGrid.RowEventHandler(this.B);
-            this.bxp.BeforeRowActivate += new Infragistics.Win.UltraWinGrid.RowEventHandler(this.A);
-            this.bxp.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.A);
-            this.bxp.BeforeAutoSizeEdit += new Infragistics.Win.UltraWinGrid.CancelableAutoSizeEditEventHandler(this.A);
-            this.bxp.BeforeRowInsert += new Infragistics.Win.UltraWinGrid.BeforeRowInsertEventHandler(this.A);
-            this.bxp.BeforeRowsDeleted += new Infragistics.Win.UltraWinGrid.BeforeRowsDeletedEventHandler(this.A);
-            this.bxp.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this.A);
-            this.bxp.Enter += new System.EventHandler(this.QB);
-            this.bxp.MouseDown += new System.Windows.Forms.MouseEventHandler(this.A);
+            this.bxp.BeforeRowActivate += new Infragistics.Win.UltraWinGrid.RowEventHandler(this.gridItems_RowChanged);
+            this.bxp.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.gridItems_ClickCellButton);
+            this.bxp.BeforeAutoSizeEdit += new Infragistics.Win.UltraWinGrid.CancelableAutoSizeEditEventHandler(this.gridItems_BeforeAutoSizeEdit);
+            this.bxp.BeforeRowInsert += new Infragistics.Win.UltraWinGrid.BeforeRowInsertEventHandler(this.gridItems_BeforeRowInsert);
+            this.bxp.BeforeRowsDeleted += new Infragistics.Win.UltraWinGrid.BeforeRowsDeletedEventHandler(this.gridItems_BeforeRowsDeleted);
+            this.bxp.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this.gridItems_MouseEnterElement);
+            this.bxp.Enter += new System.EventHandler(this.WorkorderItemArea_Enter);
+            this.bxp.MouseDown += new System.Windows.Forms.MouseEventHandler(this.gridItems_MouseDown);
             // 
             // bwg
             // 
@@ -1373,15 +1373,15 @@ namespace GarroNex
             this.byr.TabIndex = 0;
             this.byr.Text = global::A.W.A(34740);
             this.byr.AfterCellUpdate += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.B);
-            this.byr.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.B);
-            this.byr.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this.B);
-            this.byr.AfterRowsDeleted += new System.EventHandler(this.IB);
-            this.byr.BeforeRowActivate += new Infragistics.Win.UltraWinGrid.RowEventHandler(this.C);
-            this.byr.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.D);
-            this.byr.BeforeAutoSizeEdit += new Infragistics.Win.UltraWinGrid.CancelableAutoSizeEditEventHandler(this.B);
-            this.byr.BeforeRowInsert += new Infragistics.Win.UltraWinGrid.BeforeRowInsertEventHandler(this.B);
-            this.byr.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this.B);
-            this.byr.Enter += new System.EventHandler(this.RB);
+            this.byr.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.gridLabor_InitializeLayout);
+            this.byr.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this.gridLabor_InitializeRow);
+            this.byr.AfterRowsDeleted += new System.EventHandler(this.gridLabor_SetRowAddBypass);
+            this.byr.BeforeRowActivate += new Infragistics.Win.UltraWinGrid.RowEventHandler(this.gridLabor_AfterRowEvent);
+            this.byr.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.byr_ClickCellButton);
+            this.byr.BeforeAutoSizeEdit += new Infragistics.Win.UltraWinGrid.CancelableAutoSizeEditEventHandler(this.gridLabor_BeforeAutoSizeEdit);
+            this.byr.BeforeRowInsert += new Infragistics.Win.UltraWinGrid.BeforeRowInsertEventHandler(this.gridLabor_BeforeRowInsert);
+            this.byr.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this.gridLabor_MouseEnterElement);
+            this.byr.Enter += new System.EventHandler(this.DetailAreaA_Enter);
             // 
             // bwh
             // 
@@ -1395,7 +1395,7 @@ namespace GarroNex
             this.bwh.Size = new System.Drawing.Size(802, 42);
             this.bwh.TabIndex = 7;
             this.bwh.Visible = false;
-            this.bwh.SizeChanged += new System.EventHandler(this.ZB);
+            this.bwh.SizeChanged += new System.EventHandler(this.myPanelResizeHandler);
             // 
             // caq
             // 
@@ -1410,10 +1410,10 @@ namespace GarroNex
             this.caq.Size = new System.Drawing.Size(800, 128);
             this.caq.TabIndex = 3;
             this.caq.Text = global::A.W.A(175609);
-            this.caq.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.H);
-            this.caq.AfterRowsDeleted += new System.EventHandler(this.YB);
-            this.caq.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.N);
-            this.caq.BeforeRowsDeleted += new Infragistics.Win.UltraWinGrid.BeforeRowsDeletedEventHandler(this.B);
+            this.caq.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.myGridInitHandlerApp);
+            this.caq.AfterRowsDeleted += new System.EventHandler(this.myPartsVisibilityHandler);
+            this.caq.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.myPartsGridClickCellButtonHandler);
+            this.caq.BeforeRowsDeleted += new Infragistics.Win.UltraWinGrid.BeforeRowsDeletedEventHandler(this.myGridBeforeRowsDeletedHandler);
             // 
             // byy
             // 
@@ -1428,14 +1428,14 @@ namespace GarroNex
             this.byy.Size = new System.Drawing.Size(800, 114);
             this.byy.TabIndex = 2;
             this.byy.Text = global::A.W.A(34482);
-            this.byy.AfterCellUpdate += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.F);
-            this.byy.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.D);
-            this.byy.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this.D);
-            this.byy.AfterRowsDeleted += new System.EventHandler(this.KB);
-            this.byy.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.G);
-            this.byy.BeforeRowInsert += new Infragistics.Win.UltraWinGrid.BeforeRowInsertEventHandler(this.D);
-            this.byy.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this.D);
-            this.byy.Enter += new System.EventHandler(this.SB);
+            this.byy.AfterCellUpdate += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.PartsGrid_CellChange);
+            this.byy.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.PartsGrid_InitializeLayout);
+            this.byy.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this._gridPart_InitializeRow_SetRowAccess);
+            this.byy.AfterRowsDeleted += new System.EventHandler(this.MarkPartsChanged);
+            this.byy.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this._gridPart_AfterCellActivate_F2_Delete_Row_Handler);
+            this.byy.BeforeRowInsert += new Infragistics.Win.UltraWinGrid.BeforeRowInsertEventHandler(this.PartsGrid_BeforeRowInsert);
+            this.byy.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this._gridPart_MouseMove_ErrorTooltip);
+            this.byy.Enter += new System.EventHandler(this.PartsArea_Enter);
             // 
             // ccc
             // 
@@ -1468,7 +1468,7 @@ namespace GarroNex
             this.ccb.Size = new System.Drawing.Size(17, 17);
             this.ccb.TabIndex = 6;
             this.ccb.UseVisualStyleBackColor = true;
-            this.ccb.Click += new System.EventHandler(this.MB);
+            this.ccb.Click += new System.EventHandler(this.RefreshParts_Click);
             // 
             // cca
             // 
@@ -1480,39 +1480,39 @@ namespace GarroNex
             this.cca.Size = new System.Drawing.Size(17, 17);
             this.cca.TabIndex = 5;
             this.cca.UseVisualStyleBackColor = true;
-            this.cca.Click += new System.EventHandler(this.LB);
+            this.cca.Click += new System.EventHandler(this.NewPart_Click);
             // 
-            // bwi
+            // aPanel1
             // 
-            this.bwi.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle;
-            this.bwi.Controls.Add(this.bza);
-            this.bwi.Dock = System.Windows.Forms.DockStyle.Top;
-            this.bwi.Location = new System.Drawing.Point(212, 705);
-            this.bwi.Name = global::A.W.A(175680);
-            this.bwi.Size = new System.Drawing.Size(802, 74);
-            this.bwi.TabIndex = 8;
-            this.bwi.Visible = false;
+            this.aPanel1.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle;
+            this.aPanel1.Controls.Add(this.ultraGrid1);
+            this.aPanel1.Dock = System.Windows.Forms.DockStyle.Top;
+            this.aPanel1.Location = new System.Drawing.Point(212, 705);
+            this.aPanel1.Name = global::A.W.A(175680);
+            this.aPanel1.Size = new System.Drawing.Size(802, 74);
+            this.aPanel1.TabIndex = 8;
+            this.aPanel1.Visible = false;
             // 
-            // bza
+            // ultraGrid1
             // 
-            this.bza.Cursor = System.Windows.Forms.Cursors.Default;
+            this.ultraGrid1.Cursor = System.Windows.Forms.Cursors.Default;
             UAP.FontData.BoldAsString = global::A.W.A(34306);
             UAP.TextHAlignAsString = global::A.W.A(2655);
-            this.bza.DisplayLayout.CaptionAppearance = UAP;
-            this.bza.DisplayLayout.GroupByBox.Hidden = true;
-            this.bza.Dock = System.Windows.Forms.DockStyle.Fill;
-            this.bza.Location = new System.Drawing.Point(0, 0);
-            this.bza.Name = global::A.W.A(175701);
-            this.bza.Size = new System.Drawing.Size(800, 72);
-            this.bza.TabIndex = 4;
-            this.bza.Text = global::A.W.A(59109);
-            this.bza.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.F);
-            this.bza.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this.F);
-            this.bza.AfterRowsDeleted += new System.EventHandler(this.NB);
-            this.bza.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.K);
-            this.bza.BeforeAutoSizeEdit += new Infragistics.Win.UltraWinGrid.CancelableAutoSizeEditEventHandler(this.D);
-            this.bza.BeforeRowInsert += new Infragistics.Win.UltraWinGrid.BeforeRowInsertEventHandler(this.F);
-            this.bza.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this.F);
+            this.ultraGrid1.DisplayLayout.CaptionAppearance = UAP;
+            this.ultraGrid1.DisplayLayout.GroupByBox.Hidden = true;
+            this.ultraGrid1.Dock = System.Windows.Forms.DockStyle.Fill;
+            this.ultraGrid1.Location = new System.Drawing.Point(0, 0);
+            this.ultraGrid1.Name = global::A.W.A(175701);
+            this.ultraGrid1.Size = new System.Drawing.Size(800, 72);
+            this.ultraGrid1.TabIndex = 4;
+            this.ultraGrid1.Text = global::A.W.A(59109);
+            this.ultraGrid1.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.UltraGrid1_InitializeLayout);
+            this.ultraGrid1.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this.ultraGrid1_InitializeRow);
+            this.ultraGrid1.AfterRowsDeleted += new System.EventHandler(this.NB);
+            this.ultraGrid1.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.ultraGrid1_ClickCellButton);
+            this.ultraGrid1.BeforeAutoSizeEdit += new Infragistics.Win.UltraWinGrid.CancelableAutoSizeEditEventHandler(this.ultraGrid3_EditorResizing);
+            this.ultraGrid1.BeforeRowInsert += new Infragistics.Win.UltraWinGrid.BeforeRowInsertEventHandler(this.ultraGrid1_BeforeRowInsert);
+            this.ultraGrid1.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this.E_MouseEnterElement);
             // 
             // bwj
             // 
@@ -1852,16 +1852,16 @@ namespace GarroNex
             this.byz.TabIndex = 3;
             this.byz.Text = global::A.W.A(19854);
             this.byz.AfterCellUpdate += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.H);
-            this.byz.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.E);
-            this.byz.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this.E);
-            this.byz.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.I);
-            this.byz.BeforeRowInsert += new Infragistics.Win.UltraWinGrid.BeforeRowInsertEventHandler(this.E);
-            this.byz.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this.E);
-            this.byz.Enter += new System.EventHandler(this.TB);
+            this.byz.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this._gridSchedule_InitializeLayout_SetSpecialLayoutProperties);
+            this.byz.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this._gridSchedule_InitializeRow_SetRowAccess);
+            this.byz.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this._gridSchedule_AfterCellActivate_F2_Delete_Row_Handler);
+            this.byz.BeforeRowInsert += new Infragistics.Win.UltraWinGrid.BeforeRowInsertEventHandler(this._fgridSchedule_BeforeRowInsert_Catch_And_Cancel_Add_A_New_Row);
+            this.byz.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this._gridSchedule_MouseMove_ErrorTooltip);
+            this.byz.Enter += new System.EventHandler(this.DetailAreaB_Enter);
             // 
             // bwl
             // 
-            this.bwl.Controls.Add(this.cae);
+            this.bwl.Controls.Add(this.tasksugrid);
             this.bwl.Controls.Add(this.cad);
             this.bwl.Dock = System.Windows.Forms.DockStyle.Top;
             this.bwl.Location = new System.Drawing.Point(212, 1124);
@@ -1870,27 +1870,27 @@ namespace GarroNex
             this.bwl.TabIndex = 11;
             this.bwl.Visible = false;
             // 
-            // cae
+            // tasksugrid
             // 
-            this.cae.Cursor = System.Windows.Forms.Cursors.Default;
+            this.tasksugrid.Cursor = System.Windows.Forms.Cursors.Default;
             UAT.FontData.BoldAsString = global::A.W.A(34306);
             UAT.TextHAlignAsString = global::A.W.A(2655);
-            this.cae.DisplayLayout.CaptionAppearance = UAT;
-            this.cae.Dock = System.Windows.Forms.DockStyle.Fill;
-            this.cae.Location = new System.Drawing.Point(0, 83);
-            this.cae.Name = global::A.W.A(179062);
-            this.cae.Size = new System.Drawing.Size(802, 0);
-            this.cae.TabIndex = 4;
-            this.cae.Text = global::A.W.A(179081);
-            this.cae.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.G);
-            this.cae.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this.H);
-            this.cae.AfterRowsDeleted += new System.EventHandler(this.OB);
-            this.cae.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.M);
-            this.cae.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this.H);
+            this.tasksugrid.DisplayLayout.CaptionAppearance = UAT;
+            this.tasksugrid.Dock = System.Windows.Forms.DockStyle.Fill;
+            this.tasksugrid.Location = new System.Drawing.Point(0, 83);
+            this.tasksugrid.Name = global::A.W.A(179062);
+            this.tasksugrid.Size = new System.Drawing.Size(802, 0);
+            this.tasksugrid.TabIndex = 4;
+            this.tasksugrid.Text = global::A.W.A(179081);
+            this.tasksugrid.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.tasksugrid_InitializeLayout);
+            this.tasksugrid.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this.tasksugrid_InitializeRow);
+            this.tasksugrid.AfterRowsDeleted += new System.EventHandler(this.OB);
+            this.tasksugrid.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.tasksugrid_ClickCellButton);
+            this.tasksugrid.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this.E_MouseEnterElement);
             // 
             // cad
             // 
-            this.cad.Controls.Add(this.caf);
+            this.cad.Controls.Add(this.cmbTaskGroup);
             this.cad.Controls.Add(this.cag);
             this.cad.Dock = System.Windows.Forms.DockStyle.Top;
             this.cad.Location = new System.Drawing.Point(0, 0);
@@ -1898,18 +1898,18 @@ namespace GarroNex
             this.cad.Size = new System.Drawing.Size(802, 83);
             this.cad.TabIndex = 0;
             // 
-            // caf
+            // cmbTaskGroup
             // 
-            this.caf.Anchor = System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Left | System.Windows.Forms.AnchorStyles.Right;
+            this.cmbTaskGroup.Anchor = System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Left | System.Windows.Forms.AnchorStyles.Right;
             UAV.Image = ((object)(global::A.B.New16));
             UAU.Appearance = UAV;
-            this.caf.ButtonsLeft.Add(UAU);
-            this.caf.Location = new System.Drawing.Point(10, 28);
-            this.caf.Name = global::A.W.A(179159);
-            this.caf.Size = new System.Drawing.Size(449, 24);
-            this.caf.TabIndex = 8;
-            this.caf.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.NB);
-            this.caf.EditorButtonClick += new Infragistics.Win.UltraWinEditors.EditorButtonEventHandler(this.A);
+            this.cmbTaskGroup.ButtonsLeft.Add(UAU);
+            this.cmbTaskGroup.Location = new System.Drawing.Point(10, 28);
+            this.cmbTaskGroup.Name = global::A.W.A(179159);
+            this.cmbTaskGroup.Size = new System.Drawing.Size(449, 24);
+            this.cmbTaskGroup.TabIndex = 8;
+            this.cmbTaskGroup.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.LoadTaskGroupCombo);
+            this.cmbTaskGroup.EditorButtonClick += new Infragistics.Win.UltraWinEditors.EditorButtonEventHandler(this.btnSelectTaskGroup_Click);
             // 
             // cag
             // 
@@ -1923,7 +1923,7 @@ namespace GarroNex
             this.cag.Tag = global::A.W.A(7011);
             this.cag.Text = global::A.W.A(179200);
             this.cag.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
-            this.cag.Click += new System.EventHandler(this.PB);
+            this.cag.Click += new System.EventHandler(this.btnAddTaskGroup_Click);
             // 
             // bwm
             // 
@@ -1948,14 +1948,14 @@ namespace GarroNex
             this.byw.TabIndex = 1;
             this.byw.Text = global::A.W.A(58889);
             this.byw.AfterCellUpdate += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.E);
-            this.byw.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.C);
-            this.byw.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this.C);
+            this.byw.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.byw_InitializeLayout);
+            this.byw.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this.byw_InitializeRow);
             this.byw.AfterRowsDeleted += new System.EventHandler(this.JB);
-            this.byw.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.C);
-            this.byw.BeforeAutoSizeEdit += new Infragistics.Win.UltraWinGrid.CancelableAutoSizeEditEventHandler(this.C);
-            this.byw.BeforeRowInsert += new Infragistics.Win.UltraWinGrid.BeforeRowInsertEventHandler(this.C);
-            this.byw.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this.C);
-            this.byw.Enter += new System.EventHandler(this.UB);
+            this.byw.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.byw_ClickCellButton);
+            this.byw.BeforeAutoSizeEdit += new Infragistics.Win.UltraWinGrid.CancelableAutoSizeEditEventHandler(this.byw_BeforeAutoSizeEdit);
+            this.byw.BeforeRowInsert += new Infragistics.Win.UltraWinGrid.BeforeRowInsertEventHandler(this.travelGrid_BeforeRowInsert);
+            this.byw.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this.byw_MouseEnterElement);
+            this.byw.Enter += new System.EventHandler(this.DetailAreaC_Enter);
             // 
             // bwn
             // 
@@ -2037,7 +2037,7 @@ namespace GarroNex
             // 
             this.bwo.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle;
             this.bwo.Controls.Add(this.cat);
-            this.bwo.Controls.Add(this.bxy);
+            this.bwo.Controls.Add(this.btnSortCustomFields);
             this.bwo.Controls.Add(this.bxx);
             this.bwo.Controls.Add(this.bxw);
             this.bwo.Controls.Add(this.bxv);
@@ -2064,21 +2064,21 @@ namespace GarroNex
             this.cat.TabIndex = 9;
             this.cat.Text = global::A.W.A(59001);
             this.cat.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
-            this.cat.Click += new System.EventHandler(this.L);
+            this.cat.Click += new System.EventHandler(this.LoansPanelButton_Click);
             // 
-            // bxy
+            // btnSortCustomFields
             // 
             UBB.TextHAlignAsString = global::A.W.A(2655);
-            this.bxy.Appearance = UBB;
-            this.bxy.ButtonStyle = Infragistics.Win.UIElementButtonStyle.Office2003ToolbarButton;
-            this.bxy.Location = new System.Drawing.Point(0, 222);
-            this.bxy.Name = global::A.W.A(179659);
-            this.bxy.Size = new System.Drawing.Size(202, 27);
-            this.bxy.TabIndex = 8;
-            this.bxy.Text = global::A.W.A(59223);
-            this.bxy.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
-            this.bxy.Visible = false;
-            this.bxy.Click += new System.EventHandler(this.N);
+            this.btnSortCustomFields.Appearance = UBB;
+            this.btnSortCustomFields.ButtonStyle = Infragistics.Win.UIElementButtonStyle.Office2003ToolbarButton;
+            this.btnSortCustomFields.Location = new System.Drawing.Point(0, 222);
+            this.btnSortCustomFields.Name = global::A.W.A(179659);
+            this.btnSortCustomFields.Size = new System.Drawing.Size(202, 27);
+            this.btnSortCustomFields.TabIndex = 8;
+            this.btnSortCustomFields.Text = global::A.W.A(59223);
+            this.btnSortCustomFields.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
+            this.btnSortCustomFields.Visible = false;
+            this.btnSortCustomFields.Click += new System.EventHandler(this.CustomFieldsPanelButton_Click);
             // 
             // bxx
             // 
@@ -2091,7 +2091,7 @@ namespace GarroNex
             this.bxx.TabIndex = 7;
             this.bxx.Text = global::A.W.A(179741);
             this.bxx.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
-            this.bxx.Click += new System.EventHandler(this.M);
+            this.bxx.Click += new System.EventHandler(this.OutsideServicePanelButton_Click);
             // 
             // bxw
             // 
@@ -2104,7 +2104,7 @@ namespace GarroNex
             this.bxw.TabIndex = 6;
             this.bxw.Text = global::A.W.A(59109);
             this.bxw.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
-            this.bxw.Click += new System.EventHandler(this.K);
+            this.bxw.Click += new System.EventHandler(this.ExpensesPanelButton_Click);
             // 
             // bxv
             // 
@@ -2117,7 +2117,7 @@ namespace GarroNex
             this.bxv.TabIndex = 5;
             this.bxv.Text = global::A.W.A(179081);
             this.bxv.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
-            this.bxv.Click += new System.EventHandler(this.J);
+            this.bxv.Click += new System.EventHandler(this.TasksPanelButton_Click);
             // 
             // bxu
             // 
@@ -2130,7 +2130,7 @@ namespace GarroNex
             this.bxu.TabIndex = 4;
             this.bxu.Text = global::A.W.A(19854);
             this.bxu.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
-            this.bxu.Click += new System.EventHandler(this.I);
+            this.bxu.Click += new System.EventHandler(this.ScheduledUsersPanelButton_Click);
             // 
             // bxt
             // 
@@ -2143,7 +2143,7 @@ namespace GarroNex
             this.bxt.TabIndex = 3;
             this.bxt.Text = global::A.W.A(58889);
             this.bxt.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
-            this.bxt.Click += new System.EventHandler(this.H);
+            this.bxt.Click += new System.EventHandler(this.TravelPanelButton_Click);
             // 
             // bxs
             // 
@@ -2156,7 +2156,7 @@ namespace GarroNex
             this.bxs.TabIndex = 2;
             this.bxs.Text = global::A.W.A(34482);
             this.bxs.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
-            this.bxs.Click += new System.EventHandler(this.G);
+            this.bxs.Click += new System.EventHandler(this.PartsPanelButton_Click);
             // 
             // bxr
             // 
@@ -2169,7 +2169,7 @@ namespace GarroNex
             this.bxr.TabIndex = 1;
             this.bxr.Text = global::A.W.A(179588);
             this.bxr.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
-            this.bxr.Click += new System.EventHandler(this.F);
+            this.bxr.Click += new System.EventHandler(this.UnitPanelButton_Click);
             // 
             // bxq
             // 
@@ -2182,11 +2182,11 @@ namespace GarroNex
             this.bxq.TabIndex = 0;
             this.bxq.Text = global::A.W.A(34740);
             this.bxq.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
-            this.bxq.Click += new System.EventHandler(this.E);
+            this.bxq.Click += new System.EventHandler(this.LaborPanelButton_Click);
             // 
             // bxo
             // 
-            this.bxo.Controls.Add(this.cac);
+            this.bxo.Controls.Add(this.ultraGridCustomFields);
             this.bxo.Dock = System.Windows.Forms.DockStyle.Top;
             this.bxo.Location = new System.Drawing.Point(212, 1443);
             this.bxo.Name = global::A.W.A(180019);
@@ -2194,21 +2194,21 @@ namespace GarroNex
             this.bxo.TabIndex = 15;
             this.bxo.Visible = false;
             // 
-            // cac
+            // ultraGridCustomFields
             // 
-            this.cac.Cursor = System.Windows.Forms.Cursors.Default;
+            this.ultraGridCustomFields.Cursor = System.Windows.Forms.Cursors.Default;
             UFA.FontData.BoldAsString = global::A.W.A(34306);
-            this.cac.DisplayLayout.CaptionAppearance = UFA;
-            this.cac.Dock = System.Windows.Forms.DockStyle.Fill;
-            this.cac.Location = new System.Drawing.Point(0, 0);
-            this.cac.Name = global::A.W.A(7338);
-            this.cac.Size = new System.Drawing.Size(802, 64);
-            this.cac.TabIndex = 1;
-            this.cac.Tag = global::A.W.A(7011);
-            this.cac.Text = global::A.W.A(7359);
-            this.cac.AfterCellUpdate += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.L);
-            this.cac.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this.G);
-            this.cac.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this.G);
+            this.ultraGridCustomFields.DisplayLayout.CaptionAppearance = UFA;
+            this.ultraGridCustomFields.Dock = System.Windows.Forms.DockStyle.Fill;
+            this.ultraGridCustomFields.Location = new System.Drawing.Point(0, 0);
+            this.ultraGridCustomFields.Name = global::A.W.A(7338);
+            this.ultraGridCustomFields.Size = new System.Drawing.Size(802, 64);
+            this.ultraGridCustomFields.TabIndex = 1;
+            this.ultraGridCustomFields.Tag = global::A.W.A(7011);
+            this.ultraGridCustomFields.Text = global::A.W.A(7359);
+            this.ultraGridCustomFields.AfterCellUpdate += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.ultraGridCustomFields_AfterCellUpdate);
+            this.ultraGridCustomFields.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this.ultraGridCustomFields_InitializeRow);
+            this.ultraGridCustomFields.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this.E_MouseEnterElement);
             // 
             // bxz
             // 
@@ -2229,7 +2229,7 @@ namespace GarroNex
             this.bya.Controls.Add(this.bwl);
             this.bya.Controls.Add(this.bwk);
             this.bya.Controls.Add(this.bwj);
-            this.bya.Controls.Add(this.bwi);
+            this.bya.Controls.Add(this.aPanel1);
             this.bya.Controls.Add(this.bwh);
             this.bya.Controls.Add(this.bwg);
             this.bya.Controls.Add(this.bxz);
@@ -2270,14 +2270,14 @@ namespace GarroNex
             this.cav.Size = new System.Drawing.Size(800, 72);
             this.cav.TabIndex = 4;
             this.cav.Text = global::A.W.A(59001);
-            this.cav.AfterCellUpdate += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.O);
-            this.cav.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.I);
-            this.cav.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this.I);
-            this.cav.AfterRowsDeleted += new System.EventHandler(this.AC);
-            this.cav.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.P);
-            this.cav.BeforeAutoSizeEdit += new Infragistics.Win.UltraWinGrid.CancelableAutoSizeEditEventHandler(this.E);
-            this.cav.BeforeRowInsert += new Infragistics.Win.UltraWinGrid.BeforeRowInsertEventHandler(this.G);
-            this.cav.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this.I);
+            this.cav.AfterCellUpdate += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.myLoanGridAfterCellUpdateHandler);
+            this.cav.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.myGridInitHandlerLoan);
+            this.cav.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this.E_InitializeRow);
+            this.cav.AfterRowsDeleted += new System.EventHandler(this.myLoanGridChangedHandler);
+            this.cav.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.E_ClickCell);
+            this.cav.BeforeAutoSizeEdit += new Infragistics.Win.UltraWinGrid.CancelableAutoSizeEditEventHandler(this.AfterUltraGridRowSizingStart);
+            this.cav.BeforeRowInsert += new Infragistics.Win.UltraWinGrid.BeforeRowInsertEventHandler(this.myLoanGridBeforeRowInsertHandler);
+            this.cav.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this.E_MouseEnterElement);
             // 
             // byg
             // 
@@ -2297,7 +2297,7 @@ namespace GarroNex
             this.byb.Location = new System.Drawing.Point(0, 129);
             this.byb.Name = global::A.W.A(180157);
             this.byb.Size = new System.Drawing.Size(0, 895);
-            this.byb.ToolbarsManager = this.byf;
+            this.byb.ToolbarsManager = this.utmGarroNex;
             // 
             // byc
             // 
@@ -2308,7 +2308,7 @@ namespace GarroNex
             this.byc.Location = new System.Drawing.Point(1014, 129);
             this.byc.Name = global::A.W.A(180234);
             this.byc.Size = new System.Drawing.Size(0, 895);
-            this.byc.ToolbarsManager = this.byf;
+            this.byc.ToolbarsManager = this.utmGarroNex;
             // 
             // byd
             // 
@@ -2319,7 +2319,7 @@ namespace GarroNex
             this.byd.Location = new System.Drawing.Point(0, 0);
             this.byd.Name = global::A.W.A(180313);
             this.byd.Size = new System.Drawing.Size(1014, 129);
-            this.byd.ToolbarsManager = this.byf;
+            this.byd.ToolbarsManager = this.utmGarroNex;
             // 
             // bye
             // 
@@ -2330,15 +2330,15 @@ namespace GarroNex
             this.bye.Location = new System.Drawing.Point(0, 1024);
             this.bye.Name = global::A.W.A(180388);
             this.bye.Size = new System.Drawing.Size(1014, 0);
-            this.bye.ToolbarsManager = this.byf;
+            this.bye.ToolbarsManager = this.utmGarroNex;
             // 
-            // byf
+            // utmGarroNex
             // 
-            this.byf.DesignerFlags = 1;
-            this.byf.DockWithinContainer = this;
-            this.byf.DockWithinContainerBaseType = typeof(System.Windows.Forms.Form);
-            this.byf.SettingsKey = global::A.W.A(180469);
-            this.byf.ShowFullMenusDelay = 500;
+            this.utmGarroNex.DesignerFlags = 1;
+            this.utmGarroNex.DockWithinContainer = this;
+            this.utmGarroNex.DockWithinContainerBaseType = typeof(System.Windows.Forms.Form);
+            this.utmGarroNex.SettingsKey = global::A.W.A(180469);
+            this.utmGarroNex.ShowFullMenusDelay = 500;
             UBK.DockedColumn = 0;
             UBK.DockedRow = 2;
             UBK.NonInheritedTools.AddRange(new Infragistics.Win.UltraWinToolbars.ToolBase[] {
@@ -2400,14 +2400,14 @@ namespace GarroNex
             UCN.NonInheritedTools.AddRange(new Infragistics.Win.UltraWinToolbars.ToolBase[] {
             UCO});
             UCN.Text = global::A.W.A(32201);
-            this.byf.Toolbars.AddRange(new Infragistics.Win.UltraWinToolbars.UltraToolbar[] {
+            this.utmGarroNex.Toolbars.AddRange(new Infragistics.Win.UltraWinToolbars.UltraToolbar[] {
             UBK,
             UBY,
             UCG,
             UCI,
             UCL,
             UCN});
-            this.byf.ToolbarSettings.AllowCustomize = Infragistics.Win.DefaultableBoolean.False;
+            this.utmGarroNex.ToolbarSettings.AllowCustomize = Infragistics.Win.DefaultableBoolean.False;
             UCP.SharedPropsInternal.AccessibleDescription = global::A.W.A(7513);
             UCQ.Image = ((object)(global::A.B.SaveExit32));
             UCP.SharedPropsInternal.AppearancesLarge.Appearance = UCQ;
@@ -2519,7 +2519,7 @@ namespace GarroNex
             UEW.SharedPropsInternal.Caption = global::A.W.A(172929);
             UEZ.SharedPropsInternal.Caption = global::A.W.A(172643);
             UEZ.SharedPropsInternal.DisplayStyle = Infragistics.Win.UltraWinToolbars.ToolDisplayStyle.TextOnlyAlways;
-            this.byf.Tools.AddRange(new Infragistics.Win.UltraWinToolbars.ToolBase[] {
+            this.utmGarroNex.Tools.AddRange(new Infragistics.Win.UltraWinToolbars.ToolBase[] {
             UCP,
             UCS,
             UCV,
@@ -2544,8 +2544,8 @@ namespace GarroNex
             UET,
             UEW,
             UEZ});
-            this.byf.UseLargeImagesOnToolbar = true;
-            this.byf.ToolClick += new Infragistics.Win.UltraWinToolbars.ToolClickEventHandler(this.A);
+            this.utmGarroNex.UseLargeImagesOnToolbar = true;
+            this.utmGarroNex.ToolClick += new Infragistics.Win.UltraWinToolbars.ToolClickEventHandler(this.Toolbars_ToolClick);
             // 
             // WorkorderForm
             // 
@@ -2563,11 +2563,11 @@ namespace GarroNex
             this.MinimumSize = new System.Drawing.Size(614, 591);
             this.Name = global::A.W.A(180516);
             this.cbs.SetShowHelp(this, true);
-            this.Closing += new System.ComponentModel.CancelEventHandler(this.A);
-            this.Load += new System.EventHandler(this.A);
-            this.SizeChanged += new System.EventHandler(this.C);
-            this.DragDrop += new System.Windows.Forms.DragEventHandler(this.B);
-            this.DragEnter += new System.Windows.Forms.DragEventHandler(this.A);
+            this.Closing += new System.ComponentModel.CancelEventHandler(this.FormCancelEvent);
+            this.Load += new System.EventHandler(this.FormLoadEvent);
+            this.SizeChanged += new System.EventHandler(this.FormResize);
+            this.DragDrop += new System.Windows.Forms.DragEventHandler(this.myDragDropHandler);
+            this.DragEnter += new System.Windows.Forms.DragEventHandler(this.myDragEnterHandler);
             this.bwb.ResumeLayout(false);
             this.bwr.ResumeLayout(false);
             this.bwr.PerformLayout();
@@ -2639,8 +2639,8 @@ namespace GarroNex
             ((System.ComponentModel.ISupportInitialize)(this.byy)).EndInit();
             this.ccc.ResumeLayout(false);
             this.ccc.PerformLayout();
-            this.bwi.ResumeLayout(false);
-            ((System.ComponentModel.ISupportInitialize)(this.bza)).EndInit();
+            this.aPanel1.ResumeLayout(false);
+            ((System.ComponentModel.ISupportInitialize)(this.ultraGrid1)).EndInit();
             this.bwj.ResumeLayout(false);
             this.bzd.ResumeLayout(false);
             this.bzd.PerformLayout();
@@ -2663,10 +2663,10 @@ namespace GarroNex
             this.bwk.ResumeLayout(false);
             ((System.ComponentModel.ISupportInitialize)(this.byz)).EndInit();
             this.bwl.ResumeLayout(false);
-            ((System.ComponentModel.ISupportInitialize)(this.cae)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.tasksugrid)).EndInit();
             this.cad.ResumeLayout(false);
             this.cad.PerformLayout();
-            ((System.ComponentModel.ISupportInitialize)(this.caf)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.cmbTaskGroup)).EndInit();
             this.bwm.ResumeLayout(false);
             ((System.ComponentModel.ISupportInitialize)(this.byw)).EndInit();
             this.bwn.ResumeLayout(false);
@@ -2676,12 +2676,12 @@ namespace GarroNex
             ((System.ComponentModel.ISupportInitialize)(this.bys)).EndInit();
             this.bwo.ResumeLayout(false);
             this.bxo.ResumeLayout(false);
-            ((System.ComponentModel.ISupportInitialize)(this.cac)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.ultraGridCustomFields)).EndInit();
             this.bya.ResumeLayout(false);
             this.cau.ResumeLayout(false);
             ((System.ComponentModel.ISupportInitialize)(this.cav)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.byg)).EndInit();
-            ((System.ComponentModel.ISupportInitialize)(this.byf)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.utmGarroNex)).EndInit();
             this.ResumeLayout(false);
 
         }

@@ -40,7 +40,7 @@ namespace GarroNex
 			}
 
 			//As is the case with all forma we close if user has no rights
-			if ((int)cdn.Rights < (int)SecurityLevelTypes.ModifyOn)
+			if ((int)workorder.Rights < (int)SecurityLevelTypes.ModifyOn)
 			{
 				DialogResult dr = MessageBox.Show(string.Format(Util._ControlText.GetLocalizedText("AUserRightsAddNoModifyAccess"), Util._ControlText.GetLocalizedText("Workorder")));
 				Close();
@@ -48,22 +48,22 @@ namespace GarroNex
 			}
 
 			//Resolve Bankable object
-			cch = cdn.BankableResolved();
+			cch = workorder.BankableResolved();
 
 			//Instantiate and set editing conainer
 			ccn = new Infragistics.Win.ControlContainerEditor();
 			ccn.EditingControl = byx;
 
 			//Get one and only entry of associated item object that we need to view and/or edit
-			if (cdn.WorkorderItems.Count > 0)
+			if (workorder.WorkorderItems.Count > 0)
 			{
-				// Only the first workorder item is used. cdj stays null when there are none, so
+				// Only the first workorder item is used. currentWorkorderItem stays null when there are none, so
 				// later code must allow for that.
-				cdj = cdn.WorkorderItems[0];
+				currentWorkorderItem = workorder.WorkorderItems[0];
 			}
 			else
 			{
-				cdj = null;
+				currentWorkorderItem = null;
 			}
 
 			//Load most dropdown lists
@@ -74,28 +74,28 @@ namespace GarroNex
 			//restore them if there is a customization record to pick up()
 			int splitterPos = 0;
 			Util.LoadFormCustomization(
-				"WorkorderForm", this, byf, false,
+				"WorkorderForm", this, utmGarroNex, false,
 				ref splitterPos);
 
 			//Set the splitter position for this form
 			bxz.SplitPosition = splitterPos;
 
 			//Report Helper insert
-            Util.PluginInsertMenu(byf, new Util.PluginMenuOptionData(
-                true, cdn.RootObjectType, cdn, null));
+            Util.PluginInsertMenu(utmGarroNex, new Util.PluginMenuOptionData(
+                true, workorder.RootObjectType, workorder, null));
 
 			//Create and insert specific new links menu options from reporter plugin database
-			Util.ShowAllInsertMenu(byf, new TypeAndID(RootObjectTypes.Client, cdn.ClientID), this);
+			Util.ShowAllInsertMenu(utmGarroNex, new TypeAndID(RootObjectTypes.Client, workorder.ClientID), this);
 
 			//Localize helpter inserters
-			Util.LocalizeHelperInsertMenu(byf, this);
+			Util.LocalizeHelperInsertMenu(utmGarroNex, this);
 
 			//Localization of all controls                        
 			Util.Localize(this);
 
 
 			#region repositioning and docking of toolbars
-			foreach (Infragistics.Win.UltraWinToolbars.UltraToolbar tb in byf.Toolbars)
+			foreach (Infragistics.Win.UltraWinToolbars.UltraToolbar tb in utmGarroNex.Toolbars)
 			{
 				// The Plugins toolbar is docked in the first column and all other toolbars in the
 				// second, all on row 0.
@@ -121,7 +121,7 @@ namespace GarroNex
 			G();
 			BB();
 
-			A(bwn);
+			SetPanelVisible(bwn);
 
             //Show cursor back to default
 			System.Windows.Forms.Cursor.Current = Cursors.Default;
@@ -130,7 +130,7 @@ namespace GarroNex
 			Z();
 
             //Collect form controls for hide/unhide functionality
-            ccr = Name + ".WorkorderType." + cdn.WorkorderType.ToString() + ".HiddenCtrl";
+            ccr = Name + ".WorkorderType." + workorder.WorkorderType.ToString() + ".HiddenCtrl";
             // The recursive scan is skipped when no controls have been hidden at all.
             if (Util.GlobalSettings.HiddenControls.Count > 0)
             {
@@ -151,9 +151,9 @@ namespace GarroNex
 			
 			//If the client has pop up notes, then show them this is a nice place for this code because we know the window has been
 			//completely drawn and this is a modal situation whcih will leave the window's painting half done
-			if (cdn.ClientID != Guid.Empty)
+			if (workorder.ClientID != Guid.Empty)
 			{
-				string s = ClientPopUpNotesFetcher.GetNotes(cdn.ClientID);
+				string s = ClientPopUpNotesFetcher.GetNotes(workorder.ClientID);
 				//We can't very well tell the user that they have pop up notes on clients if the fetch comes back empty
 				if (s != "")
 				{
@@ -169,7 +169,7 @@ namespace GarroNex
             if (Util._MainForm != null && Util._MainForm.frmMainGrid != null)
                 this.WorkorderUpdated += new WorkorderUpdated(Util._MainForm.frmMainGrid.w_WorkorderUpdated);
 
-            if (cdn.IsServiceWorkorder && Util._MainForm != null && Util._MainForm.frmMainSchedule != null)
+            if (workorder.IsServiceWorkorder && Util._MainForm != null && Util._MainForm.frmMainSchedule != null)
             {
                 //Update the main schedule workorder box if this workorder becomes part of the schedule
                 this.WorkorderUpdated += new WorkorderUpdated(Util._MainForm.frmMainSchedule.w_WorkorderUpdated);
@@ -267,7 +267,7 @@ namespace GarroNex
                 // matches the state the control had on entry.
                 bool visible = p.Visible;
 
-                A(p, HideAll, p.Visible);
+                ColorControl(p, HideAll, p.Visible);
 
                 if (HideAll == true)
                 {
@@ -311,7 +311,7 @@ namespace GarroNex
                 Util.GlobalSettings.RemoveHiddenControl(fDBKey);
             }
 
-            A(oc, true, !visible);
+            ColorControl(oc, true, !visible);
         }
         private static void CollectHiddenControls(string FormDatabaseKey, Control P)
         {
@@ -338,7 +338,7 @@ namespace GarroNex
 			if (ccj == false)
 			{
 				//only prompt if it needs saving
-				if (!A(RecordActionType.PromptToSave))
+				if (!RecordUpdate(RecordActionType.PromptToSave))
 				{
 					// Close is cancelled when the save prompt does not return true, which keeps
 					// the form open with its data.
@@ -357,7 +357,7 @@ namespace GarroNex
 
             //Save form customizations
             Util.SaveFormCustomization(
-                "WorkorderForm", this, byf, false,
+                "WorkorderForm", this, utmGarroNex, false,
                 bxz.SplitPosition);
         }
 
@@ -368,13 +368,13 @@ namespace GarroNex
 			//Main section
 			string sBaseName = "SG";
 			// Template and normal workorders keep separate main grid layouts.
-			string bStr = (cdn.IsTemplate == true) ? "Template" : "";
+			string bStr = (workorder.IsTemplate == true) ? "Template" : "";
 			Util.SaveGridLayout(sBaseName + bStr, "", "", bxp);
 
 			// A grid layout is saved only when its flag is set, so layouts for grids that were
 			// never set up are not overwritten.
-			if (cdz == true)
-				Util.SaveGridLayout("WOI", "", "", bza);
+			if (m_expensesLayoutCompleted == true)
+				Util.SaveGridLayout("WOI", "", "", ultraGrid1);
 
 			if (ced == true)
 				Util.SaveGridLayout("WOSchedUsers", "", "", cav);
@@ -391,8 +391,8 @@ namespace GarroNex
 			if (cdy == true)
 				Util.SaveGridLayout("WOStdText", "", "", byz);
 
-			if (cea == true)
-				Util.SaveGridLayout("WOPluginList", "", "", cae);
+			if (m_tasksLayoutCompleted == true)
+				Util.SaveGridLayout("WOPluginList", "", "", tasksugrid);
 
 			if (cdv == true)
 				Util.SaveGridLayout("WOTask", "", "", byw);
@@ -405,10 +405,10 @@ namespace GarroNex
 			ccu = PriorityPickList.GetList();
 
 			//units (conditional on configuraiton)
-			ccv = UnitPickList.GetListByClient(cdn.ClientID);
+			ccv = UnitPickList.GetListByClient(workorder.ClientID);
 
 			//Rates lists
-			if (cdn.IsTemplate == true)
+			if (workorder.IsTemplate == true)
 			{
 				// Templates get all active rates. Otherwise the rates come from the resolved
 				// contract when there is one.
@@ -416,31 +416,31 @@ namespace GarroNex
 			}
 			else
 			{
-				Contract c = cdn.ContractResolved();
+				Contract c = workorder.ContractResolved();
 				if (c == null)
 					ccw = RatePickList.GetList(true);
 				else
-					ccw = RatePickList.GetListWithContract(cdn.ContractIDResolved());
+					ccw = RatePickList.GetListWithContract(workorder.ContractIDResolved());
 			}
 
 			//Users
-			ccy = UserListScheduleable.GetList();
+			usercache = UserListScheduleable.GetList();
 			ccz = UserPickList.GetList(false);
 
 			//tax codes
-			cda = TaxCodeList.GetList(cdn.ListOfTaxCodesSelected());
+			taxcodecache = TaxCodeList.GetList(workorder.ListOfTaxCodesSelected());
 
 			//Vendors
 			cdb = VendorPickList.GetList();
 
 			//Tasks
-			cdc = TaskPickList.GetList();
+			taskcache = TaskPickList.GetList();
 
 			//Loan items
 			cdd = LoanItemPickList.GetList(true);
 
 			//Parts warehouse
-			cde = PartWarehousePickList.GetActiveOnlyListWithExceptions(cdn.ListOfPartWarehousesSelected());
+			cde = PartWarehousePickList.GetActiveOnlyListWithExceptions(workorder.ListOfPartWarehousesSelected());
 
 			//Workorder item types
 			cdf = WorkorderItemTypePickList.GetList();

@@ -574,7 +574,7 @@ namespace GarroNex
                 return base.ProcessCmdKey(ref msg, keyData);
             switch (Util.HotKeys(keyData))
             {
-                case HotKeyAction.Esc:
+                case HotKeyAction.CloseForm:
                     Close();
                     return true;
                 default:

@@ -10,11 +10,11 @@ using Infragistics.Win.UltraWinTabControl;
 using Infragistics.Win.UltraWinToolbars;
 using Infragistics.Win.UltraWinToolTip;
 
-using AyaBizUtils;
+using static GARRATO.GarroNex.BLL.AyaBizUtils;
 using System.Collections.Generic;
 using Microsoft.VisualBasic;
 
-using GarroNex.Util;
+using static GarroNex.Util;
 
 namespace GarroNex
 {

@@ -43,14 +43,12 @@ namespace GarroNex {
         private UltraToolbarsDockArea toolbarsDockArea3;
         private UltraToolbarsDockArea toolbarsDockArea4;
         private UltraToolbarsManager toolbarsManager;
-        private ErrorProvider errorProvider;
         private CheckBox checkBox1;
         private GZDateTimePicker dateTimePicker1;
         private UltraCheckEditor checkEditor2;
         private UltraCheckEditor checkEditor3;
         private UltraTextEditor textEditor6;
         private UltraLabel label5;
-        private HelpProvider helpProvider;
         private UltraToolTipManager toolTipManager;
         private UltraTextEditor textEditor7;
         private UltraLabel label6;
@@ -68,11 +66,6 @@ namespace GarroNex {
         private UltraGrid grid4;
         private UltraLabel label9;
         private GZDateTimePicker dateTimePicker2;
-        /// <summary>
-        /// Holds the components that InitializeComponent registers, so that a single Dispose call
-        /// on this container releases them all together.
-        /// </summary>
-        private System.ComponentModel.IContainer components;
         private WorkorderUpdated workorderUpdated;
         private TypeAndID typeAndId;
         private bool flag1;

@@ -295,8 +295,8 @@ namespace Infragistics.Win.UltraWinExplorerBar
         public UltraExplorerBarStyle Style { get; set; }
         public StateButtonCheckStyle StateButtonCheckStyle { get; set; }
         public DefaultableBoolean UseOsThemes { get; set; }
-        public bool UseFlatMode { get; set; }
-        public bool UseLargeGroupHeaderImages { get; set; }
+        public DefaultableBoolean UseFlatMode { get; set; }
+        public DefaultableBoolean UseLargeGroupHeaderImages { get; set; }
         public bool ShowDefaultContextMenu { get; set; }
         public string SettingsKey { get; set; }
         public object ImageListSmall { get; set; }

@@ -21,7 +21,6 @@ namespace Infragistics.Win.UltraWinGrid
     public enum AllowColMoving { Default, NotAllowed, WithinBand, WithinGroup }
     public enum AllowColSwapping { Default, NotAllowed, WithinBand, WithinGroup }
     public enum Nullable { Automatic, Null, EmptyString, Nothing, Disallow }
-    public enum ScrollBarLook { Default, ViewStyle }
     public enum ShowExpansionIndicator { Default, Always, Never, CheckOnDisplay, CheckOnExpand }
     public enum TabNavigation { NextCell, NextControl, NextControlOnLastCell }
     public enum UpdateMode { Default, OnRowChange, OnCellChange, OnUpdate, OnRowChangeOrLostFocus, OnCellChangeOrLostFocus }

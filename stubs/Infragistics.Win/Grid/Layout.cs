@@ -140,7 +140,7 @@ namespace Infragistics.Win.UltraWinGrid
         public ViewStyleBand ViewStyleBand { get; set; }
         public ScrollBounds ScrollBounds { get; set; }
         public ScrollStyle ScrollStyle { get; set; }
-        public ScrollBarLook ScrollBarLook { get; set; }
+        public Infragistics.Win.UltraWinScrollBar.ScrollBarLook ScrollBarLook { get; } = new Infragistics.Win.UltraWinScrollBar.ScrollBarLook();
         public UIElementBorderStyle BorderStyle { get; set; }
         public UIElementBorderStyle BorderStyleCaption { get; set; }
         public int MaxColScrollRegions { get; set; }
@@ -167,6 +167,8 @@ namespace Infragistics.Win.UltraWinGrid
         /// <summary>Saves the column settings (hidden, width, position, caption) of each band.</summary>
         public void Save(System.IO.Stream stream) { LayoutSerializer.Save(this, stream); }
         public void Load(System.IO.Stream stream) { LayoutSerializer.Load(this, stream); }
+        public void Save(string fileName) { using (System.IO.Stream s = System.IO.File.Create(fileName)) Save(s); }
+        public void Load(string fileName) { using (System.IO.Stream s = System.IO.File.OpenRead(fileName)) Load(s); }
         public void SaveAsXml(System.IO.Stream stream) { LayoutSerializer.Save(this, stream); }
         public void LoadFromXml(System.IO.Stream stream) { LayoutSerializer.Load(this, stream); }
     }
@@ -265,7 +267,8 @@ namespace Infragistics.Win.UltraWinGrid
         public RowLayoutStyle RowLayoutStyle { get; set; }
         public int Indentation { get; set; }
         public string Header_Caption { get; set; }
-        public BandHeader Header { get; } = new BandHeader();
+        public BandHeader Header { get { if (header == null) header = new BandHeader { Band = this }; return header; } }
+        BandHeader header;
         internal PropertyDescriptorCollection ItemProperties { get; set; }
 
         /// <summary>Resolves a setting of the band's override, falling back to the layout's.</summary>
@@ -281,7 +284,17 @@ namespace Infragistics.Win.UltraWinGrid
 
     public class BandHeader
     {
+        internal UltraGridBand Band;
         public string Caption { get; set; }
+        /// <summary>Height of the header row shown over the band's rows (the inner grid's column headers).</summary>
+        public int Height
+        {
+            get
+            {
+                DataGridView dgv = (Band?.Layout?.Grid as UltraGrid)?.InnerGrid;
+                return dgv != null && dgv.ColumnHeadersVisible ? dgv.ColumnHeadersHeight : 0;
+            }
+        }
         public Appearance Appearance { get; } = new Appearance();
         public bool Enabled { get; set; }
     }

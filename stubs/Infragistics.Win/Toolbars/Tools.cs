@@ -599,7 +599,8 @@ namespace Infragistics.Win.UltraWinToolbars
         public void Remove(string key) { list.RemoveAll(x => x.Key == key); Changed(); }
         public void RemoveAt(int index) { list.RemoveAt(index); Changed(); }
         public virtual void Clear() { list.Clear(); Changed(); }
-        public IEnumerator<ToolBase> GetEnumerator() { return ((IEnumerable<ToolBase>)list.ToArray()).GetEnumerator(); }
+        public ToolsCollection.ToolEnumerator GetEnumerator() { return new ToolsCollection.ToolEnumerator(list.ToArray()); }
+        IEnumerator<ToolBase> IEnumerable<ToolBase>.GetEnumerator() { return GetEnumerator(); }
         IEnumerator IEnumerable.GetEnumerator() { return GetEnumerator(); }
 
         protected virtual void Changed() { (owner as UltraToolbar)?.Changed(); }
@@ -609,6 +610,19 @@ namespace Infragistics.Win.UltraWinToolbars
     public class ToolsCollection : ToolsCollectionBase
     {
         internal ToolsCollection(object owner) : base(owner) { }
+
+        /// <summary>Walks a snapshot of the tools, so the collection may change meanwhile.</summary>
+        public class ToolEnumerator : IEnumerator<ToolBase>
+        {
+            private readonly ToolBase[] tools;
+            private int index = -1;
+            internal ToolEnumerator(ToolBase[] tools) { this.tools = tools; }
+            public ToolBase Current => tools[index];
+            object IEnumerator.Current => Current;
+            public bool MoveNext() { return ++index < tools.Length; }
+            public void Reset() { index = -1; }
+            public void Dispose() { }
+        }
     }
 
     /// <summary>The manager's tool definitions.</summary>

@@ -128,13 +128,15 @@ namespace Infragistics.Win.UltraWinToolbars
         public int DesignerFlags { get; set; }
         public Type DockWithinContainerBaseType { get; set; }
         public bool MdiMergeable { get; set; }
+        /// <summary>The manager of the MDI child whose tools merge into this one (null: none).</summary>
+        public UltraToolbarsManager ActiveMdiChildManager { get; set; }
         public string SettingsKey { get; set; }
         public int ShowFullMenusDelay { get; set; }
         public bool UseLargeImagesOnToolbar { get; set; }
         public bool UseLargeImagesOnMenu { get; set; }
         public bool ShowQuickCustomizeButton { get; set; }
         public bool ShowShortcutsInToolTips { get; set; }
-        public bool AlwaysShowMenusExpanded { get; set; }
+        public DefaultableBoolean AlwaysShowMenusExpanded { get; set; }
         public DefaultableBoolean ShowToolTips { get; set; }
         public bool RuntimeCustomizationOptions { get; set; }
         public ToolbarStyle Style { get; set; }
