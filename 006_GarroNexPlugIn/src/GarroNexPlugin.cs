@@ -40,6 +40,14 @@ namespace GarroNex.PlugIn
         }
 
         /// <summary>
+        /// A text-only entry (no images); the plug-ins call this form.
+        /// </summary>
+        public GarroNexPluginMenuItem(String ItemKey, String ItemDisplay)
+            : this(ItemKey, ItemDisplay, null, null)
+        {
+        }
+
+        /// <summary>
         /// Key handed back to CommandSelectedForList or CommandSelectedForSingleObject when the
         /// user picks this entry.
         /// </summary>

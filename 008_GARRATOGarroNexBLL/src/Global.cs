@@ -1095,7 +1095,7 @@ namespace GARRATO.GarroNex.BLL
 			principal.UseNotification = mUseNotification;//this only matters for outgoing mail via notification so only applies for global object
 
 			//Determine readonly status according to current users role
-			bReadOnly = (AyaBizUtils.Right("Object.Global") < SecurityLevels.ReadWrite);
+			bReadOnly = (AyaBizUtils.Right("Object.Global") < (int)SecurityLevelTypes.ReadWrite);
 
 		}
 

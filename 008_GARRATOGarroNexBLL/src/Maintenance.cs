@@ -127,7 +127,7 @@ namespace GARRATO.GarroNex.BLL
         public static Maintenance EraseDatabase()
         {
 
-            int iRight = AyaBizUtils.Right(Privilege.Maintenance_Database);
+            int iRight = AyaBizUtils.Right(RootObjectTypes.Maintenance);
             if (iRight > 1)
             {
                 return (Maintenance)DataPortal.Fetch(new Criteria(("EraserDatabase"), ""));
@@ -152,7 +152,7 @@ namespace GARRATO.GarroNex.BLL
         /// </returns>
         public static Maintenance BackupDatabase(String sPath)
         {
-            int iRight = AyaBizUtils.Right(Privilege.Maintenance_Database);
+            int iRight = AyaBizUtils.Right(RootObjectTypes.Maintenance);
             if (iRight > 1)
             {
                 return (Maintenance)DataPortal.Fetch(new Criteria(("BackupDatabase"), sPath));

@@ -3,6 +3,7 @@ using System.Text;
 using CSLA;
 using CSLA.Data;
 using System.Data;
+using GARRATO.Data;
 
 namespace GARRATO.GarroNex.BLL
 {

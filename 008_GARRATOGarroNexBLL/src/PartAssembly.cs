@@ -179,7 +179,7 @@ namespace GARRATO.GarroNex.BLL
 
         public static SearchResult GetSearchResult(Guid ID, string[] searchTerms)
         {//Search snippet
-            if (AyaBizUtils.Right("Object.PartAssembly") < (long)DataRight.ReadOnly) return new SearchResult();
+            if (AyaBizUtils.Right("Object.PartAssembly") < (long)SecurityLevelTypes.ReadOnly) return new SearchResult();
 
             //IN: ID and search terms array
             //OUT: extract and ranking
@@ -232,7 +232,7 @@ namespace GARRATO.GarroNex.BLL
         /// <returns>A reference to the created <see cref="PartAssembly"/> object.</returns>
         internal static PartAssembly NewItem()
         {
-            if(AyaBizUtils.Right("Object.PartAssembly") > (long)DataRight.ReadOnly)
+            if(AyaBizUtils.Right("Object.PartAssembly") > (long)SecurityLevelTypes.ReadOnly)
                 return new PartAssembly();
             else
                 throw new System.Security.SecurityException(string.Format(LocalizedTextTable.GetLocalizedTextDirect("Error.Security.NotAuthorizedToCreate"),LocalizedTextTable.GetLocalizedTextDirect("O.PartAssembly")));
@@ -245,7 +245,7 @@ namespace GARRATO.GarroNex.BLL
         /// <returns>A reference to the fetched <see cref="PartAssembly"/> object.</returns>
         internal static PartAssembly GetItem(SafeDataReader dr)
         {
-            if (AyaBizUtils.Right("Object.PartAssembly") > (long)DataRight.ReadAccess)
+            if (AyaBizUtils.Right("Object.PartAssembly") > (long)SecurityLevelTypes.NoAccess)
             {
                 PartAssembly obj = new PartAssembly();
                 obj.Fetch(dr);
@@ -285,7 +285,7 @@ namespace GARRATO.GarroNex.BLL
 			Description = dr.GetString("aDescription");
             MarkOld();
 
-            bReadOnly = AyaBizUtils.Right("Object.PartAssembly") < (long)DataRight.ReadWrite;
+            bReadOnly = AyaBizUtils.Right("Object.PartAssembly") < (long)SecurityLevelTypes.ReadWrite;
         }
 
         /// <summary>

@@ -238,7 +238,7 @@ namespace GARRATO.GarroNex.BLL
         /// <returns>A reference to the created <see cref="PartByWarehouseInventory"/> object.</returns>
         internal static PartByWarehouseInventory NewItem()
         {
-            if (AyaBizUtils.Right("Object.PartByWarehouseInventory") > (long)DataRight.ReadOnly)
+            if (AyaBizUtils.Right("Object.PartByWarehouseInventory") > (long)SecurityLevelTypes.ReadOnly)
                 return new PartByWarehouseInventory();
             else
                 throw new System.Security.SecurityException(string.Format(LocalizedTextTable.GetLocalizedTextDirect("Error.Security.NotAuthorizedToCreate"), LocalizedTextTable.GetLocalizedTextDirect("O.PartByWarehouseInventory")));
@@ -251,7 +251,7 @@ namespace GARRATO.GarroNex.BLL
         /// <returns>A reference to the fetched <see cref="PartByWarehouseInventory"/> object.</returns>
         internal static PartByWarehouseInventory GetItem(SafeDataReader dr)
         {
-            if (AyaBizUtils.Right("Object.PartByWarehouseInventory") > (long)DataRight.ReadAccess)
+            if (AyaBizUtils.Right("Object.PartByWarehouseInventory") > (long)SecurityLevelTypes.NoAccess)
             {
                 PartByWarehouseInventory obj = new PartByWarehouseInventory();
                 obj.Fetch(dr);
@@ -285,7 +285,7 @@ namespace GARRATO.GarroNex.BLL
             mMinStockLevel = dr.GetDecimal("aMinStockLevel");
             MarkOld();
 
-            bReadOnly = AyaBizUtils.Right("Object.PartByWarehouseInventory") < (long)DataRight.ReadWrite;
+            bReadOnly = AyaBizUtils.Right("Object.PartByWarehouseInventory") < (long)SecurityLevelTypes.ReadWrite;
         }
 
         /// <summary>

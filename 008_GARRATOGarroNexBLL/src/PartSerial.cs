@@ -362,7 +362,7 @@ namespace GARRATO.GarroNex.BLL
         internal static PartSerial NewItem(RootObjectTypes ObjectType)
         {
             //SECURITY check
-            if (AyaBizUtils.Right(ObjectType) > (int)AuthorizationRights.ReadOnly)
+            if (AyaBizUtils.Right(ObjectType) > (int)SecurityLevelTypes.ReadOnly)
             {
                 return new PartSerial();
             }
@@ -371,7 +371,7 @@ namespace GARRATO.GarroNex.BLL
 
         internal static PartSerial GetItem(CSLA.Data.SafeDataReader dr, RootObjectTypes ObjectType)
         {
-            if (AyaBizUtils.Right(ObjectType) > (int)AuthorizationRights.NoAccess)
+            if (AyaBizUtils.Right(ObjectType) > (int)SecurityLevelTypes.NoAccess)
             {
                 PartSerial acct = new PartSerial();
                 acct.Fetch(dr, ObjectType);
@@ -403,7 +403,7 @@ namespace GARRATO.GarroNex.BLL
             mDateConsumed = DBUtil.ToLocal(dr.GetSmartDate("aDateConsumed"));
             SerialNumber = dr.GetString("aSerialNumber");
             mAvailable = dr.GetBoolean("AAVAILABLE");
-            bReadOnly = AyaBizUtils.Right(ObjectType) < (int)AuthorizationRights.ReadWrite;
+            bReadOnly = AyaBizUtils.Right(ObjectType) < (int)SecurityLevelTypes.ReadWrite;
             MarkOld();
         }
 

@@ -388,7 +388,7 @@ namespace GARRATO.GarroNex.BLL
         /// <returns></returns>
         public static SearchResult GetSearchResult(Guid ID, string[] searchTerms)
         {
-            if (AyaBizUtils.Right("Object.Project") < AuthorizationRoles.CanCreate)
+            if (AyaBizUtils.Right("Object.Project") < (int)SecurityLevelTypes.ReadOnly)
                 return new SearchResult();
 
             SearchResult result = new SearchResult();
@@ -472,7 +472,7 @@ namespace GARRATO.GarroNex.BLL
 
         public static Project NewItem()
 		{
-            if (AyaBizUtils.Right("Object.Project") > AuthorizationRoles.CanCreate)
+            if (AyaBizUtils.Right("Object.Project") > (int)SecurityLevelTypes.ReadOnly)
 			    return new Project();
 
             throw new SecurityException(string.Format(LocalizedTextTable.GetLocalizedTextDirect("Error.Security.NotAuthorizedToCreate"), LocalizedTextTable.GetLocalizedTextDirect("O.Project")));
@@ -483,7 +483,7 @@ namespace GARRATO.GarroNex.BLL
 			// return flat NewObject object
 			if(_ID == AyaBizUtils.NewObjectGuid) return NewItem();
 
-            if (AyaBizUtils.Right("Object.Project") > AuthorizationRoles.CanViewButNotChange)
+            if (AyaBizUtils.Right("Object.Project") > (int)SecurityLevelTypes.NoAccess)
                 return (Project)DataPortal.Fetch(new Criteria(_ID));
 
             throw new SecurityException(string.Format(LocalizedTextTable.GetLocalizedTextDirect("Error.Security.NotAuthorizedToRetrieve"), LocalizedTextTable.GetLocalizedTextDirect("O.Project")));
@@ -491,7 +491,7 @@ namespace GARRATO.GarroNex.BLL
 
         public static void DeleteItem(Guid _ID)
         {
-            if (AyaBizUtils.Right("Object.Project") > AuthorizationRoles.StandardAccess)
+            if (AyaBizUtils.Right("Object.Project") > (int)SecurityLevelTypes.ReadWrite)
                 DataPortal.Delete(new Criteria(_ID));
             else
                 throw new SecurityException(string.Format(LocalizedTextTable.GetLocalizedTextDirect("Error.Security.NotAuthorizedToDelete"), LocalizedTextTable.GetLocalizedTextDirect("O.Project")));
@@ -569,7 +569,7 @@ namespace GARRATO.GarroNex.BLL
             }
 
             MarkOld();
-            bReadOnly = AyaBizUtils.Right("Object.Project") < AuthorizationRoles.StandardAccess;
+            bReadOnly = AyaBizUtils.Right("Object.Project") < (int)SecurityLevelTypes.ReadWrite;
         }
 
 

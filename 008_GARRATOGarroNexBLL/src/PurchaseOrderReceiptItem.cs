@@ -194,7 +194,7 @@ namespace GARRATO.GarroNex.BLL
             //Normally you don't need right for the object parent for security but
             //never create an item if you don't at least have rights to see the parent since that 
             //opens a way for users to THINK they have access and can edit parent
-            if ((AyaBizUtils.Right("Object.PurchaseOrder") > ((int)AuthorizationLevels.ReadOnly)))
+            if ((AyaBizUtils.Right("Object.PurchaseOrder") > ((int)SecurityLevelTypes.ReadOnly)))
             {
                 PurchaseOrderReceiptItem NewObj = new PurchaseOrderReceiptItem();
                 NewObj.mPurchaseOrderReceiptID = obj.ID;
@@ -211,7 +211,7 @@ namespace GARRATO.GarroNex.BLL
         internal static PurchaseOrderReceiptItem GetItem(CSLA.Data.SafeDataReader dr)
         {
             //SECURITY
-            if ((AyaBizUtils.Right("Object.PurchaseOrder") > ((int)AuthorizationLevels.None)))
+            if ((AyaBizUtils.Right("Object.PurchaseOrder") > ((int)SecurityLevelTypes.NoAccess)))
             {
                 PurchaseOrderReceiptItem obj = new PurchaseOrderReceiptItem();
                 obj.Fetch(dr);
@@ -242,7 +242,7 @@ namespace GARRATO.GarroNex.BLL
             mSerialNumbers = PartSerials.GetItems(GARRATO.GarroNex.BLL.RootObjectTypes.PurchaseOrder, mID);
 
             bReadOnly = false;
-            if (AyaBizUtils.Right("Object.PurchaseOrder") < ((int)AuthorizationLevels.ReadWrite))
+            if (AyaBizUtils.Right("Object.PurchaseOrder") < ((int)SecurityLevelTypes.ReadWrite))
                 bReadOnly = true;
 
             MarkOld();

@@ -171,7 +171,7 @@ namespace GARRATO.GarroNex.BLL
 		internal static RateUnitChargeDescription NewItem()
 		{
 			//authorize
-			if (AyaBizUtils.Right("Object.RateUnitChargeDescription") > AwareRight.ReadOnly)
+			if (AyaBizUtils.Right("Object.RateUnitChargeDescription") > (int)SecurityLevelTypes.ReadOnly)
 			{
 				return new RateUnitChargeDescription();
 			}
@@ -184,7 +184,7 @@ namespace GARRATO.GarroNex.BLL
 		internal static RateUnitChargeDescription GetItem(SafeDataReader dr)
 		{
 			//authorize
-			if (AyaBizUtils.Right("Object.RateUnitChargeDescription") > AwareRight.Deny)
+			if (AyaBizUtils.Right("Object.RateUnitChargeDescription") > (int)SecurityLevelTypes.NoAccess)
 			{
 				RateUnitChargeDescription obj = new RateUnitChargeDescription();
 				obj.Fetch(dr);
@@ -221,7 +221,7 @@ namespace GARRATO.GarroNex.BLL
 			//mark old
 			MarkOld();
 			// check rights
-			bReadOnly = AyaBizUtils.Right("Object.RateUnitChargeDescription") < AwareRight.ReadWrite;
+			bReadOnly = AyaBizUtils.Right("Object.RateUnitChargeDescription") < (int)SecurityLevelTypes.ReadWrite;
 
 		}
 

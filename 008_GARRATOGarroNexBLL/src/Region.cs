@@ -657,7 +657,7 @@ public class Region : BusinessBase
 
 	public static Region NewItem()
 	{
-		if (AyaBizUtils.Right("Object.Region") <= (int)SecurityLevels.ReadOnly)
+		if (AyaBizUtils.Right("Object.Region") <= (int)SecurityLevelTypes.ReadOnly)
 		{ throw new System.Security.SecurityException(string.Format(LocalizedTextTable.GetLocalizedTextDirect("Error.Security.NotAuthorizedToCreate"), LocalizedTextTable.GetLocalizedTextDirect("O.Region"))); }
 
 		Region ret = new Region();
@@ -691,7 +691,7 @@ public class Region : BusinessBase
 				LocalizedTextTable.GetLocalizedTextDirect("O.Region")));
 		}
 
-		if (AyaBizUtils.Right("Object.Region") > (int)SecurityLevels.ReadWrite)
+		if (AyaBizUtils.Right("Object.Region") > (int)SecurityLevelTypes.ReadWrite)
 		{
 			DataPortal.Delete(new Criteria(_ID));
 		}
@@ -818,7 +818,7 @@ public class Region : BusinessBase
 		finally
 		{ if (reader != null) { reader.Close(); } }
 		MarkOld();
-		bReadOnly = AyaBizUtils.Right("Object.Region") < (int)SecurityLevels.ReadWrite;
+		bReadOnly = AyaBizUtils.Right("Object.Region") < (int)SecurityLevelTypes.ReadWrite;
 	}
 
 	protected override void DataPortal_Update()

@@ -154,7 +154,7 @@ namespace GARRATO.GarroNex.BLL
     public static SearchResult GetSearchResult(Guid ID, string[] searchTerms)
     {
 
-      if (AyaBizUtils.Right("Object.Task") < ARights.ReadOnly)
+      if (AyaBizUtils.Right("Object.Task") < (int)SecurityLevelTypes.ReadOnly)
         return new SearchResult();
 
       SearchResult res = new SearchResult();
@@ -211,7 +211,7 @@ namespace GARRATO.GarroNex.BLL
 
 internal static Task NewItem()
       { 
-      if (AyaBizUtils.Right("Object.Task") > ARights.ReadOnly)
+      if (AyaBizUtils.Right("Object.Task") > (int)SecurityLevelTypes.ReadOnly)
       {
           return new Task();  
       }
@@ -222,7 +222,7 @@ internal static Task NewItem()
     }
     internal static Task GetItem(SafeDataReader dr)
     {
-      if (AyaBizUtils.Right("Object.Task") > ARights.ReadSubset)
+      if (AyaBizUtils.Right("Object.Task") > (int)SecurityLevelTypes.NoAccess)
       {
           Task t = new Task();
           t.Fetch(dr);
@@ -258,7 +258,7 @@ internal static Task NewItem()
         mActive = dr.GetBoolean("AACTIVE");
          
         MarkOld();
-        bReadOnly = (AyaBizUtils.Right("Object.Task") < ARights.Write);
+        bReadOnly = (AyaBizUtils.Right("Object.Task") < (int)SecurityLevelTypes.ReadWrite);
     }
     internal void Update(IDbTransaction tr)
     {

@@ -183,7 +183,7 @@ namespace GARRATO.GarroNex.BLL
     public static SearchResult GetSearchResult(Guid ID, string[] searchTerms)
     {
 
-      if (AyaBizUtils.Right("Object.TaskGroup") < ARights.ReadOnly)
+      if (AyaBizUtils.Right("Object.TaskGroup") < (int)SecurityLevelTypes.ReadOnly)
         return new SearchResult();
 
 
@@ -244,7 +244,7 @@ namespace GARRATO.GarroNex.BLL
 
     public static TaskGroup NewItem()
       {
-      if (AyaBizUtils.Right("Object.TaskGroup") > ARights.ReadOnly)
+      if (AyaBizUtils.Right("Object.TaskGroup") > (int)SecurityLevelTypes.ReadOnly)
         {
           return new TaskGroup();
         }
@@ -256,7 +256,7 @@ namespace GARRATO.GarroNex.BLL
     
     public static TaskGroup GetItem(Guid _ID)
     {
-      if (AyaBizUtils.Right("Object.TaskGroup") > ARights.ReadSubset)
+      if (AyaBizUtils.Right("Object.TaskGroup") > (int)SecurityLevelTypes.NoAccess)
         return (TaskGroup)DataPortal.Fetch(new Criteria(_ID));
       else
         throw new SecurityException(string.Format(LocalizedTextTable.GetLocalizedTextDirect("Error.Security.NotAuthorizedToRetrieve"), LocalizedTextTable.GetLocalizedTextDirect("O.TaskGroup")));
@@ -264,7 +264,7 @@ namespace GARRATO.GarroNex.BLL
 
     public static void DeleteItem(Guid _ID)
     {
-      if (AyaBizUtils.Right("Object.TaskGroup") > ARights.Write)
+      if (AyaBizUtils.Right("Object.TaskGroup") > (int)SecurityLevelTypes.ReadWrite)
         DataPortal.Delete(new Criteria(_ID));
       else
         throw new SecurityException(string.Format(LocalizedTextTable.GetLocalizedTextDirect("Error.Security.NotAuthorizedToDelete"), LocalizedTextTable.GetLocalizedTextDirect("O.TaskGroup")));
@@ -340,7 +340,7 @@ namespace GARRATO.GarroNex.BLL
 
 
       MarkOld();
-        bReadOnly = (AyaBizUtils.Right("Object.TaskGroup") < ARights.Write);
+        bReadOnly = (AyaBizUtils.Right("Object.TaskGroup") < (int)SecurityLevelTypes.ReadWrite);
     }
 
     protected override void DataPortal_Update()

@@ -167,7 +167,7 @@ get
         User obj
         )
     {
-        if(AyaBizUtils.Right("Object.UserSkillAssigned") > SecurityLevel.AccessForbidden)
+        if(AyaBizUtils.Right("Object.UserSkillAssigned") > (int)SecurityLevelTypes.NoAccess)
             {//Creating an item inside new parent so do have access so can create
            UserSkillAssigned n = new UserSkillAssigned();
            n.UserSkillID = Guid.Empty;//flag for UNDEFINED
@@ -201,7 +201,7 @@ get
         mUserSkillID = dr.GetGuid("aUserSkillID");
 mUserID = dr.GetGuid("aUserID");
         mID = dr.GetGuid("aID");
-        bReadOnly = AyaBizUtils.Right("Object.UserSkillAssigned") < SecurityLevel.AccessAllowed;
+        bReadOnly = AyaBizUtils.Right("Object.UserSkillAssigned") < (int)SecurityLevelTypes.ReadWrite;
         MarkOld();//object is now marked as old since db fetch
     }//fetch
 

@@ -198,7 +198,7 @@ namespace GARRATO.GarroNex.BLL
 
         internal static UserSkillAssignments GetItems(SafeDataReader dr,bool login)
         {
-            if (login || AyaBizUtils.Right("Object.UserSkillAssigned") > SecurityLevel.AccessForbidden)
+            if (login || AyaBizUtils.Right("Object.UserSkillAssigned") > (int)SecurityLevelTypes.NoAccess)
             {//newly create empty collection, user either trusted for login or has access rights to collection
                 UserSkillAssignments l = new UserSkillAssignments();
                 l.Fetch(dr);

@@ -371,7 +371,7 @@ namespace GARRATO.GarroNex.BLL
 
         public void MoveWorkorderItem(Guid ToWorkorderID, Guid WorkorderItemID)
         {
-            if (mClosed || mServiceCompleted || this.Rights < SecurityLevelTypes.Modify)
+            if (mClosed || mServiceCompleted || this.Rights < SecurityLevelTypes.ReadWrite)
                 ThrowSetError();
             if (IsDirty || !this.IsValid)
                 throw new System.ApplicationException(LocalizedTextTable.GetLocalizedTextDirect("Workorder.Label.Error.NotMoveableUntilSavedAndValid"));
@@ -1025,7 +1025,7 @@ namespace GARRATO.GarroNex.BLL
         {
             get
             {
-                if (this.Rights < SecurityLevelTypes.Modify)
+                if (this.Rights < SecurityLevelTypes.ReadWrite)
                     return false;
                 if (this.Closed)
                     return false;
@@ -1042,7 +1042,7 @@ namespace GARRATO.GarroNex.BLL
         {
             get
             {
-                if (this.Rights < SecurityLevelTypes.Modify)
+                if (this.Rights < SecurityLevelTypes.ReadWrite)
                     return false;
                 if (this.Closed)
                     return false;
@@ -1058,7 +1058,7 @@ namespace GARRATO.GarroNex.BLL
             {
                 if (!IsEditable)
                     return false;
-                if (AyaBizUtils.Right(RootObjectTypes.WorkorderItem) < (int)SecurityLevelTypes.Modify)
+                if (AyaBizUtils.Right(RootObjectTypes.WorkorderItem) < (int)SecurityLevelTypes.ReadWrite)
                     return false;
                 return true;
             }
@@ -1072,7 +1072,7 @@ namespace GARRATO.GarroNex.BLL
             {
                 if (!IsEditable)
                     return false;
-                if (AyaBizUtils.Right(RootObjectTypes.WorkorderItem) < (int)SecurityLevelTypes.Full)
+                if (AyaBizUtils.Right(RootObjectTypes.WorkorderItem) < (int)SecurityLevelTypes.ReadWriteDelete)
                     return false;
                 return true;
             }
@@ -1084,7 +1084,7 @@ namespace GARRATO.GarroNex.BLL
         {
             if (!IsWorkorderItemEditable)
                 return false;
-            if (AyaBizUtils.Right(WorkorderItemChildObjectType) < (int)SecurityLevelTypes.Modify)
+            if (AyaBizUtils.Right(WorkorderItemChildObjectType) < (int)SecurityLevelTypes.ReadWrite)
                 return false;
             return true;
         }
@@ -1095,7 +1095,7 @@ namespace GARRATO.GarroNex.BLL
         {
             if (!IsWorkorderItemEditable)
                 return false;
-            if (AyaBizUtils.Right(WorkorderItemChildObjectType) < (int)SecurityLevelTypes.Full)
+            if (AyaBizUtils.Right(WorkorderItemChildObjectType) < (int)SecurityLevelTypes.ReadWriteDelete)
                 return false;
             return true;
         }
@@ -1125,7 +1125,7 @@ namespace GARRATO.GarroNex.BLL
         {
             get
             {
-                if (this.Rights < SecurityLevelTypes.Modify)
+                if (this.Rights < SecurityLevelTypes.ReadWrite)
                     return false;
                 if (this.Closed)
                     return false;
@@ -1138,7 +1138,7 @@ namespace GARRATO.GarroNex.BLL
         {
             get
             {
-                if (this.Rights < SecurityLevelTypes.Modify)
+                if (this.Rights < SecurityLevelTypes.ReadWrite)
                     return false;
                 if (this.Closed)
                     return false;
@@ -1152,7 +1152,7 @@ namespace GARRATO.GarroNex.BLL
         {
             get
             {
-                if (this.Rights < SecurityLevelTypes.Modify)
+                if (this.Rights < SecurityLevelTypes.ReadWrite)
                     return false;
                 if (this.Closed)
                     return false;
@@ -1216,7 +1216,7 @@ namespace GARRATO.GarroNex.BLL
             {
                 if (this.Closed)
                     return false;
-                if (this.Rights < SecurityLevelTypes.Full)
+                if (this.Rights < SecurityLevelTypes.ReadWriteDelete)
                     return false;
                 if (this.ServiceCompleted)
                     return false;
@@ -1232,7 +1232,7 @@ namespace GARRATO.GarroNex.BLL
             {
                 if (this.Closed)
                     return false;
-                if (this.Rights < SecurityLevelTypes.Modify)
+                if (this.Rights < SecurityLevelTypes.ReadWrite)
                     return false;
                 return true;
             }
@@ -1243,7 +1243,7 @@ namespace GARRATO.GarroNex.BLL
             {
                 if (!this.IsEditable)
                     return false;
-                if (AyaBizUtils.Right("Object.WorkorderService.CloseByDate") < (int)SecurityLevelTypes.Modify)
+                if (AyaBizUtils.Right("Object.WorkorderService.CloseByDate") < (int)SecurityLevelTypes.ReadWrite)
                     return false;
                 return true;
             }
@@ -1254,7 +1254,7 @@ namespace GARRATO.GarroNex.BLL
             {
                 if (!this.IsEditable)
                     return false;
-                if (AyaBizUtils.Right("Object.WorkorderItemOutsideService") < (int)SecurityLevelTypes.Modify)
+                if (AyaBizUtils.Right("Object.WorkorderItemOutsideService") < (int)SecurityLevelTypes.ReadWrite)
                     return false;
                 return true;
             }
@@ -1266,9 +1266,9 @@ namespace GARRATO.GarroNex.BLL
                 bool bAllowed = true;
                 if (!this.ServiceCompleted)
                     bAllowed = false;
-                if (bAllowed && AyaBizUtils.Right("Object.Workorder.Close") < (int)SecurityLevelTypes.Modify)
+                if (bAllowed && AyaBizUtils.Right("Object.Workorder.Close") < (int)SecurityLevelTypes.ReadWrite)
                     bAllowed = false;
-                if (bAllowed && this.Rights < SecurityLevelTypes.Modify)
+                if (bAllowed && this.Rights < SecurityLevelTypes.ReadWrite)
                     bAllowed = false;
                 if (bAllowed && this.Closed)
                     bAllowed = false;
@@ -1802,7 +1802,7 @@ namespace GARRATO.GarroNex.BLL
                     return false;
                 if (mClosed)
                     return false;
-                if (mRights < SecurityLevelTypes.Modify)
+                if (mRights < SecurityLevelTypes.ReadWrite)
                     return false;
                 if (!mServiceCompleted)
                     return false;
@@ -2924,7 +2924,7 @@ namespace GARRATO.GarroNex.BLL
         /// <param name="SourceWorkorderItemID"></param>
         public static void CopyWorkorderItem(Guid ToWorkorderID, Guid SourceWorkorderID, Guid SourceWorkorderItemID)
         {
-            if (RightsToWorkorder(ToWorkorderID) < SecurityLevelTypes.Modify)
+            if (RightsToWorkorder(ToWorkorderID) < SecurityLevelTypes.ReadWrite)
                 throw new System.Security.SecurityException(string.Format(LocalizedTextTable.GetLocalizedTextDirect("Error.Security.NotAuthorizedToCreate"), LocalizedTextTable.GetLocalizedTextDirect("O.Workorder")));
 
             Workorder source = Workorder.GetItemNoMRU(SourceWorkorderID);
@@ -3422,7 +3422,7 @@ namespace GARRATO.GarroNex.BLL
                         break;
                 }
             }
-            bReadOnly = this.mRights < SecurityLevelTypes.Modify;
+            bReadOnly = this.mRights < SecurityLevelTypes.ReadWrite;
             if (!bReadOnly && (mWorkorderType == WorkorderTypes.Service && mClosed))//closed service workorders are readonly
                 mWorkorderItems.SetReadOnly(true);
             else

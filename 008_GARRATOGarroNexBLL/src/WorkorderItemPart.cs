@@ -435,7 +435,7 @@ namespace GARRATO.GarroNex.BLL
             //RIGHTS: To access this they need rights to the workorder it's embedded in
             //RootObjectID = Workorder ID
             if (Workorder.RightsToWorkorder(WorkorderIDFetcher.GetWorkorderByRelative(RootObjectTypes.WorkorderItemPart, ID)
-                ) < (int)SecurityLevelTypes.ReadOnly)
+                ) < SecurityLevelTypes.ReadOnly)
                 return new SearchResult();
 
 

@@ -418,7 +418,7 @@ namespace GARRATO.GarroNex.BLL
             Guid woID = WorkorderIDFetcher.GetWorkorderByRelative(RootObjectTypes.WorkorderItemTravel, ID);
 
             //exit quick if no rights to parent workorder
-            if (Workorder.RightsToWorkorder(woID) < AuthorizationRights.ReadOnly)
+            if (Workorder.RightsToWorkorder(woID) < SecurityLevelTypes.ReadOnly)
                 return new SearchResult();
 
             SearchResult result = new SearchResult();
@@ -514,7 +514,7 @@ namespace GARRATO.GarroNex.BLL
                 //meaning that no matter what your rights to so called "travel" items it only matters what you have
                 //set for workorder items normal editing
 
-                if (AyaBizUtils.IsGenerator || (obj.mHeaderRights > AuthorizationRights.ReadOnly && AyaBizUtils.Right("Object.WorkorderItemTravel") > AuthorizationRights.ReadOnly)) //if in generator mode or has right to work in it
+                if (AyaBizUtils.IsGenerator || (obj.mHeaderRights > SecurityLevelTypes.ReadOnly && AyaBizUtils.Right("Object.WorkorderItemTravel") > (int)SecurityLevelTypes.ReadOnly)) //if in generator mode or has right to work in it
                 {
                     WorkorderItemTravel wo = new WorkorderItemTravel();
                     wo.mWorkorderItemID = obj.ID;
@@ -534,7 +534,7 @@ namespace GARRATO.GarroNex.BLL
                 //meaning that no matter what your rights to so called "travel" items it only matters what you have
                 //set for workorder items normal editing
 
-                if (obj.mHeaderRights > AuthorizationRights.NoAccess && AyaBizUtils.Right("Object.WorkorderItemTravel") > AuthorizationRights.NoAccess)
+                if (obj.mHeaderRights > SecurityLevelTypes.NoAccess && AyaBizUtils.Right("Object.WorkorderItemTravel") > (int)SecurityLevelTypes.NoAccess)
                 {
                     WorkorderItemTravel wo = new WorkorderItemTravel();
                     wo.Fetch(dr);
@@ -572,7 +572,7 @@ namespace GARRATO.GarroNex.BLL
                 mTaxRateSaleID = dr.GetGuid("aTaxRateSaleID");
                 mServiceBankID = dr.GetGuid("aServiceBankID");
                 //READONLY and Flagging
-                bReadOnly = (AyaBizUtils.Right("Object.WorkorderItemTravel") < AuthorizationRights.Modify);
+                bReadOnly = (AyaBizUtils.Right("Object.WorkorderItemTravel") < (int)SecurityLevelTypes.ReadWrite);
                 //mark clean and old as we are filling it from the database
                 MarkOld();
 			}

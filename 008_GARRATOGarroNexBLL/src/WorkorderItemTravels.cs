@@ -98,7 +98,7 @@ namespace GARRATO.GarroNex.BLL {
             foreach (WorkorderItemTravel s in this)
             {
                 //if readonly is false then check with rights to see if this should be set readonly
-                if (!RO) RO = (AyaBizUtils.Right("Object.WorkorderItemTravel") < AuthorizationRights.Modify);
+                if (!RO) RO = (AyaBizUtils.Right("Object.WorkorderItemTravel") < (int)SecurityLevelTypes.ReadWrite);
                 s.SetReadOnly(RO);
             }
         }
@@ -144,7 +144,7 @@ namespace GARRATO.GarroNex.BLL {
         internal static WorkorderItemTravels GetItems(WorkorderItem obj)
         {
             WorkorderItemTravels wot = new WorkorderItemTravels();
-            if (AyaBizUtils.Right(RootObjectTypes.WorkorderItemTravel) > AuthorizationRights.NoAccess)
+            if (AyaBizUtils.Right(RootObjectTypes.WorkorderItemTravel) > (int)SecurityLevelTypes.NoAccess)
                 wot.Fetch(obj);
             return wot;
         }

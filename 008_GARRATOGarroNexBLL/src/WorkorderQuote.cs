@@ -386,7 +386,7 @@ namespace GARRATO.GarroNex.BLL
         {
 			//------------------------------------------------------------------------
 			//RIGHTS check
-			if(Workorder.RightsToWorkorder(WorkorderIDFetcher.GetWorkorderByRelative(RootObjectTypes.WorkorderQuote, ID)) < 2)
+			if((int)Workorder.RightsToWorkorder(WorkorderIDFetcher.GetWorkorderByRelative(RootObjectTypes.WorkorderQuote, ID)) < 2)
 			{
 				return new SearchResult();
 			}

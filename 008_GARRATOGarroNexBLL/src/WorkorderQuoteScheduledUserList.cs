@@ -5,6 +5,7 @@ using System.Collections.Generic;
 using CSLA;
 using CSLA.Data;
 using CSLA.Security;
+using GARRATO.Data;
 
 
 namespace GARRATO.GarroNex.BLL

@@ -353,7 +353,7 @@ namespace GARRATO.GarroNex.BLL
 		public static SearchResult GetSearchResult(System.Guid ID, string[] searchTerms)
 		{
 			SearchResult obj;
-			if (Workorder.RightsToWorkorder(WorkorderIDFetcher.GetWorkorderByRelative(RootObjectTypes.WorkorderService, ID)) < 2) return new SearchResult();
+			if ((int)Workorder.RightsToWorkorder(WorkorderIDFetcher.GetWorkorderByRelative(RootObjectTypes.WorkorderService, ID)) < 2) return new SearchResult();
 			obj = new SearchResult();
 			System.Text.StringBuilder sbData = new System.Text.StringBuilder();
 			using (CSLA.Data.SafeDataReader dr = DBUtil.GetReaderFromSQLString(@"SELECT AWORKORDERSERVICE.AINVOICENUMBER, AWORKORDERSERVICE.ASERVICENUMBER, 

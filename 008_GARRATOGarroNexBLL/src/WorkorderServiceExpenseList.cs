@@ -4,6 +4,7 @@ using System.Text;
 using CSLA;
 using CSLA.Data;
 using GARRATO.GarroNex.DAL;
+using GARRATO.Data;
 namespace GARRATO.GarroNex.BLL
 {
 	[Serializable()]

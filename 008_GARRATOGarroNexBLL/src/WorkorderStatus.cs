@@ -209,7 +209,7 @@ namespace GARRATO.GarroNex.BLL
         internal static WorkorderStatus NewItem()
         {
             //test security here cause no other way
-            if (AyaBizUtils.Right("Object.WorkorderStatus") > (byte)SecurityLevel.Read)
+            if (AyaBizUtils.Right("Object.WorkorderStatus") > (byte)SecurityLevelTypes.ReadOnly)
             {
                 return new WorkorderStatus();
             }
@@ -222,7 +222,7 @@ namespace GARRATO.GarroNex.BLL
         public static WorkorderStatus GetItem(SafeDataReader dr)
         {
             //test security here cause no other way
-            if (AyaBizUtils.Right("Object.WorkorderStatus") > (byte)SecurityLevel.Nothing)
+            if (AyaBizUtils.Right("Object.WorkorderStatus") > (byte)SecurityLevelTypes.NoAccess)
             {
                 WorkorderStatus i = new WorkorderStatus();
                 i.Fetch(dr);
@@ -260,7 +260,7 @@ namespace GARRATO.GarroNex.BLL
             mARGB = dr.GetInt32("AARGB");
             mActive = dr.GetBoolean("AACTIVE");
             MarkOld();
-            bReadOnly = (AyaBizUtils.Right("Object.WorkorderStatus") < (byte)SecurityLevel.Create);
+            bReadOnly = (AyaBizUtils.Right("Object.WorkorderStatus") < (byte)SecurityLevelTypes.ReadWrite);
         }
 
         internal void Update(IDbTransaction tr)

@@ -351,7 +351,7 @@ namespace GARRATO.GarroNex.BLL
         internal static xContact NewItem(RootObjectTypes RootObjectType, Guid RootObjectID)
         {
             //test security here cause no other way
-            if (AyaBizUtils.Right(RootObjectType) > (byte)SecurityLevel.Read)
+            if (AyaBizUtils.Right(RootObjectType) > (byte)SecurityLevelTypes.ReadOnly)
             {
                 xContact obj = new xContact();
                 obj.RootObjectID = RootObjectID;
@@ -367,7 +367,7 @@ namespace GARRATO.GarroNex.BLL
         internal static xContact GetItem(SafeDataReader dr, RootObjectTypes RootObjectType)
         {
             //test security here cause no other way
-            if (AyaBizUtils.Right(RootObjectType) > (byte)SecurityLevel.Nothing)
+            if (AyaBizUtils.Right(RootObjectType) > (byte)SecurityLevelTypes.NoAccess)
             {
                 xContact obj = new xContact();
                 obj.Fetch(dr, RootObjectType);
@@ -484,7 +484,7 @@ namespace GARRATO.GarroNex.BLL
             //READONLY?
             //security setting for object
             //set readonly based on global security setting
-            bReadOnly = (AyaBizUtils.Right(RootObjectType) < (byte)SecurityLevel.Create);
+            bReadOnly = (AyaBizUtils.Right(RootObjectType) < (byte)SecurityLevelTypes.ReadWrite);
             //mark old since we just got this from the database
             base.MarkOld();
         }
