@@ -1,6 +1,6 @@
 Imports System.Web.UI
 
-Public Class BaseThemePage
+Partial Public Class BaseThemePage
     Inherits Page
 
 

@@ -3,6 +3,7 @@ Imports System.Reflection
 Imports System.Web.UI
 Imports System.Web.UI.WebControls
 Imports GARRATO.GarroNex.BLL
+Imports Unit = System.Web.UI.WebControls.Unit
 Imports GARRATO.CustomWebControls
 Imports Telerik.Web.UI
 
@@ -16,7 +17,7 @@ Partial Class GenericList
     ''' <summary>
     ''' Set in GridLoad and again in Page_Load, on the first load only.
     ''' </summary>
-    Private iRight As SecurityLevelTypes = SecurityLevelTypes.None
+    Private iRight As SecurityLevelTypes = SecurityLevelTypes.NoAccess
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs)
         ' This account check runs on every request, while the rights check below runs only on the
@@ -49,7 +50,7 @@ Partial Class GenericList
             If iRight = SecurityLevelTypes.ReadOnly Then
                 Util.SetReadOnly(Me)
             End If
-            If iRight = SecurityLevelTypes.None Then Util.Denied(Context)
+            If iRight = SecurityLevelTypes.NoAccess Then Util.Denied(Context)
         End If
     End Sub
 
@@ -189,7 +190,7 @@ Partial Class GenericList
         'Fill mnu with this business object report names
         ReportFillMenuItem(modeResourceKey)
 
-        iRight = SecurityLevelTypes.None
+        iRight = SecurityLevelTypes.NoAccess
         Select Case modeResourceKey
 
             Case RESOURCEKEY_KIND_PLURAL_CLIENTSERVICEWORKORDERSTATUSES

@@ -1,7 +1,7 @@
 Imports GARRATO.GarroNex.BLL
 Imports Telerik.Web.Ui
 
-Partial Class ClientClientServiceRequests
+Partial Public Class ClientClientServiceRequests
     Inherits BaseThemePage
     Implements System.Web.SessionState.IRequiresSessionState 'This is Telerik's additional requirement to get around their client-call 'feature' of resetting the session
 

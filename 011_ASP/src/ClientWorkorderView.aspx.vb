@@ -2,7 +2,7 @@ Imports System.Web.Caching
 Imports GARRATO.GarroNex.BLL
 
 'Accepts the rowkey, displays report
-Public Class ClientWorkorderView
+Partial Public Class ClientWorkorderView
     Inherits System.Web.UI.Page
     Implements System.Web.SessionState.IRequiresSessionState
 

@@ -2,7 +2,7 @@ Imports Telerik.Web.UI
 Imports GARRATO.GarroNex.BLL
 Imports System.Data.SqlClient
 
-Partial Class FollowUpSelector
+Partial Public Class FollowUpSelector
     Inherits BaseThemePage
 
     Protected Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)

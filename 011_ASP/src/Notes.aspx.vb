@@ -1,6 +1,7 @@
 Imports System.Web.UI.WebControls
 Imports Telerik.Web.UI
 Imports GARRATO.GarroNex.BLL
+Imports A
 
 Partial Class ClientNotesEdit
     Inherits BaseEditPage

@@ -140,7 +140,7 @@ Partial Public Class ScheduleMarkerEdit
             AddSourceToComboBox(Util.LocaleText("ScheduleMarkerGlobalSource"), Util.BOZO_SCHEDULEMARKER_SOURCE_GLOBAL & "," & GARRATO.GarroNex.BLL.ScheduleMarker.ScheduleMarkerGlobalSourceID.ToString())
 
             'Groups
-            If CurrentScheduleMarker.ScheduleMarkerSourceType = GARRATO.GarroNex.BLL.ScheduleMarkerSourceTypes.GzGroup Then
+            If CurrentScheduleMarker.ScheduleMarkerSourceType = GARRATO.GarroNex.BLL.ScheduleMarkerSourceTypes.ScheduleableUserGroup Then
                 dt = Util.GetDataBiz(Util.AYAOBJECT_GZGROUP, CurrentScheduleMarker.SourceID, True, Guid.Empty, Nothing, False)
             Else
                 dt = Util.GetDataBiz(Util.AYAOBJECT_GZGROUP, Guid.Empty, True, Guid.Empty, Nothing, False)
@@ -155,7 +155,7 @@ Partial Public Class ScheduleMarkerEdit
         End If
         ''''''''''''''''''''''''''''''''''''''''''''''''''''
         'users
-        If CurrentScheduleMarker.ScheduleMarkerSourceType = GARRATO.GarroNex.BLL.ScheduleMarkerSourceTypes.GzUser Then
+        If CurrentScheduleMarker.ScheduleMarkerSourceType = GARRATO.GarroNex.BLL.ScheduleMarkerSourceTypes.User Then
             dt = Util.GetDataBiz(Util.AYAOBJECT_GZUSER, CurrentScheduleMarker.SourceID, True, Guid.Empty, Nothing, True)
         Else
             dt = Util.GetDataBiz(Util.AYAOBJECT_GZUSER, Guid.Empty, True, Guid.Empty, Nothing, True)
@@ -169,7 +169,7 @@ Partial Public Class ScheduleMarkerEdit
         If CurrentScheduleMarker.FollowID = Guid.Empty Then
             ''''''''''''''''''''''''''''''''''''''''''''''''''
             'resources 
-            If CurrentScheduleMarker.ScheduleMarkerSourceType = GARRATO.GarroNex.BLL.ScheduleMarkerSourceTypes.GzResource Then
+            If CurrentScheduleMarker.ScheduleMarkerSourceType = GARRATO.GarroNex.BLL.ScheduleMarkerSourceTypes.DispatchZone Then
                 dt = Util.GetDataBiz(Util.AYAOBJECT_GZRESOURCE, CurrentScheduleMarker.SourceID, True, Guid.Empty, Nothing, True)
             Else
                 dt = Util.GetDataBiz(Util.AYAOBJECT_GZRESOURCE, Guid.Empty, True, Guid.Empty, Nothing, True)
@@ -209,13 +209,13 @@ Partial Public Class ScheduleMarkerEdit
             Case Util.BOZO_SCHEDULEMARKER_SOURCE_GLOBAL
                 S.ScheduleMarkerSourceType = GARRATO.GarroNex.BLL.ScheduleMarkerSourceTypes.Global
             Case Util.BOZO_SCHEDULEMARKER_SOURCE_GZRESOURCE
-                S.ScheduleMarkerSourceType = GARRATO.GarroNex.BLL.ScheduleMarkerSourceTypes.GzResource
+                S.ScheduleMarkerSourceType = GARRATO.GarroNex.BLL.ScheduleMarkerSourceTypes.DispatchZone
             Case Util.BOZO_SCHEDULEMARKER_SOURCE_GZGROUP
-                S.ScheduleMarkerSourceType = GARRATO.GarroNex.BLL.ScheduleMarkerSourceTypes.GzGroup
+                S.ScheduleMarkerSourceType = GARRATO.GarroNex.BLL.ScheduleMarkerSourceTypes.ScheduleableUserGroup
             Case Util.BOZO_SCHEDULEMARKER_SOURCE_JOBPART
                 S.ScheduleMarkerSourceType = GARRATO.GarroNex.BLL.ScheduleMarkerSourceTypes.WorkOrderItem
             Case Util.BOZO_SCHEDULEMARKER_SOURCE_GZUSER
-                S.ScheduleMarkerSourceType = GARRATO.GarroNex.BLL.ScheduleMarkerSourceTypes.GzUser
+                S.ScheduleMarkerSourceType = GARRATO.GarroNex.BLL.ScheduleMarkerSourceTypes.User
         End Select
     End Sub
     Private Sub AddSourceToComboBox(ByVal displayText As String, ByVal dataValueField As String)
@@ -230,13 +230,13 @@ Partial Public Class ScheduleMarkerEdit
         Select Case CurrentScheduleMarker.ScheduleMarkerSourceType
             Case GARRATO.GarroNex.BLL.ScheduleMarkerSourceTypes.Global
                 sourcePrefix = Util.BOZO_SCHEDULEMARKER_SOURCE_GLOBAL & ","
-            Case GARRATO.GarroNex.BLL.ScheduleMarkerSourceTypes.GzResource
+            Case GARRATO.GarroNex.BLL.ScheduleMarkerSourceTypes.DispatchZone
                 sourcePrefix = Util.BOZO_SCHEDULEMARKER_SOURCE_GZRESOURCE & ","
-            Case GARRATO.GarroNex.BLL.ScheduleMarkerSourceTypes.GzGroup
+            Case GARRATO.GarroNex.BLL.ScheduleMarkerSourceTypes.ScheduleableUserGroup
                 sourcePrefix = Util.BOZO_SCHEDULEMARKER_SOURCE_GZGROUP & ","
             Case GARRATO.GarroNex.BLL.ScheduleMarkerSourceTypes.WorkOrderItem
                 sourcePrefix = Util.BOZO_SCHEDULEMARKER_SOURCE_JOBPART & ","
-            Case GARRATO.GarroNex.BLL.ScheduleMarkerSourceTypes.GzUser
+            Case GARRATO.GarroNex.BLL.ScheduleMarkerSourceTypes.User
                 sourcePrefix = Util.BOZO_SCHEDULEMARKER_SOURCE_GZUSER & ","
         End Select
         'we instantiate a temp here because we cannot use indexof with the combobox items for some reason

@@ -1,3 +1,4 @@
+Imports Xml = System.Xml
 ''' <summary>
 ''' Integration settings persisted as one XML string through XMLData; setters mark IsDirty only when
 ''' a value really changes.

@@ -692,7 +692,7 @@ Partial Public Class WorkorderEdit
                 Else
                     Me.Title = Util.LocaleText("WorkorderQuote")
                 End If
-            Case WorkorderTypes.PM
+            Case WorkorderTypes.PreventiveMaintenance
                 If o.WorkorderPreventiveMaintenance.PreventiveMaintenanceNumber <> 0 Then
                     Me.Title = Util.LocaleText("WorkorderPM") & ":" & o.WorkorderPreventiveMaintenance.PreventiveMaintenanceNumber.ToString()
                 Else
@@ -753,7 +753,7 @@ Partial Public Class WorkorderEdit
                 dtDateSubmitted.DateInput.DbSelectedDate = o.WorkorderQuote.DateSubmitted
                 dtQuoteRequestDate.DbSelectedDate = o.WorkorderQuote.QuoteRequestDate
                 dtValidUntilDate.DbSelectedDate = o.WorkorderQuote.ValidUntilDate
-            Case WorkorderTypes.PM
+            Case WorkorderTypes.PreventiveMaintenance
                 pnlPM.Visible = True
                 If AyaBizUtils.Right(RightsType.ReportWorkorder) < 2 Then
                     Master.Menu.Items(0).Visible = False
@@ -866,7 +866,7 @@ Partial Public Class WorkorderEdit
                 o.WorkorderQuote.QuoteRequestDate = dtQuoteRequestDate.DbSelectedDate
                 o.WorkorderQuote.ValidUntilDate = dtValidUntilDate.DbSelectedDate
 
-            Case WorkorderTypes.PM
+            Case WorkorderTypes.PreventiveMaintenance
                 CurrentWorkorder.WorkorderPreventiveMaintenance.WorkorderStatusID = Util.ComboValue(cbPMWorkorderStatusID)
                 CurrentWorkorder.WorkorderPreventiveMaintenance.GenerateSpanUnit = cb2e(Of AyaUnitsOfTime).[get](cbPMGenerateSpanUnit)
                 CurrentWorkorder.WorkorderPreventiveMaintenance.ThresholdSpanUnit = cb2e(Of AyaUnitsOfTime).[get](cbPMThresholdSpanUnit)
@@ -2080,14 +2080,14 @@ Partial Public Class WorkorderEdit
             ' esbTAI starts as Unknown and is resolved on the first read. If BankableResolved
             ' returns Nothing, that is kept, and every later read returns Nothing.
             If esbTAI IsNot Nothing Then
-                If esbTAI.RootObjectType = RootObjectTypes.Unknown Then
+                If esbTAI.RootObjectType = RootObjectTypes.Nothing Then
                     esbTAI = CurrentWorkorder.BankableResolved()
                 End If
             End If
             Return esbTAI
         End Get
     End Property
-    Dim esbTAI As New TypeAndID(RootObjectTypes.Unknown, Guid.Empty) 'jit
+    Dim esbTAI As New TypeAndID(RootObjectTypes.Nothing, Guid.Empty) 'jit
 
     Private ReadOnly Property IsNormalLabor() As Boolean
         Get
@@ -3055,7 +3055,7 @@ Partial Public Class WorkorderEdit
                 sExpiry = DirectCast(u.WarrantyExpiryDateResolved, Date).ToLongDateString()
             End If
             Select Case u.WarrantyStatusResolved
-                Case WarrantyStatus.NoWarranty ' Standard unit, no warranty
+                Case WarrantyStatus.None ' Standard unit, no warranty
                     sWstring = Util.LocaleText("WarrantyNo")
                 Case WarrantyStatus.Active ' Warranty active
                     sWstring = String.Format(Util.LocaleText("WarrantyYes"), sExpiry)
@@ -3173,7 +3173,7 @@ Partial Public Class WorkorderEdit
                                 Util.Report(Me.Page, scompare(1), WorkorderServiceDetailedReportData.ReportKey, WorkorderServiceDetailedReportData.GetItem(CurrentWorkorder.ID), sx)
                             End If
                             Exit Select
-                        Case WorkorderTypes.PM
+                        Case WorkorderTypes.PreventiveMaintenance
                             If Not bIsDetailReport Then
                                 Util.Report(Me.Page, scompare(1), WorkorderPMList.ReportKey, WorkorderPMList.GetListForSingleItem(CurrentWorkorder.ID))
                             Else

@@ -32,11 +32,11 @@ Public Class WorkorderNew
             Case RootObjectTypes.Workorder
                 If AyaBizUtils.Right(RootObjectTypes.Workorder) < AuthLevels.Write Then Util.Denied(Me.Context)
                 lblTemplate.Text = Util.LocaleText("Generic template")
-                mWORKORDERTYPE = WorkorderTypes.GenericService
-            Case RootObjectTypes.PM
-                If AyaBizUtils.Right(RootObjectTypes.PM) < AuthLevels.Write Then Util.Denied(Me.Context)
+                mWORKORDERTYPE = WorkorderTypes.Service
+            Case RootObjectTypes.WorkorderPreventiveMaintenance
+                If AyaBizUtils.Right(RootObjectTypes.WorkorderPreventiveMaintenance) < AuthLevels.Write Then Util.Denied(Me.Context)
                 lblTemplate.Text = Util.LocaleText("Generic template")
-                mWORKORDERTYPE = WorkorderTypes.GenericPM
+                mWORKORDERTYPE = WorkorderTypes.PreventiveMaintenance
             Case RootObjectTypes.WorkorderItem
                 If AyaBizUtils.Right(RootObjectTypes.WorkorderItem) < AuthLevels.Write Then Util.Denied(Me.Context)
                 lblTemplate.Text = Util.LocaleText("Internal Task Template")
@@ -105,7 +105,7 @@ Public Class WorkorderNew
         Next
 
         ' WO base default template see if has chosen from client
-        If mWORKORDERTYPE = WorkorderTypes.GenericService Then
+        If mWORKORDERTYPE = WorkorderTypes.Service Then
             cbTemplates.SelectedValue = TemplateServiceResolver.ResolveTemplate(mClientID, Util.CurrentUserID).ToString
         Else
             cbTemplates.SelectedIndex = 0   '(Return value should be "none")
@@ -125,7 +125,7 @@ Public Class WorkorderNew
                 mTABLETYPE = Session("OBJECTTYPE")
             End If
             If mTABLETYPE <> RootObjectTypes.Workorder AndAlso _
-                        mTABLETYPE <> RootObjectTypes.PM AndAlso _
+                        mTABLETYPE <> RootObjectTypes.WorkorderPreventiveMaintenance AndAlso _
                         mTABLETYPE <> RootObjectTypes.WorkorderItem Then
                 mTABLETYPE = RootObjectTypes.Workorder
             End If
@@ -150,9 +150,9 @@ Public Class WorkorderNew
             'TEMPLATE WAS NOT CHOSEN so use default generic template
             Select Case TableType
                 Case RootObjectTypes.Workorder
-                    newWorkorder = Workorder.NewItem(WorkorderTypes.ServiceWorkorder)
-                Case RootObjectTypes.PM
-                    newWorkorder = Workorder.NewItem(WorkorderTypes.PMWorkorder)
+                    newWorkorder = Workorder.NewItem(WorkorderTypes.Service)
+                Case RootObjectTypes.WorkorderPreventiveMaintenance
+                    newWorkorder = Workorder.NewItem(WorkorderTypes.PreventiveMaintenance)
                 Case RootObjectTypes.WorkorderItem
                     'NOT AN ERROR THIS TIME FOR INTERNALS
                     newWorkorder = Workorder.NewItem(WorkorderTypes.InternalTaskWorkorder)

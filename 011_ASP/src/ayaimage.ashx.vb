@@ -1,4 +1,4 @@
-Public Class AyaImage
+Partial Public Class AyaImage
     Implements System.Web.IHttpHandler, System.Web.SessionState.IReadOnlySessionState, System.Web.SessionState.IRequiresSessionState
 
     Public Sub ProcessRequest(ByVal context As System.Web.HttpContext) Implements System.Web.IHttpHandler.ProcessRequest

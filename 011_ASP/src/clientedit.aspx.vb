@@ -102,7 +102,7 @@ Partial Class ClientEdit
         ' object from an earlier visit would be shown instead of a fresh load.
         If Not Me.IsPostBack AndAlso Not Me.IsAjaxCallback Then
             'Make sure stale session dirty object is removed
-            Session.Remove(BLL.SK_Client)
+            Session.Remove(SK_Client)
 
             ' On a first request Page_Init has not set mShowCustomFields, so this branch takes
             ' StyleV3.
@@ -339,21 +339,21 @@ Partial Class ClientEdit
         Select Case Master.AyMessage.MessageType
             Case AYMessageType.ToolBarClick
                 Select Case Master.AyMessage.Message
-                    Case GarroNex.Util.AyConst.Cancel
+                    Case Util.AyConst.Cancel
                         'return to whence it came
                         CancelMe()
-                    Case GarroNex.Util.AyConst.Save
+                    Case Util.AyConst.Save
                         'save and stay on the page
                         Save()
 
-                    Case GarroNex.Util.AyConst.SaveAndNew
+                    Case Util.AyConst.SaveAndNew
                         'save and close
                         If Save() Then
                             'return to whence it came
                             CancelMe()
                         End If
 
-                    Case GarroNex.Util.AyConst.Delete
+                    Case Util.AyConst.Delete
                         'delete, close page if successful
                         Try
                             BLL.Client.DeleteItem(CurrentClient.ID)
@@ -367,17 +367,17 @@ Partial Class ClientEdit
                         'go away
                         CancelMe()
 
-                    Case GarroNex.Util.AyConst.Duplicate
+                    Case Util.AyConst.Duplicate
                         'save and new
                         If Save() Then
                             'Dont' hang on to the old 
-                            Session.Remove(BLL.SK_Client)
-                            Session.Remove(BLL.SK_ClientEdit)
+                            Session.Remove(SK_Client)
+                            Session.Remove(SK_ClientEdit)
                             mClient = Nothing
                             Response.Redirect("clientedit.aspx")
                         End If
 
-                    Case GarroNex.Util.AyConst.HistoryClick
+                    Case Util.AyConst.HistoryClick
                         Util.PopupAlert(Page, Util.RecordHistoryText(CurrentClient.Creator, CurrentClient.Modifier, CurrentClient.Created, CurrentClient.Modified), "wbiTitleHistory")
                 End Select
             Case AYMessageType.Print

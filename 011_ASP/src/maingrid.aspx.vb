@@ -6,7 +6,7 @@ Imports System.Web.UI.WebControls
 Imports GARRATO.GarroNex.BLL
 Imports Telerik.Web.UI
 
-Partial Class maingrid
+Partial Public Class maingrid
     Inherits BaseThemePage
 
     ''' <summary>

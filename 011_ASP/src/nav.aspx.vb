@@ -63,7 +63,7 @@ Partial Class nav
                 ws.Items.Add(GetNavItem("WorkOrder", "Images/nav/WSINT.png", "Templates/searchjobnumber-direct.aspx"))
                 ws.Items.Add(GetNavItem("NavWorkOrderList", "Images/nav/MultiJobsSmall.png", "Templates/searchjb-direct.aspx"))
 
-                If AyaBizUtils.Right(RootObjectTypes.ScheduledUser) > 1 Then
+                If AyaBizUtils.Right(RootObjectTypes.WorkorderItemScheduledUser) > 1 Then
                     ws.Items.Add(GetNavItem("NavWorkOrderSchedule", "Images/nav/JobSched.png", "Scheduling/searchschedjb2.aspx"))
                 End If
                 If AyaBizUtils.Right(RootObjectTypes.Part) > 1 Then
@@ -72,13 +72,13 @@ Partial Class nav
                 If AyaBizUtils.Right(RootObjectTypes.PartInventoryTransaction) > 1 Then
                     ws.Items.Add(GetNavItem("NavPartInvTransList", "Images/nav/PartXferSmall.png", "SINT/search.aspx?T=32"))
                 End If
-                If AyaBizUtils.Right(RootObjectTypes.Expense) > 1 Then
+                If AyaBizUtils.Right(RootObjectTypes.WorkorderItemMiscExpense) > 1 Then
                     ws.Items.Add(GetNavItem("NavExpenseList", "Images/nav/ExpSmall.png", "SINT/search.aspx?T=26"))
                 End If
-                If AyaBizUtils.Right(RootObjectTypes.Labor) > 1 Then
+                If AyaBizUtils.Right(RootObjectTypes.WorkorderItemLabor) > 1 Then
                     ws.Items.Add(GetNavItem("NavLaborList", "Images/nav/DispatchToday.png", "SINT/search.aspx?T=60"))
                 End If
-                If AyaBizUtils.Right(RootObjectTypes.Travel) > 1 Then
+                If AyaBizUtils.Right(RootObjectTypes.WorkorderItemTravel) > 1 Then
                     ws.Items.Add(GetNavItem("NavTravelList", "Images/nav/TravelSmall.png", "SINT/search.aspx?T=28"))
                 End If
                 If Util.ShowCustomFields(AyaType.WorkOrder) Then
@@ -95,7 +95,7 @@ Partial Class nav
                 ws.PreventCollapse = False
                 ws.Items.Add(GetNavItem("PMGenToday", "Images/nav/PMGen.png", "Scheduling/PMAuto.aspx"))
                 ws.Items.Add(GetNavItem("NavWorkOrderList", "Images/nav/MultiJobsSmall.png", "Templates/searchjb-direct.aspx?O=4"))
-                If AyaBizUtils.Right(RootObjectTypes.ScheduledUser) > 1 Then
+                If AyaBizUtils.Right(RootObjectTypes.WorkorderItemScheduledUser) > 1 Then
                     ws.Items.Add(GetNavItem("NavWorkOrderSchedule", "Images/nav/JobSched.png", "Scheduling/searchschedjb2.aspx?pm=4"))
                 End If
                 If AyaBizUtils.Right(RootObjectTypes.Part) > 1 Then
@@ -104,7 +104,7 @@ Partial Class nav
                 If AyaBizUtils.Right(RootObjectTypes.PartInventoryTransaction) > 1 Then
                     ws.Items.Add(GetNavItem("NavPartInvTransList", "Images/nav/PartXferSmall.png", "SINT/search.aspx?T=32&pm=4"))
                 End If
-                If AyaBizUtils.Right(RootObjectTypes.Expense) > 1 Then
+                If AyaBizUtils.Right(RootObjectTypes.WorkorderItemMiscExpense) > 1 Then
                     ws.Items.Add(GetNavItem("NavExpenseList", "Images/nav/ExpSmall.png", "SINT/search.aspx?T=26&pm=4"))
                 End If
                 If Util.ShowCustomFields(AyaType.WorkOrder) Then
@@ -121,7 +121,7 @@ Partial Class nav
                 ' This is the same PM generation page as in the preventive maintenance group.
                 ws.Items.Add(GetNavItem("PMGenToday", "Images/nav/PMGen.png", "Scheduling/PMAuto.aspx"))
                 ws.Items.Add(GetNavItem("NavWorkOrderList", "Images/nav/MultiJobsSmall.png", "Templates/searchjb-direct.aspx?O=5"))
-                If AyaBizUtils.Right(RootObjectTypes.ScheduledUser) > 1 Then
+                If AyaBizUtils.Right(RootObjectTypes.WorkorderItemScheduledUser) > 1 Then
                     ws.Items.Add(GetNavItem("NavWorkOrderSchedule", "Images/nav/JobSched.png", "Scheduling/searchschedjb2.aspx?pm=5"))
                 End If
                 If AyaBizUtils.Right(RootObjectTypes.Part) > 1 Then
@@ -130,7 +130,7 @@ Partial Class nav
                 If AyaBizUtils.Right(RootObjectTypes.PartInventoryTransaction) > 1 Then
                     ws.Items.Add(GetNavItem("NavPartInvTransList", "Images/nav/PartXferSmall.png", "SINT/search.aspx?T=32&pm=5"))
                 End If
-                If AyaBizUtils.Right(RootObjectTypes.Expense) > 1 Then
+                If AyaBizUtils.Right(RootObjectTypes.WorkorderItemMiscExpense) > 1 Then
                     ws.Items.Add(GetNavItem("NavExpenseList", "Images/nav/ExpSmall.png", "SINT/search.aspx?T=26&pm=5"))
                 End If
                 If Util.ShowCustomFields(AyaType.WorkOrder) Then
@@ -240,7 +240,7 @@ Partial Class nav
         End If
 
         'WIKI
-        Dim bShowWikiLink As Boolean = WikiPage.ShowWikiLink(RootObjectTypes.Wiki, Util.CurrentUserID())
+        Dim bShowWikiLink As Boolean = WikiPage.ShowWikiLink(RootObjectTypes.WikiPage, Util.CurrentUserID())
         If AyaBizUtils.Right(RightType.WikiSearch) > 1 OrElse bShowWikiLink OrElse AyaBizUtils.Right(RightType.Wiki) > 1 OrElse AyaBizUtils.Right(RightType.GarroNexAdmin) > 1 Then
             ' The group header shows the signed-in user's identity name rather than a fixed label.
             s = GetNavItemWithValue(System.Threading.Thread.CurrentPrincipal.Identity.Name, "NOW", "Images/NOW.png")
@@ -250,7 +250,7 @@ Partial Class nav
                 s.Items.Add(GetNavItem("WikiSearchList", "Images/WikiSmall.png", KnowledgeBasePage & "wikisearch"))
             End If
             If bShowWikiLink Then
-                Dim item As TypeAndID = New TypeAndID(RootObjectTypes.Wiki, Util.CurrentUserID())
+                Dim item As TypeAndID = New TypeAndID(RootObjectTypes.WikiPage, Util.CurrentUserID())
                 s.Items.Add(GetNavItem_ForNonIntranetRawNav("NavWikiMyPage", "Images/WikiSmall.png", "WikiPage", "Objects/wiki-view.aspx?a=view&" & item.ToAyaURLQueryParameter()))
             End If
             If AyaBizUtils.Right(RightType.Wiki) > 1 Then

@@ -149,7 +149,7 @@ Public Class schedule
                 Dim tb As TextBox = CType(CType(tbMain.Items.FindItemByValue("quickfindtext"), ControlItem).FindControl("tbAyaType"), TextBox)
                 Util.DirectOpenWO(Page, tb.Text, WorkorderTypes.ImportReplace)
             Case "gowiki"
-                Util.OpenWikiPage(Page, New TypeAndID(RootObjectTypes.Wiki, Address.GlobalAddressID))
+                Util.OpenWikiPage(Page, New TypeAndID(RootObjectTypes.WikiPage, Address.GlobalAddressID))
         End Select
     End Sub
 

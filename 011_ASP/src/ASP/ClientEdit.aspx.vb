@@ -1,4 +1,5 @@
 Imports GARRATO.GarroNex.BLL
+Imports Unit = System.Web.UI.WebControls.Unit
 Imports Telerik.Web.UI
 Imports System.Web.UI
 Imports System.Web.UI.WebControls

@@ -8,7 +8,7 @@ Imports Telerik.Web.UI
 Namespace ASP
     <System.Runtime.CompilerServices.CompilerGlobalScope()>
     Public Class dashboard_aspx
-        Inherits Global.GARRATO.GarroNexWBI.dashboard
+        Inherits Global.dashboard
         Implements System.Web.IHttpHandler
 
         Private Shared initialized As Boolean

@@ -12,7 +12,7 @@ Namespace ASP
     ''' </summary>
     <System.Runtime.CompilerServices.CompilerGlobalScope()>
     Public Class headofficeedit_aspx
-        Inherits Global.GARRATO.GarroNexWBI.HeadOfficeEdit
+        Inherits Global.HeadOfficeEdit
         Implements System.Web.IHttpHandler
 
         ''' <summary>

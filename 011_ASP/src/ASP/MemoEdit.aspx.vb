@@ -2,6 +2,7 @@ Imports System.Web.UI
 Imports System.Web.UI.WebControls
 Imports System.Web.UI.HtmlControls
 Imports GARRATO.GarroNex.BLL
+Imports Unit = System.Web.UI.WebControls.Unit
 
 Namespace ASP
 ''' <summary>

@@ -447,7 +447,7 @@ Partial Public Class workorderedit_aspx
         grid.HorizontalAlign = System.Web.UI.WebControls.HorizontalAlign.NotSet
 
         'settings but not mastertableview
-        BuildGridPartsSettings(grid.ClientSettings)
+        ConfigurePartsGridClientSettings(grid.ClientSettings)
 
         'columns and such for mastertableview
         BuildGridPartsSettings(grid.MasterTableView)

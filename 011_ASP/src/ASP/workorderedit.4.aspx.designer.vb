@@ -213,42 +213,6 @@ Namespace ASP
         End Function
 
         <DebuggerNonUserCode()>
-        Private Function BuildTrailingLiteral1() As LiteralControl
-            Dim literal As LiteralControl = New LiteralControl("")
-            Dim traceData(4) As Object
-            traceData(0) = literal
-            traceData(2) = 67755
-            traceData(3) = 14
-            traceData(4) = True
-            Me.__PageInspector_SetTraceData(traceData)
-            Return literal
-        End Function
-
-        <DebuggerNonUserCode()>
-        Private Function BuildTrailingLiteral2() As LiteralControl
-            Dim literal As LiteralControl = New LiteralControl("")
-            Dim traceData(4) As Object
-            traceData(0) = literal
-            traceData(2) = 67814
-            traceData(3) = 18
-            traceData(4) = True
-            Me.__PageInspector_SetTraceData(traceData)
-            Return literal
-        End Function
-
-        <DebuggerNonUserCode()>
-        Private Function BuildTrailingLiteral3() As LiteralControl
-            Dim literal As LiteralControl = New LiteralControl("")
-            Dim traceData(4) As Object
-            traceData(0) = literal
-            traceData(2) = 67847
-            traceData(3) = 18
-            traceData(4) = True
-            Me.__PageInspector_SetTraceData(traceData)
-            Return literal
-        End Function
-
-        <DebuggerNonUserCode()>
         Private Sub BuildLoanResizing(ByVal resizing As GridResizing)
             resizing.AllowColumnResize = False
         End Sub

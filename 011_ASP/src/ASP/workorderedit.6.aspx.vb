@@ -6,6 +6,7 @@ Imports System.Web.UI.WebControls
 Imports System.Drawing
 Imports Telerik.Web.UI
 Imports GARRATO.GarroNex.BLL
+Imports Unit = System.Web.UI.WebControls.Unit
 
 Namespace ASP
 Partial Public Class workorderedit_aspx

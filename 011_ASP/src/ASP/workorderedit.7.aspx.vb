@@ -1,5 +1,6 @@
 Option Strict On
 Imports GARRATO.GarroNex.BLL
+Imports Unit = System.Web.UI.WebControls.Unit
 Imports Infragistics.WebUI.WebSchedule
 Imports Infragistics.WebUI.Shared
 Imports System.Web.UI.WebControls
@@ -646,7 +647,7 @@ Partial Public Class workorderedit_aspx
         ' With auto-generation off, only the columns added in ConfigureLaborGrid appear. Extra
         ' fields in the data source stay hidden.
         grid.AutoGenerateColumns = False
-        ConfigureLaborGrid(grid.ClientSettings)
+        BuildLaborClientSettings(grid.ClientSettings)
         ConfigureLaborGrid(grid.MasterTableView)
 
         ' The handlers are attached before the grid is added to the page view, so they are in

@@ -305,10 +305,6 @@ Namespace ASP
             Return literal
         End Function
 
-        Private Sub DisableColumnResize(ByVal resizing As GridResizing)
-            resizing.AllowColumnResize = False
-        End Sub
-
         ''' <summary>
         ''' Users cannot resize columns in a grid configured with these settings.
         ''' </summary>

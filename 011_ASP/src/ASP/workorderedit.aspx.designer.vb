@@ -124,6 +124,20 @@ Partial Public Class workorderedit_aspx
         End If
     End Sub
 
+    ' The other pieces of this class call SetTraceData under these names.
+    Private Sub __PageInspector_SetTraceData(ByVal parameters As Object())
+        SetTraceData(parameters)
+    End Sub
+    Private Sub PageInspectorSetTraceData(ByVal parameters As Object())
+        SetTraceData(parameters)
+    End Sub
+    Private Sub SetPageInspectorTraceData(ByVal parameters As Object())
+        SetTraceData(parameters)
+    End Sub
+    Private Sub A(ByVal parameters As Object())
+        SetTraceData(parameters)
+    End Sub
+
     <System.Diagnostics.DebuggerNonUserCode()>
     Private Function BuildLiteral1() As Global.System.Web.UI.LiteralControl
         Dim ctrl As New Global.System.Web.UI.LiteralControl("")

@@ -5,7 +5,7 @@ Imports Telerik.Web.UI
 Namespace ASP
 
     Partial Public Class workorderedit_aspx
-        Inherits GARRATO.GarroNexWBI.WorkorderEdit
+        Inherits Global.WorkorderEdit
 
         ''' <summary>
         ''' Each builder here creates one control of the work order page, sets it up and returns it;

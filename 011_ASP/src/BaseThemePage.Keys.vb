@@ -1,0 +1,8 @@
+Partial Public Class BaseThemePage
+
+    ''' <summary>Query string name of the record a page (or handler) works on.</summary>
+    Public Const QueryStr_CurrentItem As String = "ci"
+    ''' <summary>Root of the session keys under which pages keep their record between requests.</summary>
+    Public Const CacheKeyRoot As String = "WBI."
+
+End Class
