@@ -226,13 +226,13 @@ namespace GarroNex
 			
 			switch(m_UsageType )
 			{
-				case GARRATO.GarroNex.BLL.WorkorderTypes.GeneralOffer:
+				case GARRATO.GarroNex.BLL.WorkorderTypes.Quote:
 					lblInstructions.Text = A.W.A(10448);
 					break;
-				case GARRATO.GarroNex.BLL.WorkorderTypes.HourlyOffer:
+				case GARRATO.GarroNex.BLL.WorkorderTypes.PreventiveMaintenance:
 					lblInstructions.Text = A.W.A(10535);
 					break;
-				case GARRATO.GarroNex.BLL.WorkorderTypes.Workorder:
+				case GARRATO.GarroNex.BLL.WorkorderTypes.Service:
 					lblInstructions.Text = A.W.A(6851);
 					break;
 			}
@@ -286,7 +286,7 @@ namespace GarroNex
 			}
 			else
 			{
-				if(AyaBizUtils.Right("c") < (int)GARRATO.GarroNex.BLL.AccessLevels.Create)
+				if(AyaBizUtils.Right("Object.Client") < (int)GARRATO.GarroNex.BLL.SecurityLevelTypes.ReadWrite)
 					return;
 					
 				infoForm.ClientToEdit = GARRATO.GarroNex.BLL.Client.NewItem();
@@ -352,7 +352,7 @@ namespace GarroNex
 
 			// Work orders resolve a template for the selected client and current user; offers take
 			// the first template.
-			if (m_UsageType == WorkorderTypes.Workorder)
+			if (m_UsageType == WorkorderTypes.Service)
 			{
 				Util.ComboSelectGuid(cboTemplates, TemplateServiceResolver.ResolveTemplate( m_SelectedClientID, User.CurrentThreadUserID));
 			}

@@ -200,10 +200,10 @@ namespace GarroNex
             // Clearing first keeps a repeated call from adding a second "NewStatus" list.
             ugData.DisplayLayout.ValueLists.Clear();
             Infragistics.Win.ValueList vlist = ugData.DisplayLayout.ValueLists.Add("NewStatus");
-            vlist.ValueListItems.Add(NotifyDeliveryMethods.Print, Util._ControlText.GetLocalizedText("PrinterName"));
-            vlist.ValueListItems.Add(NotifyDeliveryMethods.Queue, Util._ControlText.GetLocalizedText("NotifyQueueQueue"));
-            vlist.ValueListItems.Add(NotifyDeliveryMethods.Larms, Util._ControlText.GetLocalizedText("NotifyQueueLarms"));
-            vlist.ValueListItems.Add(NotifyDeliveryMethods.Email, Util._ControlText.GetLocalizedText("GlobalCommonEmail"));
+            vlist.ValueListItems.Add(NotifyDeliveryMethods.PopUp, Util._ControlText.GetLocalizedText("PrinterName"));
+            vlist.ValueListItems.Add(NotifyDeliveryMethods.Memo, Util._ControlText.GetLocalizedText("NotifyQueueQueue"));
+            vlist.ValueListItems.Add(NotifyDeliveryMethods.SMS, Util._ControlText.GetLocalizedText("NotifyQueueLarms"));
+            vlist.ValueListItems.Add(NotifyDeliveryMethods.SMTP, Util._ControlText.GetLocalizedText("GlobalCommonEmail"));
             // DELIVERY shows the localized name of each delivery method instead of its stored
             // value.
             ugData.DisplayLayout.Bands[0].Columns["DELIVERY"].ValueList = ugData.DisplayLayout.ValueLists["NewStatus"];

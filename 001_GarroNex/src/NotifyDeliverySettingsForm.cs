@@ -918,10 +918,10 @@ namespace GarroNex
 			// hold lists with these keys, and Add would otherwise collide.
 			_FormGrid.DisplayLayout.ValueLists.Clear();
 			ValueList vlDeliveryMethod = _FormGrid.DisplayLayout.ValueLists.Add("DeliveryMethod");
-			vlDeliveryMethod.ValueListItems.Add(NotifyDeliveryMethods.Paging, Util._ControlText.GetLocalizedText(Localizables.enumNotifyDeliveryMethods[(int)NotifyDeliveryMethods.Paging]));
-			ValueListItem v1 = vlDeliveryMethod.ValueListItems.Add(NotifyDeliveryMethods.Email, Util._ControlText.GetLocalizedText(Localizables.enumNotifyDeliveryMethods[(int)NotifyDeliveryMethods.Email]));
-			ValueListItem v2 = vlDeliveryMethod.ValueListItems.Add(NotifyDeliveryMethods.FAX, Util._ControlText.GetLocalizedText(Localizables.enumNotifyDeliveryMethods[(int)NotifyDeliveryMethods.FAX]));
-			ValueListItem v3 = vlDeliveryMethod.ValueListItems.Add(NotifyDeliveryMethods.Mail, Util._ControlText.GetLocalizedText(Localizables.enumNotifyDeliveryMethods[(int)NotifyDeliveryMethods.Mail]));
+			vlDeliveryMethod.ValueListItems.Add(NotifyDeliveryMethods.SMS, Util._ControlText.GetLocalizedText("NotifyDeliveryMethods.SMS"));
+			ValueListItem v1 = vlDeliveryMethod.ValueListItems.Add(NotifyDeliveryMethods.SMTP, Util._ControlText.GetLocalizedText("NotifyDeliveryMethods.SMTP"));
+			ValueListItem v2 = vlDeliveryMethod.ValueListItems.Add(NotifyDeliveryMethods.PopUp, Util._ControlText.GetLocalizedText("NotifyDeliveryMethods.PopUp"));
+			ValueListItem v3 = vlDeliveryMethod.ValueListItems.Add(NotifyDeliveryMethods.Memo, Util._ControlText.GetLocalizedText("NotifyDeliveryMethods.Memo"));
 			_FormGrid.DisplayLayout.Bands[0].Columns["DeliveryMethod"].ValueList = _FormGrid.DisplayLayout.ValueLists["DeliveryMethod"];
 			// DropDownValidate limits the cell to the listed enum values.
 			_FormGrid.DisplayLayout.Bands[0].Columns["DeliveryMethod"].Style = Infragistics.Win.UltraWinGrid.ColumnStyle.DropDownValidate;
@@ -929,8 +929,8 @@ namespace GarroNex
 
 			
 			ValueList vlMessageFormat = _FormGrid.DisplayLayout.ValueLists.Add("MessageFormat");
-			ValueListItem v4 = vlMessageFormat.ValueListItems.Add(NotifyDeliveryMessageFormats.Plain, Util._ControlText.GetLocalizedText(Localizables.enumNotifyDeliveryMessageFormats[(int)NotifyDeliveryMessageFormats.Plain]));
-			ValueListItem v5 = vlMessageFormat.ValueListItems.Add(NotifyDeliveryMessageFormats.HTML, Util._ControlText.GetLocalizedText(Localizables.enumNotifyDeliveryMessageFormats[(int)NotifyDeliveryMessageFormats.HTML]));
+			ValueListItem v4 = vlMessageFormat.ValueListItems.Add(NotifyDeliveryMessageFormats.Brief, Util._ControlText.GetLocalizedText("NotifyDeliveryMessageFormats.Brief"));
+			ValueListItem v5 = vlMessageFormat.ValueListItems.Add(NotifyDeliveryMessageFormats.Full, Util._ControlText.GetLocalizedText("NotifyDeliveryMessageFormats.Full"));
 			_FormGrid.DisplayLayout.Bands[0].Columns["MessageFormat"].ValueList = _FormGrid.DisplayLayout.ValueLists["MessageFormat"];
 			_FormGrid.DisplayLayout.Bands[0].Columns["MessageFormat"].Style = Infragistics.Win.UltraWinGrid.ColumnStyle.DropDownValidate;
 			_FormGrid.DisplayLayout.Bands[0].Columns["MessageFormat"].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;			

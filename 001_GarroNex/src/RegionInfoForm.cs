@@ -1316,12 +1316,12 @@ namespace GarroNex
 			// NotSet comes first and uses the shared no-selection text, so a region without a
 			// quote notify status still shows a readable choice.
 			ECBXNotifyStatus.Items.Add(GARRATO.GarroNex.BLL.WorkorderQuoteStatusTypes.NotSet, Util.NoSelectionString);
-			ECBXNotifyStatus.Items.Add(GARRATO.GarroNex.BLL.WorkorderQuoteStatusTypes.Pending, Util._ControlText.GetLocalizedText("WORKORDERQUOTESTATUSLBLOWINGINQUOTE"));
-			ECBXNotifyStatus.Items.Add(GARRATO.GarroNex.BLL.WorkorderQuoteStatusTypes.Canceled, Util._ControlText.GetLocalizedText("WORKORDERQUOTESTATUSLBLCANCELED"));
-			ECBXNotifyStatus.Items.Add(GARRATO.GarroNex.BLL.WorkorderQuoteStatusTypes.Closed, Util._ControlText.GetLocalizedText("WORKORDERQUOTESTATUSLBLCLOSED"));
-			ECBXNotifyStatus.Items.Add(GARRATO.GarroNex.BLL.WorkorderQuoteStatusTypes.Created, Util._ControlText.GetLocalizedText("WORKORDERQUOTESTATUSLBLCREATED"));
-			ECBXNotifyStatus.Items.Add(GARRATO.GarroNex.BLL.WorkorderQuoteStatusTypes.Lost, Util._ControlText.GetLocalizedText("WORKORDERQUOTESTATUSLBLLOST"));
-			ECBXNotifyStatus.Items.Add(GARRATO.GarroNex.BLL.WorkorderQuoteStatusTypes.Won, Util._ControlText.GetLocalizedText("WORKORDERQUOTESTATUSLBLWON"));
+			ECBXNotifyStatus.Items.Add(GARRATO.GarroNex.BLL.WorkorderQuoteStatusTypes.InProgress, Util._ControlText.GetLocalizedText("WorkorderQuoteStatusTypes.Label.InProgress"));
+			ECBXNotifyStatus.Items.Add(GARRATO.GarroNex.BLL.WorkorderQuoteStatusTypes.NotAwarded2, Util._ControlText.GetLocalizedText("WorkorderQuoteStatusTypes.Label.NotAwarded2"));
+			ECBXNotifyStatus.Items.Add(GARRATO.GarroNex.BLL.WorkorderQuoteStatusTypes.Submitted, Util._ControlText.GetLocalizedText("WorkorderQuoteStatusTypes.Label.Submitted"));
+			ECBXNotifyStatus.Items.Add(GARRATO.GarroNex.BLL.WorkorderQuoteStatusTypes.New, Util._ControlText.GetLocalizedText("WorkorderQuoteStatusTypes.Label.New"));
+			ECBXNotifyStatus.Items.Add(GARRATO.GarroNex.BLL.WorkorderQuoteStatusTypes.NotAwarded, Util._ControlText.GetLocalizedText("WorkorderQuoteStatusTypes.Label.NotAwarded"));
+			ECBXNotifyStatus.Items.Add(GARRATO.GarroNex.BLL.WorkorderQuoteStatusTypes.Awarded, Util._ControlText.GetLocalizedText("WorkorderQuoteStatusTypes.Label.Awarded"));
 
 		}
 

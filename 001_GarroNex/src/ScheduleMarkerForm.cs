@@ -501,7 +501,7 @@ namespace GarroNex
 
 
             //Check basic rights and if all get out now
-            if (AyaBizUtils.Right(Thread.CurrentPrincipal.Identity.Name) < (int)SecurityLevelTypes.Read)
+            if (AyaBizUtils.Right("Object.ScheduleMarker") < (int)SecurityLevelTypes.ReadOnly)
             {
                 // Users below Read are turned away before FillCombo, which would otherwise
                 // dereference bRecord and load lists they may not be allowed to see.
@@ -564,7 +564,7 @@ namespace GarroNex
             {
                 // Read-only users never get the save prompt, because they have no controls with
                 // which to make edits.
-                if (AyaBizUtils.Right(Thread.CurrentPrincipal.Identity.Name) > (int)SecurityLevelTypes.Read)
+                if (AyaBizUtils.Right("Object.ScheduleMarker") > (int)SecurityLevelTypes.ReadOnly)
                 {
                     //The side effect here is if the object isn't valid etc
                     //then the user will be prompted and given the opportunity to
@@ -721,15 +721,15 @@ namespace GarroNex
         /// </summary>
         private void SetupForUserSecurityLevel()
         {
-            int right = AyaBizUtils.Right(Thread.CurrentPrincipal.Identity.Name);
+            int right = AyaBizUtils.Right("Object.ScheduleMarker");
 
             SecurityLevelTypes sLevel = (SecurityLevelTypes)right;
 
             // Any level below Update is treated as read only for editing and saving.
-            bool deny = (int)sLevel < (int)SecurityLevelTypes.Update;
+            bool deny = (int)sLevel < (int)SecurityLevelTypes.ReadWrite;
 
             //Delete button
-            toolBarsManager.Tools["CTDelete"].SharedProps.Visible = (right == (int)SecurityLevelTypes.AddOnly);
+            toolBarsManager.Tools["CTDelete"].SharedProps.Visible = (right == (int)SecurityLevelTypes.ReadWriteDelete);
             //Save and exit button
             toolBarsManager.Tools["CTSaveExit"].SharedProps.Visible = !deny;
             // Records that follow another object cannot spawn new or duplicate markers from this
@@ -1069,14 +1069,14 @@ namespace GarroNex
 
                 switch (t.RootObjectType)
                 {
-                    case RootObjectTypes.CompanyGlobalScheduleMarker:
+                    case RootObjectTypes.Global:
                         {
                             bRecord.ScheduleMarkerSourceType = ScheduleMarkerSourceTypes.Global;
                             break;
                         }
-                    case RootObjectTypes.Company:
+                    case RootObjectTypes.Region:
                         {
-                            bRecord.ScheduleMarkerSourceType = ScheduleMarkerSourceTypes.Company;
+                            bRecord.ScheduleMarkerSourceType = ScheduleMarkerSourceTypes.Regional;
                             break;
                         }
                     case RootObjectTypes.User:
@@ -1084,9 +1084,9 @@ namespace GarroNex
                             bRecord.ScheduleMarkerSourceType = ScheduleMarkerSourceTypes.User;
                             break;
                         }
-                    case RootObjectTypes.UserGroup:
+                    case RootObjectTypes.ScheduleableUserGroup:
                         {
-                            bRecord.ScheduleMarkerSourceType = ScheduleMarkerSourceTypes.UserGroup;
+                            bRecord.ScheduleMarkerSourceType = ScheduleMarkerSourceTypes.ScheduleableUserGroup;
                             break;
                         }
                     case RootObjectTypes.DispatchZone:
@@ -1115,7 +1115,7 @@ namespace GarroNex
             {
                 // The global entry and the company entries are offered only for markers that do
                 // not follow another record.
-                sourceObjectComboBox.Items.Add(new TypeAndID(RootObjectTypes.CompanyGlobalScheduleMarker, ScheduleMarker.ScheduleMarkerGlobalSourceID), Util._ControlText.GetLocalizedText("CTGlobal"));
+                sourceObjectComboBox.Items.Add(new TypeAndID(RootObjectTypes.Global, ScheduleMarker.ScheduleMarkerGlobalSourceID), Util._ControlText.GetLocalizedText("CTGlobal"));
 
                 //Fill with company marker list first
                 GenericNVList gnv = GenericNVList.GetList("CompanyProperty", "Name", "LocalizationID", true, false, true);
@@ -1123,7 +1123,7 @@ namespace GarroNex
                 {
                     // The list keys are GUID strings. A key that cannot be parsed as a GUID throws
                     // here and aborts form loading.
-                    sourceObjectComboBox.Items.Add(new TypeAndID(RootObjectTypes.Company, new Guid(((System.Collections.DictionaryEntry)gnv.BindableList[i]).Key.ToString())), Util._ControlText.GetLocalizedText("CTCompany") + ": " + ((System.Collections.DictionaryEntry)gnv.BindableList[i]).Value.ToString());
+                    sourceObjectComboBox.Items.Add(new TypeAndID(RootObjectTypes.Region, new Guid(((System.Collections.DictionaryEntry)gnv.BindableList[i]).Key.ToString())), Util._ControlText.GetLocalizedText("CTCompany") + ": " + ((System.Collections.DictionaryEntry)gnv.BindableList[i]).Value.ToString());
                 }
             }
 
@@ -1194,11 +1194,11 @@ namespace GarroNex
                 {
                     if (ug.Active)
                     {
-                        sourceObjectComboBox.Items.Add(new TypeAndID(RootObjectTypes.UserGroup, ug.ID), Util._ControlText.GetLocalizedText("CTScheduleableUserGroup") + ": " + ug.Name);
+                        sourceObjectComboBox.Items.Add(new TypeAndID(RootObjectTypes.ScheduleableUserGroup, ug.ID), Util._ControlText.GetLocalizedText("CTScheduleableUserGroup") + ": " + ug.Name);
                     }
                 }
                 //if it's not in the enabled list then add it in grayed mode so it's available to be saved (never remove from the currently assigned
-                if (this.bRecord.ScheduleMarkerSourceType == ScheduleMarkerSourceTypes.UserGroup)
+                if (this.bRecord.ScheduleMarkerSourceType == ScheduleMarkerSourceTypes.ScheduleableUserGroup)
                 {
                     foreach (ScheduleableUserGroupPickList.ScheduleableUserGroupPickListInfo ug in ugpl)
                     {
@@ -1207,7 +1207,7 @@ namespace GarroNex
                             if (!ug.Active)
                             {
                                 //but if it's selected and it's inactive add it as a disabled item
-                                ValueListItem vli = sourceObjectComboBox.Items.Add(new TypeAndID(RootObjectTypes.UserGroup, ug.ID), Util._ControlText.GetLocalizedText("CTScheduleableUserGroup") + ": " + ug.Name);
+                                ValueListItem vli = sourceObjectComboBox.Items.Add(new TypeAndID(RootObjectTypes.ScheduleableUserGroup, ug.ID), Util._ControlText.GetLocalizedText("CTScheduleableUserGroup") + ": " + ug.Name);
                                 vli.Appearance.ForeColor = SystemColors.GrayText;
                             }
                             break;

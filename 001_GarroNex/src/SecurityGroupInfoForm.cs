@@ -762,9 +762,9 @@ namespace GarroNex
             Infragistics.Win.ValueList vlTemp = UltraGrid1.DisplayLayout.ValueLists.Add(@"System Right Level");
 
             vlTemp.ValueListItems.Add(SecurityLevelTypes.NoAccess, Util._ControlText.GetLocalizedText(@"No Access"));
-            vlTemp.ValueListItems.Add(SecurityLevelTypes.View, Util._ControlText.GetLocalizedText(@"View Only"));
-            vlTemp.ValueListItems.Add(SecurityLevelTypes.Edit, Util._ControlText.GetLocalizedText(@"Edit"));
-            vlTemp.ValueListItems.Add(SecurityLevelTypes.FullAccess, Util._ControlText.GetLocalizedText(@"Full Access"));
+            vlTemp.ValueListItems.Add(SecurityLevelTypes.ReadOnly, Util._ControlText.GetLocalizedText(@"View Only"));
+            vlTemp.ValueListItems.Add(SecurityLevelTypes.ReadWrite, Util._ControlText.GetLocalizedText(@"Edit"));
+            vlTemp.ValueListItems.Add(SecurityLevelTypes.ReadWriteDelete, Util._ControlText.GetLocalizedText(@"Full Access"));
 
             UltraGrid1.DisplayLayout.Bands[0].Columns["SecurityLevel"].ValueList = UltraGrid1.DisplayLayout.ValueLists[@"System Right Level"];
             UltraGrid1.DisplayLayout.Bands[0].Columns["SecurityLevel"].Style = Infragistics.Win.UltraWinGrid.ColumnStyle.DropDownValidate;
@@ -792,9 +792,9 @@ namespace GarroNex
 			cb.ValueList.ValueListItems.Clear();
 
 			cb.ValueList.ValueListItems.Add(SecurityLevelTypes.NoAccess, Util._ControlText.GetLocalizedText(@"No Access"));
-			cb.ValueList.ValueListItems.Add(SecurityLevelTypes.View, Util._ControlText.GetLocalizedText(@"View Only"));
-			cb.ValueList.ValueListItems.Add(SecurityLevelTypes.Edit, Util._ControlText.GetLocalizedText(@"Edit"));
-			cb.ValueList.ValueListItems.Add(SecurityLevelTypes.FullAccess, Util._ControlText.GetLocalizedText(@"Full Access"));
+			cb.ValueList.ValueListItems.Add(SecurityLevelTypes.ReadOnly, Util._ControlText.GetLocalizedText(@"View Only"));
+			cb.ValueList.ValueListItems.Add(SecurityLevelTypes.ReadWrite, Util._ControlText.GetLocalizedText(@"Edit"));
+			cb.ValueList.ValueListItems.Add(SecurityLevelTypes.ReadWriteDelete, Util._ControlText.GetLocalizedText(@"Full Access"));
 
 			cb.SelectedIndex = 0;
 		}

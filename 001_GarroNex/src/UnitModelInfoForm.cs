@@ -1265,7 +1265,7 @@ namespace GarroNex
         /// <param name="e"></param>
         private void btnVendor_Click(object sender, System.EventArgs e)
         {
-            VendorInfoForm vIF = new VendorInfoForm(VendorTypes.Regular);
+            VendorInfoForm vIF = new VendorInfoForm(VendorTypes.Manufacturer);
             // The null test must come first, because unboxing a null Value to Guid would throw.
             if (uCmbVendor.Value != null && (Guid)uCmbVendor.Value != Guid.Empty)
             {

@@ -935,7 +935,7 @@ namespace GarroNex
 
 			// Levels are compared by order: anything below ReadOnly closes the form before any
 			// binding touches _Vendor.
-			if (AyaBizUtils.Right(Globals.sVendors) < SecurityLevels.ReadOnly)
+			if (AyaBizUtils.Right("Object.Vendor") < (int)SecurityLevelTypes.ReadOnly)
 			{
 				MessageBox.Show(string.Format(Util._ControlText.GetLocalizedText("Sorry you do not have the required privilege to access $1"), Util._ControlText.GetLocalizedText("Vendors")));
 				this.Close();
@@ -957,7 +957,7 @@ namespace GarroNex
 			SetViewMode();
 
 			Cursor.Current = Cursors.Default;
-			if (AyaBizUtils.Right(Globals.sReports) < SecurityLevels.ReadOnly)
+			if (AyaBizUtils.Right("Object.Report") < (int)SecurityLevelTypes.ReadOnly)
 			{
 				ultraToolbarsManager2.Tools["toolReportsMenu_Stacked"].SharedProps.Visible = false;	//hide report tool no access
 			}
@@ -968,7 +968,7 @@ namespace GarroNex
 			}
 			// The saved layout is restored after localization and menu setup so it applies to the
 			// final set of tools.
-			new FormStateStore(this).Restore(FormStateStore.StateKind.Layout);
+			Util.LoadFormCustomization("VendorInfoForm.Layout", this, ultraToolbarsManager2, false);
 			Application.Idle += new EventHandler(CheckSettingsAndUpdateDataIdleHandler);
 			this.Visible = true;
 		}
@@ -1238,8 +1238,8 @@ namespace GarroNex
 			// designmode is true only at FullEdit, which is the one level that shows Delete and
 			// allows row deletion in the custom fields grid. readOnly covers every level below
 			// ReadWrite.
-			bool designmode = (AyaBizUtils.Right(Globals.sVendors) == SecurityLevels.FullEdit);
-			bool readOnly = (AyaBizUtils.Right(Globals.sVendors) < SecurityLevels.ReadWrite);
+			bool designmode = (AyaBizUtils.Right("Object.Vendor") == (int)SecurityLevelTypes.ReadWriteDelete);
+			bool readOnly = (AyaBizUtils.Right("Object.Vendor") < (int)SecurityLevelTypes.ReadWrite);
 
 			ultraToolbarsManager2.Tools["toolDelete"].SharedProps.Visible = designmode;
 			if (designmode)
@@ -1255,7 +1255,7 @@ namespace GarroNex
 			ultraToolbarsManager2.Tools["toolSaveAndNew"].SharedProps.Visible = !readOnly;
 			ultraToolbarsManager2.Tools["toolSave"].SharedProps.Visible = !readOnly;
 			ultraToolbarsManager2.Tools["toolClose"].SharedProps.Visible = false;
-			ultraToolbarsManager2.Tools["toolFollowUp"].SharedProps.Visible = (AyaBizUtils.Right(Globals.FollowUp) > SecurityLevels.None);
+			ultraToolbarsManager2.Tools["toolFollowUp"].SharedProps.Visible = (AyaBizUtils.Right("Object.ScheduleMarker") > (int)SecurityLevelTypes.NoAccess);
 			ultraToolbarsManager2.Tools["toolWiki"].SharedProps.Visible = _Vendor.CanWiki;
             // This line and the next give a visible sign of newly attached documents. Change is
             // measured by Docs.Count against _taggedDocsLastCount.
@@ -1300,7 +1300,7 @@ namespace GarroNex
 			_Vendor.GetBrokenRulesCollection().ListChanged += new System.ComponentModel.ListChangedEventHandler(OnBrokenRuleListChanged);
 
 			//set default for new object
-			if (_Vendor.VendorType == VendorTypes.Unknown)
+			if (_Vendor.VendorType == VendorTypes.All)
 				_Vendor.VendorType = _VendorTypesToOffer;
 
 
@@ -1542,38 +1542,38 @@ namespace GarroNex
 
 			switch (_VendorTypesToOffer)
 			{
-				case VendorTypes.Unknown:
+				case VendorTypes.All:
 					{
-						cboType.Items.Add(VendorTypes.Supplier, Util._ControlText.GetLocalizedText("Supplier"));
-						cboType.Items.Add(VendorTypes.Dealer, Util._ControlText.GetLocalizedText("Dealer"));
-						cboType.Items.Add(VendorTypes.Manufacturer, Util._ControlText.GetLocalizedText("Manufacturer"));
-						cboType.Items.Add(VendorTypes.Sales, Util._ControlText.GetLocalizedText("Sales"));
-						cboType.Items.Add(VendorTypes.Other, Util._ControlText.GetLocalizedText("Other"));
+						cboType.Items.Add(VendorTypes.Wholesaler, Util._ControlText.GetLocalizedText("Vendor.Label.VendorType.Wholesaler"));
+						cboType.Items.Add(VendorTypes.Shipper, Util._ControlText.GetLocalizedText("Vendor.Label.VendorType.Shipper"));
+						cboType.Items.Add(VendorTypes.Manufacturer, Util._ControlText.GetLocalizedText("Vendor.Label.VendorType.Manufacturer"));
+						cboType.Items.Add(VendorTypes.ThirdPartyRepair, Util._ControlText.GetLocalizedText("Vendor.Label.VendorType.ThirdPartyRepair"));
+						cboType.Items.Add(VendorTypes.SubContractor, Util._ControlText.GetLocalizedText("Vendor.Label.VendorType.SubContractor"));
 						break;
 					}
-				case VendorTypes.Supplier:
+				case VendorTypes.Wholesaler:
 					{
-						cboType.Items.Add(VendorTypes.Supplier, Util._ControlText.GetLocalizedText("Supplier"));
+						cboType.Items.Add(VendorTypes.Wholesaler, Util._ControlText.GetLocalizedText("Vendor.Label.VendorType.Wholesaler"));
 						break;
 					}
-				case VendorTypes.Dealer:
+				case VendorTypes.Shipper:
 					{
-						cboType.Items.Add(VendorTypes.Dealer, Util._ControlText.GetLocalizedText("Dealer"));
+						cboType.Items.Add(VendorTypes.Shipper, Util._ControlText.GetLocalizedText("Vendor.Label.VendorType.Shipper"));
 						break;
 					}
 				case VendorTypes.Manufacturer:
 					{
-						cboType.Items.Add(VendorTypes.Manufacturer, Util._ControlText.GetLocalizedText("Manufacturer"));
+						cboType.Items.Add(VendorTypes.Manufacturer, Util._ControlText.GetLocalizedText("Vendor.Label.VendorType.Manufacturer"));
 						break;
 					}
-				case VendorTypes.Sales:
+				case VendorTypes.ThirdPartyRepair:
 					{
-						cboType.Items.Add(VendorTypes.Sales, Util._ControlText.GetLocalizedText("Sales"));
+						cboType.Items.Add(VendorTypes.ThirdPartyRepair, Util._ControlText.GetLocalizedText("Vendor.Label.VendorType.ThirdPartyRepair"));
 						break;
 					}
-				case VendorTypes.Other:
+				case VendorTypes.SubContractor:
 					{
-						cboType.Items.Add(VendorTypes.Other, Util._ControlText.GetLocalizedText("Other"));
+						cboType.Items.Add(VendorTypes.SubContractor, Util._ControlText.GetLocalizedText("Vendor.Label.VendorType.SubContractor"));
 						break;
 					}
 
@@ -1632,7 +1632,7 @@ namespace GarroNex
 			{
 				_Vendor = Vendor.NewItem();
 				//set default for new object
-				if (_VendorTypesToOffer != VendorTypes.Unknown)
+				if (_VendorTypesToOffer != VendorTypes.All)
 				{
 					_Vendor.VendorType = _VendorTypesToOffer;
 				}
@@ -1652,7 +1652,7 @@ namespace GarroNex
 		{
 			// Whichever address is currently shown is edited, and the other one is passed as the
 			// copy target. The third argument makes the dialog read-only below ReadWrite.
-			AddressForm a = new AddressForm(txtGoToAddress.Visible, false, AyaBizUtils.Right(Globals.sVendors) < SecurityLevels.ReadWrite);
+			AddressForm a = new AddressForm(txtGoToAddress.Visible, false, AyaBizUtils.Right("Object.Vendor") < (int)SecurityLevelTypes.ReadWrite);
 			if (txtGoToAddress.Visible)
 			{
 				a.AddressToEdit = _Vendor.GoToAddress;

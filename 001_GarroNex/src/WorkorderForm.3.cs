@@ -54,7 +54,7 @@ namespace GarroNex
         {
 		    // Preventive maintenance orders open where they are, with no item or sub-item
 		    // selected.
-		    if (cdk == GARRATO.GarroNex.BLL.RootObjectTypes.Preventivemaintenance)
+		    if (cdk == GARRATO.GarroNex.BLL.RootObjectTypes.WorkorderPreventiveMaintenance)
 		    	return;
 
 		    bool found = false;
@@ -80,7 +80,7 @@ namespace GarroNex
 		    // is left with no active row.
 		    switch (cdk)
 		    {
-		      case RootObjectTypes.Part:
+		      case RootObjectTypes.WorkorderItemLabor:
 		        SetPanelVisible(bwg);
 		        byr.Focus();
 		        found = false;
@@ -122,7 +122,7 @@ namespace GarroNex
 		        byz.Rows[0].Activate();
 		        break;
 
-		      case RootObjectTypes.PartRequest:
+		      case RootObjectTypes.WorkorderItemLoan:
 			    SetPanelVisible(cau);
 			    cav.Focus();
 			    found = false;
@@ -143,7 +143,7 @@ namespace GarroNex
 		        cav.Rows[0].Activate();
 		        break;
 
-		      case RootObjectTypes.Message:
+		      case RootObjectTypes.WorkorderItemPart:
 		        // Messages run HB before the page is shown. The other cases do not.
 		        HB();
 		        SetPanelVisible(bwh);
@@ -166,7 +166,7 @@ namespace GarroNex
 		        byy.Rows[0].Activate();
 		        break;
 
-		      case RootObjectTypes.OutsideService:
+		      case RootObjectTypes.WorkorderItemMiscExpense:
 		        SetPanelVisible(aPanel1);
 		        ultraGrid1.Focus();
 		        found = false;
@@ -300,9 +300,9 @@ namespace GarroNex
             // Public, external and API users are never offered. An inactive user is skipped unless
             // that user is the quote's current preparer, so an existing quote keeps showing who
             // prepared it.
-            if (item.Type == UserTypes.PublicUser ||
-              item.Type == UserTypes.ExternalUser ||
-              item.Type == UserTypes.API ||
+            if (item.Type == UserTypes.Client ||
+              item.Type == UserTypes.HeadOffice ||
+              item.Type == UserTypes.Client ||
               (item.Active == false && item.ID!=workorder.WorkorderQuote.PreparedByID))
               continue;
             Infragistics.Win.ValueListItem nli = byq.Items.Add(item.ID, item.Name);
@@ -321,13 +321,13 @@ namespace GarroNex
             Util.FillGZComboBoxWithNameIDList(global::A.W.A(9116), cbx, true, workorder.RegionID, true);
           switch (workorder.WorkorderType)
           {
-            case WorkorderTypes.Unscheduled:
-            case WorkorderTypes.WorkorderTemplate:
+            case WorkorderTypes.Service:
+            case WorkorderTypes.TemplateService:
               Util.FillGZComboBoxWithNameIDList(global::A.W.A(36327), bxi, true, workorder.WorkorderService.WorkorderStatusID, false);
               break;
 
-            case WorkorderTypes.Preventivemaintenance:
-            case WorkorderTypes.PreventivemaintenanceTemplate:
+            case WorkorderTypes.PreventiveMaintenance:
+            case WorkorderTypes.TemplatePreventiveMaintenance:
               Util.FillGZComboBoxWithNameIDList(global::A.W.A(36327), cbm, true, workorder.WorkorderPreventiveMaintenance.WorkorderStatusID, false);
               // These unit lists are built with Add each time, so calling this twice would list
               // every unit twice. cbb has no Hours entry, while cbe has one.
@@ -340,18 +340,18 @@ namespace GarroNex
               cbe.Items.Add(AyaUnitsOfTime.Weeks, Util._ControlText.GetLocalizedText(global::A.W.A(92845)));
               Infragistics.Win.ValueListItem iMonths = cbe.Items.Add(AyaUnitsOfTime.Months, Util._ControlText.GetLocalizedText(global::A.W.A(92890)));
               Infragistics.Win.ValueListItem iyears = cbe.Items.Add(AyaUnitsOfTime.Years, Util._ControlText.GetLocalizedText(global::A.W.A(92939)));
-              Infragistics.Win.ValueListItem iSun = cbh.Items.Add(AyaDayOfWeek.Sun, Util._ControlText.GetLocalizedText(global::A.W.A(92402)));
-              Infragistics.Win.ValueListItem Imon = cbh.Items.Add(AyaDayOfWeek.Mon, Util._ControlText.GetLocalizedText(global::A.W.A(92435)));
-              Infragistics.Win.ValueListItem iTue = cbh.Items.Add(AyaDayOfWeek.Tue, Util._ControlText.GetLocalizedText(global::A.W.A(92474)));
-              Infragistics.Win.ValueListItem iWed = cbh.Items.Add(AyaDayOfWeek.Wed, Util._ControlText.GetLocalizedText(global::A.W.A(92515)));
-              Infragistics.Win.ValueListItem iThur = cbh.Items.Add(AyaDayOfWeek.Thur, Util._ControlText.GetLocalizedText(global::A.W.A(92560)));
-              Infragistics.Win.ValueListItem iFri = cbh.Items.Add(AyaDayOfWeek.Fri, Util._ControlText.GetLocalizedText(global::A.W.A(92603)));
-              Infragistics.Win.ValueListItem iSat = cbh.Items.Add(AyaDayOfWeek.Sat, Util._ControlText.GetLocalizedText(global::A.W.A(92642)));
-              Infragistics.Win.ValueListItem iMNth = cbh.Items.Add(AyaDayOfWeek.Mnth, Util._ControlText.GetLocalizedText(global::A.W.A(92685)));
+              Infragistics.Win.ValueListItem iSun = cbh.Items.Add(AyaDayOfWeek.Sunday, Util._ControlText.GetLocalizedText(global::A.W.A(92402)));
+              Infragistics.Win.ValueListItem Imon = cbh.Items.Add(AyaDayOfWeek.Monday, Util._ControlText.GetLocalizedText(global::A.W.A(92435)));
+              Infragistics.Win.ValueListItem iTue = cbh.Items.Add(AyaDayOfWeek.Tuesday, Util._ControlText.GetLocalizedText(global::A.W.A(92474)));
+              Infragistics.Win.ValueListItem iWed = cbh.Items.Add(AyaDayOfWeek.Wednesday, Util._ControlText.GetLocalizedText(global::A.W.A(92515)));
+              Infragistics.Win.ValueListItem iThur = cbh.Items.Add(AyaDayOfWeek.Thursday, Util._ControlText.GetLocalizedText(global::A.W.A(92560)));
+              Infragistics.Win.ValueListItem iFri = cbh.Items.Add(AyaDayOfWeek.Friday, Util._ControlText.GetLocalizedText(global::A.W.A(92603)));
+              Infragistics.Win.ValueListItem iSat = cbh.Items.Add(AyaDayOfWeek.Saturday, Util._ControlText.GetLocalizedText(global::A.W.A(92642)));
+              Infragistics.Win.ValueListItem iMNth = cbh.Items.Add(AyaDayOfWeek.AnyDayOfWeek, Util._ControlText.GetLocalizedText(global::A.W.A(92685)));
               break;
 
             case WorkorderTypes.Quote:
-            case WorkorderTypes.QuoteTemplate:
+            case WorkorderTypes.TemplateQuote:
               if (workorder.WorkorderQuote.PreparedByID != System.Guid.Empty)
               {
                 // This looks up the preparer's name in ccz by the ID's string form, so it expects
@@ -364,12 +364,12 @@ namespace GarroNex
               
               // Quote statuses are added in a fixed order and the enum value is stored as each
               // item's data value.
-              Infragistics.Win.ValueListItem iWaiting = caw.Items.Add(WorkorderQuoteStatusTypes.Awaiting, Util._ControlText.GetLocalizedText(global::A.W.A(95065)));
-              caw.Items.Add(WorkorderQuoteStatusTypes.Converted, Util._ControlText.GetLocalizedText(global::A.W.A(95144)));
-              Infragistics.Win.ValueListItem iWon = caw.Items.Add(WorkorderQuoteStatusTypes.Won, Util._ControlText.GetLocalizedText(global::A.W.A(95229)));
-              Infragistics.Win.ValueListItem iLost = caw.Items.Add(WorkorderQuoteStatusTypes.Lost, Util._ControlText.GetLocalizedText(global::A.W.A(95314)));
-              Infragistics.Win.ValueListItem iPending = caw.Items.Add(WorkorderQuoteStatusTypes.Pending, Util._ControlText.GetLocalizedText(global::A.W.A(95397)));
-              Infragistics.Win.ValueListItem iExpired = caw.Items.Add(WorkorderQuoteStatusTypes.Expired, Util._ControlText.GetLocalizedText(global::A.W.A(95468)));
+              Infragistics.Win.ValueListItem iWaiting = caw.Items.Add(WorkorderQuoteStatusTypes.Submitted, Util._ControlText.GetLocalizedText(global::A.W.A(95065)));
+              caw.Items.Add(WorkorderQuoteStatusTypes.New, Util._ControlText.GetLocalizedText(global::A.W.A(95144)));
+              Infragistics.Win.ValueListItem iWon = caw.Items.Add(WorkorderQuoteStatusTypes.Awarded, Util._ControlText.GetLocalizedText(global::A.W.A(95229)));
+              Infragistics.Win.ValueListItem iLost = caw.Items.Add(WorkorderQuoteStatusTypes.NotAwarded, Util._ControlText.GetLocalizedText(global::A.W.A(95314)));
+              Infragistics.Win.ValueListItem iPending = caw.Items.Add(WorkorderQuoteStatusTypes.InProgress, Util._ControlText.GetLocalizedText(global::A.W.A(95397)));
+              Infragistics.Win.ValueListItem iExpired = caw.Items.Add(WorkorderQuoteStatusTypes.NotAwarded2, Util._ControlText.GetLocalizedText(global::A.W.A(95468)));
               break;
           }
         }

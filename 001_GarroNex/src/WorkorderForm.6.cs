@@ -384,10 +384,10 @@ namespace GarroNex
                                             // If the user declines the request, quantity drops to
                                             // zero so the row adds nothing to totals. Accepting
                                             // moves one unit of this row's item to a request.
-                                            if (ConfirmPartRequest(new decimal(0), new decimal(1)))
+                                            if (ShowOverCommitmentWarning(new decimal(0), new decimal(1)))
                                             {
                                                 currentWorkorderItem.MovePartToRequest((Guid)e.Cell.Row.Cells[GarroNex.Util.A.L("F0F5E881E77C03CA4041B046")].Value, 1);
-                                                RefreshPartRequests();
+                                                ShowHidePartRequestGrid();
                                             }
                                             else
                                             {
@@ -397,10 +397,10 @@ namespace GarroNex
                                     }
                                     catch
                                     {
-                                        if (ConfirmPartRequest(new decimal(0), new decimal(1)))
+                                        if (ShowOverCommitmentWarning(new decimal(0), new decimal(1)))
                                         {
                                             currentWorkorderItem.MovePartToRequest((Guid)e.Cell.Row.Cells[GarroNex.Util.A.L("F0F5E881E77C03CA4041B046")].Value, 1);
-                                            RefreshPartRequests();
+                                            ShowHidePartRequestGrid();
                                         }
                                         else
                                         {

@@ -311,7 +311,7 @@ namespace GarroNex
 			{
 				// Only selectable service rates are offered; travel and other rate types are left
 				// out.
-				if (info.Selectable && info.RateType==RateTypes.Services)
+				if (info.Selectable && info.RateType==RateTypes.Service)
 					valueList2.ValueListItems.Add(info.ID, info.Name);
 			}
             valueList2.SortStyle = Infragistics.Win.ValueListSortStyle.Ascending;

@@ -90,7 +90,7 @@ namespace GarroNex
 
                             break;
                         }
-                    case WorkorderTypes.PM:
+                    case WorkorderTypes.PreventiveMaintenance:
                         {
                             if (Util.ReportHandleToolClickIsSummary(e.Tool))
                             {
@@ -329,7 +329,7 @@ namespace GarroNex
 
                     // Rebinds rate pickers to the reloaded list only when the rates editor reports
                     // changes.
-                    GB();
+                    FillRateValueList();
                 }
             }
             else if (key == global::A.W.A(31739))
@@ -356,7 +356,7 @@ namespace GarroNex
                 DialogResult dr = f.ShowDialog();
                 if (f.ChangesMade)
                 {
-                    EB();
+                    FillServiceStatusList();
                 }
             }
             else if (key == global::A.W.A(31861))
@@ -466,10 +466,10 @@ namespace GarroNex
 
                 // These three fields say which record to open next: a Labor entry under the
                 // current item, with the new ID. I() then acts on them.
-                cdk = RootObjectTypes.Labor;
+                cdk = RootObjectTypes.WorkorderItemLabor;
                 cdl = currentWorkorderItem.ID;
                 cdm = newid;
-                I();
+                GoToStartLocation();
             }
             else if (key == global::A.W.A(4855))
             {//New Follow Up

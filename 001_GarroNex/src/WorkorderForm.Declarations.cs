@@ -176,7 +176,7 @@ namespace GarroNex
 
         #region Form state
         private TypeAndID cch;                               // bankable object the work order resolves to
-        private ToolTip toolTip1 = new ToolTip();                 // broken-rules tooltip of the grids
+        private ToolTip toolTip1 = new ToolTip();            // broken-rules tooltip of the grids
         private bool ccj;                                    // closing without the save prompt
         private bool ccl;
         private bool ccm;                                    // bindings done
@@ -200,12 +200,12 @@ namespace GarroNex
         private List<Guid> cdg;                              // warehouses the user may use
         private System.Windows.Forms.Panel cdh;
         private bool cdi;                                    // blocks re-entry of the checkbox handlers
-        private WorkorderItem currentWorkorderItem;                           // the work order item being edited
+        private WorkorderItem currentWorkorderItem;          // the work order item being edited
         private RootObjectTypes cdk = RootObjectTypes.Workorder;
         private Guid cdl = Guid.Empty;
         private Guid cdm = Guid.Empty;
-        private Workorder workorder;                               // the work order being edited
-        private bool m_ChangesMade;                                    // changes made
+        private Workorder workorder;                         // the work order being edited
+        private bool m_ChangesMade;                          // changes made
         private bool cdt;                                    // layout of each grid done once
         private string cdu;                                  // bank balance tooltip
         private bool cdv;
@@ -214,7 +214,7 @@ namespace GarroNex
         private bool cdy;
         private bool m_expensesLayoutCompleted;
         private bool m_tasksLayoutCompleted;
-        private string tbChecklistToolbarTarget = "";                             // key of the visible context toolbar
+        private string tbChecklistToolbarTarget = "";        // key of the visible context toolbar
         private bool cec;
         private bool m_hasAssignedCustomFields;              // the custom fields grid has fields to show
         private bool ced;

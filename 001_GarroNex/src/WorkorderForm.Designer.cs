@@ -1508,7 +1508,7 @@ namespace GarroNex
             this.ultraGrid1.Text = global::A.W.A(59109);
             this.ultraGrid1.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.UltraGrid1_InitializeLayout);
             this.ultraGrid1.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this.ultraGrid1_InitializeRow);
-            this.ultraGrid1.AfterRowsDeleted += new System.EventHandler(this.NB);
+            this.ultraGrid1.AfterRowsDeleted += new System.EventHandler(this.txtOverall_TextChanged);
             this.ultraGrid1.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.ultraGrid1_ClickCellButton);
             this.ultraGrid1.BeforeAutoSizeEdit += new Infragistics.Win.UltraWinGrid.CancelableAutoSizeEditEventHandler(this.ultraGrid3_EditorResizing);
             this.ultraGrid1.BeforeRowInsert += new Infragistics.Win.UltraWinGrid.BeforeRowInsertEventHandler(this.ultraGrid1_BeforeRowInsert);
@@ -1884,7 +1884,7 @@ namespace GarroNex
             this.tasksugrid.Text = global::A.W.A(179081);
             this.tasksugrid.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.tasksugrid_InitializeLayout);
             this.tasksugrid.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this.tasksugrid_InitializeRow);
-            this.tasksugrid.AfterRowsDeleted += new System.EventHandler(this.OB);
+            this.tasksugrid.AfterRowsDeleted += new System.EventHandler(this.txtTaskOverall_TextChanged);
             this.tasksugrid.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.tasksugrid_ClickCellButton);
             this.tasksugrid.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this.E_MouseEnterElement);
             // 
@@ -1950,7 +1950,7 @@ namespace GarroNex
             this.byw.AfterCellUpdate += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.E);
             this.byw.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.byw_InitializeLayout);
             this.byw.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this.byw_InitializeRow);
-            this.byw.AfterRowsDeleted += new System.EventHandler(this.JB);
+            this.byw.AfterRowsDeleted += new System.EventHandler(this.OnDataChanged);
             this.byw.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.byw_ClickCellButton);
             this.byw.BeforeAutoSizeEdit += new Infragistics.Win.UltraWinGrid.CancelableAutoSizeEditEventHandler(this.byw_BeforeAutoSizeEdit);
             this.byw.BeforeRowInsert += new Infragistics.Win.UltraWinGrid.BeforeRowInsertEventHandler(this.travelGrid_BeforeRowInsert);

@@ -7,9 +7,10 @@ namespace GarroNex
 {
     // Members the work order form's files call and no file holds: the record action (save,
     // delete, prompt) that its toolbar, check boxes and closing run (after the sibling
-    // WorkorderFormLite's RecordUpdate), the detail panel switch and its column of panel
-    // buttons, and the colouring of hideable controls. Each panel button carries the same
-    // hidden caption as the grid of the panel it shows, which is how they are paired here.
+    // WorkorderFormLite's RecordUpdate), the column of buttons that switch the detail panel
+    // (through SetPanelVisible of WorkorderForm.2.cs) and the colouring of hideable controls.
+    // Each panel button carries the same hidden caption as the grid of the panel it shows,
+    // which is how they are paired here.
     public partial class WorkorderForm : System.Windows.Forms.Form
     {
         private Panel pnlCurrentPanel;
@@ -121,24 +122,6 @@ namespace GarroNex
         {
             if (WorkorderUpdated != null)
                 WorkorderUpdated(this, EventArgs.Empty);
-        }
-
-        /// <summary>Shows one detail panel in the detail area in place of the one shown before.</summary>
-        private void SetPanelVisible(Panel p)
-        {
-            if (p == null || p == pnlCurrentPanel)
-                return;
-            // A context toolbar belongs to the panel it was shown for.
-            if (tbChecklistToolbarTarget != "")
-            {
-                utmGarroNex.Toolbars[tbChecklistToolbarTarget].Visible = false;
-                tbChecklistToolbarTarget = "";
-            }
-            if (pnlCurrentPanel != null)
-                pnlCurrentPanel.Visible = false;
-            p.Dock = DockStyle.Fill;
-            p.Visible = true;
-            pnlCurrentPanel = p;
         }
 
         private void LaborPanelButton_Click(object sender, EventArgs e) { SetPanelVisible(bwg); }

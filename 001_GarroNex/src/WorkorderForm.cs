@@ -40,7 +40,7 @@ namespace GarroNex
 			}
 
 			//As is the case with all forma we close if user has no rights
-			if ((int)workorder.Rights < (int)SecurityLevelTypes.ModifyOn)
+			if ((int)workorder.Rights < (int)SecurityLevelTypes.ReadOnly)
 			{
 				DialogResult dr = MessageBox.Show(string.Format(Util._ControlText.GetLocalizedText("AUserRightsAddNoModifyAccess"), Util._ControlText.GetLocalizedText("Workorder")));
 				Close();
@@ -143,7 +143,7 @@ namespace GarroNex
 			//Grid autocollapse
 			FormGridAutoCollapse();
 
-			I();
+			GoToStartLocation();
 
 			// The resize is run by hand once the form is visible so that panel heights are set for
 			// the first layout.

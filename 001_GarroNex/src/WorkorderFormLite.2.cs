@@ -18,7 +18,7 @@ namespace GarroNex
 	public partial class WorkorderFormLite : Form
 	{
 		/// <summary>
-		/// Custom accessors keep the handlers in the ph delegate field. Combine and Remove with a
+		/// Custom accessors keep the handlers in the workorderUpdated delegate field. Combine and Remove with a
 		/// null delegate are harmless, so adding the first handler or removing one that was never
 		/// added does not throw.
 		/// </summary>
@@ -26,11 +26,11 @@ namespace GarroNex
 		{
 			add
 			{
-				this.ph = (WorkorderUpdated)Delegate.Combine(this.ph, value);
+				this.workorderUpdated = (WorkorderUpdated)Delegate.Combine(this.workorderUpdated, value);
 			}
 			remove
 			{
-				this.ph = (WorkorderUpdated)Delegate.Remove(this.ph, value);
+				this.workorderUpdated = (WorkorderUpdated)Delegate.Remove(this.workorderUpdated, value);
 			}
 		}
 		/// <summary>
@@ -40,11 +40,11 @@ namespace GarroNex
 		{
 			set
 			{
-				qf = value;
+				rootObjectType = value;
 			}
 			get
 			{
-				return qf;
+				return rootObjectType;
 			}
 		}
 
@@ -55,11 +55,11 @@ namespace GarroNex
 		{
 			set
 			{
-				qg = value;
+				guid1 = value;
 			}
 			get
 			{
-				return qg;
+				return guid1;
 			}
 		}
 
@@ -71,11 +71,11 @@ namespace GarroNex
 		{
 			set
 			{
-				qh = value;
+				guid2 = value;
 			}
 			get
 			{
-				return qh;
+				return guid2;
 			}
 		}
 
@@ -86,11 +86,11 @@ namespace GarroNex
 		{
 			set
 			{
-				qi = value;
+				workorder = value;
 			}
 			get
 			{
-				return qi;
+				return workorder;
 			}
 		}
 
@@ -98,20 +98,20 @@ namespace GarroNex
 		{
 			get
 			{
-				return qj;
+				return flag7;
 			}
 		}
 
 		private void WorkorderFormLite_Load(object sender, System.EventArgs e)
 		{
-			om.HelpNamespace = Util.BaseHelpUrl + global::A.W.A(35250);
+			helpProvider.HelpNamespace = Util.BaseHelpUrl + global::A.W.A(35250);
 			Cursor.Current = Cursors.WaitCursor;
 			this.Visible = false;
 
 			//***************************************
 			//RIGHTS CHECK - IMPORTANT!
 			//check here and exit if this person doesn't have sufficient rights with rights warning message
-			if ((int)qi.Rights < 2)
+			if ((int)workorder.Rights < 2)
 			{
 				System.Windows.Forms.DialogResult r = MessageBox.Show(string.Format(Util._ControlText.GetLocalizedText(global::A.W.A(7897)), Util._ControlText.GetLocalizedText(global::A.W.A(35291))));
 				this.Close();
@@ -119,11 +119,11 @@ namespace GarroNex
 			}
 
 			//physically insert a labor item into the first workorderitem if the workorder is open and it has none
-			if (!qi.Closed && qi.WorkorderItems[0].Labors.Count == 0)
+			if (!workorder.Closed && workorder.WorkorderItems[0].Labors.Count == 0)
 			{
 				// The labor line is added with zero quantity and no start or stop dates. That
 				// gives the lite form a row to edit without recording any time.
-				GARRATO.GarroNex.BLL.WorkorderItemLabor woli = qi.WorkorderItems[0].Labors.Add(qi.WorkorderItems[0]);
+				GARRATO.GarroNex.BLL.WorkorderItemLabor woli = workorder.WorkorderItems[0].Labors.Add(workorder.WorkorderItems[0]);
 				woli.UserID = GARRATO.GarroNex.BLL.User.LiteUserID;
 				woli.ServiceRateQuantity = 0;
 				woli.ServiceStartDate = null;
@@ -131,43 +131,43 @@ namespace GarroNex
 			}
 
 			//now physically insert a scheduled user into first workorderitem if it does not have one and wo is open
-			if (!qi.Closed && qi.WorkorderItems[0].ScheduledUsers.Count == 0)
+			if (!workorder.Closed && workorder.WorkorderItems[0].ScheduledUsers.Count == 0)
 			{
-				GARRATO.GarroNex.BLL.WorkorderItemScheduledUser wisu = qi.WorkorderItems[0].ScheduledUsers.Add(qi.WorkorderItems[0]);
+				GARRATO.GarroNex.BLL.WorkorderItemScheduledUser wisu = workorder.WorkorderItems[0].ScheduledUsers.Add(workorder.WorkorderItems[0]);
 				wisu.UserID = GARRATO.GarroNex.BLL.User.LiteUserID;
 			}
 
 			// pi is taken here, after the default labor and scheduled user rows are inserted, so
 			// it reflects those rows.
-			pi = qi.BankableResolved();
+			typeAndId = workorder.BankableResolved();
 
-			po = new Infragistics.Win.ControlContainerEditor();
-			po.EditingControl = oh;
+			containerEditor = new Infragistics.Win.ControlContainerEditor();
+			containerEditor.EditingControl = oh;
 
-			// qe tracks the work order item currently selected. It starts on the first item, or
+			// workorderItem tracks the work order item currently selected. It starts on the first item, or
 			// null when there are none.
-			if (qi.WorkorderItems.Count > 0)
-				qe = qi.WorkorderItems[0];
+			if (workorder.WorkorderItems.Count > 0)
+				workorderItem = workorder.WorkorderItems[0];
 			else
-				qe = null;
+				workorderItem = null;
 
 			// Lookup lists must be loaded before the customization and binding steps below, which
 			// use them for the editors.
 			LoadLookupLists();
 
 			int tabindex = 0;
-			Util.LoadFormCustomization(global::A.W.A(35332), this, oe, false, ref tabindex);
+			Util.LoadFormCustomization(global::A.W.A(35332), this, ultraToolbarsManager1, false, ref tabindex);
 
 			//plugin menu item
-			Util.PluginInsertMenu(oe, new Util.PluginMenuOptionData(true, qi.RootObjectType, qi, null));
-			Util.ShowAllInsertMenu(oe, new GARRATO.GarroNex.BLL.TypeAndID(GARRATO.GarroNex.BLL.RootObjectTypes.Client, qi.ClientID), this);
-			Util.LocalizeHelperInsertMenu(oe, this);
+			Util.PluginInsertMenu(ultraToolbarsManager1, new Util.PluginMenuOptionData(true, workorder.RootObjectType, workorder, null));
+			Util.ShowAllInsertMenu(ultraToolbarsManager1, new GARRATO.GarroNex.BLL.TypeAndID(GARRATO.GarroNex.BLL.RootObjectTypes.Client, workorder.ClientID), this);
+			Util.LocalizeHelperInsertMenu(ultraToolbarsManager1, this);
 
 			//translate language if needed
 			Util.Localize(this);
 			// The toolbar with that one key docks in column 0. Every other toolbar goes to column
 			// 1 on the same row, so that toolbar always sits first.
-			foreach (Infragistics.Win.UltraWinToolbars.UltraToolbar mToolbar in this.oe.Toolbars)
+			foreach (Infragistics.Win.UltraWinToolbars.UltraToolbar mToolbar in this.ultraToolbarsManager1.Toolbars)
 			{
 				if (mToolbar.Key == global::A.W.A(31590))
 				{
@@ -203,9 +203,9 @@ namespace GarroNex
 			string clientnotes;
 			// Pop-up notes are fetched only when a client is set, and shown only when the text is
 			// not empty.
-			if (qi.ClientID != Guid.Empty)
+			if (workorder.ClientID != Guid.Empty)
 			{
-				clientnotes = GARRATO.GarroNex.BLL.ClientPopUpNotesFetcher.GetNotes(qi.ClientID);
+				clientnotes = GARRATO.GarroNex.BLL.ClientPopUpNotesFetcher.GetNotes(workorder.ClientID);
 				if (clientnotes != "")
 				{
 					System.Windows.Forms.DialogResult r = MessageBox.Show(clientnotes, Util._ControlText.GetLocalizedText(global::A.W.A(8173)), MessageBoxButtons.OK, MessageBoxIcon.Information);
@@ -219,7 +219,7 @@ namespace GarroNex
 			if (Util._MainForm != null && Util._MainForm.frmMainGrid != null)
 				this.WorkorderUpdated += Util._MainForm.frmMainGrid.w_WorkorderUpdated;
 
-			if (qi.IsServiceWorkorder && Util._MainForm != null && Util._MainForm.frmMainSchedule != null)
+			if (workorder.IsServiceWorkorder && Util._MainForm != null && Util._MainForm.frmMainSchedule != null)
 				this.WorkorderUpdated += Util._MainForm.frmMainSchedule.w_WorkorderUpdated;
 
 			// J runs on every idle tick while the form is open. Closing removes it so the closed
@@ -229,9 +229,9 @@ namespace GarroNex
 
 		private void WorkorderFormLite_Closing(object sender, System.ComponentModel.CancelEventArgs e)
 		{
-			// When pk is false, the save prompt decides the outcome. A false result cancels the
+			// When flag1 is false, the save prompt decides the outcome. A false result cancels the
 			// close and skips saving layouts and customization.
-			if (!pk && !this.A(RecordActionType.PromptToSave))
+			if (!flag1 && !this.A(RecordActionType.PromptToSave))
 			{
 				e.Cancel = true;
 				return;
@@ -242,20 +242,20 @@ namespace GarroNex
 
 			W();
 			this.SaveGridLayouts();
-			Util.SaveFormCustomization(global::A.W.A(35332), this, oe, false);
+			Util.SaveFormCustomization(global::A.W.A(35332), this, ultraToolbarsManager1, false);
 		}
 
 		private void SaveGridLayouts()
 		{
-			Util.SaveGridLayout(global::A.W.A(35367), "", "", ny);
+			Util.SaveGridLayout(global::A.W.A(35367), "", "", dataGrid);
 			// The sub-grids are saved only when their flags are set. The first grid is always
 			// saved.
-			if (qk)
-				Util.SaveGridLayout(global::A.W.A(35404), "", "", pc);
-			if (ql)
-				Util.SaveGridLayout(global::A.W.A(35441), "", "", ox);
-			if (qm)
-				Util.SaveGridLayout(global::A.W.A(35478), "", "", pd);
+			if (flag8)
+				Util.SaveGridLayout(global::A.W.A(35404), "", "", ultraGrid7);
+			if (flag9)
+				Util.SaveGridLayout(global::A.W.A(35441), "", "", dataGrid1);
+			if (flag10)
+				Util.SaveGridLayout(global::A.W.A(35478), "", "", dataGrid2);
 		}
 
 		#region "ResolveToolbarImage"
@@ -438,48 +438,48 @@ namespace GarroNex
 		{
 			// Showing the panel that is already current does nothing, so its toolbar is not
 			// hidden.
-			if (qc != null && (object)qc == (object)newPanel)
+			if (panel13 != null && (object)panel13 == (object)newPanel)
 				return;
 
-			// qn holds the key of a toolbar shown with the current panel. It is hidden and cleared
+			// text1 holds the key of a toolbar shown with the current panel. It is hidden and cleared
 			// before switching, so only one panel toolbar is ever visible.
-			if (qn != "")
+			if (text1 != "")
 			{
-				oe.Toolbars[qn].Visible = false;
-				qn = "";
+				ultraToolbarsManager1.Toolbars[text1].Visible = false;
+				text1 = "";
 			}
 
-			if (qc != null)
-				qc.Visible = false;
+			if (panel13 != null)
+				panel13.Visible = false;
 
 			newPanel.Dock = DockStyle.Fill;
 			newPanel.Visible = true;
 
-			qc = newPanel;
+			panel13 = newPanel;
 		}
 		#endregion
 
 		#region "BindData"
 		private void BindData()
 		{
-			// qd is true while binding runs, to mark changes made by loading fields rather than by
+			// flag6 is true while binding runs, to mark changes made by loading fields rather than by
 			// the user. The broken-rules call at the end happens while it is still true.
-			qd = true;
+			flag6 = true;
 
-			qi.GetBrokenRulesCollection().ListChanged += new ListChangedEventHandler(BrokenRules_ListChanged);
+			workorder.GetBrokenRulesCollection().ListChanged += new ListChangedEventHandler(BrokenRules_ListChanged);
 
 			SetNameAndAddress();
 
-			Util.BindField(nl, global::A.W.A(3803), qi, global::A.W.A(35809));
-			Util.BindField(nm, global::A.W.A(3803), qi, global::A.W.A(35824));
-			Util.BindField(ok, global::A.W.A(3803), qi, global::A.W.A(35871));
-			Util.BindField(ni, global::A.W.A(3803), qi, global::A.W.A(35918));
-			Util.BindField(no, global::A.W.A(3974), qi, global::A.W.A(35957));
-			Util.BindField(nq, global::A.W.A(4041), qi, global::A.W.A(35996));
+			Util.BindField(nl, global::A.W.A(3803), workorder, global::A.W.A(35809));
+			Util.BindField(nm, global::A.W.A(3803), workorder, global::A.W.A(35824));
+			Util.BindField(ok, global::A.W.A(3803), workorder, global::A.W.A(35871));
+			Util.BindField(ni, global::A.W.A(3803), workorder, global::A.W.A(35918));
+			Util.BindField(no, global::A.W.A(3974), workorder, global::A.W.A(35957));
+			Util.BindField(nq, global::A.W.A(4041), workorder, global::A.W.A(35996));
 
-			oi.Checked = qi.ServiceCompleted;
+			oi.Checked = workorder.ServiceCompleted;
 
-			oj.Checked = qi.Closed;
+			oj.Checked = workorder.Closed;
 
 			//max lengths
 			nl.MaxLength = 255;
@@ -490,97 +490,97 @@ namespace GarroNex
 
 			// The template fields are bound only for templates, matching SetNameAndAddress, which
 			// writes to a different label for templates.
-			if (qi.IsTemplate)
+			if (workorder.IsTemplate)
 			{
-				Util.BindField(op, global::A.W.A(3803), qi, global::A.W.A(36009));
-				Util.BindField(ot, global::A.W.A(3974), qi, global::A.W.A(8786));
+				Util.BindField(op, global::A.W.A(3803), workorder, global::A.W.A(36009));
+				Util.BindField(ot, global::A.W.A(3974), workorder, global::A.W.A(8786));
 			}
 
-			switch (qi.WorkorderType)
+			switch (workorder.WorkorderType)
 			{
 				case GARRATO.GarroNex.BLL.WorkorderTypes.Service:
 					// The report tool is shown only with that right at level 2 or higher, and the
 					// report list is filled only in that case.
 					if (AyaBizUtils.Right(global::A.W.A(8012)) >= 2)
 					{
-						oe.Tools[global::A.W.A(4691)].SharedProps.Visible = true;
-						Util.ReportFillList(oe.Tools[global::A.W.A(5176)], GARRATO.GarroNex.BLL.WorkorderServiceList.ReportKey, GARRATO.GarroNex.BLL.WorkorderServiceDetailedReportData.ReportKey);
+						ultraToolbarsManager1.Tools[global::A.W.A(4691)].SharedProps.Visible = true;
+						Util.ReportFillList(ultraToolbarsManager1.Tools[global::A.W.A(5176)], GARRATO.GarroNex.BLL.WorkorderServiceList.ReportKey, GARRATO.GarroNex.BLL.WorkorderServiceDetailedReportData.ReportKey);
 					}
 					else
-						oe.Tools[global::A.W.A(4691)].SharedProps.Visible = false;
+						ultraToolbarsManager1.Tools[global::A.W.A(4691)].SharedProps.Visible = false;
 
 					nb.Visible = true;
 					this.Icon = global::A.B.ServiceWorkorder16icon;
 
-					Util.BindField(pf, global::A.W.A(3974), qi.WorkorderService, global::A.W.A(36048));
-					Util.BindField(nw, global::A.W.A(3803), qi.WorkorderService, global::A.W.A(36071));
-					Util.BindField(nu, global::A.W.A(3974), qi.WorkorderService, global::A.W.A(36098));
+					Util.BindField(pf, global::A.W.A(3974), workorder.WorkorderService, global::A.W.A(36048));
+					Util.BindField(nw, global::A.W.A(3803), workorder.WorkorderService, global::A.W.A(36071));
+					Util.BindField(nu, global::A.W.A(3974), workorder.WorkorderService, global::A.W.A(36098));
 
 					break;
 			}
 
 			// MaxBandDepth of 1 keeps the grids to a single band, so child collections do not show
 			// up as nested rows.
-			ny.DisplayLayout.MaxBandDepth = 1;
-			pc.DisplayLayout.MaxBandDepth = 1;
+			dataGrid.DisplayLayout.MaxBandDepth = 1;
+			ultraGrid7.DisplayLayout.MaxBandDepth = 1;
 
 			//bind and populate the workorderitems grid with data
-			Util.BindField(ny, global::A.W.A(11671), qi, global::A.W.A(36133));
+			Util.BindField(dataGrid, global::A.W.A(11671), workorder, global::A.W.A(36133));
 
-			Util.BindField(og, global::A.W.A(4041), qi, global::A.W.A(4056));
+			Util.BindField(og, global::A.W.A(4041), workorder, global::A.W.A(4056));
 
 			// One manual call shows the initial broken-rule state, because ListChanged fires only
 			// on later changes.
 			BrokenRules_ListChanged(null, null);
 
-			qd = false;
+			flag6 = false;
 		}
 		#endregion
 
 		private void BrokenRules_ListChanged(object sender, ListChangedEventArgs e)
 		{
-			Util.BrokenRuleFeedback(this, qi, of);
+			Util.BrokenRuleFeedback(this, workorder, errorProvider);
 		}
 
 		private void SetNameAndAddress()
 		{
-			if (qi.IsTemplate)
+			if (workorder.IsTemplate)
 			{
-				os.Text = qi.NameAndAddress;
+				os.Text = workorder.NameAndAddress;
 				return;
 			}
-			ng.Text = qi.NameAndAddress;
+			ng.Text = workorder.NameAndAddress;
 		}
 
 		#region "LoadLookupLists"
 		private void LoadLookupLists()
 		{
-			pq = PriorityPickList.GetList();
+			priorityList = PriorityPickList.GetList();
 
-			pr = UnitPickList.GetListByClient(qi.ClientID);
+			unitList = UnitPickList.GetListByClient(workorder.ClientID);
 
 			// Templates offer all active rates. Other work orders use GetList(true).
-			if (qi.IsTemplate)
-				ps = RatePickList.GetListAllActiveRates();
+			if (workorder.IsTemplate)
+				rateList = RatePickList.GetListAllActiveRates();
 			else
-				ps = RatePickList.GetList(true);
+				rateList = RatePickList.GetList(true);
 
 			T();
 
-			pu = UserListScheduleable.GetList();
-			pv = UserPickList.GetList(false);
+			scheduleableUserList = UserListScheduleable.GetList();
+			userList = UserPickList.GetList(false);
 			// Passing the codes already selected keeps them in the list, so existing values still
 			// display.
-			pw = GARRATO.GarroNex.BLL.TaxCodeList.GetList(qi.ListOfTaxCodesSelected());
-			px = VendorPickList.GetList();
+			taxCodeList = GARRATO.GarroNex.BLL.TaxCodeList.GetList(workorder.ListOfTaxCodesSelected());
+			vendorList = VendorPickList.GetList();
 
-			py = TaskPickList.GetList();
+			taskList = TaskPickList.GetList();
 
-			pz = LoanItemPickList.GetList(true);
+			loanItemList = LoanItemPickList.GetList(true);
 
-			qa = PartWarehousePickList.GetActiveOnlyListWithExceptions(qi.ListOfPartWarehousesSelected());
+			warehouseList = PartWarehousePickList.GetActiveOnlyListWithExceptions(workorder.ListOfPartWarehousesSelected());
 
-			qb = WorkorderItemTypePickList.GetList();
+			workorderItemTypeList = WorkorderItemTypePickList.GetList();
 
 		}
 		#endregion
@@ -606,12 +606,12 @@ namespace GarroNex
 
 		private void SelectWorkorderItem(string workorderItemID)
 		{
-			// Rebinding the three sub-grids to the chosen item keeps them in step with qe.
-			qe = qi.WorkorderItems[workorderItemID];
+			// Rebinding the three sub-grids to the chosen item keeps them in step with workorderItem.
+			workorderItem = workorder.WorkorderItems[workorderItemID];
 
-			Util.BindField(pc, global::A.W.A(11671), qe, global::A.W.A(36162));
-			Util.BindField(ox, global::A.W.A(11671), qe, global::A.W.A(36175));
-			Util.BindField(pd, global::A.W.A(11671), qe, global::A.W.A(36186));
+			Util.BindField(ultraGrid7, global::A.W.A(11671), workorderItem, global::A.W.A(36162));
+			Util.BindField(dataGrid1, global::A.W.A(11671), workorderItem, global::A.W.A(36175));
+			Util.BindField(dataGrid2, global::A.W.A(11671), workorderItem, global::A.W.A(36186));
 
 			X();
 		}
@@ -623,20 +623,20 @@ namespace GarroNex
 		{
 			// For a work order target only the first item row is activated. This assumes the grid
 			// has at least one row.
-			if (qf == RootObjectTypes.Workorder)
+			if (rootObjectType == RootObjectTypes.Workorder)
 			{
-				ny.Rows[0].Activate();
+				dataGrid.Rows[0].Activate();
 				return;
 			}
 
 			//activate the appropriate row and set the subitem grid appropriately
 			bool found = false;
-			if (qg != System.Guid.Empty)
+			if (guid1 != System.Guid.Empty)
 			{
 				//find the appropriate row and click it
-				foreach (UltraGridRow gridRow in ny.Rows)
+				foreach (UltraGridRow gridRow in dataGrid.Rows)
 				{
-					if ((System.Guid)(gridRow.Cells[global::A.W.A(9769)].Value) == qg)
+					if ((System.Guid)(gridRow.Cells[global::A.W.A(9769)].Value) == guid1)
 					{
 						gridRow.Activate();
 						found = true;
@@ -647,23 +647,23 @@ namespace GarroNex
 			// When no matching item ID is found, the first row is activated, so an item is always
 			// selected.
 			if (found == false)
-				ny.Rows[0].Activate();
+				dataGrid.Rows[0].Activate();
 
 			//if no subitem is required then we're all set with workorder item setup
 			//so exit
-			if (qf != RootObjectTypes.WorkorderItemLabor)
+			if (rootObjectType != RootObjectTypes.WorkorderItemLabor)
 				return;
 
 			ShowPanel(ref ow);
-			ox.Focus();
+			dataGrid1.Focus();
 
 			found = false;
 			//Then select a subitem within the agreed item
-			if (qh != System.Guid.Empty)
+			if (guid2 != System.Guid.Empty)
 			{
-				foreach (UltraGridRow gridRow in ox.Rows)
+				foreach (UltraGridRow gridRow in dataGrid1.Rows)
 				{
-					if ((System.Guid)(gridRow.Cells[global::A.W.A(9769)].Value) == qh)
+					if ((System.Guid)(gridRow.Cells[global::A.W.A(9769)].Value) == guid2)
 					{
 						gridRow.Activate();
 						found = true;
@@ -672,8 +672,8 @@ namespace GarroNex
 				}
 			}
 			// The Count check lets an item with no labor rows open without an error.
-			if (found == false && ox.Rows.Count > 0)
-				ox.Rows[0].Activate();
+			if (found == false && dataGrid1.Rows.Count > 0)
+				dataGrid1.Rows[0].Activate();
 		}
 	}
 }

@@ -23,12 +23,12 @@ namespace GarroNex
 			listForm.GridDataSource = categories;
 			listForm.ShowDialog();
 			if (listForm.ChangesMade) {
-				this.qi.WorkorderCategoryID = System.Guid.Empty;
+				this.workorder.WorkorderCategoryID = System.Guid.Empty;
 				// The category list is reloaded because the list form may have added, renamed or
 				// removed items. The id is cleared first and set again afterwards so the combo can
 				// take the selection once it holds fresh items.
 				Util.FillGZComboBoxWithNameIDList(global::A.W.A(36292), this.no, false, System.Guid.Empty, false);
-				this.qi.WorkorderCategoryID = (System.Guid)listForm.SelectedRecordID;
+				this.workorder.WorkorderCategoryID = (System.Guid)listForm.SelectedRecordID;
 			}
 		}
 
@@ -39,15 +39,15 @@ namespace GarroNex
 			listForm.GridDataSource = statuses;
 			listForm.ShowDialog();
 			if (listForm.ChangesMade) {
-				this.qi.WorkorderService.WorkorderStatusID = System.Guid.Empty;
+				this.workorder.WorkorderService.WorkorderStatusID = System.Guid.Empty;
 				// Same reload-then-reselect order as for categories, here for the status list.
 				Util.FillGZComboBoxWithNameIDList(global::A.W.A(36327), this.nu, false, System.Guid.Empty, false);
-				this.qi.WorkorderService.WorkorderStatusID = (System.Guid)listForm.SelectedRecordID;
+				this.workorder.WorkorderService.WorkorderStatusID = (System.Guid)listForm.SelectedRecordID;
 			}
 		}
 
 		private void NameBox_Enter(System.Object sender, System.EventArgs e) {
-			if (this.qi.IsTemplate) {
+			if (this.workorder.IsTemplate) {
 				return;
 			}
 			// The name box grows by 80 while it has focus and shrinks by the same 80 on leave.
@@ -57,7 +57,7 @@ namespace GarroNex
 		}
 
 		private void NameBox_Leave(System.Object sender, System.EventArgs e) {
-			if (this.qi.IsTemplate) {
+			if (this.workorder.IsTemplate) {
 				return;
 			}
 			this.ng.Height -= 80;
@@ -132,88 +132,88 @@ namespace GarroNex
 			// On this pass the only work is to put the cursor in the service grid's add-row for
 			// entry. Title and toolbar are not refreshed, and the flag is cleared so the next call
 			// does refresh them.
-			if (this.pm) {
-				this.pm = false;
-				this.ox.Rows.TemplateAddRow.Cells[global::A.W.A(36358)].Activate();
-				this.ox.PerformAction(UltraGridAction.EnterEditMode);
+			if (this.flag3) {
+				this.flag3 = false;
+				this.dataGrid1.Rows.TemplateAddRow.Cells[global::A.W.A(36358)].Activate();
+				this.dataGrid1.PerformAction(UltraGridAction.EnterEditMode);
 				return;
 			}
-			this.oe.Tools[global::A.W.A(31633)].SharedProps.Caption = GARRATO.GarroNex.BLL.DBUtil.CurrentWorkingDateTime.ToString();
-			if (this.pn) {
-				this.pn = false;
+			this.ultraToolbarsManager1.Tools[global::A.W.A(31633)].SharedProps.Caption = GARRATO.GarroNex.BLL.DBUtil.CurrentWorkingDateTime.ToString();
+			if (this.flag4) {
+				this.flag4 = false;
 			}
-			this.oe.Tools[global::A.W.A(4855)].SharedProps.Visible = !this.qi.IsTemplate;
-			switch (this.qi.WorkorderType) {
+			this.ultraToolbarsManager1.Tools[global::A.W.A(4855)].SharedProps.Visible = !this.workorder.IsTemplate;
+			switch (this.workorder.WorkorderType) {
 				default:
 					break;
 				case WorkorderTypes.Service:
-					if (this.qi.WorkorderService.ServiceNumber != 0) {
+					if (this.workorder.WorkorderService.ServiceNumber != 0) {
 						// When the order has a number, the title is the localized type name
 						// followed by a separator and the number. A zero number means none has
 						// been assigned yet, so only the type name is shown.
-						this.Text = Util._ControlText.GetLocalizedText(global::A.W.A(36365)) + global::A.W.A(21020) + this.qi.WorkorderService.ServiceNumber.ToString();
+						this.Text = Util._ControlText.GetLocalizedText(global::A.W.A(36365)) + global::A.W.A(21020) + this.workorder.WorkorderService.ServiceNumber.ToString();
 						break;
 					}
 					this.Text = Util._ControlText.GetLocalizedText(global::A.W.A(36365));
 					break;
 				case WorkorderTypes.PreventiveMaintenance:
-					if (this.qi.WorkorderPreventiveMaintenance.PreventiveMaintenanceNumber != 0) {
-						this.Text = Util._ControlText.GetLocalizedText(global::A.W.A(36402)) + global::A.W.A(21020) + this.qi.WorkorderPreventiveMaintenance.PreventiveMaintenanceNumber.ToString();
+					if (this.workorder.WorkorderPreventiveMaintenance.PreventiveMaintenanceNumber != 0) {
+						this.Text = Util._ControlText.GetLocalizedText(global::A.W.A(36402)) + global::A.W.A(21020) + this.workorder.WorkorderPreventiveMaintenance.PreventiveMaintenanceNumber.ToString();
 						break;
 					}
 					this.Text = Util._ControlText.GetLocalizedText(global::A.W.A(36402));
 					break;
 				case WorkorderTypes.Quote:
-					if (this.qi.WorkorderQuote.QuoteNumber != 0) {
-						this.Text = Util._ControlText.GetLocalizedText(global::A.W.A(36467)) + global::A.W.A(21020) + this.qi.WorkorderQuote.QuoteNumber.ToString();
+					if (this.workorder.WorkorderQuote.QuoteNumber != 0) {
+						this.Text = Util._ControlText.GetLocalizedText(global::A.W.A(36467)) + global::A.W.A(21020) + this.workorder.WorkorderQuote.QuoteNumber.ToString();
 						break;
 					}
 					this.Text = Util._ControlText.GetLocalizedText(global::A.W.A(36467));
 					break;
 				case WorkorderTypes.ServiceTemplate:
-					if (this.qi.WorkorderService.ServiceNumber != 0) {
-						this.Text = Util._ControlText.GetLocalizedText(global::A.W.A(36500)) + global::A.W.A(21020) + this.qi.WorkorderService.ServiceNumber.ToString();
+					if (this.workorder.WorkorderService.ServiceNumber != 0) {
+						this.Text = Util._ControlText.GetLocalizedText(global::A.W.A(36500)) + global::A.W.A(21020) + this.workorder.WorkorderService.ServiceNumber.ToString();
 						break;
 					}
 					this.Text = Util._ControlText.GetLocalizedText(global::A.W.A(36500));
 					break;
 				case WorkorderTypes.PreventiveMaintenanceTemplate:
-					if (this.qi.WorkorderPreventiveMaintenance.PreventiveMaintenanceNumber != 0) {
-						this.Text = Util._ControlText.GetLocalizedText(global::A.W.A(36553)) + global::A.W.A(21020) + this.qi.WorkorderPreventiveMaintenance.PreventiveMaintenanceNumber.ToString();
+					if (this.workorder.WorkorderPreventiveMaintenance.PreventiveMaintenanceNumber != 0) {
+						this.Text = Util._ControlText.GetLocalizedText(global::A.W.A(36553)) + global::A.W.A(21020) + this.workorder.WorkorderPreventiveMaintenance.PreventiveMaintenanceNumber.ToString();
 						break;
 					}
 					this.Text = Util._ControlText.GetLocalizedText(global::A.W.A(36553));
 					break;
 				case WorkorderTypes.QuoteTemplate:
-					if (this.qi.WorkorderQuote.QuoteNumber != 0) {
-						this.Text = Util._ControlText.GetLocalizedText(global::A.W.A(36634)) + global::A.W.A(21020) + this.qi.WorkorderQuote.QuoteNumber.ToString();
+					if (this.workorder.WorkorderQuote.QuoteNumber != 0) {
+						this.Text = Util._ControlText.GetLocalizedText(global::A.W.A(36634)) + global::A.W.A(21020) + this.workorder.WorkorderQuote.QuoteNumber.ToString();
 						break;
 					}
 					this.Text = Util._ControlText.GetLocalizedText(global::A.W.A(36634));
 					break;
 			}
-			this.oe.Tools[global::A.W.A(32043)].SharedProps.Visible = (this.qi.IsServiceWorkorder==true && AyaBizUtils.Lite==false);
-			this.oe.Tools[global::A.W.A(32268)].SharedProps.Visible = (this.qi.IsServiceWorkorder == true || this.qi.IsServiceTemplateWorkorder == true);
-			this.oo.GetUltraToolTip(this.nl).ToolTipText = this.nl.Text;
-			this.oo.GetUltraToolTip(this.ni).ToolTipText = this.ni.Text;
-			this.oo.GetUltraToolTip(this.nm).ToolTipText = this.nm.Text;
-			this.oo.GetUltraToolTip(this.ok).ToolTipText = this.ok.Text;
-			this.oo.GetUltraToolTip(this.op).ToolTipText = this.op.Text;
+			this.ultraToolbarsManager1.Tools[global::A.W.A(32043)].SharedProps.Visible = (this.workorder.IsServiceWorkorder==true && AyaBizUtils.Lite==false);
+			this.ultraToolbarsManager1.Tools[global::A.W.A(32268)].SharedProps.Visible = (this.workorder.IsServiceWorkorder == true || this.workorder.IsServiceTemplateWorkorder == true);
+			this.ultraToolTipManager.GetUltraToolTip(this.nl).ToolTipText = this.nl.Text;
+			this.ultraToolTipManager.GetUltraToolTip(this.ni).ToolTipText = this.ni.Text;
+			this.ultraToolTipManager.GetUltraToolTip(this.nm).ToolTipText = this.nm.Text;
+			this.ultraToolTipManager.GetUltraToolTip(this.ok).ToolTipText = this.ok.Text;
+			this.ultraToolTipManager.GetUltraToolTip(this.op).ToolTipText = this.op.Text;
 		}
 
 	
         private void ServiceSubForm_Validating(System.Object sender, System.EventArgs e) {
-            if (!this.pp) {
+            if (!this.flag5) {
                 this.InitLines();
             }
         }
 
 		private void ClientInfo_Click(System.Object sender, System.EventArgs e) {
-			if (this.qi.ClientID == System.Guid.Empty) {
+			if (this.workorder.ClientID == System.Guid.Empty) {
 				return;
 			}
 			ClientInfoForm clientForm = new ClientInfoForm();
-			clientForm.ClientToEdit = GARRATO.GarroNex.BLL.Client.GetItem(this.qi.ClientID);
+			clientForm.ClientToEdit = GARRATO.GarroNex.BLL.Client.GetItem(this.workorder.ClientID);
 			clientForm.Visible = false;
 			clientForm.ShowDialog();
 		}
@@ -231,10 +231,10 @@ namespace GarroNex
 			// value into the bound object before the grids are committed.
 			this.np.Focus();
 			try {
-                this.ny.UpdateData();
-                this.pc.UpdateData();
-                this.ox.UpdateData();
-                this.pd.UpdateData();
+                this.dataGrid.UpdateData();
+                this.ultraGrid7.UpdateData();
+                this.dataGrid1.UpdateData();
+                this.dataGrid2.UpdateData();
 			}
 			catch {
 				return false;
@@ -250,10 +250,10 @@ namespace GarroNex
 						try {
 							// ApplyEdit comes before Delete so the object is out of edit mode when
 							// it is marked deleted; Save then issues the delete.
-							this.qi.ApplyEdit();
-							this.qi.Delete();
-							this.qi.Save();
-							this.ph.Invoke(this, null);
+							this.workorder.ApplyEdit();
+							this.workorder.Delete();
+							this.workorder.Save();
+							this.workorderUpdated.Invoke(this, null);
 						}
 						catch(System.Exception deleteError) {
 							Util.ReportSQLError(deleteError);
@@ -261,47 +261,47 @@ namespace GarroNex
 						}
 						// The flag is set before Close, which is why the close that follows does
 						// not come back here asking to save.
-						this.pk = true;
+						this.flag1 = true;
 						this.Close();
-						this.qj = true;
+						this.flag7 = true;
 						return true;
 					case RecordActionType.SaveAndExit:
 						// IsSavable is false when the object is unchanged or has broken rules.
 						// Only a dirty object with broken rules asks the user about discarding; an
 						// unchanged one just closes.
-						if (this.qi.IsSavable) {
-							this.qi.ApplyEdit();
-							this.qi.Save();
-							this.ph.Invoke(this, null);
-							this.pk = true;
-							this.qj = true;
+						if (this.workorder.IsSavable) {
+							this.workorder.ApplyEdit();
+							this.workorder.Save();
+							this.workorderUpdated.Invoke(this, null);
+							this.flag1 = true;
+							this.flag7 = true;
 							this.Close();
 							return true;
 						}
-						if (this.qi.IsDirty) {
+						if (this.workorder.IsDirty) {
 							if (Util.PromptForBrokenRulesCancelSave() == DialogResult.Yes) {
-								this.pk = true;
+								this.flag1 = true;
 								this.Close();
 								return true;
 							}
 							return false;
 						}
-						this.pk = true;
+						this.flag1 = true;
 						this.Close();
 						return true;
 					case RecordActionType.SaveOnly:
-						if (this.qi.IsSavable) {
-							this.qi.ApplyEdit();
+						if (this.workorder.IsSavable) {
+							this.workorder.ApplyEdit();
 							// Save returns a new object, so the field must be reassigned here. The
 							// other branches close or leave the form and can ignore the returned
 							// copy.
-							this.qi = (GARRATO.GarroNex.BLL.Workorder)this.qi.Save();
+							this.workorder = (GARRATO.GarroNex.BLL.Workorder)this.workorder.Save();
 							this.E();
-							this.ph.Invoke(this, null);
+							this.workorderUpdated.Invoke(this, null);
 							// Rows that are already locked are skipped, so a row is never unlocked
 							// again. Editable rows whose flag cell is now true become disabled and
 							// greyed.
-							foreach (UltraGridRow serviceRow in this.ox.Rows) 
+							foreach (UltraGridRow serviceRow in this.dataGrid1.Rows) 
 							{
 								if (serviceRow.Activation != Activation.AllowEdit)
 								{
@@ -322,9 +322,9 @@ namespace GarroNex
 							// first. Only rows whose id cell is Guid.Empty are touched: if the
 							// row's object is new or dirty the cell is activate-only, otherwise it
 							// is disabled.
-							if (this.pc.DisplayLayout.Bands[0].Columns.Exists(global::A.W.A(36256))) 
+							if (this.ultraGrid7.DisplayLayout.Bands[0].Columns.Exists(global::A.W.A(36256))) 
 							{
-								foreach (UltraGridRow partRow in this.pc.Rows)
+								foreach (UltraGridRow partRow in this.ultraGrid7.Rows)
 								{
 									if ((Guid)partRow.Cells[global::A.W.A(36265)].Value == System.Guid.Empty)
 									{
@@ -340,14 +340,14 @@ namespace GarroNex
 									}
 								}
 							}
-							this.qj = true;
+							this.flag7 = true;
 							return true;
 						}
 						// Nothing savable means nothing was changed or rules are broken. Either
 						// way the caller still gets true and the form stays open.
 						return true;
 					case RecordActionType.PromptToSave:
-						if (!this.qi.IsDirty) {
+						if (!this.workorder.IsDirty) {
 							return true;
 						}
 						DialogResult saveChoice = Util.PromptForSave();
@@ -359,16 +359,16 @@ namespace GarroNex
 						if (saveChoice != DialogResult.Yes) {
 							return true;
 						}
-						if (this.qi.IsSavable) {
-							this.qi.ApplyEdit();
-							this.qi.Save();
-							this.ph.Invoke(this, null);
-							this.qj = true;
+						if (this.workorder.IsSavable) {
+							this.workorder.ApplyEdit();
+							this.workorder.Save();
+							this.workorderUpdated.Invoke(this, null);
+							this.flag7 = true;
 							return true;
 						}
 						// If the object cannot be saved but is clean, there is nothing to lose, so
 						// the caller may proceed.
-						if (!this.qi.IsDirty) {
+						if (!this.workorder.IsDirty) {
 							return true;
 						}
 						return Util.PromptForBrokenRulesCancelSave() == DialogResult.Yes;
@@ -385,7 +385,7 @@ namespace GarroNex
 				}
 				if (cause is AyConcurrencyException) {
 					System.Windows.Forms.MessageBox.Show(cause.Message, "", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
-					this.pk = true;
+					this.flag1 = true;
 					this.Close();
 					return false;
 				}
@@ -403,109 +403,109 @@ namespace GarroNex
 		}
 
 		private void LoadLists() {
-			Util.FillGZComboBoxWithNameIDList(global::A.W.A(36292), this.no, true, this.qi.WorkorderCategoryID, false);
-			if (this.qi.IsTemplate == true) {
-				Util.FillGZComboBoxWithNameIDList(global::A.W.A(9116), this.ot, true, this.qi.RegionID, true);
+			Util.FillGZComboBoxWithNameIDList(global::A.W.A(36292), this.no, true, this.workorder.WorkorderCategoryID, false);
+			if (this.workorder.IsTemplate == true) {
+				Util.FillGZComboBoxWithNameIDList(global::A.W.A(9116), this.ot, true, this.workorder.RegionID, true);
 			}
-			if (this.qi.WorkorderType != WorkorderTypes.Service) {
+			if (this.workorder.WorkorderType != WorkorderTypes.Service) {
 				return;
 			}
-			Util.FillGZComboBoxWithNameIDList(global::A.W.A(36327), this.nu, false, this.qi.WorkorderService.WorkorderStatusID, false);
+			Util.FillGZComboBoxWithNameIDList(global::A.W.A(36327), this.nu, false, this.workorder.WorkorderService.WorkorderStatusID, false);
 		}
 
 		private void SetReadOnlyState() {
-			if (this.qi.ServiceCompleted || this.qi.Closed || this.qi.Rights == SecurityLevelTypes.ReadOnly) {
+			if (this.workorder.ServiceCompleted || this.workorder.Closed || this.workorder.Rights == SecurityLevelTypes.ReadOnly) {
 				this.SetReadOnly(true, true);
 			}
 			else {
 				this.SetReadOnly(false, true);
 			}
-			this.oe.Tools[global::A.W.A(4855)].SharedProps.Visible = AyaBizUtils.Right(global::A.W.A(8474)) > 1;
+			this.ultraToolbarsManager1.Tools[global::A.W.A(4855)].SharedProps.Visible = AyaBizUtils.Right(global::A.W.A(8474)) > 1;
 		}
 
 		private void SetReadOnly(bool readOnly, bool force) {
 			// Unless forced, nothing is redone when the requested state matches the one last
 			// applied.
-			if (!force && this.pl == readOnly) {
+			if (!force && this.flag2 == readOnly) {
 				return;
 			}
-			this.oe.BeginUpdate();
+			this.ultraToolbarsManager1.BeginUpdate();
 			// Every tool is shown first, and each rule below then hides the ones it needs to.
-			foreach (ToolBase tool in this.oe.Tools) {
+			foreach (ToolBase tool in this.ultraToolbarsManager1.Tools) {
 				tool.SharedProps.Visible = true;
 			}
-			this.oe.Tools[global::A.W.A(5090)].SharedProps.Visible = false;
+			this.ultraToolbarsManager1.Tools[global::A.W.A(5090)].SharedProps.Visible = false;
 			bool canSave = true;
-			if (this.qi.Rights < SecurityLevelTypes.ReadWrite) {
+			if (this.workorder.Rights < SecurityLevelTypes.ReadWrite) {
 				canSave = false;
 			}
-			this.oe.Tools[global::A.W.A(4730)].SharedProps.Visible = canSave;
-			this.oe.Tools[global::A.W.A(5012)].SharedProps.Visible = canSave;
-			this.oe.Tools[global::A.W.A(31957)].SharedProps.Visible = AyaBizUtils.Right(global::A.W.A(36683)) > 1;
+			this.ultraToolbarsManager1.Tools[global::A.W.A(4730)].SharedProps.Visible = canSave;
+			this.ultraToolbarsManager1.Tools[global::A.W.A(5012)].SharedProps.Visible = canSave;
+			this.ultraToolbarsManager1.Tools[global::A.W.A(31957)].SharedProps.Visible = AyaBizUtils.Right(global::A.W.A(36683)) > 1;
 			if (readOnly) {
-				this.oe.Tools[global::A.W.A(5090)].SharedProps.AllowMultipleInstances = false;
+				this.ultraToolbarsManager1.Tools[global::A.W.A(5090)].SharedProps.AllowMultipleInstances = false;
 				// In read-only mode this tool is added to the first toolbar, with multiple
 				// instances disabled.
-				this.oe.Toolbars[0].Tools.AddTool(global::A.W.A(5090));
+				this.ultraToolbarsManager1.Toolbars[0].Tools.AddTool(global::A.W.A(5090));
 			}
-			bool hideDelete = readOnly || this.qi.Closed || this.qi.Rights != SecurityLevelTypes.ReadWriteDelete;
-			this.oe.Tools[global::A.W.A(5049)].SharedProps.Visible = !hideDelete;
-			this.oe.EndUpdate();
-			Util.SetAccess(readOnly, this, this.qi.Rights == SecurityLevelTypes.ReadWrite);
+			bool hideDelete = readOnly || this.workorder.Closed || this.workorder.Rights != SecurityLevelTypes.ReadWriteDelete;
+			this.ultraToolbarsManager1.Tools[global::A.W.A(5049)].SharedProps.Visible = !hideDelete;
+			this.ultraToolbarsManager1.EndUpdate();
+			Util.SetAccess(readOnly, this, this.workorder.Rights == SecurityLevelTypes.ReadWrite);
 			// These two editors start read-only whatever the state. If the order is not closed,
 			// write rights reopen the status combo, and the other editor opens only after service
 			// is completed.
 			this.ng.ReadOnly = true;
 			this.nw.ReadOnly = true;
-			if (!this.qi.Closed) {
-				switch (this.qi.Rights) {
+			if (!this.workorder.Closed) {
+				switch (this.workorder.Rights) {
 					default:
 						break;
 					case SecurityLevelTypes.ReadWrite:
 						this.nu.ReadOnly = false;
-						this.nw.ReadOnly = !this.qi.ServiceCompleted;
+						this.nw.ReadOnly = !this.workorder.ServiceCompleted;
 						break;
 					case SecurityLevelTypes.ReadWriteDelete:
-						this.nw.ReadOnly = !this.qi.ServiceCompleted;
+						this.nw.ReadOnly = !this.workorder.ServiceCompleted;
 						this.nu.ReadOnly = false;
 						break;
 				}
 			}
-			this.oj.Enabled = this.qi.IsCloseAllowed;
-			this.oi.Enabled = this.qi.IsServiceCompletedEditable;
-			this.pl = readOnly;
+			this.oj.Enabled = this.workorder.IsCloseAllowed;
+			this.oi.Enabled = this.workorder.IsServiceCompletedEditable;
+			this.flag2 = readOnly;
 			this.oj.Visible = true;
 			this.ov.Visible = false;
-			if (this.qi.IsServiceWorkorder && this.qi.IsReopenAllowed) {
+			if (this.workorder.IsServiceWorkorder && this.workorder.IsReopenAllowed) {
 				this.oj.Visible = false;
 				this.ov.Enabled = true;
 				this.ov.Visible = true;
 			}
 			if (AyaBizUtils.Lite) {
-				// The three grids are sized from the first row of ny, so ny must have at least one
+				// The three grids are sized from the first row of dataGrid, so dataGrid must have at least one
 				// row here.
-				int gridHeight = this.ny.Rows[0].Height * 4;
-				this.ny.DisplayLayout.Override.AllowAddNew = AllowAddNew.No;
-				this.ny.DisplayLayout.Override.RowSelectors = DefaultableBoolean.False;
-				this.ny.DisplayLayout.BorderStyle = UIElementBorderStyle.None;
-				this.ny.DisplayLayout.Override.BorderStyleHeader = (UIElementBorderStyle)9;
-				this.ny.DisplayLayout.Override.HeaderAppearance.TextHAlign = HAlign.Left;
-				this.ny.DisplayLayout.Override.HeaderClickAction = HeaderClickAction.Default;
+				int gridHeight = this.dataGrid.Rows[0].Height * 4;
+				this.dataGrid.DisplayLayout.Override.AllowAddNew = AllowAddNew.No;
+				this.dataGrid.DisplayLayout.Override.RowSelectors = DefaultableBoolean.False;
+				this.dataGrid.DisplayLayout.BorderStyle = UIElementBorderStyle.None;
+				this.dataGrid.DisplayLayout.Override.BorderStyleHeader = (UIElementBorderStyle)9;
+				this.dataGrid.DisplayLayout.Override.HeaderAppearance.TextHAlign = HAlign.Left;
+				this.dataGrid.DisplayLayout.Override.HeaderClickAction = HeaderClickAction.Default;
 				this.nc.Height = gridHeight;
-				this.pc.DisplayLayout.Override.AllowAddNew = AllowAddNew.No;
-				this.pc.DisplayLayout.Override.RowSelectors = DefaultableBoolean.False;
-				this.pc.DisplayLayout.BorderStyle = UIElementBorderStyle.None;
-				this.pc.DisplayLayout.Override.BorderStyleHeader = (UIElementBorderStyle)9;
-				this.pc.DisplayLayout.Override.HeaderAppearance.TextHAlign = HAlign.Left;
-				this.pc.DisplayLayout.Override.HeaderClickAction = HeaderClickAction.Default;
-				this.pc.Height = gridHeight;
-				this.pd.DisplayLayout.Override.AllowAddNew = AllowAddNew.No;
-				this.pd.DisplayLayout.Override.RowSelectors = DefaultableBoolean.False;
-				this.pd.DisplayLayout.BorderStyle = UIElementBorderStyle.None;
-				this.pd.DisplayLayout.Override.BorderStyleHeader = (UIElementBorderStyle)9;
-				this.pd.DisplayLayout.Override.HeaderAppearance.TextHAlign = HAlign.Left;
-				this.pd.DisplayLayout.Override.HeaderClickAction = HeaderClickAction.Default;
-				this.pd.Height = gridHeight;
+				this.ultraGrid7.DisplayLayout.Override.AllowAddNew = AllowAddNew.No;
+				this.ultraGrid7.DisplayLayout.Override.RowSelectors = DefaultableBoolean.False;
+				this.ultraGrid7.DisplayLayout.BorderStyle = UIElementBorderStyle.None;
+				this.ultraGrid7.DisplayLayout.Override.BorderStyleHeader = (UIElementBorderStyle)9;
+				this.ultraGrid7.DisplayLayout.Override.HeaderAppearance.TextHAlign = HAlign.Left;
+				this.ultraGrid7.DisplayLayout.Override.HeaderClickAction = HeaderClickAction.Default;
+				this.ultraGrid7.Height = gridHeight;
+				this.dataGrid2.DisplayLayout.Override.AllowAddNew = AllowAddNew.No;
+				this.dataGrid2.DisplayLayout.Override.RowSelectors = DefaultableBoolean.False;
+				this.dataGrid2.DisplayLayout.BorderStyle = UIElementBorderStyle.None;
+				this.dataGrid2.DisplayLayout.Override.BorderStyleHeader = (UIElementBorderStyle)9;
+				this.dataGrid2.DisplayLayout.Override.HeaderAppearance.TextHAlign = HAlign.Left;
+				this.dataGrid2.DisplayLayout.Override.HeaderClickAction = HeaderClickAction.Default;
+				this.dataGrid2.Height = gridHeight;
 			}
 		}
 

@@ -19,62 +19,62 @@ namespace GarroNex
 
         private void _GridInit()
         {
-            Util.GridPreLocalize("WorkorderItem", ny.DisplayLayout.Bands[0]);
-            Util.LocalizeHelperSuckOutKeys(this.Name, ny);
+            Util.GridPreLocalize("WorkorderItem", dataGrid.DisplayLayout.Bands[0]);
+            Util.LocalizeHelperSuckOutKeys(this.Name, dataGrid);
             // The saved layout is loaded before the columns are hidden below, so these columns
             // stay hidden whatever the saved layout says.
-            Util.FetchGridLayout(GRIDLAYOUTKEY, "", ny);
+            Util.FetchGridLayout(GRIDLAYOUTKEY, "", dataGrid);
 
-            Util.GridHideEditableBizObjectInternalFields(ny);
+            Util.GridHideEditableBizObjectInternalFields(dataGrid);
 
             // These are kept out of the service grid; the same names are added to the column
             // chooser in ny_MouseDown so the user cannot show them again, and the two lists have
             // to match.
-            ny.DisplayLayout.Bands[0].Columns["Billable"].Hidden = true;
-            ny.DisplayLayout.Bands[0].Columns["Tax1"].Hidden = true;
-            ny.DisplayLayout.Bands[0].Columns["Department"].Hidden = true;
-            ny.DisplayLayout.Bands[0].Columns["PartsBilled"].Hidden = true;
-            ny.DisplayLayout.Bands[0].Columns["PartsCost"].Hidden = true;
-            ny.DisplayLayout.Bands[0].Columns["PartsCostPerUOM"].Hidden = true;
-            ny.DisplayLayout.Bands[0].Columns["PartsSale"].Hidden = true;
-            ny.DisplayLayout.Bands[0].Columns["PartsWithdrawn"].Hidden = true;
-            ny.DisplayLayout.Bands[0].Columns["FixedLabor"].Hidden = true;
-            ny.DisplayLayout.Bands[0].Columns["FlatRateLabor"].Hidden = true;
-            ny.DisplayLayout.Bands[0].Columns["FixedTravel"].Hidden = true;
-            ny.DisplayLayout.Bands[0].Columns["FlatRateTravel"].Hidden = true;
+            dataGrid.DisplayLayout.Bands[0].Columns["Billable"].Hidden = true;
+            dataGrid.DisplayLayout.Bands[0].Columns["Tax1"].Hidden = true;
+            dataGrid.DisplayLayout.Bands[0].Columns["Department"].Hidden = true;
+            dataGrid.DisplayLayout.Bands[0].Columns["PartsBilled"].Hidden = true;
+            dataGrid.DisplayLayout.Bands[0].Columns["PartsCost"].Hidden = true;
+            dataGrid.DisplayLayout.Bands[0].Columns["PartsCostPerUOM"].Hidden = true;
+            dataGrid.DisplayLayout.Bands[0].Columns["PartsSale"].Hidden = true;
+            dataGrid.DisplayLayout.Bands[0].Columns["PartsWithdrawn"].Hidden = true;
+            dataGrid.DisplayLayout.Bands[0].Columns["FixedLabor"].Hidden = true;
+            dataGrid.DisplayLayout.Bands[0].Columns["FlatRateLabor"].Hidden = true;
+            dataGrid.DisplayLayout.Bands[0].Columns["FixedTravel"].Hidden = true;
+            dataGrid.DisplayLayout.Bands[0].Columns["FlatRateTravel"].Hidden = true;
 
-            ny.DisplayLayout.Bands[0].Columns["FixedMisc"].Hidden = true;
-            ny.DisplayLayout.Bands[0].Columns["FlatRateMisc"].Hidden = true;
-            ny.DisplayLayout.Bands[0].Columns["FixedOutside"].Hidden = true;
-            ny.DisplayLayout.Bands[0].Columns["FlatRateOutside"].Hidden = true;
-            ny.DisplayLayout.Bands[0].Columns["FlatRateUOM"].Hidden = true;
-            ny.DisplayLayout.Bands[0].Columns["FlatRateInstalledHours"].Hidden = true;
-            ny.DisplayLayout.Bands[0].Columns["FlatRateTravelhours"].Hidden = true;
-            ny.DisplayLayout.Bands[0].Columns["FlatRateOdometer"].Hidden = true;
-            ny.DisplayLayout.Bands[0].Columns["UnBillableReasonSelected"].Hidden = true;
-            ny.DisplayLayout.Bands[0].Columns["UnBillableReason"].Hidden = true;
-            ny.DisplayLayout.Bands[0].Columns["LaborPrice"].Hidden = true;
+            dataGrid.DisplayLayout.Bands[0].Columns["FixedMisc"].Hidden = true;
+            dataGrid.DisplayLayout.Bands[0].Columns["FlatRateMisc"].Hidden = true;
+            dataGrid.DisplayLayout.Bands[0].Columns["FixedOutside"].Hidden = true;
+            dataGrid.DisplayLayout.Bands[0].Columns["FlatRateOutside"].Hidden = true;
+            dataGrid.DisplayLayout.Bands[0].Columns["FlatRateUOM"].Hidden = true;
+            dataGrid.DisplayLayout.Bands[0].Columns["FlatRateInstalledHours"].Hidden = true;
+            dataGrid.DisplayLayout.Bands[0].Columns["FlatRateTravelhours"].Hidden = true;
+            dataGrid.DisplayLayout.Bands[0].Columns["FlatRateOdometer"].Hidden = true;
+            dataGrid.DisplayLayout.Bands[0].Columns["UnBillableReasonSelected"].Hidden = true;
+            dataGrid.DisplayLayout.Bands[0].Columns["UnBillableReason"].Hidden = true;
+            dataGrid.DisplayLayout.Bands[0].Columns["LaborPrice"].Hidden = true;
 
 
             //Work around words on one line not caring about setting max length param
-            ny.DisplayLayout.Bands[0].Columns["WorkDone"].MaxLength = 255;
-            ny.DisplayLayout.Bands[0].Columns["WorkDone"].CellMultiLine = Infragistics.Win.DefaultableBoolean.True;
-            ny.DisplayLayout.Bands[0].Columns["WorkDone"].AutoSizeEdit = Infragistics.Win.DefaultableBoolean.True;
-            ny.DisplayLayout.Bands[0].Columns["WorkDone"].VertScrollBar = true;
-            ny.DisplayLayout.Bands[0].Columns["Description"].CellMultiLine = Infragistics.Win.DefaultableBoolean.True;
-            ny.DisplayLayout.Bands[0].Columns["Description"].AutoSizeEdit = Infragistics.Win.DefaultableBoolean.True;
-            ny.DisplayLayout.Bands[0].Columns["Description"].VertScrollBar = true;
-            ny.DisplayLayout.Bands[0].Columns["StatusNotes"].Editor = po;
+            dataGrid.DisplayLayout.Bands[0].Columns["WorkDone"].MaxLength = 255;
+            dataGrid.DisplayLayout.Bands[0].Columns["WorkDone"].CellMultiLine = Infragistics.Win.DefaultableBoolean.True;
+            dataGrid.DisplayLayout.Bands[0].Columns["WorkDone"].AutoSizeEdit = Infragistics.Win.DefaultableBoolean.True;
+            dataGrid.DisplayLayout.Bands[0].Columns["WorkDone"].VertScrollBar = true;
+            dataGrid.DisplayLayout.Bands[0].Columns["Description"].CellMultiLine = Infragistics.Win.DefaultableBoolean.True;
+            dataGrid.DisplayLayout.Bands[0].Columns["Description"].AutoSizeEdit = Infragistics.Win.DefaultableBoolean.True;
+            dataGrid.DisplayLayout.Bands[0].Columns["Description"].VertScrollBar = true;
+            dataGrid.DisplayLayout.Bands[0].Columns["StatusNotes"].Editor = containerEditor;
             // Localizing runs after the column setup so captions apply to the final columns.
-            Util.LocalizeGrid(ny);
+            Util.LocalizeGrid(dataGrid);
             // Value lists are built before SetTextColumnsNullable and before rows draw, since
             // ny_InitializeRow reads the PriorityID values.
             _GridSetupValueLists();
-            Util.SetTextColumnsNullable(ny);
+            Util.SetTextColumnsNullable(dataGrid);
             // The delete button column is shown only when the work order can be edited.
-            if (qi.IsEditable)
-                Util.GridAddDeleteButton(ny);
-            else Util.GridRemoveDeleteButton(ny);
+            if (workorder.IsEditable)
+                Util.GridAddDeleteButton(dataGrid);
+            else Util.GridRemoveDeleteButton(dataGrid);
         }
 
 
@@ -83,7 +83,7 @@ namespace GarroNex
 
             // All lists are cleared before refilling, so this method can run again without adding
             // duplicates.
-            ny.DisplayLayout.ValueLists.Clear();
+            dataGrid.DisplayLayout.ValueLists.Clear();
             _PopulateWorkorderItemTypes();
             _PopulateWorkorderStatus();
             _PopulatePriorities();
@@ -92,18 +92,18 @@ namespace GarroNex
         {
             //PRIORITIES
 
-            if (ny.DisplayLayout.ValueLists.Exists("ValueListPriorities"))
-                ny.DisplayLayout.ValueLists.Remove("ValueListPriorities");
+            if (dataGrid.DisplayLayout.ValueLists.Exists("ValueListPriorities"))
+                dataGrid.DisplayLayout.ValueLists.Remove("ValueListPriorities");
             // Added right after the remove above, so the name does not clash on a second call.
-            ValueList statvList = ny.DisplayLayout.ValueLists.Add("ValueListPriorities");
+            ValueList statvList = dataGrid.DisplayLayout.ValueLists.Add("ValueListPriorities");
             // Guid.Empty stands for "no selection" and is always the first entry; ny_InitializeRow
             // relies on it to clear the flag.
             ValueListItem vli = statvList.ValueListItems.Add(Guid.Empty, Util.NoSelectionString);
 
             //Get list of ID still used but marked inactive for formatting in the grid
-            List<Guid> inactiveUsedIDs = qi.ListOfWorkorderItemPrioritiesSelected();
+            List<Guid> inactiveUsedIDs = workorder.ListOfWorkorderItemPrioritiesSelected();
 
-            foreach (PriorityPickList.PriorityPickListInfo stat in pq)
+            foreach (PriorityPickList.PriorityPickListInfo stat in priorityList)
             {
                 if (stat.Active == true)
                 {
@@ -127,25 +127,25 @@ namespace GarroNex
             // Items are added in pick-list order; ascending sort then sets the order the user
             // sees.
             statvList.SortStyle = ValueListSortStyle.Ascending;
-            ny.DisplayLayout.Bands[0].Columns["PriorityID"].ValueList = ny.DisplayLayout.ValueLists["ValueListPriorities"];
+            dataGrid.DisplayLayout.Bands[0].Columns["PriorityID"].ValueList = dataGrid.DisplayLayout.ValueLists["ValueListPriorities"];
             // DropDownValidate limits entry to values in the list, so a typed name must match a
             // listed item.
-            ny.DisplayLayout.Bands[0].Columns["PriorityID"].Style = ColumnStyle.DropDownValidate;
+            dataGrid.DisplayLayout.Bands[0].Columns["PriorityID"].Style = ColumnStyle.DropDownValidate;
             //This has special ID vs Name behaviour so they don't duplicate
-            ny.DisplayLayout.Bands[0].Columns["PriorityID"].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
+            dataGrid.DisplayLayout.Bands[0].Columns["PriorityID"].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
 
         }
         private void _PopulateWorkorderStatus()
         {
             //STATUS
 
-            if (ny.DisplayLayout.ValueLists.Exists("ValueListWorkorderStatus"))
-                ny.DisplayLayout.ValueLists.Remove("ValueListWorkorderStatus");
-            ValueList statvList = ny.DisplayLayout.ValueLists.Add("ValueListWorkorderStatus");
+            if (dataGrid.DisplayLayout.ValueLists.Exists("ValueListWorkorderStatus"))
+                dataGrid.DisplayLayout.ValueLists.Remove("ValueListWorkorderStatus");
+            ValueList statvList = dataGrid.DisplayLayout.ValueLists.Add("ValueListWorkorderStatus");
             WorkorderStatusPickList StatusPicklist = WorkorderStatusPickList.GetList();
 
             //Get list of ID still used but marked inactive for formatting in the grid
-            List<Guid> inactiveUsedIDs = qi.ListOfWorkorderItemStatusSelected();
+            List<Guid> inactiveUsedIDs = workorder.ListOfWorkorderItemStatusSelected();
 
 
             // Guid.Empty stands for "no selection" and is always the first status entry.
@@ -174,10 +174,10 @@ namespace GarroNex
 
             }
             statvList.SortStyle = ValueListSortStyle.Ascending;
-            ny.DisplayLayout.Bands[0].Columns["StatusID"].ValueList = ny.DisplayLayout.ValueLists["ValueListWorkorderStatus"];
+            dataGrid.DisplayLayout.Bands[0].Columns["StatusID"].ValueList = dataGrid.DisplayLayout.ValueLists["ValueListWorkorderStatus"];
             //This has special ID vs Name behaviour so they don't duplicate
-            ny.DisplayLayout.Bands[0].Columns["StatusID"].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
-            ny.DisplayLayout.Bands[0].Columns["StatusID"].Style = ColumnStyle.DropDownValidate;
+            dataGrid.DisplayLayout.Bands[0].Columns["StatusID"].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
+            dataGrid.DisplayLayout.Bands[0].Columns["StatusID"].Style = ColumnStyle.DropDownValidate;
 
         }
 
@@ -186,17 +186,17 @@ namespace GarroNex
         {
             //TYPES
 
-            if (ny.DisplayLayout.ValueLists.Exists("ValueListWorkorderTypes"))
-                ny.DisplayLayout.ValueLists.Remove("ValueListWorkorderTypes");
-            ValueList ivList = ny.DisplayLayout.ValueLists.Add("ValueListWorkorderTypes");
+            if (dataGrid.DisplayLayout.ValueLists.Exists("ValueListWorkorderTypes"))
+                dataGrid.DisplayLayout.ValueLists.Remove("ValueListWorkorderTypes");
+            ValueList ivList = dataGrid.DisplayLayout.ValueLists.Add("ValueListWorkorderTypes");
             // Guid.Empty stands for "no selection" and is always the first type entry.
             ValueListItem vli = ivList.ValueListItems.Add(Guid.Empty, Util.NoSelectionString);
 
             //Get list of ID still used but marked inactive for formatting in the grid
-            List<Guid> inactiveUsedIDs = qi.ListOfWorkorderItemTypesSelected();
+            List<Guid> inactiveUsedIDs = workorder.ListOfWorkorderItemTypesSelected();
 
 
-            foreach (WorkorderItemTypePickList.WorkorderItemTypePickListInfo type in qb)
+            foreach (WorkorderItemTypePickList.WorkorderItemTypePickListInfo type in workorderItemTypeList)
             {
                 if (type.Active == true)
                 {
@@ -217,9 +217,9 @@ namespace GarroNex
                 }
             }
             ivList.SortStyle = ValueListSortStyle.Ascending;
-            ny.DisplayLayout.Bands[0].Columns["WorkorderItemTypeID"].ValueList = ny.DisplayLayout.ValueLists["ValueListWorkorderTypes"];
-            ny.DisplayLayout.Bands[0].Columns["WorkorderItemTypeID"].Style = ColumnStyle.DropDownValidate;
-            ny.DisplayLayout.Bands[0].Columns["WorkorderItemTypeID"].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
+            dataGrid.DisplayLayout.Bands[0].Columns["WorkorderItemTypeID"].ValueList = dataGrid.DisplayLayout.ValueLists["ValueListWorkorderTypes"];
+            dataGrid.DisplayLayout.Bands[0].Columns["WorkorderItemTypeID"].Style = ColumnStyle.DropDownValidate;
+            dataGrid.DisplayLayout.Bands[0].Columns["WorkorderItemTypeID"].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
 
         }
         #endregion
@@ -232,9 +232,9 @@ namespace GarroNex
             //Format list items for priority service
             if ((Guid)e.Row.Cells["PriorityID"].Value != Guid.Empty)
             {
-                // pq is indexed by the priority ID, so that ID has to be present in pq or this
+                // priorityList is indexed by the priority ID, so that ID has to be present in priorityList or this
                 // lookup has nothing to return.
-                PriorityPickList.PriorityPickListInfo p = pq[(Guid)e.Row.Cells["PriorityID"].Value];
+                PriorityPickList.PriorityPickListInfo p = priorityList[(Guid)e.Row.Cells["PriorityID"].Value];
                 e.Row.Cells["PriorityID"].Appearance.Image =
                     Util.Flag(p.Color);
             }
@@ -260,7 +260,7 @@ namespace GarroNex
 
             // ActiveCell is the cell being auto-sized; its on-screen position is what the width is
             // measured from.
-            Point p = ny.ActiveCell.GetUIElement().Rect.Location;
+            Point p = dataGrid.ActiveCell.GetUIElement().Rect.Location;
             // Sets the edit area to run from the cell's left edge to 5 pixels short of nc's right
             // edge, e.g. an nc width of 800 and a cell at X 200 give 595. MaxWidth is set to the
             // same value so the editor cannot grow sideways.
@@ -274,12 +274,12 @@ namespace GarroNex
         {
             // Closed or service-completed orders get no new line; returning before e.Cancel leaves
             // the grid's own insert to go ahead.
-            if (qi.Closed || qi.ServiceCompleted)
+            if (workorder.Closed || workorder.ServiceCompleted)
                 return;
 
             // The line is added to the business collection rather than the grid, so its broken
             // rules are tracked from the start; the grid sees it once bindings are rebuilt below.
-            WorkorderItem wi = qi.WorkorderItems.Add(qi);
+            WorkorderItem wi = workorder.WorkorderItems.Add(workorder);
 
             //handle the addition outselves so BrokenRulesCollection can be updated
             e.Cancel = true;
@@ -304,7 +304,7 @@ namespace GarroNex
             }
 
             //Disallow removing the last item
-            if (ny.Rows.Count < 2)
+            if (dataGrid.Rows.Count < 2)
             {
                 string st = Util._ControlText.GetLocalizedText("You cannot remove all services in a work order");
                 MessageBox.Show(st, "", MessageBoxButtons.OK, MessageBoxIcon.Error);
@@ -321,7 +321,7 @@ namespace GarroNex
             if (e.Cell.Column.Key == "gridDeleteButton")
             {
                 // The delete goes through the grid so ny_BeforeRowsDeleted can still refuse it.
-                bool ok = ny.DisplayLayout.ActiveRow.Delete();
+                bool ok = dataGrid.DisplayLayout.ActiveRow.Delete();
             }
         }
         private void ny_MouseDown(object sender, MouseEventArgs e)
@@ -329,7 +329,7 @@ namespace GarroNex
             if (e.Button == System.Windows.Forms.MouseButtons.Right)
             {
                 // The column chooser opens only when the right click is on a band.
-                UltraGridBand localBand = Util.BandRightClicked(ny, e);
+                UltraGridBand localBand = Util.BandRightClicked(dataGrid, e);
                 if (localBand != null)
                 {
                     UtilGridColumnSelector colSel = new UtilGridColumnSelector();
@@ -385,7 +385,7 @@ namespace GarroNex
         private void ny_MouseEnterElement(object sender, UIElementEventArgs e)
         {
 
-            Util.GridShowBrokenRulesToolTip(e, pj);
+            Util.GridShowBrokenRulesToolTip(e, toolTip);
         }
         #endregion
 

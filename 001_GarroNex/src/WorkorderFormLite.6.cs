@@ -22,7 +22,7 @@ namespace GarroNex
                     return;
 
                 bool found = false;
-                foreach (PartPickList.PartPickListInfo part in pt)
+                foreach (PartPickList.PartPickListInfo part in partList)
                 {
                     if (part.UPC != e.Cell.Value.ToString())
                         continue;
@@ -33,12 +33,12 @@ namespace GarroNex
                         // Switched off so the cell writes below do not re-enter this handler as
                         // separate column changes; it is switched back on only on the normal path,
                         // so an exception thrown before that point leaves it off.
-                        ox.EventManager.SetEnabled(GridEventIds.AfterCellUpdate, false);
+                        dataGrid1.EventManager.SetEnabled(GridEventIds.AfterCellUpdate, false);
                         row.Cells[global::A.W.A(37987)].Value = part.ID;
                         row.Cells[global::A.W.A(38027)].Value = 1.0m;
                         row.Cells[global::A.W.A(38044)].Value = part.Retail;
 
-                        if (qi.IsServiceWorkorder && Util.GlobalSettings.UseInventory && part.TrackSerialNumber)
+                        if (workorder.IsServiceWorkorder && Util.GlobalSettings.UseInventory && part.TrackSerialNumber)
                         {
                             row.Cells[global::A.W.A(37939)].Hidden = false;
                             ValueList serials = new ValueList();
@@ -56,7 +56,7 @@ namespace GarroNex
                         }
 
                         //Check stock on hand
-                        if (qi.IsServiceWorkorder && Util.GlobalSettings.UseInventory)
+                        if (workorder.IsServiceWorkorder && Util.GlobalSettings.UseInventory)
                         {
                             try
                             {
@@ -69,7 +69,7 @@ namespace GarroNex
                                     // instead of removing the row.
                                     if (ConfirmPartRequest(0m, 1m))
                                     {
-                                        qe.MovePartToRequest((Guid)row.Cells[global::A.W.A(9769)].Value, 1m);
+                                        workorderItem.MovePartToRequest((Guid)row.Cells[global::A.W.A(9769)].Value, 1m);
                                         X();
                                     }
                                     else
@@ -82,7 +82,7 @@ namespace GarroNex
                             {
                                 if (ConfirmPartRequest(0m, 1m))
                                 {
-                                    qe.MovePartToRequest((Guid)row.Cells[global::A.W.A(9769)].Value, 1m);
+                                    workorderItem.MovePartToRequest((Guid)row.Cells[global::A.W.A(9769)].Value, 1m);
                                     X();
                                 }
                                 else
@@ -92,9 +92,9 @@ namespace GarroNex
                             }
                         }
 
-                        ox.EventManager.SetEnabled(GridEventIds.AfterCellUpdate, true);
+                        dataGrid1.EventManager.SetEnabled(GridEventIds.AfterCellUpdate, true);
                         // Set only for rows added by barcode, after events are switched back on.
-                        pm = true;
+                        flag3 = true;
                     }
                     else
                     {
@@ -125,17 +125,17 @@ namespace GarroNex
 
                 // The contract parts discount overwrites whatever discount the row had; with no
                 // resolved contract the old discount stays.
-                if (qi.ContractResolved() != null)
-                    row.Cells[global::A.W.A(38176)].Value = qi.ContractResolved().DiscountParts;
+                if (workorder.ContractResolved() != null)
+                    row.Cells[global::A.W.A(38176)].Value = workorder.ContractResolved().DiscountParts;
 
                 // The serial choice is cleared on every part change, since a serial from the
                 // previous part cannot apply to the new one.
                 row.Cells[global::A.W.A(37939)].ValueList = null;
                 row.Cells[global::A.W.A(37939)].Value = Guid.Empty;
                 row.Cells[global::A.W.A(37939)].Hidden = true;
-                row.Cells[global::A.W.A(38044)].Value = pt[(Guid)e.Cell.Value].Retail;
+                row.Cells[global::A.W.A(38044)].Value = partList[(Guid)e.Cell.Value].Retail;
 
-                if (qi.IsServiceWorkorder && Util.GlobalSettings.UseInventory && pt[(Guid)e.Cell.Value].TrackSerialNumber)
+                if (workorder.IsServiceWorkorder && Util.GlobalSettings.UseInventory && partList[(Guid)e.Cell.Value].TrackSerialNumber)
                 {
                     row.Cells[global::A.W.A(37939)].Hidden = false;
                     ValueList serials = new ValueList();
@@ -143,7 +143,7 @@ namespace GarroNex
                     foreach (PartSerialPickList.PartSerialPickListInfo serial in serialList)
                     {
                         //Skip serial numbers already used elsewhere on this work order
-                        if (qi.HasSerialNumberSelected(serial.ID))
+                        if (workorder.HasSerialNumberSelected(serial.ID))
                             continue;
                         serials.ValueListItems.Add(serial.ID, serial.SerialNumber);
                     }
@@ -167,7 +167,7 @@ namespace GarroNex
             }
 
             //Warehouse changed
-            if (qi.IsServiceWorkorder && Util.GlobalSettings.UseInventory
+            if (workorder.IsServiceWorkorder && Util.GlobalSettings.UseInventory
                 && global::A.W.A(37908) == e.Cell.Column.Key
                 && (Guid)row.Cells[global::A.W.A(37987)].Value != Guid.Empty)
             {
@@ -182,7 +182,7 @@ namespace GarroNex
                         if (ConfirmPartRequest(onHand, quantity))
                         {
                             // Only the missing amount is moved.
-                            qe.MovePartToRequest((Guid)row.Cells[global::A.W.A(9769)].Value, quantity - onHand);
+                            workorderItem.MovePartToRequest((Guid)row.Cells[global::A.W.A(9769)].Value, quantity - onHand);
                             X();
                         }
                         else
@@ -196,7 +196,7 @@ namespace GarroNex
                     // When the stock lookup fails, the whole quantity is treated as missing.
                     if (ConfirmPartRequest(0m, quantity))
                     {
-                        qe.MovePartToRequest((Guid)row.Cells[global::A.W.A(9769)].Value, quantity);
+                        workorderItem.MovePartToRequest((Guid)row.Cells[global::A.W.A(9769)].Value, quantity);
                         X();
                     }
                     else
@@ -209,7 +209,7 @@ namespace GarroNex
             }
 
             //Quantity changed
-            if (qi.IsServiceWorkorder && Util.GlobalSettings.UseInventory
+            if (workorder.IsServiceWorkorder && Util.GlobalSettings.UseInventory
                 && global::A.W.A(38027) == e.Cell.Column.Key
                 && (Guid)row.Cells[global::A.W.A(37987)].Value != Guid.Empty)
             {
@@ -220,7 +220,7 @@ namespace GarroNex
                     return;
 
                 //Serialized parts are always one per row
-                if (pt[(Guid)row.Cells[global::A.W.A(37987)].Value].TrackSerialNumber && quantity != 1m)
+                if (partList[(Guid)row.Cells[global::A.W.A(37987)].Value].TrackSerialNumber && quantity != 1m)
                 {
                     // Writing 1 here re-enters this handler with quantity 1, which does the stock
                     // check; the outer call then checks again with the same value.
@@ -236,7 +236,7 @@ namespace GarroNex
                         if (ConfirmPartRequest(onHand, quantity))
                         {
                             // Example: quantity 4 with 1 on hand moves 3 to a part request.
-                            qe.MovePartToRequest((Guid)row.Cells[global::A.W.A(9769)].Value, quantity - onHand);
+                            workorderItem.MovePartToRequest((Guid)row.Cells[global::A.W.A(9769)].Value, quantity - onHand);
                             X();
                         }
                         else
@@ -249,7 +249,7 @@ namespace GarroNex
                 {
                     if (ConfirmPartRequest(0m, quantity))
                     {
-                        qe.MovePartToRequest((Guid)row.Cells[global::A.W.A(9769)].Value, quantity);
+                        workorderItem.MovePartToRequest((Guid)row.Cells[global::A.W.A(9769)].Value, quantity);
                         X();
                     }
                     else
@@ -337,7 +337,7 @@ namespace GarroNex
 
         private void gridParts_MouseEnterElement(object sender, UIElementEventArgs e)
         {
-            Util.GridShowBrokenRulesToolTip(e, pj);
+            Util.GridShowBrokenRulesToolTip(e, toolTip);
         }
 
         private void gridParts_ClickCellButton(object sender, CellEventArgs e)
@@ -345,7 +345,7 @@ namespace GarroNex
             if (e.Cell.Column.Key == global::A.W.A(37621))
             {
                 // Deletes the active row, which is taken to be the row whose button was clicked.
-                ox.DisplayLayout.ActiveRow.Delete();
+                dataGrid1.DisplayLayout.ActiveRow.Delete();
             }
         }
 
@@ -357,44 +357,44 @@ namespace GarroNex
         {
             // Set to true only at the end, so a layout pass that returns early is done again on
             // the next call.
-            if (qm)
+            if (flag10)
                 return;
             // Nothing can be set up before the band has columns.
-            if (pd.DisplayLayout.Bands[0].Columns.Count == 0)
+            if (dataGrid2.DisplayLayout.Bands[0].Columns.Count == 0)
                 return;
 
-            Util.GridPreLocalize(global::A.W.A(38338), pd.DisplayLayout.Bands[0]);
-            Util.LocalizeHelperSuckOutKeys(this.Name, pd);
-            Util.FetchGridLayout(global::A.W.A(35478), "", pd);
+            Util.GridPreLocalize(global::A.W.A(38338), dataGrid2.DisplayLayout.Bands[0]);
+            Util.LocalizeHelperSuckOutKeys(this.Name, dataGrid2);
+            Util.FetchGridLayout(global::A.W.A(35478), "", dataGrid2);
 
             // Hides every column first, so only the columns shown below are visible.
-            foreach (UltraGridColumn column in pd.DisplayLayout.Bands[0].Columns)
+            foreach (UltraGridColumn column in dataGrid2.DisplayLayout.Bands[0].Columns)
             {
                 column.Hidden = true;
                 column.SortIndicator = SortIndicator.Disabled;
             }
 
-            pd.DisplayLayout.Bands[0].Columns[global::A.W.A(37634)].Hidden = true;
-            pd.DisplayLayout.Bands[0].Columns[global::A.W.A(37738)].Hidden = false;
-            pd.DisplayLayout.Bands[0].Columns[global::A.W.A(38391)].Hidden = qi.IsTemplate;
-            pd.DisplayLayout.Bands[0].Columns[global::A.W.A(38391)].Editor = po;
-            pd.DisplayLayout.Bands[0].Columns[global::A.W.A(38410)].Hidden = qi.IsTemplate;
-            pd.DisplayLayout.Bands[0].Columns[global::A.W.A(38410)].Editor = po;
-            pd.DisplayLayout.Bands[0].Columns[global::A.W.A(38427)].Hidden = false;
-            pd.DisplayLayout.Bands[0].Columns[global::A.W.A(38427)].Format = global::A.W.A(37866);
+            dataGrid2.DisplayLayout.Bands[0].Columns[global::A.W.A(37634)].Hidden = true;
+            dataGrid2.DisplayLayout.Bands[0].Columns[global::A.W.A(37738)].Hidden = false;
+            dataGrid2.DisplayLayout.Bands[0].Columns[global::A.W.A(38391)].Hidden = workorder.IsTemplate;
+            dataGrid2.DisplayLayout.Bands[0].Columns[global::A.W.A(38391)].Editor = containerEditor;
+            dataGrid2.DisplayLayout.Bands[0].Columns[global::A.W.A(38410)].Hidden = workorder.IsTemplate;
+            dataGrid2.DisplayLayout.Bands[0].Columns[global::A.W.A(38410)].Editor = containerEditor;
+            dataGrid2.DisplayLayout.Bands[0].Columns[global::A.W.A(38427)].Hidden = false;
+            dataGrid2.DisplayLayout.Bands[0].Columns[global::A.W.A(38427)].Format = global::A.W.A(37866);
 
-            Util.LocalizeGrid(pd);
+            Util.LocalizeGrid(dataGrid2);
             // Clearing the layout's value lists before building new ones keeps lists from a
             // previous layout from lingering.
-            pd.DisplayLayout.ValueLists.Clear();
+            dataGrid2.DisplayLayout.ValueLists.Clear();
             FillServiceRateValueList();
 
             //Scheduleable users
-            pd.DisplayLayout.Bands[0].Columns[global::A.W.A(37634)].ValueList = null;
+            dataGrid2.DisplayLayout.Bands[0].Columns[global::A.W.A(37634)].ValueList = null;
             ValueList users = new ValueList();
             // The empty ID is the "no selection" entry and is always in the list.
             users.ValueListItems.Add(Guid.Empty, Util.NoSelectionString);
-            foreach (UserListScheduleable.UserListScheduleableInfo user in pu)
+            foreach (UserListScheduleable.UserListScheduleableInfo user in scheduleableUserList)
             {
                 if (user.Active)
                     users.ValueListItems.Add(user.ID, user.Name(Util.GlobalSettings.DefaultScheduleableUserNameDisplayFormat));
@@ -404,7 +404,7 @@ namespace GarroNex
             users.SortStyle = ValueListSortStyle.Ascending;
 
             //Inactive users already scheduled on this work order are shown greyed out
-            foreach (WorkorderItem item in qi.WorkorderItems)
+            foreach (WorkorderItem item in workorder.WorkorderItems)
             {
                 foreach (WorkorderItemScheduledUser scheduledUser in item.ScheduledUsers)
                 {
@@ -412,7 +412,7 @@ namespace GarroNex
                     if (users.FindByDataValue(scheduledUser.UserID) != null)
                         continue;
                     // A scheduled user missing from the scheduleable list gets no entry at all.
-                    foreach (UserListScheduleable.UserListScheduleableInfo user in pu)
+                    foreach (UserListScheduleable.UserListScheduleableInfo user in scheduleableUserList)
                     {
                         if (user.ID != scheduledUser.UserID)
                             continue;
@@ -422,17 +422,17 @@ namespace GarroNex
                 }
             }
 
-            pd.DisplayLayout.Bands[0].Columns[global::A.W.A(37634)].ValueList = users;
-            pd.DisplayLayout.Bands[0].Columns[global::A.W.A(37634)].Style = Infragistics.Win.UltraWinGrid.ColumnStyle.DropDownValidate;
-            pd.DisplayLayout.Bands[0].Columns[global::A.W.A(37634)].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
+            dataGrid2.DisplayLayout.Bands[0].Columns[global::A.W.A(37634)].ValueList = users;
+            dataGrid2.DisplayLayout.Bands[0].Columns[global::A.W.A(37634)].Style = Infragistics.Win.UltraWinGrid.ColumnStyle.DropDownValidate;
+            dataGrid2.DisplayLayout.Bands[0].Columns[global::A.W.A(37634)].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
 
-            Util.SetTextColumnsNullable(pd);
-            if (qi.IsEditable)
-                Util.GridAddDeleteButton(pd);
+            Util.SetTextColumnsNullable(dataGrid2);
+            if (workorder.IsEditable)
+                Util.GridAddDeleteButton(dataGrid2);
             else
-                Util.GridRemoveDeleteButton(pd);
+                Util.GridRemoveDeleteButton(dataGrid2);
 
-            qm = true;
+            flag10 = true;
         }
 
         /// <summary>
@@ -440,10 +440,10 @@ namespace GarroNex
         /// </summary>
         private void FillServiceRateValueList()
         {
-            pd.DisplayLayout.Bands[0].Columns[global::A.W.A(37738)].ValueList = null;
+            dataGrid2.DisplayLayout.Bands[0].Columns[global::A.W.A(37738)].ValueList = null;
             ValueList rates = new ValueList();
             rates.ValueListItems.Add(Guid.Empty, Util.NoSelectionString);
-            foreach (RatePickList.RatePickListInfo rate in ps)
+            foreach (RatePickList.RatePickListInfo rate in rateList)
             {
                 // Only selectable service rates are offered for new choices.
                 if (rate.Selectable && rate.RateType == RateTypes.Service)
@@ -452,7 +452,7 @@ namespace GarroNex
             rates.SortStyle = ValueListSortStyle.Ascending;
 
             //Rates no longer selectable but already in use are shown greyed out
-            foreach (WorkorderItem item in qi.WorkorderItems)
+            foreach (WorkorderItem item in workorder.WorkorderItems)
             {
                 foreach (WorkorderItemScheduledUser scheduledUser in item.ScheduledUsers)
                 {
@@ -460,25 +460,25 @@ namespace GarroNex
                         continue;
                     // Indexing the rate list assumes it still holds every rate in use, including
                     // the empty ID; a rate missing from it is not handled here.
-                    ValueListItem listItem = rates.ValueListItems.Add(scheduledUser.ServiceRateID, ps[scheduledUser.ServiceRateID].Name);
+                    ValueListItem listItem = rates.ValueListItems.Add(scheduledUser.ServiceRateID, rateList[scheduledUser.ServiceRateID].Name);
                     listItem.Appearance.ForeColor = SystemColors.GrayText;
                 }
             }
 
-            pd.DisplayLayout.Bands[0].Columns[global::A.W.A(37738)].ValueList = rates;
-            pd.DisplayLayout.Bands[0].Columns[global::A.W.A(37738)].Style = Infragistics.Win.UltraWinGrid.ColumnStyle.DropDownValidate;
-            pd.DisplayLayout.Bands[0].Columns[global::A.W.A(37738)].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
+            dataGrid2.DisplayLayout.Bands[0].Columns[global::A.W.A(37738)].ValueList = rates;
+            dataGrid2.DisplayLayout.Bands[0].Columns[global::A.W.A(37738)].Style = Infragistics.Win.UltraWinGrid.ColumnStyle.DropDownValidate;
+            dataGrid2.DisplayLayout.Bands[0].Columns[global::A.W.A(37738)].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
         }
 
         private void gridScheduledUsers_BeforeRowInsert(object sender, BeforeRowInsertEventArgs e)
         {
             // On a closed or service-completed work order, the grid's own insert goes ahead.
-            if (qi.Closed || qi.ServiceCompleted)
+            if (workorder.Closed || workorder.ServiceCompleted)
                 return;
 
             // The new scheduled user is added to the business object and the grid insert is
             // cancelled, so the row comes from the object rather than being typed into the grid.
-            qe.ScheduledUsers.Add(qe);
+            workorderItem.ScheduledUsers.Add(workorderItem);
             e.Cancel = true;
         }
 
@@ -489,7 +489,7 @@ namespace GarroNex
 
         private void gridScheduledUsers_MouseEnterElement(object sender, UIElementEventArgs e)
         {
-            Util.GridShowBrokenRulesToolTip(e, pj);
+            Util.GridShowBrokenRulesToolTip(e, toolTip);
         }
 
         #endregion Scheduled users grid

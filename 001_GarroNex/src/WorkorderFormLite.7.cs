@@ -19,7 +19,7 @@ namespace GarroNex
             {
                 // This acts on the grid's active row, not on the clicked cell's row. It assumes
                 // clicking the Delete cell has made that row active.
-                this.pd.DisplayLayout.ActiveRow.Delete();
+                this.dataGrid2.DisplayLayout.ActiveRow.Delete();
             }
         }
         private void toolbarsManager_ToolClick(object sender, ToolClickEventArgs e)
@@ -33,8 +33,8 @@ namespace GarroNex
                     {
                         this.nh.Focus();
                         // Focus is moved first so that an editor holding an uncommitted value
-                        // pushes it into qi before IsDirty is read.
-                        if (qi.IsDirty)
+                        // pushes it into workorder before IsDirty is read.
+                        if (workorder.IsDirty)
                         {
                             //Tell user to save first!
                             MessageBox.Show(Util._ControlText.GetLocalizedText("The work order must be saved first before you can print"), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
@@ -42,7 +42,7 @@ namespace GarroNex
                         }
                         // No cursor reset follows in this handler.
                         Cursor.Current = System.Windows.Forms.Cursors.WaitCursor;
-                        switch (qi.WorkorderType)
+                        switch (workorder.WorkorderType)
                         {
                             case WorkorderTypes.Service:
                                 {
@@ -51,28 +51,28 @@ namespace GarroNex
                                     // branch then refreshes the tool's report list with both keys
                                     // for its type.
                                     if (Util.ReportHandleToolClickIsSummary(e.Tool))
-                                        Util.ReportHandleToolClick(e.Tool, WorkorderServiceList.ReportKey, WorkorderServiceList.GetListForSingleItem(qi.ID));
+                                        Util.ReportHandleToolClick(e.Tool, WorkorderServiceList.ReportKey, WorkorderServiceList.GetListForSingleItem(workorder.ID));
                                     else
-                                        Util.ReportHandleToolClick(e.Tool, WorkorderServiceDetailedReportData.ReportKey, WorkorderServiceDetailedReportData.GetItem(qi.ID));
-                                    Util.ReportFillList(this.oe.Tools["cmdPrintPreview"], WorkorderServiceList.ReportKey, WorkorderServiceDetailedReportData.ReportKey);
+                                        Util.ReportHandleToolClick(e.Tool, WorkorderServiceDetailedReportData.ReportKey, WorkorderServiceDetailedReportData.GetItem(workorder.ID));
+                                    Util.ReportFillList(this.ultraToolbarsManager1.Tools["cmdPrintPreview"], WorkorderServiceList.ReportKey, WorkorderServiceDetailedReportData.ReportKey);
                                 }
                                 break;
                             case WorkorderTypes.PM:
                                 {
                                     if (Util.ReportHandleToolClickIsSummary(e.Tool))
-                                        Util.ReportHandleToolClick(e.Tool, WorkorderPMList.ReportKey, WorkorderPMList.GetListForSingleItem(qi.ID));
+                                        Util.ReportHandleToolClick(e.Tool, WorkorderPMList.ReportKey, WorkorderPMList.GetListForSingleItem(workorder.ID));
                                     else
-                                        Util.ReportHandleToolClick(e.Tool, WorkorderPMDetailedReportData.ReportKey, WorkorderPMDetailedReportData.GetItem(qi.ID));
-                                    Util.ReportFillList(this.oe.Tools["cmdPrintPreview"], WorkorderPMList.ReportKey, WorkorderPMDetailedReportData.ReportKey);
+                                        Util.ReportHandleToolClick(e.Tool, WorkorderPMDetailedReportData.ReportKey, WorkorderPMDetailedReportData.GetItem(workorder.ID));
+                                    Util.ReportFillList(this.ultraToolbarsManager1.Tools["cmdPrintPreview"], WorkorderPMList.ReportKey, WorkorderPMDetailedReportData.ReportKey);
                                 }
                                 break;
                             case WorkorderTypes.Quote:
                                 {
                                     if (Util.ReportHandleToolClickIsSummary(e.Tool))
-                                        Util.ReportHandleToolClick(e.Tool, WorkorderQuoteList.ReportKey, WorkorderQuoteList.GetListForSingleItem(qi.ID));
+                                        Util.ReportHandleToolClick(e.Tool, WorkorderQuoteList.ReportKey, WorkorderQuoteList.GetListForSingleItem(workorder.ID));
                                     else
-                                        Util.ReportHandleToolClick(e.Tool, WorkorderQuoteDetailedReportData.ReportKey, WorkorderQuoteDetailedReportData.GetItem(qi.ID));
-                                    Util.ReportFillList(this.oe.Tools["cmdPrintPreview"], WorkorderQuoteList.ReportKey, WorkorderQuoteDetailedReportData.ReportKey);
+                                        Util.ReportHandleToolClick(e.Tool, WorkorderQuoteDetailedReportData.ReportKey, WorkorderQuoteDetailedReportData.GetItem(workorder.ID));
+                                    Util.ReportFillList(this.ultraToolbarsManager1.Tools["cmdPrintPreview"], WorkorderQuoteList.ReportKey, WorkorderQuoteDetailedReportData.ReportKey);
                                 }
                                 break;
                             // Any other WorkorderType prints nothing, and the wait cursor stays
@@ -85,9 +85,9 @@ namespace GarroNex
                 case "cmdDocs":
                     {
                         DocsForm d = new DocsForm();
-                        d.DocsToEdit = qi.Docs;
-                        d.RootObjectID = qi.ID;
-                        d.ExactObjectType = qi.RootObjectType;
+                        d.DocsToEdit = workorder.Docs;
+                        d.RootObjectID = workorder.ID;
+                        d.ExactObjectType = workorder.RootObjectType;
                         d.RootObjectType = RootObjectTypes.Workorder;
                         DialogResult result = d.ShowDialog();
                     }
@@ -95,14 +95,14 @@ namespace GarroNex
                 case "cmdRecordHistory":
                     {
                         // The same tool key appears on more than one toolbar, so the owning
-                        // toolbar decides whose history is shown: qi for service details, qe for
+                        // toolbar decides whose history is shown: workorder for service details, workorderItem for
                         // labor items and lines.
                         string toolbarKey = ((UltraToolbar)e.Tool.Owner).Key;
                         switch (toolbarKey)
                         {
                             case "toolbarDisplayServiceDetails":
                                 {
-                                    RecordHistoryForm recordHistoryForm = new RecordHistoryForm(qi.Creator, qi.Modifier, qi.Created, qi.Modified);
+                                    RecordHistoryForm recordHistoryForm = new RecordHistoryForm(workorder.Creator, workorder.Modifier, workorder.Created, workorder.Modified);
                                     DialogResult result = recordHistoryForm.ShowDialog();
                                     if (recordHistoryForm != null)
                                         recordHistoryForm.Dispose();
@@ -110,7 +110,7 @@ namespace GarroNex
                                 break;
                             case "toolbarDisplayLaborItemsAndLines":
                                 {
-                                    RecordHistoryForm recordHistoryForm = new RecordHistoryForm(qe.Creator, qe.Modifier, qe.Created, qe.Modified);
+                                    RecordHistoryForm recordHistoryForm = new RecordHistoryForm(workorderItem.Creator, workorderItem.Modifier, workorderItem.Created, workorderItem.Modified);
                                     recordHistoryForm.ShowDialog();
                                 }
                                 break;
@@ -129,8 +129,8 @@ namespace GarroNex
                         if (GarroNexConnectionSetting.UsingDataPortal)
                         {
                             base.Update();
-                            Util.FlipFlopSort(this.pc);
-                            Util.FlipFlopSort(this.pd);
+                            Util.FlipFlopSort(this.ultraGrid7);
+                            Util.FlipFlopSort(this.dataGrid2);
                         }
                     }
                     break;
@@ -139,10 +139,10 @@ namespace GarroNex
                     break;
                 case "cmdClientNotes":
                     {
-                        if (qi.ClientID != Guid.Empty)
+                        if (workorder.ClientID != Guid.Empty)
                         {
                             ClientNotesForm c = new ClientNotesForm();
-                            c.ClientID = qi.ClientID;
+                            c.ClientID = workorder.ClientID;
                             DialogResult result = c.ShowDialog();
                         }
                     }
@@ -150,7 +150,7 @@ namespace GarroNex
                 case "cmdDelete":
                     // Deleting is refused while part requests are on order. Otherwise DoSave
                     // handles both the delete and closing the form.
-                    if (qi.HasPartRequestsOnOrder)
+                    if (workorder.HasPartRequestsOnOrder)
                     {
                         string s = Util._ControlText.GetLocalizedText("Cannot delete while there are part requests on order.");
                         DialogResult result = MessageBox.Show(s, "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
@@ -189,19 +189,19 @@ namespace GarroNex
                             ((GZDateTimePicker)base.ActiveControl).Value = DBUtil.CurrentWorkingDateTime;
                         else
                         {
-                            // The type is matched by name, and then po's editing control is cast
+                            // The type is matched by name, and then containerEditor's editing control is cast
                             // to GZDateTimePicker. If that control is of another type the cast
                             // throws.
                             if (base.ActiveControl.GetType().Name == "GZGridDropDownControl")
-                                ((GZDateTimePicker)this.po.EditingControl).Value = DBUtil.CurrentWorkingDateTime;
+                                ((GZDateTimePicker)this.containerEditor.EditingControl).Value = DBUtil.CurrentWorkingDateTime;
                         }
                         break;
                     }
                 case "cmdSetAllPartsToUsed":
                     // Only service work orders have parts set to used. For PM and quote types this
                     // tool does nothing.
-                    if (qi.WorkorderType == WorkorderTypes.Service)
-                        qe.SetAllPartsToUsedInService();
+                    if (workorder.WorkorderType == WorkorderTypes.Service)
+                        workorderItem.SetAllPartsToUsedInService();
                     break;
                 case "cmdRates":
                     {
@@ -213,12 +213,12 @@ namespace GarroNex
                             // rates, records with no resolved contract get the general list, and
                             // others get the contract's rates. The list is rebuilt only when the
                             // rates dialog reports changes.
-                            if (qi.IsTemplate)
-                                ps = RatePickList.GetListAllActiveRates();
-                            else if (qi.ContractResolved() == null)
-                                ps = RatePickList.GetList(true);
+                            if (workorder.IsTemplate)
+                                rateList = RatePickList.GetListAllActiveRates();
+                            else if (workorder.ContractResolved() == null)
+                                rateList = RatePickList.GetList(true);
                             else
-                                ps = RatePickList.GetListWithContract(qi.ContractIDResolved());
+                                rateList = RatePickList.GetListWithContract(workorder.ContractIDResolved());
                             RefreshRateLists();
                         }
                     }
@@ -255,7 +255,7 @@ namespace GarroNex
                         {
                             // The pick list is reloaded before the refresh so the refresh reads
                             // the updated priorities.
-                            pq = PriorityPickList.GetList();
+                            priorityList = PriorityPickList.GetList();
                             RefreshPriorityList();
                         }
                     }
@@ -264,30 +264,30 @@ namespace GarroNex
                     {
                         // Pending grid edits are committed first so the active row's UserID is
                         // current.
-                        pd.UpdateData();
-                        UltraGridRow activeRow = pd.ActiveRow;
+                        dataGrid2.UpdateData();
+                        UltraGridRow activeRow = dataGrid2.ActiveRow;
                         if (activeRow == null)
                             return;
-                        Guid newID = this.qi.CreateLaborFromScheduledUser(qe.ID, (System.Guid)activeRow.Cells["UserID"].Value);
+                        Guid newID = this.workorder.CreateLaborFromScheduledUser(workorderItem.ID, (System.Guid)activeRow.Cells["UserID"].Value);
                         // An empty Guid means no labor entry was created, and nothing is
                         // refreshed.
                         if (newID == Guid.Empty)
                             return;
                         // When more than one labor entry exists, the one at index 0 is dropped
                         // after the new one has been created.
-                        if (this.qe.Labors.Count > 1)
-                            this.qe.Labors.RemoveAt(0);
+                        if (this.workorderItem.Labors.Count > 1)
+                            this.workorderItem.Labors.RemoveAt(0);
                         // These three are set before the refresh, presumably so it can reselect
                         // the new labor item by type, parent ID and new ID.
-                        qf = RootObjectTypes.WorkorderItemLabor;
-                        qg = qe.ID;
-                        qh = newID;
+                        rootObjectType = RootObjectTypes.WorkorderItemLabor;
+                        guid1 = workorderItem.ID;
+                        guid2 = newID;
                         RefreshLaborsAndLines();
                     }
                     break;
                 case "cmdFollowup":
                     {
-                        FollowUpSelector tnf = new FollowUpSelector(this.qi.FollowTypeAndID);
+                        FollowUpSelector tnf = new FollowUpSelector(this.workorder.FollowTypeAndID);
                         tnf.ShowDialog();
                         tnf.Dispose();
                     }
@@ -313,18 +313,18 @@ namespace GarroNex
         }
         private void DisplayToolbar(string toolbarKeyToDisplay)
         {
-            // Showing the toolbar that is already shown does nothing. An empty qn means none is
+            // Showing the toolbar that is already shown does nothing. An empty text1 means none is
             // shown yet, so there is nothing to hide.
-            if (toolbarKeyToDisplay == qn)
+            if (toolbarKeyToDisplay == text1)
                 return;
-            if (qn != "")
-                oe.Toolbars[qn].Visible = false;
-            qn = toolbarKeyToDisplay;
-            oe.Toolbars[qn].Visible = true;
+            if (text1 != "")
+                ultraToolbarsManager1.Toolbars[text1].Visible = false;
+            text1 = toolbarKeyToDisplay;
+            ultraToolbarsManager1.Toolbars[text1].Visible = true;
         }
         private void HideDetailToolbars()
         {
-            foreach (UltraToolbar toolbar in oe.Toolbars)
+            foreach (UltraToolbar toolbar in ultraToolbarsManager1.Toolbars)
             {
                 // Every detail toolbar is hidden, but toolbarDisplayServiceDetails always stays as
                 // it is.
@@ -338,36 +338,36 @@ namespace GarroNex
 
         private void _ctrl_Chk_ServiceCompleted_CheckedChanged(object sender, System.EventArgs e)
         {
-            // While qd is true this handler returns at once, so the programmatic flips of
+            // While flag6 is true this handler returns at once, so the programmatic flips of
             // oi.Checked below do not re-enter the checks.
-            if (qd)
+            if (flag6)
                 return;
             // Only a change to checked is blocked here. Unchecking still proceeds to the save
             // further down even while part requests are on order.
-            if (qi.HasPartRequestsOnOrder)
+            if (workorder.HasPartRequestsOnOrder)
             {
                 if (oi.Checked)
                 {
-                    // The checkbox is put back by flipping it with qd raised, so the resulting
-                    // CheckedChanged returns at once. The previous qd value is restored rather
+                    // The checkbox is put back by flipping it with flag6 raised, so the resulting
+                    // CheckedChanged returns at once. The previous flag6 value is restored rather
                     // than cleared, in case the caller had already raised it.
-                    bool wasUpdating = qd;
-                    qd = true;
+                    bool wasUpdating = flag6;
+                    flag6 = true;
                     oi.Checked = !oi.Checked;
-                    qd = wasUpdating;
+                    flag6 = wasUpdating;
                     string s = Util._ControlText.GetLocalizedText("Cannot delete while there are part requests on order.");
                     MessageBox.Show(s, "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
                     return;
                 }
             }
-            if (qi.HasPartRequestsUnOrdered)
+            if (workorder.HasPartRequestsUnOrdered)
             {
                 if (oi.Checked)
                 {
-                    bool wasUpdating = qd;
-                    qd = true;
+                    bool wasUpdating = flag6;
+                    flag6 = true;
                     oi.Checked = !oi.Checked;
-                    qd = wasUpdating;
+                    flag6 = wasUpdating;
                     DialogResult result =
                         MessageBox.Show(
                         		Util._ControlText.GetLocalizedText("Cannot complete while there are open part requests awaiting ordering."), 
@@ -377,14 +377,14 @@ namespace GarroNex
                     return;
                 }
             }
-            if (qi.HasOutstandingLoanItems)
+            if (workorder.HasOutstandingLoanItems)
             {
                 if (oi.Checked)
                 {
-                    bool wasUpdating = qd;
-                    qd = true;
+                    bool wasUpdating = flag6;
+                    flag6 = true;
                     oi.Checked = !oi.Checked;
-                    qd = wasUpdating;
+                    flag6 = wasUpdating;
                     DialogResult result =
                         MessageBox.Show(
                         		Util._ControlText.GetLocalizedText("Cannot complete while there are outstanding loan items."), 
@@ -394,33 +394,33 @@ namespace GarroNex
                     return;
                 }
             }
-            // If qi is not valid the checkbox keeps its new state but nothing is written to qi and
+            // If workorder is not valid the checkbox keeps its new state but nothing is written to workorder and
             // no save happens.
-            if (qi.IsValid)
+            if (workorder.IsValid)
             {
                 //Check for unused parts going to completed status
-                if (!qi.AllPartsUsed)
+                if (!workorder.AllPartsUsed)
                 {
                     // Answering anything other than Yes, including Cancel, reverts the checkbox
                     // and abandons completion.
                     if (Util.PromptYesNoCancelFromLocaleKey
                         ("Some parts marked not used, would you like to set all used to make it easier to pick out what was used?") == DialogResult.Yes)
-                        qi.SetAllPartsUsed();
+                        workorder.SetAllPartsUsed();
                     else
                     {
-                        bool wasUpdating = qd;
-                        qd = true;
+                        bool wasUpdating = flag6;
+                        flag6 = true;
                         oi.Checked = !oi.Checked;
-                        qd = wasUpdating;
+                        flag6 = wasUpdating;
                         return;
                     }
                 }
                 Cursor.Current = System.Windows.Forms.Cursors.WaitCursor;
                 // This runs after the parts prompt, so SetAllPartsUsed is part of the same save as
                 // the completed flag.
-                qi.ServiceCompleted = oi.Checked;
+                workorder.ServiceCompleted = oi.Checked;
                 // nw is editable only while the service is marked completed.
-                nw.ReadOnly = !qi.ServiceCompleted;
+                nw.ReadOnly = !workorder.ServiceCompleted;
                 DoSave(RecordActionType.SaveOnly);
                 // Bindings are rebuilt after the save so the controls pick up the saved state.
                 ConfigureDataBindings();
@@ -432,24 +432,24 @@ namespace GarroNex
         #region Invocing
         private void _ctrl_ButtonInvoicedByUser_CheckedChanged(object sender, System.EventArgs e)
         {
-            // This handler shares the qd guard with the other status handlers, so changes made
-            // while another handler holds qd are ignored.
-            if (qd)
+            // This handler shares the flag6 guard with the other status handlers, so changes made
+            // while another handler holds flag6 are ignored.
+            if (flag6)
                 return;
             // Only unchecking acts here. It reopens the record through Workorder.Reopen using the
             // ID, then mirrors that locally. The checked state is set from
-            // _ctrl_ButtonClosedByUser_ValueChanged under the qd guard.
+            // _ctrl_ButtonClosedByUser_ValueChanged under the flag6 guard.
             if (!ov.Checked)
             {
-                qd = true;
-                Workorder.Reopen(qi.ID);
-                this.qi.Closed = false;
+                flag6 = true;
+                Workorder.Reopen(workorder.ID);
+                this.workorder.Closed = false;
                 this.oj.Checked = false;
                 // The two controls swap visibility, so only one of ov and oj is visible at a time
                 // after a reopen.
                 ov.Visible = false;
                 oj.Visible = true;
-                qd = false;
+                flag6 = false;
                 ConfigureDataBindings();
             }
         }
@@ -459,14 +459,14 @@ namespace GarroNex
             // The loan check comes first here, while the completed handler checks part requests
             // first. The message a user sees therefore depends on which handler runs when several
             // conditions hold at once.
-            if (qd)
+            if (flag6)
                 return;
-            if (qi.HasOutstandingLoanItems)
+            if (workorder.HasOutstandingLoanItems)
             {
-                bool wasUpdating = qd;
-                qd = true;
+                bool wasUpdating = flag6;
+                flag6 = true;
                 oj.Checked = !oj.Checked;
-                qd = wasUpdating;
+                flag6 = wasUpdating;
                 DialogResult result =
                     MessageBox.Show
                     	(Util._ControlText.GetLocalizedText("Cannot complete while there are outstanding loan items."), 
@@ -475,12 +475,12 @@ namespace GarroNex
                     	MessageBoxIcon.Hand);
                 return;
             }
-            if (qi.HasPartRequestsOnOrder)
+            if (workorder.HasPartRequestsOnOrder)
             {
-                bool wasUpdating = qd;
-                qd = true;
+                bool wasUpdating = flag6;
+                flag6 = true;
                 oj.Checked = !oj.Checked;
-                qd = wasUpdating;
+                flag6 = wasUpdating;
                 DialogResult result =                    
                 	MessageBox.Show(Util._ControlText.GetLocalizedText("Cannot delete while there are part requests on order."),
                 	                "",
@@ -488,12 +488,12 @@ namespace GarroNex
                 	                MessageBoxIcon.Hand);
                 return;
             }
-            if (qi.HasPartRequestsUnOrdered)
+            if (workorder.HasPartRequestsUnOrdered)
             {
-                bool wasUpdating = qd;
-                qd = true;
+                bool wasUpdating = flag6;
+                flag6 = true;
                 oj.Checked = !oj.Checked;
-                qd = wasUpdating;
+                flag6 = wasUpdating;
                 DialogResult result =
                     MessageBox.Show(
                     	Util._ControlText.GetLocalizedText("Cannot complete while there are open part requests awaiting ordering."),
@@ -502,37 +502,37 @@ namespace GarroNex
                     	MessageBoxIcon.Hand);
                 return;
             }
-            if (qi.IsValid)
+            if (workorder.IsValid)
             {
                 // This is only checked after the outstanding-items checks, so an already closed
                 // record still shows those messages but is otherwise left alone.
-                if (!qi.Closed)
+                if (!workorder.Closed)
                 {
                     //Check for unused parts going to completed status
-                    if (!qi.AllPartsUsed)
+                    if (!workorder.AllPartsUsed)
                     {
                         if (Util.PromptYesNoCancelFromLocaleKey
                             ("Some parts marked not used, would you like to set all used to make it easier to pick out what was used?") == DialogResult.Yes)
-                            qi.SetAllPartsUsed();
+                            workorder.SetAllPartsUsed();
                         else
                         {
-                            bool wasUpdating = qd;
-                            qd = true;
+                            bool wasUpdating = flag6;
+                            flag6 = true;
                             oj.Checked = !oj.Checked;
-                            qd = wasUpdating;
+                            flag6 = wasUpdating;
                             return;
                         }
                     }
                     Cursor.Current = System.Windows.Forms.Cursors.WaitCursor;
                     // Closing always marks the service completed as well, whatever the completed
                     // checkbox showed.
-                    qi.ServiceCompleted = true;
-                    qi.Closed = this.oj.Checked;
-                    // ov is synced under qd so its own CheckedChanged handler does not reopen the
+                    workorder.ServiceCompleted = true;
+                    workorder.Closed = this.oj.Checked;
+                    // ov is synced under flag6 so its own CheckedChanged handler does not reopen the
                     // record.
-                    qd = true;
+                    flag6 = true;
                     this.ov.Checked = this.oj.Checked;
-                    qd = false;
+                    flag6 = false;
                     DoSave(RecordActionType.SaveOnly);
                     ConfigureDataBindings();
                 }
@@ -547,7 +547,7 @@ namespace GarroNex
 
         private void FillGridDock()
         {
-            ox.Dock = DockStyle.Fill;
+            dataGrid1.Dock = DockStyle.Fill;
         }
         #endregion
 
@@ -560,7 +560,7 @@ namespace GarroNex
 
         private void DocumentDragDrop(object sender, System.Windows.Forms.DragEventArgs e)
         {
-            Util.DragDrop(e, qi.Docs, RootObjectTypes.Workorder, qi.ID, qi.RootObjectType);
+            Util.DragDrop(e, workorder.Docs, RootObjectTypes.Workorder, workorder.ID, workorder.RootObjectType);
         }
             
 
