@@ -760,7 +760,7 @@ namespace GarroNex.PlugIn.QBOI
 
                     break;
 
-                case RootObjectTypes.CustomRate:    //Rates
+                case RootObjectTypes.Rate:    //Rates
 
                     // Clears the rate context each time rates are listed; DoDragImport then passes
                     // this value to the rate import.
@@ -791,11 +791,11 @@ namespace GarroNex.PlugIn.QBOI
                         // ItemType. Rates show only Service and Labor items, and parts show only
                         // Inventory, NonInventory and Assembly items.
                         Util.qbitemtype q = (Util.qbitemtype)QB["ItemType"];
-                        if (q == Util.qbitemtype.Service || q == Util.qbitemtype.Labor)
+                        if (q == Util.qbitemtype.Service)
                         {
 
 
-                            bool IsLinked = Util.QBOIntegration.Maps.Contains(QB["ID"].ToString(), RootObjectTypes.CustomRate);
+                            bool IsLinked = Util.QBOIntegration.Maps.Contains(QB["ID"].ToString(), RootObjectTypes.Rate);
 
                             if (ShowThis(IsLinked))
                             {
@@ -960,28 +960,28 @@ namespace GarroNex.PlugIn.QBOI
                     break;
 
                 case "btnLabor":
-                    if (mObjectType == RootObjectTypes.CustomRate)
+                    if (mObjectType == RootObjectTypes.Rate)
                     {
                         if (mRateType == RateTypes.Service)
                         {
                             break;
                         }
                     }
-                    mObjectType = RootObjectTypes.CustomRate;
+                    mObjectType = RootObjectTypes.Rate;
                     mRateType = RateTypes.Service;
                     this.Text = "Service & Labor rate linking";
                     FillGrids();
                     break;
                 case "btnMarkup":
-                    if (mObjectType == RootObjectTypes.CustomRate)
+                    if (mObjectType == RootObjectTypes.Rate)
                     {
-                        if (mRateType == RateTypes.Markup)
+                        if (mRateType == RateTypes.Travel)
                         {
                             break;
                         }
                     }
-                    mObjectType = RootObjectTypes.CustomRate;
-                    mRateType = RateTypes.Markup;
+                    mObjectType = RootObjectTypes.Rate;
+                    mRateType = RateTypes.Travel;
                     this.Text = "Markup linking";
                     FillGrids();
                     break;
@@ -1206,7 +1206,7 @@ namespace GarroNex.PlugIn.QBOI
                             case RootObjectTypes.Vendor:
                                 Util.PopulateAyaVendorList();
                                 break;
-                            case RootObjectTypes.CustomRate:
+                            case RootObjectTypes.Rate:
                                 Util.PopulateAyaRateList();
                                 break;
                             case RootObjectTypes.Part:
@@ -1749,7 +1749,7 @@ namespace GarroNex.PlugIn.QBOI
                             Util.ImportQBPart(N.ID, Problems);
                         }
                         break;
-                    case RootObjectTypes.CustomRate:
+                    case RootObjectTypes.Rate:
                         foreach (QBNameID N in GridData.Rows)
                         {
                             Wait.Step = N.Name;
@@ -1846,7 +1846,7 @@ namespace GarroNex.PlugIn.QBOI
                             Util.ImportAyaVendor(N.ID, Problems);
                         }
                         break;
-                    case RootObjectTypes.CustomRate:
+                    case RootObjectTypes.Rate:
                         //Service or markup rates being exported to QB
 
                         //Prompt now for the service and account info
@@ -1944,7 +1944,7 @@ namespace GarroNex.PlugIn.QBOI
                         return Util.AyaVendorList[AyaID].Name;
                     else
                         return "[Unknown]";
-                case RootObjectTypes.CustomRate:
+                case RootObjectTypes.Rate:
                     if (Util.AyaRateList.Contains(AyaID))
                     {
                         RatePickList.RatePickListInfo Rate = Util.AyaRateList[AyaID];
@@ -2042,7 +2042,7 @@ namespace GarroNex.PlugIn.QBOI
 
                         break;
 
-                    case RootObjectTypes.CustomRate:
+                    case RootObjectTypes.Rate:
                         //Rates (Service & Markup)
 
                         foreach (RatePickList.RatePickListInfo Aya in Util.AyaRateList)

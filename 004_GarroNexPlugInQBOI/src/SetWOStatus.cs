@@ -4,7 +4,6 @@ using GARRATO.GarroNex.BLL;
 using Infragistics.Win.UltraWinEditors;
 using Infragistics.Win.Misc;
 using CSLA;
-using Util;
 
 namespace GarroNex.PlugIn.QBOI
 {

@@ -47,30 +47,30 @@ namespace GarroNex.PlugIn.QBOI
                 GARRATO.GarroNex.BLL.Vendor nc = GARRATO.GarroNex.BLL.Vendor.NewItem();
                 nc.VendorType = AsVendorType;
                 nc.Name = ctname;
-                Address cAddress = (Address)(vr[3]);
+                Address cAddress = (Address)(vr[QDCN_BillAddressA]);
                 nc.MailToAddress.DeliveryAddress = cAddress.DeliveryAddress;
                 nc.MailToAddress.City = cAddress.City;
                 nc.MailToAddress.StateProv = cAddress.StateProv;
                 nc.MailToAddress.Country = cAddress.Country;
                 nc.MailToAddress.Postal = cAddress.Postal;
 
-                cAddress = (Address)(vr[4]);
+                cAddress = (Address)(vr[QDCN_ShipAddressA]);
                 nc.GoToAddress.DeliveryAddress = cAddress.DeliveryAddress;
                 nc.GoToAddress.City = cAddress.City;
                 nc.GoToAddress.StateProv = cAddress.StateProv;
                 nc.GoToAddress.Country = cAddress.Country;
                 nc.GoToAddress.Postal = cAddress.Postal;
-                nc.Contact = vr[5].ToString();
-                if (vr[6].ToString() != "")
-                    nc.Phone1 = vr[6].ToString();
-                if (vr[7].ToString() != "")
-                    nc.Phone2 = vr[7].ToString();
-                if (vr[8].ToString() != "")
-                    nc.Phone3 = vr[8].ToString();
-                if (vr[9].ToString() != "")
-                    nc.Email = vr[9].ToString();
-                if (vr[10].ToString() != "")
-                    nc.AccountNumber = vr[10].ToString();
+                nc.Contact = vr["Contact"].ToString();
+                if (vr[QDCN_Phone].ToString() != "")
+                    nc.Phone1 = vr[QDCN_Phone].ToString();
+                if (vr[QDCN_Phone2].ToString() != "")
+                    nc.Phone2 = vr[QDCN_Phone2].ToString();
+                if (vr[QDCN_Fax].ToString() != "")
+                    nc.Phone3 = vr[QDCN_Fax].ToString();
+                if (vr[QDCN_EMail].ToString() != "")
+                    nc.Email = vr[QDCN_EMail].ToString();
+                if (vr["AccountNumber"].ToString() != "")
+                    nc.AccountNumber = vr["AccountNumber"].ToString();
                 // An object that breaks its rules is reported with those rules and never saved, so
                 // no integration map is written for it.
                 if (!nc.IsSavable)
@@ -128,10 +128,10 @@ namespace GarroNex.PlugIn.QBOI
                 no.Name = ctname;
                 // These unboxing casts throw if the columns do not hold decimals. The catch below
                 // reports that as an import error.
-                no.Charge = (decimal)(vr[27]);
+                no.Charge = (decimal)(vr[QDPCN_SalesPrice]);
                 no.ContractRate = false;
-                no.Cost = (decimal)(vr[28]);
-                no.Description = Util.A(255, vr[16].ToString());
+                no.Cost = (decimal)(vr[QDPCN_PurchaseCost]);
+                no.Description = Util.A(255, vr[QDPCN_Description].ToString());
                 no.RateUnitChargeDescriptionID = MostLikelyRateUnitChargeDescriptionID;	// Likely a one time
                 if (!no.IsSavable)
                 {
@@ -196,12 +196,12 @@ namespace GarroNex.PlugIn.QBOI
             if (ctname.Length > 255)
                 ctname = ctname.Substring(0, 255);
             pe.PartNumber = ctname;
-            pe.Name = Util.A(255, vr[16].ToString());
+            pe.Name = Util.A(255, vr[QDPCN_Description].ToString());
             // The wholesaler comes from the item's QuickBooks data. New imports use the configured
             // default vendor instead.
             pe.WholesalerID = Util.AyaVendorForQBItem(m.ForeignID);
-            pe.Retail = (decimal)(vr[27]);
-            pe.Cost = (decimal)(vr[28]);
+            pe.Retail = (decimal)(vr[QDPCN_SalesPrice]);
+            pe.Cost = (decimal)(vr[QDPCN_PurchaseCost]);
         }
 
         public static void ImportQBPart(string QuickBooksID, System.Collections.ArrayList alErrors)
@@ -229,10 +229,10 @@ namespace GarroNex.PlugIn.QBOI
                 // Create the local object
                 Part rlobj = Part.NewItem();
                 rlobj.PartNumber = ctname;
-                rlobj.Name = Util.A(255, vr[16].ToString());
+                rlobj.Name = Util.A(255, vr[QDPCN_Description].ToString());
                 rlobj.WholesalerID = Util._ImportPartToGarroNexDefaultVendorId;
-                rlobj.Retail = (decimal)(vr[27]);
-                rlobj.Cost = (decimal)(vr[28]);
+                rlobj.Retail = (decimal)(vr[QDPCN_SalesPrice]);
+                rlobj.Cost = (decimal)(vr[QDPCN_PurchaseCost]);
                 if (!rlobj.IsSavable)
                 {
                     alErrors.Add(Util.strlTranslate.Translate(44873) + rlobj.Name + Util.strlTranslate.Translate(43416) + rlobj.GetBrokenRulesString());
@@ -506,16 +506,16 @@ namespace GarroNex.PlugIn.QBOI
                 // new Id. A failed add therefore leaves the table unchanged.
                 System.Data.DataRow newrow = hs.NewRow();
                 newrow[1] = Bill.DisplayName;
-                newrow[3] = new Address();
-                newrow[4] = new Address();
-                newrow[5] = "";
-                newrow[6] = "";
-                newrow[7] = "";
-                newrow[8] = "";
-                newrow[9] = nc.Email;
-                newrow[10] = "";
-                newrow[11] = DateTime.MinValue;
-                newrow[12] = DateTime.MinValue;
+                newrow[QDCN_BillAddressA] = new Address();
+                newrow[QDCN_ShipAddressA] = new Address();
+                newrow["Contact"] = "";
+                newrow[QDCN_Phone] = "";
+                newrow[QDCN_Phone2] = "";
+                newrow[QDCN_Fax] = "";
+                newrow[QDCN_EMail] = nc.Email;
+                newrow["AccountNumber"] = "";
+                newrow[QDCN_DE] = DateTime.MinValue;
+                newrow[QDCN_DL] = DateTime.MinValue;
 
                 Bill.SalesTermRef = new ReferenceType() { Value = QDat.TermsDefault };
 
@@ -546,7 +546,7 @@ namespace GarroNex.PlugIn.QBOI
 
                 // The Id from QuickBooks is stored both in the row and as the map's ForeignID. A
                 // later refresh finds the customer through that Id.
-                newrow[2] = ent.Id;
+                newrow[QDCN_ListID] = ent.Id;
                 hs.Rows.Add(newrow);
 
                 //And the integration map

@@ -34,7 +34,7 @@ namespace GarroNex.PlugIn.QBOI
             try
             {
                 Intuit.Ipp.Data.Vendor QBVen = new Intuit.Ipp.Data.Vendor();
-                ConvertVendorOrManufacturerA2Q(AyaVen, QBVen);
+                CopyVendorToQBVendor(AyaVen, QBVen);
 
                 //Check to see if the QB name will be truncated upon save, if so, throw the warning.
                 if (QBVen.DisplayName != AyaVen.Name)
@@ -620,7 +620,7 @@ namespace GarroNex.PlugIn.QBOI
                         if (QDat.OutsideServiceChargeAs == null || QDat.OutsideServiceChargeAs == "" || !QBItems.Rows.Contains(QDat.OutsideServiceChargeAs))
                         {
                             rValue = false;
-                            AppendMisMatch("Outside service charge item", Guid.Empty, RootObjectTypes.OutsideService, MisMatchReason.NotLinkedToQB, MisMatches);
+                            AppendMisMatch("Outside service charge item", Guid.Empty, RootObjectTypes.WorkorderItemOutsideService, MisMatchReason.NotLinkedToQB, MisMatches);
                         }
                     }
                 }
@@ -676,7 +676,7 @@ namespace GarroNex.PlugIn.QBOI
             if (rValue == true && HasMatches == false)//need something to export
             {
                 rValue = false;
-                AppendMisMatch("Woid:" + wo.WorkorderService.ServiceNumber.ToString() + ", no items to export", Guid.Empty, RootObjectTypes.Unknown, MisMatchReason.NothingToInvoice, MisMatches);
+                AppendMisMatch("Woid:" + wo.WorkorderService.ServiceNumber.ToString() + ", no items to export", Guid.Empty, RootObjectTypes.Nothing, MisMatchReason.NothingToInvoice, MisMatches);
             }
             return rValue;
         }

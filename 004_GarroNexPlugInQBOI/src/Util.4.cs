@@ -163,7 +163,7 @@ namespace GarroNex.PlugIn.QBOI
         {
             // Throws if the list ID is not cached in QBItems; only inventory items get past the
             // switch below.
-            qbitemtype AyaTypeID = (qbitemtype)QBItems.Rows.Find(QBListID)["AyaTypeID"];
+            qbitemtype AyaTypeID = (qbitemtype)QBItems.Rows.Find(QBListID)["ItemType"];
 
             switch (AyaTypeID)
             {
@@ -200,7 +200,7 @@ namespace GarroNex.PlugIn.QBOI
                 Item serviceResult = service.Update<Item>(itemToBeUpdated);
                 // The cached price is updated only after Update returns without throwing, so a
                 // failed call leaves the cache alone.
-                QBItems.Rows.Find(QBListID)["Price"] = NewPrice;
+                QBItems.Rows.Find(QBListID)["Retail"] = NewPrice;
             }
             catch (System.Exception ex)
             {

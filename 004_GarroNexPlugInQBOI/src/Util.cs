@@ -31,7 +31,7 @@ namespace GarroNex.PlugIn.QBOI
                 // The table is built only once and is cleared on later loads, which keeps its
                 // schema and keeps the same instance for anyone holding a reference to it.
                 hs = new DataTable("CustomerDataTable");
-                hs.Columns.Add("QuickBooksID", typeof(String)); //QB identifier
+                hs.Columns.Add("ID", typeof(String)); //QB identifier
                 DataColumn dc = hs.Columns.Add("Name", typeof(String));
                 DataColumn dcBillAddr = hs.Columns.Add("BillingAddress", typeof(Address));
                 DataColumn dcShipAddr = hs.Columns.Add("ShippingAddress", typeof(Address));
@@ -203,7 +203,7 @@ namespace GarroNex.PlugIn.QBOI
             if (ht == null)
             {
                 ht = new DataTable("VendorDataTable");
-                DataColumn dc = ht.Columns.Add("QuickBooksID", typeof(String));
+                DataColumn dc = ht.Columns.Add("ID", typeof(String));
                 DataColumn dc1 = ht.Columns.Add("Name", typeof(String));
                 DataColumn dcBillAddr = ht.Columns.Add("BillingAddress", typeof(Address));
                 ht.Columns.Add("ShippingAddress", typeof(Address));
@@ -337,7 +337,7 @@ namespace GarroNex.PlugIn.QBOI
             if (hv == null)
             {
                 hv = new DataTable("TermsDataTable");
-                DataColumn dc1 = hv.Columns.Add("QuickBooksID", typeof(String));
+                DataColumn dc1 = hv.Columns.Add("ID", typeof(String));
                 DataColumn dc2 = hv.Columns.Add("Name", typeof(String));
                 hv.PrimaryKey = new DataColumn[] { hv.Columns[0] };
                 hv.DefaultView.Sort = "Name";

@@ -9,6 +9,7 @@ using System.Drawing;
 using GarroNex.PlugIn;
 using GARRATO.GarroNex.BLL;
 using GarroNex.PlugIn.QBOI;
+using Timestamp = GarroNex.PlugIn.QBOI.Timestamp;
 
 namespace A
 {
