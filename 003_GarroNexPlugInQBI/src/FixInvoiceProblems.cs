@@ -547,7 +547,7 @@ namespace GarroNex.PlugIn.QBI
             // The button column is added before DataSource is set, so it sits beside the bound
             // mismatch properties, which have no action field.
             UltraGridColumn ugc = w.DisplayLayout.Bands[0].Columns.Add(StringTable.GetString(888));
-            w.DisplayLayout.Bands[0].Columns[StringTable.GetString(888)].Style = ColumnStyle.Button;
+            w.DisplayLayout.Bands[0].Columns[StringTable.GetString(888)].Style = Infragistics.Win.UltraWinGrid.ColumnStyle.Button;
             // MisMatches must be set before the form loads; the hidden columns below are read by
             // the click handler but not shown to the user.
             w.DataSource = this._misMatches;

@@ -836,7 +836,7 @@ namespace GarroNex.PlugIn.QBI
 					foreach(DataRow row in Util.QBItems.Rows)
 					{
 						Util.qbitemtype type=(Util.qbitemtype)row[StringTable.GetString(13737)];
-						if(type == Util.qbitemtype.InventoryPart || type == Util.qbitemtype.NonInventory || type == Util.qbitemtype.Assembly)
+						if(type == Util.qbitemtype.Inventory || type == Util.qbitemtype.NonInventory || type == Util.qbitemtype.Assembly)
 						{
 							bool linked = Util.QBI.Maps.Contains(row[StringTable.GetString(8335)].ToString(),RootObjectTypes.Part);
 							if(this.IsRowWanted(linked))

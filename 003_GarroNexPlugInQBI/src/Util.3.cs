@@ -51,7 +51,7 @@ namespace GarroNex.PlugIn.QBI
 				// building needs no session cleanup. ctLocalQBDLaunchUI starts the accounting
 				// program if it is not already running.
 				sessionManager.OpenConnection2("", "GarroNex QBIntegration", ENConnectionType.ctLocalQBDLaunchUI);
-				sessionManager.BeginSession("", ENOpenMode.omDoNotCare);
+				sessionManager.BeginSession("", ENOpenMode.omDontCare);
 				// From here on the catch block has to end the session. EndSession is called before
 				// CloseConnection in both paths.
 				sessionBegun = true;
@@ -142,7 +142,7 @@ namespace GarroNex.PlugIn.QBI
 				requestMsgSet.Attributes.OnError = ENRqOnError.roeContinue;
 				ITemplateQuery quickBooksTemplateRq = requestMsgSet.AppendTemplateQueryRq();
 				sessionManager.OpenConnection2("", "GarroNex QBIntegration", ENConnectionType.ctLocalQBDLaunchUI);
-				sessionManager.BeginSession("", ENOpenMode.omDoNotCare);
+				sessionManager.BeginSession("", ENOpenMode.omDontCare);
 				sessionBegun = true;
 
 				IMsgSetResponse responseMsgSet = sessionManager.DoRequests(requestMsgSet);
@@ -224,7 +224,7 @@ namespace GarroNex.PlugIn.QBI
 				customerQueryRq.ORCustomerListQuery.ListIDList.Add(customerListId);
 
 				sessionManager.OpenConnection2("", "GarroNex QBIntegration", ENConnectionType.ctLocalQBDLaunchUI);
-				sessionManager.BeginSession("", ENOpenMode.omDoNotCare);
+				sessionManager.BeginSession("", ENOpenMode.omDontCare);
 				sessionBegun = true;
 
 				IMsgSetResponse responseMsgSet = sessionManager.DoRequests(requestMsgSet);
@@ -319,7 +319,7 @@ namespace GarroNex.PlugIn.QBI
 				customerQueryRq.ORCustomerListQuery.CustomerListFilter.ORNameFilter.NameRangeFilter.ToName.SetValue("~");
 
 				sessionManager.OpenConnection2("", "GarroNex QBIntegration", ENConnectionType.ctLocalQBDLaunchUI);
-				sessionManager.BeginSession("", ENOpenMode.omDoNotCare);
+				sessionManager.BeginSession("", ENOpenMode.omDontCare);
 				sessionBegun = true;
 
 				IMsgSetResponse responseMsgSet = sessionManager.DoRequests(requestMsgSet);
@@ -454,7 +454,7 @@ namespace GarroNex.PlugIn.QBI
 				vendorQueryRq.ORVendorListQuery.VendorListFilter.ActiveStatus.SetValue(ENActiveStatus.asActiveOnly);
 
 				sessionManager.OpenConnection2("", "GarroNex QBIntegration", ENConnectionType.ctLocalQBDLaunchUI);
-				sessionManager.BeginSession("", ENOpenMode.omDoNotCare);
+				sessionManager.BeginSession("", ENOpenMode.omDontCare);
 				sessionBegun = true;
 
 				IMsgSetResponse responseMsgSet = sessionManager.DoRequests(requestMsgSet);
@@ -595,7 +595,7 @@ namespace GarroNex.PlugIn.QBI
 				requestMsgSet.Attributes.OnError = ENRqOnError.roeContinue;
 				ITermsQuery quickBooksTermsRq = requestMsgSet.AppendTermsQueryRq();
 				sessionManager.OpenConnection2("", "GarroNex QBIntegration", ENConnectionType.ctLocalQBDLaunchUI);
-				sessionManager.BeginSession("", ENOpenMode.omDoNotCare);
+				sessionManager.BeginSession("", ENOpenMode.omDontCare);
 				sessionBegun = true;
 
 				IMsgSetResponse responseMsgSet = sessionManager.DoRequests(requestMsgSet);
@@ -684,7 +684,7 @@ namespace GarroNex.PlugIn.QBI
 				IAccountQuery quickBooksAccountRq = requestMsgSet.AppendAccountQueryRq();
 				quickBooksAccountRq.ORAccountListQuery.AccountListFilter.ActiveStatus.SetValue(ENActiveStatus.asActiveOnly);
 				sessionManager.OpenConnection2("", "GarroNex QBIntegration", ENConnectionType.ctLocalQBDLaunchUI);
-				sessionManager.BeginSession("", ENOpenMode.omDoNotCare);
+				sessionManager.BeginSession("", ENOpenMode.omDontCare);
 				sessionBegun = true;
 
 				IMsgSetResponse responseMsgSet = sessionManager.DoRequests(requestMsgSet);

@@ -91,7 +91,7 @@ namespace GarroNex.PlugIn.QBI
                 GARRATO.GarroNex.BLL.IntegrationMap newmap = Util.QBI.Maps.Add(Util.QBI);
                 newmap.Name = rname;
                 newmap.RootObjectID = rateinfo.ID;
-                newmap.RootObjectType = GARRATO.GarroNex.BLL.RootObjectTypes.ServiceRate;
+                newmap.RootObjectType = GARRATO.GarroNex.BLL.RootObjectTypes.Rate;
                 newmap.LastSync = DateTime.Now;
                 newmap.ForeignID = strServiceListID;
                 QBI = (GARRATO.GarroNex.BLL.Integration)Util.QBI.Save();
@@ -150,7 +150,7 @@ namespace GarroNex.PlugIn.QBI
 					{
 						linksOk=false;
 						GARRATO.GarroNex.BLL.RatePickList.RatePickListInfo rpc = AyaRateList[wil.ServiceRateID];
-						AddMismatch(rpc.Name, wil.ServiceRateID, GARRATO.GarroNex.BLL.RootObjectTypes.ServiceRate, MisMatchReason.NotLinkedToQB, MisMatches);
+						AddMismatch(rpc.Name, wil.ServiceRateID, GARRATO.GarroNex.BLL.RootObjectTypes.Rate, MisMatchReason.NotLinkedToQB, MisMatches);
 					}
 				}
 				foreach(GARRATO.GarroNex.BLL.WorkorderItemTravel wit in wi.Travels)
@@ -161,7 +161,7 @@ namespace GarroNex.PlugIn.QBI
 					if(!Util.QBI.Maps.Contains(wit.TravelRateID))
 					{
 						linksOk=false;
-						AddMismatch(AyaRateList[wit.TravelRateID].Name, wit.TravelRateID, GARRATO.GarroNex.BLL.RootObjectTypes.ServiceRate, MisMatchReason.NotLinkedToQB, MisMatches);
+						AddMismatch(AyaRateList[wit.TravelRateID].Name, wit.TravelRateID, GARRATO.GarroNex.BLL.RootObjectTypes.Rate, MisMatchReason.NotLinkedToQB, MisMatches);
 					}
 				}
 				foreach(GARRATO.GarroNex.BLL.WorkorderItemPart wip in wi.Parts)
@@ -216,7 +216,7 @@ namespace GarroNex.PlugIn.QBI
 					if(Util.QDat.OutsideServiceChargeAs == null || Util.QDat.OutsideServiceChargeAs == "" || !Util.QBItems.Rows.Contains(Util.QDat.OutsideServiceChargeAs))
 					{
 						linksOk=false;
-						AddMismatch(Resources.StringTable.GetString(30806), Guid.Empty, GARRATO.GarroNex.BLL.RootObjectTypes.OutsideService, MisMatchReason.NotLinkedToQB, MisMatches);
+						AddMismatch(Resources.StringTable.GetString(30806), Guid.Empty, GARRATO.GarroNex.BLL.RootObjectTypes.WorkorderItemOutsideService, MisMatchReason.NotLinkedToQB, MisMatches);
 					}
 				}
 				if(wi.HasLoans)
@@ -229,7 +229,7 @@ namespace GarroNex.PlugIn.QBI
 							if(Util.QDat.WorkorderItemLoanChargeAs == null || Util.QDat.WorkorderItemLoanChargeAs == "" || !Util.QBItems.Rows.Contains(Util.QDat.WorkorderItemLoanChargeAs))
 							{
 								linksOk=false;
-								AddMismatch(Resources.StringTable.GetString(45084), Guid.Empty, GARRATO.GarroNex.BLL.RootObjectTypes.WorkorderItemLoanUnit, MisMatchReason.NotLinkedToQB, MisMatches);
+								AddMismatch(Resources.StringTable.GetString(45084), Guid.Empty, GARRATO.GarroNex.BLL.RootObjectTypes.WorkorderItemLoan, MisMatchReason.NotLinkedToQB, MisMatches);
 								// One loan mismatch per item is enough, since every loan maps to
 								// the same ChargeAs item.
 								break;
@@ -262,7 +262,7 @@ namespace GarroNex.PlugIn.QBI
 				if(!hasBillableItems)
 				{
 					linksOk=false;
-					AddMismatch(Resources.StringTable.GetString(11399) + wo.WorkorderService.ServiceNumber.ToString() + Resources.StringTable.GetString(45168), Guid.Empty, GARRATO.GarroNex.BLL.RootObjectTypes.Unknown, MisMatchReason.NothingToInvoice, MisMatches);
+					AddMismatch(Resources.StringTable.GetString(11399) + wo.WorkorderService.ServiceNumber.ToString() + Resources.StringTable.GetString(45168), Guid.Empty, GARRATO.GarroNex.BLL.RootObjectTypes.Nothing, MisMatchReason.NothingToInvoice, MisMatches);
 				}
 			}
 			return linksOk;

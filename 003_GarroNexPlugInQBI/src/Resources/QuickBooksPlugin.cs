@@ -9,6 +9,8 @@ using System.Windows.Forms;
 using GARRATO.GarroNex.BLL;
 using GarroNex.PlugIn;
 using GarroNex.PlugIn.QBI;
+using GarroNex;
+using Timestamp = GarroNex.PlugIn.QBI.Timestamp;
 
 namespace Resources
 {
