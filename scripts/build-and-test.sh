@@ -9,7 +9,8 @@ runner=$(ls ~/.nuget/packages/xunit.runner.console/*/tools/net48/xunit.console.e
 total=0; failed=0; rc=0
 for dll in Tests/bin/GarroNex.Tests.dll; do
   [ -f "$dll" ] || continue
-  out=$(mono "$runner" "$dll" -noshadow 2>&1); r=$?
+  if [ -n "$DISPLAY" ]; then out=$(mono "$runner" "$dll" -noshadow -parallel none 2>&1); r=$?
+  else out=$(xvfb-run -a mono "$runner" "$dll" -noshadow -parallel none 2>&1); r=$?; fi
   echo "$out"
   line=$(echo "$out" | grep -E "Total: [0-9]+" | tail -1)
   t=$(echo "$line" | sed -E 's/.*Total: ([0-9]+).*/\1/'); f=$(echo "$line" | sed -E 's/.*Failed: ([0-9]+).*/\1/')
