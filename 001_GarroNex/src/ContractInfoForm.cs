@@ -992,10 +992,10 @@ namespace GarroNex
         /// </summary>
         /// <param name="sender"></param>
         /// <param name="e"></param>
-        private void boundRegionID_NeedMoreData(GARRATO.WinForm.Controls.GZUltraComboEditor sender, GARRATO.WinForm.Controls.NeedMoreDataEventArgs e)
+        private void boundRegionID_NeedMoreData()
         {
             Util.FillGZComboBoxWithNameIDList("ContractRegion",
-               this.boundRegionID, e.NeedListSelectedItemFlag, biz.RegionID, true);
+               this.boundRegionID, false, biz.RegionID, true);
         }
         #region "Local Functions"
 

@@ -425,11 +425,11 @@ namespace GarroNex
 			// Each list item stores the FormFieldDataTypes value and shows localized text. The
 			// DropDownList style keeps users from entering values outside the list.
 			Infragistics.Win.ValueListItem VLI = DataTypes.ValueListItems.Add(FormFieldDataTypes.Text, Util._ControlText.GetLocalizedText("fdtText"));
-			VLI = DataTypes.ValueListItems.Add(FormFieldDataTypes.Date, Util._ControlText.GetLocalizedText("fdtDate"));
+			VLI = DataTypes.ValueListItems.Add(FormFieldDataTypes.DateOnly, Util._ControlText.GetLocalizedText("fdtDate"));
 			VLI = DataTypes.ValueListItems.Add(FormFieldDataTypes.Number, Util._ControlText.GetLocalizedText("fdtNumber"));
-			VLI = DataTypes.ValueListItems.Add(FormFieldDataTypes.Checkbox, Util._ControlText.GetLocalizedText("fdtCheckbox"));
-			VLI = DataTypes.ValueListItems.Add(FormFieldDataTypes.Combo, Util._ControlText.GetLocalizedText("fdtCombo"));
-			VLI = DataTypes.ValueListItems.Add(FormFieldDataTypes.MultiSelectCombo, Util._ControlText.GetLocalizedText("fdtMultiCb"));
+			VLI = DataTypes.ValueListItems.Add(FormFieldDataTypes.TrueFalse, Util._ControlText.GetLocalizedText("fdtCheckbox"));
+			VLI = DataTypes.ValueListItems.Add(FormFieldDataTypes.DateTime, Util._ControlText.GetLocalizedText("fdtDateTime"));
+			VLI = DataTypes.ValueListItems.Add(FormFieldDataTypes.TimeOnly, Util._ControlText.GetLocalizedText("fdtTime"));
 			VLI = DataTypes.ValueListItems.Add(FormFieldDataTypes.Currency, Util._ControlText.GetLocalizedText("fdtCurrency"));
 			//assign the combo
 			uOCF.DisplayLayout.Bands[0].Columns["FFDenum"].ValueList = uOCF.DisplayLayout.ValueLists["DataTypes"];

@@ -399,14 +399,14 @@ namespace GarroNex
 				{
 
 					//decimal
-					case FormFieldDataTypes.AyaDecimal:
+					case FormFieldDataTypes.Currency:
 						s = new DefaultEditorOwnerSettings();
 						s.DataType = typeof(decimal);
                         ugr.Cells[global::A.W.A(159103)].Editor = new EditorWithMask(new DefaultEditorOwner(s));
 						break;
 
 					//date
-					case FormFieldDataTypes.AyaDate:
+					case FormFieldDataTypes.DateOnly:
 						s = new DefaultEditorOwnerSettings();
 						s.DataType = typeof(DateTime);
 						s.MaskInput = DateMask;
@@ -414,7 +414,7 @@ namespace GarroNex
 						break;
 
 					//datetime
-					case FormFieldDataTypes.AyaDateTime:
+					case FormFieldDataTypes.DateTime:
 						s = new DefaultEditorOwnerSettings();
 						s.DataType = typeof(DateTime);
 						s.MaskInput = DateTimeMask;
@@ -422,14 +422,14 @@ namespace GarroNex
 						break;
 
 					//double
-					case FormFieldDataTypes.AyaDouble:
+					case FormFieldDataTypes.Number:
 						s = new DefaultEditorOwnerSettings();
 						s.DataType = typeof(double);
                         ugr.Cells[global::A.W.A(159103)].Editor = new EditorWithMask(new DefaultEditorOwner(s));
 						break;
 
 					//time
-					case FormFieldDataTypes.AyaTime:
+					case FormFieldDataTypes.TimeOnly:
 						s = new DefaultEditorOwnerSettings();
 						s.DataType = typeof(DateTime);
 						s.MaskInput = TimeMask;
@@ -437,11 +437,11 @@ namespace GarroNex
 						break;
 
 					//string
-					case FormFieldDataTypes.AyaText:
+					case FormFieldDataTypes.Text:
 						//nothing needed to be done here
 						break;
 					//bool
-					case FormFieldDataTypes.AyaBool:
+					case FormFieldDataTypes.TrueFalse:
 						s = new DefaultEditorOwnerSettings();
 						s.DataType = typeof(bool);
 						ugr.Cells[global::A.W.A(159103)].Editor = new CheckEditor(new DefaultEditorOwner(s));

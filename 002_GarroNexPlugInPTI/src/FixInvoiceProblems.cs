@@ -43,7 +43,7 @@ namespace GarroNex.PlugIn.PTI
     public FixInvoiceProblems()
     {
       InitializeComponent();
-      Icon = A.EB.PTI16icon;
+      Icon = Properties.Resources.PTI16icon;
     }
 
     protected override void Dispose(bool disposing)

@@ -858,9 +858,9 @@ namespace GarroNex.PlugIn.PTI
                 case "rates_regular":
                     // A rate switch is skipped only when both the object type and the rate type
                     // are unchanged, so going from Regular to Travel still reloads.
-                    if (mAyaType == RootObjectTypes.Rate && mRateTypes == RateTypes.Regular) return;
+                    if (mAyaType == RootObjectTypes.Rate && mRateTypes == RateTypes.Service) return;
                     mAyaType = RootObjectTypes.Rate;
-                    mRateTypes = RateTypes.Regular;
+                    mRateTypes = RateTypes.Service;
                     Text = "Aya Regular Rates To Peachtree Items";
                     Refresh_Grids();
                     break;

@@ -318,7 +318,7 @@ namespace GarroNex.PlugIn.PTI
 			if (preFlightPassed)
 				return true;
 			AyaLocal.Util.pfstat pref = AyaLocal.Util.PreFlightCheck();
-			if (pref == AyaLocal.Util.pfstat.ok)
+			if (pref == AyaLocal.Util.pfstat.OK)
 				{
 				preFlightPassed = true;
 				return true;

@@ -12,6 +12,7 @@ using System.Globalization;
 using System.Collections;
 using System.Collections.Generic;
 using GARRATO.GarroNex.BLL;
+using PeachtreeAccounting;
 
 namespace GarroNex.PlugIn.PTI
 {

@@ -107,7 +107,9 @@ namespace GARRATO.GarroNex.BLL
         //WARNING: CHG TO THIS ENUM REQUIRE CHG TO report.cs file compare dialog results parse tables
         Default = 0,
         StringToDate = 1,
-        StringToInt32 = 2
+        StringToInt32 = 2,
+        //Named by the web grid: a column whose filter offers no pick list of literal values
+        NoLiteralPickListItems = 3
     }
 
 
@@ -221,7 +223,18 @@ namespace GARRATO.GarroNex.BLL
         ListClientServiceRequestPriority = 23,
         ListQuoteStatusTypes = 24,
         ListLoanItemRates = 25,
-        SpecialControl = 99
+        SpecialControl = 99,
+        //Named by the web grid's column switch; no property of this layer is shown as these yet
+        DateTimeFormatLongWeekday = 100,
+        CurrencyWholeNumber = 101,
+        EditableText = 102,
+        Link_WorkOrder = 103,
+        Link_Calendar = 104,
+        ValueList = 105,
+        Tendency = 106,
+        ServiceWorkorderStatus = 107,
+        LookupList = 108,
+        PartSupplyType = 109
     }
 
 

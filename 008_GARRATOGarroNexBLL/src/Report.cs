@@ -158,6 +158,12 @@ namespace GARRATO.GarroNex.BLL
             throw new System.Security.SecurityException(string.Format(LocalizedTextTable.GetLocalizedTextDirect("Error.Security.NotAuthorizedToCreate"), LocalizedTextTable.GetLocalizedTextDirect("O.Report")));
         }
 
+        /// <summary>True when the current user may open reports (the same right GetItem asks)</summary>
+        public static bool UserCanViewReports
+        {
+            get { return AyaBizUtils.Right("Object.Report") > (int)SecurityLevelTypes.NoAccess; }
+        }
+
         public static Report GetItem(Guid ID)
         {
             if (AyaBizUtils.Right("Object.Report") > (int)SecurityLevelTypes.NoAccess)

@@ -35,7 +35,7 @@ Partial Class GenericList
             Dim sLocaleKey As String = Util.GetBizObjectLocaleKey(_DataSource)
             Select Case sLocaleKey
                 Case "LabelWorkOrderStatus"
-                    iRight = CType(AyaBizUtils.Right(RootObjectTypes.ClientServiceWO), SecurityLevelTypes)
+                    iRight = CType(AyaBizUtils.Right(RootObjectTypes.WorkorderStatus), SecurityLevelTypes)
                 Case "LabelVendorServiceTypes"
                     iRight = CType(AyaBizUtils.Right(RootObjectTypes.Vendor), SecurityLevelTypes)
                 Case Else
@@ -194,7 +194,7 @@ Partial Class GenericList
         Select Case modeResourceKey
 
             Case RESOURCEKEY_KIND_PLURAL_CLIENTSERVICEWORKORDERSTATUSES
-                iRight = CType(AyaBizUtils.Right(RootObjectTypes.ClientServiceWO), SecurityLevelTypes)
+                iRight = CType(AyaBizUtils.Right(RootObjectTypes.WorkorderStatus), SecurityLevelTypes)
             Case RESOURCEKEY_KIND_PLURAL_VENDORSERVICETYPES
                 iRight = CType(AyaBizUtils.Right(RootObjectTypes.Vendor), SecurityLevelTypes)
             Case Else

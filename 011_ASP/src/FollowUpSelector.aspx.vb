@@ -42,7 +42,7 @@ Partial Public Class FollowUpSelector
 
         obj.FollowID = New Guid(Request.QueryString(WebConstants.QSParam.ID).ToString)
         obj.FollowType = CType(Integer.Parse(Request.QueryString(WebConstants.QSParam.Type).ToString), RootObjectTypes)
-        obj.ScheduleMarkerSourceType = ScheduleMarkerSourceTypes.Workorder
+        obj.ScheduleMarkerSourceType = ScheduleMarkerSourceTypes.User
         obj.SourceID = Util.CurrentUserID
         obj.StartDate = DBUtil.CurrentWorkingDateTime
         ' A new follow-up starts at the current working time and lasts one hour.

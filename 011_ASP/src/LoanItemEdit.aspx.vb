@@ -48,9 +48,9 @@ FreshLoad:
 #Region "Page events"
     Protected Sub Page_Init()
         'Access check
-        If Util.CurrentUser.IsClientOrHeadOfficeAccount OrElse GARRATO.GarroNex.BLL.AyaBizUtils.Right(GARRATO.GarroNex.BLL.AuthorizationItem.RootKey) < 2 Then Util.Denied(Context)
+        If Util.CurrentUser.IsClientOrHeadOfficeAccount OrElse GARRATO.GarroNex.BLL.AyaBizUtils.Right(GARRATO.GarroNex.BLL.RootObjectTypes.LoanItem) < 2 Then Util.Denied(Context)
         '----------------
-        _showCustomFields = Util.ShowCustomFields(GARRATO.GarroNex.BLL.LoanItemList.CustomFieldListProduceKey, Nothing, Me.CustomFields, Me.phCustom, False, Me.rc1.ID, Me.rt1.ID)
+        _showCustomFields = Util.ShowCustomFields("LoanItem", Nothing, Me.CustomFields, Me.phCustom, False, Me.rc1.ID, Me.rt1.ID)
     End Sub
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -71,7 +71,7 @@ FreshLoad:
                 Me.divC2.Attributes.Add("class", "LayoutColumnHalfPageWide")
             End If
             'Access check
-            If GARRATO.GarroNex.BLL.AyaBizUtils.Right(GARRATO.GarroNex.BLL.AuthorizationItem.RootKey) < 3 Then Util.SetReadOnly(Me)
+            If GARRATO.GarroNex.BLL.AyaBizUtils.Right(GARRATO.GarroNex.BLL.RootObjectTypes.LoanItem) < 3 Then Util.SetReadOnly(Me)
         End If
     End Sub
     Protected Sub Page_LoadComplete(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -79,7 +79,7 @@ FreshLoad:
             ' Posted edits are copied into the object before LoadData rewrites the controls.
             ' Without this order, every postback would overwrite the user's input with stored
             ' values. Only rights above 2 save, matching the read-only view set below 3.
-            If GARRATO.GarroNex.BLL.AyaBizUtils.Right(GARRATO.GarroNex.BLL.AuthorizationItem.RootKey) > 2 Then SaveToObject()
+            If GARRATO.GarroNex.BLL.AyaBizUtils.Right(GARRATO.GarroNex.BLL.RootObjectTypes.LoanItem) > 2 Then SaveToObject()
         End If
         If Not IsAjaxCallback Then
             Util.Localize(Page)
@@ -112,7 +112,7 @@ FreshLoad:
         edRateYear.Text = oLoanItem.RateYear.ToString(GARRATO.GarroNex.BLL.Consts.DecimalDisplayFormat)
 
 
-        Util.ShowCustomFields(GARRATO.GarroNex.BLL.LoanItemList.CustomFieldListProduceKey, oLoanItem, Me.CustomFields, Me.phCustom, False, Me.rc1.ID, Me.rt1.ID)
+        Util.ShowCustomFields("LoanItem", oLoanItem, Me.CustomFields, Me.phCustom, False, Me.rc1.ID, Me.rt1.ID)
 
         'Access check
         If GARRATO.GarroNex.BLL.AyaBizUtils.Right("Object.Report") < 2 Then
@@ -137,7 +137,7 @@ FreshLoad:
         oLoanItem.RateWeek = Util.ParseDecimal(edRateWeek.Text)
         oLoanItem.RateMonth = Util.ParseDecimal(edRateMonth.Text)
         oLoanItem.RateYear = Util.ParseDecimal(edRateYear.Text)
-        Util.GetCustomFields(GARRATO.GarroNex.BLL.LoanItemList.CustomFieldListProduceKey, oLoanItem, Me.phCustom)
+        Util.GetCustomFields("LoanItem", oLoanItem, Me.phCustom)
 
     End Sub
 #End Region

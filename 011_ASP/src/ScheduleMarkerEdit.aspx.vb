@@ -182,7 +182,7 @@ Partial Public Class ScheduleMarkerEdit
 
             ''''''''''''''''''''''''''''''''''''''''''''''''''
             'workorder items 
-            If CurrentScheduleMarker.ScheduleMarkerSourceType = GARRATO.GarroNex.BLL.ScheduleMarkerSourceTypes.WorkOrderItem Then
+            If CurrentScheduleMarker.ScheduleMarkerSourceType = GARRATO.GarroNex.BLL.ScheduleMarkerSourceTypes.Regional Then
                 dt = Util.GetDataBiz(Util.AYAOBJECT_JOBPART, CurrentScheduleMarker.SourceID, True, Guid.Empty, Nothing, False)
             Else
                 dt = Util.GetDataBiz(Util.AYAOBJECT_JOBPART, Guid.Empty, True, Guid.Empty, Nothing, False)
@@ -213,7 +213,7 @@ Partial Public Class ScheduleMarkerEdit
             Case Util.BOZO_SCHEDULEMARKER_SOURCE_GZGROUP
                 S.ScheduleMarkerSourceType = GARRATO.GarroNex.BLL.ScheduleMarkerSourceTypes.ScheduleableUserGroup
             Case Util.BOZO_SCHEDULEMARKER_SOURCE_JOBPART
-                S.ScheduleMarkerSourceType = GARRATO.GarroNex.BLL.ScheduleMarkerSourceTypes.WorkOrderItem
+                S.ScheduleMarkerSourceType = GARRATO.GarroNex.BLL.ScheduleMarkerSourceTypes.Regional
             Case Util.BOZO_SCHEDULEMARKER_SOURCE_GZUSER
                 S.ScheduleMarkerSourceType = GARRATO.GarroNex.BLL.ScheduleMarkerSourceTypes.User
         End Select
@@ -234,7 +234,7 @@ Partial Public Class ScheduleMarkerEdit
                 sourcePrefix = Util.BOZO_SCHEDULEMARKER_SOURCE_GZRESOURCE & ","
             Case GARRATO.GarroNex.BLL.ScheduleMarkerSourceTypes.ScheduleableUserGroup
                 sourcePrefix = Util.BOZO_SCHEDULEMARKER_SOURCE_GZGROUP & ","
-            Case GARRATO.GarroNex.BLL.ScheduleMarkerSourceTypes.WorkOrderItem
+            Case GARRATO.GarroNex.BLL.ScheduleMarkerSourceTypes.Regional
                 sourcePrefix = Util.BOZO_SCHEDULEMARKER_SOURCE_JOBPART & ","
             Case GARRATO.GarroNex.BLL.ScheduleMarkerSourceTypes.User
                 sourcePrefix = Util.BOZO_SCHEDULEMARKER_SOURCE_GZUSER & ","

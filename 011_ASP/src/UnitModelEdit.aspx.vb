@@ -115,10 +115,10 @@ Public Class UnitModelEdit
     Private Sub LoadData()
         Dim c As BLL.UnitModel = CurrentUnitModel
 
-        Util.ComboPopulateBizList(BLL.BizTypes.UnitModelCategory, cbUnitModelCategoryID, False, Nothing, False)
+        Util.ComboPopulateBizList("UnitModelCategory", cbUnitModelCategoryID, False, Nothing, False)
         cbUnitModelCategoryID.SelectedValue = c.UnitModelCategoryID.ToString
 
-        Util.ComboInitialize(cbVendor, BLL.BizObjects.Vendor, c.VendorID)
+        Util.ComboInitialize(cbVendor, "Vendor", c.VendorID)
 
         edModelNumber.Text = c.ModelNumber
         edName.Text = c.Name
@@ -166,7 +166,7 @@ Public Class UnitModelEdit
     End Sub
 
     Protected Sub cbVendor_ItemsRequested(ByVal o As Object, ByVal e As Telerik.Web.UI.RadComboBoxItemsRequestedEventArgs)
-        Util.ComboPopulateBizList(BLL.BizObjects.Vendor, cbVendor, True, e, False)
+        Util.ComboPopulateBizList("Vendor", cbVendor, True, e, False)
     End Sub
 #End Region
 

@@ -1509,11 +1509,11 @@ Partial Public Class WorkorderEdit
                     Case WorkorderItemTaskCompletionTypes.NotApplicable
                         f.Bold = False
                         c = Color.Gray
-                    Case WorkorderItemTaskCompletionTypes.Cancelled
+                    Case WorkorderItemTaskCompletionTypes.Complete
                         f.Bold = False
                         f.Italic = True
                         c = Color.Gray
-                    Case WorkorderItemTaskCompletionTypes.Mandatory
+                    Case WorkorderItemTaskCompletionTypes.Incomplete
                         f.Bold = True
                         c = Color.Black
                 End Select
@@ -1599,7 +1599,7 @@ Partial Public Class WorkorderEdit
 
             oTask.TaskID = oTaskGroupTask.TaskID
             oTask.TaskGroupID = oTaskGroup.ID
-            oTask.WorkorderItemTaskCompletionType = WorkorderItemTaskCompletionTypes.Mandatory
+            oTask.WorkorderItemTaskCompletionType = WorkorderItemTaskCompletionTypes.Incomplete
 
         Next
         Me.gridTasks.Rebind()
@@ -1761,7 +1761,7 @@ Partial Public Class WorkorderEdit
                 End If
 
                 Dim dQoh As Decimal
-                dQoh = PartByWarehouseInventoryValuesFetcher.GetItem(q.PartID, q.PartWarehouseID).QuantityOnHand
+                dQoh = PartByWarehouseInventoryValuesFetcher.GetItem(q.PartID, q.PartWarehouseID, Nothing).QuantityOnHand
                 ' The shortfall is moved to a part request: quantity 5 with 3 on hand moves 2. ey
                 ' is set because CurrentWorkorderItem was read above.
                 If dQoh < q.Quantity AndAlso Not q.PartID = Guid.Empty AndAlso Not q.PartWarehouseID = Guid.Empty Then
@@ -1935,7 +1935,7 @@ Partial Public Class WorkorderEdit
                     End If
 
                     Try
-                        Dim nqoh As Decimal = PartByWarehouseInventoryValuesFetcher.GetItem(dPartID, dWarehouseID).QuantityOnHand 'check to see if there is inventory 
+                        Dim nqoh As Decimal = PartByWarehouseInventoryValuesFetcher.GetItem(dPartID, dWarehouseID, Nothing).QuantityOnHand 'check to see if there is inventory 
                         If nqoh < vbu Then
                             OutOfStockNotice(nqoh, vbu, g)
                         End If

@@ -40,7 +40,7 @@ Public Class WorkorderNew
             Case RootObjectTypes.WorkorderItem
                 If AyaBizUtils.Right(RootObjectTypes.WorkorderItem) < AuthLevels.Write Then Util.Denied(Me.Context)
                 lblTemplate.Text = Util.LocaleText("Internal Task Template")
-                mWORKORDERTYPE = WorkorderTypes.InternalTask
+                mWORKORDERTYPE = WorkorderTypes.Service
         End Select
 
 
@@ -155,7 +155,7 @@ Public Class WorkorderNew
                     newWorkorder = Workorder.NewItem(WorkorderTypes.PreventiveMaintenance)
                 Case RootObjectTypes.WorkorderItem
                     'NOT AN ERROR THIS TIME FOR INTERNALS
-                    newWorkorder = Workorder.NewItem(WorkorderTypes.InternalTaskWorkorder)
+                    newWorkorder = Workorder.NewItem(WorkorderTypes.Service)
             End Select
             newWorkorder.ClientID = mClientID
 

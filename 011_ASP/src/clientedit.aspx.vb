@@ -86,7 +86,7 @@ Partial Class ClientEdit
     ''' </summary>
     ''' <remarks></remarks>
     Protected Sub Page_Init()
-        If Util.CurrentUser.IsClientOrHeadOfficeAccount OrElse GarroNex.BLL.AyaBizUtils.Right(GarroNex.BLL.BitFlags.Client) < GarroNex.BLL.AccessLevels.Read Then
+        If Util.CurrentUser.IsClientOrHeadOfficeAccount OrElse GarroNex.BLL.AyaBizUtils.Right(GarroNex.BLL.RootObjectTypes.Client) < GarroNex.BLL.AyaBizUtils.AccessLevels.Read Then
             Util.Denied(Context)
         End If
         ' Built in Init on postbacks so any controls it adds to phCustom exist before posted
@@ -140,7 +140,7 @@ Partial Class ClientEdit
 
             ' Read-only is applied only on the first request. On postbacks the rights check in
             ' Page_LoadComplete stops edits from being written back.
-            If GarroNex.BLL.AyaBizUtils.Right(GarroNex.BLL.BitFlags.Client) < AccessLevels.Modify Then
+            If GarroNex.BLL.AyaBizUtils.Right(GarroNex.BLL.RootObjectTypes.Client) < GarroNex.BLL.AyaBizUtils.AccessLevels.Modify Then
                 Util.SetReadOnly(Me)
             End If
         End If
@@ -155,7 +155,7 @@ Partial Class ClientEdit
         ' UnloadUI runs before LoadUI and HandleAyMessage, so posted edits reach the object before
         ' the page redraws from it and before Save reads it.
         If IsPostBack AndAlso Not Me.IsAjaxCallback Then
-            If GarroNex.BLL.AyaBizUtils.Right(GarroNex.BLL.BitFlags.Client) >= BLL.AccessLevels.Modify Then
+            If GarroNex.BLL.AyaBizUtils.Right(GarroNex.BLL.RootObjectTypes.Client) >= BLL.AyaBizUtils.AccessLevels.Modify Then
                 UnloadUI()   'unload page values into object
             End If
         End If
@@ -266,7 +266,7 @@ Partial Class ClientEdit
 
 
             'REPORTS ON OBJECT MENU IF USER HAS RIGHTS
-            If GarroNex.BLL.AyaBizUtils.Right(GarroNex.BLL.BitFlags.Report) >= BLL.AccessLevels.Read Then
+            If GarroNex.BLL.AyaBizUtils.Right(GarroNex.BLL.RootObjectTypes.Report) >= BLL.AyaBizUtils.AccessLevels.Read Then
                 ' Page_Load only appends menu items, so it does not move the item at index 0.
                 Util.ReportFillList(Master.Menu.Items(0), BLL.ClientList.ReportKey, BLL.ClientListDetailed.ReportKey)  'Menu item Parameters
             Else

@@ -463,7 +463,7 @@ Partial Public Class maingrid
 
 
             ' These root types never show the edit menu, whatever the user's rights.
-            Case RootObjectTypes.Vendor, RootObjectTypes.WorkorderItemPart, RootObjectTypes.User, RootObjectTypes.Contract, RootObjectTypes.ScheduleMarker, RootObjectTypes.WorkorderItemPartRequest, RootObjectTypes.ClientServiceRequest, RootObjectTypes.SearchResult, RootObjectTypes.WorkorderServiceItem
+            Case RootObjectTypes.Vendor, RootObjectTypes.WorkorderItemPart, RootObjectTypes.User, RootObjectTypes.Contract, RootObjectTypes.ScheduleMarker, RootObjectTypes.WorkorderItemPartRequest, RootObjectTypes.ClientServiceRequest, RootObjectTypes.SearchResult, RootObjectTypes.WorkorderItem
 
                 tbMain.Items.FindItemByValue("MnuEdit").Visible = False
 
@@ -558,7 +558,7 @@ Partial Public Class maingrid
             ' columns, and against the grid's own root type otherwise.
             Dim da As RootObjectTypes = dicItem.Value.RootObjectType
             If da = RootObjectTypes.Workorder Then
-                If (GridRootObjectType = RootObjectTypes.WorkorderService OrElse GridRootObjectType = RootObjectTypes.WorkorderServiceItem) AndAlso dicItem.Key = "O_WorkorderWithWorkorderItemReport" Then
+                If (GridRootObjectType = RootObjectTypes.WorkorderService OrElse GridRootObjectType = RootObjectTypes.WorkorderItem) AndAlso dicItem.Key = "O_WorkorderWithWorkorderItemReport" Then
                     da = RootObjectTypes.WorkorderService
                 ElseIf dicItem.Key = "O_WorkorderReport" Then
                     da = RootObjectTypes.WorkorderService
@@ -574,10 +574,10 @@ Partial Public Class maingrid
                 AddColumnHidden(dicItem.Key)
             Else
                 Select Case dicItem.Value.DisplayAs
-                    Case DisplayType.None
+                    Case DisplayType.Hidden
                         'M2M field that isn't displayed or some other hidden field
                         AddColumnHidden(dicItem.Key)
-                    Case DisplayType.Link
+                    Case DisplayType.Button
                         If Util.ObjectCanOpenInWBI(dicItem.Key) Then
                             AddColumnLink(dicItem.Key)
                         Else
@@ -585,38 +585,38 @@ Partial Public Class maingrid
                             AddColumnBound(dicItem.Key, "g")
                         End If
 
-                    Case DisplayType.DateUserFormat
+                    Case DisplayType.DateOnly
                         ' For example, "n0" shows 1234.5678 as 1,235 in en-US, and "c3" shows 12.5
                         ' as $12.500.
                         AddColumnBound(dicItem.Key, "d")
 
-                    Case DisplayType.DateTimeFormatMedium
+                    Case DisplayType.DateTime
                         AddColumnBound(dicItem.Key, "G")
                     Case DisplayType.DateTimeFormatLongWeekday
                         AddColumnBound(dicItem.Key, "f")
-                    Case DisplayType.YesNo
+                    Case DisplayType.TrueFalse
                         AddColumnCheckBox(dicItem.Key)
                     Case DisplayType.CurrencyWholeNumber
                         AddColumnBound(dicItem.Key, "c0")
                     Case DisplayType.EditableText
                         AddColumnBound(dicItem.Key, "g")
-                    Case DisplayType.CurrencyThreeDecimals
+                    Case DisplayType.Currency
                         AddColumnBound(dicItem.Key, "c3")
-                    Case DisplayType.EditableTextLarge
+                    Case DisplayType.MultiLineText
                         AddColumnBound(dicItem.Key, "g")
-                    Case DisplayType.QuantityDecimalFour
+                    Case DisplayType.WholeNumber
                         'OK so this IS quantity of parts which is just whole numbers...
                         'it makes me a little nervous for instance do fractional part qty values get rounded by the db?
                         'it seems not so maybe they are in separate fields??  That would make sense I guess, cause you can't
                         'just lop off the fractional part like that, it must get it's own column.
                         AddColumnBound(dicItem.Key, "n0")
-                    Case DisplayType.CustomLink
+                    Case DisplayType.URL_Web
                         AddColumnHyperLink(dicItem.Key)
                     Case DisplayType.Link_WorkOrder
                         AddColumnHyperLink(dicItem.Key)
                     Case DisplayType.Link_Calendar
                         AddColumnHyperLink(dicItem.Key)
-                    Case DisplayType.ClientServiceRequestPriority
+                    Case DisplayType.ListClientServiceRequestPriority
                         AddColumnBound(dicItem.Key, Nothing)
                     Case DisplayType.ValueList
                         AddListItemColumn(dicItem.Key, "ValueListTranslation", False)
@@ -627,13 +627,13 @@ Partial Public Class maingrid
                     Case DisplayType.ServiceWorkorderStatus
                         AddListItemColumn(dicItem.Key, "ServiceWorkorderStatusTranslation", False)
 
-                    Case DisplayType.PurchaseOrderStatus
+                    Case DisplayType.ListPurchaseOrderStatus
                         AddListItemColumn(dicItem.Key, "PurchaseOrderStatusTranslation", False)
 
                     Case DisplayType.LookupList
                         AddListItemColumn(dicItem.Key, "LT_Common_Label_Name", True)
 
-                    Case DisplayType.EstimateStatus
+                    Case DisplayType.ListQuoteStatusTypes
                         AddListItemColumn(dicItem.Key, "EstimateStatusTranslation", False)
 
                     Case DisplayType.PartSupplyType
@@ -926,7 +926,7 @@ Partial Public Class maingrid
 
                 End If
 
-                If GridRootObjectType = RootObjectTypes.WorkorderServiceItem Then Return
+                If GridRootObjectType = RootObjectTypes.WorkorderItem Then Return
 
                 ' For example, a Client grid opens "ClientCollectionPrint".
                 Dim ROP As String = GridRootObjectType.ToString & "CollectionPrint"

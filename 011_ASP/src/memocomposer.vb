@@ -63,12 +63,12 @@ Public Class MemoComposer
         av = New Data.DataTable("PossibleRecipients")
 
         Dim utd As New Dictionary(Of UserTypes, String)
-        utd.Add(UserTypes.Contact, Util.LocaleText("Contact"))
-        utd.Add(UserTypes.Customer, Util.LocaleText("Customer"))
-        utd.Add(UserTypes.Staff, Util.LocaleText("Staff"))
-        utd.Add(UserTypes.CustomerClient, Util.LocaleText("CustomerClient"))
-        utd.Add(UserTypes.CustomerHeadOffice, Util.LocaleText("CustomerOffice"))
-        utd.Add(UserTypes.Partner, Util.LocaleText("Partner"))
+        utd.Add(UserTypes.NonSchedulable, Util.LocaleText("Contact"))
+        utd.Add(UserTypes.Administrator, Util.LocaleText("Customer"))
+        utd.Add(UserTypes.Schedulable, Util.LocaleText("Staff"))
+        utd.Add(UserTypes.Client, Util.LocaleText("CustomerClient"))
+        utd.Add(UserTypes.HeadOffice, Util.LocaleText("CustomerOffice"))
+        utd.Add(UserTypes.Utility, Util.LocaleText("Partner"))
 
         Dim c1 As Data.DataColumn = av.Columns.Add("Name", GetType(String))
         Dim c2 As Data.DataColumn = av.Columns.Add("Type", GetType(String))

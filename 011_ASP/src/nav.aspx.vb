@@ -69,7 +69,7 @@ Partial Class nav
                 If AyaBizUtils.Right(RootObjectTypes.Part) > 1 Then
                     ws.Items.Add(GetNavItem("NavPartListTypeSearch", "Images/nav/PartsSmall.png", "SINT/search.aspx?T=30"))
                 End If
-                If AyaBizUtils.Right(RootObjectTypes.PartInventoryTransaction) > 1 Then
+                If AyaBizUtils.Right(RootObjectTypes.PartInventoryAdjustment) > 1 Then
                     ws.Items.Add(GetNavItem("NavPartInvTransList", "Images/nav/PartXferSmall.png", "SINT/search.aspx?T=32"))
                 End If
                 If AyaBizUtils.Right(RootObjectTypes.WorkorderItemMiscExpense) > 1 Then
@@ -101,7 +101,7 @@ Partial Class nav
                 If AyaBizUtils.Right(RootObjectTypes.Part) > 1 Then
                     ws.Items.Add(GetNavItem("NavPartListTypeSearch", "Images/nav/PartsSmall.png", "SINT/search.aspx?T=30&pm=4"))
                 End If
-                If AyaBizUtils.Right(RootObjectTypes.PartInventoryTransaction) > 1 Then
+                If AyaBizUtils.Right(RootObjectTypes.PartInventoryAdjustment) > 1 Then
                     ws.Items.Add(GetNavItem("NavPartInvTransList", "Images/nav/PartXferSmall.png", "SINT/search.aspx?T=32&pm=4"))
                 End If
                 If AyaBizUtils.Right(RootObjectTypes.WorkorderItemMiscExpense) > 1 Then
@@ -127,7 +127,7 @@ Partial Class nav
                 If AyaBizUtils.Right(RootObjectTypes.Part) > 1 Then
                     ws.Items.Add(GetNavItem("NavPartListTypeSearch", "Images/nav/PartsSmall.png", "SINT/search.aspx?T=30&pm=5"))
                 End If
-                If AyaBizUtils.Right(RootObjectTypes.PartInventoryTransaction) > 1 Then
+                If AyaBizUtils.Right(RootObjectTypes.PartInventoryAdjustment) > 1 Then
                     ws.Items.Add(GetNavItem("NavPartInvTransList", "Images/nav/PartXferSmall.png", "SINT/search.aspx?T=32&pm=5"))
                 End If
                 If AyaBizUtils.Right(RootObjectTypes.WorkorderItemMiscExpense) > 1 Then
@@ -258,7 +258,7 @@ Partial Class nav
             End If
             ' This needs both the right and the GarroNexAdmin user type, so the group can open on
             ' the right alone and still lack this item.
-            If AyaBizUtils.Right(RightType.GarroNexAdmin) > 1 AndAlso Util.CurrentUser.UserType = UserTypes.GarroNexAdmin Then
+            If AyaBizUtils.Right(RightType.GarroNexAdmin) > 1 AndAlso Util.CurrentUser.UserType = UserTypes.Administrator Then
                 s.Items.Add(GetNavItem("UserAgreementLink", "Images/UserAgreement.png", KnowledgeBasePage & "UserManageAgree"))
             End If
             NavPanel.Items.Add(s)
@@ -275,7 +275,7 @@ Partial Class nav
         NavPanel.Items.Add(a)
 
         'ADMINISTRATION TOOLS
-        If (AyaBizUtils.Right(RightType.TaskGroup) > 2 OrElse AyaBizUtils.Right(RightType.Pref) > 1 OrElse AyaBizUtils.Right(RightType.Custom) > 1 OrElse AyaBizUtils.Right(RightType.Wiki) > 1 OrElse AyaBizUtils.Right(RightType.AssetType) > 1 OrElse AyaBizUtils.Right(RightType.ServiceBank) > 1 OrElse AyaBizUtils.Right(RightType.SystemSettings) > 1 OrElse AyaBizUtils.Right(RightType.GarroNexAdmin) > 1) AndAlso Util.CurrentUser.UserType = UserTypes.SysAdmin Then
+        If (AyaBizUtils.Right(RightType.TaskGroup) > 2 OrElse AyaBizUtils.Right(RightType.Pref) > 1 OrElse AyaBizUtils.Right(RightType.Custom) > 1 OrElse AyaBizUtils.Right(RightType.Wiki) > 1 OrElse AyaBizUtils.Right(RightType.AssetType) > 1 OrElse AyaBizUtils.Right(RightType.ServiceBank) > 1 OrElse AyaBizUtils.Right(RightType.SystemSettings) > 1 OrElse AyaBizUtils.Right(RightType.GarroNexAdmin) > 1) AndAlso Util.CurrentUser.UserType = UserTypes.Administrator Then
             Dim adm As Telerik.Web.UI.RadPanelItem = GetNavItemWithValue("AdminToolsName", "AdminTools", "Images/admintools.png")
             adm.PreventCollapse = False
             If AyaBizUtils.Right(RightType.TaskGroup) > 2 Then

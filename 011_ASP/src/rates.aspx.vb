@@ -48,7 +48,7 @@ Public Class RatesView
             s.Append("<tr><td class='tdHead'>")
             s.Append(rateTypeLocale)
             s.Append("</td><td>")
-            s.Append(If(CType(r.RateType, RateTypes) = RateTypes.rtypTime, rateTypeTime, rateTypeItem))
+            s.Append(If(CType(r.RateType, RateTypes) = RateTypes.Service, rateTypeTime, rateTypeItem))
             s.Append("<tr><td class='tdHead'>")
             s.Append(chargeLocale)
             s.Append("</td><td>")

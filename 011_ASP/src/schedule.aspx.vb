@@ -45,9 +45,9 @@ Public Class schedule
         Util.MRUFillList(tbMain.Items.FindItemByValue("mru"))
 
         'only display the option to create new scheduleMarker if the user has write permissions
-        CType(tbMain.Items.FindItemByValue("newworkorderitem"), RadMenuItem).Visible = AyaBizUtils.Right(RootObjectTypes.Service) > AccessLevels.Limited
+        CType(tbMain.Items.FindItemByValue("newworkorderitem"), RadMenuItem).Visible = AyaBizUtils.Right(RootObjectTypes.ScheduleMarker) > AyaBizUtils.AccessLevels.Limited
         ' Work orders need more than Limited access, the same threshold as service markers.
-        CType(tbMain.Items.FindItemByValue("newworkorder"), RadMenuItem).Visible = AyaBizUtils.Right(RootObjectTypes.WorkOrder) > AccessLevels.Limited
+        CType(tbMain.Items.FindItemByValue("newworkorder"), RadMenuItem).Visible = AyaBizUtils.Right(RootObjectTypes.WorkOrder) > AyaBizUtils.AccessLevels.Limited
 
         'only download the user list once - first time in and never later on (if you hit refresh do not refill everything)
         If IsPostBack Then Exit Sub
@@ -124,7 +124,7 @@ Public Class schedule
                 ' With show all selected the marker gets no source.
                 If ays.ActiveUserID <> Guid.Empty Then
                     nsm.SourceID = ays.ActiveUserID
-                    nsm.ScheduleMarkerSourceType = ScheduleMarkerSourceTypes.Task
+                    nsm.ScheduleMarkerSourceType = ScheduleMarkerSourceTypes.User
                 End If
                 ' The marker waits in session; the script receives only its ID.
                 Session(Constants.Session_NewItem) = nsm
@@ -141,13 +141,13 @@ Public Class schedule
             Case "stickyupdate"
                 ' The three quick-open cases read the same box and differ only in WorkorderTypes.
                 Dim tb As TextBox = CType(CType(tbMain.Items.FindItemByValue("quickfindtext"), ControlItem).FindControl("tbAyaType"), TextBox)
-                Util.DirectOpenWO(Page, tb.Text, WorkorderTypes.StickyUpdate)
+                Util.DirectOpenWO(Page, tb.Text, WorkorderTypes.Service)
             Case "stickystop"
                 Dim tb As TextBox = CType(CType(tbMain.Items.FindItemByValue("quickfindtext"), ControlItem).FindControl("tbAyaType"), TextBox)
-                Util.DirectOpenWO(Page, tb.Text, WorkorderTypes.StickyStop)
+                Util.DirectOpenWO(Page, tb.Text, WorkorderTypes.PreventiveMaintenance)
             Case "scheduleridreplace"
                 Dim tb As TextBox = CType(CType(tbMain.Items.FindItemByValue("quickfindtext"), ControlItem).FindControl("tbAyaType"), TextBox)
-                Util.DirectOpenWO(Page, tb.Text, WorkorderTypes.ImportReplace)
+                Util.DirectOpenWO(Page, tb.Text, WorkorderTypes.Quote)
             Case "gowiki"
                 Util.OpenWikiPage(Page, New TypeAndID(RootObjectTypes.WikiPage, Address.GlobalAddressID))
         End Select

@@ -44,7 +44,7 @@ namespace Telerik.Web.UI
     public class AjaxUpdatedControlsCollection : CollectionBase
     {
         public AjaxUpdatedControl this[int index] { get { return (AjaxUpdatedControl)List[index]; } }
-        public void Add(AjaxUpdatedControl c) { List.Add(c); }
+        public int Add(AjaxUpdatedControl c) { return List.Add(c); }
     }
 
     public class AjaxSetting

@@ -131,8 +131,8 @@ namespace Telerik.Web.UI
         public ITemplate CommandItemTemplate { get; set; }
         public ITemplate NoRecordsTemplate { get; set; }
         public GridEditFormSettings EditFormSettings { get; } = new GridEditFormSettings();
-        public GridRowIndicatorColumn RowIndicatorColumn { get; } = new GridRowIndicatorColumn();
-        public GridExpandColumn ExpandCollapseColumn { get; } = new GridExpandColumn();
+        public GridRowIndicatorColumn RowIndicatorColumn { get; set; } = new GridRowIndicatorColumn();
+        public GridExpandColumn ExpandCollapseColumn { get; set; } = new GridExpandColumn();
         public bool? AllowPagingValue { get { return (bool?)ViewState["AllowPaging"]; } }
         public bool AllowPaging { get { return (bool?)ViewState["AllowPaging"] ?? (OwnerGrid != null && OwnerGrid.AllowPaging); } set { ViewState["AllowPaging"] = value; } }
         public int PageSize { get { return (int?)ViewState["PageSize"] ?? (OwnerGrid != null ? OwnerGrid.PageSize : 10); } set { ViewState["PageSize"] = value; } }

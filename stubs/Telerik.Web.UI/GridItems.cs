@@ -58,7 +58,21 @@ namespace Telerik.Web.UI
         }
     }
 
-    public class GridHeaderItem : GridItem { internal GridHeaderItem(GridTableView o) : base(o, GridItemType.Header, -1) { } }
+    public class GridHeaderItem : GridItem
+    {
+        internal GridHeaderItem(GridTableView o) : base(o, GridItemType.Header, -1) { }
+        /// <summary>The header cell of the column named (header cells stand in the order of the columns).</summary>
+        public TableCell this[string columnUniqueName]
+        {
+            get
+            {
+                GridColumnCollection cols = OwnerTableView.Columns;
+                for (int i = 0; i < cols.Count && i < Cells.Count; i++)
+                    if (string.Equals(cols[i].UniqueName, columnUniqueName, StringComparison.OrdinalIgnoreCase)) return Cells[i];
+                throw new GridException("Cannot find a header cell for column name '" + columnUniqueName + "'");
+            }
+        }
+    }
     public class GridFooterItem : GridItem { internal GridFooterItem(GridTableView o) : base(o, GridItemType.Footer, -1) { } }
     public class GridCommandItem : GridItem { internal GridCommandItem(GridTableView o) : base(o, GridItemType.CommandItem, -1) { } }
     public class GridNoRecordsItem : GridItem { internal GridNoRecordsItem(GridTableView o) : base(o, GridItemType.NoRecordsItem, -1) { } }

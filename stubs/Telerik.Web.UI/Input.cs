@@ -19,6 +19,15 @@ namespace Telerik.Web.UI
 
     public class DateInputSettings
     {
+        readonly RadDatePicker owner;
+        public DateInputSettings() { }
+        internal DateInputSettings(RadDatePicker owner) { this.owner = owner; }
+        /// <summary>The date of the picker this input belongs to.</summary>
+        public object DbSelectedDate
+        {
+            get { return owner != null ? owner.DbSelectedDate : null; }
+            set { if (owner != null) owner.DbSelectedDate = value; }
+        }
         public string DateFormat { get; set; }
         public string DisplayDateFormat { get; set; }
         public string EmptyMessage { get; set; }
@@ -69,7 +78,8 @@ namespace Telerik.Web.UI
         public RadCalendar SharedCalendar { get; set; }
         public RadTimeView SharedTimeView { get; set; }
         public bool EnableTyping { get; set; } = true;
-        public DateInputSettings DateInput { get; } = new DateInputSettings();
+        public DateInputSettings DateInput { get { return dateInput ?? (dateInput = new DateInputSettings(this)); } }
+        DateInputSettings dateInput;
         public RadCalendar Calendar { get { return calendar ?? (calendar = new RadCalendar()); } }
         public RadTimeView TimeView { get { return timeView ?? (timeView = new RadTimeView()); } }
         public bool IsEmpty { get { return !selected.HasValue; } }

@@ -153,6 +153,9 @@ namespace Telerik.Web.UI
         public AnimationSettings ExpandAnimation { get; } = new AnimationSettings();
         public AnimationSettings CollapseAnimation { get; } = new AnimationSettings();
         public MenuFlow Flow { get; set; }
+        public MenuItemGroupSettings DefaultGroupSettings { get; } = new MenuItemGroupSettings();
+        /// <summary>Milliseconds before a sub menu opens; sub menus here open by the browser's hover, so it is kept only.</summary>
+        public int ExpandDelay { get; set; }
         public event RadMenuEventHandler ItemClick;
 
         public RadMenuItem FindItemByValue(string value) { return Items.FindItemByValue(value); }
@@ -209,6 +212,9 @@ namespace Telerik.Web.UI
         {
             w.AddAttribute(HtmlTextWriterAttribute.Class, "rmRootGroup");
             if (Flow == MenuFlow.Horizontal) w.AddStyleAttribute("list-style", "none");
+            if (!DefaultGroupSettings.Height.IsEmpty) { w.AddStyleAttribute(HtmlTextWriterStyle.Height, DefaultGroupSettings.Height.ToString()); w.AddStyleAttribute(HtmlTextWriterStyle.OverflowY, "auto"); }
+            if (!DefaultGroupSettings.Width.IsEmpty) w.AddStyleAttribute(HtmlTextWriterStyle.Width, DefaultGroupSettings.Width.ToString());
+            if (DefaultGroupSettings.Flow == ItemFlow.Horizontal) w.AddStyleAttribute(HtmlTextWriterStyle.Display, "flex");
             w.RenderBeginTag(HtmlTextWriterTag.Ul);
             foreach (RadMenuItem i in Items) i.RenderControl(w);
             w.RenderEndTag();
@@ -216,6 +222,15 @@ namespace Telerik.Web.UI
     }
 
     public enum MenuFlow { Horizontal, Vertical }
+    public enum ItemFlow { Vertical, Horizontal }
+
+    /// <summary>How a menu lays out its items: their flow and the size of the group (scrolling past the height).</summary>
+    public class MenuItemGroupSettings
+    {
+        public ItemFlow Flow { get; set; }
+        public Unit Height { get; set; }
+        public Unit Width { get; set; }
+    }
 
     /// <summary>A menu shown on demand: rendered hidden, shown by the script show(id, x, y) it writes.</summary>
     public class RadContextMenu : RadMenu

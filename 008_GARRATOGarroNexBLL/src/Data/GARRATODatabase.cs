@@ -189,7 +189,7 @@ namespace GARRATO.Data
         #endregion
 
         /// <summary>
-        /// Values as the BLL hands them (SmartDate, enums) made plain for the data provider.
+        /// Values as the BLL hands them (SmartDate, enums, ids) made plain for the data provider.
         /// </summary>
         protected static object PlainValue(object value)
         {
@@ -197,6 +197,9 @@ namespace GARRATO.Data
                 return DBNull.Value;
             if (value is CSLA.SmartDate)
                 return ((CSLA.SmartDate)value).DBValue ?? DBNull.Value;
+            //an empty id is "none": stored as NULL (foreign keys; list SQL asks "IS NULL")
+            if (value is Guid && (Guid)value == Guid.Empty)
+                return DBNull.Value;
             if (value is Enum)
                 return Convert.ChangeType(value, Enum.GetUnderlyingType(value.GetType()));
             return value;

@@ -78,12 +78,12 @@ public class memoedit : System.Web.UI.Page {
     d = new DataTable(StringTable.GetString(2350));
     //Users translated to a string
     Dictionary<UserTypes, string> dictUserTypes = new Dictionary<UserTypes, string>();
-    dictUserTypes.Add(UserTypes.NotSet, util.LocaleText(StringTable.GetString(2371)));
+    dictUserTypes.Add(UserTypes.Utility, util.LocaleText(StringTable.GetString(2371)));
     dictUserTypes.Add(UserTypes.Client, util.LocaleText(StringTable.GetString(2430)));
-    dictUserTypes.Add(UserTypes.ClientWithPortalAccess, util.LocaleText(StringTable.GetString(2485)));
+    dictUserTypes.Add(UserTypes.NonSchedulable, util.LocaleText(StringTable.GetString(2485)));
     dictUserTypes.Add(UserTypes.HeadOffice, util.LocaleText(StringTable.GetString(2546)));
-    dictUserTypes.Add(UserTypes.Management, util.LocaleText(StringTable.GetString(2591)));
-    dictUserTypes.Add(UserTypes.Staff, util.LocaleText(StringTable.GetString(2644)));
+    dictUserTypes.Add(UserTypes.Administrator, util.LocaleText(StringTable.GetString(2591)));
+    dictUserTypes.Add(UserTypes.Schedulable, util.LocaleText(StringTable.GetString(2644)));
     //Create the columns
     DataColumn entry = d.Columns.Add(StringTable.GetString(2691), typeof(string));
     d.Columns.Add(StringTable.GetString(2710), typeof(string));

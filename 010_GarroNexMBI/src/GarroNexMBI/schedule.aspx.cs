@@ -150,7 +150,7 @@ namespace GarroNexMBI
 
                         }
                         break;
-                    case RootObjectTypes.Event:
+                    case RootObjectTypes.ScheduleMarker:
                         //Visibility decisions here
 
                         bool isvisible = false;
@@ -160,7 +160,7 @@ namespace GarroNexMBI
                                 if (theuser.RegionID == a.AppliesToObjectID)
                                     isvisible = true;
                                 break;
-                            case RootObjectTypes.Company:
+                            case RootObjectTypes.Global:
                                 isvisible = true;
                                 break;
                             case RootObjectTypes.User:
@@ -188,7 +188,7 @@ namespace GarroNexMBI
                             sb.Append(a.EndDateTime.ToShortTimeString());
                             sb.Append("</big></div>");
                             sb.Append("<br />");
-                            sb.Append(util.GetRoLink("", a.SourceObjectID, RootObjectTypes.Event, a.Subject));
+                            sb.Append(util.GetRoLink("", a.SourceObjectID, RootObjectTypes.ScheduleMarker, a.Subject));
                             sb.Append("<br />");
 
                             dr = dtpastitems.NewRow();

@@ -19,9 +19,9 @@ Partial Public Class workorderedit_aspx
     Private Function GetPartWarehouseColumn() As GridTemplateColumn
         Dim acol As New GridTemplateColumn
         'item 
-        acol.ItemTemplate = New CompiledBindableTemplateBuilder(AddressOf BuildPartWarehouseColumnControlsItem, Nothing)
+        acol.ItemTemplate = New CompiledBindableTemplateBuilder(AddressOf BuildPartsWarehouseItemTemplate, Nothing)
         'edititem
-        acol.EditItemTemplate = New CompiledBindableTemplateBuilder(AddressOf BuildPartWarehouseColumnControlsEditItem, Nothing)
+        acol.EditItemTemplate = New CompiledBindableTemplateBuilder(AddressOf BuildPartsWarehouseEditTemplate, Nothing)
         acol.UniqueName = GridPartsResource.Warehouse
         acol.HeaderText = GridPartsResource.Warehouse
         Return acol
@@ -384,7 +384,7 @@ Partial Public Class workorderedit_aspx
     ''' </summary>
     Private Sub BuildGridPartColumns(ByVal Cols As GridColumnCollection)
 
-        Dim acol As GridEditCommandColumn = Me.GetCommonEditCommandColumn
+        Dim acol As GridEditCommandColumn = Me.BuildPartsEditColumn
         Cols.Add(acol)
 
         Cols.Add(GetPartWarehouseColumn)
@@ -417,7 +417,7 @@ Partial Public Class workorderedit_aspx
 
         ' The command item at the bottom is built from InsertItemTemplate, which is where new part
         ' rows start.
-        ts.CommandItemTemplate = New CompiledTemplateBuilder(AddressOf InsertItemTemplate)
+        ts.CommandItemTemplate = New CompiledTemplateBuilder(AddressOf BuildPartsCommandItemTemplate)
         ' Only the data fields named by columns are taken from each data item, not every field of
         ' the source.
         ts.RetrieveAllDataFields = False
@@ -467,8 +467,6 @@ Partial Public Class workorderedit_aspx
 
 #End Region
 
-    Private gridParts As RadGrid
-    Private lblPartRequests As Label
 
 #Region "Labels"
     Private Function BuildPartRequestsLiteralStart() As System.Web.UI.LiteralControl

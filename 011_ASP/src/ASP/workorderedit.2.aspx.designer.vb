@@ -198,35 +198,35 @@ Partial Public Class workorderedit_aspx
         ctrl.ID = "pnlQuote"
         ctrl.Width = New Global.System.Web.UI.WebControls.Unit(100, Global.System.Web.UI.WebControls.UnitType.Percentage)
         Dim target As Global.System.Web.UI.LiteralControl
-        target = Me.BuildQuoteLiteral1
+        target = Me.__BuildControl__control22
         Dim parser As Global.System.Web.UI.IParserAccessor = CType(ctrl, Global.System.Web.UI.IParserAccessor)
         parser.AddParsedSubObject(target)
         Dim target1 As Global.System.Web.UI.WebControls.Label
-        target1 = Me.BuildQuoteLabel1
+        target1 = Me.__BuildControllblPreparedByID
         parser.AddParsedSubObject(target1)
         Dim target2 As Global.System.Web.UI.LiteralControl
-        target2 = Me.BuildQuoteLiteral2
+        target2 = Me.__BuildControl__control23
         parser.AddParsedSubObject(target2)
         Dim target3 As Global.Telerik.Web.UI.RadComboBox
-        target3 = Me.BuildQuoteComboBox1
+        target3 = Me.__BuildControlcbPreparedByID
         parser.AddParsedSubObject(target3)
         Dim target4 As Global.System.Web.UI.LiteralControl
-        target4 = Me.BuildQuoteLiteral3
+        target4 = Me.__BuildControl__control24
         parser.AddParsedSubObject(target4)
         Dim target5 As Global.System.Web.UI.WebControls.Label
-        target5 = Me.BuildQuoteLabel2
+        target5 = Me.__BuildControllblIntroduction
         parser.AddParsedSubObject(target5)
         Dim target6 As Global.System.Web.UI.WebControls.TextBox
-        target6 = Me.BuildQuoteTextBox1
+        target6 = Me.__BuildControledIntroduction
         parser.AddParsedSubObject(target6)
         Dim target7 As Global.System.Web.UI.LiteralControl
-        target7 = Me.BuildQuoteLiteral4
+        target7 = Me.__BuildControl__control25
         parser.AddParsedSubObject(target7)
         Dim target8 As Global.System.Web.UI.WebControls.Label
-        target8 = Me.BuildQuoteLabel3
+        target8 = Me.__BuildControllblDateApproved
         parser.AddParsedSubObject(target8)
         Dim target9 As Global.System.Web.UI.LiteralControl
-        target9 = Me.BuildQuoteLiteral5
+        target9 = Me.__BuildControl__control26
         parser.AddParsedSubObject(target9)
         Dim target10 As Global.Telerik.Web.UI.RadDateTimePicker
         target10 = Me.BuildControldtDateApproved

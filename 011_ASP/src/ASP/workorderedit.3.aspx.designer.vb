@@ -5,46 +5,11 @@ Namespace ASP
 Partial Public Class workorderedit_aspx
     Inherits WorkorderEdit
 
-    '''<summary>
-    '''gridWorkorderItems control.
-    '''</summary>
-    Protected WithEvents gridWorkorderItems As Global.Telerik.Web.UI.RadGrid
-
-    '''<summary>
-    '''RadTabStrip1 control.
-    '''</summary>
-    Protected WithEvents RadTabStrip1 As Global.Telerik.Web.UI.RadTabStrip
-
-    '''<summary>
-    '''cbWorkorderItemUnitServiceTypeID control.
-    '''</summary>
-    Protected WithEvents cbWorkorderItemUnitServiceTypeID As Global.Telerik.Web.UI.RadComboBox
-
-    '''<summary>
-    '''btnUnitID control.
-    '''</summary>
-    Protected WithEvents btnUnitID As Global.System.Web.UI.WebControls.Label
-
-    '''<summary>
-    '''cbWorkorderItemUnitID control.
-    '''</summary>
-    Protected WithEvents cbWorkorderItemUnitID As Global.Telerik.Web.UI.RadComboBox
-
-    '''<summary>
-    '''hlMetered control.
-    '''</summary>
-    Protected WithEvents hlMetered As Global.System.Web.UI.WebControls.HyperLink
-
-    '''<summary>
-    '''edWarrantyInfo control.
-    '''</summary>
-    Protected WithEvents edWarrantyInfo As Global.System.Web.UI.WebControls.TextBox
-
     <System.Diagnostics.DebuggerNonUserCode()>
     Private Function BuildColumn7() As Global.Telerik.Web.UI.GridTemplateColumn
         Dim column As New Global.Telerik.Web.UI.GridTemplateColumn()
-        column.ItemTemplate = New System.Web.UI.CompiledBindableTemplateBuilder(New System.Web.UI.BuildTemplateMethod(AddressOf BuildColumn7ItemTemplate), Nothing)
-        column.EditItemTemplate = New System.Web.UI.CompiledBindableTemplateBuilder(New System.Web.UI.BuildTemplateMethod(AddressOf BuildColumn7EditTemplate), Nothing)
+        column.ItemTemplate = New System.Web.UI.CompiledBindableTemplateBuilder(New System.Web.UI.BuildTemplateMethod(AddressOf BuildColumn4ItemTemplate), Nothing)
+        column.EditItemTemplate = New System.Web.UI.CompiledBindableTemplateBuilder(New System.Web.UI.BuildTemplateMethod(AddressOf BuildColumn4EditTemplate), Nothing)
         column.UniqueName = Global.A.M.A(90263)
         column.HeaderText = Global.A.M.A(90263)
         Return column
@@ -201,17 +166,17 @@ Partial Public Class workorderedit_aspx
 
     <System.Diagnostics.DebuggerNonUserCode()>
     Private Sub BuildItemsGridColumns(ByVal columns As Global.Telerik.Web.UI.GridColumnCollection)
-        Dim column1 As Global.Telerik.Web.UI.GridButtonColumn = BuildColumn1()
+        Dim column1 As Global.Telerik.Web.UI.GridButtonColumn = BuildButtonColumn()
         columns.Add(column1)
-        Dim column2 As Global.Telerik.Web.UI.GridEditCommandColumn = BuildColumn2()
+        Dim column2 As Global.Telerik.Web.UI.GridEditCommandColumn = BuildEditCommandColumn()
         columns.Add(column2)
-        Dim column3 As Global.Telerik.Web.UI.GridTemplateColumn = BuildColumn3()
+        Dim column3 As Global.Telerik.Web.UI.GridTemplateColumn = BuildTemplateColumn1()
         columns.Add(column3)
-        Dim column4 As Global.Telerik.Web.UI.GridBoundColumn = BuildColumn4()
+        Dim column4 As Global.Telerik.Web.UI.GridBoundColumn = BuildBoundColumn()
         columns.Add(column4)
-        Dim column5 As Global.Telerik.Web.UI.GridTemplateColumn = BuildColumn5()
+        Dim column5 As Global.Telerik.Web.UI.GridTemplateColumn = BuildTemplateColumn2()
         columns.Add(column5)
-        Dim column6 As Global.Telerik.Web.UI.GridTemplateColumn = BuildColumn6()
+        Dim column6 As Global.Telerik.Web.UI.GridTemplateColumn = BuildTemplateColumn3()
         columns.Add(column6)
         Dim column7 As Global.Telerik.Web.UI.GridTemplateColumn = BuildColumn7()
         columns.Add(column7)
@@ -246,7 +211,7 @@ Partial Public Class workorderedit_aspx
 
     <System.Diagnostics.DebuggerNonUserCode()>
     Private Sub BuildItemsGridMasterTableView(ByVal tableView As Global.Telerik.Web.UI.GridTableView)
-        tableView.CommandItemTemplate = New System.Web.UI.CompiledTemplateBuilder(New System.Web.UI.BuildTemplateMethod(AddressOf Me.BuildItemsGridCommandItemTemplate))
+        tableView.CommandItemTemplate = New System.Web.UI.CompiledTemplateBuilder(New System.Web.UI.BuildTemplateMethod(AddressOf Me.BuildCommandItemTemplate))
         tableView.RetrieveAllDataFields = False
         tableView.EditMode = Global.Telerik.Web.UI.GridEditMode.InPlace
         tableView.CommandItemDisplay = Global.Telerik.Web.UI.GridCommandItemDisplay.Bottom
@@ -269,7 +234,7 @@ Partial Public Class workorderedit_aspx
         grid.AutoGenerateColumns = False
         grid.EnableViewState = True
         grid.HorizontalAlign = System.Web.UI.WebControls.HorizontalAlign.NotSet
-        Me.BuildItemsGridClientSettings(grid.ClientSettings)
+        Me.BuildGridClientSettings(grid.ClientSettings)
         Me.BuildItemsGridMasterTableView(grid.MasterTableView)
         Me.BuildItemsGridItemStyle(grid.ItemStyle)
         AddHandler grid.NeedDataSource, AddressOf gridWorkorderItems_NeedDataSource

@@ -26,47 +26,47 @@ Partial Public Class workorderedit_aspx
         __ctrl.ApplyStyleSheetSkin(Me)
         __ctrl.ID = "pv1"
         Dim literal0 As System.Web.UI.LiteralControl
-        literal0 = __BuildControlpv1Literal0()
+        literal0 = BuildUnitLiteral3()
         ' Children are added in markup order, literal text interleaved with controls. That order
         ' is the render order, so moving a call here moves that element on the page.
         Dim __parser As System.Web.UI.IParserAccessor
         __parser = __ctrl
         __parser.AddParsedSubObject(literal0)
         Dim label1 As System.Web.UI.WebControls.Label
-        label1 = __BuildControllabel1()
+        label1 = BuildUnitServiceTypeLabel()
         __parser.AddParsedSubObject(label1)
         Dim literal1 As System.Web.UI.LiteralControl
-        literal1 = __BuildControlpv1Literal1()
+        literal1 = BuildUnitLiteral4()
         __parser.AddParsedSubObject(literal1)
         Dim ddlWorkorderService As Telerik.Web.UI.RadComboBox
-        ddlWorkorderService = __BuildControlddlWorkorderService()
+        ddlWorkorderService = BuildCbWorkorderItemUnitServiceTypeID()
         __parser.AddParsedSubObject(ddlWorkorderService)
         Dim literal2 As System.Web.UI.LiteralControl
-        literal2 = __BuildControlpv1Literal2()
+        literal2 = BuildUnitLiteral5()
         __parser.AddParsedSubObject(literal2)
         Dim lbl As System.Web.UI.WebControls.Label
-        lbl = __BuildControllbl()
+        lbl = BuildBtnUnitID()
         __parser.AddParsedSubObject(lbl)
         Dim literal3 As System.Web.UI.LiteralControl
-        literal3 = __BuildControlpv1Literal3()
+        literal3 = BuildUnitLiteral6()
         __parser.AddParsedSubObject(literal3)
         Dim ddlStatus As Telerik.Web.UI.RadComboBox
-        ddlStatus = __BuildControlddlStatus()
+        ddlStatus = BuildCbWorkorderItemUnitID()
         __parser.AddParsedSubObject(ddlStatus)
         Dim literal4 As System.Web.UI.LiteralControl
-        literal4 = __BuildControlpv1Literal4()
+        literal4 = BuildUnitLiteral7()
         __parser.AddParsedSubObject(literal4)
         Dim Label7 As System.Web.UI.WebControls.HyperLink
-        Label7 = __BuildControlLabel7()
+        Label7 = BuildHlMetered()
         __parser.AddParsedSubObject(Label7)
         Dim literal5 As System.Web.UI.LiteralControl
-        literal5 = __BuildControlpv1Literal5()
+        literal5 = BuildUnitLiteral8()
         __parser.AddParsedSubObject(literal5)
         Dim txtcomment As System.Web.UI.WebControls.TextBox
-        txtcomment = __BuildControltxtcomment()
+        txtcomment = BuildEdWarrantyInfo()
         __parser.AddParsedSubObject(txtcomment)
         Dim literal6 As System.Web.UI.LiteralControl
-        literal6 = __BuildControlpv1Literal6()
+        literal6 = BuildUnitLiteral9()
         __parser.AddParsedSubObject(literal6)
         ' Trace data is recorded for the finished page view only after all of its children are
         ' attached.

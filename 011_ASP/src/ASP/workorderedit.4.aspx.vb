@@ -20,8 +20,8 @@ Namespace ASP
             c.AutoGenerateColumns = False
             ' NotSet leaves alignment to the skin and page styles.
             c.HorizontalAlign = HorizontalAlign.NotSet
-            ConfigureScheduledUsersClientSettings(c.ClientSettings)
-            ConfigureScheduledUsersTableView(c.MasterTableView)
+            __ConfigControltagGridClientSettings(c.ClientSettings)
+            __ConfigControltag(c.MasterTableView)
             ' The grid raises NeedDataSource whenever it needs rows, so data is supplied there
             ' rather than through an explicit DataBind call.
             AddHandler c.NeedDataSource, AddressOf gridScheduledUsers_NeedDataSource
@@ -56,7 +56,7 @@ Namespace ASP
             pv2 = c
             c.ApplyStyleSheetSkin(Me)
             c.ID = "pv2"
-            Dim e As LiteralControl = BuildSchedulePageLiteral1()
+            Dim e As LiteralControl = __BuildControltagBlockquote1()
             ' Children are added through IParserAccessor in the order they render. The grid sits
             ' between the two literals, and moving a call moves the markup around it.
             Dim g As IParserAccessor = c

@@ -624,13 +624,13 @@ Namespace ASP
 
         <DebuggerNonUserCode()>
         Private Sub BuildLoanColumns(ByVal columns As GridColumnCollection)
-            Dim editColumn As GridEditCommandColumn = BuildLoanEditColumn()
+            Dim editColumn As GridEditCommandColumn = BuildLoanEditCommandColumn()
             columns.Add(DirectCast(editColumn, GridColumn))
-            Dim templateColumn1 As GridTemplateColumn = BuildLoanTemplateColumn1()
+            Dim templateColumn1 As GridTemplateColumn = BuildLoanColumn1()
             columns.Add(DirectCast(templateColumn1, GridColumn))
-            Dim templateColumn2 As GridTemplateColumn = BuildLoanTemplateColumn2()
+            Dim templateColumn2 As GridTemplateColumn = BuildLoanColumn2()
             columns.Add(DirectCast(templateColumn2, GridColumn))
-            Dim templateColumn3 As GridTemplateColumn = BuildLoanTemplateColumn3()
+            Dim templateColumn3 As GridTemplateColumn = BuildLoanColumn3()
             columns.Add(DirectCast(templateColumn3, GridColumn))
             Dim dateColumn1 As GridTemplateColumn = BuildLoanDateColumn1()
             columns.Add(DirectCast(dateColumn1, GridColumn))

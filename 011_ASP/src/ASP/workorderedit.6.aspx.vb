@@ -292,16 +292,16 @@ Partial Public Class workorderedit_aspx
         control1.ID = "pv4"
         ' The page view renders its children in the order they are added. The parts grid comes
         ' first, then the part-requests label and the part-requests grid.
-        Dim literal1 As LiteralControl = Me.BuildPv4Literal1()
+        Dim literal1 As LiteralControl = Me.BuildPartsPageLiteral1()
         Dim accessor As IParserAccessor = control1
         accessor.AddParsedSubObject(literal1)
-        Dim partsGrid As RadGrid = Me.BuildPartsGrid()
+        Dim partsGrid As RadGrid = Me.gridPartsMaster()
         accessor.AddParsedSubObject(partsGrid)
-        Dim literal2 As LiteralControl = Me.BuildPv4Literal2()
+        Dim literal2 As LiteralControl = Me.BuildPartRequestsLiteralStart()
         accessor.AddParsedSubObject(literal2)
-        Dim literal3 As LiteralControl = Me.BuildPv4Literal3()
+        Dim literal3 As LiteralControl = Me.BuildPartRequestsLiteralEnd()
         accessor.AddParsedSubObject(literal3)
-        Dim label1 As Label = Me.BuildPartRequestsLabel()
+        Dim label1 As Label = Me.BuildLabelPartRequests()
         accessor.AddParsedSubObject(label1)
         Dim literal4 As LiteralControl = Me.BuildPv4Literal4()
         accessor.AddParsedSubObject(literal4)

@@ -30,11 +30,11 @@ Partial Public Class workorderedit_aspx
     ''' markup.
     ''' </summary>
     Private Sub BuildActivityItemTemplate(ByVal container As System.Web.UI.Control)
-        Dim ctrl1 As System.Web.UI.LiteralControl = BuildActivityItemStart()
+        Dim ctrl1 As System.Web.UI.LiteralControl = BuildLaborCol3Literal1()
         Dim __parser As System.Web.UI.IParserAccessor = container
 
         __parser.AddParsedSubObject(ctrl1)
-        Dim lbl As System.Web.UI.WebControls.Label = BuildActivityLabel()
+        Dim lbl As System.Web.UI.WebControls.Label = BuildLaborCol3Label()
         __parser.AddParsedSubObject(lbl)
         Dim ctrl2 As System.Web.UI.LiteralControl = BuildActivityItemEnd()
         __parser.AddParsedSubObject(ctrl2)
@@ -573,13 +573,13 @@ Partial Public Class workorderedit_aspx
     ''' screen.
     ''' </summary>
     Private Sub ConfigureLaborGrid(ByVal Columns As Telerik.Web.UI.GridColumnCollection)
-        Dim CommandColumn As Telerik.Web.UI.GridEditCommandColumn = MakeLaborEditCommandColumn()
+        Dim CommandColumn As Telerik.Web.UI.GridEditCommandColumn = BuildLaborEditColumn()
         Columns.Add(CommandColumn)
 
-        Dim TemplateColumn As Telerik.Web.UI.GridTemplateColumn = BuildLaborTemplateColumn1()
+        Dim TemplateColumn As Telerik.Web.UI.GridTemplateColumn = BuildLaborCol1()
         Columns.Add(TemplateColumn)
 
-        Dim TemplateColumn0 As Telerik.Web.UI.GridTemplateColumn = BuildLaborTemplateColumn2()
+        Dim TemplateColumn0 As Telerik.Web.UI.GridTemplateColumn = BuildLaborCol2()
         Columns.Add(TemplateColumn0)
 
         Dim TemplateColumn2 As Telerik.Web.UI.GridTemplateColumn = BuildActivityColumn()
@@ -616,7 +616,7 @@ Partial Public Class workorderedit_aspx
     ''' argument type.
     ''' </summary>
     Private Sub ConfigureLaborGrid(ByVal MasterTableView As Telerik.Web.UI.GridTableView)
-        MasterTableView.CommandItemTemplate = New System.Web.UI.CompiledTemplateBuilder(AddressOf BuildLaborCommandItem)
+        MasterTableView.CommandItemTemplate = New System.Web.UI.CompiledTemplateBuilder(AddressOf BuildLaborCommandItemTemplate)
         ' With RetrieveAllDataFields off, each item only gets the data fields that columns name. A
         ' field such as AssetId therefore needs a column, here a hidden one, to be available per
         ' row.
@@ -628,7 +628,7 @@ Partial Public Class workorderedit_aspx
         MasterTableView.CommandItemDisplay = Telerik.Web.UI.GridCommandItemDisplay.Bottom
 
 
-        ConfigureLaborEditForm(MasterTableView.EditFormSettings)
+        BuildLaborEditFormSettings(MasterTableView.EditFormSettings)
 
         ConfigureLaborGrid(MasterTableView.Columns)
     End Sub
@@ -737,13 +737,13 @@ Partial Public Class workorderedit_aspx
 
         RadPageView.ID = "pv5"
 
-        Dim ctrl1 As System.Web.UI.LiteralControl = BuildServiceBankLiteral1()
+        Dim ctrl1 As System.Web.UI.LiteralControl = BuildPageViewsLiteral2()
         Dim __parser As System.Web.UI.IParserAccessor = RadPageView
 
         __parser.AddParsedSubObject(ctrl1)
 
 
-        Dim ctrl2 As System.Web.UI.LiteralControl = BuildServiceBankLiteral2()
+        Dim ctrl2 As System.Web.UI.LiteralControl = BuildPageViewsLiteral3()
         __parser.AddParsedSubObject(ctrl2)
 
 

@@ -46,7 +46,7 @@ Namespace ASP
 
         <System.Diagnostics.DebuggerNonUserCode()>
         Private Sub BuildTravelLinkTemplate(ByVal ctrl As System.Web.UI.Control)
-            Dim prefix As System.Web.UI.LiteralControl = BuildTravelLinkPrefix()
+            Dim prefix As System.Web.UI.LiteralControl = BuildLinkTemplateStart()
             ' The container is cast to IParserAccessor so that children can be added the same way
             ' parsed markup adds them. The order of the AddParsedSubObject calls is the order in
             ' which they render.
@@ -54,7 +54,7 @@ Namespace ASP
             ' The prefix, link and suffix are added in that order. Moving a call moves that piece
             ' of output in the rendered cell.
             parser.AddParsedSubObject(prefix)
-            Dim link As System.Web.UI.WebControls.LinkButton = BuildTravelLinkButton()
+            Dim link As System.Web.UI.WebControls.LinkButton = BuildSelectLinkButton()
             parser.AddParsedSubObject(link)
             Dim suffix As System.Web.UI.LiteralControl = BuildTravelLinkSuffix()
             parser.AddParsedSubObject(suffix)

@@ -13,8 +13,8 @@ Namespace ASP
             ' Passing Nothing as the extract method means no two-way bound values are collected
             ' from the edit template. Handlers must find the template's controls by ID to read
             ' input.
-            column.ItemTemplate = New CompiledBindableTemplateBuilder(New BuildTemplateMethod(AddressOf IC), Nothing)
-            column.EditItemTemplate = New CompiledBindableTemplateBuilder(New BuildTemplateMethod(AddressOf JC), Nothing)
+            column.ItemTemplate = New CompiledBindableTemplateBuilder(New BuildTemplateMethod(AddressOf BuildTravelColumn6ItemTemplate), Nothing)
+            column.EditItemTemplate = New CompiledBindableTemplateBuilder(New BuildTemplateMethod(AddressOf BuildTravelColumn6EditTemplate), Nothing)
             column.HeaderText = Global.A.M.A(93172)
             ' UniqueName and HeaderText use the same key, so changing the header text also changes
             ' the name handlers use to find this column.
@@ -103,17 +103,17 @@ Namespace ASP
 
         Private Sub BuildTravelColumns(ByVal columns As GridColumnCollection)
             ' This column is first, so it is the leftmost in the travel grid.
-            Dim editColumn As GridEditCommandColumn = adx()
+            Dim editColumn As GridEditCommandColumn = BuildTravelEditCommandColumn()
             columns.Add(editColumn)
-            Dim templateColumn1 As GridTemplateColumn = ajy()
+            Dim templateColumn1 As GridTemplateColumn = BuildTravelColumn1()
             columns.Add(templateColumn1)
-            Dim templateColumn2 As GridTemplateColumn = akd()
+            Dim templateColumn2 As GridTemplateColumn = BuildTravelColumn2()
             columns.Add(templateColumn2)
-            Dim templateColumn3 As GridTemplateColumn = aki()
+            Dim templateColumn3 As GridTemplateColumn = BuildTravelColumn3()
             columns.Add(templateColumn3)
-            Dim templateColumn4 As GridTemplateColumn = akn()
+            Dim templateColumn4 As GridTemplateColumn = BuildTravelColumn4()
             columns.Add(templateColumn4)
-            Dim templateColumn5 As GridTemplateColumn = akq()
+            Dim templateColumn5 As GridTemplateColumn = BuildTravelColumn5()
             columns.Add(templateColumn5)
             Dim templateColumn6 As GridTemplateColumn = BuildTravelTemplateColumn()
             columns.Add(templateColumn6)
@@ -132,7 +132,7 @@ Namespace ASP
         End Sub
 
         Private Sub BuildTravelTableView(ByVal tableView As GridTableView)
-            tableView.CommandItemTemplate = New CompiledTemplateBuilder(New BuildTemplateMethod(AddressOf XB))
+            tableView.CommandItemTemplate = New CompiledTemplateBuilder(New BuildTemplateMethod(AddressOf BuildTravelLinkTemplate))
             ' With this set to False, the grid does not pull every field of the data source into
             ' each item. Handlers that read row values should use fields bound to columns.
             tableView.RetrieveAllDataFields = False
@@ -142,7 +142,7 @@ Namespace ASP
             tableView.EditMode = GridEditMode.InPlace
             ' The command item template (XB) renders below the rows.
             tableView.CommandItemDisplay = GridCommandItemDisplay.Bottom
-            D(tableView.EditFormSettings)
+            ConfigureEditFormSettings(tableView.EditFormSettings)
             ' Columns render left to right in the order they are added. Handlers look columns up
             ' by UniqueName, so renaming a UniqueName means updating them too.
             BuildTravelColumns(tableView.Columns)
@@ -161,7 +161,7 @@ Namespace ASP
             ' Only the columns added in BuildTravelColumns are shown, so a data field needs an
             ' explicit column to appear in the grid.
             grid.AutoGenerateColumns = False
-            G(grid.ClientSettings)
+            DisableColumnResize(grid.ClientSettings)
             BuildTravelTableView(grid.MasterTableView)
             AddHandler grid.ItemCommand, AddressOf gridTravel_ItemCommand
             AddHandler grid.ItemDataBound, AddressOf gridTravel_ItemDataBound
@@ -245,13 +245,13 @@ Namespace ASP
             pv6 = pageView
             pageView.ApplyStyleSheetSkin(Me)
             pageView.ID = Global.A.M.A(90418)
-            Dim literal1 As LiteralControl = YH()
+            Dim literal1 As LiteralControl = BuildTrailingLiteral2()
             ' AddParsedSubObject appends children in call order. The literals therefore wrap the
             ' grid and the balance label in the order listed here, and reordering these calls
             ' changes the markup.
             Dim parser As IParserAccessor = pageView
             parser.AddParsedSubObject(literal1)
-            Dim literal2 As LiteralControl = ZH()
+            Dim literal2 As LiteralControl = BuildTrailingLiteral3()
             parser.AddParsedSubObject(literal2)
             Dim grid As RadGrid = BuildGridTravel()
             parser.AddParsedSubObject(grid)

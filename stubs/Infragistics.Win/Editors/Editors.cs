@@ -354,8 +354,11 @@ namespace Infragistics.Win.UltraWinEditors
             HostInner();
             Size = new Size(144, 21);
             picker.ValueChanged += (s, e) => { if (!setting) OnValueChanged(e); };
+            picker.DropDown += (s, e) => { if (BeforeDropDown != null) BeforeDropDown(this, new CancelEventArgs()); };
         }
         protected override Control Inner { get { return picker; } }
+        /// <summary>Raised as the calendar drops down.</summary>
+        public event CancelEventHandler BeforeDropDown;
         public DateTimePicker DateTimePicker { get { return picker; } }
         public string FormatString { get { return picker.CustomFormat; } set { picker.CustomFormat = value; picker.Format = string.IsNullOrEmpty(value) ? DateTimePickerFormat.Short : DateTimePickerFormat.Custom; } }
         public string MaskInput { get; set; }

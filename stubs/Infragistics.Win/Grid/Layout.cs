@@ -42,7 +42,7 @@ namespace Infragistics.Win.UltraWinGrid
         public AllowColSwapping AllowColSwapping { get; set; }
         public AllowGroupBy AllowGroupBy { get; set; }
         public DefaultableBoolean AllowRowFiltering { get; set; }
-        public DefaultableBoolean AllowRowSummaries { get; set; }
+        public AllowRowSummaries AllowRowSummaries { get; set; }
         public DefaultableBoolean AllowMultiCellOperations { get; set; }
         public Activation CellActivation { get; set; }
         public UIElementBorderStyle BorderStyleCell { get; set; }
@@ -116,6 +116,10 @@ namespace Infragistics.Win.UltraWinGrid
     public enum SpecialRowSeparator { Default, None, TemplateAddRow, FixedRows, FilterRow, SummaryRow, All }
     [Flags] public enum SummaryDisplayAreas { Default = 0, None = 1, Top = 2, Bottom = 4, TopFixed = 8, BottomFixed = 16, InGroupByRows = 32, GroupByRowsFooter = 64, RootRowsFootersOnly = 128 }
 
+    public enum AllowRowSummaries { Default, False, True, SingleSummary, SingleSummaryBasedOnDataType, BasedOnDataType }
+    /// <summary>Which settings a layout load restores.</summary>
+    [Flags] public enum PropertyCategories { None = 0, AppearanceCollection = 1, Bands = 2, Columns = 4, ColScrollRegions = 8, Groups = 16, RowScrollRegions = 32, SortedColumns = 64, UnboundColumns = 128, ValueLists = 256, Summaries = 512, ColumnFilters = 1024, CaptionAppearance = 2048, All = 0xFFFF }
+
     public class UltraGridLayout
     {
         Appearance appearance, captionAppearance, groupByBoxAppearance;
@@ -145,6 +149,8 @@ namespace Infragistics.Win.UltraWinGrid
         public UIElementBorderStyle BorderStyleCaption { get; set; }
         public int MaxColScrollRegions { get; set; }
         public int MaxRowScrollRegions { get; set; }
+        /// <summary>How many bands deep the grid shows; the grid shows its first band, the others through the rows' child bands.</summary>
+        public int MaxBandDepth { get; set; }
         public int InterBandSpacing { get; set; }
         public TabNavigation TabNavigation { get; set; }
         public EmptyRowSettings EmptyRowSettings { get; } = new EmptyRowSettings();
@@ -171,6 +177,8 @@ namespace Infragistics.Win.UltraWinGrid
         public void Load(string fileName) { using (System.IO.Stream s = System.IO.File.OpenRead(fileName)) Load(s); }
         public void SaveAsXml(System.IO.Stream stream) { LayoutSerializer.Save(this, stream); }
         public void LoadFromXml(System.IO.Stream stream) { LayoutSerializer.Load(this, stream); }
+        /// <summary>Loads the saved settings when the categories take bands or columns (all a saved layout holds).</summary>
+        public void Load(System.IO.Stream stream, PropertyCategories categories) { if ((categories & (PropertyCategories.Bands | PropertyCategories.Columns)) != 0) Load(stream); }
     }
 
     public class AddNewBox
@@ -441,7 +449,7 @@ namespace Infragistics.Win.UltraWinGrid
         public int MaxLength { get; set; }
         public DefaultableBoolean TabStop { get; set; }
         public DefaultableBoolean AllowRowFiltering { get; set; }
-        public DefaultableBoolean AllowRowSummaries { get; set; }
+        public AllowRowSummaries AllowRowSummaries { get; set; }
         public DefaultableBoolean AllowGroupBy { get; set; }
         public DefaultableBoolean AutoSizeEdit { get; set; }
         public ColumnAutoSizeMode AutoSizeMode { get; set; }

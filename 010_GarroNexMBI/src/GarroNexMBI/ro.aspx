@@ -1,0 +1,8 @@
+<%@ Page Language="C#" AutoEventWireup="true" Inherits="GarroNexMBI.RoPage" %>
+<!DOCTYPE html>
+<html xmlns="http://www.w3.org/1999/xhtml">
+<head runat="server"><title></title><meta name="viewport" content="width=device-width, initial-scale=1" /></head>
+<body>
+<asp:Literal ID="lit" runat="server" />
+</body>
+</html>

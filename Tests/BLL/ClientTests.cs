@@ -1,0 +1,49 @@
+using System;
+using GARRATO.GarroNex.BLL;
+using Xunit;
+
+namespace GarroNex.Tests.BLL
+{
+    // Clients and head offices: new, save, fetch, delete through the BLL's factory methods.
+    [Collection("Database")]
+    public class ClientTests
+    {
+        public ClientTests(DatabaseFixture db) { db.Use(); }
+
+        [Fact]
+        public void HeadOfficeAndClientSaveFetchDelete()
+        {
+            HeadOffice h = HeadOffice.NewItem();
+            h.Name = "HO " + Guid.NewGuid();
+            h = (HeadOffice)h.Save();
+
+            Client c = Client.NewItem();
+            c.Name = "Client " + Guid.NewGuid();
+            c.HeadOfficeID = h.ID;
+            c.BillHeadOffice = true;
+            c.GoToAddress.City = "Springfield";
+            c = (Client)c.Save();
+
+            Client f = Client.GetItem(c.ID);
+            Assert.Equal(c.Name, f.Name);
+            Assert.Equal(h.ID, f.HeadOfficeID);
+            Assert.True(f.BillHeadOffice);
+            Assert.Equal("Springfield", f.GoToAddress.City);
+            Assert.Equal(h.Name, HeadOffice.GetItem(h.ID).Name);
+
+            Client.DeleteItem(c.ID);
+            HeadOffice.DeleteItem(h.ID);
+            Assert.ThrowsAny<Exception>(() => Client.GetItem(c.ID));
+            Assert.ThrowsAny<Exception>(() => HeadOffice.GetItem(h.ID));
+        }
+
+        [Fact]
+        public void ClientWithoutNameIsRefused()
+        {
+            Client c = Client.NewItem();
+            Assert.False(c.IsValid);
+            Assert.Contains("Error.Object.RequiredFieldEmpty,Client.Label.Name", c.BrokenRulesText);
+            Assert.ThrowsAny<Exception>(() => c.Save());
+        }
+    }
+}

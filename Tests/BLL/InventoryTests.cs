@@ -1,0 +1,88 @@
+using System;
+using GARRATO.GarroNex.BLL;
+using Xunit;
+
+namespace GarroNex.Tests.BLL
+{
+    // Vendors, parts, units, loan items, purchase orders and their receipts.
+    [Collection("Database")]
+    public class InventoryTests
+    {
+        public InventoryTests(DatabaseFixture db) { db.Use(); }
+
+        [Fact]
+        public void VendorPartUnitLoanItemSaveFetchDelete()
+        {
+            Vendor v = Vendor.NewItem();
+            v.Name = "Vendor " + Guid.NewGuid();
+            v = (Vendor)v.Save();
+            Part p = Part.NewItem();
+            p.PartNumber = "PN-" + Guid.NewGuid();
+            p.WholesalerID = v.ID;
+            p = (Part)p.Save();
+            Client c = WorkorderTests.NewClient();
+            Unit u = Unit.NewItem();
+            u.ClientID = c.ID;
+            u.Serial = "SN-" + Guid.NewGuid();
+            u = (Unit)u.Save();
+            LoanItem li = LoanItem.NewItem();
+            li.Name = "Loaner " + Guid.NewGuid();
+            li = (LoanItem)li.Save();
+
+            Assert.Equal(v.Name, Vendor.GetItem(v.ID).Name);
+            Assert.Equal(v.ID, Part.GetItem(p.ID).WholesalerID);
+            Assert.Equal(c.ID, Unit.GetItem(u.ID).ClientID);
+            Assert.Equal(li.Name, LoanItem.GetItem(li.ID).Name);
+
+            LoanItem.DeleteItem(li.ID);
+            Unit.DeleteItem(u.ID);
+            Part.DeleteItem(p.ID);
+            Vendor.DeleteItem(v.ID);
+            Assert.ThrowsAny<Exception>(() => Vendor.GetItem(v.ID));
+            Assert.ThrowsAny<Exception>(() => Unit.GetItem(u.ID));
+        }
+
+        [Fact]
+        public void UnitWithoutSerialIsRefused()
+        {
+            Unit u = Unit.NewItem();
+            Assert.Contains("Error.Object.RequiredFieldEmpty,Unit.Label.Serial", u.BrokenRulesText);
+            Assert.ThrowsAny<Exception>(() => u.Save());
+        }
+
+        [Fact]
+        public void PurchaseOrderIsOrderedAndReceived()
+        {
+            Vendor v = Vendor.NewItem();
+            v.Name = "PO vendor " + Guid.NewGuid();
+            v = (Vendor)v.Save();
+            Part p = Part.NewItem();
+            p.PartNumber = "PO-" + Guid.NewGuid();
+            p = (Part)p.Save();
+
+            PurchaseOrder po = PurchaseOrder.NewItem();
+            po.VendorID = v.ID;
+            po.OrderedDate = DateTime.Now;
+            po.ExpectedReceiveDate = DateTime.Now.AddDays(7);
+            PurchaseOrderItem poi = po.OrderItems.Add(po);
+            poi.PartID = p.ID;
+            poi.QuantityOrdered = 5;
+            poi.PurchaseOrderCost = 2.5m;
+            po.Status = PurchaseOrderStatus.OpenOrdered;
+            po = (PurchaseOrder)po.Save();
+            Assert.Equal(5m, PurchaseOrder.GetItem(po.ID).OrderItems[0].QuantityOrdered);
+
+            PurchaseOrderReceipt r = PurchaseOrderReceipt.NewItem();
+            r.VendorID = v.ID;
+            r.ReceivedDate = DateTime.Now;
+            r.AddContentsOfPurchaseOrder(po.ID);
+            Assert.Equal(1, r.Items.Count);
+            r = (PurchaseOrderReceipt)r.Save();
+
+            Assert.Equal(1, PurchaseOrderReceipt.GetItem(r.ID).Items.Count);
+            PurchaseOrder f = PurchaseOrder.GetItem(po.ID);
+            Assert.Equal(PurchaseOrderStatus.ClosedFullReceived, f.Status);
+            Assert.Equal(5m, f.OrderItems[0].QuantityReceived);
+        }
+    }
+}
