@@ -880,7 +880,7 @@ namespace GarroNex
             this.addressStateTypeComboBox.DataSource = AddressFieldPickList.GetList(AddressFieldPickList.AddressField.State);
             this.addressStateTypeComboBox.DisplayMember = "Name";
 
-            this.addressRegionTypeComboBox.DataSource = AddressFieldPickList.GetList(AddressFieldPickList.AddressField.Region);
+            this.addressRegionTypeComboBox.DataSource = AddressFieldPickList.GetList(AddressFieldPickList.AddressField.Postal);
             this.addressRegionTypeComboBox.DisplayMember = "Name";
 
             this.addressCountryTypeComboBox.DataSource = AddressFieldPickList.GetList(AddressFieldPickList.AddressField.Country);

@@ -99,7 +99,7 @@ namespace GarroNex
 
             // Call idle event now so record count and other control state-based stuff 
             // gets setup right away
-            new FormUtil(this).FormIdleProcessing(FormUtil.IdleChoices.RefreshCountAndSaveButton);
+            OnIdle(this, EventArgs.Empty);
 
             // Removed again in the Closing handler. A new delegate for the same instance method
             // compares equal, so the unsubscribe matches this subscription.
@@ -313,13 +313,13 @@ namespace GarroNex
             nameof(ClientServiceRequest.Title));
 
             Util.BindField(uteNotesReadOnly, "Text", this.ClientServiceRequestToEdit,
-            nameof(ClientServiceRequest.Notes));
+            nameof(ClientServiceRequest.Details));
 
             Util.BindField(uteLocation, "Text", this.ClientServiceRequestToEdit,
-            nameof(ClientServiceRequest.LocationInfo));
+            nameof(ClientServiceRequest.ClientRef));
 
             Util.BindField(uteSn, "Text", this.ClientServiceRequestToEdit,
-            nameof(ClientServiceRequest.ReportedBy));
+            nameof(ClientServiceRequest.RequestedBy));
 
 
             Util.BindField(gzuceUnit, "Value", this.ClientServiceRequestToEdit,
@@ -502,7 +502,7 @@ namespace GarroNex
             // each label text localized.
             sbHeading.Append(Util._ControlText.GetLocalizedText("Reported by {0}"));
             sbHeading.Append(":");  //label
-            sbHeading.Append(NameFetcher.GetItem(RootObjectTypes.Client, Const.NameColumn, ClientServiceRequestToEdit.ClientID).RecordName);//Client name
+            sbHeading.Append(NameFetcher.GetItem(RootObjectTypes.Client, ClientServiceRequestToEdit.ClientID).RecordName);//Client name
             sbHeading.Append(" ");
             sbHeading.Append(Util._ControlText.GetLocalizedText("on"));
             sbHeading.Append(":");  //label

@@ -527,7 +527,7 @@ namespace GarroNex
 
             Cursor.Current = Cursors.Default;
 
-            new FormSizeTest(this).Test(FormSizeTest.TestType.MaxSize);
+            Util.EnsureFormVisible(this);
 
             ResetControlsLayoutAndColor();
 

@@ -182,10 +182,10 @@ namespace GarroNex
 		{// Configure the help
 			// Help must be configured before the saved layout is loaded so the same form key is
 			// used for both.
-			m_helpProvider.HelpNamespace = Util.BaseHelpUrl + Help.frm_CustomizableObjectsForm;
+			m_helpProvider.HelpNamespace = Util.BaseHelpUrl + "CustomizableObjectsForm";
 
 			// Load previously saved column customizations
-			Util.LoadFormCustomization( Help.frm_CustomizableObjectsForm,
+			Util.LoadFormCustomization( "CustomizableObjectsForm",
 				this,
 				m_tbManager,
 				true );
@@ -292,7 +292,7 @@ namespace GarroNex
 		{
 			// Save the form
 			Util.SaveFormCustomization(
-				Help.frm_CustomizableObjectsForm,
+				"CustomizableObjectsForm",
 				this,
 				m_tbManager,
 				true );

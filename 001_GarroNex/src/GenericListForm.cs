@@ -419,9 +419,9 @@ namespace GarroNex
 				bizObjectKey=Util.GetBizObjectLocaleKey(value);
 				//Everything in here is as per BRAND NEW ROW USER (this form has no save/reload capability)
 				if(bizObjectKey==A.W.A(78144))//serial object, no in savable interests, use the object right
-						securityLevel=(SecurityLevelTypes)AyaBizUtils.Right(RootObjectTypes.Serial);
+						securityLevel=(SecurityLevelTypes)AyaBizUtils.Right(RootObjectTypes.PartSerial);
 					else if(bizObjectKey==A.W.A(78195))
-					securityLevel=(SecurityLevelTypes)AyaBizUtils.Right(RootObjectTypes.StockLocation);
+					securityLevel=(SecurityLevelTypes)AyaBizUtils.Right(RootObjectTypes.PartWarehouse);
 				else
 					securityLevel=(SecurityLevelTypes)AyaBizUtils.Right(A.W.A(78252)+bizObjectKey.Substring(0,bizObjectKey.IndexOf(A.W.A(78267))));
 				//Turn off printing if insufficient rights

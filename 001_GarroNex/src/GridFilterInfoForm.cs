@@ -347,7 +347,7 @@ namespace GarroNex
             this.PutPermissionsToEditControls();
             Util.LoadFormCustomization(Globals.GridFilterTablename, this, toolbarManager, false);
             Util.PluginInsertMenu(toolbarManager, new Util.PluginMenuOptionData(true,
-                RootObjectTypes.Filter,
+                RootObjectTypes.GridFilter,
                 mGridFilter,
                 null
                 ));

@@ -1145,7 +1145,7 @@ namespace GarroNex
                 PrimaryEditorToolbarsManager.Tools["PrintButton"].SharedProps.Visible = true;
                 Util.ReportFillList(PrimaryEditorToolbarsManager.Tools["ReportsGenericButtonList"], HeadOfficeList.ReportKey, HeadOfficeListDetailed.ReportKey);
             }
-            int iCanWork = new AuthCheck(this).getAuthLevel(AuthCheck.AuthRecordType.WorkOrder);
+            int iCanWork = AyaBizUtils.Right(RootObjectTypes.Workorder);
 
             //based on authorization we display information as read only or editable
             initAuthorization();

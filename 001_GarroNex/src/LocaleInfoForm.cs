@@ -263,7 +263,7 @@ namespace GarroNex
 			//customize form
 			Util.LoadFormCustomization("LocalizeForm",this,this.ultraToolbarsManager,false);
 			//insert plugin menu options
-			Util.PluginInsertMenu(this.ultraToolbarsManager,new Util.PluginMenuOptionData(true,RootObjectTypes.Localization,LocaleToEdit,null));
+			Util.PluginInsertMenu(this.ultraToolbarsManager,new Util.PluginMenuOptionData(true,RootObjectTypes.Locale,LocaleToEdit,null));
 			// Must run after _LocaleName is set, since the default locale check reads it; running
 			// it earlier would treat every locale as non-default.
 			SetEditingMode();

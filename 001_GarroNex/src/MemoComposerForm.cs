@@ -321,7 +321,7 @@ namespace GarroNex
             int cnt = GARRATO.GarroNex.BLL.AyaBizUtils.Right("Object.Memo");
             if (cnt < 2)
             {
-                System.Windows.Forms.MessageBox.Show(string.Format(Util.LocaleText.GetLocalizedText("Sorry this list type not available yet"), Util.LocaleText.GetLocalizedText("Memo")));
+                System.Windows.Forms.MessageBox.Show(string.Format(Util._ControlText.GetLocalizedText("Sorry this list type not available yet"), Util._ControlText.GetLocalizedText("Memo")));
                 this.Close();
                 return;
             }

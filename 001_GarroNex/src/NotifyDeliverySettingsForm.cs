@@ -818,7 +818,7 @@ namespace GarroNex
 
 		private void NotifyDeliverySettingsForm_Load(object sender, System.EventArgs e)
 		{
-			this.Icon = Icons.NotificationDeliveryMethod16icon;			
+			this.Icon = global::GarroNex.Properties.Resources.NotificationDeliveryMethod16icon;			
 
 			
 			//Build event window holder array

@@ -436,7 +436,7 @@ namespace GarroNex
 
             // Rights below ReadOnly mean no access at all. The form closes before any binding, so
             // no other setup runs.
-            if (AyaBizUtils.Right(GarroNex.ROIndex.NOTIFY) < (int)RightsType.ReadOnly)
+            if (AyaBizUtils.Right(RootObjectTypes.NotifySubscription) < (int)SecurityLevelTypes.ReadOnly)
             {
                 System.Windows.Forms.MessageBox.Show(string.Format(Util._ControlText.GetLocalizedText("TextMsg_Error_NoRightsForAction"), Util._ControlText.GetLocalizedText("RootObjectType_" + RootObjectTypes.NotifySubscription.ToString() + "_plural")));
                 Close();
@@ -773,17 +773,17 @@ namespace GarroNex
             {
                 // Editors stay editable for any right above ReadOnly. Rights below ReadOnly never
                 // reach here, because OnFormLoad closes first.
-                _NumFrequency.ReadOnly = (AyaBizUtils.Right(GarroNex.ROIndex.NOTIFY) == (int)RightsType.ReadOnly);
-                _ComboItem.ReadOnly = (AyaBizUtils.Right(GarroNex.ROIndex.NOTIFY) == (int)RightsType.ReadOnly);
+                _NumFrequency.ReadOnly = (AyaBizUtils.Right(RootObjectTypes.NotifySubscription) == (int)SecurityLevelTypes.ReadOnly);
+                _ComboItem.ReadOnly = (AyaBizUtils.Right(RootObjectTypes.NotifySubscription) == (int)SecurityLevelTypes.ReadOnly);
             }
         }
 
         private void UpdateTools()
         {
             //Control security
-            _UTBMmanager.Tools["DeleteAndExit"].SharedProps.Visible = (AyaBizUtils.Right(GarroNex.ROIndex.NOTIFY) == (int)RightsType.Delete);
+            _UTBMmanager.Tools["DeleteAndExit"].SharedProps.Visible = (AyaBizUtils.Right(RootObjectTypes.NotifySubscription) == (int)SecurityLevelTypes.ReadWriteDelete);
             // Read-only users see no tool that could write or delete the record.
-            bool ready_only = AyaBizUtils.Right(GarroNex.ROIndex.NOTIFY) == (int)RightsType.ReadOnly;
+            bool ready_only = AyaBizUtils.Right(RootObjectTypes.NotifySubscription) == (int)SecurityLevelTypes.ReadOnly;
             _UTBMmanager.Tools["SaveAndExit"].SharedProps.Visible = !ready_only;
             _UTBMmanager.Tools["DeleteAndExit"].SharedProps.Visible = !ready_only;
             _UTBMmanager.Tools["SaveOnly"].SharedProps.Visible = !ready_only;
@@ -842,7 +842,7 @@ namespace GarroNex
             Util.GridHideEditableBizObjectInternalFields(_GridDetail);
             // ID is hidden after the generic pass because that helper does not cover it.
             _GridDetail.DisplayLayout.Bands[0].Columns["ID"].Hidden = true;
-            _GridDetail.DisplayLayout.Bands[0].Columns["NotifyDeliverySettingID"].Header.Caption = Util._ControlText.GetLocalizedText(RootObjectTypes.NotifyDeliverySetting);
+            _GridDetail.DisplayLayout.Bands[0].Columns["NotifyDeliverySettingID"].Header.Caption = Util._ControlText.GetLocalizedText("O.NotifyDeliverySetting");
             _GridDetail.DisplayLayout.Bands[0].AddButtonCaption = Util._ControlText.GetLocalizedText("NotifySubscriptionInfoForm_NewDeliveryMethodToolTip");
             _GridDetail.DisplayLayout.AddNewBox.Style = Infragistics.Win.UltraWinGrid.AddNewBoxStyle.Compact;
 

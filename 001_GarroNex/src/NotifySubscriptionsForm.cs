@@ -423,7 +423,7 @@ namespace GarroNex
                                 n.EventType = es.SelectedEventType;
                                 // Only a work order status-changed subscription stores the
                                 // selected status. Other event types leave GuidValue unset.
-                                if(es.SelectedRootObjectType == RootObjectTypes.WorkOrder && es.SelectedEventType == (int)WorkOrderSubscriptionEvents.StatusChanged)
+                                if(es.SelectedRootObjectType == RootObjectTypes.Workorder && es.SelectedEventType == (int)WorkorderEvent.Status)
                                     n.GuidValue = es.SelectedWorkorderStatus;
                                 // The ID is read before Save, and the subscription is fetched
                                 // again by that ID. This way the edit form receives a freshly

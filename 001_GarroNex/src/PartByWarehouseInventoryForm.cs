@@ -229,7 +229,7 @@ public class PartByWarehouseInventoryForm : System.Windows.Forms.Form
         this.Icon = global::GarroNex.Properties.Resources.Part16icon;
 
         // check user rights.
-        if (AyaBizUtils.Right("iv") < (int)GARRATO.GarroNex.BLL.AWRight.ReadOnly)
+        if (AyaBizUtils.Right("iv") < (int)GARRATO.GarroNex.BLL.SecurityLevelTypes.ReadOnly)
         {
             DialogResult dr = MessageBox.Show(String.Format(Util._ControlText.GetLocalizedText("@9326"),Util._ControlText.GetLocalizedText("@9347")));
             this.Close();
@@ -286,7 +286,7 @@ public class PartByWarehouseInventoryForm : System.Windows.Forms.Form
     {
         // get the current create right to determine what the 
         // save and new button will be
-        bool bCanCreate = AyaBizUtils.Right("iv") >= (int)GARRATO.GarroNex.BLL.AWRight.ReadWriteCreate;
+        bool bCanCreate = AyaBizUtils.Right("iv") >= (int)GARRATO.GarroNex.BLL.SecurityLevelTypes.ReadWrite;
 
         //Se save buttons
         _toolbars.Tools["save-exit"].SharedProps.Visible = bCanCreate;
@@ -448,7 +448,7 @@ public class PartByWarehouseInventoryForm : System.Windows.Forms.Form
 
 
         //Filter all out but the fields that the user can edit.
-        if (AyaBizUtils.Right("iv") < (int)GARRATO.GarroNex.BLL.AWRight.ReadWriteCreate)
+        if (AyaBizUtils.Right("iv") < (int)GARRATO.GarroNex.BLL.SecurityLevelTypes.ReadWrite)
             _grid.DisplayLayout.Bands[0].Override.AllowUpdate = DefaultableBoolean.False;
 
 

@@ -539,7 +539,7 @@ namespace GarroNex
             this.Visible = false;
             this.Icon = global::A.B.Project16icon;
             //Check right and get out if no rights
-            if (AyaBizUtils.Right(RightsId.CreateEditDeleteCustomers) < 2)
+            if (AyaBizUtils.Right(RootObjectTypes.Project) < 2)
                 {
                 MessageBox.Show(String.Format(Util._ControlText.GetLocalizedText("$Error_NoRight"), Util._ControlText.GetLocalizedText(DocForms.ProjectInfoForm)));
                 Close();
@@ -702,8 +702,8 @@ namespace GarroNex
 
             // Rights are graded: 4 allows delete, 3 or more allows edit, and below 3 the form is
             // read only.
-            bool bDeleteAllowed = (AyaBizUtils.Right(RightsId.CreateEditDeleteCustomers) == 4);
-            bool bNoEditAllowed = AyaBizUtils.Right(RightsId.CreateEditDeleteCustomers) < 3;
+            bool bDeleteAllowed = (AyaBizUtils.Right(RootObjectTypes.Project) == 4);
+            bool bNoEditAllowed = AyaBizUtils.Right(RootObjectTypes.Project) < 3;
 
             //Delete Tool
             _toolbarsManager.Tools[("_tool_Delete")].SharedProps.Visible = bDeleteAllowed;
@@ -1025,7 +1025,7 @@ namespace GarroNex
 
             // The region list is seeded with the current RegionID so an existing value can be
             // displayed even if it is not in the default list.
-            Util.FillGZComboBoxWithNameIDList(EntityList.StandardRegion, ultraComboEditor, true, m_object.RegionID, true);
+            Util.FillGZComboBoxWithNameIDList("Region", ultraComboEditor, true, m_object.RegionID, true);
 
             GARRATO.GarroNex.BLL.UserPickList ul = GARRATO.GarroNex.BLL.UserPickList.GetList(true);
             foreach (GARRATO.GarroNex.BLL.UserPickList.UserPickListInfo item in ul)
@@ -1046,7 +1046,7 @@ namespace GarroNex
             {
             // Requested by the combo when more entries are needed; it refills without a
             // preselected region.
-            Util.FillGZComboBoxWithNameIDList(EntityList.StandardRegion, ultraComboEditor, false, Guid.Empty, true);
+            Util.FillGZComboBoxWithNameIDList("Region", ultraComboEditor, false, Guid.Empty, true);
             }
 
 

@@ -918,7 +918,7 @@ namespace GarroNex
                         // Confirming marks the order as placed with nothing received yet. This
                         // leaves OpenNotYetOrdered, so items become read only on the next idle
                         // pass.
-                        purchaseOrder.Status = PurchaseOrderStatus.OpenNoneReceived;
+                        purchaseOrder.Status = PurchaseOrderStatus.OpenOrdered;
                     }
 
                     break;
@@ -1043,12 +1043,12 @@ namespace GarroNex
             switch (this.purchaseOrder.Status)
             {
             case PurchaseOrderStatus.ClosedNoneReceived:
-                this.purchaseOrder.Status = PurchaseOrderStatus.OpenNoneReceived;
+                this.purchaseOrder.Status = PurchaseOrderStatus.OpenOrdered;
                 break;
             case PurchaseOrderStatus.ClosedPartialReceived:
                 this.purchaseOrder.Status = PurchaseOrderStatus.OpenPartialReceived;
                 break;
-            case PurchaseOrderStatus.OpenNoneReceived:
+            case PurchaseOrderStatus.OpenOrdered:
                 this.purchaseOrder.Status = PurchaseOrderStatus.ClosedNoneReceived;
                 break;
             case PurchaseOrderStatus.OpenPartialReceived:
@@ -1112,7 +1112,7 @@ namespace GarroNex
                 }
                 break;
 
-            case PurchaseOrderStatus.OpenNoneReceived:
+            case PurchaseOrderStatus.OpenOrdered:
                 labStatus.Text = Util._ControlText.GetLocalizedText("PurchaseOrderStatus.OpenNoneReceived");
                 setReadOnlyState(true, false);
                 // After ordering, users with edit rights can still change notes, dates, drop ship
@@ -1168,7 +1168,7 @@ namespace GarroNex
             case PurchaseOrderStatus.OpenNotYetOrdered:
                 gridParts.DisplayLayout.Bands[0].Columns["QuantityReceived"].Hidden = true;
                 break;
-            case PurchaseOrderStatus.OpenNoneReceived:
+            case PurchaseOrderStatus.OpenOrdered:
                 gridParts.DisplayLayout.Bands[0].Columns["QuantityReceived"].Hidden = true;
                 break;
             case PurchaseOrderStatus.OpenPartialReceived:

@@ -477,7 +477,7 @@ namespace GarroNex
 
       // The print menu is shown only when the user has more than read-level rights on the receipt
       // list.
-      if(AyaBizUtils.Right(GARRATO.GarroNex.BLL.RootObjectTypes.PurchaseOrderReceiptList)>1)
+      if(AyaBizUtils.Right(GARRATO.GarroNex.BLL.RootObjectTypes.PurchaseOrderReceipt)>1)
       {
         this.ultraToolbarsManager1.Tools["poptlFile"].SharedProps.Visible = true;
         Util.ReportFillList((ListTool)this.ultraToolbarsManager1.Tools["listToolReports"], GARRATO.GarroNex.BLL.PurchaseOrderReceiptList.ReportKey, GARRATO.GarroNex.BLL.PurchaseOrderReceiptDetailedReportData.ReportKey);

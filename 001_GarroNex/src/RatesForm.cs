@@ -361,8 +361,8 @@ namespace GarroNex
 			// Rate type uses 0 for no selection, next to the RateTypes values, as this column is
 			// not Guid-keyed.
 			valueList.ValueListItems.Add(0, Util.NoSelectionString); 
-			valueList.ValueListItems.Add(RateTypes.Regular, Util._ControlText.GetLocalizedText("RateType.Regular"));  
-			valueList.ValueListItems.Add(RateTypes.Overtime, Util._ControlText.GetLocalizedText("RateType.Overtime")); 
+			valueList.ValueListItems.Add(RateTypes.Service, Util._ControlText.GetLocalizedText("RateType.Regular"));  
+			valueList.ValueListItems.Add(RateTypes.Travel, Util._ControlText.GetLocalizedText("RateType.Overtime")); 
 			grid.DisplayLayout.Bands[0].Columns["RateType"].ValueList =
 				grid.DisplayLayout.ValueLists["RateTypeList"];
 			grid.DisplayLayout.Bands[0].Columns["RateType"].Style =

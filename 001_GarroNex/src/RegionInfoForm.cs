@@ -902,7 +902,7 @@ namespace GarroNex
 			Util.LocalizeHelperInsertMenu(utmMain, this);
 			Util.Localize(this);
 			System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default;
-			new FormLayoutAdjuster(this).Adjust(FormLayoutAdjuster.AdjustMode.Standard);
+			Util.EnsureFormVisible(this);
 			//Set idle event handler for window
 			System.Windows.Forms.Application.Idle+=new EventHandler(this.OnIdle);
 			Visible = true;

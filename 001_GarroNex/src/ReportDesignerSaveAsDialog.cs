@@ -118,14 +118,14 @@ namespace GarroNex
 			this.m_objUltraToolbarsManager.ToolbarSettings.AllowCustomize = Infragistics.Win.DefaultableBoolean.False;
 			this.m_objUltraToolbarsManager.ToolbarSettings.AllowFloating = Infragistics.Win.DefaultableBoolean.False;
 			this.m_objUltraToolbarsManager.ToolbarSettings.AllowHiding = Infragistics.Win.DefaultableBoolean.False;
-			_ReportDesignerSaveAsDialog_Toolbars_Appearance.Image = global::GarroNex.UIHelpers.Graphics.Cancel32;
+			_ReportDesignerSaveAsDialog_Toolbars_Appearance.Image = global::GarroNex.Properties.Resources.Cancel32;
 			_tlCancel_2.SharedPropsInternal.AppearancesLarge.Appearance = _ReportDesignerSaveAsDialog_Toolbars_Appearance;
-			_ReportDesignerSaveAsDialog_Toolbars_Appearance_2.Image = global::GarroNex.UIHelpers.Graphics.Cancel16;
+			_ReportDesignerSaveAsDialog_Toolbars_Appearance_2.Image = global::GarroNex.Properties.Resources.Cancel16;
 			_tlCancel_2.SharedPropsInternal.AppearancesSmall.Appearance = _ReportDesignerSaveAsDialog_Toolbars_Appearance_2;
 			_tlCancel_2.SharedPropsInternal.Caption = "Cancel";
-			_ReportDesignerSaveAsDialog_Toolbars_Appearance_3.Image = global::GarroNex.UIHelpers.Graphics.OK32;
+			_ReportDesignerSaveAsDialog_Toolbars_Appearance_3.Image = global::GarroNex.Properties.Resources.OK32;
 			_tlOK_2.SharedPropsInternal.AppearancesLarge.Appearance = _ReportDesignerSaveAsDialog_Toolbars_Appearance_3;
-			_ReportDesignerSaveAsDialog_Toolbars_Appearance_4.Image = global::GarroNex.UIHelpers.Graphics.OK16;
+			_ReportDesignerSaveAsDialog_Toolbars_Appearance_4.Image = global::GarroNex.Properties.Resources.OK16;
 			_tlOK_2.SharedPropsInternal.AppearancesSmall.Appearance = _ReportDesignerSaveAsDialog_Toolbars_Appearance_4;
 			_tlOK_2.SharedPropsInternal.Caption = "OK";
 			this.m_objUltraToolbarsManager.Tools.AddRange(new Infragistics.Win.UltraWinToolbars.ToolBase[] {
@@ -266,7 +266,7 @@ namespace GarroNex
 		private void ReportDesignerSaveAsDialog_Load(object sender, System.EventArgs e) 
 		{
 			Util.LoadFormCustomization("ReportDesignerSaveAsDialog", this, m_objUltraToolbarsManager, true);
-			this.Icon = UIHelpers.Graphics.ReportTemplate16icon;
+			this.Icon = global::GarroNex.Properties.Resources.ReportTemplate16icon;
 			
 			Util.Localize(this);
 

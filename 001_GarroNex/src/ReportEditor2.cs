@@ -170,7 +170,7 @@ namespace GarroNex
                 return;
             }
 
-            GarroNex.Util.Util.LoadFormCustomization("Report Editor", this, null, false);
+            GarroNex.Util.LoadFormCustomization("Report Editor", this, null, false);
 
 
 			//Init fresh for a new report
@@ -197,7 +197,7 @@ namespace GarroNex
             }
 
             //Save the form custimization so it appears the next time it's loaded.
-			GarroNex.Util.Util.SaveFormCustomization("Report Editor", (System.Windows.Forms.Form)this, null, false);
+			GarroNex.Util.SaveFormCustomization("Report Editor", (System.Windows.Forms.Form)this, null, false);
 
 		}
 
@@ -527,7 +527,7 @@ namespace GarroNex
                     // prompt even if the layout itself is unchanged.
                     if (this.m_IsReportChanged || this.myReport.IsDirty)
                     {
-                        DialogResult choice = GarroNex.Util.Util.PromptForSave();
+                        DialogResult choice = GarroNex.Util.PromptForSave();
 
                         if (choice == DialogResult.Cancel)
                             return false;

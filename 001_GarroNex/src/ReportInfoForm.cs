@@ -489,7 +489,7 @@ namespace GarroNex
 			PopulateComboEditorWithObjectList();
             LoadControlBindings();
 			Util.LoadFormCustomization(A.W.A(130024), this, _tbMain, false);
-            Util.PluginInsertMenu(_tbMain, new Util.PluginMenuOptionData(true, RootObjectTypes.ReportInstance, _reportToEdit, null));
+            Util.PluginInsertMenu(_tbMain, new Util.PluginMenuOptionData(true, RootObjectTypes.Report, _reportToEdit, null));
 
 			Util.LocalizeHelperInsertMenu(_tbMain, this);
 		  	Util.Localize( this);
@@ -564,7 +564,7 @@ namespace GarroNex
 		{
 			// The first fill passes the current RegionID so the selected region can be shown. The
 			// full list is loaded on demand in On_RegionNeedData.
-			Util.FillGZComboBoxWithNameIDList(  A.W.A(9116) ,_editRegion, true, _reportToEdit.RegionID, true );
+			Util.FillGZComboBoxWithNameIDList(  A.W.A(9116) ,_editRegion, true, Guid.Empty, true );
 
 			GARRATO.GarroNex.BLL.GenericNVList lang = GARRATO.GarroNex.BLL.GenericNVList.GetList(A.W.A(55459),A.W.A(10003),A.W.A(10010),true,false,false);
 			Util.ComboBeginUpdate(_editLanguage);

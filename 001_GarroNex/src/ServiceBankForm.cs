@@ -465,7 +465,7 @@ namespace GarroNex
 				return;
 			}
 
-			if (item.RootObjectType == RootObjectTypes.BLANK)
+			if (item.RootObjectType == RootObjectTypes.Nothing)
 			{
 				return;
 			}
@@ -570,7 +570,7 @@ namespace GarroNex
 				tToEdit.AppliesToRootObjectType = mObjectType;
 				tToEdit.AppliesToRootObjectID = mObjectID;
 				// A manual entry gets a BLANK source, so OpenItem later ignores it.
-				tToEdit.SourceRootObjectType = RootObjectTypes.BLANK;
+				tToEdit.SourceRootObjectType = RootObjectTypes.Nothing;
 				tToEdit.SourceRootObjectID = System.Guid.Empty;
 				addRecordForm.ServiceBankToEdit = tToEdit;
 				DialogResult tDlgResult = addRecordForm.ShowDialog();

@@ -838,57 +838,57 @@ namespace GarroNex
             this.toolbarsManagerMain.ToolbarSettings.AllowFloating = Infragistics.Win.DefaultableBoolean.False;
             this.toolbarsManagerMain.ToolbarSettings.AllowHiding = Infragistics.Win.DefaultableBoolean.False;
             tlbSave.SharedPropsInternal.AccessibleDescription = "Save and exit";
-            appearance4.Image = ImageResourceFetcher.SaveExit32;
+            appearance4.Image = global::GarroNex.Properties.Resources.SaveExit32;
             tlbSave.SharedPropsInternal.AppearancesLarge.Appearance = appearance4;
-            appearance5.Image = ImageResourceFetcher.SaveExit16;
+            appearance5.Image = global::GarroNex.Properties.Resources.SaveExit16;
             tlbSave.SharedPropsInternal.AppearancesSmall.Appearance = appearance5;
             tlbSave.SharedPropsInternal.Caption = "save_exit.toolbar";
-            appearance6.Image = ImageResourceFetcher.Documents32;
+            appearance6.Image = global::GarroNex.Properties.Resources.Documents32;
             tlbDocs.SharedPropsInternal.AppearancesLarge.Appearance = appearance6;
-            appearance7.Image = ImageResourceFetcher.Documents16;
+            appearance7.Image = global::GarroNex.Properties.Resources.Documents16;
             tlbDocs.SharedPropsInternal.AppearancesSmall.Appearance = appearance7;
             tlbDocs.SharedPropsInternal.Caption = "docs.toolbar";
-            appearance8.Image = ImageResourceFetcher.RecordHistory32;
+            appearance8.Image = global::GarroNex.Properties.Resources.RecordHistory32;
             tlbHistory.SharedPropsInternal.AppearancesLarge.Appearance = appearance8;
-            appearance9.Image = ImageResourceFetcher.RecordHistory16;
+            appearance9.Image = global::GarroNex.Properties.Resources.RecordHistory16;
             tlbHistory.SharedPropsInternal.AppearancesSmall.Appearance = appearance9;
             tlbHistory.SharedPropsInternal.Caption = "recordhistory.toolbar";
             tlbSaveOnly.SharedPropsInternal.Caption = "save.toolbar";
             tlbSaveOnly.SharedPropsInternal.DisplayStyle = Infragistics.Win.UltraWinToolbars.ToolDisplayStyle.TextOnlyAlways;
-            appearance10.Image = ImageResourceFetcher.SaveNew32;
+            appearance10.Image = global::GarroNex.Properties.Resources.SaveNew32;
             tlbSaveNew.SharedPropsInternal.AppearancesLarge.Appearance = appearance10;
-            appearance11.Image = ImageResourceFetcher.SaveNew16;
+            appearance11.Image = global::GarroNex.Properties.Resources.SaveNew16;
             tlbSaveNew.SharedPropsInternal.AppearancesSmall.Appearance = appearance11;
             tlbSaveNew.SharedPropsInternal.Caption = "save_new.toolbar";
             tlbClose.SharedPropsInternal.Caption = "close.toolbar";
             tlbClose.SharedPropsInternal.DisplayStyle = Infragistics.Win.UltraWinToolbars.ToolDisplayStyle.TextOnlyAlways;
-            appearance12.Image = ImageResourceFetcher.Delete32;
+            appearance12.Image = global::GarroNex.Properties.Resources.Delete32;
             tlbDelete.SharedPropsInternal.AppearancesLarge.Appearance = appearance12;
-            appearance13.Image = ImageResourceFetcher.Delete16;
+            appearance13.Image = global::GarroNex.Properties.Resources.Delete16;
             tlbDelete.SharedPropsInternal.AppearancesSmall.Appearance = appearance13;
             tlbDelete.SharedPropsInternal.Caption = "delete.toolbar";
-            appearance14.Image = ImageResourceFetcher.Print32;
+            appearance14.Image = global::GarroNex.Properties.Resources.Print32;
             tlbTopPrint.SharedPropsInternal.AppearancesLarge.Appearance = appearance14;
-            appearance15.Image = ImageResourceFetcher.Print16;
+            appearance15.Image = global::GarroNex.Properties.Resources.Print16;
             tlbTopPrint.SharedPropsInternal.AppearancesSmall.Appearance = appearance15;
             tlbTopPrint.SharedPropsInternal.Caption = "popreports.menu";
             tlbTopPrint.SharedPropsInternal.DisplayStyle = Infragistics.Win.UltraWinToolbars.ToolDisplayStyle.ImageAndText;
             tlbTopPrint.Tools.AddRange(new Infragistics.Win.UltraWinToolbars.ToolBase[] {
             mnuReports});
-            appearance16.Image = ImageResourceFetcher.FollowUp32;
+            appearance16.Image = global::GarroNex.Properties.Resources.FollowUp32;
             tlbFollowUp.SharedPropsInternal.AppearancesLarge.Appearance = appearance16;
-            appearance17.Image = ImageResourceFetcher.FollowUp16;
+            appearance17.Image = global::GarroNex.Properties.Resources.FollowUp16;
             tlbFollowUp.SharedPropsInternal.AppearancesSmall.Appearance = appearance17;
             tlbFollowUp.SharedPropsInternal.Caption = "followup.toolbar";
             tlbFollowUp.SharedPropsInternal.DisplayStyle = Infragistics.Win.UltraWinToolbars.ToolDisplayStyle.ImageAndText;
-            appearance18.Image = ImageResourceFetcher.Wiki32;
+            appearance18.Image = global::GarroNex.Properties.Resources.Wiki32;
             tlbWiki.SharedPropsInternal.AppearancesLarge.Appearance = appearance18;
-            appearance19.Image = ImageResourceFetcher.Wiki16;
+            appearance19.Image = global::GarroNex.Properties.Resources.Wiki16;
             tlbWiki.SharedPropsInternal.AppearancesSmall.Appearance = appearance19;
             tlbWiki.SharedPropsInternal.Caption = "wiki.toolbar";
-            appearance20.Image = ImageResourceFetcher.Duplicate32;
+            appearance20.Image = global::GarroNex.Properties.Resources.Duplicate32;
             tlbDuplicate.SharedPropsInternal.AppearancesLarge.Appearance = appearance20;
-            appearance21.Image = ImageResourceFetcher.Duplicate16;
+            appearance21.Image = global::GarroNex.Properties.Resources.Duplicate16;
             tlbDuplicate.SharedPropsInternal.AppearancesSmall.Appearance = appearance21;
             tlbDuplicate.SharedPropsInternal.Caption = "duplicate.toolbar";
             this.toolbarsManagerMain.Tools.AddRange(new Infragistics.Win.UltraWinToolbars.ToolBase[] {
@@ -977,7 +977,7 @@ namespace GarroNex
 			Cursor.Current=Cursors.WaitCursor;
 			// The form is hidden while it is being built and is shown again at the end of Load.
 			Visible=false;   //need this to force the layout calls to take, i.e. it started showing up as minimized with certain window broadcast events. 
-            Icon = ImageResourceFetcher.Unit16icon;
+            Icon = global::GarroNex.Properties.Resources.Unit16icon;
 
 			//this form won't open without this right			
             #region security check for right to view units
@@ -985,7 +985,7 @@ namespace GarroNex
 			{
 				// A user below ReadOnly on units never sees the form, and Load returns before any
 				// binding or idle handler is set up.
-				DialogResult dr=System.Windows.Forms.MessageBox.Show(string.Format(Util.LocaleText.GetLocalizedText("InsufficientRolePermissionForFeatureMsg"),Util.LocaleText.GetLocalizedText("Unit")));
+				DialogResult dr=System.Windows.Forms.MessageBox.Show(string.Format(Util._ControlText.GetLocalizedText("InsufficientRolePermissionForFeatureMsg"),Util._ControlText.GetLocalizedText("Unit")));
 				Close();
 				return;
 			}

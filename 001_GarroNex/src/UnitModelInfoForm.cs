@@ -1050,7 +1050,7 @@ namespace GarroNex
 			System.Windows.Forms.Cursor.Current = Cursors.Default;
 			// Size and position are restored while the form is still hidden, so it appears in
 			// place when Visible is set.
-			new FormStateHelper(this).Restore(FormStateHelper.StateKind.SizeAndPosition);
+			Util.EnsureFormVisible(this);
 			// Application.Idle is a static event, so the handler added here keeps this form
 			// reachable until Window_Closing removes it.
 			Application.Idle+=new EventHandler(Form_Idle);
@@ -1215,7 +1215,7 @@ namespace GarroNex
                     if (Util.ReportHandleToolClickIsSummary(e.Tool))
                     {
                         // A summary report gets a list built for this single record's ID.
-                        List<Guid> idList = GARRATO.GarroNex.BLL.UnitModelList.GetListForSingleItem(u.ID);
+                        GARRATO.GarroNex.BLL.UnitModelList idList = GARRATO.GarroNex.BLL.UnitModelList.GetListForSingleItem(u.ID);
                         Util.ReportHandleToolClick(e.Tool, GARRATO.GarroNex.BLL.UnitModelList.ReportKey, idList);
                     }
                     // The report list is refilled after each run.

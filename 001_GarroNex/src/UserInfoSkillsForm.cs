@@ -101,7 +101,7 @@ namespace GarroNex
             this.cbo.Anchor = ((System.Windows.Forms.AnchorStyles)(((System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Left) 
             | System.Windows.Forms.AnchorStyles.Right)));
             this.cbo.AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
-            appearance1.Image = Icons.New16;
+            appearance1.Image = global::GarroNex.Properties.Resources.New16;
             editorButton1.Appearance = appearance1;
             this.cbo.ButtonsLeft.Add(editorButton1);
             this.cbo.Location = new System.Drawing.Point(0, 28);
@@ -160,11 +160,11 @@ namespace GarroNex
 
         private void Form_Load(object sender, System.EventArgs e)
         {
-            this.Icon = Icons.UserSkill16icon;
+            this.Icon = global::GarroNex.Properties.Resources.UserSkill16icon;
             //security
-            if (AyaBizUtils.Right(clsUser.sSecUserSkills) < 2)
+            if (AyaBizUtils.Right(RootObjectTypes.UserSkillAssigned) < 2)
             {
-                DialogResult dlr = MessageBox.Show(String.Format(Util.RM.GetLocalizedText(GarroNex.Util.ErrorCodes.UserSecurityNotAllowed), Util.RM.GetLocalizedText("User Skills")));
+                DialogResult dlr = MessageBox.Show(String.Format(Util._ControlText.GetLocalizedText("Error.Security.NotAuthorizedToRetrieve"), Util._ControlText.GetLocalizedText("User Skills")));
                 this.Close();
                 return;
             }
@@ -176,7 +176,7 @@ namespace GarroNex
             Util.GridPreLocalize("UserSkillItems", grid.DisplayLayout.Bands[0]);
             Util.GridHideEditableBizObjectInternalFields(grid);
             grid.DisplayLayout.Bands[0].Columns["Id"].Hidden = true;
-            grid.DisplayLayout.Bands[0].Columns["UserSkillID"].Header.Caption = Util.RM.GetLocalizedText("SIDELIST User skill");
+            grid.DisplayLayout.Bands[0].Columns["UserSkillID"].Header.Caption = Util._ControlText.GetLocalizedText("SIDELIST User skill");
             LoadValueLists();
 
             grid.DisplayLayout.Override.HeaderClickAction = HeaderClickAction.SortSingle;
@@ -191,14 +191,14 @@ namespace GarroNex
 
             // Rights 4 and above show the per-row delete button; below 4 it is removed, so a row
             // is deleted only by a user with full rights.
-            if (AyaBizUtils.Right(clsUser.sSecUserSkills) < 4)
+            if (AyaBizUtils.Right(RootObjectTypes.UserSkillAssigned) < 4)
                 Util.GridRemoveDeleteButton(grid);
             else
                 Util.GridAddDeleteButton(grid);
             // Access is read-only below right 3, and deletion is disabled below right 4.
-            Util.SetAccess(AyaBizUtils.Right(clsUser.sSecUserSkills) < 3,
+            Util.SetAccess(AyaBizUtils.Right(RootObjectTypes.UserSkillAssigned) < 3,
                             this,
-                            AyaBizUtils.Right(clsUser.sSecUserSkills) < 4);
+                            AyaBizUtils.Right(RootObjectTypes.UserSkillAssigned) < 4);
         }
 
         private void Form_Closing(object sender, CancelEventArgs e)

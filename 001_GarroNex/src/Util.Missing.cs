@@ -324,5 +324,21 @@ namespace GarroNex
     {
         /// <summary>Separates an object name from a field name in a localized text key ("Client.Label.Name").</summary>
         internal const string KeySep = ".Label.";
+
+        // The notification subscription list (NotifySubscriptionsForm): its help page, grid layout
+        // key, the unbound name column and the list columns it reads.
+        internal const string NOTIFYSUBSCRIPTIONLISTHELPPAGE = "NotifySubscriptionListForm.htm";
+        internal const string NOTIFYSUBSCRIPTIONGRIDLAYOUTNAME = "NotifySubscriptionListGrid";
+        internal const string nameVALUE = "NAMEVALUE";
+        internal const string FIELD_EVENTTYPE = "LT_NotifySubscription_Label_EventDescription";
+        internal const string FIELD_MODIFIERID = "GuidValue";
+        /// <summary>Event text of a subscription made for another user (no event of this program has it).</summary>
+        internal const string CREATESUBSCRIPTION = "NotifySubscription.Label.Event.Created";
+        internal const string NAMEFETCHERTABLE = "aUser";
+        /// <summary>Text after the name of the user a subscription was made for.</summary>
+        internal static string MAILON
+        {
+            get { return Util._ControlText.GetLocalizedText("NotifySubscription.Label.MailOn"); }
+        }
     }
 }

@@ -780,7 +780,7 @@ namespace GarroNex
         {
             // Images embedded in the page are stored as attachments but hidden from the list,
             // which shows only user files.
-            if ((AyaFileType)e.Row.Cells[A.W.A(51149)].Value == AyaFileType.WikiImage)
+            if ((AyaFileType)e.Row.Cells[A.W.A(51149)].Value == AyaFileType.EmbeddedWikiImage)
             {
                 e.Row.Hidden = true;
                 return;
@@ -862,7 +862,7 @@ namespace GarroNex
 
                 // A page tied to a record whose link is no longer valid closes the form before
                 // anything is bound.
-                if (_Page.ExactRootObjectType != RootObjectTypes.Unassigned)
+                if (_Page.ExactRootObjectType != RootObjectTypes.Nothing)
                 {
                     //If this page is associated to an invalid link
                     //close the form 
@@ -1360,7 +1360,7 @@ namespace GarroNex
             }
              MemoryStream M = new MemoryStream();
              i.Save(M, System.Drawing.Imaging.ImageFormat.Png);
-             t.FileType = AyaFileType.WikiImage;
+             t.FileType = AyaFileType.EmbeddedWikiImage;
              t.SetContent(M);
              // The file is saved right away, before the page is saved. If it ends up unreferenced,
              // UploadAndCleanUp deletes it on the next page save.
@@ -1382,7 +1382,7 @@ namespace GarroNex
             t.Name = A.W.A(51336) + _NextAttachedImageNum.ToString() + A.W.A(51347);
             MemoryStream M = new MemoryStream();
             i.Save(M, System.Drawing.Imaging.ImageFormat.Png);
-            t.FileType = AyaFileType.WikiImage;
+            t.FileType = AyaFileType.EmbeddedWikiImage;
             t.SetContent(M);
             t = (GARRATO.GarroNex.BLL.AyaFile)t.Save();
             M.Dispose();
@@ -1555,7 +1555,7 @@ namespace GarroNex
             {
                 // Deletes stored wiki images that are no longer referenced by _AttachedImages.
                 // Only files of type WikiImage are touched; user attachments are left alone.
-                if (item.FileType == AyaFileType.WikiImage)
+                if (item.FileType == AyaFileType.EmbeddedWikiImage)
                     if (!_AttachedImages.ContainsValue(item.LT_O_AyaFile.Value))
                         GARRATO.GarroNex.BLL.AyaFile.DeleteItem(item.LT_O_AyaFile.Value);
             }
@@ -1715,18 +1715,18 @@ namespace GarroNex
                 Cursor.Current = Cursors.WaitCursor;
                 Guid guid = Guid.Empty;
                 String WOLabel = Util._ControlText.GetLocalizedText(A.W.A(36365));
-                WorkorderTypes WOtype = WorkorderTypes.WorkOrder;
+                WorkorderTypes WOtype = WorkorderTypes.Service;
                 // Group 1 chooses the work-order type and group 2 holds the visible number.
                 // Anything not listed is treated as an ordinary work order.
                 String WOURLMarker = m.Groups[1].Value.ToLowerInvariant();
                 if (WOURLMarker == A.W.A(51647))
                 {
-                    WOtype = WorkorderTypes.Estimate;
+                    WOtype = WorkorderTypes.Quote;
                     WOLabel = Util._ControlText.GetLocalizedText(A.W.A(36467));
                 }
                 else if (WOURLMarker == A.W.A(51660))
                 {
-                    WOtype = WorkorderTypes.InternalMaintenance;
+                    WOtype = WorkorderTypes.PreventiveMaintenance;
                     WOLabel = Util._ControlText.GetLocalizedText(A.W.A(36402));
                 }
 
@@ -1735,9 +1735,9 @@ namespace GarroNex
                 {
                     // Records outside the user's region are reported as not found, the same as an
                     // unknown number.
-                    if (AyaBizUtils.InYourRegion(ObjectRegionIDFetcher.ObjectRegion(new TypeAndID(RootObjectTypes.WorkOrder, guid))))
+                    if (AyaBizUtils.InYourRegion(ObjectRegionIDFetcher.ObjectRegion(new TypeAndID(RootObjectTypes.Workorder, guid))))
                     {
-                        Util.EditRecord(RootObjectTypes.WorkOrder, guid);
+                        Util.EditRecord(RootObjectTypes.Workorder, guid);
                         return;
                     }
                 }

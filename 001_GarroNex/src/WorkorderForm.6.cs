@@ -450,10 +450,10 @@ namespace GarroNex
                 e.Cell.Row.Cells[GarroNex.Util.A.L("B14C42C644E31DE53785112F")].Value = ccx[(Guid)e.Cell.Value].Retail;
 
                 //Set computed cells appropriately
-                SetPartRetailTotal(e.Cell.Row);
+                _gridPart_InitializeRow_SerialNumberCell(e.Cell.Row);
 
                 decimal qty = ((decimal)e.Cell.Row.Cells[GarroNex.Util.A.L("F702F1BA89317635BF23BD59")].Value);
-                SetWOITotalPart(e, qty);
+                _gridPart_BeforeCellDeactivateQOHTest_for_services(e, qty);
             }
             if (Util.GlobalSettings.UseInventory)
             {
@@ -471,9 +471,9 @@ namespace GarroNex
                 // and returns, so the quantity and serial rules below do not run for that edit.
                 if (GarroNex.Util.A.L("5D83518C2726899DC75194D7") == e.Cell.Column.Key && (Guid)e.Cell.Row.Cells[GarroNex.Util.A.L("5F10A3CC8E2EA7500FE2F2F0")].Value != Guid.Empty)
                 {
-                    SetPartRetailTotal(e.Cell.Row);
+                    _gridPart_InitializeRow_SerialNumberCell(e.Cell.Row);
                     decimal qty = ((decimal)e.Cell.Row.Cells[GarroNex.Util.A.L("F702F1BA89317635BF23BD59")].Value);
-                    SetWOITotalPart(e, qty);
+                    _gridPart_BeforeCellDeactivateQOHTest_for_services(e, qty);
                     return;
                 }
             }
@@ -505,10 +505,10 @@ namespace GarroNex
                             // dropdown set up yet.
                             if (e.Cell.Row.Cells[GarroNex.Util.A.L("5F9A7EDE7EFCA499F7C78F41")].ValueList == null)
                             {
-                                SetPartRetailTotal(e.Cell.Row);
+                                _gridPart_InitializeRow_SerialNumberCell(e.Cell.Row);
                             }
                         }
-                        SetWOITotalPart(e, qty);
+                        _gridPart_BeforeCellDeactivateQOHTest_for_services(e, qty);
                     }
                 }
             }

@@ -43,7 +43,7 @@ namespace GarroNex
 						// Only the shortfall is moved to a parts request, so the row keeps what is
 						// on hand; e.g. 3 on hand and 5 requested moves 2 and leaves 3 on the row.
 						currentWorkorderItem.MovePartToRequest((Guid)e.Cell.Row.Cells["ID"].Value, qtyRequested - qoh);
-						SetQuantityCellMessage();
+						ShowHidePartRequestGrid();
 					}
 				}
 			}
@@ -54,7 +54,7 @@ namespace GarroNex
 				if (ShowOverCommitmentWarning(0,qtyRequested))
 				{
 					currentWorkorderItem.MovePartToRequest((Guid)e.Cell.Row.Cells["ID"].Value, qtyRequested);
-					SetQuantityCellMessage();
+					ShowHidePartRequestGrid();
 				}
 				else
 				{

@@ -373,6 +373,20 @@ namespace GARRATO.GarroNex.BLL
 			}
 		}
 
+		/// <summary>Format of date and time columns in the program's grids: the current culture's short date and time.</summary>
+		[Browsable(false)]
+		public string DefaultDateTimeFormat
+		{
+			get { return "g"; }
+		}
+
+		/// <summary>Format of date and time columns in list grids (as DefaultDateTimeFormat).</summary>
+		[Browsable(false)]
+		public string DefaultDateTimeFormatGridView
+		{
+			get { return DefaultDateTimeFormat; }
+		}
+
 		[DefaultValue(false)]
 		public bool CJKIndex
 		{

@@ -54,6 +54,12 @@ namespace GARRATO.GarroNex.BLL
             return (PartByWarehouseInventoryValuesFetcher)DataPortal.Fetch(new Criteria(PartID, PartWarehouseID, tr));
         }
 
+        /// <summary>The part's stock values in a warehouse, read outside any transaction.</summary>
+        public static PartByWarehouseInventoryValuesFetcher GetItem(Guid PartID, Guid PartWarehouseID)
+        {
+            return GetItem(PartID, PartWarehouseID, null);
+        }
+
         #endregion
 
         #region Data Access

@@ -33,6 +33,18 @@ namespace GarroNex.Tests.MBI
                 p.StandardOutput.ReadToEnd();
                 p.WaitForExit();
             }
+            // ready when the login page answers (the first request builds the app)
+            for (int i = 0; i < 60; i++)
+            {
+                try
+                {
+                    HttpWebRequest r = (HttpWebRequest)WebRequest.Create("http://127.0.0.1:" + Port + "/default.aspx");
+                    using (HttpWebResponse w = (HttpWebResponse)r.GetResponse())
+                        if (w.StatusCode == HttpStatusCode.OK) break;
+                }
+                catch (WebException) { }
+                System.Threading.Thread.Sleep(1000);
+            }
         }
 
         static void Copy(string from, string to)

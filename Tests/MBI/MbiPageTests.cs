@@ -139,6 +139,13 @@ namespace GarroNex.Tests.MBI
             Assert.Equal(1.5m, l.ServiceRateQuantity);
             Assert.Equal("Replaced the fan", l.ServiceDetails);
             Assert.Equal(start, Convert.ToDateTime(l.ServiceStartDate));
+
+            // sched2labor.aspx (Default.2.aspx.cs) turns the scheduled appointment into labor
+            Guid su = wo.WorkorderItems[0].ScheduledUsers[0].ID;
+            MbiKit.Run<sched2labor>(Tech(), "id=" + su);
+            db.Use();
+            Assert.Equal(2, Workorder.GetItem(wo.ID).WorkorderItems[0].Labors.Count);
+            Assert.StartsWith("labor.aspx?id=", MbiKit.LastRedirect.TrimStart('/'));
         }
 
         [Fact]

@@ -6,6 +6,8 @@ namespace GarroNex.Properties
     {
         internal static System.Drawing.Icon BankedService16icon { get { return global::GarroNex.BlankImages.Icon(16); } }
         internal static System.Drawing.Bitmap BankedServiceNew16 { get { return global::GarroNex.BlankImages.Bitmap(16); } }
+        internal static System.Drawing.Bitmap Cancel16 { get { return global::GarroNex.BlankImages.Bitmap(16); } }
+        internal static System.Drawing.Bitmap Cancel32 { get { return global::GarroNex.BlankImages.Bitmap(32); } }
         internal static System.Drawing.Icon CSR16icon { get { return global::GarroNex.BlankImages.Icon(16); } }
         internal static System.Drawing.Bitmap CSRAccceptedToNewWO16 { get { return global::GarroNex.BlankImages.Bitmap(16); } }
         internal static System.Drawing.Bitmap CSRAccceptedToNewWO32 { get { return global::GarroNex.BlankImages.Bitmap(32); } }
@@ -55,6 +57,7 @@ namespace GarroNex.Properties
         internal static System.Drawing.Bitmap MiscExpense32 { get { return global::GarroNex.BlankImages.Bitmap(32); } }
         internal static System.Drawing.Bitmap New16 { get { return global::GarroNex.BlankImages.Bitmap(16); } }
         internal static System.Drawing.Bitmap New32 { get { return global::GarroNex.BlankImages.Bitmap(32); } }
+        internal static System.Drawing.Icon NotificationDeliveryMethod16icon { get { return global::GarroNex.BlankImages.Icon(16); } }
         internal static System.Drawing.Bitmap OK16 { get { return global::GarroNex.BlankImages.Bitmap(16); } }
         internal static System.Drawing.Bitmap OK24 { get { return global::GarroNex.BlankImages.Bitmap(24); } }
         internal static System.Drawing.Bitmap OK32 { get { return global::GarroNex.BlankImages.Bitmap(32); } }
@@ -109,10 +112,12 @@ namespace GarroNex.Properties
         internal static System.Drawing.Bitmap Travel24 { get { return global::GarroNex.BlankImages.Bitmap(24); } }
         internal static System.Drawing.Bitmap Travel32 { get { return global::GarroNex.BlankImages.Bitmap(32); } }
         internal static System.Drawing.Bitmap Unit16 { get { return global::GarroNex.BlankImages.Bitmap(16); } }
+        internal static System.Drawing.Icon Unit16icon { get { return global::GarroNex.BlankImages.Icon(16); } }
         internal static System.Drawing.Bitmap Unit24 { get { return global::GarroNex.BlankImages.Bitmap(24); } }
         internal static System.Drawing.Bitmap Unit32 { get { return global::GarroNex.BlankImages.Bitmap(32); } }
         internal static System.Drawing.Icon UnitModel16icon { get { return global::GarroNex.BlankImages.Icon(16); } }
         internal static System.Drawing.Icon UserCertificate16icon { get { return global::GarroNex.BlankImages.Icon(16); } }
+        internal static System.Drawing.Icon UserSkill16icon { get { return global::GarroNex.BlankImages.Icon(16); } }
         internal static System.Drawing.Icon Vendor16icon { get { return global::GarroNex.BlankImages.Icon(16); } }
         internal static System.Drawing.Bitmap Wiki16 { get { return global::GarroNex.BlankImages.Bitmap(16); } }
         internal static System.Drawing.Bitmap Wiki32 { get { return global::GarroNex.BlankImages.Bitmap(32); } }

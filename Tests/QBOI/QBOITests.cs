@@ -1,0 +1,480 @@
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.Data;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
+using GarroNex.PlugIn;
+using GARRATO.GarroNex.BLL;
+using Infragistics.Win.UltraWinEditors;
+using Infragistics.Win.UltraWinToolbars;
+using Intuit.Ipp.Core;
+using Intuit.Ipp.Data;
+using Intuit.Ipp.DataService;
+using Intuit.Ipp.QueryFilter;
+using Intuit.Ipp.Security;
+using Xunit;
+
+namespace GarroNex.Tests.QBOI
+{
+    // Plug-in 004 (QuickBooks Online) loaded from the host's plug-in folder as the desktop loads a
+    // plug-in, against the Intuit.Ipp stand-in's in-memory company (one realm per run, named in the
+    // QBOI.tokens file beside the plug-in) and the database of DatabaseFixture. The database is
+    // unlicensed, so the plug-in refuses its menus; each job is then run from behind that check:
+    // its menu commands through CommandSelectedForSingleObject, its main window's tools, and the
+    // pre-flight check the menus run first. Dialogs are answered by a timer inside their modal loops.
+    [Collection("Database")]
+    public class QBOITests
+    {
+        static IGarroNexPlugin plugin;
+        static Type util;
+        static DataService qb;
+        static ServiceContext ctx;
+        static Guid preStatus, postStatus;
+        static Exception setupError;
+        readonly string u = Guid.NewGuid().ToString("N").Substring(0, 8);
+
+        public QBOITests(DatabaseFixture db)
+        {
+            db.Use();
+            if (plugin == null && setupError == null)
+                try { Setup(); }
+                catch (Exception e) { setupError = e; }
+            if (setupError != null) throw new InvalidOperationException("QBOI setup failed", setupError);
+        }
+
+        #region setup and helpers
+        static void Setup()
+        {
+            string folder = Path.Combine(DatabaseFixture.RepoRoot, "bin", "plugins");
+            string realm = "realm-" + Guid.NewGuid().ToString("N");
+            File.WriteAllLines(Path.Combine(folder, "QBOI.tokens"), new[] { realm, "refresh-" + realm });
+            ctx = new ServiceContext(realm, IntuitServicesType.QBO, new OAuth2RequestValidator("test-token"));
+            qb = new DataService(ctx);
+            CompanyInfo ci = Query<CompanyInfo>("SELECT * FROM CompanyInfo").Single();
+            ci.CompanyName = "Test Company"; ci.Country = "CA";
+            qb.Update(ci);
+            Preferences pr = Query<Preferences>("SELECT * FROM Preferences").Single();
+            pr.ProductAndServicesPrefs.QuantityOnHand = true;
+            qb.Update(pr);
+            qb.Add(new Account { Name = "Sales", AccountType = AccountTypeEnum.Income });
+            qb.Add(new Account { Name = "Cost of sales", AccountType = AccountTypeEnum.CostofGoodsSold });
+            qb.Add(new Account { Name = "Stock", AccountType = AccountTypeEnum.OtherCurrentAsset });
+            qb.Add(new Term { Name = "Net 30" });
+            qb.Add(new Intuit.Ipp.Data.TaxCode { Name = "GST", Taxable = true });
+
+            WorkorderStatuses ss = WorkorderStatuses.GetItems();
+            WorkorderStatus pre = ss.Add(); pre.Name = "QBOI ready " + realm.Substring(6, 8);
+            WorkorderStatus post = ss.Add(); post.Name = "QBOI invoiced " + realm.Substring(6, 8);
+            ss.Save();
+            preStatus = WorkorderStatus.GetIDFromName(pre.Name);
+            postStatus = WorkorderStatus.GetIDFromName(post.Name);
+
+            foreach (string f in Directory.GetFiles(folder, "GarroNex.PlugIn.QBOI.dll"))
+            {
+                Assembly a = Assembly.LoadFrom(f);
+                util = a.GetType("GarroNex.PlugIn.QBOI.Util", true);
+                foreach (Type t in a.GetTypes())
+                    if (typeof(IGarroNexPlugin).IsAssignableFrom(t))
+                    {
+                        IGarroNexPlugin p = (IGarroNexPlugin)Activator.CreateInstance(t);
+                        // As the host: its version and the user's language's text table.
+                        Assert.True(p.Initialize(new Version(7, 6, 0, 0), LocalizedTextTable.Load("English")));
+                        plugin = p;
+                    }
+            }
+            if (plugin == null) throw new InvalidOperationException("QBOI plug-in not found under " + folder);
+
+            // What the menus run once the licence lets them: the pre-flight check, which connects,
+            // fills the caches, creates the integration record and asks for the settings.
+            object r = null;
+            Dialogs(() => r = U("PreFlightCheck"), f =>
+            {
+                UltraComboEditor cbo = All(f).OfType<UltraComboEditor>().FirstOrDefault();
+                if (f.Name == "SetWOStatus")
+                    cbo.SelectedItem = cbo.Items.Cast<Infragistics.Win.ValueListItem>().First(i =>
+                        (Guid)i.DataValue == (f.Text.Contains("Post") ? postStatus : preStatus));
+                else if (cbo != null)
+                    cbo.SelectedItem = cbo.Items.Cast<Infragistics.Win.ValueListItem>().Last();
+                return Ok(f);
+            });
+            Assert.Equal("OK", r.ToString());
+        }
+
+        static List<T> Query<T>(string q) where T : IntuitEntity
+        {
+            return new QueryService<T>(ctx).ExecuteIdsQuery(q).ToList();
+        }
+
+        static T Find<T>(string field, string value) where T : IntuitEntity
+        {
+            return Query<T>("SELECT * FROM " + typeof(T).Name + " WHERE " + field + " = '" + value.Replace("'", "\\'") + "'").SingleOrDefault();
+        }
+
+        // Calls a static member of the plug-in's Util (by name and argument count).
+        static object U(string name, params object[] args)
+        {
+            MethodInfo m = util.GetMethods(BindingFlags.Public | BindingFlags.Static).First(x => x.Name == name &&
+                x.GetParameters().Length == args.Length &&
+                x.GetParameters().Select((p, i) => args[i] == null || p.ParameterType.IsInstanceOfType(args[i])).All(b => b));
+            try { return m.Invoke(null, args); }
+            catch (TargetInvocationException e) { throw e.InnerException; }
+        }
+
+        static object UF(string name)
+        {
+            FieldInfo f = util.GetField(name, BindingFlags.Public | BindingFlags.Static);
+            return f != null ? f.GetValue(null) : util.GetProperty(name, BindingFlags.Public | BindingFlags.Static).GetValue(null, null);
+        }
+
+        static bool IsLinked(Guid id) { return (bool)U("IsLinked", id); }
+
+        static IEnumerable<Control> All(Control c)
+        {
+            foreach (Control k in c.Controls)
+            {
+                yield return k;
+                foreach (Control x in All(k)) yield return x;
+            }
+        }
+
+        static string Message(Form f)
+        {
+            FieldInfo t = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance);
+            return f.Text + ": " + (t != null ? t.GetValue(f) : string.Join(" ", All(f).Select(c => c.Text)));
+        }
+
+        static bool IsMessageBox(Form f) { return f.GetType().Name.Contains("MessageBox"); }
+
+        // Presses the dialog's button with that caption (message boxes, SetBase dialogs).
+        static bool Press(Form f, string caption)
+        {
+            Button b = All(f).OfType<Button>().FirstOrDefault(x => x.Text.Replace("&", "") == caption);
+            if (b == null) return false;
+            b.PerformClick();
+            return true;
+        }
+
+        static bool Ok(Form f) { return Press(f, "OK") || Press(f, "Yes"); }
+
+        static readonly List<string> seen = new List<string>();
+
+        // Runs a command; each modal window that opens goes to answer (false: not handled), then
+        // message boxes are answered OK / Yes and recorded; any other window fails the test.
+        static List<string> Dialogs(Action command, Func<Form, bool> answer = null)
+        {
+            seen.Clear();
+            List<string> problems = new List<string>();
+            HashSet<Form> handled = new HashSet<Form>();
+            DateTime until = DateTime.Now.AddSeconds(120);
+            Timer t = new Timer();
+            t.Interval = 150;
+            t.Tick += (s, e) =>
+            {
+                Form f = Application.OpenForms.Cast<Form>().LastOrDefault(x => x.Visible && x.Modal && !handled.Contains(x));
+                if (f == null) return;
+                t.Stop();
+                handled.Add(f);
+                try
+                {
+                    seen.Add(f.Name + " " + Message(f));
+                    if (DateTime.Now > until || !((answer != null && answer(f)) || (IsMessageBox(f) && Ok(f))))
+                    {
+                        problems.Add("unexpected window " + f.Name + " " + Message(f) + " [" + string.Join("|", All(f).Select(c => c.GetType().Name + ":" + c.Text)) + "]");
+                        f.Close();
+                    }
+                }
+                catch (Exception ex)
+                {
+                    problems.Add(ex.ToString());
+                    f.Close();
+                }
+                t.Start();
+            };
+            t.Start();
+            try { command(); }
+            finally { t.Stop(); t.Dispose(); }
+            Assert.Empty(problems);
+            return new List<string>(seen);
+        }
+
+        // Clicks a tool (by key) on a window's toolbars and menus.
+        static void Tool(Form f, string key)
+        {
+            IEnumerable<ToolStripItem> Items(ToolStripItemCollection c)
+            {
+                foreach (ToolStripItem i in c)
+                {
+                    yield return i;
+                    ToolStripDropDownItem d = i as ToolStripDropDownItem;
+                    if (d != null) foreach (ToolStripItem x in Items(d.DropDownItems)) yield return x;
+                }
+            }
+            ToolStripItem item = All(f).OfType<ToolStrip>().SelectMany(s => Items(s.Items))
+                .First(i => i.Tag is ToolBase && ((ToolBase)i.Tag).Key == key);
+            item.PerformClick();
+        }
+
+        static T Field<T>(object o, string name)
+        {
+            return (T)o.GetType().GetField(name, BindingFlags.NonPublic | BindingFlags.Instance).GetValue(o);
+        }
+
+        static Client NewClient(string name)
+        {
+            Client c = Client.NewItem();
+            c.Name = name;
+            return (Client)c.Save();
+        }
+
+        static Part NewPart(string number, decimal retail)
+        {
+            Part p = Part.NewItem();
+            p.PartNumber = number;
+            p.Name = "Part " + number;
+            p.Retail = retail;
+            p.Cost = retail / 2;
+            return (Part)p.Save();
+        }
+
+        // A client and a part exported to QuickBooks by the plug-in (linked both ways).
+        static Client ImportClient(Client c)
+        {
+            Assert.Equal(2, Dialogs(() => plugin.CommandSelectedForSingleObject("[19798]", RootObjectTypes.Client, c)).Count); // sure? done
+            Assert.True(IsLinked(c.ID));
+            return c;
+        }
+
+        // Imports a part with the accounts dialog answered: the named income, COGS and asset accounts.
+        static Part ImportPart(Part p)
+        {
+            Assert.Equal(3, Dialogs(() => plugin.CommandSelectedForSingleObject("[19946]", RootObjectTypes.Part, p), f =>
+            {
+                if (f.Name != "SetQBImportInventoryAccounts") return false;
+                ComboBox[] pickers = All(f).OfType<ComboBox>().ToArray();
+                string[] names = { "Sales", "Cost of sales", "Stock", "GST" };
+                for (int i = 0; i < 4; i++)
+                    pickers[i].SelectedIndex = pickers[i].Items.Cast<DataRowView>().ToList().FindIndex(r => (string)r[1] == names[i]);
+                return Press(f, "OK");
+            }).Count); // sure? accounts, done
+            Assert.True(IsLinked(p.ID));
+            return p;
+        }
+
+        Client LinkedClient() { return ImportClient(NewClient("Linked client " + u)); }
+
+        Part LinkedPart(decimal retail) { return ImportPart(NewPart("LP-" + u, retail)); }
+
+        // A service work order of the client, with the part, in the plug-in's pre-invoice status.
+        static Workorder ReadyWorkorder(Client c, Part p, decimal price)
+        {
+            Workorder w = Workorder.NewItem(WorkorderTypes.Service);
+            w.ClientID = c.ID;
+            w.WorkorderService.WorkorderStatusID = preStatus;
+            WorkorderItem wi = w.WorkorderItems[0];
+            wi.Summary = "QBOI item";
+            WorkorderItemPart wp = wi.Parts.Add(wi);
+            wp.PartID = p.ID;
+            wp.Quantity = 2;
+            wp.Price = price;
+            return (Workorder)w.Save();
+        }
+
+        #endregion
+
+        [Fact]
+        public void UnlicensedDatabaseRefusesTheMenus()
+        {
+            List<RootObjectTypes> types = new List<RootObjectTypes> { RootObjectTypes.Nothing, RootObjectTypes.Client, RootObjectTypes.Part };
+            foreach (RootObjectTypes t in types)
+            {
+                List<GarroNexPluginMenuItem> single = null, list = null;
+                Assert.Contains("[19340]", Dialogs(() => single = plugin.SingleObjectMenuOptions(t, null)).Single());
+                Assert.Null(single);
+                if (t != RootObjectTypes.Nothing)
+                {
+                    Assert.Contains("[19340]", Dialogs(() => list = plugin.MultipleObjectsMenuOptions(t)).Single());
+                    Assert.Null(list);
+                }
+            }
+            Assert.False(plugin.SingleObjectMenuShow(RootObjectTypes.Workorder));
+            Assert.True(plugin.SingleObjectMenuShow(RootObjectTypes.Client));
+        }
+
+        // The main window's data set takes its culture from a hidden string, whose placeholder names
+        // no culture: the window can't be built. What it runs on opening is tested from behind:
+        // the pre-invoice list it fills, each order scanned for links (ScanLinksOK).
+        [Fact]
+        public void MainWindowIsRefusedByItsHiddenCultureAndItsListIsFilledFromBehind()
+        {
+            Exception e = Assert.ThrowsAny<System.Globalization.CultureNotFoundException>(() =>
+                plugin.CommandSelectedForSingleObject("[19514]", RootObjectTypes.Nothing, null));
+            Assert.Contains("[11058]", e.Message);
+            Assert.False((bool)UF("bMainWindowOpen"));
+
+            Client c = LinkedClient();
+            Part p = LinkedPart(10m);
+            Workorder w = ReadyWorkorder(c, p, 10m);
+            object qdat = UF("QDat");
+            Guid pre = (Guid)qdat.GetType().GetProperty("PreWOStatus").GetValue(qdat, null);
+            Assert.Equal(preStatus, pre);
+            Assert.Contains(WorkorderServiceBillableList.GetList(pre, true).Cast<WorkorderServiceBillableList.WorkorderServiceBillableListInfo>(), i => i.ID == w.ID);
+            ArrayList mis = new ArrayList();
+            Assert.True((bool)U("ScanLinksOK", w.ID, mis, new ArrayList()));
+            Assert.Empty(mis);
+        }
+
+        [Fact]
+        public void RefreshCachesReadsBothSides()
+        {
+            qb.Add(new Customer { DisplayName = "Cache customer " + u });
+            Client c = NewClient("Cache client " + u);
+            Dialogs(() => plugin.CommandSelectedForSingleObject("[19542]", RootObjectTypes.Nothing, null));
+            Assert.Contains(((DataTable)UF("QBClients")).Rows.Cast<DataRow>(), r => (string)r["Name"] == "Cache customer " + u);
+            Assert.Contains(((ClientPickList)UF("AyaClientList")).Cast<ClientPickList.ClientPickListInfo>(), i => i.ID == c.ID);
+        }
+
+        // The link dialog (the main window's map tool), its auto-link of same-named clients.
+        [Fact]
+        public void MapLinksSameNamedClients()
+        {
+            Customer cu = qb.Add(new Customer { DisplayName = "Mapped " + u });
+            Client c = NewClient("Mapped " + u);
+            Dialogs(() => plugin.CommandSelectedForSingleObject("[19542]", RootObjectTypes.Nothing, null));
+            Form map = (Form)Activator.CreateInstance(util.Assembly.GetType("GarroNex.PlugIn.QBOI.Map"));
+            Dialogs(() => map.ShowDialog(), f =>
+            {
+                if (f != map) return false;
+                Tool(f, "btnMap");
+                f.Close();
+                return true;
+            });
+            map.Dispose();
+            Assert.True(IsLinked(c.ID));
+            Assert.Equal(cu.Id, ((Integration)UF("QBOIntegration")).Maps[c.ID].ForeignID);
+        }
+
+        [Fact]
+        public void ImportClientCreatesACustomer()
+        {
+            Client c = NewClient("Imported client " + u);
+            c.Phone1 = "555-0101";
+            ImportClient((Client)c.Save());
+            Customer cu = Find<Customer>("DisplayName", "Imported client " + u);
+            Assert.Equal("555-0101", cu.PrimaryPhone.FreeFormNumber);
+            Assert.Equal(cu.Id, ((Integration)UF("QBOIntegration")).Maps[c.ID].ForeignID);
+        }
+
+        [Fact]
+        public void ImportPartCreatesAnItem()
+        {
+            Part p = ImportPart(NewPart("IP-" + u, 12.5m));
+            Item it = Find<Item>("Name", "IP-" + u);
+            Assert.Equal(ItemTypeEnum.Inventory, it.Type);
+            Assert.Equal(12.5m, it.UnitPrice);
+            Assert.Equal(it.Id, ((Integration)UF("QBOIntegration")).Maps[p.ID].ForeignID);
+        }
+
+        [Fact]
+        public void UpdateClientEachSide()
+        {
+            Client c = LinkedClient();
+            Customer cu = Find<Customer>("DisplayName", c.Name);
+            cu.PrimaryPhone = new TelephoneNumber { FreeFormNumber = "555-0202" };
+            qb.Update(cu);
+            Assert.Equal(2, Dialogs(() => plugin.CommandSelectedForSingleObject("[19620]", RootObjectTypes.Client, c)).Count);
+            Assert.Equal("555-0202", c.Phone1);
+
+            c.Name = "Renamed client " + u;
+            c = (Client)c.Save();
+            Assert.Equal(2, Dialogs(() => plugin.CommandSelectedForSingleObject("[19698]", RootObjectTypes.Client, c)).Count);
+            Assert.Equal(cu.Id, Find<Customer>("DisplayName", "Renamed client " + u).Id);
+        }
+
+        [Fact]
+        public void UpdatePartEachSide()
+        {
+            Part p = LinkedPart(20m);
+            Item it = Find<Item>("Name", p.PartNumber);
+            it.UnitPrice = 22m;
+            qb.Update(it);
+            Assert.Equal(2, Dialogs(() => plugin.CommandSelectedForSingleObject("[19886]", RootObjectTypes.Part, p)).Count);
+            Assert.Equal(22m, p.Retail);
+
+            p.Retail = 25m;
+            p = (Part)p.Save();
+            Assert.Equal(2, Dialogs(() => plugin.CommandSelectedForSingleObject("[19915]", RootObjectTypes.Part, p)).Count);
+            Assert.Equal(25m, Find<Item>("Id", it.Id).UnitPrice);
+        }
+
+        // The main window's invoice tools (behind its hidden culture): one selected order, then all
+        // of a client's ready orders on one invoice, as InvoiceSelected hands them to Util.Invoice.
+        [Fact]
+        public void InvoiceSelectedAndAllWorkorders()
+        {
+            Client c = LinkedClient();
+            Part p = LinkedPart(10m);
+            Workorder w1 = ReadyWorkorder(c, p, 10m), w2 = ReadyWorkorder(c, p, 10m), w3 = ReadyWorkorder(c, p, 10m);
+            string cid = Find<Customer>("DisplayName", c.Name).Id;
+            ArrayList errors = new ArrayList();
+
+            U("Invoice", new ArrayList { w1.ID }, errors);
+            Assert.Empty(errors);
+            Invoice inv = Query<Invoice>("SELECT * FROM Invoice WHERE CustomerRef = '" + cid + "'").Single();
+            Assert.Equal(20m, inv.TotalAmt);
+            Workorder f1 = Workorder.GetItem(w1.ID);
+            Assert.Equal(postStatus, f1.WorkorderService.WorkorderStatusID);
+            Assert.Equal(inv.DocNumber, f1.WorkorderService.InvoiceNumber);
+
+            ArrayList all = new ArrayList(WorkorderServiceBillableList.GetList(preStatus, true)
+                .Cast<WorkorderServiceBillableList.WorkorderServiceBillableListInfo>().Where(i => i.ClientID == c.ID).Select(i => (object)i.ID).ToList());
+            Assert.Equal(2, all.Count);
+            U("Invoice", all, errors);
+            Assert.Empty(errors);
+            List<Invoice> invs = Query<Invoice>("SELECT * FROM Invoice WHERE CustomerRef = '" + cid + "'");
+            Assert.Equal(2, invs.Count);
+            Assert.Equal(40m, invs.Single(i => i.Id != inv.Id).TotalAmt);
+            Assert.Equal(postStatus, Workorder.GetItem(w2.ID).WorkorderService.WorkorderStatusID);
+            Assert.Equal(postStatus, Workorder.GetItem(w3.ID).WorkorderService.WorkorderStatusID);
+        }
+
+        // A price that differs from the QuickBooks item's: the scan reports it; the fix dialog's
+        // "change the QuickBooks price" resolution makes the item's price the order's.
+        [Fact]
+        public void FixInvoiceProblemsChangesTheQuickBooksPrice()
+        {
+            Client c = LinkedClient();
+            Part p = LinkedPart(10m);
+            Workorder w = ReadyWorkorder(c, p, 14m);
+            ArrayList mis = new ArrayList(), overrides = new ArrayList();
+            Assert.False((bool)U("ScanLinksOK", w.ID, mis, overrides));
+            Assert.Single(mis);
+
+            Form fix = (Form)Activator.CreateInstance(util.Assembly.GetType("GarroNex.PlugIn.QBOI.FixInvoiceProblems"));
+            fix.GetType().GetProperty("MisMatches").SetValue(fix, mis, null);
+            fix.GetType().GetProperty("PartPriceOverrides").SetValue(fix, overrides, null);
+            Dialogs(() => fix.ShowDialog(), f =>
+            {
+                if (f == fix)
+                {
+                    DataGridView dgv = All(f).OfType<DataGridView>().First();
+                    int col = dgv.Columns.Cast<DataGridViewColumn>().First(x => x is DataGridViewButtonColumn && x.Visible).Index;
+                    typeof(DataGridView).GetMethod("OnCellContentClick", BindingFlags.NonPublic | BindingFlags.Instance)
+                        .Invoke(dgv, new object[] { new DataGridViewCellEventArgs(col, 0) });
+                    if (f.Visible) f.Close();
+                    return true;
+                }
+                if (f.Name != "FixPriceDifference") return false;
+                Infragistics.Win.UltraWinEditors.UltraOptionSet o = All(f).OfType<Infragistics.Win.UltraWinEditors.UltraOptionSet>().First();
+                o.CheckedItem = o.Items.Cast<Infragistics.Win.ValueListItem>().First(i => i.DataValue.ToString() == "[2718]");
+                return Press(f, "OK");
+            });
+            Assert.Equal(14m, Find<Item>("Name", p.PartNumber).UnitPrice);
+            Assert.True((bool)fix.GetType().GetProperty("ChangesMade").GetValue(fix, null));
+            fix.Dispose();
+            Assert.True((bool)U("ScanLinksOK", w.ID, new ArrayList(), overrides));
+        }
+    }
+}
