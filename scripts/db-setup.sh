@@ -80,3 +80,14 @@ cat > "$OUTDIR/config.txt" <<EOF
 </configuration>
 EOF
 echo "Wrote $OUTDIR/config.txt"
+
+# Once the business layer is built beside config.txt, run the program's own schema upgrade
+# (AyaBizUtils.UpdateSchema, as the desktop's start does) so the web apps get a current database.
+if [ -f "$OUTDIR/GARRATO.GarroNex.BLL.dll" ] && command -v csharp >/dev/null; then
+    (cd "$OUTDIR" && MONO_PATH="$OUTDIR" csharp -r:GARRATO.GarroNex.BLL.dll -r:GARRATO.Profile.dll -e '
+        GARRATO.GarroNex.BLL.AyaBizUtils.Initialize();
+        GARRATO.GarroNex.BLL.AyaBizUtils.Login("admin", "admin");
+        if (GARRATO.GarroNex.BLL.AyaBizUtils.SchemaOutdated) GARRATO.GarroNex.BLL.AyaBizUtils.UpdateSchema();
+        print("Database schema " + GARRATO.GarroNex.BLL.GlobalX.GetItem().DBSchemaVersion);') \
+        || echo "Schema upgrade through the business layer failed (the desktop's start runs it too)" >&2
+fi
