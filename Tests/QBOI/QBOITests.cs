@@ -87,8 +87,19 @@ namespace GarroNex.Tests.QBOI
             }
             if (plugin == null) throw new InvalidOperationException("QBOI plug-in not found under " + folder);
 
+            // The settings the pre-flight check would ask for: the work order status dialog lists
+            // statuses through GenericNVList.GetList("Preferences", "WorkOrderStatus", "NVList : 0", …),
+            // which the business layer can't read yet, so they are set in the plug-in's data
+            // (QDat) as its dialogs set them.
+            U("IntegrationObjectCheck");
+            object qdat = UF("QDat");
+            qdat.GetType().GetProperty("PreWOStatus").SetValue(qdat, preStatus, null);
+            qdat.GetType().GetProperty("PostWOStatus").SetValue(qdat, postStatus, null);
+            qdat.GetType().GetProperty("TermsDefault").SetValue(qdat, Query<Term>("SELECT * FROM Term").Single().Id, null);
+            U("SaveQBIData");
+
             // What the menus run once the licence lets them: the pre-flight check, which connects,
-            // fills the caches, creates the integration record and asks for the settings.
+            // fills the caches, loads the integration record and checks the settings.
             object r = null;
             Dialogs(() => r = U("PreFlightCheck"), f =>
             {
