@@ -284,19 +284,19 @@ namespace GarroNex.PlugIn.QBI
 			{
 				customerTable = new DataTable("QBClients");
 				DataColumn valueCol = customerTable.Columns.Add("Value", typeof(string));
-				DataColumn textCol = customerTable.Columns.Add("Text", typeof(string));
-				DataColumn BillAddressCol = customerTable.Columns.Add("BillAddress", typeof(Address));
-				DataColumn ShipAddressCol = customerTable.Columns.Add("ShipAddress", typeof(Address));
-				DataColumn PhoneCol = customerTable.Columns.Add("Phone", typeof(string));
-				DataColumn FaxCol = customerTable.Columns.Add("Fax", typeof(string));
-				DataColumn AltPhoneCol = customerTable.Columns.Add("AltPhone", typeof(string));
+				DataColumn textCol = customerTable.Columns.Add("Name", typeof(string));
+				DataColumn BillAddressCol = customerTable.Columns.Add("MailToAddress", typeof(Address));
+				DataColumn ShipAddressCol = customerTable.Columns.Add("GoToAddress", typeof(Address));
+				DataColumn PhoneCol = customerTable.Columns.Add("Phone1", typeof(string));
+				DataColumn FaxCol = customerTable.Columns.Add("Phone2", typeof(string));
+				DataColumn AltPhoneCol = customerTable.Columns.Add("Phone3", typeof(string));
 				DataColumn EmailCol = customerTable.Columns.Add("Email", typeof(string));
 				DataColumn ContactCol = customerTable.Columns.Add("Contact", typeof(string));
 				DataColumn TimeCreatedCol = customerTable.Columns.Add("TimeCreated", typeof(DateTime));
 				DataColumn TimeModifiedCol = customerTable.Columns.Add("TimeModified", typeof(DateTime));
 				DataColumn AccountNumberCol = customerTable.Columns.Add("AccountNumber", typeof(string));
 				customerTable.PrimaryKey = new DataColumn[] {customerTable.Columns[0]};
-				customerTable.DefaultView.Sort = "Text ASC";
+				customerTable.DefaultView.Sort = "Name ASC";
 			}
 			else
 			{
@@ -425,19 +425,19 @@ namespace GarroNex.PlugIn.QBI
 			{
 				vendorTable = new DataTable("QBVendors");
 				DataColumn valueCol = vendorTable.Columns.Add("Value", typeof(string));
-				DataColumn textCol = vendorTable.Columns.Add("Text", typeof(string));
-				DataColumn BillAddressCol = vendorTable.Columns.Add("BillAddress", typeof(Address));
-				DataColumn ShipAddressCol = vendorTable.Columns.Add("ShipAddress", typeof(Address));
-				DataColumn PhoneCol = vendorTable.Columns.Add("Phone", typeof(string));
-				DataColumn FaxCol = vendorTable.Columns.Add("Fax", typeof(string));
-				DataColumn AltPhoneCol = vendorTable.Columns.Add("AltPhone", typeof(string));
+				DataColumn textCol = vendorTable.Columns.Add("Name", typeof(string));
+				DataColumn BillAddressCol = vendorTable.Columns.Add("MailToAddress", typeof(Address));
+				DataColumn ShipAddressCol = vendorTable.Columns.Add("GoToAddress", typeof(Address));
+				DataColumn PhoneCol = vendorTable.Columns.Add("Phone1", typeof(string));
+				DataColumn FaxCol = vendorTable.Columns.Add("Phone2", typeof(string));
+				DataColumn AltPhoneCol = vendorTable.Columns.Add("Phone3", typeof(string));
 				DataColumn EmailCol = vendorTable.Columns.Add("Email", typeof(string));
 				DataColumn ContactCol = vendorTable.Columns.Add("Contact", typeof(string));
 				DataColumn TimeCreatedCol = vendorTable.Columns.Add("TimeCreated", typeof(DateTime));
 				DataColumn TimeModifiedCol = vendorTable.Columns.Add("TimeModified", typeof(DateTime));
 				DataColumn AccountNumberCol = vendorTable.Columns.Add("AccountNumber", typeof(string));
 				vendorTable.PrimaryKey = new DataColumn[] {vendorTable.Columns[0]};
-				vendorTable.DefaultView.Sort = "Text ASC";
+				vendorTable.DefaultView.Sort = "Name ASC";
 			}
 			else
 			{

@@ -131,7 +131,7 @@ namespace Infragistics.Win.UltraWinEditors
             if (dataSource == null) return;
             IList l = ListBindingHelper.GetList(dataSource, DataMember) as IList;
             if (l == null) return;
-            PropertyDescriptorCollection props = ListBindingHelper.GetListItemProperties(dataSource, DataMember, null);
+            PropertyDescriptorCollection props = ListBindingHelper.GetListItemProperties(l);
             PropertyDescriptor dp = string.IsNullOrEmpty(displayMember) ? null : props.Find(displayMember, true);
             PropertyDescriptor vp = string.IsNullOrEmpty(valueMember) ? null : props.Find(valueMember, true);
             ValueListItem[] items = new ValueListItem[l.Count];

@@ -110,7 +110,7 @@ namespace Infragistics.Win.UltraWinGrid
             List<UltraGridBand> bands = new List<UltraGridBand>();
             if (dataSource != null)
             {
-                PropertyDescriptorCollection props = BoundList is ITypedList ? ((ITypedList)BoundList).GetItemProperties(null) : ListBindingHelper.GetListItemProperties(dataSource, dataMember, null);
+                PropertyDescriptorCollection props = BoundList is ITypedList ? ((ITypedList)BoundList).GetItemProperties(null) : ListBindingHelper.GetListItemProperties(BoundList ?? ListBindingHelper.GetList(dataSource, dataMember));
                 string key = BoundList is ITypedList ? ((ITypedList)BoundList).GetListName(null) : null;
                 if (string.IsNullOrEmpty(key)) key = string.IsNullOrEmpty(dataMember) ? (BoundList != null ? BoundList.GetType().Name : "Band 0") : dataMember;
                 AddBand(bands, key, props, null, 0);
