@@ -6,7 +6,7 @@ cd "$(dirname "$0")/.."
 export MONO_IOMAP=all
 dotnet build GarroNex.sln -v q -nologo || exit 1
 runner=$(ls ~/.nuget/packages/xunit.runner.console/*/tools/net48/xunit.console.exe | tail -1)
-total=0; failed=0; rc=0
+total=0; failed=0; skipped=0; rc=0
 for dll in Tests/bin/GarroNex.Tests.dll; do
   [ -f "$dll" ] || continue
   if [ -n "$DISPLAY" ]; then out=$(mono "$runner" "$dll" -noshadow -parallel none 2>&1); r=$?
@@ -14,10 +14,10 @@ for dll in Tests/bin/GarroNex.Tests.dll; do
   echo "$out"
   line=$(echo "$out" | grep -E "Total: [0-9]+" | tail -1)
   t=$(echo "$line" | sed -E 's/.*Total: ([0-9]+).*/\1/'); f=$(echo "$line" | sed -E 's/.*Failed: ([0-9]+).*/\1/')
-  e=$(echo "$line" | sed -E 's/.*Errors: ([0-9]+).*/\1/')
-  [ -n "$line" ] || { t=0; f=1; }
-  total=$((total + t)); failed=$((failed + f + e))
+  e=$(echo "$line" | sed -E 's/.*Errors: ([0-9]+).*/\1/'); k=$(echo "$line" | sed -E 's/.*Skipped: ([0-9]+).*/\1/')
+  [ -n "$line" ] || { t=0; f=1; e=0; k=0; }
+  total=$((total + t)); failed=$((failed + f + e)); skipped=$((skipped + k))
   [ $r -eq 0 ] || rc=1
 done
-echo "$((total - failed)) passed, $failed failed"
+echo "$((total - failed - skipped)) passed, $failed failed, $skipped skipped"
 [ $total -gt 0 ] && [ $failed -eq 0 ] && [ $rc -eq 0 ]

@@ -42,8 +42,8 @@ namespace GarroNex
 			Util.BindField(bzz, global::A.W.A(3974), currentWorkorderItem.OutsideService, global::A.W.A(181675));
 			Util.BindField(cab, global::A.W.A(3974), currentWorkorderItem.OutsideService, global::A.W.A(181690));
 			KB();
-			S();
-			T();
+			PrepareCustomFieldsGrid();
+			ShowHidePartRequestGrid();
 			PB();
 			// ccm is set only after all bindings and the following refresh calls have run.
 			ccm = true;
@@ -145,7 +145,7 @@ namespace GarroNex
 
 		      case RootObjectTypes.WorkorderItemPart:
 		        // Messages run HB before the page is shown. The other cases do not.
-		        HB();
+		        RefreshPartListDropDown();
 		        SetPanelVisible(bwh);
 		        byy.Focus();
 		        found = false;

@@ -249,10 +249,10 @@ namespace GarroNex
 			byw.DisplayLayout.Bands[0].Columns[UltraGridUtil.grtExpense].Format = UltraGridUtil.gridNumberFormatString;
 
 			// Warranty work orders clear cdu and rebuild the numeric editors for this grid.
-			if (workorder.WorkorderType == WorkorderTypes.Warranty)
+			if (workorder.WorkorderType == WorkorderTypes.Service)
 			{
 				cdu = null;
-				ResetForNewNumericEditors(byw);
+				ShowBankColumn(byw);
 			}
 
 			Util.LocalizeGrid(byw);

@@ -723,7 +723,7 @@ namespace GarroNex
                 workorder.Closed = cai.Checked;
                 if (originalStatusID != workorder.WorkorderService.WorkorderStatusID)
                 {
-                    N();
+                    FillServiceStatusList();
                 }
                 // Syncs the read-only closed box under the cdi guard so its own handler does not
                 // reopen the order.

@@ -8,7 +8,8 @@ namespace GarroNex
     // Members the work order form's files call and no file holds: the record action (save,
     // delete, prompt) that its toolbar, check boxes and closing run (after the sibling
     // WorkorderFormLite's RecordUpdate), the column of buttons that switch the detail panel
-    // (through SetPanelVisible of WorkorderForm.2.cs) and the colouring of hideable controls.
+    // (through SetPanelVisible, as WorkorderForm.2.cs of another version has it) and the colouring
+    // of hideable controls.
     // Each panel button carries the same hidden caption as the grid of the panel it shows,
     // which is how they are paired here.
     public partial class WorkorderForm : System.Windows.Forms.Form
@@ -152,6 +153,25 @@ namespace GarroNex
                 c.ResetBackColor();
             else
                 c.BackColor = visible ? System.Drawing.Color.LightGreen : System.Drawing.Color.LightSalmon;
+        }
+            /// <summary>
+        /// Shows one detail panel in the area and hides the one shown before, with any context
+        /// toolbar that belonged to it.
+        /// </summary>
+        private void SetPanelVisible(Panel p)
+        {
+            if (null != pnlCurrentPanel && p == pnlCurrentPanel)
+                return;
+            if (tbChecklistToolbarTarget != "")
+            {
+                utmGarroNex.Toolbars[tbChecklistToolbarTarget].Visible = false;
+                tbChecklistToolbarTarget = "";
+            }
+            if (null != pnlCurrentPanel)
+                pnlCurrentPanel.Visible = false;
+            p.Dock = DockStyle.Fill;
+            p.Visible = true;
+            pnlCurrentPanel = p;
         }
     }
 }

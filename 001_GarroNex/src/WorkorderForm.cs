@@ -112,12 +112,12 @@ namespace GarroNex
 			}
 			#endregion repositioning and docking of toolbars
 
-			F();
+			FillListsForWorkorder();
 
 			cco = false;
 
 			E();
-			P();
+			RefreshPartList();
 			G();
 			BB();
 
@@ -126,7 +126,7 @@ namespace GarroNex
             //Show cursor back to default
 			System.Windows.Forms.Cursor.Current = Cursors.Default;
 
-			OB();
+			HideContextToolbars();
 			Z();
 
             //Collect form controls for hide/unhide functionality
@@ -179,7 +179,7 @@ namespace GarroNex
 			ccc.BackColor = Color.Honeydew;
 
 			//We need to know when application is idle and then to resize
-			Application.Idle += new System.EventHandler(GB);
+			Application.Idle += new System.EventHandler(FormMinimize);
 		}
 		#region Customization of interface hide/unhide
 		private void ToggleHiding(bool HideAll)
@@ -348,9 +348,9 @@ namespace GarroNex
 			}
 
             //Disconnect idle event handler
-            Application.Idle -= new EventHandler(GB);
+            Application.Idle -= new EventHandler(FormMinimize);
 
-            OB();
+            HideContextToolbars();
 
             //save grid settings
             SaveGridLayoutsOnClosing();
