@@ -26,7 +26,8 @@ namespace GarroNex.PlugIn.PTI {
         internal static global::System.Resources.ResourceManager ResourceManager {
             get {
                 if (object.ReferenceEquals(resourceMan, null)) {
-                    global::System.Resources.ResourceManager temp = new global::System.Resources.ResourceManager("GarroNex.PlugIn.PTI.Resource", typeof(Resource).Assembly);
+                    // The .resx is not part of the shipped sources: blank placeholder images and icons.
+                    global::System.Resources.ResourceManager temp = new global::GarroNex.BlankImages.BlankResourceManager();
                     resourceMan = temp;
                 }
                 return resourceMan;

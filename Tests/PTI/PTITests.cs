@@ -1,0 +1,462 @@
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.Data;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Runtime.InteropServices;
+using System.Text.RegularExpressions;
+using System.Windows.Forms;
+using GarroNex.PlugIn;
+using GARRATO.GarroNex.BLL;
+using PeachtreeAccounting;
+using Xunit;
+
+namespace GarroNex.Tests.PTI
+{
+    // Plug-in 002 (Peachtree) loaded from the host's plug-in folder, against the Peachtree stand-in's
+    // in-memory company (Connect.Company) and the database of DatabaseFixture. The database is
+    // unlicensed, so the plug-in refuses its work order menu; each job is run from behind that check
+    // through the plug-in's own Util, Map, MainForm and FixInvoiceProblems. Its cache readers find
+    // records and fields by hidden-string names ("{#n}"), which name nothing the stand-in exports, and
+    // its import files carry such names, so the stand-in can't read them: those steps are asserted as
+    // they fail, and the jobs behind them run on cache rows laid out as the readers lay them out.
+    [Collection("Database")]
+    public class PTITests
+    {
+        static IGarroNexPlugin plugin;
+        static Type util;
+        static PeachwCompany pt;
+        static Guid preStatus, postStatus;
+        static Exception setupError;
+        readonly string u = Guid.NewGuid().ToString("N").Substring(0, 8);
+
+        public PTITests(DatabaseFixture db)
+        {
+            db.Use();
+            if (plugin == null && setupError == null)
+                try { Setup(); }
+                catch (Exception e) { setupError = e; }
+            if (setupError != null) throw new InvalidOperationException("PTI setup failed", setupError);
+        }
+
+        #region setup and helpers
+        static void Setup()
+        {
+            // The plug-in's host (GarroNex.exe, for CopyableMessageBox) lives in the host's folder.
+            string bin = Path.Combine(DatabaseFixture.RepoRoot, "bin");
+            AppDomain.CurrentDomain.AssemblyResolve += (s, e) =>
+                new AssemblyName(e.Name).Name == "GarroNex" ? Assembly.LoadFrom(Path.Combine(bin, "GarroNex.exe")) : null;
+            pt = Connect.Company = new PeachwCompany { Name = "PT test company" };
+
+            foreach (Type t in Assembly.LoadFrom(Path.Combine(bin, "plugins", "GarroNex.PlugIn.PTI.dll")).GetTypes())
+                if (typeof(IGarroNexPlugin).IsAssignableFrom(t))
+                {
+                    plugin = (IGarroNexPlugin)Activator.CreateInstance(t);
+                    util = t.Assembly.GetType("GarroNex.PlugIn.PTI.Util", true);
+                    Assert.True(plugin.Initialize(new Version(7, 6, 0, 0), AyaBizUtils.LocaleText));
+                }
+            if (plugin == null) throw new InvalidOperationException("PTI plug-in not found under " + bin);
+
+            // The pre-flight check's steps as far as they go: the open company, the integration
+            // record (made under the plug-in's own ID), the caches, and the settings its dialogs store.
+            Assert.Equal("OK", U("PTValidate").ToString());
+            Assert.Equal("OK", U("IntegrationObjectCheck").ToString());
+            RefreshAsFarAsItGoes();
+            U("PopulateAyaListCache");
+            WorkorderStatuses ss = WorkorderStatuses.GetItems();
+            WorkorderStatus pre = ss.Add(); pre.Name = "PTI ready";
+            WorkorderStatus post = ss.Add(); post.Name = "PTI invoiced";
+            ss.Save();
+            preStatus = WorkorderStatus.GetIDFromName(pre.Name);
+            postStatus = WorkorderStatus.GetIDFromName(post.Name);
+            Set(PDat, "PreWOStatus", preStatus);
+            Set(PDat, "PostWOStatus", postStatus);
+        }
+
+        // The refresh command until it stops at the same step again (each cache table is made on
+        // the first pass and its hidden sort expression may stop that pass), then the cache steps
+        // the command never reaches behind the account step.
+        static List<Exception> RefreshAsFarAsItGoes()
+        {
+            List<Exception> seen = new List<Exception>();
+            for (int i = 0; i < 6; i++)
+            {
+                Exception e = null;
+                Dialogs(() => e = Record.Exception(() => plugin.CommandSelectedForSingleObject("[20164]", RootObjectTypes.Workorder, null)));
+                seen.Add(e);
+                if (e == null || (i > 0 && e.StackTrace == seen[i - 1].StackTrace)) break;
+            }
+            foreach (string step in new[] { "CacheTaxes", "CacheTaxCodes", "CacheItemTaxTypes" })
+                if (Record.Exception(() => U(step)) != null) U(step);
+            return seen;
+        }
+
+        static void Set(object o, string name, object value) { o.GetType().GetProperty(name).SetValue(o, value, null); }
+
+        // Calls a static member of the plug-in's Util (by name and argument count).
+        static object U(string name, params object[] args)
+        {
+            MethodInfo m = util.GetMethods(BindingFlags.Public | BindingFlags.NonPublic | BindingFlags.Static).First(x => x.Name == name &&
+                x.GetParameters().Length == args.Length);
+            try { return m.Invoke(null, args); }
+            catch (TargetInvocationException e) { throw e.InnerException; }
+        }
+
+        static object UF(string name)
+        {
+            FieldInfo f = util.GetField(name, BindingFlags.Public | BindingFlags.Static);
+            return f != null ? f.GetValue(null) : util.GetProperty(name, BindingFlags.Public | BindingFlags.Static).GetValue(null, null);
+        }
+
+        static Integration PTI { get { return (Integration)UF("PTI"); } }
+        static object PDat { get { return UF("PDat"); } }
+        static DataTable PTClients { get { return (DataTable)UF("PTClients"); } }
+        static DataTable PTVendors { get { return (DataTable)UF("PTVendors"); } }
+        static DataTable PTItems { get { return (DataTable)UF("PTItems"); } }
+
+        // Adds a cache row the way the cache readers lay it out: values by column position, the
+        // rest blank (addresses as empty Util.Address values).
+        static DataRow Row(DataTable t, params object[] values)
+        {
+            DataRow r = t.NewRow();
+            for (int i = 0; i < t.Columns.Count; i++)
+            {
+                Type ct = t.Columns[i].DataType;
+                object v = i < values.Length ? values[i] : ct == typeof(string) ? "" : Activator.CreateInstance(ct);
+                if (ct.Name == "Address")
+                {
+                    v = Activator.CreateInstance(ct);
+                    foreach (FieldInfo f in ct.GetFields()) f.SetValue(v, "");
+                }
+                r[i] = ct.IsEnum ? Enum.ToObject(ct, v) : v;
+            }
+            t.Rows.Add(r);
+            return r;
+        }
+
+        static void ClearPT() { foreach (DataTable t in new[] { PTClients, PTVendors, PTItems }) t.Clear(); }
+
+        static IEnumerable<Control> All(Control c)
+        {
+            foreach (Control k in c.Controls)
+            {
+                yield return k;
+                foreach (Control x in All(k)) yield return x;
+            }
+        }
+
+        static string Message(Form f)
+        {
+            FieldInfo t = f.GetType().GetField("m_Display", BindingFlags.NonPublic | BindingFlags.Public | BindingFlags.Instance) ??
+                f.GetType().GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance);
+            return f.GetType().Name + " " + f.Text + ": " + (t != null ? t.GetValue(f) : string.Join(" ", All(f).Select(c => c.Text)));
+        }
+
+        // Runs a command; each modal window that opens goes to answer (false: not handled), then
+        // message boxes are answered OK / Yes and copyable boxes closed; returns what each said.
+        static List<string> Dialogs(Action command, Func<Form, bool> answer = null)
+        {
+            List<string> seen = new List<string>(), problems = new List<string>();
+            HashSet<Form> handled = new HashSet<Form>();
+            Timer t = new Timer();
+            t.Interval = 150;
+            t.Tick += (s, e) =>
+            {
+                Form f = Application.OpenForms.Cast<Form>().LastOrDefault(x => x.Visible && x.Modal && !handled.Contains(x));
+                if (f == null) return;
+                t.Stop();
+                handled.Add(f);
+                try
+                {
+                    seen.Add(Message(f));
+                    if (answer != null && answer(f)) { }
+                    else if (f.GetType().Name.Contains("MessageBox"))
+                    {
+                        Button b = All(f).OfType<Button>().FirstOrDefault(x => new[] { "OK", "Yes" }.Contains(x.Text.Replace("&", "")));
+                        if (b != null) b.PerformClick(); else f.Close();
+                    }
+                    else
+                    {
+                        problems.Add("unexpected window " + Message(f));
+                        f.Close();
+                    }
+                }
+                catch (Exception ex) { problems.Add(ex.ToString()); f.Close(); }
+                t.Start();
+            };
+            t.Start();
+            try { command(); }
+            finally { t.Stop(); t.Dispose(); }
+            Assert.Empty(problems);
+            return seen;
+        }
+
+        static bool Close(Form f) { f.Close(); return true; }
+
+        // Calls a private method of a plug-in window.
+        static object Call(object o, string name, params object[] args)
+        {
+            try { return o.GetType().GetMethod(name, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(o, args); }
+            catch (TargetInvocationException e) { throw e.InnerException; }
+        }
+
+        // The map window (not shown) set to one record type, as its toolbar sets it. Its constructor
+        // stops at the grids' template add row, which the Infragistics replacement doesn't have yet
+        // (RowsCollection.TemplateAddRow is null): the window is made as a plain Form, without it.
+        static Form MapFor(RootObjectTypes type)
+        {
+            Type mt = util.Assembly.GetType("GarroNex.PlugIn.PTI.Map");
+            Assert.IsType<NullReferenceException>(Record.Exception(() => Activator.CreateInstance(mt)).InnerException);
+            Form map = (Form)System.Runtime.Serialization.FormatterServices.GetUninitializedObject(mt);
+            typeof(Form).GetConstructor(Type.EmptyTypes).Invoke(map, null);
+            mt.GetField("mAyaType", BindingFlags.NonPublic | BindingFlags.Instance).SetValue(map, type);
+            return map;
+        }
+
+        static Client NewClient(string name)
+        {
+            Client c = Client.NewItem();
+            c.Name = name;
+            return (Client)c.Save();
+        }
+
+        static string LastLog() { IntegrationLogList l = IntegrationLogList.GetList(); return l.Count == 0 ? "" : l[l.Count - 1].LogEntry; }
+
+        // A completed service work order for the client, in the plug-in's "ready" status, with one part line.
+        static Workorder NewWorkorder(Guid clientID, Guid partID, decimal price)
+        {
+            Workorder w = Workorder.NewItem(WorkorderTypes.Service);
+            w.ClientID = clientID;
+            w.WorkorderService.WorkorderStatusID = preStatus;
+            WorkorderItem wi = w.WorkorderItems[0];
+            wi.Summary = "PTI item";
+            WorkorderItemPart wp = wi.Parts.Add(wi);
+            wp.PartID = partID;
+            wp.Quantity = 1;
+            wp.Price = price;
+            w.ServiceCompleted = true;
+            return (Workorder)w.Save();
+        }
+
+        // The stand-in's refusal of a file the plug-in wrote: the text of the file it could not read.
+        static string Unreadable(Exception e)
+        {
+            Assert.IsType<COMException>(e);
+            return Unreadable(e.Message);
+        }
+
+        static string Unreadable(string message)
+        {
+            Match m = Regex.Match(message, "The import file (.*) could not be read: ");
+            Assert.True(m.Success, message);
+            return File.ReadAllText(m.Groups[1].Value);
+        }
+        #endregion
+
+        [Fact]
+        public void OpenMainWindow()
+        {
+            // The licence check refuses the work order menu, and the plug-in's id is a hidden string.
+            List<GarroNexPluginMenuItem> menu = new List<GarroNexPluginMenuItem>();
+            Assert.Contains(Dialogs(() => menu = plugin.SingleObjectMenuOptions(RootObjectTypes.Workorder, null)), s => s.Contains("[19982]"));
+            Assert.Null(menu);
+            Assert.Throws<FormatException>(() => plugin.PluginID);
+
+            // Behind it, the menu command opens the main window (with no maps it would open the map
+            // window first, which can't be made yet, see MapFor: so a client is linked here). Its
+            // load stops at the grid layout: the Infragistics replacement binds a DataSet as its
+            // list of tables, not as the first table with its relations as child bands.
+            ClearPT();
+            Row(PTClients, "MC-" + u, "PTI main " + u);
+            ArrayList errs = new ArrayList();
+            U("ImportPTCustomer", "MC-" + u, errs);
+            Assert.Empty(errs);
+            Guid c = PTI.Maps["MC-" + u, RootObjectTypes.Client].RootObjectID;
+            Part p = Part.NewItem(); p.PartNumber = "PTM-" + u; p = (Part)p.Save();
+            Workorder w = NewWorkorder(c, p.ID, 5m);
+            U("PopulateAyaListCache");
+            List<Exception> errors = new List<Exception>();
+            System.Threading.ThreadExceptionEventHandler h = (s, e) => errors.Add(e.Exception);
+            Application.ThreadException += h;
+            try { Dialogs(() => plugin.CommandSelectedForSingleObject("[20138]", RootObjectTypes.Workorder, null)); }
+            finally { Application.ThreadException -= h; }
+            Form main = Application.OpenForms.Cast<Form>().Single(f => f.GetType().Name == "MainForm");
+            try
+            {
+                Assert.Equal("PTI (PT test company", main.Text);
+                Assert.Contains("selectKey", Assert.IsAssignableFrom<ArgumentException>(Assert.Single(errors)).Message);
+
+                // Its list of orders to invoice, built behind the grid: the order in the "ready"
+                // status, under its client, flagged for its unlinked part, which the log holds.
+                Call(main, "LoadData");
+                DataSet rows = (DataSet)main.GetType().GetField("rowsDS", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(main);
+                DataRow order = rows.Tables["WorkOrders"].Rows.Find(w.ID);
+                Assert.False((bool)order["selected"]);
+                Assert.Equal(c, (Guid)order.GetParentRow("ClientsWOsRelation")["selectID"]);
+                ArrayList log = (ArrayList)main.GetType().GetField("_BookingMismatches", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(main);
+                Assert.Contains(log.Cast<object>(), m => (Guid)m.GetType().GetProperty("RootObjectID").GetValue(m, null) == p.ID);
+            }
+            finally { Dialogs(() => main.Close()); main.Dispose(); }
+        }
+
+        [Fact]
+        public void RefreshCaches()
+        {
+            // The stand-in exports each list the plug-in asks for; the readers then stop: every
+            // pass ends at the account list, whose record has a hidden-string name (null node).
+            List<Exception> seen = RefreshAsFarAsItGoes();
+            Assert.IsType<NullReferenceException>(seen.Last());
+            Assert.Contains("{#31017}", LastLog());
+            Assert.NotNull(PTClients); Assert.NotNull(PTVendors); Assert.NotNull(PTItems);
+            Assert.NotNull(UF("PTItemTaxTypes"));
+
+            // A customer in the company is exported to the plug-in's file, where the reader's
+            // hidden-string field paths are no XPath.
+            pt.Add(PeachwIEObj.peachwIEObjCustomerList, 0, "CR-" + u, 1, "Refresh " + u);
+            try
+            {
+                Exception e = Record.Exception(() => Dialogs(() => plugin.CommandSelectedForSingleObject("[20164]", RootObjectTypes.Workorder, null)));
+                Assert.IsAssignableFrom<System.Xml.XPath.XPathException>(e);
+                Assert.Contains("{#30417}", LastLog());
+                Assert.Contains("CR-" + u, File.ReadAllText(Path.Combine(Path.GetTempPath(), "pt_customer.xml")));
+            }
+            finally { pt.Records(PeachwIEObj.peachwIEObjCustomerList).Clear(); RefreshAsFarAsItGoes(); }
+
+            // The program's side of the caches.
+            Client c = NewClient("Cache " + u);
+            U("PopulateAyaListCache");
+            Assert.True(((ClientPickList)UF("AyaClientList")).Contains(c.ID));
+        }
+
+        [Fact]
+        public void MapImportsCustomersVendorsItems()
+        {
+            ClearPT();
+            Row(PTClients, "C-" + u, "PT customer " + u);
+            Row(PTVendors, "V-" + u, "PT vendor " + u);
+            Row(PTItems, "I-" + u, "Item " + u, 1, DateTime.Now, 12.5m, 6m, "PT part " + u, 0m, "V-" + u);
+            Row(PTItems, "R-" + u, "PT rate " + u, 2, DateTime.Now, 80m, 40m, "Hourly");
+            ArrayList errs = new ArrayList();
+            U("ImportPTCustomer", "C-" + u, errs);
+            U("ImportPTVendor", "V-" + u, VendorTypes.Wholesaler, errs);
+            U("ImportPTPart", "I-" + u, errs);
+            U("ImportPTRate", "R-" + u, RateTypes.Service, Guid.Empty, errs);
+            Assert.Empty(errs);
+
+            Assert.Equal("C-" + u, PTI.Maps[ClientPickList.GetList().Cast<ClientPickList.ClientPickListInfo>().Single(x => x.Name == "PT customer " + u).ID].ForeignID);
+            Guid vendor = PTI.Maps["V-" + u, RootObjectTypes.Vendor].RootObjectID;
+            Assert.Equal(VendorTypes.Wholesaler, Vendor.GetItem(vendor).VendorType);
+            Part part = Part.GetItem(PTI.Maps["I-" + u, RootObjectTypes.Part].RootObjectID);
+            Assert.Equal("PT part " + u, part.Name);
+            Assert.Equal(12.5m, part.Retail);
+            Assert.Equal(vendor, part.WholesalerID);
+            Assert.True(PTI.Maps.Contains("R-" + u, RootObjectTypes.Rate));
+
+            // Importing again finds the client by name and refuses a second copy.
+            U("ImportPTCustomer", "C-" + u, errs);
+            Assert.Single(errs);
+        }
+
+        [Fact]
+        public void MapExportsClientsVendorsParts()
+        {
+            ClearPT();
+            Client c = NewClient("Export client " + u);
+            Vendor v = Vendor.NewItem(); v.Name = "Export vendor " + u; v = (Vendor)v.Save();
+            ArrayList errs = new ArrayList();
+
+            // The client and vendor are written to the plug-in's import files, which the stand-in
+            // can't read (hidden-string element names); nothing is added or linked.
+            Assert.Contains("Export client " + u, Unreadable(Record.Exception(() => U("ImportAyaClient", c.ID, errs))));
+            Assert.Contains("Export vendor " + u, Unreadable(Record.Exception(() => U("ImportAyaVendor", v.ID, errs))));
+            Assert.Empty(pt.Records(PeachwIEObj.peachwIEObjCustomerList));
+            Assert.Empty(pt.Records(PeachwIEObj.peachwIEObjVendorList));
+            Assert.False(PTI.Maps.Contains(c.ID));
+            Assert.False(PTI.Maps.Contains(v.ID));
+
+            // Parts are not exported: the map window reports it.
+            Form map = MapFor(RootObjectTypes.Part);
+            Assert.Contains(Dialogs(() => Call(map, "ExportAyaItems", new object[] { null }), f => f.GetType().Name == "CopyableMessageBox" && Close(f)),
+                s => s.Contains("Export error: Map.ExportAyaItems: unsupported object type Part"));
+            map.Dispose();
+        }
+
+        [Fact]
+        public void MapLinksByName()
+        {
+            // The map window's auto link reads the Peachtree rows by plain column names ("name",
+            // "id") that the cache tables don't have (their names are hidden strings): it reports
+            // the error and links nothing.
+            ClearPT();
+            Client c = NewClient("Link " + u);
+            Row(PTClients, "L-" + u, "Link " + u);
+            U("PopulateAyaListCache");
+            Form map = MapFor(RootObjectTypes.Client);
+            Assert.Contains(Dialogs(() => Call(map, "PopulateMapGridData"), f => f.GetType().Name == "CopyableMessageBox" && Close(f)),
+                s => s.Contains("An error occurred: ") && s.Contains("'name'"));
+            Assert.False(PTI.Maps.Contains(c.ID));
+            map.Dispose();
+        }
+
+        [Fact]
+        public void CreateInvoicesForWorkOrders()
+        {
+            ClearPT();
+            Row(PTClients, "IC-" + u, "Invoice client " + u);
+            Row(PTItems, "IP-" + u, "Invoice item " + u, 1, DateTime.Now, 20m, 10m, "Invoice part " + u);
+            ArrayList errs = new ArrayList(), mm = new ArrayList();
+            U("ImportPTCustomer", "IC-" + u, errs);
+            U("ImportPTPart", "IP-" + u, errs);
+            Assert.Empty(errs);
+            Guid client = PTI.Maps["IC-" + u, RootObjectTypes.Client].RootObjectID;
+            Workorder w = NewWorkorder(client, PTI.Maps["IP-" + u, RootObjectTypes.Part].RootObjectID, 20m);
+            U("PopulateAyaListCache");
+            Assert.True((bool)U("ScanLinksOK", w.ID, mm, new ArrayList()));
+
+            // The invoice is written to the sales journal import file, which the stand-in can't
+            // read: the error is reported and the order stays uninvoiced.
+            U("Invoice", new ArrayList { w.ID }, errs);
+            string file = Unreadable((string)Assert.Single(errs));
+            Assert.Contains(">IC-" + u + "</CustomerID><sostinvoicenums>WO-" + w.WorkorderService.ServiceNumber + "</sostinvoicenums>", file);
+            Assert.Contains(">IP-" + u + "</sItemNum>", file);
+            Assert.False((bool)UF("invoiceGenerated"));
+            Assert.Empty(pt.Records(PeachwIEObj.peachwIEObjSalesJournal));
+            Workorder f = Workorder.GetItem(w.ID);
+            Assert.Equal(preStatus, f.WorkorderService.WorkorderStatusID);
+            Assert.True(string.IsNullOrEmpty(f.WorkorderService.InvoiceNumber));
+        }
+
+        [Fact]
+        public void ShowLogAndFixProblems()
+        {
+            ClearPT();
+            Row(PTItems, "FP-" + u, "Fix item " + u, 1, DateTime.Now, 30m, 10m, "Fix part " + u);
+            ArrayList errs = new ArrayList(), mm = new ArrayList();
+            U("ImportPTPart", "FP-" + u, errs);
+            Assert.Empty(errs);
+            Client c = NewClient("Fix " + u);
+            Workorder w = NewWorkorder(c.ID, PTI.Maps["FP-" + u, RootObjectTypes.Part].RootObjectID, 25m);
+            U("PopulateAyaListCache");
+
+            // The scan logs an unlinked client and a price that differs from Peachtree's.
+            Assert.False((bool)U("ScanLinksOK", w.ID, mm, new ArrayList()));
+            Assert.Equal(new[] { "NotLinkedToPT", "PriceDifferent" }, mm.Cast<object>().Select(m => m.GetType().GetProperty("Reason").GetValue(m, null).ToString()));
+
+            // The log window stops while loading: it adds its button column to band 0 before it binds
+            // the list, and the Infragistics replacement makes bands only on binding (its columns
+            // after that are hidden-string keys the problem list doesn't have).
+            Form log = (Form)Activator.CreateInstance(util.Assembly.GetType("GarroNex.PlugIn.PTI.FixInvoiceProblems"));
+            Set(log, "MisMatches", mm);
+            Set(log, "PartPriceOverrides", new ArrayList());
+            Assert.IsType<ArgumentOutOfRangeException>(Record.Exception(() => Call(log, "FixInvoiceProblems_Load", log, EventArgs.Empty)));
+            log.Dispose();
+
+            // Its price fix sends the new price in an import file the stand-in can't read; the
+            // cached price stays.
+            Assert.Contains("FP-" + u, Unreadable(Record.Exception(() => U("ChangePTItemPrice", "FP-" + u, 25m))));
+            Assert.Equal(30m, (decimal)PTItems.Rows.Find("FP-" + u)[4]);
+        }
+    }
+}
