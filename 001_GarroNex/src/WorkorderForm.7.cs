@@ -137,7 +137,7 @@ namespace GarroNex
 					{
 						// A saved row gets a one-item list holding only its own serial, so the
 						// cell shows the serial name rather than the raw ID.
-						NameFetcher item = NameFetcher.GetItem(AyaBizUtils.GetTableNameForType(AyaType.PartSerial), AyaBizUtils.GetDisplayFieldForType(AyaType.PartSerial), serialID);
+						NameFetcher item = NameFetcher.GetItem(global::A.W.A(38292), global::A.W.A(38313), serialID);
 						Infragistics.Win.ValueList list = new Infragistics.Win.ValueList();
 						Infragistics.Win.ValueListItem item2 = list.ValueListItems.Add(serialID, item.RecordName);
 						e.Row.Cells["SerialNumber"].ValueList = list;

@@ -12,7 +12,6 @@ using Infragistics.Win.Misc;
 using Infragistics.Win;
 using Infragistics.Win.UltraWinTabControl;
 
-using CustomUtilities;
 using Microsoft.Win32;
 
 namespace GarroNex

@@ -1,6 +1,7 @@
 using System;
 using System.Windows.Forms;
 using GARRATO.GarroNex.BLL;
+using Infragistics.Win;
 using Infragistics.Win.UltraWinGrid;
 
 namespace GarroNex
@@ -154,7 +155,8 @@ namespace GarroNex
             else
                 c.BackColor = visible ? System.Drawing.Color.LightGreen : System.Drawing.Color.LightSalmon;
         }
-            /// <summary>
+
+        /// <summary>
         /// Shows one detail panel in the area and hides the one shown before, with any context
         /// toolbar that belonged to it.
         /// </summary>
@@ -173,5 +175,328 @@ namespace GarroNex
             p.Visible = true;
             pnlCurrentPanel = p;
         }
+
+        #region Members called under their short names that no file held
+        // The form's files call these by the short names its designer and the other parts use;
+        // written from their callers and the sibling methods they parallel.
+
+        /// <summary>
+        /// Sizes the type panels and the panel buttons to the form. Until the form is shown the
+        /// sizes are not final, so the Idle handler (FormMinimize) runs this again until then.
+        /// </summary>
+        private void E()
+        {
+            HeaderPanel_Resize(null, null);
+            ServicePanel_Resize(null, null);
+            QuotePanel_Resize(null, null);
+            Y(null, null);
+            DB(null, null);
+            PB();
+            cco = Visible;
+        }
+
+        /// <summary>
+        /// Shows the panel of the work order's type, binds the items grid and the first item.
+        /// </summary>
+        private void G()
+        {
+            bwc.Visible = workorder.WorkorderType == WorkorderTypes.Service || workorder.WorkorderType == WorkorderTypes.TemplateService;
+            bwd.Visible = workorder.WorkorderType == WorkorderTypes.Quote || workorder.WorkorderType == WorkorderTypes.TemplateQuote;
+            bwe.Visible = workorder.WorkorderType == WorkorderTypes.PreventiveMaintenance || workorder.WorkorderType == WorkorderTypes.TemplatePreventiveMaintenance;
+            bxp.DataSource = workorder.WorkorderItems;
+            if (currentWorkorderItem != null)
+                BindWorkorderItem(currentWorkorderItem.ID.ToString());
+        }
+
+        /// <summary>
+        /// Panel buttons: loans, unit and outside service belong to service work orders only, and
+        /// a button is hidden when the user's right to its records is below 2.
+        /// </summary>
+        private void BB()
+        {
+            cat.Visible = workorder.IsServiceWorkorder;
+            bxr.Visible = workorder.IsServiceWorkorder;
+            bxx.Visible = workorder.IsServiceWorkorder;
+            if (AyaBizUtils.Right(RootObjectTypes.WorkorderItemLabor) < 2) bxq.Visible = false;
+            if (AyaBizUtils.Right(RootObjectTypes.WorkorderItemUnit) < 2) bxr.Visible = false;
+            if (AyaBizUtils.Right(RootObjectTypes.WorkorderItemPart) < 2) bxs.Visible = false;
+            if (AyaBizUtils.Right(RootObjectTypes.WorkorderItemTravel) < 2) bxt.Visible = false;
+            if (AyaBizUtils.Right(RootObjectTypes.WorkorderItemScheduledUser) < 2) bxu.Visible = false;
+            if (AyaBizUtils.Right(RootObjectTypes.WorkorderItemTask) < 2) bxv.Visible = false;
+            if (AyaBizUtils.Right(RootObjectTypes.WorkorderItemMiscExpense) < 2) bxw.Visible = false;
+            if (AyaBizUtils.Right(RootObjectTypes.WorkorderItemOutsideService) < 2) bxx.Visible = false;
+            if (AyaBizUtils.Right(RootObjectTypes.WorkorderItemLoan) < 2) cat.Visible = false;
+        }
+
+        /// <summary>
+        /// Brings the closed / service completed boxes and the fields they govern in line with
+        /// the work order, under the cdi guard so their handlers do not run.
+        /// </summary>
+        private void Z()
+        {
+            cdi = true;
+            cah.Checked = workorder.ServiceCompleted;
+            cai.Checked = workorder.Closed;
+            ccd.Checked = workorder.Closed;
+            cdi = false;
+            ccd.Visible = workorder.Closed;
+            cai.Visible = !workorder.Closed;
+            bxm.ReadOnly = !workorder.ServiceCompleted;
+            PB();
+        }
+
+        /// <summary>
+        /// Items grid: the pending edits of the detail grids go into the item before the active
+        /// item changes, is deleted or another is added; once the grid has settled on its row,
+        /// the detail area is bound to that row's item.
+        /// </summary>
+        private void D()
+        {
+            foreach (UltraGrid g in new UltraGrid[] { byr, byw, byy, byz, ultraGrid1, tasksugrid, caq, cav })
+                g.UpdateData();
+            ccm = true;
+            if (!IsHandleCreated) return;
+            BeginInvoke((MethodInvoker)delegate
+            {
+                WorkorderItem wi = bxp.ActiveRow == null ? null : bxp.ActiveRow.ListObject as WorkorderItem;
+                if (wi != null && wi != currentWorkorderItem)
+                    BindWorkorderItem(wi.ID.ToString());
+            });
+        }
+
+        /// <summary>
+        /// The panel buttons' images at the size the button column allows, marked where the
+        /// item has entries of that kind.
+        /// </summary>
+        private void PB()
+        {
+            int size = bwo.Width >= 48 ? 32 : (bwo.Width >= 32 ? 24 : 16);
+            WorkorderItem wi = currentWorkorderItem;
+            bxq.Appearance.Image = GetImageForGrid("WOItemLaborDT", size, wi != null && wi.HasLabor);
+            bxr.Appearance.Image = GetImageForGrid("WOItemUnitDT", size, wi != null && wi.HasUnit);
+            bxs.Appearance.Image = GetImageForGrid("WOItemPartDT", size, wi != null && wi.HasParts);
+            bxt.Appearance.Image = GetImageForGrid("WOItemTravelDT", size, wi != null && wi.HasTravel);
+            bxu.Appearance.Image = GetImageForGrid("WOSchedUsers", size, wi != null && wi.HasScheduledUsers);
+            bxv.Appearance.Image = GetImageForGrid("WOTask", size, wi != null && wi.HasTasks);
+            bxw.Appearance.Image = GetImageForGrid("WOExpenses", size, wi != null && wi.HasExpenses);
+            bxx.Appearance.Image = GetImageForGrid("WOOutsideService", size, wi != null && wi.HasOutsideService);
+            btnSortCustomFields.Appearance.Image = GetImageForGrid("WOCustomFields", size, m_hasAssignedCustomFields);
+            cat.Appearance.Image = GetImageForGrid("WOLoanItems", size, wi != null && wi.HasLoans);
+        }
+
+        /// <summary>Unit combo: the client's units, an inactive one only when it is the item's.</summary>
+        private void Q()
+        {
+            bys.ClearList();
+            Util.ComboBeginUpdate(bys);
+            foreach (UnitPickList.UnitPickListInfo u in ccv)
+            {
+                if (!u.Active && u.ID != currentWorkorderItem.UnitID)
+                    continue;
+                Infragistics.Win.ValueListItem vli = bys.Items.Add(u.ID, u.UnitName(Util.GlobalSettings.DefaultUnitNameDisplayFormat));
+                if (!u.Active) vli.Appearance.ForeColor = System.Drawing.SystemColors.GrayText;
+            }
+            Util.ComboEndUpdate(bys);
+        }
+
+        private void R() { Q(); }
+
+        /// <summary>Unit service type combo: active types, an inactive one only when it is the item's.</summary>
+        private void V()
+        {
+            byu.ClearList();
+            Util.ComboBeginUpdate(byu);
+            foreach (UnitServiceTypePickList.UnitServiceTypePickListInfo t in UnitServiceTypePickList.GetList())
+            {
+                if (!t.Active && t.ID != currentWorkorderItem.WorkorderItemUnitServiceTypeID)
+                    continue;
+                Infragistics.Win.ValueListItem vli = byu.Items.Add(t.ID, t.Name);
+                if (!t.Active) vli.Appearance.ForeColor = System.Drawing.SystemColors.GrayText;
+            }
+            Util.ComboEndUpdate(byu);
+        }
+
+        private void U() { V(); }
+
+        /// <summary>Outside service vendors: the repairer sent to and the shipper sent via.</summary>
+        private void KB()
+        {
+            W();
+            X();
+        }
+
+        private void W()
+        {
+            FillVendorCombo(bzs, currentWorkorderItem.OutsideService.VendorSentToID);
+        }
+
+        private void X()
+        {
+            FillVendorCombo(bzu, currentWorkorderItem.OutsideService.VendorSentViaID);
+        }
+
+        /// <summary>
+        /// Active vendors from cdb, as the purchase order's vendor combo lists them; an inactive
+        /// one appears greyed only when it is the current choice.
+        /// </summary>
+        private void FillVendorCombo(GARRATO.WinForm.Controls.GZUltraComboEditor cb, Guid current)
+        {
+            cb.ClearList();
+            Util.ComboBeginUpdate(cb);
+            foreach (VendorPickList.VendorPickListInfo v in cdb)
+            {
+                if (v.Active)
+                    cb.Items.Add(v.ID, v.Name);
+                else if (v.ID == current)
+                    cb.Items.Add(v.ID, v.Name).Appearance.ForeColor = System.Drawing.SystemColors.GrayText;
+            }
+            Util.ComboEndUpdate(cb);
+        }
+
+        /// <summary>Item type pick list of the items grid, reloaded after the types were edited.</summary>
+        private void FB()
+        {
+            cdf = WorkorderItemTypePickList.GetList();
+            if (!bxp.DisplayLayout.Bands[0].Columns.Exists("TypeID")) return;
+            ValueList vl = new ValueList();
+            vl.ValueListItems.Add(Guid.Empty, Util.NoSelectionString);
+            foreach (WorkorderItemTypePickList.WorkorderItemTypePickListInfo t in cdf)
+            {
+                if (t.Active) vl.ValueListItems.Add(t.ID, t.Name);
+            }
+            vl.SortStyle = ValueListSortStyle.Ascending;
+            foreach (WorkorderItem wi in workorder.WorkorderItems)
+            {
+                if (vl.FindByDataValue(wi.TypeID) == null)
+                    vl.ValueListItems.Add(wi.TypeID, cdf[wi.TypeID].Name).Appearance.ForeColor = System.Drawing.SystemColors.GrayText;
+            }
+            bxp.DisplayLayout.Bands[0].Columns["TypeID"].ValueList = vl;
+            bxp.DisplayLayout.Bands[0].Columns["TypeID"].Style = Infragistics.Win.UltraWinGrid.ColumnStyle.DropDownValidate;
+        }
+
+        /// <summary>Priority pick list of the items grid, from ccu.</summary>
+        private void DB()
+        {
+            if (!bxp.DisplayLayout.Bands[0].Columns.Exists("PriorityID")) return;
+            ValueList vl = new ValueList();
+            vl.ValueListItems.Add(Guid.Empty, Util.NoSelectionString);
+            foreach (PriorityPickList.PriorityPickListInfo p in ccu)
+            {
+                if (p.Active) vl.ValueListItems.Add(p.ID, p.Name);
+            }
+            vl.SortStyle = ValueListSortStyle.Ascending;
+            foreach (WorkorderItem wi in workorder.WorkorderItems)
+            {
+                if (vl.FindByDataValue(wi.PriorityID) == null)
+                    vl.ValueListItems.Add(wi.PriorityID, ccu[wi.PriorityID].Name).Appearance.ForeColor = System.Drawing.SystemColors.GrayText;
+            }
+            bxp.DisplayLayout.Bands[0].Columns["PriorityID"].ValueList = vl;
+            bxp.DisplayLayout.Bands[0].Columns["PriorityID"].Style = Infragistics.Win.UltraWinGrid.ColumnStyle.DropDownValidate;
+        }
+
+        /// <summary>Items grid layout: the saved layout (named as SaveGridLayoutsOnClosing saves it) and the pick lists.</summary>
+        private void A(object sender, InitializeLayoutEventArgs e)
+        {
+            if (bxp.DisplayLayout.Bands[0].Columns.Count == 0) return;
+            bxp.DisplayLayout.Override.HeaderClickAction = HeaderClickAction.SortSingle;
+            bxp.DisplayLayout.Override.AllowAddNew = AllowAddNew.FixedAddRowOnTop;
+            bxp.DisplayLayout.ScrollBounds = ScrollBounds.ScrollToLastItem;
+            Util.FetchGridLayout("SG" + (workorder.IsTemplate ? "Template" : ""), "", bxp);
+            FB();
+            DB();
+            Util.LocalizeGrid(bxp);
+            Util.SetTextColumnsNullable(bxp);
+            Util.SetAccessOnGrid(!workorder.IsWorkorderItemChildEditable(RootObjectTypes.WorkorderItem), bxp, !workorder.IsWorkorderItemChildDeletable(RootObjectTypes.WorkorderItem));
+        }
+
+        private void B(object sender, RowEventArgs e) { FormGridAutoCollapse(); }
+
+        // Edits in the labor, travel and scheduled users grids mark the form changed.
+        private void B(object sender, CellEventArgs e) { ccm = true; }
+        private void E(object sender, CellEventArgs e) { ccm = true; }
+        private void H(object sender, CellEventArgs e) { ccm = true; }
+
+        /// <summary>Preventive maintenance panel: three equal columns, as the other type panels.</summary>
+        private void Y(object sender, EventArgs e)
+        {
+            if (WindowState == FormWindowState.Minimized) return;
+            int sup3rd = bwe.Width / 3;
+            cay.Width = sup3rd;
+            caz.Width = sup3rd;
+            cbo.Width = sup3rd;
+        }
+
+        /// <summary>Outside service panel: three equal columns.</summary>
+        private void DB(object sender, EventArgs e)
+        {
+            if (WindowState == FormWindowState.Minimized) return;
+            int sup3rd = bwj.Width / 3;
+            bzb.Width = sup3rd;
+            bzc.Width = sup3rd;
+            bzd.Width = sup3rd;
+        }
+
+        private void D(object sender, EventArgs e) { PB(); }
+
+        /// <summary>Another unit picked: the bank column and its balance follow the unit.</summary>
+        private void Z(object sender, EventArgs e)
+        {
+            cdu = null;
+            if (cdt && workorder.WorkorderType == WorkorderTypes.Service) ShowBankColumn(byr);
+            if (cdv && workorder.WorkorderType == WorkorderTypes.Service) ShowBankColumn(byw);
+        }
+
+        /// <summary>Opens the picked unit, or a new one, and reloads the unit list when it changed.</summary>
+        private void AB(object sender, EventArgs e)
+        {
+            UnitInfoForm f = new UnitInfoForm();
+            if (bys.Value is Guid && (Guid)bys.Value != Guid.Empty)
+                f.UnitToEdit = Unit.GetItem((Guid)bys.Value);
+            else
+                f.UnitToEdit = Unit.NewItem();
+            f.ShowDialog();
+            if (f.ChangesMade)
+            {
+                ccv = UnitPickList.GetListByClient(workorder.ClientID);
+                Q();
+            }
+            f.Dispose();
+        }
+
+        /// <summary>Edits the unit service types and reloads their list.</summary>
+        private void BB(object sender, EventArgs e)
+        {
+            GenericListForm f = new GenericListForm();
+            f.GridDataSource = UnitServiceTypes.GetItems();
+            f.ShowDialog();
+            if (f.ChangesMade)
+                V();
+        }
+
+        private void CB(object sender, EventArgs e) { PB(); }
+
+        // The buttons beside the two vendor combos (sent to a repairer, sent via a shipper) open the
+        // vendor picked there.
+        private void EB(object sender, EventArgs e) { EditVendor(bzs, VendorTypes.ThirdPartyRepair); }
+        private void FB(object sender, EventArgs e) { EditVendor(bzu, VendorTypes.Shipper); }
+
+        private void EditVendor(GARRATO.WinForm.Controls.GZUltraComboEditor cb, VendorTypes offered)
+        {
+            if (!(cb.Value is Guid) || (Guid)cb.Value == Guid.Empty) return;
+            VendorInfoForm f = new VendorInfoForm(offered);
+            f.VendorToEdit = Vendor.GetItem((Guid)cb.Value);
+            f.ShowDialog();
+            f.Dispose();
+        }
+        #endregion
+    }
+
+    /// <summary>
+    /// Layout key of the work order's travel grid, written from WorkorderForm: the key its
+    /// layout is fetched and localized under, the one SaveGridLayoutsOnClosing saves it under.
+    /// </summary>
+    internal static class UserFields
+    {
+        internal const string wotravellayout = "WOTask";
     }
 }

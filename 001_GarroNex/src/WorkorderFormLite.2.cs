@@ -142,7 +142,7 @@ namespace GarroNex
 			typeAndId = workorder.BankableResolved();
 
 			containerEditor = new Infragistics.Win.ControlContainerEditor();
-			containerEditor.EditingControl = oh;
+			containerEditor.EditingControl = dateTimePicker1;
 
 			// workorderItem tracks the work order item currently selected. It starts on the first item, or
 			// null when there are none.
@@ -180,16 +180,16 @@ namespace GarroNex
 				mToolbar.DockedRow = 0;
 			}
 
-			J();
+			LoadLists();
 			BindData();
-			N();
+			_GridInit();
 
 			Cursor.Current = Cursors.Default;
 
 			// The form stays hidden until binding and layout are done, then becomes visible.
 			// SetGridHeight and the row selection run after it is shown.
-			W();
-			L();
+			HideDetailToolbars();
+			SetReadOnlyState();
 			this.Visible = true;
 			SetGridHeight();
 			//select first row in workorderitems grid
@@ -231,7 +231,7 @@ namespace GarroNex
 		{
 			// When flag1 is false, the save prompt decides the outcome. A false result cancels the
 			// close and skips saving layouts and customization.
-			if (!flag1 && !this.A(RecordActionType.PromptToSave))
+			if (!flag1 && !this.RecordUpdate(RecordActionType.PromptToSave))
 			{
 				e.Cancel = true;
 				return;
@@ -240,7 +240,7 @@ namespace GarroNex
 			// compares the target and the method.
 			System.Windows.Forms.Application.Idle -= new EventHandler(J);
 
-			W();
+			HideDetailToolbars();
 			this.SaveGridLayouts();
 			Util.SaveFormCustomization(global::A.W.A(35332), this, ultraToolbarsManager1, false);
 		}
@@ -470,30 +470,30 @@ namespace GarroNex
 
 			SetNameAndAddress();
 
-			Util.BindField(nl, global::A.W.A(3803), workorder, global::A.W.A(35809));
-			Util.BindField(nm, global::A.W.A(3803), workorder, global::A.W.A(35824));
-			Util.BindField(ok, global::A.W.A(3803), workorder, global::A.W.A(35871));
-			Util.BindField(ni, global::A.W.A(3803), workorder, global::A.W.A(35918));
-			Util.BindField(no, global::A.W.A(3974), workorder, global::A.W.A(35957));
-			Util.BindField(nq, global::A.W.A(4041), workorder, global::A.W.A(35996));
+			Util.BindField(textEditor3, global::A.W.A(3803), workorder, global::A.W.A(35809));
+			Util.BindField(textEditor4, global::A.W.A(3803), workorder, global::A.W.A(35824));
+			Util.BindField(textEditor6, global::A.W.A(3803), workorder, global::A.W.A(35871));
+			Util.BindField(textEditor2, global::A.W.A(3803), workorder, global::A.W.A(35918));
+			Util.BindField(comboEditor1, global::A.W.A(3974), workorder, global::A.W.A(35957));
+			Util.BindField(checkEditor1, global::A.W.A(4041), workorder, global::A.W.A(35996));
 
-			oi.Checked = workorder.ServiceCompleted;
+			checkEditor2.Checked = workorder.ServiceCompleted;
 
-			oj.Checked = workorder.Closed;
+			checkEditor3.Checked = workorder.Closed;
 
 			//max lengths
-			nl.MaxLength = 255;
-			ni.MaxLength = 255;
-			nm.MaxLength = 255;
-			ok.MaxLength = 255;
-			op.MaxLength = 255;
+			textEditor3.MaxLength = 255;
+			textEditor2.MaxLength = 255;
+			textEditor4.MaxLength = 255;
+			textEditor6.MaxLength = 255;
+			textEditor7.MaxLength = 255;
 
 			// The template fields are bound only for templates, matching SetNameAndAddress, which
 			// writes to a different label for templates.
 			if (workorder.IsTemplate)
 			{
-				Util.BindField(op, global::A.W.A(3803), workorder, global::A.W.A(36009));
-				Util.BindField(ot, global::A.W.A(3974), workorder, global::A.W.A(8786));
+				Util.BindField(textEditor7, global::A.W.A(3803), workorder, global::A.W.A(36009));
+				Util.BindField(comboEditor3, global::A.W.A(3974), workorder, global::A.W.A(8786));
 			}
 
 			switch (workorder.WorkorderType)
@@ -509,12 +509,12 @@ namespace GarroNex
 					else
 						ultraToolbarsManager1.Tools[global::A.W.A(4691)].SharedProps.Visible = false;
 
-					nb.Visible = true;
+					panel2.Visible = true;
 					this.Icon = global::A.B.ServiceWorkorder16icon;
 
-					Util.BindField(pf, global::A.W.A(3974), workorder.WorkorderService, global::A.W.A(36048));
-					Util.BindField(nw, global::A.W.A(3803), workorder.WorkorderService, global::A.W.A(36071));
-					Util.BindField(nu, global::A.W.A(3974), workorder.WorkorderService, global::A.W.A(36098));
+					Util.BindField(dateTimePicker2, global::A.W.A(3974), workorder.WorkorderService, global::A.W.A(36048));
+					Util.BindField(textEditor5, global::A.W.A(3803), workorder.WorkorderService, global::A.W.A(36071));
+					Util.BindField(comboEditor2, global::A.W.A(3974), workorder.WorkorderService, global::A.W.A(36098));
 
 					break;
 			}
@@ -527,7 +527,7 @@ namespace GarroNex
 			//bind and populate the workorderitems grid with data
 			Util.BindField(dataGrid, global::A.W.A(11671), workorder, global::A.W.A(36133));
 
-			Util.BindField(og, global::A.W.A(4041), workorder, global::A.W.A(4056));
+			Util.BindField(checkBox1, global::A.W.A(4041), workorder, global::A.W.A(4056));
 
 			// One manual call shows the initial broken-rule state, because ListChanged fires only
 			// on later changes.
@@ -546,10 +546,10 @@ namespace GarroNex
 		{
 			if (workorder.IsTemplate)
 			{
-				os.Text = workorder.NameAndAddress;
+				label10.Text = workorder.NameAndAddress;
 				return;
 			}
-			ng.Text = workorder.NameAndAddress;
+			textEditor1.Text = workorder.NameAndAddress;
 		}
 
 		#region "LoadLookupLists"
@@ -565,7 +565,7 @@ namespace GarroNex
 			else
 				rateList = RatePickList.GetList(true);
 
-			T();
+			LoadPartListLite();
 
 			scheduleableUserList = UserListScheduleable.GetList();
 			userList = UserPickList.GetList(false);
@@ -590,8 +590,8 @@ namespace GarroNex
 		{
 			if (this.WindowState == FormWindowState.Minimized)
 				return;
-			na.Height = 106;
-			nb.Height = 66;
+			panel1.Height = 106;
+			panel2.Height = 66;
 
 			SetGridHeight();
 		}
@@ -613,7 +613,7 @@ namespace GarroNex
 			Util.BindField(dataGrid1, global::A.W.A(11671), workorderItem, global::A.W.A(36175));
 			Util.BindField(dataGrid2, global::A.W.A(11671), workorderItem, global::A.W.A(36186));
 
-			X();
+			FillGridDock();
 		}
 
 		/// <summary>
@@ -654,7 +654,7 @@ namespace GarroNex
 			if (rootObjectType != RootObjectTypes.WorkorderItemLabor)
 				return;
 
-			ShowPanel(ref ow);
+			ShowPanel(ref panel11);
 			dataGrid1.Focus();
 
 			found = false;

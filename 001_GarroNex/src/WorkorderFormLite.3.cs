@@ -19,7 +19,7 @@ namespace GarroNex
 		private void CategoryEdit_Click(System.Object sender, System.EventArgs e) {
 			GenericListForm listForm = new GenericListForm();
 			GARRATO.GarroNex.BLL.WorkorderCategories categories = GARRATO.GarroNex.BLL.WorkorderCategories.GetItems();
-			listForm.SelectedRecordID = this.no.Value;
+			listForm.SelectedRecordID = this.comboEditor1.Value;
 			listForm.GridDataSource = categories;
 			listForm.ShowDialog();
 			if (listForm.ChangesMade) {
@@ -27,7 +27,7 @@ namespace GarroNex
 				// The category list is reloaded because the list form may have added, renamed or
 				// removed items. The id is cleared first and set again afterwards so the combo can
 				// take the selection once it holds fresh items.
-				Util.FillGZComboBoxWithNameIDList(global::A.W.A(36292), this.no, false, System.Guid.Empty, false);
+				Util.FillGZComboBoxWithNameIDList(global::A.W.A(36292), this.comboEditor1, false, System.Guid.Empty, false);
 				this.workorder.WorkorderCategoryID = (System.Guid)listForm.SelectedRecordID;
 			}
 		}
@@ -35,13 +35,13 @@ namespace GarroNex
 		private void StatusEdit_Click(System.Object sender, System.EventArgs e) {
 			GenericListForm listForm = new GenericListForm();
 			GARRATO.GarroNex.BLL.WorkorderStatuses statuses = GARRATO.GarroNex.BLL.WorkorderStatuses.GetItems();
-			listForm.SelectedRecordID = this.nu.Value;
+			listForm.SelectedRecordID = this.comboEditor2.Value;
 			listForm.GridDataSource = statuses;
 			listForm.ShowDialog();
 			if (listForm.ChangesMade) {
 				this.workorder.WorkorderService.WorkorderStatusID = System.Guid.Empty;
 				// Same reload-then-reselect order as for categories, here for the status list.
-				Util.FillGZComboBoxWithNameIDList(global::A.W.A(36327), this.nu, false, System.Guid.Empty, false);
+				Util.FillGZComboBoxWithNameIDList(global::A.W.A(36327), this.comboEditor2, false, System.Guid.Empty, false);
 				this.workorder.WorkorderService.WorkorderStatusID = (System.Guid)listForm.SelectedRecordID;
 			}
 		}
@@ -52,16 +52,16 @@ namespace GarroNex
 			}
 			// The name box grows by 80 while it has focus and shrinks by the same 80 on leave.
 			// Both handlers must keep the same template check, or the heights drift apart.
-			this.ng.Height += 80;
-			this.na.Height += 80;
+			this.textEditor1.Height += 80;
+			this.panel1.Height += 80;
 		}
 
 		private void NameBox_Leave(System.Object sender, System.EventArgs e) {
 			if (this.workorder.IsTemplate) {
 				return;
 			}
-			this.ng.Height -= 80;
-			this.na.Height -= 80;
+			this.textEditor1.Height -= 80;
+			this.panel1.Height -= 80;
 		}
 		#endregion
 
@@ -73,59 +73,59 @@ namespace GarroNex
 			// The panel is split into three columns, and each column gets a one-third label and
 			// the rest as editor. For example, a width of 900 gives columns of 300, labels of 100
 			// and editors of 300-100-16=184. Integer division drops any remainder.
-			int panelWidth = this.na.Width/3;
-			this.nd.Width = panelWidth;
-			this.ne.Width = panelWidth;
-			this.nf.Width = panelWidth;
+			int panelWidth = this.panel1.Width/3;
+			this.panel4.Width = panelWidth;
+			this.panel5.Width = panelWidth;
+			this.panel6.Width = panelWidth;
 			int labelWidth = panelWidth/3;
 			int editorWidth = panelWidth - labelWidth;
 			editorWidth -= 16;
-			this.os.Width = labelWidth + editorWidth;
-			this.oq.Width = labelWidth;
-			this.op.Left = labelWidth;
-			this.op.Width = editorWidth;
-			this.ou.Width = labelWidth + editorWidth;
-			this.ot.Left = labelWidth;
-			this.ot.Width = editorWidth;
-			this.nk.Width = labelWidth;
-			this.nl.Left = labelWidth;
-			this.nl.Width = editorWidth;
-			this.np.Width = labelWidth;
-			this.no.Left = labelWidth;
-			this.no.Width = editorWidth;
+			this.label10.Width = labelWidth + editorWidth;
+			this.label6.Width = labelWidth;
+			this.textEditor7.Left = labelWidth;
+			this.textEditor7.Width = editorWidth;
+			this.label8.Width = labelWidth + editorWidth;
+			this.comboEditor3.Left = labelWidth;
+			this.comboEditor3.Width = editorWidth;
+			this.label2.Width = labelWidth;
+			this.textEditor3.Left = labelWidth;
+			this.textEditor3.Width = editorWidth;
+			this.ultraButton2.Width = labelWidth;
+			this.comboEditor1.Left = labelWidth;
+			this.comboEditor1.Width = editorWidth;
 			// The editors set after this point are 8 wider (192 in the example).
 			editorWidth += 8;
-			this.nn.Width = labelWidth;
-			this.nm.Left = labelWidth;
-			this.nm.Width = editorWidth;
-			this.ol.Width = labelWidth;
-			this.ok.Left = labelWidth;
-			this.ok.Width = editorWidth;
-			this.nj.Width = labelWidth;
-			this.ni.Left = labelWidth;
-			this.ni.Width = editorWidth;
+			this.label3.Width = labelWidth;
+			this.textEditor4.Left = labelWidth;
+			this.textEditor4.Width = editorWidth;
+			this.label5.Width = labelWidth;
+			this.textEditor6.Left = labelWidth;
+			this.textEditor6.Width = editorWidth;
+			this.label1.Width = labelWidth;
+			this.textEditor2.Left = labelWidth;
+			this.textEditor2.Width = editorWidth;
 		}
 
 		private void ServiceSubForm_FormShown(System.Object sender, System.EventArgs e) {
 			if (this.WindowState == FormWindowState.Minimized) {
 				return;
 			}
-			int panelWidth = this.nb.Width/3;
-			this.nr.Width = panelWidth;
-			this.ns.Width = panelWidth;
-			this.nt.Width = panelWidth;
+			int panelWidth = this.panel2.Width/3;
+			this.panel7.Width = panelWidth;
+			this.panel8.Width = panelWidth;
+			this.panel9.Width = panelWidth;
 			int labelWidth = panelWidth/3;
 			int editorWidth = panelWidth - labelWidth;
 			editorWidth -= 16;
-			this.nv.Width = labelWidth;
-			this.nu.Left = labelWidth;
-			this.nu.Width = editorWidth;
-			this.nx.Width = labelWidth;
-			this.nw.Left = labelWidth;
-			this.nw.Width = editorWidth;
-			this.pe.Width = labelWidth;
-			this.pf.Left = labelWidth;
-			this.pf.Width = editorWidth;
+			this.ultraButton3.Width = labelWidth;
+			this.comboEditor2.Left = labelWidth;
+			this.comboEditor2.Width = editorWidth;
+			this.label4.Width = labelWidth;
+			this.textEditor5.Left = labelWidth;
+			this.textEditor5.Width = editorWidth;
+			this.label9.Width = labelWidth;
+			this.dateTimePicker2.Left = labelWidth;
+			this.dateTimePicker2.Width = editorWidth;
 		}
 
 		private void InitLines() {
@@ -170,21 +170,21 @@ namespace GarroNex
 					}
 					this.Text = Util._ControlText.GetLocalizedText(global::A.W.A(36467));
 					break;
-				case WorkorderTypes.ServiceTemplate:
+				case WorkorderTypes.TemplateService:
 					if (this.workorder.WorkorderService.ServiceNumber != 0) {
 						this.Text = Util._ControlText.GetLocalizedText(global::A.W.A(36500)) + global::A.W.A(21020) + this.workorder.WorkorderService.ServiceNumber.ToString();
 						break;
 					}
 					this.Text = Util._ControlText.GetLocalizedText(global::A.W.A(36500));
 					break;
-				case WorkorderTypes.PreventiveMaintenanceTemplate:
+				case WorkorderTypes.TemplatePreventiveMaintenance:
 					if (this.workorder.WorkorderPreventiveMaintenance.PreventiveMaintenanceNumber != 0) {
 						this.Text = Util._ControlText.GetLocalizedText(global::A.W.A(36553)) + global::A.W.A(21020) + this.workorder.WorkorderPreventiveMaintenance.PreventiveMaintenanceNumber.ToString();
 						break;
 					}
 					this.Text = Util._ControlText.GetLocalizedText(global::A.W.A(36553));
 					break;
-				case WorkorderTypes.QuoteTemplate:
+				case WorkorderTypes.TemplateQuote:
 					if (this.workorder.WorkorderQuote.QuoteNumber != 0) {
 						this.Text = Util._ControlText.GetLocalizedText(global::A.W.A(36634)) + global::A.W.A(21020) + this.workorder.WorkorderQuote.QuoteNumber.ToString();
 						break;
@@ -194,11 +194,11 @@ namespace GarroNex
 			}
 			this.ultraToolbarsManager1.Tools[global::A.W.A(32043)].SharedProps.Visible = (this.workorder.IsServiceWorkorder==true && AyaBizUtils.Lite==false);
 			this.ultraToolbarsManager1.Tools[global::A.W.A(32268)].SharedProps.Visible = (this.workorder.IsServiceWorkorder == true || this.workorder.IsServiceTemplateWorkorder == true);
-			this.ultraToolTipManager.GetUltraToolTip(this.nl).ToolTipText = this.nl.Text;
-			this.ultraToolTipManager.GetUltraToolTip(this.ni).ToolTipText = this.ni.Text;
-			this.ultraToolTipManager.GetUltraToolTip(this.nm).ToolTipText = this.nm.Text;
-			this.ultraToolTipManager.GetUltraToolTip(this.ok).ToolTipText = this.ok.Text;
-			this.ultraToolTipManager.GetUltraToolTip(this.op).ToolTipText = this.op.Text;
+			this.ultraToolTipManager.GetUltraToolTip(this.textEditor3).ToolTipText = this.textEditor3.Text;
+			this.ultraToolTipManager.GetUltraToolTip(this.textEditor2).ToolTipText = this.textEditor2.Text;
+			this.ultraToolTipManager.GetUltraToolTip(this.textEditor4).ToolTipText = this.textEditor4.Text;
+			this.ultraToolTipManager.GetUltraToolTip(this.textEditor6).ToolTipText = this.textEditor6.Text;
+			this.ultraToolTipManager.GetUltraToolTip(this.textEditor7).ToolTipText = this.textEditor7.Text;
 		}
 
 	
@@ -229,7 +229,7 @@ namespace GarroNex
 		private bool RecordUpdate(RecordActionType actionType) {
 			// Moving focus off the editors first makes any control still being edited push its
 			// value into the bound object before the grids are committed.
-			this.np.Focus();
+			this.ultraButton2.Focus();
 			try {
                 this.dataGrid.UpdateData();
                 this.ultraGrid7.UpdateData();
@@ -296,7 +296,7 @@ namespace GarroNex
 							// other branches close or leave the form and can ignore the returned
 							// copy.
 							this.workorder = (GARRATO.GarroNex.BLL.Workorder)this.workorder.Save();
-							this.E();
+							this.BindData();
 							this.workorderUpdated.Invoke(this, null);
 							// Rows that are already locked are skipped, so a row is never unlocked
 							// again. Editable rows whose flag cell is now true become disabled and
@@ -395,22 +395,22 @@ namespace GarroNex
 		}
 
 		private void LoadCategoryList() {
-			Util.FillGZComboBoxWithNameIDList(global::A.W.A(36292), this.no, false, System.Guid.Empty, false);
+			Util.FillGZComboBoxWithNameIDList(global::A.W.A(36292), this.comboEditor1, false, System.Guid.Empty, false);
 		}
 
 		private void LoadTaxCodeList() {
-			Util.FillGZComboBoxWithNameIDList(global::A.W.A(9116), this.ot, false, System.Guid.Empty, true);
+			Util.FillGZComboBoxWithNameIDList(global::A.W.A(9116), this.comboEditor3, false, System.Guid.Empty, true);
 		}
 
 		private void LoadLists() {
-			Util.FillGZComboBoxWithNameIDList(global::A.W.A(36292), this.no, true, this.workorder.WorkorderCategoryID, false);
+			Util.FillGZComboBoxWithNameIDList(global::A.W.A(36292), this.comboEditor1, true, this.workorder.WorkorderCategoryID, false);
 			if (this.workorder.IsTemplate == true) {
-				Util.FillGZComboBoxWithNameIDList(global::A.W.A(9116), this.ot, true, this.workorder.RegionID, true);
+				Util.FillGZComboBoxWithNameIDList(global::A.W.A(9116), this.comboEditor3, true, this.workorder.RegionID, true);
 			}
 			if (this.workorder.WorkorderType != WorkorderTypes.Service) {
 				return;
 			}
-			Util.FillGZComboBoxWithNameIDList(global::A.W.A(36327), this.nu, false, this.workorder.WorkorderService.WorkorderStatusID, false);
+			Util.FillGZComboBoxWithNameIDList(global::A.W.A(36327), this.comboEditor2, false, this.workorder.WorkorderService.WorkorderStatusID, false);
 		}
 
 		private void SetReadOnlyState() {
@@ -455,31 +455,31 @@ namespace GarroNex
 			// These two editors start read-only whatever the state. If the order is not closed,
 			// write rights reopen the status combo, and the other editor opens only after service
 			// is completed.
-			this.ng.ReadOnly = true;
-			this.nw.ReadOnly = true;
+			this.textEditor1.ReadOnly = true;
+			this.textEditor5.ReadOnly = true;
 			if (!this.workorder.Closed) {
 				switch (this.workorder.Rights) {
 					default:
 						break;
 					case SecurityLevelTypes.ReadWrite:
-						this.nu.ReadOnly = false;
-						this.nw.ReadOnly = !this.workorder.ServiceCompleted;
+						this.comboEditor2.ReadOnly = false;
+						this.textEditor5.ReadOnly = !this.workorder.ServiceCompleted;
 						break;
 					case SecurityLevelTypes.ReadWriteDelete:
-						this.nw.ReadOnly = !this.workorder.ServiceCompleted;
-						this.nu.ReadOnly = false;
+						this.textEditor5.ReadOnly = !this.workorder.ServiceCompleted;
+						this.comboEditor2.ReadOnly = false;
 						break;
 				}
 			}
-			this.oj.Enabled = this.workorder.IsCloseAllowed;
-			this.oi.Enabled = this.workorder.IsServiceCompletedEditable;
+			this.checkEditor3.Enabled = this.workorder.IsCloseAllowed;
+			this.checkEditor2.Enabled = this.workorder.IsServiceCompletedEditable;
 			this.flag2 = readOnly;
-			this.oj.Visible = true;
-			this.ov.Visible = false;
+			this.checkEditor3.Visible = true;
+			this.checkEditor4.Visible = false;
 			if (this.workorder.IsServiceWorkorder && this.workorder.IsReopenAllowed) {
-				this.oj.Visible = false;
-				this.ov.Enabled = true;
-				this.ov.Visible = true;
+				this.checkEditor3.Visible = false;
+				this.checkEditor4.Enabled = true;
+				this.checkEditor4.Visible = true;
 			}
 			if (AyaBizUtils.Lite) {
 				// The three grids are sized from the first row of dataGrid, so dataGrid must have at least one
@@ -491,7 +491,7 @@ namespace GarroNex
 				this.dataGrid.DisplayLayout.Override.BorderStyleHeader = (UIElementBorderStyle)9;
 				this.dataGrid.DisplayLayout.Override.HeaderAppearance.TextHAlign = HAlign.Left;
 				this.dataGrid.DisplayLayout.Override.HeaderClickAction = HeaderClickAction.Default;
-				this.nc.Height = gridHeight;
+				this.panel3.Height = gridHeight;
 				this.ultraGrid7.DisplayLayout.Override.AllowAddNew = AllowAddNew.No;
 				this.ultraGrid7.DisplayLayout.Override.RowSelectors = DefaultableBoolean.False;
 				this.ultraGrid7.DisplayLayout.BorderStyle = UIElementBorderStyle.None;

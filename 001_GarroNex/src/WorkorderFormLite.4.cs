@@ -248,7 +248,7 @@ namespace GarroNex
             Cursor.Current = Cursors.WaitCursor;
             // Status note popups are rebuilt for the active line's ID each time a row becomes
             // active; the wait cursor covers that load.
-            _SetStatusNotesContextPopups(e.Row.Cells["ID"].Value.ToString());
+            SelectWorkorderItem(e.Row.Cells["ID"].Value.ToString());
             Cursor.Current = Cursors.Default;
         }
 
@@ -264,7 +264,7 @@ namespace GarroNex
             // Sets the edit area to run from the cell's left edge to 5 pixels short of nc's right
             // edge, e.g. an nc width of 800 and a cell at X 200 give 595. MaxWidth is set to the
             // same value so the editor cannot grow sideways.
-            e.StartWidth = nc.Width - 5 - p.X;
+            e.StartWidth = panel3.Width - 5 - p.X;
             e.MaxWidth = e.StartWidth;
         }
 
@@ -284,7 +284,7 @@ namespace GarroNex
             //handle the addition outselves so BrokenRulesCollection can be updated
             e.Cancel = true;
             // Rebuilding bindings shows the new line in the grid.
-            SetBindingsBasedOnSelectedLanguage();
+            BindData();
         }
 
 
@@ -312,7 +312,7 @@ namespace GarroNex
                 return;
             }
             // Bindings are rebuilt only once both checks pass.
-            SetBindingsBasedOnSelectedLanguage();
+            BindData();
         }
 
 
@@ -371,7 +371,7 @@ namespace GarroNex
         private void ny_AfterRowInsert(object sender, RowEventArgs e)
         {
             // Bindings are rebuilt after any insert the grid completes itself.
-            SetBindingsBasedOnSelectedLanguage();
+            BindData();
         }
 
 

@@ -42,9 +42,9 @@ namespace GarroNex
             // Templates carry no actual times, so start and end columns are only shown on real
             // work orders.
             ultraGrid7.DisplayLayout.Bands[0].Columns["TimeStart"].Hidden = workorder.IsTemplate;
-            ultraGrid7.DisplayLayout.Bands[0].Columns["TimeStart"].Editor = _uPartPreferredListEditor;
+            ultraGrid7.DisplayLayout.Bands[0].Columns["TimeStart"].Editor = containerEditor;
             ultraGrid7.DisplayLayout.Bands[0].Columns["TimeEnd"].Hidden = workorder.IsTemplate;
-            ultraGrid7.DisplayLayout.Bands[0].Columns["TimeEnd"].Editor = _uPartPreferredListEditor;
+            ultraGrid7.DisplayLayout.Bands[0].Columns["TimeEnd"].Editor = containerEditor;
             ultraGrid7.DisplayLayout.Bands[0].Columns["RateName"].Hidden = false;
             ultraGrid7.DisplayLayout.Bands[0].Columns["Notes"].Hidden = false;
             ultraGrid7.DisplayLayout.Bands[0].Columns["Notes"].CellMultiLine = Infragistics.Win.DefaultableBoolean.True;
@@ -150,7 +150,7 @@ namespace GarroNex
                 // in use come back greyed in the loop below.
                 if (vi.Selectable != true)
                     continue;
-                if (vi.RateType == RateTypes.LaborOrTravel)
+                if (vi.RateType == RateTypes.Service)
                 {
                     vlRates.ValueListItems.Add(vi.ID, vi.Name);
                 }

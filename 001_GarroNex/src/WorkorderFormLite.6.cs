@@ -70,7 +70,7 @@ namespace GarroNex
                                     if (ConfirmPartRequest(0m, 1m))
                                     {
                                         workorderItem.MovePartToRequest((Guid)row.Cells[global::A.W.A(9769)].Value, 1m);
-                                        X();
+                                        FillGridDock();
                                     }
                                     else
                                     {
@@ -83,7 +83,7 @@ namespace GarroNex
                                 if (ConfirmPartRequest(0m, 1m))
                                 {
                                     workorderItem.MovePartToRequest((Guid)row.Cells[global::A.W.A(9769)].Value, 1m);
-                                    X();
+                                    FillGridDock();
                                 }
                                 else
                                 {
@@ -183,7 +183,7 @@ namespace GarroNex
                         {
                             // Only the missing amount is moved.
                             workorderItem.MovePartToRequest((Guid)row.Cells[global::A.W.A(9769)].Value, quantity - onHand);
-                            X();
+                            FillGridDock();
                         }
                         else
                         {
@@ -197,7 +197,7 @@ namespace GarroNex
                     if (ConfirmPartRequest(0m, quantity))
                     {
                         workorderItem.MovePartToRequest((Guid)row.Cells[global::A.W.A(9769)].Value, quantity);
-                        X();
+                        FillGridDock();
                     }
                     else
                     {
@@ -237,7 +237,7 @@ namespace GarroNex
                         {
                             // Example: quantity 4 with 1 on hand moves 3 to a part request.
                             workorderItem.MovePartToRequest((Guid)row.Cells[global::A.W.A(9769)].Value, quantity - onHand);
-                            X();
+                            FillGridDock();
                         }
                         else
                         {
@@ -250,7 +250,7 @@ namespace GarroNex
                     if (ConfirmPartRequest(0m, quantity))
                     {
                         workorderItem.MovePartToRequest((Guid)row.Cells[global::A.W.A(9769)].Value, quantity);
-                        X();
+                        FillGridDock();
                     }
                     else
                     {

@@ -27,11 +27,11 @@ namespace GarroNex
             switch (e.Tool.Key)
             {
                 case "cmdSaveAndClose":
-                    DoSave(RecordActionType.SaveAndExit);
+                    RecordUpdate(RecordActionType.SaveAndExit);
                     break;
                 case "cmdPrintPreview":
                     {
-                        this.nh.Focus();
+                        this.ultraButton1.Focus();
                         // Focus is moved first so that an editor holding an uncommitted value
                         // pushes it into workorder before IsDirty is read.
                         if (workorder.IsDirty)
@@ -57,7 +57,7 @@ namespace GarroNex
                                     Util.ReportFillList(this.ultraToolbarsManager1.Tools["cmdPrintPreview"], WorkorderServiceList.ReportKey, WorkorderServiceDetailedReportData.ReportKey);
                                 }
                                 break;
-                            case WorkorderTypes.PM:
+                            case WorkorderTypes.PreventiveMaintenance:
                                 {
                                     if (Util.ReportHandleToolClickIsSummary(e.Tool))
                                         Util.ReportHandleToolClick(e.Tool, WorkorderPMList.ReportKey, WorkorderPMList.GetListForSingleItem(workorder.ID));
@@ -121,7 +121,7 @@ namespace GarroNex
                     break;
                 case "cmdSave":
                     {
-                        bool saveAfterThis = DoSave(RecordActionType.SaveOnly);
+                        bool saveAfterThis = RecordUpdate(RecordActionType.SaveOnly);
                         GARRATO.Profile.GarroNexConnectionSettings GarroNexConnectionSetting = AyaBizUtils.GarroNexConnectionSetting;
                         // The grid re-sort and Update run only over a data portal connection. The
                         // return value of DoSave is not checked, so this also runs when the save
@@ -157,7 +157,7 @@ namespace GarroNex
                     }
                     else
                     {
-                        bool saveAfterThis = DoSave(RecordActionType.DeleteAndExit);
+                        bool saveAfterThis = RecordUpdate(RecordActionType.DeleteAndExit);
                     }
                     break;
                 case "cmdPasteDate":
@@ -219,7 +219,7 @@ namespace GarroNex
                                 rateList = RatePickList.GetList(true);
                             else
                                 rateList = RatePickList.GetListWithContract(workorder.ContractIDResolved());
-                            RefreshRateLists();
+                            LoadComboLaborRates();
                         }
                     }
                     break;
@@ -230,7 +230,7 @@ namespace GarroNex
                         l.GridDataSource = wIT;
                         DialogResult result = l.ShowDialog();
                         if (l.ChangesMade)
-                            RefreshItemTypes();
+                            _PopulateWorkorderItemTypes();
                     }
                     break;
                 case "cmdUpdateWorkOrderStates":
@@ -241,7 +241,7 @@ namespace GarroNex
                         l.Visible = false;
                         DialogResult result = l.ShowDialog();
                         if (l.ChangesMade)
-                            RefreshStatuses();
+                            _PopulateWorkorderStatus();
                     }
                     break;
                 case "cmdUpdatePriorities":
@@ -256,7 +256,7 @@ namespace GarroNex
                             // The pick list is reloaded before the refresh so the refresh reads
                             // the updated priorities.
                             priorityList = PriorityPickList.GetList();
-                            RefreshPriorityList();
+                            _PopulatePriorities();
                         }
                     }
                     break;
@@ -282,7 +282,7 @@ namespace GarroNex
                         rootObjectType = RootObjectTypes.WorkorderItemLabor;
                         guid1 = workorderItem.ID;
                         guid2 = newID;
-                        RefreshLaborsAndLines();
+                        SelectDefaultWorkorderItemSubitem();
                     }
                     break;
                 case "cmdFollowup":
@@ -346,14 +346,14 @@ namespace GarroNex
             // further down even while part requests are on order.
             if (workorder.HasPartRequestsOnOrder)
             {
-                if (oi.Checked)
+                if (checkEditor2.Checked)
                 {
                     // The checkbox is put back by flipping it with flag6 raised, so the resulting
                     // CheckedChanged returns at once. The previous flag6 value is restored rather
                     // than cleared, in case the caller had already raised it.
                     bool wasUpdating = flag6;
                     flag6 = true;
-                    oi.Checked = !oi.Checked;
+                    checkEditor2.Checked = !checkEditor2.Checked;
                     flag6 = wasUpdating;
                     string s = Util._ControlText.GetLocalizedText("Cannot delete while there are part requests on order.");
                     MessageBox.Show(s, "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
@@ -362,11 +362,11 @@ namespace GarroNex
             }
             if (workorder.HasPartRequestsUnOrdered)
             {
-                if (oi.Checked)
+                if (checkEditor2.Checked)
                 {
                     bool wasUpdating = flag6;
                     flag6 = true;
-                    oi.Checked = !oi.Checked;
+                    checkEditor2.Checked = !checkEditor2.Checked;
                     flag6 = wasUpdating;
                     DialogResult result =
                         MessageBox.Show(
@@ -379,11 +379,11 @@ namespace GarroNex
             }
             if (workorder.HasOutstandingLoanItems)
             {
-                if (oi.Checked)
+                if (checkEditor2.Checked)
                 {
                     bool wasUpdating = flag6;
                     flag6 = true;
-                    oi.Checked = !oi.Checked;
+                    checkEditor2.Checked = !checkEditor2.Checked;
                     flag6 = wasUpdating;
                     DialogResult result =
                         MessageBox.Show(
@@ -410,7 +410,7 @@ namespace GarroNex
                     {
                         bool wasUpdating = flag6;
                         flag6 = true;
-                        oi.Checked = !oi.Checked;
+                        checkEditor2.Checked = !checkEditor2.Checked;
                         flag6 = wasUpdating;
                         return;
                     }
@@ -418,12 +418,12 @@ namespace GarroNex
                 Cursor.Current = System.Windows.Forms.Cursors.WaitCursor;
                 // This runs after the parts prompt, so SetAllPartsUsed is part of the same save as
                 // the completed flag.
-                workorder.ServiceCompleted = oi.Checked;
+                workorder.ServiceCompleted = checkEditor2.Checked;
                 // nw is editable only while the service is marked completed.
-                nw.ReadOnly = !workorder.ServiceCompleted;
-                DoSave(RecordActionType.SaveOnly);
+                textEditor5.ReadOnly = !workorder.ServiceCompleted;
+                RecordUpdate(RecordActionType.SaveOnly);
                 // Bindings are rebuilt after the save so the controls pick up the saved state.
-                ConfigureDataBindings();
+                BindData();
             }
         }
 
@@ -439,18 +439,18 @@ namespace GarroNex
             // Only unchecking acts here. It reopens the record through Workorder.Reopen using the
             // ID, then mirrors that locally. The checked state is set from
             // _ctrl_ButtonClosedByUser_ValueChanged under the flag6 guard.
-            if (!ov.Checked)
+            if (!checkEditor4.Checked)
             {
                 flag6 = true;
                 Workorder.Reopen(workorder.ID);
                 this.workorder.Closed = false;
-                this.oj.Checked = false;
+                this.checkEditor3.Checked = false;
                 // The two controls swap visibility, so only one of ov and oj is visible at a time
                 // after a reopen.
-                ov.Visible = false;
-                oj.Visible = true;
+                checkEditor4.Visible = false;
+                checkEditor3.Visible = true;
                 flag6 = false;
-                ConfigureDataBindings();
+                BindData();
             }
         }
 
@@ -465,7 +465,7 @@ namespace GarroNex
             {
                 bool wasUpdating = flag6;
                 flag6 = true;
-                oj.Checked = !oj.Checked;
+                checkEditor3.Checked = !checkEditor3.Checked;
                 flag6 = wasUpdating;
                 DialogResult result =
                     MessageBox.Show
@@ -479,7 +479,7 @@ namespace GarroNex
             {
                 bool wasUpdating = flag6;
                 flag6 = true;
-                oj.Checked = !oj.Checked;
+                checkEditor3.Checked = !checkEditor3.Checked;
                 flag6 = wasUpdating;
                 DialogResult result =                    
                 	MessageBox.Show(Util._ControlText.GetLocalizedText("Cannot delete while there are part requests on order."),
@@ -492,7 +492,7 @@ namespace GarroNex
             {
                 bool wasUpdating = flag6;
                 flag6 = true;
-                oj.Checked = !oj.Checked;
+                checkEditor3.Checked = !checkEditor3.Checked;
                 flag6 = wasUpdating;
                 DialogResult result =
                     MessageBox.Show(
@@ -518,7 +518,7 @@ namespace GarroNex
                         {
                             bool wasUpdating = flag6;
                             flag6 = true;
-                            oj.Checked = !oj.Checked;
+                            checkEditor3.Checked = !checkEditor3.Checked;
                             flag6 = wasUpdating;
                             return;
                         }
@@ -527,14 +527,14 @@ namespace GarroNex
                     // Closing always marks the service completed as well, whatever the completed
                     // checkbox showed.
                     workorder.ServiceCompleted = true;
-                    workorder.Closed = this.oj.Checked;
+                    workorder.Closed = this.checkEditor3.Checked;
                     // ov is synced under flag6 so its own CheckedChanged handler does not reopen the
                     // record.
                     flag6 = true;
-                    this.ov.Checked = this.oj.Checked;
+                    this.checkEditor4.Checked = this.checkEditor3.Checked;
                     flag6 = false;
-                    DoSave(RecordActionType.SaveOnly);
-                    ConfigureDataBindings();
+                    RecordUpdate(RecordActionType.SaveOnly);
+                    BindData();
                 }
             }
         }

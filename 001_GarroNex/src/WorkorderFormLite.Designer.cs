@@ -203,7 +203,7 @@ namespace GarroNex
             this.clientPanel.Name = "clientPanel";
             this.clientPanel.Size = new System.Drawing.Size(1016, 111);
             this.clientPanel.TabIndex = 0;
-            this.clientPanel.SizeChanged += new System.EventHandler(this.OnClientPanelSizeChanged);
+            this.clientPanel.SizeChanged += new System.EventHandler(this.Workorder_FormShown);
             // 
             // routeAndDatePanel
             // 
@@ -318,7 +318,7 @@ namespace GarroNex
             this.ultraCombo4.Name = "ultraCombo4";
             this.ultraCombo4.Size = new System.Drawing.Size(105, 21);
             this.ultraCombo4.TabIndex = 3;
-            this.ultraCombo4.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.OnSecondaryTechCbxNeedMoreData);
+            this.ultraCombo4.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.LoadTaxCodeList);
             // 
             // btnSecondaryUser
             // 
@@ -332,7 +332,7 @@ namespace GarroNex
             this.btnSecondaryUser.Text = "Add &tech";
             this.btnSecondaryUser.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
             this.btnSecondaryUser.WrapText = false;
-            this.btnSecondaryUser.Click += new System.EventHandler(this.OnSecondaryTechClick);
+            this.btnSecondaryUser.Click += new System.EventHandler(this.StatusEdit_Click);
             // 
             // tbxSecondaryUser
             // 
@@ -380,7 +380,7 @@ namespace GarroNex
             this.ultraCombo2.Size = new System.Drawing.Size(80, 21);
             this.ultraCombo2.TabIndex = 156;
             this.ultraCombo2.Visible = false;
-            this.ultraCombo2.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.OnPrimaryTechCbxNeedMoreData);
+            this.ultraCombo2.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.LoadCategoryList);
             // 
             // ultraLabel1
             // 
@@ -447,8 +447,8 @@ namespace GarroNex
             this.tbxNotes.Scrollbars = System.Windows.Forms.ScrollBars.Vertical;
             this.tbxNotes.Size = new System.Drawing.Size(276, 74);
             this.tbxNotes.TabIndex = 147;
-            this.tbxNotes.Enter += new System.EventHandler(this.OnWorkorderNotesEnter);
-            this.tbxNotes.Leave += new System.EventHandler(this.OnWorkorderNotesLeave);
+            this.tbxNotes.Enter += new System.EventHandler(this.NameBox_Enter);
+            this.tbxNotes.Leave += new System.EventHandler(this.NameBox_Leave);
             // 
             // btnNotes
             // 
@@ -465,7 +465,7 @@ namespace GarroNex
             this.btnNotes.Text = "Workorder No&tes";
             this.btnNotes.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
             this.btnNotes.WrapText = false;
-            this.btnNotes.Click += new System.EventHandler(this.OnWorkorderNotesClick);
+            this.btnNotes.Click += new System.EventHandler(this.CategoryEdit_Click);
             // 
             // optionsPanel
             // 
@@ -478,7 +478,7 @@ namespace GarroNex
             this.optionsPanel.Size = new System.Drawing.Size(1016, 65);
             this.optionsPanel.TabIndex = 2;
             this.optionsPanel.Visible = false;
-            this.optionsPanel.SizeChanged += new System.EventHandler(this.OnOptionsPanelSizeChanged);
+            this.optionsPanel.SizeChanged += new System.EventHandler(this.ServiceSubForm_FormShown);
             // 
             // clientInfoPanel
             // 
@@ -506,7 +506,7 @@ namespace GarroNex
             this.chbPartsOnOrder.Tag = "";
             this.chbPartsOnOrder.Text = "Parts to be ordered";
             this.chbPartsOnOrder.Visible = false;
-            this.chbPartsOnOrder.CheckedChanged += new System.EventHandler(this.OnPartsOnOrderChanged);
+            this.chbPartsOnOrder.CheckedChanged += new System.EventHandler(this._ctrl_ButtonInvoicedByUser_CheckedChanged);
             // 
             // chbLaborScheduled
             // 
@@ -519,7 +519,7 @@ namespace GarroNex
             this.chbLaborScheduled.TabStop = false;
             this.chbLaborScheduled.Tag = "";
             this.chbLaborScheduled.Text = "Parts to be ordered";
-            this.chbLaborScheduled.CheckedChanged += new System.EventHandler(this.OnLaborScheduledChanged);
+            this.chbLaborScheduled.CheckedChanged += new System.EventHandler(this._ctrl_ButtonClosedByUser_ValueChanged);
             // 
             // chbBillable
             // 
@@ -531,7 +531,7 @@ namespace GarroNex
             this.chbBillable.TabIndex = 153;
             this.chbBillable.Tag = "";
             this.chbBillable.Text = "Customer chargable";
-            this.chbBillable.CheckedChanged += new System.EventHandler(this.OnCustomerChargableChanged);
+            this.chbBillable.CheckedChanged += new System.EventHandler(this._ctrl_Chk_ServiceCompleted_CheckedChanged);
             // 
             // customerInfoPanel
             // 
@@ -618,7 +618,7 @@ namespace GarroNex
             this.btnClient.Text = "Customer &list";
             this.btnClient.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
             this.btnClient.WrapText = false;
-            this.btnClient.Click += new System.EventHandler(this.OnCustomerClick);
+            this.btnClient.Click += new System.EventHandler(this.ClientInfo_Click);
             // 
             // groupBoxQuoteStages
             // 
@@ -642,16 +642,16 @@ namespace GarroNex
             this.dataGrid.Size = new System.Drawing.Size(1016, 100);
             this.dataGrid.TabIndex = 0;
             this.dataGrid.Text = "Quote stages for this project phase";
-            this.dataGrid.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this.OnMainNoteInitializeRow);
+            this.dataGrid.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this.ny_InitializeRow);
             this.dataGrid.AfterRowResize += new Infragistics.Win.UltraWinGrid.RowEventHandler(this.OnMainNoteRowResize);
-            this.dataGrid.BeforeRowActivate += new Infragistics.Win.UltraWinGrid.RowEventHandler(this.OnMainNoteRowActivate);
-            this.dataGrid.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.OnMainNoteClickCellButton);
-            this.dataGrid.BeforeAutoSizeEdit += new Infragistics.Win.UltraWinGrid.CancelableAutoSizeEditEventHandler(this.OnMainNoteGridBeforeAutoSizeEdit);
-            this.dataGrid.BeforeRowInsert += new Infragistics.Win.UltraWinGrid.BeforeRowInsertEventHandler(this.OnMainNoteBeforeRowInsert);
-            this.dataGrid.BeforeRowsDeleted += new Infragistics.Win.UltraWinGrid.BeforeRowsDeletedEventHandler(this.OnMainNoteBeforeRowsDeleted);
-            this.dataGrid.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this.OnMainNoteMouseEnterElement);
-            this.dataGrid.Enter += new System.EventHandler(this.OnDataGridEnter);
-            this.dataGrid.MouseDown += new System.Windows.Forms.MouseEventHandler(this.OnDataGridMouseDown);
+            this.dataGrid.BeforeRowActivate += new Infragistics.Win.UltraWinGrid.RowEventHandler(this.ny_AfterRowActivate);
+            this.dataGrid.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.ny_ClickCell);
+            this.dataGrid.BeforeAutoSizeEdit += new Infragistics.Win.UltraWinGrid.CancelableAutoSizeEditEventHandler(this.ny_CancelAutoSizeEdit);
+            this.dataGrid.BeforeRowInsert += new Infragistics.Win.UltraWinGrid.BeforeRowInsertEventHandler(this.ny_BeforeRowInsert);
+            this.dataGrid.BeforeRowsDeleted += new Infragistics.Win.UltraWinGrid.BeforeRowsDeletedEventHandler(this.ny_BeforeRowsDeleted);
+            this.dataGrid.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this.ny_MouseEnterElement);
+            this.dataGrid.Enter += new System.EventHandler(this.DisplayToolbar);
+            this.dataGrid.MouseDown += new System.Windows.Forms.MouseEventHandler(this.ny_MouseDown);
             // 
             // mainPanel
             // 
@@ -691,14 +691,14 @@ namespace GarroNex
             this.ultraGrid7.Size = new System.Drawing.Size(1016, 419);
             this.ultraGrid7.TabIndex = 2;
             this.ultraGrid7.Text = "Service history";
-            this.ultraGrid7.AfterCellUpdate += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.OnHistoryNoteAfterCellUpdate);
-            this.ultraGrid7.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.OnHistoryNoteInitializeLayout);
-            this.ultraGrid7.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this.OnHistoryNoteInitializeRow);
-            this.ultraGrid7.AfterRowsDeleted += new System.EventHandler(this.OnHistoryNoteAfterRowsDeleted);
+            this.ultraGrid7.AfterCellUpdate += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.LaborChanged);
+            this.ultraGrid7.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this._uWorkItems_InitializeLayout);
+            this.ultraGrid7.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this._uWorkItems_InitializeRow);
+            this.ultraGrid7.AfterRowsDeleted += new System.EventHandler(this.LaborChanged);
             this.ultraGrid7.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.OnHistoryNoteClickCellButton);
-            this.ultraGrid7.BeforeRowInsert += new Infragistics.Win.UltraWinGrid.BeforeRowInsertEventHandler(this.OnHistoryNoteBeforeRowInsert);
-            this.ultraGrid7.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this.OnHistoryNoteMouseEnterElement);
-            this.ultraGrid7.Enter += new System.EventHandler(this.OnHistoryNoteEnter);
+            this.ultraGrid7.BeforeRowInsert += new Infragistics.Win.UltraWinGrid.BeforeRowInsertEventHandler(this._uWorkItems_BeforeRowInsert);
+            this.ultraGrid7.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this._uWorkItems_MouseEnterElement);
+            this.ultraGrid7.Enter += new System.EventHandler(this.DisplayDetailsToolbar);
             // 
             // ultraPanel2
             // 
@@ -731,7 +731,7 @@ namespace GarroNex
             this.btnHistoryRefresh.Size = new System.Drawing.Size(17, 17);
             this.btnHistoryRefresh.TabIndex = 6;
             this.btnHistoryRefresh.UseVisualStyleBackColor = true;
-            this.btnHistoryRefresh.Click += new System.EventHandler(this.btnHistoryRefresh_Click);
+            this.btnHistoryRefresh.Click += new System.EventHandler(this._cmbPartToAdd_TextChanged);
             // 
             // btnHistoryNew
             // 
@@ -743,7 +743,7 @@ namespace GarroNex
             this.btnHistoryNew.Size = new System.Drawing.Size(17, 17);
             this.btnHistoryNew.TabIndex = 5;
             this.btnHistoryNew.UseVisualStyleBackColor = true;
-            this.btnHistoryNew.Click += new System.EventHandler(this.btnHistoryNew_Click);
+            this.btnHistoryNew.Click += new System.EventHandler(this.CreateNewPart);
             // 
             // dataGrid1
             // 
@@ -757,13 +757,13 @@ namespace GarroNex
             this.dataGrid1.Size = new System.Drawing.Size(1016, 86);
             this.dataGrid1.TabIndex = 17;
             this.dataGrid1.Text = "Parts";
-            this.dataGrid1.AfterCellUpdate += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.OnPartAfterCellUpdate);
-            this.dataGrid1.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.OnPartInitializeLayout);
-            this.dataGrid1.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this.OnPartInitializeRow);
+            this.dataGrid1.AfterCellUpdate += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.gridParts_AfterCellUpdate);
+            this.dataGrid1.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this._uSubItem_InitializeLayout);
+            this.dataGrid1.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this.gridParts_InitializeRow);
             this.dataGrid1.BeforeRowActivate += new Infragistics.Win.UltraWinGrid.RowEventHandler(this.OnPartBeforeRowActivate);
-            this.dataGrid1.BeforeAutoSizeEdit += new Infragistics.Win.UltraWinGrid.CancelableAutoSizeEditEventHandler(this.OnPartBeforeAutoSizeEdit);
-            this.dataGrid1.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this.OnPartMouseEnterElement);
-            this.dataGrid1.Enter += new System.EventHandler(this.OnPartEnter);
+            this.dataGrid1.BeforeAutoSizeEdit += new Infragistics.Win.UltraWinGrid.CancelableAutoSizeEditEventHandler(this._uWorkItems_CellDataResizing);
+            this.dataGrid1.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this.gridParts_MouseEnterElement);
+            this.dataGrid1.Enter += new System.EventHandler(this.DisplayOtherDataToolbar);
             // 
             // dataGrid2
             // 
@@ -777,12 +777,12 @@ namespace GarroNex
             this.dataGrid2.Size = new System.Drawing.Size(1016, 84);
             this.dataGrid2.TabIndex = 16;
             this.dataGrid2.Text = "Scheduled labor";
-            this.dataGrid2.AfterCellUpdate += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.OnScheduledLaborAfterCellUpdate);
-            this.dataGrid2.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.OnScheduledLaborInitializeLayout);
-            this.dataGrid2.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this.OnScheduledLaborInitializeRow);
-            this.dataGrid2.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.OnScheduledLaborClickCellButton);
-            this.dataGrid2.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this.OnScheduledLaborMouseEnterElement);
-            this.dataGrid2.Enter += new System.EventHandler(this.OnScheduledLaborEnter);
+            this.dataGrid2.AfterCellUpdate += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.PartChanged);
+            this.dataGrid2.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.gridScheduledUsers_InitializeLayout);
+            this.dataGrid2.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this.gridScheduledUsers_InitializeRow);
+            this.dataGrid2.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this._ctrl_Btn_DeleteLaborItem_Clicked);
+            this.dataGrid2.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this.gridScheduledUsers_MouseEnterElement);
+            this.dataGrid2.Enter += new System.EventHandler(this.DisplayOtherDataToolbar);
             // 
             // errorProvider
             // 
@@ -964,7 +964,7 @@ namespace GarroNex
             listTool2,
             buttonTool30});
             this.ultraToolbarsManager1.UseLargeImagesOnToolbar = true;
-            this.ultraToolbarsManager1.ToolClick += new Infragistics.Win.UltraWinToolbars.ToolClickEventHandler(this.OnToolClick);
+            this.ultraToolbarsManager1.ToolClick += new Infragistics.Win.UltraWinToolbars.ToolClickEventHandler(this.toolbarsManager_ToolClick);
             // 
             // rightDockArea
             // 
@@ -1015,11 +1015,11 @@ namespace GarroNex
             this.MinimumSize = new System.Drawing.Size(614, 591);
             this.Name = "WorkorderFormLite";
             this.helpProvider.SetShowHelp(this, true);
-            this.Closing += new System.ComponentModel.CancelEventHandler(this.OnFormClosing);
-            this.Load += new System.EventHandler(this.OnFormLoad);
-            this.SizeChanged += new System.EventHandler(this.OnFormSizeChanged);
-            this.DragDrop += new System.Windows.Forms.DragEventHandler(this.OnFormDragDrop);
-            this.DragEnter += new System.Windows.Forms.DragEventHandler(this.OnFormDragEnter);
+            this.Closing += new System.ComponentModel.CancelEventHandler(this.WorkorderFormLite_Closing);
+            this.Load += new System.EventHandler(this.WorkorderFormLite_Load);
+            this.SizeChanged += new System.EventHandler(this.WorkorderFormLite_Resize);
+            this.DragDrop += new System.Windows.Forms.DragEventHandler(this.DocumentDragDrop);
+            this.DragEnter += new System.Windows.Forms.DragEventHandler(this.DocumentDragEnter);
             this.clientPanel.ResumeLayout(false);
             this.routeAndDatePanel.ResumeLayout(false);
             this.routeAndDatePanel.PerformLayout();
