@@ -127,7 +127,7 @@ namespace Infragistics.Win.UltraWinGrid
         AutoFitStyle autoFitStyle;
 
         public UltraGridLayout() { Bands = new BandsCollection(this); ValueLists = new ValueListsCollection(); GroupByBox = new GroupByBox(); ScrollBounds = ScrollBounds.ScrollToLastItem; }
-        internal UltraGridLayout(UltraGridBase grid) : this() { Grid = grid; }
+        internal UltraGridLayout(UltraGridBase grid) : this() { Grid = grid; Bands.Set(new List<UltraGridBand> { new UltraGridBand(this, string.Empty, 0, null) }); }
 
         public UltraGridBase Grid { get; internal set; }
         public BandsCollection Bands { get; private set; }
@@ -256,7 +256,7 @@ namespace Infragistics.Win.UltraWinGrid
         }
 
         public UltraGridLayout Layout { get; private set; }
-        public string Key { get; private set; }
+        public string Key { get; internal set; }
         public int Index { get; private set; }
         public UltraGridBand ParentBand { get; private set; }
         public ColumnsCollection Columns { get; private set; }

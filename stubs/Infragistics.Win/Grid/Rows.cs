@@ -40,7 +40,8 @@ namespace Infragistics.Win.UltraWinGrid
         public Activation Activation { get; set; }
         public int Height { get { return GridRow != null ? GridRow.Height : 20; } set { if (GridRow != null) GridRow.Height = value; } }
         public bool IsAddRow { get { return GridRow != null && GridRow.IsNewRow; } }
-        public bool IsTemplateAddRow { get { return GridRow != null && GridRow.IsNewRow; } }
+        internal bool IsTemplate;
+        public bool IsTemplateAddRow { get { return IsTemplate || GridRow != null && GridRow.IsNewRow; } }
         public bool IsUnmodifiedTemplateAddRow { get { return IsTemplateAddRow; } }
         public bool IsGroupByRow { get { return false; } }
         public bool IsDataRow { get { return !IsAddRow; } }
@@ -57,7 +58,7 @@ namespace Infragistics.Win.UltraWinGrid
         public bool Hidden
         {
             get { return hidden; }
-            set { hidden = value; if (GridRow != null && GridRow.Index >= 0) { Grid.SetRowVisible(this, !value); } }
+            set { hidden = value; if (IsTemplate ? Grid != null : GridRow != null && GridRow.Index >= 0) { Grid.SetRowVisible(this, !value); } }
         }
 
         public bool Selected
@@ -140,7 +141,8 @@ namespace Infragistics.Win.UltraWinGrid
         public EmbeddableEditorBase EditorResolved { get { var e = editor ?? Column.EditorResolved; e.Value = Value; return e; } }
         public object ValueList { get { return valueList; } set { valueList = value; if (Row.Grid != null) Row.Grid.CellSettingsChanged(this); } }
         internal object ValueListResolved { get { return valueList ?? Column.ValueList; } }
-        public ColumnStyle Style { get; set; }
+        ColumnStyle style;
+        public ColumnStyle Style { get { return style; } set { style = value; if (Row.Grid != null) Row.Grid.CellSettingsChanged(this); } }
 
         public object Value
         {
@@ -213,7 +215,16 @@ namespace Infragistics.Win.UltraWinGrid
         public int VisibleRowCount { get { int n = 0; foreach (UltraGridRow r in L) if (!r.Hidden && !r.IsFilteredOut) n++; return n; } }
         public int FilteredInRowCount { get { int n = 0; foreach (UltraGridRow r in L) if (!r.IsFilteredOut) n++; return n; } }
         public UltraGridRow this[int index] { get { return L[index]; } }
-        public UltraGridRow TemplateAddRow { get { return null; } }
+        /// <summary>Band 0's template add-row where the band lets rows be added.</summary>
+        public UltraGridRow TemplateAddRow
+        {
+            get
+            {
+                UltraGridBase g = Band == null || Band.Index != 0 || Band.Layout == null ? null : Band.Layout.Grid;
+                AllowAddNew a = g == null ? AllowAddNew.Default : Band.Resolve(o => o.AllowAddNew, AllowAddNew.Default);
+                return a == AllowAddNew.Default || a == AllowAddNew.No ? null : g.TemplateRow;
+            }
+        }
         public UltraGridRow FilterRow { get { return null; } }
         public bool Contains(UltraGridRow row) { return L.Contains(row); }
         public int IndexOf(UltraGridRow row) { return L.IndexOf(row); }

@@ -22,6 +22,13 @@ namespace Infragistics.Win.UltraWinGrid
                 if (Owner.BeforeHeaderSort(e.ColumnIndex)) return;
                 base.OnColumnHeaderMouseClick(e);
             }
+            protected override void OnUserAddedRow(DataGridViewRowEventArgs e)
+            {
+                // Mono moves onto the new row when a bound list gains an item it doesn't show yet: no user adds a row then
+                CurrencyManager cm = Owner.Currency;
+                if (cm != null && NewRowIndex >= 0 && Rows.Count - 1 < cm.Count) return;
+                base.OnUserAddedRow(e);
+            }
             protected override bool ProcessDialogKey(Keys keyData)
             {
                 if (Owner.ProcessKeyMapping(keyData)) return true;
@@ -122,6 +129,7 @@ namespace Infragistics.Win.UltraWinGrid
             dgv.DataBindingComplete += (s, e) => { if (e.ListChangedType == System.ComponentModel.ListChangedType.Reset && bound) { InvalidateRows(); ApplyLayout(); FireInitializeRows(); } };
             dgv.RowsAdded += (s, e) => { InvalidateRows(); if (bound && !applying) for (int i = e.RowIndex; i < e.RowIndex + e.RowCount && i < dgv.Rows.Count; i++) if (!dgv.Rows[i].IsNewRow) { UltraGridRow r = RowOf(dgv.Rows[i]); if (r != null && !r_initialized.Contains(r)) { r_initialized.Add(r); FireInitializeRow(r, false); } } };
             dgv.RowsRemoved += (s, e) => InvalidateRows();
+            dgv.RowPrePaint += (s, e) => { if (e.RowIndex == dgv.NewRowIndex) SyncTemplateRow(); };
             dgv.Sorted += (s, e) => { InvalidateRows(); SyncSortIndicators(); };
             dgv.CellFormatting += OnCellFormatting;
             dgv.CellBeginEdit += OnCellBeginEdit;
@@ -176,15 +184,28 @@ namespace Infragistics.Win.UltraWinGrid
                 bound = false;
                 rowMap.Clear(); r_initialized.Clear(); InvalidateRows();
                 dgv.DataSource = null;
+                if (listenedList != null) { listenedList.ListChanged -= OnListChanged; listenedList = null; }
                 dgv.Columns.Clear();
                 if (DataSource == null || DisplayLayout.Bands.Count == 0) return;
                 foreach (UltraGridColumn c in DisplayLayout.Bands[0].Columns) { c.GridColumn = null; AddGridColumn(c); }
-                dgv.DataMember = DataMember;
+                dgv.DataMember = BoundMember;
                 dgv.DataSource = DataSource;
+                listenedList = BoundList as IBindingList;
+                if (listenedList != null) listenedList.ListChanged += OnListChanged;
                 bound = true;
             }
             finally { applying = false; }
             InvalidateRows();
+        }
+
+        IBindingList listenedList;
+        /// <summary>An item added to the bound list initializes its row (Mono's DataGridView raises no RowsAdded for it).</summary>
+        void OnListChanged(object sender, ListChangedEventArgs e)
+        {
+            if (e.ListChangedType != ListChangedType.ItemAdded || !bound || applying || e.NewIndex < 0 || e.NewIndex >= dgv.Rows.Count || dgv.Rows[e.NewIndex].IsNewRow) return;
+            InvalidateRows();
+            UltraGridRow r = RowOf(dgv.Rows[e.NewIndex]);
+            if (r != null) { r_initialized.Add(r); FireInitializeRow(r, false); }
         }
 
         void AddGridColumn(UltraGridColumn c)
@@ -197,14 +218,24 @@ namespace Infragistics.Win.UltraWinGrid
 
         enum Kind { Text, Check, Combo, Button, Image }
 
-        static Kind KindOf(UltraGridColumn c)
+        static Kind KindOf(UltraGridColumn c) { return KindOf(c, c.Style); }
+        static Kind KindOf(UltraGridColumn c, ColumnStyle style)
         {
             Type t = System.Nullable.GetUnderlyingType(c.DataType ?? typeof(string)) ?? c.DataType ?? typeof(string);
-            if (c.Style == ColumnStyle.Button || c.Style == ColumnStyle.EditButton) return Kind.Button;
-            if (c.Style == ColumnStyle.CheckBox || c.Style == ColumnStyle.TriStateCheck || c.Editor is CheckEditor) return Kind.Check;
-            if (c.ValueList != null && c.Style != ColumnStyle.Edit) return Kind.Combo;
-            if (t == typeof(bool) && c.Style == ColumnStyle.Default && c.Editor == null) return Kind.Check;
+            if (style == ColumnStyle.Button || style == ColumnStyle.EditButton) return Kind.Button;
+            if (style == ColumnStyle.CheckBox || style == ColumnStyle.TriStateCheck || c.Editor is CheckEditor) return Kind.Check;
+            if (c.ValueList != null && style != ColumnStyle.Edit) return Kind.Combo;
+            if (t == typeof(bool) && style == ColumnStyle.Default && c.Editor == null) return Kind.Check;
             if (typeof(Image).IsAssignableFrom(t)) return Kind.Image;
+            return Kind.Text;
+        }
+
+        static Kind KindOf(DataGridViewCell gc)
+        {
+            if (gc is DataGridViewCheckBoxCell) return Kind.Check;
+            if (gc is DataGridViewComboBoxCell) return Kind.Combo;
+            if (gc is DataGridViewButtonCell) return Kind.Button;
+            if (gc is DataGridViewImageCell) return Kind.Image;
             return Kind.Text;
         }
 
@@ -327,7 +358,7 @@ namespace Infragistics.Win.UltraWinGrid
                 DefaultableBoolean selectors = b.Resolve(o => o.RowSelectors, DefaultableBoolean.Default);
                 IBindingList bl = BoundList as IBindingList;
                 dgv.ReadOnly = BandReadOnly(b);
-                dgv.AllowUserToAddRows = addNew != AllowAddNew.Default && addNew != AllowAddNew.No && !dgv.ReadOnly && (bl == null || bl.AllowNew);
+                dgv.AllowUserToAddRows = addNew != AllowAddNew.Default && addNew != AllowAddNew.No && (bl == null || bl.AllowNew) && !TemplateRow.Hidden;
                 dgv.AllowUserToDeleteRows = allowDelete != DefaultableBoolean.False;
                 dgv.MultiSelect = selRow != SelectType.Single && selRow != SelectType.SingleAutoDrag && selRow != SelectType.None;
                 dgv.SelectionMode = click == CellClickAction.RowSelect || click == CellClickAction.Default && dgv.ReadOnly ? DataGridViewSelectionMode.FullRowSelect : DataGridViewSelectionMode.RowHeaderSelect;
@@ -364,6 +395,15 @@ namespace Infragistics.Win.UltraWinGrid
             finally { applying = false; }
             UpdateCaption();
             ApplyFilters();
+            SyncTemplateRow();
+        }
+
+        /// <summary>Lays the template add-row's own cell styles onto the DataGridView's new row.</summary>
+        void SyncTemplateRow()
+        {
+            UltraGridRow t = TemplateRow;
+            if (t == null || dgv.NewRowIndex < 0) return;
+            foreach (UltraGridColumn c in t.Band.Columns) if (t.Cells[c].Style != ColumnStyle.Default) CellSettingsChanged(t.Cells[c]);
         }
 
         // ---- rows ----
@@ -373,6 +413,7 @@ namespace Infragistics.Win.UltraWinGrid
         {
             if (gr == null || DisplayLayout.Bands.Count == 0) return null;
             if (gr.Index < 0 && gr.DataGridView == dgv) gr = dgv.Rows[gr.Index >= 0 ? gr.Index : 0];
+            if (gr.IsNewRow) { TemplateRow.GridRow = gr; return TemplateRow; }
             UltraGridRow r;
             if (!rowMap.TryGetValue(gr, out r))
             {
@@ -396,7 +437,7 @@ namespace Infragistics.Win.UltraWinGrid
 
         List<UltraGridRow> GridRows()
         {
-            if (rowList != null) return rowList;
+            if (rowList != null && rowList.Count == dgv.Rows.Count - (dgv.NewRowIndex >= 0 ? 1 : 0)) return rowList;
             List<UltraGridRow> l = new List<UltraGridRow>();
             if (bound)
                 for (int i = 0; i < dgv.Rows.Count; i++)
@@ -443,7 +484,7 @@ namespace Infragistics.Win.UltraWinGrid
 
         internal override DataGridViewCell GridCellOf(UltraGridCell cell)
         {
-            DataGridViewRow gr = cell.Row.GridRow;
+            DataGridViewRow gr = cell.Row.IsTemplate ? (cell.Row.GridRow = dgv.NewRowIndex < 0 ? null : dgv.Rows[dgv.NewRowIndex]) : cell.Row.GridRow;
             DataGridViewColumn gc = cell.Column.GridColumn;
             if (gr == null || gc == null || gr.DataGridView != dgv || gc.DataGridView != dgv || gr.Index < 0) return null;
             return dgv.Rows[gr.Index].Cells[gc.Index];
@@ -451,6 +492,7 @@ namespace Infragistics.Win.UltraWinGrid
 
         public override object GetCellValue(UltraGridCell cell)
         {
+            if (cell.Row.IsTemplate) return base.GetCellValue(cell);
             DataGridViewCell gc = GridCellOf(cell);
             if (gc != null && !cell.Column.IsBound) return gc.Value;
             if (cell.Column.IsBound && cell.Row.ListObject == null && gc != null) return gc.Value;
@@ -459,6 +501,7 @@ namespace Infragistics.Win.UltraWinGrid
 
         public override void SetCellValue(UltraGridCell cell, object value)
         {
+            if (cell.Row.IsTemplate) { base.SetCellValue(cell, value); if (GridCellOf(cell) != null) cell.Row.Invalidate(); return; }
             DataGridViewCell gc = GridCellOf(cell);
             settingValue = true;
             try
@@ -488,7 +531,7 @@ namespace Infragistics.Win.UltraWinGrid
             base.CommitRow(null);
         }
 
-        internal override void SetRowVisible(UltraGridRow row, bool visible) { ApplyFilters(); }
+        internal override void SetRowVisible(UltraGridRow row, bool visible) { if (row.IsTemplate) LayoutChanged(); else ApplyFilters(); }
 
         internal override void ApplyFilters()
         {
@@ -598,10 +641,17 @@ namespace Infragistics.Win.UltraWinGrid
             DataGridViewRow gr = gc.OwningRow;
             int ci = gc.ColumnIndex;
             // a cell may edit differently from its column: its DataGridView cell is replaced by one of the right kind
+            Kind kind = KindOf(cell.Column, cell.Style);
+            if (cell.Style != ColumnStyle.Default && ed == null && vl == null && kind != KindOf(gc))
+            {
+                object v = gc.Value;
+                ReplaceCell(gr, ci, kind == Kind.Button ? new DataGridViewButtonCell() : kind == Kind.Check ? new DataGridViewCheckBoxCell() : (DataGridViewCell)new DataGridViewTextBoxCell());
+                if (!cell.Column.IsBound) gr.Cells[ci].Value = v;
+            }
             if (ed is CheckEditor && !(gc is DataGridViewCheckBoxCell))
             {
                 object v = gc.Value;
-                gr.Cells[ci] = new DataGridViewCheckBoxCell { ValueType = typeof(bool) };
+                ReplaceCell(gr, ci, new DataGridViewCheckBoxCell { ValueType = typeof(bool) });
                 if (!cell.Column.IsBound) gr.Cells[ci].Value = v;
             }
             else if (vl != null && !(gc is DataGridViewComboBoxCell))
@@ -609,18 +659,25 @@ namespace Infragistics.Win.UltraWinGrid
                 DataGridViewComboBoxCell cc = new DataGridViewComboBoxCell { DisplayStyle = DataGridViewComboBoxDisplayStyle.Nothing, FlatStyle = FlatStyle.Flat };
                 FillCombo(cc, vl);
                 object v = gc.Value;
-                gr.Cells[ci] = cc;
+                ReplaceCell(gr, ci, cc);
                 if (!cell.Column.IsBound) cc.Value = v;
             }
             else if (vl != null && gc is DataGridViewComboBoxCell) FillCombo((DataGridViewComboBoxCell)gc, vl);
             else if (ed != null && !(ed is CheckEditor) && gc is DataGridViewCheckBoxCell)
             {
                 object v = gc.Value;
-                gr.Cells[ci] = new DataGridViewTextBoxCell();
+                ReplaceCell(gr, ci, new DataGridViewTextBoxCell());
                 if (!cell.Column.IsBound) gr.Cells[ci].Value = v;
             }
             gr.Cells[ci].ReadOnly = cell.Activation != Activation.AllowEdit;
             if (ed != null && ed.DataType != null && !cell.Column.IsBound) gr.Cells[ci].ValueType = ed.DataType;
+        }
+
+        /// <summary>Puts a cell in place of a row's cell (Mono's indexer inserts it before the old one, which then goes).</summary>
+        static void ReplaceCell(DataGridViewRow gr, int ci, DataGridViewCell cell)
+        {
+            gr.Cells[ci] = cell;
+            if (gr.DataGridView != null && gr.Cells.Count > gr.DataGridView.Columns.Count) ((IList)gr.Cells).RemoveAt(ci + 1);
         }
 
         // ---- painting: appearances ----
@@ -635,6 +692,14 @@ namespace Infragistics.Win.UltraWinGrid
             {
                 Apply(e.CellStyle, lo.TemplateAddRowAppearance);
                 if (bo != null) Apply(e.CellStyle, bo.TemplateAddRowAppearance);
+                // the template add-row's own appearance and the values it holds
+                UltraGridRow t = TemplateRow;
+                Apply(e.CellStyle, t.AppearanceOrNull);
+                if (col == null) return;
+                Apply(e.CellStyle, t.Cells[col].AppearanceOrNull);
+                object v;
+                if (t.UnboundValues.TryGetValue(col, out v) && v != null && v != DBNull.Value && (e.DesiredType == typeof(string) || e.DesiredType != null && e.DesiredType.IsInstanceOfType(v)))
+                { e.Value = e.DesiredType == typeof(string) ? Convert.ToString(v) : v; e.FormattingApplied = true; }
                 return;
             }
             UltraGridRow row = RowOf(gr);

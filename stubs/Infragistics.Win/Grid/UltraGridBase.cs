@@ -68,6 +68,12 @@ namespace Infragistics.Win.UltraWinGrid
         public void DataBind() { Bind(); }
         public void ResetDisplayLayout() { DisplayLayout.Reset(); LayoutChanged(); }
 
+        /// <summary>The member bound: DataMember, or a DataSet's first table when none is named.</summary>
+        internal string BoundMember
+        {
+            get { DataSet ds = dataSource as DataSet; return dataMember.Length == 0 && ds != null && ds.Tables.Count > 0 ? ds.Tables[0].TableName : dataMember; }
+        }
+
         /// <summary>The list the grid shows, resolved from DataSource and DataMember.</summary>
         protected IList ResolveList()
         {
@@ -75,10 +81,10 @@ namespace Infragistics.Win.UltraWinGrid
             try
             {
                 BindingContext bc = BindingContext;
-                if (bc != null) return ((CurrencyManager)bc[dataSource, dataMember]).List;
+                if (bc != null) return ((CurrencyManager)bc[dataSource, BoundMember]).List;
             }
             catch (Exception) { }
-            return ListBindingHelper.GetList(dataSource, dataMember) as IList;
+            return ListBindingHelper.GetList(dataSource, BoundMember) as IList;
         }
 
         internal CurrencyManager Currency
@@ -86,7 +92,7 @@ namespace Infragistics.Win.UltraWinGrid
             get
             {
                 if (dataSource == null || BindingContext == null) return null;
-                try { return BindingContext[dataSource, dataMember] as CurrencyManager; } catch (Exception) { return null; }
+                try { return BindingContext[dataSource, BoundMember] as CurrencyManager; } catch (Exception) { return null; }
             }
         }
 
@@ -104,23 +110,34 @@ namespace Infragistics.Win.UltraWinGrid
             FireInitializeRows();
         }
 
-        /// <summary>Builds band 0 from the list's item properties and a band for each child list property.</summary>
+        /// <summary>Builds band 0 from the list's item properties and a band for each child list property
+        /// (a DataSet's relations); without a DataSource band 0 stays, holding its unbound columns.</summary>
         void BuildBands()
         {
             List<UltraGridBand> bands = new List<UltraGridBand>();
             if (dataSource != null)
             {
-                PropertyDescriptorCollection props = BoundList is ITypedList ? ((ITypedList)BoundList).GetItemProperties(null) : ListBindingHelper.GetListItemProperties(BoundList ?? ListBindingHelper.GetList(dataSource, dataMember));
-                string key = BoundList is ITypedList ? ((ITypedList)BoundList).GetListName(null) : null;
-                if (string.IsNullOrEmpty(key)) key = string.IsNullOrEmpty(dataMember) ? (BoundList != null ? BoundList.GetType().Name : "Band 0") : dataMember;
-                AddBand(bands, key, props, null, 0);
+                ITypedList tl = BoundList as ITypedList;
+                PropertyDescriptorCollection props = tl != null ? tl.GetItemProperties(null) : ListBindingHelper.GetListItemProperties(BoundList ?? ListBindingHelper.GetList(dataSource, BoundMember));
+                string key = tl != null ? tl.GetListName(null) : null;
+                if (string.IsNullOrEmpty(key)) key = string.IsNullOrEmpty(BoundMember) ? (BoundList != null ? BoundList.GetType().Name : "Band 0") : BoundMember;
+                AddBand(bands, key, props, null, 0, tl, new List<PropertyDescriptor>());
+            }
+            else
+            {
+                UltraGridBand b0 = DisplayLayout.Bands.Count > 0 ? DisplayLayout.Bands[0] : new UltraGridBand(DisplayLayout, string.Empty, 0, null);
+                b0.ItemProperties = null;
+                b0.Columns.Set(b0.Columns.List.FindAll(c => !c.IsBound));
+                bands.Add(b0);
             }
             DisplayLayout.Bands.Set(bands);
         }
 
-        void AddBand(List<UltraGridBand> bands, string key, PropertyDescriptorCollection props, UltraGridBand parent, int depth)
+        void AddBand(List<UltraGridBand> bands, string key, PropertyDescriptorCollection props, UltraGridBand parent, int depth, ITypedList typed, List<PropertyDescriptor> path)
         {
             UltraGridBand old = DisplayLayout.Bands.Find(key);
+            // band 0 laid out before any binding (its unbound columns) becomes the bound band 0
+            if (old == null && depth == 0 && DisplayLayout.Bands.Count > 0 && DisplayLayout.Bands[0].ItemProperties == null) { old = DisplayLayout.Bands[0]; old.Key = key; }
             UltraGridBand band = old != null && old.Index == bands.Count ? old : new UltraGridBand(DisplayLayout, key, bands.Count, parent);
             band.ItemProperties = props;
             bands.Add(band);
@@ -140,9 +157,10 @@ namespace Infragistics.Win.UltraWinGrid
             if (depth < 4)
                 foreach (PropertyDescriptor p in children)
                 {
-                    PropertyDescriptorCollection cp = p is ITypedList ? null : ListBindingHelper.GetListItemProperties(p.PropertyType);
-                    if (p.GetType().Name.Contains("Relat")) { cp = null; }
-                    AddBand(bands, p.Name, cp, band, depth + 1);
+                    List<PropertyDescriptor> sub = new List<PropertyDescriptor>(path) { p };
+                    // a typed list (a DataView) answers the child list's columns (a relation's child table) itself
+                    PropertyDescriptorCollection cp = (typed != null ? typed.GetItemProperties(sub.ToArray()) : null) ?? ListBindingHelper.GetListItemProperties(p.PropertyType);
+                    AddBand(bands, p.Name, cp, band, depth + 1, typed, sub);
                 }
         }
 
@@ -158,6 +176,18 @@ namespace Infragistics.Win.UltraWinGrid
             }
             PropertyDescriptor p = TypeDescriptor.GetProperties(item)[key];
             return p == null ? null : p.GetValue(item) as IList;
+        }
+
+        UltraGridRow templateRow;
+        /// <summary>Band 0's template add-row: holds its cell values and appearance; the UltraGrid shows it as its new row.</summary>
+        internal UltraGridRow TemplateRow
+        {
+            get
+            {
+                if (DisplayLayout.Bands.Count == 0) return null;
+                if (templateRow == null || templateRow.Band != DisplayLayout.Bands[0]) templateRow = new UltraGridRow(this, DisplayLayout.Bands[0], null, -1, null, null) { IsTemplate = true };
+                return templateRow;
+            }
         }
 
         protected virtual void OnDataBound() { }
