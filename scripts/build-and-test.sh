@@ -7,7 +7,7 @@ export MONO_IOMAP=all
 dotnet build GarroNex.sln -v q -nologo || exit 1
 runner=$(ls ~/.nuget/packages/xunit.runner.console/*/tools/net48/xunit.console.exe | tail -1)
 total=0; failed=0; skipped=0; rc=0
-for dll in Tests/bin/GarroNex.Tests.dll; do
+for dll in Tests/bin/GarroNex.Tests.dll Tests/WebTests/bin/GarroNex.WebTests.dll; do
   [ -f "$dll" ] || continue
   if [ -n "$DISPLAY" ]; then out=$(mono "$runner" "$dll" -noshadow -parallel none 2>&1); r=$?
   else out=$(xvfb-run -a mono "$runner" "$dll" -noshadow -parallel none 2>&1); r=$?; fi

@@ -10,20 +10,25 @@ Imports Infragistics.WebUI.WebSchedule
 Public Class AyaScheduleProvider
     Inherits WebScheduleDbProvider
 
-    Private _ActiveUserID As Guid = Util.CurrentUserID
+    ' Made with the page, before the request's session restores the signed-in user: the active
+    ' user defaults to the signed-in one when first read.
+    Private _ActiveUserID As Guid
+    Private _ActiveUserSet As Boolean
 
     ''' <summary>The user whose appointments are shown (Guid.Empty: all users' unassigned ones).</summary>
     Public Property ActiveUserID() As Guid
         Get
+            If Not _ActiveUserSet Then Return Util.CurrentUserID
             Return _ActiveUserID
         End Get
         Set(ByVal value As Guid)
             _ActiveUserID = value
+            _ActiveUserSet = True
         End Set
     End Property
 
     Protected Overrides Sub FetchActivities(ByVal context As FetchActivitiesContext)
-        Dim list As AppointmentList = AppointmentList.GetList(context.FrameInterval.StartDate.Value, context.FrameInterval.EndDate.Value, _ActiveUserID)
+        Dim list As AppointmentList = AppointmentList.GetList(context.FrameInterval.StartDate.Value, context.FrameInterval.EndDate.Value, ActiveUserID)
         Dim activities As IList = context.Activities
         For i As Integer = 0 To list.Count - 1
             Dim info As AppointmentList.AppointmentListInfo = list(i)

@@ -1,4 +1,7 @@
 Partial Public Class BaseThemePage
+    ' The pages keep the signed-in principal and their records in the session (the compiled page
+    ' classes lost the marker that asks the host for it).
+    Implements System.Web.SessionState.IRequiresSessionState
 
     ''' <summary>Query string name of the record a page (or handler) works on.</summary>
     Public Const QueryStr_CurrentItem As String = "ci"

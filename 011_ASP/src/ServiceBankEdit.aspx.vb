@@ -13,7 +13,7 @@ Partial Class ServiceBankEdit
     ''' </summary>
     Protected Sub Page_Load(sender As Object, e As EventArgs)
         'Deny access if service account or less security level
-        If Util.CurrentUser.IsClientOrHeadOfficeAccount OrElse AyaBizUtils.Right("ServiceBank") < 2 Then Util.Denied(Context)
+        If Util.CurrentUser.IsClientOrHeadOfficeAccount OrElse AyaBizUtils.Right("Object.ServiceBank") < 2 Then Util.Denied(Context)
 
 
         ' Grid setup runs only on the first full page request. Postbacks and AJAX callbacks keep

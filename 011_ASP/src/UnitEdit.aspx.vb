@@ -43,7 +43,7 @@ Partial Public Class UnitEdit
     Protected Sub Page_Init()
         ' Rights below 2 are denied, 2 is read-only (Page_Load), and 3 or more may save
         ' (Page_LoadComplete).
-        If Util.CurrentUser.IsClientOrHeadOfficeAccount OrElse (AyaBizUtils.Right("RA.Unit") < 2) Then Util.Denied(Context)
+        If Util.CurrentUser.IsClientOrHeadOfficeAccount OrElse (AyaBizUtils.Right("Object.Unit") < 2) Then Util.Denied(Context)
         ' Custom field controls are built during Init so they exist before posted values are
         ' loaded. The result only chooses the CSS class of the two column divs in Page_Load.
         fr = Util.ShowCustomFields("Unit", Nothing, Me.CustomFields, Me.phCustom, False, Me.rc1.ID, Me.rt1.ID)
@@ -71,7 +71,7 @@ Partial Public Class UnitEdit
             If (Me.CurrentUnit.CanWiki()) Then
                 Util.WikiPageInsertMenuItem(Me.Master.Menu, RootObjectTypes.Unit, Me.CurrentUnit.ID)
             End If
-            If (AyaBizUtils.Right("RA.Unit") < 3) Then
+            If (AyaBizUtils.Right("Object.Unit") < 3) Then
                 Util.SetReadOnly(Me)
             End If
         End If
@@ -80,7 +80,7 @@ Partial Public Class UnitEdit
         ' Posted form values are copied into the unit before the toolbar message is handled below,
         ' so save uses what the user typed. Read-only users skip this, so their posted values are
         ' never applied.
-        If Me.IsPostBack AndAlso Not Me.IsAjaxCallback AndAlso AyaBizUtils.Right("RA.Unit") > 2 Then
+        If Me.IsPostBack AndAlso Not Me.IsAjaxCallback AndAlso AyaBizUtils.Right("Object.Unit") > 2 Then
             SaveData()
         End If
         If Not Me.IsAjaxCallback Then
@@ -147,7 +147,7 @@ Partial Public Class UnitEdit
         Me.edText4.Text = Unit.Text4
         Util.ShowCustomFields("Unit", Unit, Me.CustomFields, Me.phCustom, False, Me.rc1.ID, Me.rt1.ID)
 
-        If (AyaBizUtils.Right("RA.Report") < 2) Then
+        If (AyaBizUtils.Right("Object.Report") < 2) Then
             ' Menu item 0 is taken to be the report menu.
             Master.Menu.Items(0).Visible = False
         Else

@@ -17,7 +17,7 @@ Public Class Util
     Public Const PREFIX_REPORTTYPE As String = "RPT"
     Public Const COLOR_PICKER_FALLBACK As Integer = -1
     Public Const SESSION_SCHEDULEMARKER As String = "ScheduleMarker"
-    Public Const SCHEDULEMARKER_TOKEN As String = "~SM~"
+    Public Const SCHEDULEMARKER_TOKEN As String = "Object.ScheduleMarker"
     Public Const AYAOBJECT_GZUSER As String = "GZUSER"
     Public Const AYAOBJECT_GZGROUP As String = "GZGROUP"
     Public Const AYAOBJECT_GZRESOURCE As String = "GZRESOURCE"
@@ -248,8 +248,16 @@ Public Class Util
         OpenWindow(page, EditUrl(objectType, id))
     End Sub
 
-    Public Shared Function ObjectCanOpenInWBI(ByVal objectType As RootObjectTypes) As Boolean
-        Select Case objectType
+    ''' <summary>Whether records of a type open in a page here; the type may be given as a list's
+    ''' link column (LT_O_Client names a client).</summary>
+    Public Shared Function ObjectCanOpenInWBI(ByVal objectType As Object) As Boolean
+        If TypeOf objectType Is String Then
+            Dim name As String = CStr(objectType)
+            name = name.Substring(name.LastIndexOf("O_", StringComparison.Ordinal) + 2)
+            If Not [Enum].IsDefined(GetType(RootObjectTypes), name) Then Return False
+            objectType = [Enum].Parse(GetType(RootObjectTypes), name)
+        End If
+        Select Case CType(objectType, RootObjectTypes)
             Case RootObjectTypes.Client, RootObjectTypes.HeadOffice, RootObjectTypes.Unit, RootObjectTypes.UnitModel,
                  RootObjectTypes.Project, RootObjectTypes.LoanItem, RootObjectTypes.Workorder, RootObjectTypes.WorkorderService,
                  RootObjectTypes.WorkorderQuote, RootObjectTypes.WorkorderPreventiveMaintenance, RootObjectTypes.ScheduleMarker,

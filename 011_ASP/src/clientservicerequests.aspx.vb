@@ -14,7 +14,7 @@ Partial Class ClientServiceRequests
     ''' </summary>
     Protected Sub Page_Init()
 
-        If Not Util.CurrentUser.IsClientOrHeadOfficeAccount OrElse AyaBizUtils.Right("ClientServiceRequest") < 2 Then
+        If Not Util.CurrentUser.IsClientOrHeadOfficeAccount OrElse AyaBizUtils.Right("Object.ClientServiceRequest") < 2 Then
             Util.Denied(Context)
         End If
 
@@ -49,9 +49,9 @@ Partial Class ClientServiceRequests
         End If
         Title = Util.LocaleText("ClientServiceRequests2BeDone")
         ' Right thresholds: 2 may view, above 2 shows "new", above 1 shows refresh.
-        mnu.Items.FindItemByValue("new").Visible = AyaBizUtils.Right("ClientServiceRequest") > 2
+        mnu.Items.FindItemByValue("new").Visible = AyaBizUtils.Right("Object.ClientServiceRequest") > 2
 
-        mnu.Items.FindItemByValue("refresh").Visible = AyaBizUtils.Right("ClientServiceRequest") > 1
+        mnu.Items.FindItemByValue("refresh").Visible = AyaBizUtils.Right("Object.ClientServiceRequest") > 1
 
 
 

@@ -104,8 +104,8 @@ Partial Public Class Login
             ' A failed login leaves the page without a message from this handler.
             If System.Threading.Thread.CurrentPrincipal.Identity.IsAuthenticated Then
                 'Store principle to session for use in logging for any html client updates during page request:
-                Session("A.M.A(22800)") = System.Threading.Thread.CurrentPrincipal
-                HttpContext.Current.User = CType(Session("A.M.A(22800)"), System.Security.Principal.IPrincipal)
+                Session(A.M.A(22800)) = System.Threading.Thread.CurrentPrincipal
+                HttpContext.Current.User = CType(Session(A.M.A(22800)), System.Security.Principal.IPrincipal)
                 'Now log the user in to the form:
                 Dim tick As New System.Web.Security.FormsAuthenticationTicket(Util.CurrentUserID.ToString, False, 999999)
                 Dim cook As New System.Web.HttpCookie(System.Web.Security.FormsAuthentication.FormsCookieName, System.Web.Security.FormsAuthentication.Encrypt(tick))

@@ -52,13 +52,13 @@ Partial Public Class maingrid
     'Toolbar drop downs
     Private ReadOnly Property cmbGridFilter() As DropDownList
         Get
-            Return DirectCast(tbMain.Items.FindItemByValue("FilterDropDown").FindControl("cmbFilterList"), DropDownList)
+            Return DirectCast(tbMain.Items.FindItemByValue(A.M.A(105198)).FindControl(A.M.A(105211)), DropDownList)
         End Get
     End Property
 
     Private ReadOnly Property cmbGridLimit() As DropDownList
         Get
-            Return DirectCast(tbMain.Items.FindItemByValue("LimitDropdown").FindControl("cmbLimit"), DropDownList)
+            Return DirectCast(tbMain.Items.FindItemByValue(A.M.A(105176)).FindControl(A.M.A(105187)), DropDownList)
         End Get
     End Property
 
@@ -190,7 +190,7 @@ Partial Public Class maingrid
         Select Case QueryString_ListType
 
             Case _FILTER_QUERYSTRING_NAME
-                Dim searchTextBox As TextBox = DirectCast(tbMain.Items.FindItemByValue("txtSearchText").FindControl("txtSearchBox"), TextBox)
+                Dim searchTextBox As TextBox = DirectCast(tbMain.Items.FindItemByValue(A.M.A(105531)).FindControl(A.M.A(75886)), TextBox)
                 blnRefreshList = False
                 strViewXML = searchTextBox.Text
             Case Else
@@ -311,7 +311,7 @@ Partial Public Class maingrid
 
         ' Kept in session so later requests, such as toolbar clicks and filter menu calls, can
         ' read it without fetching the list again.
-        GridRootObjectType = DirectCast(AyaBizUtils.GetBizObjectStaticPropertyValue(_DataList, "GetListRootObjectType"), RootObjectTypes)
+        GridRootObjectType = DirectCast(AyaBizUtils.GetBizObjectStaticPropertyValue(_DataList, "BaseObjectType"), RootObjectTypes)
 
     End Sub
 
@@ -391,9 +391,9 @@ Partial Public Class maingrid
         'Set filter DDL visibility  if on search list then make it happen
         If blnVisible Then
             SetFilterfilterDDLState(GridUserLastView(QueryString_ListType).FilterID)
-            tbMain.Items.FindItemByValue("FilterDropDown").Visible = True
+            tbMain.Items.FindItemByValue(A.M.A(105198)).Visible = True
         Else
-            tbMain.Items.FindItemByValue("FilterDropDown").Visible = False
+            tbMain.Items.FindItemByValue(A.M.A(105198)).Visible = False
         End If
 
 
@@ -405,36 +405,36 @@ Partial Public Class maingrid
 
         If QueryString_ListType = _FILTER_QUERYSTRING_NAME Then
             Grid.AllowSorting = True
-            tbMain.Items.FindItemByValue("SearchModeDropDown").Visible = True
-            tbMain.Items.FindItemByValue("txtSearchText").Visible = True
+            tbMain.Items.FindItemByValue(A.M.A(106057)).Visible = True
+            tbMain.Items.FindItemByValue(A.M.A(105531)).Visible = True
         Else
             Grid.AllowSorting = False
-            tbMain.Items.FindItemByValue("SearchModeDropDown").Visible = False
-            tbMain.Items.FindItemByValue("txtSearchText").Visible = False
+            tbMain.Items.FindItemByValue(A.M.A(106057)).Visible = False
+            tbMain.Items.FindItemByValue(A.M.A(105531)).Visible = False
         End If
 
         If QueryString_ListType = _PMLIST_QUERYSTRING_NAME Then
-            tbMain.Items.FindItemByValue("PMGenWOMenu").Visible = False
+            tbMain.Items.FindItemByValue(A.M.A(106116)).Visible = False
 
         Else
-            tbMain.Items.FindItemByValue("PMGenWOMenu").Visible = False
+            tbMain.Items.FindItemByValue(A.M.A(106116)).Visible = False
         End If
 
 
         ' Shown only for this list type and with Workorder rights above 2. The QuoteGenWO handler
         ' casts the selected row to WorkorderQuoteListInfo.
         If QueryString_ListType = _WORKORDER_CALENDAR_QUERYSTRING_NAME AndAlso AyaBizUtils.Right("Object.Workorder") > 2 Then
-            tbMain.Items.FindItemByValue("QuoteGenWO").Visible = True
+            tbMain.Items.FindItemByValue(A.M.A(106095)).Visible = True
         Else
-            tbMain.Items.FindItemByValue("QuoteGenWO").Visible = False
+            tbMain.Items.FindItemByValue(A.M.A(106095)).Visible = False
         End If
 
         ' The PMGenWO handler casts the selected row to WorkorderPMListInfo, so this item must
         ' appear only on PMList.
         If QueryString_ListType = "PMList" AndAlso AyaBizUtils.Right("Object.Workorder") > 2 Then
-            tbMain.Items.FindItemByValue("PMGenWO").Visible = True
+            tbMain.Items.FindItemByValue(A.M.A(106116)).Visible = True
         Else
-            tbMain.Items.FindItemByValue("PMGenWO").Visible = False
+            tbMain.Items.FindItemByValue(A.M.A(106116)).Visible = False
         End If
 
         ' This must run after SetFilterfilterDDLState, because it reads the filter ID selected in
@@ -445,18 +445,18 @@ Partial Public Class maingrid
 
         'Reports menu visibility by rights
         If AyaBizUtils.Right("Object.Report") < 2 Then
-            tbMain.Items.FindItemByValue("ReportTemplates").Visible = False
+            tbMain.Items.FindItemByValue(A.M.A(25319)).Visible = False
         Else
-            tbMain.Items.FindItemByValue("ReportTemplates").Visible = True
-            Util.ReportFillList(tbMain.Items.FindItemByValue("ReportTemplates"), Convert.ToString(AyaBizUtils.GetBizObjectStaticPropertyValue(_DataList, "ReportKey")), Convert.ToString(AyaBizUtils.GetBizObjectStaticPropertyValue(_DataList, "ListKey")))
+            tbMain.Items.FindItemByValue(A.M.A(25319)).Visible = True
+            Util.ReportFillList(tbMain.Items.FindItemByValue(A.M.A(25319)), Convert.ToString(AyaBizUtils.GetBizObjectStaticPropertyValue(_DataList, "ReportKey")), Convert.ToString(AyaBizUtils.GetBizObjectStaticPropertyValue(_DataList, "ListKey")))
         End If
 
-        Util.MRUFillList(tbMain.Items.FindItemByValue("MRU"))
+        Util.MRUFillList(tbMain.Items.FindItemByValue(A.M.A(106185)))
 
 
         ' Read from the current list for the rights check below, while the Select reads the
         ' session-backed GridRootObjectType.
-        _CurrentListRootObjectType = DirectCast(AyaBizUtils.GetBizObjectStaticPropertyValue(_DataList, "GetListRootObjectType"), RootObjectTypes)
+        _CurrentListRootObjectType = DirectCast(AyaBizUtils.GetBizObjectStaticPropertyValue(_DataList, "BaseObjectType"), RootObjectTypes)
 
 
         Select Case GridRootObjectType
@@ -465,10 +465,10 @@ Partial Public Class maingrid
             ' These root types never show the edit menu, whatever the user's rights.
             Case RootObjectTypes.Vendor, RootObjectTypes.WorkorderItemPart, RootObjectTypes.User, RootObjectTypes.Contract, RootObjectTypes.ScheduleMarker, RootObjectTypes.WorkorderItemPartRequest, RootObjectTypes.ClientServiceRequest, RootObjectTypes.SearchResult, RootObjectTypes.WorkorderItem
 
-                tbMain.Items.FindItemByValue("MnuEdit").Visible = False
+                tbMain.Items.FindItemByValue(A.M.A(45475)).Visible = False
 
             Case Else
-                tbMain.Items.FindItemByValue("MnuEdit").Visible = (AyaBizUtils.Right(_CurrentListRootObjectType) > 2)
+                tbMain.Items.FindItemByValue(A.M.A(45475)).Visible = (AyaBizUtils.Right(_CurrentListRootObjectType) > 2)
 
         End Select
     End Sub

@@ -10,7 +10,7 @@ Namespace ASP
     <System.Runtime.CompilerServices.CompilerGlobalScope()>
     Public Class limbo_aspx
         Inherits Global.ClientLimbo
-        Implements System.Web.IHttpHandler
+        Implements System.Web.IHttpHandler, System.Web.SessionState.IRequiresSessionState
 
         ''' <summary>
         ''' Stays False until the first constructor finishes building the dependency list.

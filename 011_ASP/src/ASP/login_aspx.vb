@@ -6,7 +6,7 @@ Namespace ASP
     <System.Runtime.CompilerServices.CompilerGlobalScope()>
     Public Class login_aspx
         Inherits Login
-        Implements System.Web.IHttpHandler
+        Implements System.Web.IHttpHandler, System.Web.SessionState.IRequiresSessionState
 
         ''' <summary>
         ''' These shared fields are filled by the first instance in each application domain, and

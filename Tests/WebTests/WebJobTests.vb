@@ -1,0 +1,159 @@
+Imports System.Net
+Imports System.Text.RegularExpressions
+Imports GARRATO.GarroNex.BLL
+
+' One test per job of the main web app, each from a fresh browser against the hosted app.
+<Collection("Web")>
+Public Class WebJobTests
+    Private ReadOnly app As WebApp
+
+    Public Sub New(app As WebApp)
+        Me.app = app
+    End Sub
+
+    Private Shared Function Admin() As Browser
+        Dim b As New Browser()
+        Assert.True(b.SignIn("admin", "admin"))
+        Return b
+    End Function
+
+    <Fact>
+    Public Sub Login_LicenceCheckRefusesTheForm_WrongPasswordRefused_PagesNeedLogin()
+        Dim b As New Browser()
+        ' the login page's subscription check (no licence) answers with its message and no form
+        Dim r = b.Get("login.aspx")
+        Assert.Equal(HttpStatusCode.OK, r.Status)
+        Assert.Contains("A.M.A(36277)", r.Body)
+        Assert.DoesNotContain("<form", r.Body)
+        ' an anonymous user is sent to the login page from every page
+        For Each page In {"dashboard.aspx", "nav.aspx", "maingrid.aspx?l=ClientList", "clientedit.aspx", "schedule.aspx", "memoedit.aspx"}
+            r = b.Get(page)
+            Assert.Equal(HttpStatusCode.Found, r.Status)
+            Assert.Contains("login.aspx?ReturnUrl=", r.Location)
+        Next
+        ' behind the check: a wrong password is refused and pages still need login; the right one opens them
+        Assert.False(b.SignIn("admin", "wrong"))
+        Assert.Equal(HttpStatusCode.Found, b.Get("dashboard.aspx").Status)
+        Assert.True(b.SignIn("admin", "admin"))
+        Assert.Equal(HttpStatusCode.OK, b.Get("dashboard.aspx").Status)
+    End Sub
+
+    <Fact>
+    Public Sub Navigation_ShowsTheMenuOfTheSignedInUser()
+        Dim r = Admin().Get("nav.aspx")
+        Assert.Equal(HttpStatusCode.OK, r.Status)
+        Assert.Contains("help.aspx?topic=", r.Body)
+    End Sub
+
+    <Fact>
+    Public Sub Dashboard_Shows()
+        Dim r = Admin().Get("dashboard.aspx")
+        Assert.Equal(HttpStatusCode.OK, r.Status)
+        Assert.Contains("<form", r.Body)
+        Assert.Contains("__VIEWSTATE", r.Body)
+    End Sub
+    <Fact>
+    Public Sub MainGrid_ClientList_ShowsTheClients_LimitChoicePostsBack()
+        app.UseAdmin()
+        Dim c As Client = Client.NewItem()
+        c.Name = "Gridtest Plumbing 4711"
+        c = CType(c.Save(), Client)
+        Dim b = Admin()
+        Dim r = b.Get("maingrid.aspx?l=ClientList")
+        Assert.Equal(HttpStatusCode.OK, r.Status)
+        Assert.Contains("Gridtest Plumbing 4711", r.Body)
+        ' the row limit and the filter choices of the tool bar
+        Dim limit As String = Regex.Match(r.Body, "<select name=""([^""]*)""[^>]*__doPostBack").Groups(1).Value
+        Assert.NotEqual("", limit)
+        Assert.Contains("<option selected=""selected"" value=""100"">", r.Body)
+        ' choosing another limit posts back and the list is shown again with that choice
+        r = b.Send("maingrid.aspx?l=ClientList", Browser.PostBack(r.Body, "__EVENTTARGET", limit, limit, "25"))
+        Assert.Equal(HttpStatusCode.OK, r.Status)
+        Assert.Contains("<option selected=""selected"" value=""25"">", r.Body)
+        Assert.Contains("Gridtest Plumbing 4711", r.Body)
+    End Sub
+
+    <Fact>
+    Public Sub MainGrid_EachRecordType_ShowsItsList()
+        Dim b = Admin()
+        For Each l In {"ClientList", "HeadOfficeList", "ProjectList", "UnitList", "UnitModelList", "LoanItemList", "WorkorderServiceList",
+                       "WorkorderQuoteList", "WorkorderPMList", "PartList", "MemoList", "ScheduleMarkerList", "ClientServiceRequestList",
+                       "UserList", "VendorList", "ContractList", "PurchaseOrderList", "PartWarehouseInventoryList"}
+            Dim r = b.Get("maingrid.aspx?l=" & l)
+            Assert.True(r.Status = HttpStatusCode.OK, l & ": " & r.Status.ToString())
+            Assert.Contains("rgMasterTable", r.Body)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub TimeZoneOffset_SavesTheUsersOffset()
+        Dim b = Admin()
+        Dim r = b.Get("timezoneoffset.aspx")
+        Assert.Equal(HttpStatusCode.OK, r.Status)
+        Assert.Contains("name=""edTimeZoneOffset""", r.Body)
+        r = b.Send("timezoneoffset.aspx", Browser.PostBack(r.Body, "edTimeZoneOffset", "-5", "btnOK.x", "3", "btnOK.y", "3"))
+        Assert.Equal(HttpStatusCode.OK, r.Status)
+        app.UseAdmin()
+        Assert.Equal(-5D, User.GetItem(User.CurrentThreadUserID).TimeZoneOffset)
+    End Sub
+
+    <Fact>
+    Public Sub GlobalSettings_Shows()
+        Dim r = Admin().Get("GlobalSet.aspx")
+        Assert.Equal(HttpStatusCode.OK, r.Status)
+        Assert.Contains("name=""btnSave""", r.Body)
+        Assert.Contains("name=""ckWoWiki""", r.Body)
+    End Sub
+
+    <Fact>
+    Public Sub MemoComposer_Shows()
+        Dim r = Admin().Get("memocomposer.aspx")
+        Assert.Equal(HttpStatusCode.OK, r.Status)
+        Assert.Contains("name=""edSubject""", r.Body)
+    End Sub
+
+    ' rule: the client portal's pages are for client and head-office accounts; staff are denied
+    <Fact>
+    Public Sub ClientPortal_DeniesStaffAccounts()
+        Dim b = Admin()
+        For Each page In {"clientworkorders.aspx", "ClientClientServiceRequests.aspx"}
+            Assert.Equal(HttpStatusCode.Forbidden, b.Get(page).Status)
+        Next
+    End Sub
+    ' rule: the schedule page's controls check their licence when the page builds them; there is no
+    ' key, so the page is refused (WebScheduleTests in Tests/ show the views from behind that check)
+    <Fact>
+    Public Sub Schedule_RefusedByTheScheduleControlsLicenceCheck()
+        Dim r = Admin().Get("schedule.aspx")
+        Assert.Equal(HttpStatusCode.InternalServerError, r.Status)
+        Assert.Contains("LicenseException", r.Body)
+        Assert.Contains("Not Licensed", r.Body)
+    End Sub
+    Private Function NewUnit(serial As String) As Unit
+        app.UseAdmin()
+        Dim c As Client = Client.NewItem()
+        c.Name = "Owner of " & serial
+        c = CType(c.Save(), Client)
+        Dim u As Unit = Unit.NewItem()
+        u.Serial = serial
+        u.ClientID = c.ID
+        Return CType(u.Save(), Unit)
+    End Function
+
+    <Fact>
+    Public Sub MeterReadings_ShowsTheUnitsReadings()
+        Dim u = NewUnit("MR-5150")
+        Dim r = Admin().Get("UnitMeterReadings.aspx?id=" & u.ID.ToString())
+        Assert.Equal(HttpStatusCode.OK, r.Status)
+        Assert.Contains("MR-5150", r.Body)
+        Assert.Contains("rgMasterTable", r.Body)
+    End Sub
+
+    <Fact>
+    Public Sub ServiceBank_ShowsTheUnitsServiceBank()
+        Dim u = NewUnit("SB-2112")
+        Dim r = Admin().Get("servicebankedit.aspx?FKtype=" & CInt(RootObjectTypes.Unit).ToString() & "&FKID=" & u.ID.ToString())
+        Assert.Equal(HttpStatusCode.OK, r.Status)
+        Assert.Contains("rgMasterTable", r.Body)
+    End Sub
+End Class
