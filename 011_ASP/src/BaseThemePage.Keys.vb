@@ -4,7 +4,7 @@ Partial Public Class BaseThemePage
     Implements System.Web.SessionState.IRequiresSessionState
 
     ''' <summary>Query string name of the record a page (or handler) works on.</summary>
-    Public Const QueryStr_CurrentItem As String = "ci"
+    Public Const QueryStr_CurrentItem As String = "id"
     ''' <summary>Root of the session keys under which pages keep their record between requests.</summary>
     Public Const CacheKeyRoot As String = "WBI."
 

@@ -2,7 +2,7 @@
 Public Class WebConstants
     Public Const cStrTarget_Blank As String = "_blank"
     Public Const cReportCodeBase As String = Util.PREFIX_REPORTTYPE
-    Public Const GridWorkorderItemLabelColName As String = "WorkorderItemLabel"
+    Public Const GridWorkorderItemLabelColName As String = "LINK_COLUMN"
 
     Public Class QSParam
         Public Const ID As String = Util.ID_PARAM

@@ -30,7 +30,7 @@ Public Class WorkorderNew
 
         Select Case TableType
             Case RootObjectTypes.Workorder
-                If AyaBizUtils.Right(RootObjectTypes.Workorder) < AuthLevels.Write Then Util.Denied(Me.Context)
+                If AyaBizUtils.Right(RootObjectTypes.WorkorderService) < AuthLevels.Write Then Util.Denied(Me.Context)
                 lblTemplate.Text = Util.LocaleText("Generic template")
                 mWORKORDERTYPE = WorkorderTypes.Service
             Case RootObjectTypes.WorkorderPreventiveMaintenance

@@ -423,7 +423,7 @@ Partial Public Class maingrid
 
         ' Shown only for this list type and with Workorder rights above 2. The QuoteGenWO handler
         ' casts the selected row to WorkorderQuoteListInfo.
-        If QueryString_ListType = _WORKORDER_CALENDAR_QUERYSTRING_NAME AndAlso AyaBizUtils.Right("Object.Workorder") > 2 Then
+        If QueryString_ListType = _WORKORDER_CALENDAR_QUERYSTRING_NAME AndAlso AyaBizUtils.Right("Object.WorkorderService") > 2 Then
             tbMain.Items.FindItemByValue(A.M.A(106095)).Visible = True
         Else
             tbMain.Items.FindItemByValue(A.M.A(106095)).Visible = False
@@ -431,7 +431,7 @@ Partial Public Class maingrid
 
         ' The PMGenWO handler casts the selected row to WorkorderPMListInfo, so this item must
         ' appear only on PMList.
-        If QueryString_ListType = "PMList" AndAlso AyaBizUtils.Right("Object.Workorder") > 2 Then
+        If QueryString_ListType = "PMList" AndAlso AyaBizUtils.Right("Object.WorkorderService") > 2 Then
             tbMain.Items.FindItemByValue(A.M.A(106116)).Visible = True
         Else
             tbMain.Items.FindItemByValue(A.M.A(106116)).Visible = False

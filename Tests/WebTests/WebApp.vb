@@ -6,7 +6,7 @@ Imports System.Threading
 Imports GARRATO.GarroNex.BLL
 
 ' The main web app (011) hosted as the README starts it (scripts/web-start.sh: nginx in front of
-' fastcgi-mono-server4) on loopback port 8094, from a copy of its app root whose config.txt points at
+' fastcgi-mono-server4) on loopback port 8094 (or GARRONEX_WEBTEST_PORT), from a copy of its app root whose config.txt points at
 ' a test database made once per run like Tests/DatabaseFixture.cs does: created from schema.sql with
 ' isql-fb, brought to the required schema by the program's own upgrade, as admin/admin.
 '
@@ -16,9 +16,9 @@ Imports GARRATO.GarroNex.BLL
 Public Class WebApp
     Implements IDisposable
 
-    Public Const Port As Integer = 8094
+    Public Shared ReadOnly Port As Integer = If(Environment.GetEnvironmentVariable("GARRONEX_WEBTEST_PORT"), "8094")
     Public Shared ReadOnly DbPath As String = If(Environment.GetEnvironmentVariable("GARRONEX_WEBTEST_DB"), "/var/lib/firebird/3.0/data/garronex-webtest.fdb")
-    Public ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "garronex-011-tests-app")
+    Public ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "garronex-011-tests-app-" & Port)
     Public Shared Principal As System.Security.Principal.IPrincipal
 
     Public Sub New()
@@ -162,12 +162,12 @@ Public Class Browser
         Return [Get]("behind/behindlogin.aspx?u=" & Uri.EscapeDataString(login) & "&p=" & Uri.EscapeDataString(password)).Body.Contains("signed in")
     End Function
 
-    ''' <summary>A postback of the page's form: its hidden state fields, then the given fields (name, value, ...).</summary>
+    ''' <summary>A postback of the page's form: its hidden state fields (but those given), then the given fields (name, value, ...).</summary>
     Public Shared Function PostBack(html As String, ParamArray fields As String()) As String
         Dim sb As New StringBuilder()
         For Each m As Match In Regex.Matches(html, "<input[^>]*type=""hidden""[^>]*>")
             Dim name As String = Regex.Match(m.Value, "name=""([^""]*)""").Groups(1).Value
-            If name.StartsWith("__") Then
+            If name.StartsWith("__") AndAlso Array.IndexOf(fields, name) Mod 2 <> 0 Then
                 sb.Append("&" & Uri.EscapeDataString(name) & "=" & Uri.EscapeDataString(System.Net.WebUtility.HtmlDecode(Regex.Match(m.Value, "value=""([^""]*)""").Groups(1).Value)))
             End If
         Next

@@ -1,0 +1,270 @@
+Imports System.Net
+Imports System.Text.RegularExpressions
+Imports GARRATO.GarroNex.BLL
+
+' The jobs of the main web app that work on seeded records, each from a fresh browser.
+<Collection("Web")>
+Public Class WebRecordJobTests
+    Private ReadOnly app As WebApp
+
+    Public Sub New(app As WebApp)
+        Me.app = app
+    End Sub
+
+    Private Shared Function Admin() As Browser
+        Dim b As New Browser()
+        Assert.True(b.SignIn("admin", "admin"))
+        Return b
+    End Function
+
+    Private Function NewClient(name As String) As Client
+        app.UseAdmin()
+        Dim c As Client = Client.NewItem()
+        c.Name = name
+        Return CType(c.Save(), Client)
+    End Function
+
+    <Fact>
+    Public Sub WorkorderNew_FindsTheClient_AndOpensTheNewServiceWorkorder()
+        Dim c = NewClient("Wonew Heating 3141")
+        Dim b = Admin()
+        Dim r = b.Get("workordernew.aspx")
+        Assert.Equal(HttpStatusCode.OK, r.Status)
+        r = b.Send("workordernew.aspx", Browser.PostBack(r.Body, "edSearch", "Wonew Heating 3141", "btnSearch.x", "2", "btnSearch.y", "2"))
+        Dim item As String = Regex.Match(r.Body, "<option value=""([^""]*)""[^>]*>\s*Wonew Heating 3141").Groups(1).Value
+        Assert.NotEqual("", item)
+        r = b.Send("workordernew.aspx", Browser.PostBack(r.Body, "edSearch", "Wonew Heating 3141", "cbClient", item, "btnOK.x", "2", "btnOK.y", "2"))
+        Assert.Equal(HttpStatusCode.Found, r.Status)
+        Assert.Matches("/workorder\.aspx\?id=[0-9a-f-]{36}$", r.Location)
+    End Sub
+
+    <Fact>
+    Public Sub PartInventory_ShowsAPartWithoutStock_ByItsName()
+        app.UseAdmin()
+        Dim p As Part = Part.NewItem()
+        p.PartNumber = "PN-8086"
+        p.Name = "Gasket 8086"
+        p = CType(p.Save(), Part)
+        Dim r = Admin().Get("partinventoryview.aspx?id=" & p.ID.ToString())
+        Assert.Equal(HttpStatusCode.OK, r.Status)
+        Assert.Contains("<h1>PartStockView</h1><table border = ""0"">Gasket 8086<tr>", r.Body)
+    End Sub
+
+    <Fact>
+    Public Sub Rates_ShowsEachRate()
+        app.UseAdmin()
+        Dim rates As Rates = Rates.GetItems(False)
+        Dim rt As Rate = rates.Add()
+        rt.Name = "Shop labour 1618"
+        rt.Charge = 85.5D
+        rates = CType(rates.Save(), Rates)
+        Dim r = Admin().Get("rates.aspx")
+        Assert.Equal(HttpStatusCode.OK, r.Status)
+        Assert.Contains("Shop labour 1618", r.Body)
+        Assert.Contains("85.50", r.Body)
+    End Sub
+
+    <Fact>
+    Public Sub Help_ShowsVersionAndSupportInfo()
+        Dim r = Admin().Get("help.aspx?topic=Client")
+        Assert.Equal(HttpStatusCode.OK, r.Status)
+        Assert.Contains("&nbsp;Version ", r.Body)
+        Assert.Contains("Runtime: ", r.Body)
+    End Sub
+
+    <Fact>
+    Public Sub Signature_IsDrawnFromItsCode()
+        Dim r = Admin().Get("sign.aspx?id=" & Uri.EscapeDataString("{width=300height=100captured=2026:1:2:3:4:5}X10,10 20,20 30,25"))
+        Assert.Equal(HttpStatusCode.OK, r.Status)
+        Assert.Equal("image/png", r.ContentType)
+        Assert.Equal("PNG", r.Body.Substring(1, 3))
+    End Sub
+
+    ' the client's wiki page, its embedded image and its attached file, through the links the page shows
+    <Fact>
+    Public Sub Wiki_ShowsThePage_ItsImageAndAttachedFile()
+        Dim c = NewClient("Wiki Owner 2718")
+        Dim w As WikiPage = WikiPage.GetItem(New TypeAndID(RootObjectTypes.Client, c.ID))
+        Dim img As AyaFile = AyaFile.NewItem()
+        img.RootObjectID = w.ID
+        img.RootObjectType = RootObjectTypes.WikiPage
+        img.FileType = AyaFileType.EmbeddedWikiImage
+        img.Name = "dot.png"
+        Using bmp As New System.Drawing.Bitmap(2, 2), ms As New MemoryStream()
+            bmp.Save(ms, System.Drawing.Imaging.ImageFormat.Png)
+            img.SetContent(ms.ToArray())
+        End Using
+        img = CType(img.Save(), AyaFile)
+        Dim f As AyaFile = AyaFile.NewItem()
+        f.RootObjectID = w.ID
+        f.RootObjectType = RootObjectTypes.WikiPage
+        f.Name = "notes2718.txt"
+        f.SetContent(System.Text.Encoding.UTF8.GetBytes("attached 2718"))
+        f.Save()
+        w.SetContent("Wiki text 2718 [AyaImage:" & img.ID.ToString() & "]")
+        w.Save()
+
+        Dim b = Admin()
+        Dim r = b.Get("wiki.aspx" & TypeAndID.ToAyaURLQueryParameter(RootObjectTypes.Client, c.ID))
+        Assert.Equal(HttpStatusCode.OK, r.Status)
+        Assert.Contains("Wiki text 2718", r.Body)
+        Dim image = b.Get(Regex.Match(r.Body, "<img src=""(AyaImage\.ashx\?id=[^""]+)""").Groups(1).Value)
+        Assert.Equal("image/png", image.ContentType)
+        Dim file = b.Get(System.Net.WebUtility.HtmlDecode(Regex.Match(r.Body, "<a href=""(AyaFileHandler\.ashx\?id=[^""]+)"">notes2718\.txt").Groups(1).Value))
+        Assert.Equal(HttpStatusCode.OK, file.Status)
+        Assert.Equal("attached 2718", file.Body)
+    End Sub
+
+    ' the meter readings page's report menu opens the report viewer over the unit's readings
+    <Fact>
+    Public Sub ReportView_FromTheReportMenu_ShowsTheReadings()
+        app.UseAdmin()
+        Dim c = NewClient("Owner of RV-1729")
+        Dim u As Unit = Unit.NewItem()
+        u.Serial = "RV-1729"
+        u.ClientID = c.ID
+        u = CType(u.Save(), Unit)
+        Dim m As UnitMeterReading = UnitMeterReading.NewItem()
+        m.UnitID = u.ID
+        m.Meter = 8642
+        m.Description = "Oil check 1729"
+        m.MeterDate = DateTime.Now
+        m.Save()
+        Dim layout As New DevExpress.XtraReports.UI.XtraReport()
+        Dim band As New DevExpress.XtraReports.UI.DetailBand()
+        layout.Bands.Add(band)
+        band.Controls.Add(New DevExpress.XtraReports.UI.XRLabel() With {.DataField = "LT_UnitMeterReading_Label_Description"})
+        Dim rpt As Report = Report.NewItem()
+        rpt.Name = "Readings report 1729"
+        rpt.ReportKey = UnitMeterReadingList.ReportKey
+        Using ms As New MemoryStream()
+            layout.SaveLayout(ms)
+            ms.Position = 0
+            rpt.SetReportContent(ms)
+        End Using
+        rpt.Save()
+
+        Dim b = Admin()
+        Dim page As String = "UnitMeterReadings.aspx?id=" & u.ID.ToString()
+        Dim r = b.Get(page)
+        Dim arg As String = Regex.Match(r.Body, "__doPostBack\(&#39;mnu&#39;,&#39;([0-9:]+)&#39;\)"">Readings report 1729").Groups(1).Value
+        Assert.NotEqual("", arg)
+        r = b.Send(page, Browser.PostBack(r.Body, "__EVENTTARGET", "mnu", "__EVENTARGUMENT", arg))
+        Dim viewer As String = Regex.Match(r.Body, "window\.open\(""/([^""]*ReportView\.aspx[^""]*)""").Groups(1).Value
+        Assert.Contains("ReportDataSetKey=", viewer)
+        r = b.Get(viewer)
+        Assert.Equal(HttpStatusCode.OK, r.Status)
+        Assert.Contains("Oil check 1729", r.Body)
+    End Sub
+End Class
+
+' The jobs that a hidden string or a right the database never holds stops: each test asserts what the code does.
+<Collection("Web")>
+Public Class WebStoppedJobTests
+    Private ReadOnly app As WebApp
+
+    Public Sub New(app As WebApp)
+        Me.app = app
+    End Sub
+
+    Private Shared Function Admin() As Browser
+        Dim b As New Browser()
+        Assert.True(b.SignIn("admin", "admin"))
+        Return b
+    End Function
+
+    ' the client, head office, unit model and work order edit pages name their master page by a hidden
+    ' string (A.M.A(52694)); its placeholder names no file, so the host refuses the page
+    <Theory>
+    <InlineData("clientedit.aspx")>
+    <InlineData("headofficeedit.aspx")>
+    <InlineData("unitmodeledit.aspx")>
+    <InlineData("workorderedit.aspx")>
+    Public Sub EditPage_MasterPageNamedByAHiddenString_IsNotFound(page As String)
+        Dim r = Admin().Get(page)
+        Assert.Equal(HttpStatusCode.InternalServerError, r.Status)
+        Assert.Contains("The file &#39;/[52694]&#39; does not exist.", r.Body)
+    End Sub
+
+    ' the unit, loan item and schedule marker edit pages name a blank master page (their markup's strings
+    ' are lost), so their content template is never built and the code meets controls that are not there
+    <Theory>
+    <InlineData("unitedit.aspx")>
+    <InlineData("loanitemedit.aspx")>
+    <InlineData("schedulemarkeredit.aspx")>
+    Public Sub EditPage_WithABlankMasterPage_MeetsNoControls(page As String)
+        Dim r = Admin().Get(page)
+        Assert.Equal(HttpStatusCode.InternalServerError, r.Status)
+        Assert.Contains("System.NullReferenceException", r.Body)
+    End Sub
+
+    ' the project and client notes pages check rights named by hidden strings, which no user holds
+    <Theory>
+    <InlineData("projectedit.aspx")>
+    <InlineData("ClientNotesEdit.aspx")>
+    Public Sub EditPage_RightNamedByAHiddenString_IsDenied(page As String)
+        Assert.Equal(HttpStatusCode.Forbidden, Admin().Get(page).Status)
+    End Sub
+
+    ' the memo page reads the memo's id under a hidden query key (A.M.A(22856)), which no link carries
+    <Fact>
+    Public Sub MemoRead_IdUnderAHiddenQueryKey_IsNotFound()
+        app.UseAdmin()
+        Dim m As Memo = Memo.NewItem()
+        m.ToID = User.CurrentThreadUserID
+        m.Subject = "Memo 6174"
+        m.Message = "text"
+        m = CType(m.Save(), Memo)
+        Dim r = Admin().Get("memoedit.aspx?id=" & m.ID.ToString())
+        Assert.Equal(HttpStatusCode.InternalServerError, r.Status)
+        Assert.Contains("System.NullReferenceException", r.Body)
+    End Sub
+
+    ' the composer opens the recipient chooser over the memo it composes; the chooser's grid names its
+    ' columns by hidden strings, which match no column of the recipients' table
+    <Fact>
+    Public Sub MemoRecipients_ChooserColumnsNamedByHiddenStrings_AreNotFound()
+        Dim b = Admin()
+        Dim r = b.Get("memocomposer.aspx")
+        Assert.Equal(HttpStatusCode.OK, r.Status)
+        Dim chooser As String = Regex.Match(r.Body, "memosend\.aspx\?id=[0-9a-f-]{36}").Value
+        Assert.NotEqual("", chooser)
+        r = b.Get(chooser)
+        Assert.Equal(HttpStatusCode.InternalServerError, r.Status)
+        Assert.Contains("Cannot find column 41180.", r.Body)
+    End Sub
+
+    ' a client account: its work orders check the right "clwoe" that no security group has; its service
+    ' requests page looks its menu items up by values the compiled page holds blank
+    <Fact>
+    Public Sub ClientPortal_ClientAccount_WorkordersDenied_ServiceRequestsMenuBlank()
+        app.UseAdmin()
+        Dim c As Client = Client.NewItem()
+        c.Name = "Portal Client 1123"
+        c = CType(c.Save(), Client)
+        Dim g As SecurityGroup = SecurityGroup.NewItem()
+        g.Name = "Portal group 1123"
+        For Each right As UserRight In g.Rights
+            If right.Right = "Object.ClientServiceRequest" OrElse right.Right = "Object.WorkorderService" Then right.SecurityLevel = SecurityLevelTypes.ReadWrite
+        Next
+        g = CType(g.Save(), SecurityGroup)
+        Dim u As User = User.NewItem()
+        u.FirstName = "Pat"
+        u.LastName = "Portal"
+        u.Initials = "PP"
+        u.UserType = UserTypes.Client
+        u.ClientID = c.ID
+        u.MemberOfGroup = g.ID
+        u.Login = "portal1123"
+        u.Password = "pw1123"
+        u.Save()
+        Dim b As New Browser()
+        Assert.True(b.SignIn("portal1123", "pw1123"))
+        Assert.Equal(HttpStatusCode.Forbidden, b.Get("clientworkorders.aspx").Status)
+        For Each page In {"ClientServiceRequests.aspx", "ClientClientServiceRequests.aspx"}
+            Dim r = b.Get(page)
+            Assert.Equal(HttpStatusCode.InternalServerError, r.Status)
+            Assert.Contains("System.NullReferenceException", r.Body)
+        Next
+    End Sub
+End Class
