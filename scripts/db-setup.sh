@@ -23,6 +23,7 @@ done
 
 REPO="$(cd "$(dirname "${BASH_SOURCE[0]}")/.." && pwd)"
 OUTDIR="${OUTDIR:-$REPO/bin}"
+mkdir -p "$OUTDIR" && OUTDIR=$(cd "$OUTDIR" && pwd)
 SCHEMA="$REPO/008_GARRATOGarroNexBLL/db/schema.sql"
 DB="${GARRONEX_DB:-/var/lib/firebird/3.0/data/garronex.fdb}"
 PWFILE=/etc/firebird/3.0/SYSDBA.password

@@ -14,7 +14,7 @@ Partial Public Class ClientWorkorders
     Protected ReadOnly Property DataSource() As BLL.ClientWorkorderListEx
         Get
             If mDataSource IsNot Nothing Then Return mDataSource
-            mDataSource = DirectCast(Session("A.M.A(34108)"), BLL.ClientWorkorderListEx)
+            mDataSource = DirectCast(Session(A.M.A(34108)), BLL.ClientWorkorderListEx)
 
             'If the cache could not supply the dataset then create it and Set the cache
             If (mDataSource Is Nothing) Then
@@ -41,7 +41,7 @@ Partial Public Class ClientWorkorders
                     End If
 
                     ' A Nothing result is stored as well, and the next read rebuilds it.
-                    Session("A.M.A(34108)") = mDataSource
+                    Session(A.M.A(34108)) = mDataSource
                 Catch ex As System.Security.SecurityException
                     ' Rights failures while fetching the list go to the denied handler and are not
                     ' shown as an error.
@@ -61,7 +61,7 @@ Partial Public Class ClientWorkorders
         ' All three are cleared so the next NeedDataSource fetches again with the current filter
         ' values.
         mDataSource = Nothing
-        Session.Remove("A.M.A(34108)")
+        Session.Remove(A.M.A(34108))
         Grid.DataSource = Nothing
     End Sub
 #End Region
@@ -147,7 +147,7 @@ Partial Public Class ClientWorkorders
                     hl.NavigateUrl = "printitem.aspx?ot=wo&id=" & nWoID.ToString
                     ' Both links use the same target name, so they open in the same named browser
                     ' window.
-                    hl.Target = "A.M.A(12577)"
+                    hl.Target = A.M.A(12577)
                 End If
 
                 If Util.IntegrationData.ClientViewWorkorderWiki Then
@@ -156,7 +156,7 @@ Partial Public Class ClientWorkorders
                         Dim col2 As Telerik.Web.UI.GridColumn = e.Item.OwnerTableView.Columns.FindByUniqueName("wti")
                         Dim hl As WebControls.HyperLink = TryCast(DirectCast(di, Telerik.Web.UI.GridEditableItem)(col2).Controls(0), WebControls.HyperLink)
                         hl.NavigateUrl = "wiki.aspx?" & BLL.TypeAndID.ToAyaURLQueryParameter(BLL.RootObjectTypes.Workorder, nWoID)
-                        hl.Target = "A.M.A(12577)"
+                        hl.Target = A.M.A(12577)
                         hl.ImageUrl = "Images/toolbar/doc.gif"
                         hl.ToolTip = Util.LocaleText("ViewWikiPage")
                     End If
@@ -176,12 +176,12 @@ Partial Public Class ClientWorkorders
         'remove undesired default filter menu options
         Dim gfm As Telerik.Web.UI.GridFilterMenu = Grid.FilterMenu
         ' Options are matched by their menu text, and any that are not found are skipped.
-        RemoveFilterMenuItem(gfm, "A.M.A(34380)")
-        RemoveFilterMenuItem(gfm, "A.M.A(34393)")
-        RemoveFilterMenuItem(gfm, "A.M.A(34412)")
-        RemoveFilterMenuItem(gfm, "A.M.A(34427)")
-        RemoveFilterMenuItem(gfm, "A.M.A(34448)")
-        RemoveFilterMenuItem(gfm, "A.M.A(34463)")
+        RemoveFilterMenuItem(gfm, A.M.A(34380))
+        RemoveFilterMenuItem(gfm, A.M.A(34393))
+        RemoveFilterMenuItem(gfm, A.M.A(34412))
+        RemoveFilterMenuItem(gfm, A.M.A(34427))
+        RemoveFilterMenuItem(gfm, A.M.A(34448))
+        RemoveFilterMenuItem(gfm, A.M.A(34463))
     End Sub
     Private Sub RemoveFilterMenuItem(gfm As Telerik.Web.UI.GridFilterMenu, sItem As String)
         Dim fm As Telerik.Web.UI.RadMenuItem = gfm.Items.FindItemByText(sItem)

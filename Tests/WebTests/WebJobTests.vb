@@ -23,7 +23,7 @@ Public Class WebJobTests
         ' the login page's subscription check (no licence) answers with its message and no form
         Dim r = b.Get("login.aspx")
         Assert.Equal(HttpStatusCode.OK, r.Status)
-        Assert.Contains("A.M.A(36277)", r.Body)
+        Assert.Contains("[36277]", r.Body)
         Assert.DoesNotContain("<form", r.Body)
         ' an anonymous user is sent to the login page from every page
         For Each page In {"dashboard.aspx", "nav.aspx", "maingrid.aspx?l=ClientList", "clientedit.aspx", "schedule.aspx", "memoedit.aspx"}
