@@ -154,12 +154,12 @@ namespace GarroNex.Tests.PTI
             return f.GetType().Name + " " + f.Text + ": " + (t != null ? t.GetValue(f) : string.Join(" ", All(f).Select(c => c.Text)));
         }
 
-        // Runs a command; each modal window that opens goes to answer (false: not handled), then
+        // Runs a command; each modal window that it opens goes to answer (false: not handled), then
         // message boxes are answered OK / Yes and copyable boxes closed; returns what each said.
         static List<string> Dialogs(Action command, Func<Form, bool> answer = null)
         {
             List<string> seen = new List<string>(), problems = new List<string>();
-            HashSet<Form> handled = new HashSet<Form>();
+            HashSet<Form> handled = new HashSet<Form>(Application.OpenForms.Cast<Form>());
             Timer t = new Timer();
             t.Interval = 150;
             t.Tick += (s, e) =>
@@ -202,17 +202,57 @@ namespace GarroNex.Tests.PTI
             catch (TargetInvocationException e) { throw e.InnerException; }
         }
 
-        // The map window (not shown) set to one record type, as its toolbar sets it. Its constructor
-        // stops at the grids' template add row, which the Infragistics replacement doesn't have yet
-        // (RowsCollection.TemplateAddRow is null): the window is made as a plain Form, without it.
-        static Form MapFor(RootObjectTypes type)
+        // Clicks a tool (by key) on a window's toolbars and menus.
+        static void Tool(Form f, string key)
         {
-            Type mt = util.Assembly.GetType("GarroNex.PlugIn.PTI.Map");
-            Assert.IsType<NullReferenceException>(Record.Exception(() => Activator.CreateInstance(mt)).InnerException);
-            Form map = (Form)System.Runtime.Serialization.FormatterServices.GetUninitializedObject(mt);
-            typeof(Form).GetConstructor(Type.EmptyTypes).Invoke(map, null);
-            mt.GetField("mAyaType", BindingFlags.NonPublic | BindingFlags.Instance).SetValue(map, type);
-            return map;
+            IEnumerable<ToolStripItem> Items(ToolStripItemCollection c)
+            {
+                foreach (ToolStripItem i in c)
+                {
+                    yield return i;
+                    ToolStripDropDownItem d = i as ToolStripDropDownItem;
+                    if (d == null) continue;
+                    // A popup menu's tools are laid in when it opens.
+                    d.ShowDropDown();
+                    d.HideDropDown();
+                    foreach (ToolStripItem x in Items(d.DropDownItems)) yield return x;
+                }
+            }
+            All(f).OfType<ToolStrip>().SelectMany(s => Items(s.Items))
+                .First(i => i.Tag is Infragistics.Win.UltraWinToolbars.ToolBase && ((Infragistics.Win.UltraWinToolbars.ToolBase)i.Tag).Key == key).PerformClick();
+        }
+
+        static T Field<T>(object o, string name)
+        {
+            return (T)o.GetType().GetField(name, BindingFlags.NonPublic | BindingFlags.Instance).GetValue(o);
+        }
+
+        // The map window as the main window's map tool opens it (modal); act runs inside it, then
+        // it is closed.
+        static void InMap(Action<Form> act)
+        {
+            Form map = (Form)Activator.CreateInstance(util.Assembly.GetType("GarroNex.PlugIn.PTI.Map"));
+            try
+            {
+                Dialogs(() => map.ShowDialog(), f =>
+                {
+                    if (f != map) return false;
+                    try { act(f); }
+                    finally { f.Close(); }
+                    return true;
+                });
+            }
+            finally { map.Dispose(); }
+        }
+
+        // The main window as the plug-in's menu command opens it; errors its handlers raise are kept.
+        static Form OpenMain(List<Exception> errors)
+        {
+            System.Threading.ThreadExceptionEventHandler h = (s, e) => errors.Add(e.Exception);
+            Application.ThreadException += h;
+            try { Dialogs(() => plugin.CommandSelectedForSingleObject("[20138]", RootObjectTypes.Workorder, null)); }
+            finally { Application.ThreadException -= h; }
+            return Application.OpenForms.Cast<Form>().Single(f => f.GetType().Name == "MainForm");
         }
 
         static Client NewClient(string name)
@@ -264,10 +304,8 @@ namespace GarroNex.Tests.PTI
             Assert.Null(menu);
             Assert.Throws<FormatException>(() => plugin.PluginID);
 
-            // Behind it, the menu command opens the main window (with no maps it would open the map
-            // window first, which can't be made yet, see MapFor: so a client is linked here). Its
-            // load stops at the grid layout: the Infragistics replacement binds a DataSet as its
-            // list of tables, not as the first table with its relations as child bands.
+            // Behind it, the menu command opens the main window (with no maps it would ask for
+            // the first one in the map window first: so a client is linked here).
             ClearPT();
             Row(PTClients, "MC-" + u, "PTI main " + u);
             ArrayList errs = new ArrayList();
@@ -278,25 +316,34 @@ namespace GarroNex.Tests.PTI
             Workorder w = NewWorkorder(c, p.ID, 5m);
             U("PopulateAyaListCache");
             List<Exception> errors = new List<Exception>();
-            System.Threading.ThreadExceptionEventHandler h = (s, e) => errors.Add(e.Exception);
-            Application.ThreadException += h;
-            try { Dialogs(() => plugin.CommandSelectedForSingleObject("[20138]", RootObjectTypes.Workorder, null)); }
-            finally { Application.ThreadException -= h; }
-            Form main = Application.OpenForms.Cast<Form>().Single(f => f.GetType().Name == "MainForm");
+            Form main = OpenMain(errors);
             try
             {
+                Assert.Empty(errors);
                 Assert.Equal("PTI (PT test company", main.Text);
-                Assert.Contains("selectKey", Assert.IsAssignableFrom<ArgumentException>(Assert.Single(errors)).Message);
 
-                // Its list of orders to invoice, built behind the grid: the order in the "ready"
-                // status, under its client, flagged for its unlinked part, which the log holds.
-                Call(main, "LoadData");
-                DataSet rows = (DataSet)main.GetType().GetField("rowsDS", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(main);
+                // Its list of orders to invoice: the order in the "ready" status under its client,
+                // flagged for its unlinked part, which the log holds.
+                DataSet rows = Field<DataSet>(main, "rowsDS");
                 DataRow order = rows.Tables["WorkOrders"].Rows.Find(w.ID);
                 Assert.False((bool)order["selected"]);
                 Assert.Equal(c, (Guid)order.GetParentRow("ClientsWOsRelation")["selectID"]);
-                ArrayList log = (ArrayList)main.GetType().GetField("_BookingMismatches", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(main);
+                Infragistics.Win.UltraWinGrid.UltraGrid grid = Field<Infragistics.Win.UltraWinGrid.UltraGrid>(main, "grid");
+                Assert.True(grid.Visible);
+                Infragistics.Win.UltraWinGrid.UltraGridRow cr = grid.Rows.Cast<Infragistics.Win.UltraWinGrid.UltraGridRow>()
+                    .Single(r => (Guid)r.Cells["selectID"].Value == c);
+                Infragistics.Win.UltraWinGrid.UltraGridRow or = cr.ChildBands[0].Rows.Cast<Infragistics.Win.UltraWinGrid.UltraGridRow>()
+                    .Single(r => (Guid)r.Cells["WOID"].Value == w.ID);
+                Assert.False((bool)or.Cells["selected"].Value);
+                ArrayList log = Field<ArrayList>(main, "_BookingMismatches");
                 Assert.Contains(log.Cast<object>(), m => (Guid)m.GetType().GetProperty("RootObjectID").GetValue(m, null) == p.ID);
+
+                // Its invoice tool with the client selected: the flagged order is left out, no
+                // invoice is made and the list is reloaded with the order still in it.
+                cr.Selected = true;
+                Dialogs(() => Tool(main, "btnCreateInvoices"));
+                Assert.True(string.IsNullOrEmpty(Workorder.GetItem(w.ID).WorkorderService.InvoiceNumber));
+                Assert.NotNull(Field<DataSet>(main, "rowsDS").Tables["WorkOrders"].Rows.Find(w.ID));
             }
             finally { Dialogs(() => main.Close()); main.Dispose(); }
         }
@@ -359,45 +406,80 @@ namespace GarroNex.Tests.PTI
             Assert.Single(errs);
         }
 
+        // Selects the record's row in the map window's program list and hands the selection to the
+        // export that a drop on Peachtree's add row runs (the drop's payload, GridRowMoveData).
+        static void Export(Form map, Guid id)
+        {
+            Infragistics.Win.UltraWinGrid.UltraGrid aya = Field<Infragistics.Win.UltraWinGrid.UltraGrid>(map, "aya");
+            foreach (Infragistics.Win.UltraWinGrid.UltraGridRow r in aya.Rows)
+                r.Selected = (Guid)r.Cells["id"].Value == id;
+            Type data = util.Assembly.GetType("GarroNex.PlugIn.PTI.Map+GridRowMoveData");
+            object rows = Activator.CreateInstance(data, aya, false);
+            Assert.Single(((ICollection)data.GetProperty("Rows").GetValue(rows, null)).Cast<object>());
+            Call(map, "ExportAyaItems", rows);
+            Call(map, "Refresh_Grids");
+        }
+
+        static bool CloseCopyable(Form f) { return f.GetType().Name == "CopyableMessageBox" && Close(f); }
+
         [Fact]
         public void MapExportsClientsVendorsParts()
         {
             ClearPT();
             Client c = NewClient("Export client " + u);
-            Vendor v = Vendor.NewItem(); v.Name = "Export vendor " + u; v = (Vendor)v.Save();
-            ArrayList errs = new ArrayList();
+            Vendor v = Vendor.NewItem(); v.Name = "Export vendor " + u; v.VendorType = VendorTypes.Wholesaler; v = (Vendor)v.Save();
+            Part p = Part.NewItem(); p.PartNumber = "PTX-" + u; p = (Part)p.Save();
+            U("PopulateAyaListCache");
 
-            // The client and vendor are written to the plug-in's import files, which the stand-in
-            // can't read (hidden-string element names); nothing is added or linked.
-            Assert.Contains("Export client " + u, Unreadable(Record.Exception(() => U("ImportAyaClient", c.ID, errs))));
-            Assert.Contains("Export vendor " + u, Unreadable(Record.Exception(() => U("ImportAyaVendor", v.ID, errs))));
+            // In the map window the client, then (under the wholesalers' menu) the vendor are
+            // exported: each is written to the plug-in's import file, which the stand-in can't read
+            // (hidden-string element names), and the window reports it; nothing is added or linked.
+            string client = null, vendor = null;
+            List<string> part = null;
+            InMap(map =>
+            {
+                client = Unreadable(Assert.Single(Dialogs(() => Export(map, c.ID), CloseCopyable)));
+                Dialogs(() => Tool(map, "Wholesalers"));
+                Assert.Equal("Aya Wholesalers To Peachtree Vendors", map.Text);
+                vendor = Unreadable(Assert.Single(Dialogs(() => Export(map, v.ID), CloseCopyable)));
+
+                // Parts are not exported: the window reports it.
+                Dialogs(() => Tool(map, "parts"));
+                part = Dialogs(() => Export(map, p.ID), CloseCopyable);
+            });
+            Assert.Contains("Export client " + u, client);
+            Assert.Contains("Export vendor " + u, vendor);
+            Assert.Contains(part, s => s.Contains("Export error: Map.ExportAyaItems: unsupported object type Part"));
             Assert.Empty(pt.Records(PeachwIEObj.peachwIEObjCustomerList));
             Assert.Empty(pt.Records(PeachwIEObj.peachwIEObjVendorList));
             Assert.False(PTI.Maps.Contains(c.ID));
             Assert.False(PTI.Maps.Contains(v.ID));
-
-            // Parts are not exported: the map window reports it.
-            Form map = MapFor(RootObjectTypes.Part);
-            Assert.Contains(Dialogs(() => Call(map, "ExportAyaItems", new object[] { null }), f => f.GetType().Name == "CopyableMessageBox" && Close(f)),
-                s => s.Contains("Export error: Map.ExportAyaItems: unsupported object type Part"));
-            map.Dispose();
+            Assert.False(PTI.Maps.Contains(p.ID));
         }
 
         [Fact]
         public void MapLinksByName()
         {
-            // The map window's auto link reads the Peachtree rows by plain column names ("name",
-            // "id") that the cache tables don't have (their names are hidden strings): it reports
-            // the error and links nothing.
             ClearPT();
             Client c = NewClient("Link " + u);
-            Row(PTClients, "L-" + u, "Link " + u);
             U("PopulateAyaListCache");
-            Form map = MapFor(RootObjectTypes.Client);
-            Assert.Contains(Dialogs(() => Call(map, "PopulateMapGridData"), f => f.GetType().Name == "CopyableMessageBox" && Close(f)),
-                s => s.Contains("An error occurred: ") && s.Contains("'name'"));
+            List<string> said = null;
+            Exception reload = null;
+            InMap(map =>
+            {
+                // The map window lists the program's clients, this one unlinked.
+                DataTable aya = Field<DataTable>(map, "ayatable");
+                Assert.Contains(aya.Rows.Cast<DataRow>(), r => (Guid)r["id"] == c.ID && !(bool)r["linked"]);
+
+                // Its auto link reads the Peachtree rows by plain column names ("name", "id") that
+                // the cache tables don't have (their names are hidden strings): it reports the
+                // error and links nothing, and the tool's reload of the lists stops at "id".
+                Row(PTClients, "L-" + u, "Link " + u);
+                said = Dialogs(() => reload = Record.Exception(() => Tool(map, "auto_link")), CloseCopyable);
+            });
+            Assert.Contains(said, s => s.Contains("An error occurred: ") && s.Contains("'name'"));
+            Assert.Contains("'id'", Assert.IsAssignableFrom<ArgumentException>(reload).Message);
             Assert.False(PTI.Maps.Contains(c.ID));
-            map.Dispose();
         }
 
         [Fact]
@@ -444,14 +526,33 @@ namespace GarroNex.Tests.PTI
             Assert.False((bool)U("ScanLinksOK", w.ID, mm, new ArrayList()));
             Assert.Equal(new[] { "NotLinkedToPT", "PriceDifferent" }, mm.Cast<object>().Select(m => m.GetType().GetProperty("Reason").GetValue(m, null).ToString()));
 
-            // The log window stops while loading: it adds its button column to band 0 before it binds
-            // the list, and the Infragistics replacement makes bands only on binding (its columns
-            // after that are hidden-string keys the problem list doesn't have).
-            Form log = (Form)Activator.CreateInstance(util.Assembly.GetType("GarroNex.PlugIn.PTI.FixInvoiceProblems"));
-            Set(log, "MisMatches", mm);
-            Set(log, "PartPriceOverrides", new ArrayList());
-            Assert.IsType<ArgumentOutOfRangeException>(Record.Exception(() => Call(log, "FixInvoiceProblems_Load", log, EventArgs.Empty)));
-            log.Dispose();
+            // The main window lists the order, and its log tool opens the problem list. Its load
+            // adds its button column and binds the list; the row handler then stops at the first
+            // column it names by a hidden string (the reason), which the problem list doesn't have.
+            List<Exception> errors = new List<Exception>();
+            Form main = OpenMain(errors);
+            try
+            {
+                Assert.Empty(errors);
+                Assert.Contains(Field<ArrayList>(main, "_BookingMismatches").Cast<object>(),
+                    m => (Guid)m.GetType().GetProperty("RootObjectID").GetValue(m, null) == c.ID);
+                int listed = -1;
+                System.Threading.ThreadExceptionEventHandler h = (s, e) => errors.Add(e.Exception);
+                Application.ThreadException += h;
+                try
+                {
+                    Dialogs(() => Tool(main, "btnShowLog"), f =>
+                    {
+                        if (f.GetType().Name != "FixInvoiceProblems") return false;
+                        listed = Field<Infragistics.Win.UltraWinGrid.UltraGrid>(f, "grid").Rows.Count;
+                        return Close(f);
+                    });
+                }
+                finally { Application.ThreadException -= h; }
+                Assert.Contains("[1033]", Assert.IsAssignableFrom<ArgumentException>(Assert.Single(errors)).Message);
+                Assert.Equal(Field<ArrayList>(main, "_BookingMismatches").Count, listed);
+            }
+            finally { Dialogs(() => main.Close()); main.Dispose(); }
 
             // Its price fix sends the new price in an import file the stand-in can't read; the
             // cached price stays.

@@ -335,7 +335,7 @@ namespace GarroNex.Tests.QBOI
         }
 
         // The link dialog (the main window's map tool), its auto-link of same-named clients.
-        [Fact(Skip = "Map's constructor sets its grids' template add row, which the Infragistics.Win replacement doesn't have yet (RowsCollection.TemplateAddRow is null)")]
+        [Fact]
         public void MapLinksSameNamedClients()
         {
             Customer cu = qb.Add(new Customer { DisplayName = "Mapped " + u });
