@@ -141,7 +141,7 @@ namespace GarroNex
             txtWebAddress = AddText("Client.Label.WebAddress", false);
             cbHeadOffice = AddCombo("Client.Label.HeadOfficeID");
             cbHeadOffice.NeedMoreData += new NeedMoreDataHandler(OnFillHeadOfficeList);
-            cbRegion = AddCombo("Client.Label.RegionID");
+            cbRegion = AddCombo("O.Region");
             cbRegion.NeedMoreData += new NeedMoreDataHandler(OnFillRegionList);
             cbClientGroup = AddCombo("Client.Label.ClientGroupID");
             cbClientGroup.NeedMoreData += new NeedMoreDataHandler(OnFillClientGroupList);

@@ -498,7 +498,7 @@ namespace GarroNex
             Icon = global::GarroNex.Properties.Resources.Contract;
 
             //Right Check
-            if (AyaBizUtils.Right("QUOTE") <= 1)
+            if (AyaBizUtils.Right("Object.Contract") <= 1)
             {
                 System.Windows.Forms.DialogResult result = MessageBox.Show(String.Format(Util._ControlText.GetLocalizedText("sys err - insufficient rights"), Util._ControlText.GetLocalizedText("Rates")));
                 this.Close();
@@ -1008,9 +1008,9 @@ namespace GarroNex
         private void ResetControlsLayoutAndColor()
         {
             //Toolbar Buttons
-            TM.Tools["ContractInfoForm_Toolbars_Dock_Area_Left_Toolbar_Tools_DeleteAndExit"].SharedProps.Visible = (AyaBizUtils.Right("QUOTE") == 4);
+            TM.Tools["ContractInfoForm_Toolbars_Dock_Area_Left_Toolbar_Tools_DeleteAndExit"].SharedProps.Visible = (AyaBizUtils.Right("Object.Contract") == 4);
 
-            bool cpr = (AyaBizUtils.Right("QUOTE") < 3);
+            bool cpr = (AyaBizUtils.Right("Object.Contract") < 3);
 
             TM.Tools["ContractInfoForm_Toolbars_Dock_Area_Left_Toolbar_Tools_SaveAndExit"].SharedProps.Visible = (!cpr);
             TM.Tools["ContractInfoForm_Toolbars_Dock_Area_Left_Toolbar_Tools_SaveOnly"].SharedProps.Visible = (!cpr);

@@ -1109,7 +1109,7 @@ namespace GarroNex
 			this.Icon = global::GarroNex.Properties.Resources.HeadOffice16icon;
 
             //Check to make sure we're allowed to view this record
-            if (AyaBizUtils.Right("HeadOffice.Rights") < 2)
+            if (AyaBizUtils.Right("Object.HeadOffice") < 2)
             {
                 System.Windows.Forms.DialogResult dr = MessageBox.Show(String.Format(Util._ControlText.GetLocalizedText("AccessDeniedMessage"), Util._ControlText.GetLocalizedText("ATtPlanningHeaderOffice Caption")));
                 this.Close();
@@ -1386,7 +1386,7 @@ namespace GarroNex
             bool sB = ebce_gotoaddress.Visible;
             // The third argument makes the address dialog read-only for users below rights level
             // 3.
-            AddressForm af = new AddressForm(sB, false, AyaBizUtils.Right("HeadOffice.Rights") < 3);
+            AddressForm af = new AddressForm(sB, false, AyaBizUtils.Right("Object.HeadOffice") < 3);
             // The visible address box decides which address is edited; the other one is passed
             // along as the copy target.
             if (sB)
@@ -1504,8 +1504,8 @@ namespace GarroNex
         /// </summary>
         void initAuthorization()
         {
-            bool bFullRights = AyaBizUtils.Right("HeadOffice.Rights") == 4;
-            bool bReadOnly = AyaBizUtils.Right("HeadOffice.Rights") < 3;
+            bool bFullRights = AyaBizUtils.Right("Object.HeadOffice") == 4;
+            bool bReadOnly = AyaBizUtils.Right("Object.HeadOffice") < 3;
 
             PrimaryEditorToolbarsManager.Tools["ToolbarButtonDelete"].SharedProps.Visible = bFullRights;
             if (bFullRights)

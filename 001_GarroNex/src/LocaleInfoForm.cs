@@ -238,7 +238,7 @@ namespace GarroNex
 			this.Icon=global::GarroNex.Properties.Resources.Localization16icon;
 			//-----------------------------------------------------------------------------
 			//check access rights
-			if(AyaBizUtils.Right("Object.Localization")<2)
+			if(AyaBizUtils.Right("Object.LocalizedText")<2)
 			{
 				System.Windows.Forms.DialogResult nResult=System.Windows.Forms.MessageBox.Show(String.Format(Util._ControlText.GetLocalizedText("NOT AUTHORIZED FOR XXX CONTACT ADMIN"),Util._ControlText.GetLocalizedText("MODULENAME_LOCALIZATION")));
 				Close();

@@ -41,7 +41,10 @@ namespace GarroNex
             m_LoggingIn = false;
             // Reading Handle creates the window, so it can be brought to the front before it is
             // shown. The return value is ignored.
-            int retVal = SetForegroundWindow(this.Handle);
+            // Off Windows (Mono) there is no User32 to call: the entry point is not found, and the
+            // window comes to the front when shown as a dialog.
+            try { int retVal = SetForegroundWindow(this.Handle); }
+            catch (TypeLoadException) { }
         }
         //------------------------------------------------------------------
         protected override void Dispose(bool disposing)

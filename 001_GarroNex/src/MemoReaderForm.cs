@@ -248,7 +248,7 @@ public class MemoReaderForm : System.Windows.Forms.Form {
 
       // Runs before getMemo, so a user without read rights never marks the memo as read; Close
       // here still lets Closing save the layout.
-      if(AyaBizUtils.Right("bizmemo")<(int)SecurityLevelTypes.ReadOnly){
+      if(AyaBizUtils.Right("Object.Memo")<(int)SecurityLevelTypes.ReadOnly){
         DialogResult t=MessageBox.Show(
           string.Format(Util._ControlText.GetLocalizedText("AccessDenyMsg1"),
           Util._ControlText.GetLocalizedText("TitleMemo")));

@@ -229,7 +229,7 @@ public class PartByWarehouseInventoryForm : System.Windows.Forms.Form
         this.Icon = global::GarroNex.Properties.Resources.Part16icon;
 
         // check user rights.
-        if (AyaBizUtils.Right("iv") < (int)GARRATO.GarroNex.BLL.SecurityLevelTypes.ReadOnly)
+        if (AyaBizUtils.Right("Object.PartByWarehouseInventory") < (int)GARRATO.GarroNex.BLL.SecurityLevelTypes.ReadOnly)
         {
             DialogResult dr = MessageBox.Show(String.Format(Util._ControlText.GetLocalizedText("@9326"),Util._ControlText.GetLocalizedText("@9347")));
             this.Close();
@@ -448,7 +448,7 @@ public class PartByWarehouseInventoryForm : System.Windows.Forms.Form
 
 
         //Filter all out but the fields that the user can edit.
-        if (AyaBizUtils.Right("iv") < (int)GARRATO.GarroNex.BLL.SecurityLevelTypes.ReadWrite)
+        if (AyaBizUtils.Right("Object.PartByWarehouseInventory") < (int)GARRATO.GarroNex.BLL.SecurityLevelTypes.ReadWrite)
             _grid.DisplayLayout.Bands[0].Override.AllowUpdate = DefaultableBoolean.False;
 
 

@@ -1118,7 +1118,7 @@ namespace GarroNex
                 sourceObjectComboBox.Items.Add(new TypeAndID(RootObjectTypes.Global, ScheduleMarker.ScheduleMarkerGlobalSourceID), Util._ControlText.GetLocalizedText("CTGlobal"));
 
                 //Fill with company marker list first
-                GenericNVList gnv = GenericNVList.GetList("CompanyProperty", "Name", "LocalizationID", true, false, true);
+                GenericNVList gnv = GenericNVList.GetList("aRegion", "aID", "aName", true, false, false);
                 for (int i = 0; i < gnv.Count; i++)
                 {
                     // The list keys are GUID strings. A key that cannot be parsed as a GUID throws

@@ -981,7 +981,7 @@ namespace GarroNex
 
 			//this form won't open without this right			
             #region security check for right to view units
-            if (AyaBizUtils.Right("unit") < (int)SecurityLevelTypes.ReadOnly)
+            if (AyaBizUtils.Right("Object.Unit") < (int)SecurityLevelTypes.ReadOnly)
 			{
 				// A user below ReadOnly on units never sees the form, and Load returns before any
 				// binding or idle handler is set up.

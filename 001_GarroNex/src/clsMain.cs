@@ -36,7 +36,10 @@ namespace GarroNex
 		}
 		public class MyApp : WindowsFormsApplicationBase
 		{
-			public MyApp()
+			// The program signs its users in itself (Form1.Login through AyaBizUtils.Login): the
+			// framework's default, Windows authentication, would put the OS account on the thread as
+			// an authenticated principal that Login then takes for a signed-in user of its own.
+			public MyApp() : base(AuthenticationMode.ApplicationDefined)
 			{
 			}
 

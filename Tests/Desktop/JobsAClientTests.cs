@@ -1,0 +1,164 @@
+using System;
+using GARRATO.GarroNex.BLL;
+using GarroNex;
+using Xunit;
+using static GarroNex.Tests.Desktop.JobsBKit;
+
+namespace GarroNex.Tests.Desktop
+{
+    // Clients, head offices, client notes, contracts and the service bank, opened as the program
+    // opens them (Util.EditRecord, or the client editor's buttons): each shows the database's
+    // record, saves what is entered, and a new record without its required field shows the
+    // business layer's broken-rule message.
+    [Collection("Desktop")]
+    public class JobsAClientTests
+    {
+        readonly DesktopFixture fx;
+        public JobsAClientTests(DesktopFixture fx) { this.fx = fx; fx.MainWindow(); }
+
+        [Fact]
+        public void ClientEditorShowsSavesAndNamesMissingName()
+        {
+            Client c = Client.NewItem();
+            c.Name = Name("client");
+            c = (Client)c.Save();
+            string changed = Name("client");
+            int errors = fx.UiErrors.Count;
+            Edit<ClientInfoForm>(fx, RootObjectTypes.Client, c.ID, f =>
+            {
+                Showing(c.Name, C(f, "txtName"));
+                Enter(C(f, "txtName"), "Text", changed);
+                Tool(f, "ToolbarButtonSaveAndExit");
+            });
+            Assert.Equal(changed, Client.GetItem(c.ID).Name);
+            Assert.Equal(errors, fx.UiErrors.Count);
+
+            Edit<ClientInfoForm>(fx, RootObjectTypes.Client, AyaBizUtils.NewObjectGuid, f =>
+                Assert.Equal(RuleMsg("Error.Object.RequiredFieldEmpty,Client.Label.Name"), Error(f, C(f, "txtName"))));
+        }
+
+        [Fact]
+        public void HeadOfficeEditorShowsAndSaves()
+        {
+            HeadOffice h = HeadOffice.NewItem();
+            h.Name = Name("head office");
+            h = (HeadOffice)h.Save();
+            string changed = Name("head office");
+            Edit<HeadOfficeInfoForm>(fx, RootObjectTypes.HeadOffice, h.ID, f =>
+            {
+                Showing(h.Name, C(f, "ebce_name"));
+                Enter(C(f, "ebce_name"), "Text", changed);
+                Tool(f, "ToolbarButtonSaveAndExit");
+            });
+            Assert.Equal(changed, HeadOffice.GetItem(h.ID).Name);
+
+            // The editor binds fields this business object lacks (To, BillNumber, TAR ...): binding
+            // stops at "To", before the broken-rule feedback, so a new head office shows no message.
+            int errors = fx.UiErrors.Count;
+            Edit<HeadOfficeInfoForm>(fx, RootObjectTypes.HeadOffice, AyaBizUtils.NewObjectGuid, f =>
+                Assert.Equal("", Error(f, C(f, "ebce_name"))));
+            Assert.Contains(fx.UiErrors.GetRange(errors, fx.UiErrors.Count - errors), x => x.Message.Contains("'To'"));
+        }
+
+        [Fact]
+        public void ClientNotesShowAndSaveNotes()
+        {
+            Client c = Client.NewItem();
+            c.Name = Name("notes client");
+            c = (Client)c.Save();
+            ClientNotes notes = ClientNotes.GetItems(c.ID);
+            ClientNote n = notes.Add();
+            n.ClientID = c.ID;
+            n.Notes = Name("note");
+            notes.Save();
+            string added = Name("note");
+            int shown = -1;
+            // Opened as the client editor's and the main grid's ClientNotes tool open it.
+            Modal<ClientNotesForm, bool>(fx, () => { ClientNotesForm cn = new ClientNotesForm(); cn.ClientID = c.ID; cn.ShowDialog(); return true; }, f =>
+            {
+                Infragistics.Win.UltraWinGrid.UltraGrid g = DesktopFixture.Field<Infragistics.Win.UltraWinGrid.UltraGrid>(f, "gridNotes");
+                shown = g.Rows.Count;
+                Assert.Equal(n.Notes, g.Rows[0].Cells["Notes"].Value);
+                ClientNote m = DesktopFixture.Field<ClientNotes>(f, "clientNotes").Add();
+                m.ClientID = c.ID;
+                m.Notes = added;
+                f.Close();
+            });
+            Assert.Equal(1, shown);
+            Assert.Equal(2, ClientNotes.GetItems(c.ID).Count);
+        }
+
+        [Fact]
+        public void ContractEditorShowsAndSaves()
+        {
+            Contract k = Contract.NewItem();
+            k.Name = Name("contract");
+            k = (Contract)k.Save();
+            string changed = Name("contract");
+            Edit<ContractInfoForm>(fx, RootObjectTypes.Contract, k.ID, f =>
+            {
+                Showing(k.Name, C(f, "baseName"));
+                Enter(C(f, "baseName"), "Text", changed);
+                Tool(f, "ContractInfoForm_Toolbars_Dock_Area_Left_Toolbar_Tools_SaveAndExit");
+            });
+            Assert.Equal(changed, Contract.GetItem(k.ID).Name);
+        }
+
+        [Fact]
+        public void ServiceBankRefusesAndItsAddRecordSaves()
+        {
+            Client c = Client.NewItem();
+            c.Name = Name("bank client");
+            c.UsesBanking = true;
+            c = (Client)c.Save();
+            // The client editor's service bank button: the list checks a right named by a hidden
+            // string, which no one holds, so it shows its refusal and closes.
+            int dialogs = fx.Dialogs.Count;
+            fx.Ui(() => { ServiceBankForm sb = new ServiceBankForm(); sb.ObjectType = RootObjectTypes.Client; sb.ObjectID = c.ID; sb.ShowDialog(); });
+            Assert.Contains(fx.Dialogs.GetRange(dialogs, fx.Dialogs.Count - dialogs), d => d.Contains(DesktopFixture.Hidden(7897)));
+
+            // From behind the check: the record dialog its New tool opens, set up as that tool does.
+            int errors = fx.UiErrors.Count;
+            Modal<ServiceBankAddRecord, bool>(fx, () =>
+            {
+                ServiceBankAddRecord a = new ServiceBankAddRecord();
+                ServiceBank t = ServiceBank.NewItem();
+                t.AppliesToRootObjectType = RootObjectTypes.Client;
+                t.AppliesToRootObjectID = c.ID;
+                t.SourceRootObjectType = RootObjectTypes.Nothing;
+                t.SourceRootObjectID = Guid.Empty;
+                a.ServiceBankToEdit = t;
+                return a.ShowDialog() == System.Windows.Forms.DialogResult.OK;
+            }, a =>
+            {
+                Enter(C(a, "gzAmount"), "Value", 12.5m);
+                ((System.Windows.Forms.Button)C(a, "btnSave")).PerformClick();
+            });
+            Assert.Contains(fx.UiErrors.GetRange(errors, fx.UiErrors.Count - errors), x => x.Message.Contains("'gzNote'"));
+            // The dialog binds properties the service bank record lacks (gzNote, gzCurrencyAmount ...):
+            // binding stops at the first, so the record saves without what was entered.
+            ServiceBankList l = ServiceBankList.GetList(RootObjectTypes.Client, c.ID, "");
+            Assert.Equal(1, l.Count);
+            Assert.Equal(0m, l[0].LT_ServiceBank_Label_Currency);
+        }
+
+        [Fact]
+        public void ClientServiceRequestEditorShowsAndSaves()
+        {
+            Client c = Client.NewItem();
+            c.Name = Name("request client");
+            c = (Client)c.Save();
+            ClientServiceRequest r = ClientServiceRequest.NewItem(c.ID);
+            r.Title = Name("request");
+            r = (ClientServiceRequest)r.Save();
+            string changed = Name("request");
+            Edit<ClientServiceRequestInfoForm>(fx, RootObjectTypes.ClientServiceRequest, r.ID, f =>
+            {
+                Showing(r.Title, C(f, "uteTitle"));
+                Enter(C(f, "uteTitle"), "Text", changed);
+                Tool(f, "Save_and_Exit");
+            });
+            Assert.Equal(changed, ClientServiceRequest.GetItem(r.ID).Title);
+        }
+    }
+}

@@ -1,0 +1,81 @@
+using System;
+using GARRATO.GarroNex.BLL;
+using GarroNex;
+using Xunit;
+using static GarroNex.Tests.Desktop.JobsBKit;
+
+namespace GarroNex.Tests.Desktop
+{
+    // Schedule markers, the schedule view and the dashboard, reached as the main window reaches them.
+    [Collection("Desktop")]
+    public class JobsAScheduleTests
+    {
+        readonly DesktopFixture fx;
+        public JobsAScheduleTests(DesktopFixture fx) { this.fx = fx; fx.MainWindow(); }
+
+        [Fact]
+        public void ScheduleMarkerEditorShowsAndSaves()
+        {
+            ScheduleMarker m = ScheduleMarker.NewItem();
+            m.Name = Name("marker");
+            m.SourceID = User.AdministratorID;
+            m.StartDate = DateTime.Today.AddHours(9);
+            m.StopDate = DateTime.Today.AddHours(10);
+            m = (ScheduleMarker)m.Save();
+            string changed = Name("marker");
+            Edit<ScheduleMarkerForm>(fx, RootObjectTypes.ScheduleMarker, m.ID, f =>
+            {
+                Showing(m.Name, C(f, "nameTextBox"));
+                Enter(C(f, "nameTextBox"), "Text", changed);
+                Tool(f, "CTSaveExit");
+            });
+            Assert.Equal(changed, ScheduleMarker.GetItem(m.ID).Name);
+
+            // The editor binds IsOutOfOffice, which a schedule marker lacks: binding stops there,
+            // before the broken-rule feedback, so a new marker shows no message.
+            int errors = fx.UiErrors.Count;
+            Edit<ScheduleMarkerForm>(fx, RootObjectTypes.ScheduleMarker, AyaBizUtils.NewObjectGuid, f =>
+                Assert.Equal("", Error(f, C(f, "nameTextBox"))));
+            Assert.Contains(fx.UiErrors.GetRange(errors, fx.UiErrors.Count - errors), x => x.Message.Contains("'IsOutOfOffice'"));
+        }
+
+        [Fact]
+        public void ScheduleViewOpensFromMainWindow()
+        {
+            Form1 main = fx.MainWindow();
+            object view = fx.Ui(() =>
+            {
+                DesktopFixture.Call(main, "SelectServiceNodeToLoad", "glCust", "", false);
+                return main.frmMainSchedule;
+            });
+            Assert.NotNull(view);
+            // Unlicensed: no user is scheduleable, so the view lists no one.
+            Assert.Empty(fx.Ui(() => main.frmMainSchedule.VisibleUsers));
+        }
+
+        [Fact]
+        public void DashboardOpensFromMainWindowAndListsNewRequests()
+        {
+            Client c = Client.NewItem();
+            c.Name = Name("dash client");
+            c = (Client)c.Save();
+            ClientServiceRequest r = ClientServiceRequest.NewItem(c.ID);
+            r.Title = Name("dash request");
+            r.Save();
+            Form1 main = fx.MainWindow();
+            object dash = fx.Ui(() =>
+            {
+                DesktopFixture.Call(main, "SelectServiceNodeToLoad", "glCRM", "", false);
+                return DesktopFixture.Field<DashboardForm>(main, "CurrentDashboardForm");
+            });
+            Assert.NotNull(dash);
+            int rows = fx.Ui(() =>
+            {
+                DashboardForm d = DesktopFixture.Field<DashboardForm>(main, "CurrentDashboardForm");
+                DesktopFixture.Call(d, "btnRefreshDashboard_Click", d, EventArgs.Empty);
+                return DesktopFixture.Field<System.Windows.Forms.DataGridView>(d, "compNewServiceRequestsDataGrid").Rows.Count;
+            });
+            Assert.True(rows > 0);
+        }
+    }
+}
