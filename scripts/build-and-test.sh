@@ -7,10 +7,15 @@ export MONO_IOMAP=all
 dotnet build GarroNex.sln -v q -nologo || exit 1
 runner=$(ls ~/.nuget/packages/xunit.runner.console/*/tools/net48/xunit.console.exe | tail -1)
 total=0; failed=0; skipped=0; rc=0
-for dll in Tests/bin/GarroNex.Tests.dll Tests/WebTests/bin/GarroNex.WebTests.dll; do
+# The desktop start tests run in a process of their own: the program's start installs
+# application-wide handlers that the other suites must not inherit.
+start=GarroNex.Tests.Desktop.StartTests
+for run in "Tests/bin/GarroNex.Tests.dll -noclass $start" "Tests/bin/GarroNex.Tests.dll -class $start" \
+           "Tests/WebTests/bin/GarroNex.WebTests.dll"; do
+  set -- $run; dll=$1; shift
   [ -f "$dll" ] || continue
-  if [ -n "$DISPLAY" ]; then out=$(mono "$runner" "$dll" -noshadow -parallel none 2>&1); r=$?
-  else out=$(xvfb-run -a mono "$runner" "$dll" -noshadow -parallel none 2>&1); r=$?; fi
+  if [ -n "$DISPLAY" ]; then out=$(mono "$runner" "$dll" "$@" -noshadow -parallel none 2>&1); r=$?
+  else out=$(xvfb-run -a mono "$runner" "$dll" "$@" -noshadow -parallel none 2>&1); r=$?; fi
   echo "$out"
   line=$(echo "$out" | grep -E "Total: [0-9]+" | tail -1)
   t=$(echo "$line" | sed -E 's/.*Total: ([0-9]+).*/\1/'); f=$(echo "$line" | sed -E 's/.*Failed: ([0-9]+).*/\1/')
