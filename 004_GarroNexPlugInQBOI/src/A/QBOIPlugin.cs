@@ -10,6 +10,7 @@ using GarroNex.PlugIn;
 using GARRATO.GarroNex.BLL;
 using GarroNex.PlugIn.QBOI;
 using Timestamp = GarroNex.PlugIn.QBOI.Timestamp;
+using CopyableMessageBox = GarroNex.CopyableMessageBox;
 
 namespace A
 {
