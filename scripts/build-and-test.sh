@@ -8,9 +8,10 @@ dotnet build GarroNex.sln -v q -nologo || exit 1
 runner=$(ls ~/.nuget/packages/xunit.runner.console/*/tools/net48/xunit.console.exe | tail -1)
 total=0; failed=0; skipped=0; rc=0
 # The desktop start tests run in a process of their own: the program's start installs
-# application-wide handlers that the other suites must not inherit.
-start=GarroNex.Tests.Desktop.StartTests
-for run in "Tests/bin/GarroNex.Tests.dll -noclass $start" "Tests/bin/GarroNex.Tests.dll -class $start" \
+# application-wide handlers that the other suites must not inherit; the licence check's exit, in another.
+start=GarroNex.Tests.Desktop.StartTests; exit=$start.AdminSignsInAndTheLicenceCheckRefusesWithNoKey
+for run in "Tests/bin/GarroNex.Tests.dll -noclass $start" "Tests/bin/GarroNex.Tests.dll -class $start -nomethod $exit" \
+           "Tests/bin/GarroNex.Tests.dll -method $exit" \
            "Tests/WebTests/bin/GarroNex.WebTests.dll"; do
   set -- $run; dll=$1; shift
   [ -f "$dll" ] || continue

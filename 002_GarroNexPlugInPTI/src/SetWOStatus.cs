@@ -108,7 +108,7 @@ namespace GarroNex.PlugIn.PTI
             this.ultraLabel1.Text = Util.LocaleText.GetLocalizedText("label");
 
             // The status list is fetched on every load.
-            GenericNVList statusList = GenericNVList.GetList("Status", "WONumber", "Name", true, false, false);
+            GenericNVList statusList = GenericNVList.GetList("aWorkorderStatus", "aID", "aName", true, false, false);
 
             if (isPreStatus == true)
             {

@@ -116,7 +116,7 @@ namespace GarroNex.PlugIn.QBI
 		{
 			ultraLabel1.Text = Util.LocaleText.GetLocalizedText("Select a pre-status");
 			GARRATO.GarroNex.BLL.GenericNVList SROStatuses = GARRATO.GarroNex.BLL.GenericNVList.GetList(
-				"WORKORDERSTATUS", "Value", "ID", true, false, false);
+				"aWorkorderStatus", "aID", "aName", true, false, false);
 
 			// The Guid.Empty entry is selected first and stays selected unless a listed status
 			// matches the startup status.

@@ -5,7 +5,7 @@ using System.Windows.Forms;
 namespace GarroNex.PlugIn.QBOI
 {
 	/// <summary>
-	/// Shows one GarroNex object of the map and what it is linked to in QuickBooks; a linked
+	/// Shows one GarroNex object of the map and what it is linked to; a linked
 	/// object can be unlinked by clearing IsLinked and choosing OK.
 	/// </summary>
 	public class AyaMapDetails : System.Windows.Forms.Form
@@ -51,7 +51,7 @@ namespace GarroNex.PlugIn.QBOI
 		}
 
 		public string ObjectDescription { set { lblObject.Text = "GarroNex: " + value; } }
-		public string LinkedToDescription { set { lblLinkedTo.Text = "QuickBooks: " + value; } }
+		public string LinkedToDescription { set { lblLinkedTo.Text = "Linked to: " + value; } }
 
 		/// <summary>Only a link can be removed here; an unlinked object stays unlinked.</summary>
 		public bool IsLinked

@@ -175,35 +175,7 @@ namespace GarroNex.PlugIn.QBOI
                 }));
             // This fetches the work order status name/value pairs. The keys must be GUID strings,
             // because they are parsed by new Guid below.
-            GenericNVList status = GenericNVList.GetList(new string(new char[] {
-                    'P',
-                    'r',
-                    'e',
-                    'f',
-                    'e',
-                    'r',
-                    'e',
-                    'n',
-                    'c',
-                    'e',
-                    's'
-                }), new string(new char[] {
-                    'W',
-                    'o',
-                    'r',
-                    'k',
-                    'O',
-                    'r',
-                    'd',
-                    'e',
-                    'r',
-                    'S',
-                    't',
-                    'a',
-                    't',
-                    'u',
-                    's'
-                }), "NVList : 0", true, false, false);
+            GenericNVList status = GenericNVList.GetList("aWorkorderStatus", "aID", "aName", true, false, false);
             // The placeholder is added first and selected by default, so the dialog always has a
             // selection even if no status matches the preset.
             if (showErrorAsPlugInPre)

@@ -762,6 +762,7 @@ Public Class Util
         Else
             i = Integration.NewItem(WBIIntegrationID)
             i.Name = "WBI"
+            i.AppVersion = Version
             i.Active = True
         End If
         i.AIObject = d.XMLData

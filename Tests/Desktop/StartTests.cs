@@ -33,10 +33,9 @@ namespace GarroNex.Tests.Desktop
             Assert.True(seen.FindIndex(d => d.EndsWith(refused)) < seen.FindLastIndex(d => d.StartsWith(new GarroNex.Login("", "").Text + ":")));
         }
 
-        // Skipped in the suite: the licence check's Application.Exit, run on the start's thread, closes the
-        // forms of every thread and has left the runner without its closing counts. Run it alone with
-        // -method to see the refusal.
-        [Fact(Skip = "Application.Exit of the licence check disturbs the shared UI thread of the run")]
+        // Run in a process of its own (scripts/build-and-test.sh): the licence check's Application.Exit,
+        // run on the start's thread, closes the forms of every thread.
+        [Fact]
         public void AdminSignsInAndTheLicenceCheckRefusesWithNoKey()
         {
             string licence = ": " + DesktopFixture.Hidden(67788) + DesktopFixture.Hidden(68663);

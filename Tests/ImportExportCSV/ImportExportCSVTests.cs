@@ -301,6 +301,35 @@ namespace GarroNex.Tests.ImportExportCSV
             ImportNames("MAIN_WORKORDER_ITEM_TYPES", n => WorkorderItemTypes.GetItems().Cast<WorkorderItemType>().Any(c => c.Name == n));
         }
 
+        // The duplicate-import options are a licensed feature: on an unlicensed database
+        // (PluginAllowed refuses) the menu does not offer them and duplicates are skipped. Behind
+        // that answer, the options command stores the chosen fields in the plug-in's integration
+        // record, and a duplicate client then gets those fields from the file.
+        [Fact]
+        public void DuplicateImportOptions()
+        {
+            Assert.DoesNotContain(plugin.SingleObjectMenuOptions(RootObjectTypes.All, null), m => m.CommandKey == "OPTIONS");
+            Client c = NewClient("Dupe " + u);
+            string f = WriteCsv("dupe.csv", ClientHeader, ClientRow(c.Name, "Capital City", "555-0199", ""));
+            Has(Import("MAIN_CLIENTS", f), "Added 0, updated 0, skipped 1, errors 0");
+
+            Type util = plugin.GetType().Assembly.GetType("GarroNex.PlugIn.ImportExportCSV.Util", true);
+            WithDialogs(() => plugin.CommandSelectedForSingleObject("OPTIONS", RootObjectTypes.All, null), d =>
+            {
+                object o = All(d).OfType<PropertyGrid>().Single().SelectedObject;
+                o.GetType().GetProperty("ClientPhoneNumbers").SetValue(o, true, null);
+                ((Button)All(d).First(x => x.Text == "OK")).PerformClick();
+            });
+            Assert.Contains("<ClientPhoneNumbers>true</ClientPhoneNumbers>", Integration.GetItem((Guid)util.GetField("IntegrationID").GetValue(null)).AIObject.ToString());
+
+            util.GetField("LicensedMode").SetValue(null, true);
+            try { Has(Import("MAIN_CLIENTS", f), "Added 0, updated 1, skipped 0, errors 0"); }
+            finally { util.GetField("LicensedMode").SetValue(null, false); }
+            Client d2 = Client.GetItemNoMRU(c.ID);
+            Assert.Equal("555-0199", d2.Phone1);
+            Assert.Equal("Springfield", d2.MailToAddress.City);
+        }
+
         [Fact]
         public void ExportSelectedClients()
         {

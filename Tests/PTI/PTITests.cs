@@ -55,7 +55,7 @@ namespace GarroNex.Tests.PTI
                 {
                     plugin = (IGarroNexPlugin)Activator.CreateInstance(t);
                     util = t.Assembly.GetType("GarroNex.PlugIn.PTI.Util", true);
-                    Assert.True(plugin.Initialize(new Version(7, 6, 0, 0), AyaBizUtils.LocaleText));
+                    Assert.True(plugin.Initialize(new Version(7, 6, 0, 0), LocalizedTextTable.Load("English")));
                 }
             if (plugin == null) throw new InvalidOperationException("PTI plug-in not found under " + bin);
 
@@ -66,13 +66,33 @@ namespace GarroNex.Tests.PTI
             RefreshAsFarAsItGoes();
             U("PopulateAyaListCache");
             WorkorderStatuses ss = WorkorderStatuses.GetItems();
-            WorkorderStatus pre = ss.Add(); pre.Name = "PTI ready";
-            WorkorderStatus post = ss.Add(); post.Name = "PTI invoiced";
+            WorkorderStatus pre = ss.Add(); pre.Name = "PTI ready"; pre.Active = true;
+            WorkorderStatus post = ss.Add(); post.Name = "PTI invoiced"; post.Active = true;
             ss.Save();
             preStatus = WorkorderStatus.GetIDFromName(pre.Name);
             postStatus = WorkorderStatus.GetIDFromName(post.Name);
-            Set(PDat, "PreWOStatus", preStatus);
-            Set(PDat, "PostWOStatus", postStatus);
+            Set(PDat, "PreWOStatus", AskStatus(preStatus, true));
+            Set(PDat, "PostWOStatus", AskStatus(postStatus, false));
+        }
+
+        // The pre-flight check's status step: the plug-in's work order status dialog as its
+        // ValidateSettings opens it, with the stored status, answered OK; the status it returns.
+        static Guid AskStatus(Guid stored, bool pre)
+        {
+            Type t = util.Assembly.GetType("GarroNex.PlugIn.PTI.SetWOStatus", true);
+            Form f = (Form)Activator.CreateInstance(t);
+            t.GetProperty("SelectedStatus").SetValue(f, stored, null);
+            t.GetProperty("PreStatus").SetValue(f, pre, null);
+            Dialogs(() => f.ShowDialog(), d =>
+            {
+                if (d != f) return false;
+                All(d).OfType<Button>().First(b => b.Text.Replace("&", "") == "OK").PerformClick();
+                return true;
+            });
+            Guid chosen = (Guid)t.GetProperty("SelectedStatus").GetValue(f, null);
+            f.Dispose();
+            Assert.Equal(stored, chosen);
+            return chosen;
         }
 
         // The refresh command until it stops at the same step again (each cache table is made on

@@ -56,8 +56,8 @@ namespace GarroNex.Tests.QBI
             qb.Add("Template", "Name", "Service invoice", "TemplateType", ENTemplateType.ttInvoice);
 
             WorkorderStatuses ss = WorkorderStatuses.GetItems();
-            WorkorderStatus pre = ss.Add(); pre.Name = "QBI ready";
-            WorkorderStatus post = ss.Add(); post.Name = "QBI invoiced";
+            WorkorderStatus pre = ss.Add(); pre.Name = "QBI ready"; pre.Active = true;
+            WorkorderStatus post = ss.Add(); post.Name = "QBI invoiced"; post.Active = true;
             ss.Save();
             preStatus = WorkorderStatus.GetIDFromName(pre.Name);
             postStatus = WorkorderStatus.GetIDFromName(post.Name);
@@ -67,7 +67,7 @@ namespace GarroNex.Tests.QBI
                 {
                     plugin = (IGarroNexPlugin)Activator.CreateInstance(t);
                     util = t.Assembly.GetType("GarroNex.PlugIn.QBI.Util", true);
-                    Assert.True(plugin.Initialize(new Version(7, 6, 0, 0), AyaBizUtils.LocaleText));
+                    Assert.True(plugin.Initialize(new Version(7, 6, 0, 0), LocalizedTextTable.Load("English")));
                 }
             if (plugin == null) throw new InvalidOperationException("QBI plug-in not found under " + bin);
 
@@ -80,8 +80,8 @@ namespace GarroNex.Tests.QBI
             qbi.Name = "QBI test";
             qbi.AppVersion = "7.6";
             object qdat = Activator.CreateInstance(util.Assembly.GetType("GarroNex.PlugIn.QBI.QBIDataEx"));
-            Set(qdat, "PreWOStatus", preStatus);
-            Set(qdat, "PostWOStatus", postStatus);
+            Set(qdat, "PreWOStatus", AskStatus(preStatus, true));
+            Set(qdat, "PostWOStatus", AskStatus(postStatus, false));
             Set(qdat, "TermsDefault", terms);
             Set(qdat, "QBInventoryIncomeAccountReference", income);
             Set(qdat, "QBInventoryCOGSAccountRef", cogs);
@@ -94,6 +94,26 @@ namespace GarroNex.Tests.QBI
             // is kept, so the next refresh fills it.
             firstRefreshError = Assert.ThrowsAny<Exception>(() => Refresh());
             Refresh();
+        }
+
+        // The pre-flight check's status step: the plug-in's work order status dialog as its
+        // ValidateSettings opens it, with the stored status, answered OK; the status it returns.
+        static Guid AskStatus(Guid stored, bool pre)
+        {
+            Type t = util.Assembly.GetType("GarroNex.PlugIn.QBI.SetWOStatus", true);
+            Form f = (Form)Activator.CreateInstance(t);
+            t.GetProperty("SelectedStatus").SetValue(f, stored, null);
+            t.GetProperty("PreStatus").SetValue(f, pre, null);
+            Dialogs(() => f.ShowDialog(), d =>
+            {
+                if (d != f) return false;
+                All(d).OfType<Button>().First(b => b.Text.Replace("&", "") == "OK").PerformClick();
+                return true;
+            });
+            Guid chosen = (Guid)t.GetProperty("SelectedStatus").GetValue(f, null);
+            f.Dispose();
+            Assert.Equal(stored, chosen);
+            return chosen;
         }
 
         static void Set(object o, string name, object value) { o.GetType().GetProperty(name).SetValue(o, value, null); }
@@ -437,15 +457,35 @@ namespace GarroNex.Tests.QBI
             Assert.Equal(inv["RefNumber"].ToString(), f.WorkorderService.InvoiceNumber);
         }
 
-        // A price that differs from the QuickBooks item's: the scan reports it. The fix dialog
-        // can't open (its grid names the mismatch columns by hidden strings); what its price
-        // resolutions run is run: an override lets the order's price stand, "change the QuickBooks
-        // price" sets the item's price.
+        // A price that differs from the QuickBooks item's: the scan reports it. The main window's
+        // fix tool opens the problem list, whose row handler stops at the reason column it names
+        // by a hidden string ([991]) as the list is bound; what its price resolutions run is run
+        // from behind: an override lets the order's price stand, "change the QuickBooks price"
+        // sets the item's price.
         [Fact]
         public void ScanAndFixInvoiceProblems()
         {
             Part p = LinkedPart(10);
             Workorder w = ReadyWorkorder(LinkedClient(), p, 14m);
+            plugin.CommandSelectedForSingleObject("[18463]", RootObjectTypes.Nothing, null);
+            Form main = Application.OpenForms.Cast<Form>().Single(x => x.Name == "MainForm");
+            List<Exception> stops = new List<Exception>();
+            System.Threading.ThreadExceptionEventHandler h = (s, e) => stops.Add(e.Exception);
+            Application.ThreadException += h;
+            try
+            {
+                Exception e = Record.Exception(() => Dialogs(() => All(main).OfType<ToolStrip>().Single().Items.Cast<ToolStripItem>()
+                    .Single(i => i.Text == "Fix invoice problems").PerformClick(), f =>
+                    {
+                        if (f.Name != "FixInvoiceProblems") return false;
+                        f.Close();
+                        return true;
+                    }));
+                if (e != null) stops.Add(e);
+            }
+            finally { Application.ThreadException -= h; main.Close(); }
+            Assert.Contains("[991]", Assert.Single(stops).Message);
+
             ArrayList mis = new ArrayList(), overrides = new ArrayList();
             Assert.False((bool)U("ScanLinksOK", w.ID, mis, overrides));
             object m = mis.Cast<object>().Single();

@@ -66,8 +66,8 @@ namespace GarroNex.Tests.QBOI
             qb.Add(new Intuit.Ipp.Data.TaxCode { Name = "GST", Taxable = true });
 
             WorkorderStatuses ss = WorkorderStatuses.GetItems();
-            WorkorderStatus pre = ss.Add(); pre.Name = "QBOI ready " + realm.Substring(6, 8);
-            WorkorderStatus post = ss.Add(); post.Name = "QBOI invoiced " + realm.Substring(6, 8);
+            WorkorderStatus pre = ss.Add(); pre.Name = "QBOI ready " + realm.Substring(6, 8); pre.Active = true;
+            WorkorderStatus post = ss.Add(); post.Name = "QBOI invoiced " + realm.Substring(6, 8); post.Active = true;
             ss.Save();
             preStatus = WorkorderStatus.GetIDFromName(pre.Name);
             postStatus = WorkorderStatus.GetIDFromName(post.Name);
@@ -87,14 +87,12 @@ namespace GarroNex.Tests.QBOI
             }
             if (plugin == null) throw new InvalidOperationException("QBOI plug-in not found under " + folder);
 
-            // The settings the pre-flight check would ask for: the work order status dialog lists
-            // statuses through GenericNVList.GetList("Preferences", "WorkOrderStatus", "NVList : 0", …),
-            // which the business layer can't read yet, so they are set in the plug-in's data
-            // (QDat) as its dialogs set them.
+            // The settings the pre-flight check would ask for: the work order statuses through the
+            // plug-in's status dialog, the terms in the plug-in's data (QDat) as its dialog sets them.
             U("IntegrationObjectCheck");
             object qdat = UF("QDat");
-            qdat.GetType().GetProperty("PreWOStatus").SetValue(qdat, preStatus, null);
-            qdat.GetType().GetProperty("PostWOStatus").SetValue(qdat, postStatus, null);
+            qdat.GetType().GetProperty("PreWOStatus").SetValue(qdat, AskStatus(preStatus, true), null);
+            qdat.GetType().GetProperty("PostWOStatus").SetValue(qdat, AskStatus(postStatus, false), null);
             qdat.GetType().GetProperty("TermsDefault").SetValue(qdat, Query<Term>("SELECT * FROM Term").Single().Id, null);
             U("SaveQBIData");
 
@@ -103,6 +101,26 @@ namespace GarroNex.Tests.QBOI
             object r = null;
             Dialogs(() => r = U("PreFlightCheck"));
             Assert.Equal("OK", r.ToString());
+        }
+
+        // The pre-flight check's status step: the plug-in's work order status dialog as its
+        // ValidateSettings opens it, with the stored status, answered OK; the status it returns.
+        static Guid AskStatus(Guid stored, bool pre)
+        {
+            Type t = util.Assembly.GetType("GarroNex.PlugIn.QBOI.SetWOStatus", true);
+            Form f = (Form)Activator.CreateInstance(t);
+            t.GetProperty("SelectedStatus").SetValue(f, stored, null);
+            t.GetProperty("PreStatus").SetValue(f, pre, null);
+            Dialogs(() => f.ShowDialog(), d =>
+            {
+                if (d != f) return false;
+                All(d).OfType<Button>().First(b => b.Text.Replace("&", "") == "OK").PerformClick();
+                return true;
+            });
+            Guid chosen = (Guid)t.GetProperty("SelectedStatus").GetValue(f, null);
+            f.Dispose();
+            Assert.Equal(stored, chosen);
+            return chosen;
         }
 
         static List<T> Query<T>(string q) where T : IntuitEntity
@@ -456,6 +474,28 @@ namespace GarroNex.Tests.QBOI
             Assert.Equal("PriceDifferent", field("Reason").ToString());
             Assert.Equal(14m, field("AyaPrice"));
             Assert.Equal(10m, field("QBPrice"));
+
+            // The problem list as the main window's fix tool opens it: as the list is bound, its row
+            // handler stops at the reason column it names by a hidden string ([2370]).
+            Type ft = util.Assembly.GetType("GarroNex.PlugIn.QBOI.FixInvoiceProblems");
+            Form fix = (Form)Activator.CreateInstance(ft);
+            ft.GetProperty("MisMatches").SetValue(fix, mis, null);
+            ft.GetProperty("PartPriceOverrides").SetValue(fix, overrides, null);
+            List<Exception> stops = new List<Exception>();
+            System.Threading.ThreadExceptionEventHandler h = (s, ev) => stops.Add(ev.Exception);
+            Application.ThreadException += h;
+            try
+            {
+                Exception ex = Record.Exception(() => Dialogs(() => fix.ShowDialog(), x =>
+                {
+                    if (x != fix) return false;
+                    x.Close();
+                    return true;
+                }));
+                if (ex != null) stops.Add(ex);
+            }
+            finally { Application.ThreadException -= h; fix.Dispose(); }
+            Assert.Contains("[2370]", Assert.Single(stops).Message);
 
             Form fpd = (Form)Activator.CreateInstance(util.Assembly.GetType("GarroNex.PlugIn.QBOI.FixPriceDifference"));
             fpd.GetType().GetProperty("PriceDescription").SetValue(fpd, field("Name").ToString(), null);

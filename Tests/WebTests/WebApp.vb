@@ -168,11 +168,11 @@ Public Class Browser
         For Each m As Match In Regex.Matches(html, "<input[^>]*type=""hidden""[^>]*>")
             Dim name As String = Regex.Match(m.Value, "name=""([^""]*)""").Groups(1).Value
             If name.StartsWith("__") AndAlso Array.IndexOf(fields, name) Mod 2 <> 0 Then
-                sb.Append("&" & Uri.EscapeDataString(name) & "=" & Uri.EscapeDataString(System.Net.WebUtility.HtmlDecode(Regex.Match(m.Value, "value=""([^""]*)""").Groups(1).Value)))
+                sb.Append("&" & WebUtility.UrlEncode(name) & "=" & WebUtility.UrlEncode(System.Net.WebUtility.HtmlDecode(Regex.Match(m.Value, "value=""([^""]*)""").Groups(1).Value)))
             End If
         Next
         For i As Integer = 0 To fields.Length - 2 Step 2
-            sb.Append("&" & Uri.EscapeDataString(fields(i)) & "=" & Uri.EscapeDataString(fields(i + 1)))
+            sb.Append("&" & WebUtility.UrlEncode(fields(i)) & "=" & WebUtility.UrlEncode(fields(i + 1)))
         Next
         Return sb.ToString().TrimStart("&"c)
     End Function

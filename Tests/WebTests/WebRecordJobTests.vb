@@ -36,6 +36,10 @@ Public Class WebRecordJobTests
         r = b.Send("workordernew.aspx", Browser.PostBack(r.Body, "edSearch", "Wonew Heating 3141", "cbClient", item, "btnOK.x", "2", "btnOK.y", "2"))
         Assert.Equal(HttpStatusCode.Found, r.Status)
         Assert.Matches("/workorder\.aspx\?id=[0-9a-f-]{36}$", r.Location)
+        ' the work order page it opens names its master page by a hidden string, like workorderedit.aspx
+        r = b.Get(r.Location.Substring(r.Location.IndexOf("workorder.aspx")))
+        Assert.Equal(HttpStatusCode.InternalServerError, r.Status)
+        Assert.Contains("The file &#39;/[52694]&#39; does not exist.", r.Body)
     End Sub
 
     <Fact>

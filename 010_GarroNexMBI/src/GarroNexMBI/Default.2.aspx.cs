@@ -29,7 +29,7 @@ namespace GarroNexMBI
                 throw new System.ApplicationException("Unable to create labor");
             wo.Save();
 
-            Response.Redirect("labor.aspx?id=" + labor.ToString());
+            Response.Redirect("labor.aspx?" + Counting.StringTable.GetString(2032) + "=" + labor.ToString());
             return;
         }
         #endregion

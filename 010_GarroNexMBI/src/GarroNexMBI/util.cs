@@ -197,7 +197,7 @@ namespace GarroNexMBI
             sb.Append(" | ");
             MenuItem(sb, current, "memos", "ro.aspx?t=Memo", LocaleText("O.Memo"));
             sb.Append(" | ");
-            MenuItem(sb, current, "newmemo", "memoedit.aspx?id=" + AyaBizUtils.NewObjectGuid.ToString(), LocaleText("UI.Toolbar.New"));
+            MenuItem(sb, current, "newmemo", "memoedit.aspx?" + Counting.StringTable.GetString(2032) + "=" + AyaBizUtils.NewObjectGuid.ToString(), LocaleText("UI.Toolbar.New"));
             return sb.ToString();
         }
 
@@ -266,11 +266,11 @@ namespace GarroNexMBI
                 sb.Append(GetWOItemStatusLink(wi.ID)).Append("<br />");
                 foreach (WorkorderItemLabor l in wi.Labors)
                 {
-                    sb.Append("<a href=\"").Append(BaseURL).Append("labor.aspx?id=").Append(l.ID.ToString()).Append("\">")
+                    sb.Append("<a href=\"").Append(BaseURL).Append("labor.aspx?").Append(Counting.StringTable.GetString(2032)).Append("=").Append(l.ID.ToString()).Append("\">")
                       .Append(HttpUtility.HtmlEncode(LocaleText("O.WorkorderItemLabor") + " " + Convert.ToString(l.ServiceStartDate) + " " + l.ServiceRateQuantity.ToString("g29")))
                       .Append("</a><br />");
                 }
-                sb.Append("<a href=\"").Append(BaseURL).Append("cmd.aspx?cmd=addlabor&amp;id=").Append(wi.ID.ToString()).Append("\">")
+                sb.Append("<a href=\"").Append(BaseURL).Append("cmd.aspx?cmd=").Append(HttpUtility.UrlEncode(Counting.StringTable.GetString(1))).Append("&amp;id=").Append(wi.ID.ToString()).Append("\">")
                   .Append(HttpUtility.HtmlEncode(LocaleText("UI.Toolbar.New") + " " + LocaleText("O.WorkorderItemLabor"))).Append("</a><br />");
             }
             return title;
@@ -315,7 +315,7 @@ namespace GarroNexMBI
             Field(sb, "Memo.Label.FromID", m.From);
             Field(sb, "Memo.Label.Sent", m.Created);
             sb.Append(StringWebify(m.Message)).Append("<br /><hr />");
-            sb.Append("<a href=\"").Append(BaseURL).Append("memoedit.aspx?id=").Append(id.ToString()).Append("\">")
+            sb.Append("<a href=\"").Append(BaseURL).Append("memoedit.aspx?").Append(Counting.StringTable.GetString(2032)).Append("=").Append(id.ToString()).Append("\">")
               .Append(HttpUtility.HtmlEncode(LocaleText("Memo.Label.Command.Reply"))).Append("</a>");
             return m.Subject;
         }
