@@ -127,6 +127,8 @@ Public Class WebAuditJobTests
         m.Message = "please reply"
         m = CType(m.Save(), Memo)
         Dim b = Admin()
+        ' the memo list shows the subject (a bound column with the program's bare format "g")
+        Assert.Contains("Memo 9021", b.Get("maingrid.aspx?l=MemoList").Body)
         Dim r = b.Get("MemoEdit.aspx?id=" & m.ID.ToString())
         Assert.Equal(HttpStatusCode.InternalServerError, r.Status)
         Assert.Contains("System.NullReferenceException", r.Body)

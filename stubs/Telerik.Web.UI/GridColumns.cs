@@ -102,7 +102,9 @@ namespace Telerik.Web.UI
         internal static string Format(object value, string format)
         {
             if (value == null || value is DBNull) return "";
-            if (!string.IsNullOrEmpty(format)) return string.Format(CultureInfo.CurrentCulture, format, value);
+            // the program gives both composite formats ("{0:d}") and bare specifiers ("d", "c3")
+            if (!string.IsNullOrEmpty(format) && format.Contains("{")) return string.Format(CultureInfo.CurrentCulture, format, value);
+            if (!string.IsNullOrEmpty(format) && value is IFormattable f) return f.ToString(format, CultureInfo.CurrentCulture);
             return Convert.ToString(value, CultureInfo.CurrentCulture);
         }
 
