@@ -197,10 +197,10 @@ namespace GarroNex
 			LoadGrid(false);
 
 			// Change the column as fields
-			m_grid.DisplayLayout.Bands[0].Columns["Fields"].Style = ColumnStyle.Button;
-			// Must run after LoadGrid, because the Fields and object columns exist only once the
+			m_grid.DisplayLayout.Bands[0].Columns["LT_ObjectCustomField_Label_ObjectName"].Style = ColumnStyle.Button;
+			// Must run after LoadGrid, because the name and Key columns exist only once the
 			// grid is bound.
-			m_grid.DisplayLayout.Bands[0].Columns["object"].Hidden = true;
+			m_grid.DisplayLayout.Bands[0].Columns["Key"].Hidden = true;
 
 			// Localize
 			Util.LocalizeGrid(m_grid);
@@ -253,7 +253,7 @@ namespace GarroNex
 		private void m_grid_ClickCellButton(object sender, Infragistics.Win.UltraWinGrid.CellEventArgs e)
 		{
 			// Edit clicked
-			string objectName = e.Cell.Row.Cells["object"].Value.ToString();
+			string objectName = e.Cell.Row.Cells["Key"].Value.ToString();
 
 			// Load values
 			ObjectCustomFields objectCustomFields = ObjectCustomFields.GetItems(objectName);

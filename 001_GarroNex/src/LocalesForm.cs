@@ -183,12 +183,12 @@ namespace GarroNex
 			ultraGrid.DisplayLayout.CaptionAppearance.TextHAlign = HAlign.Left;
 			this.ultraGrid.DisplayLayout.Override.HeaderClickAction = HeaderClickAction.SortSingle;
 			Util.Localize(this);
-			// RefreshData must run before the SPECIAL column is styled below, because that column
+			// RefreshData must run before the Locale column is styled below, because that column
 			// exists only once the locale list is bound to the grid.
 			RefreshData(false);
 			//Special button
-            ultraGrid.DisplayLayout.Bands[0].Columns["SPECIAL"].Style = ColumnStyle.Button;
-            ultraGrid.DisplayLayout.Bands[0].Columns["SPECIAL"].Header.Caption = Util._ControlText.GetLocalizedText("Edit");
+            ultraGrid.DisplayLayout.Bands[0].Columns["Locale"].Style = ColumnStyle.Button;
+            ultraGrid.DisplayLayout.Bands[0].Columns["Locale"].Header.Caption = Util._ControlText.GetLocalizedText("Edit");
             ((ToolsCollectionBase)this.toolbarsManager.Tools)["ButtonImport"].SharedProps.Visible = GARRATO.GarroNex.BLL.AyaBizUtils.Right("LOCALE") > 2;
 			Util.GridStyler(this.ultraGrid);
 		}

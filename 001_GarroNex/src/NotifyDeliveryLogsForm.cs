@@ -87,13 +87,13 @@ namespace GarroNex
             ugData.DisplayLayout.CaptionAppearance.TextHAlign = HAlign.Left;
             // The raw type key is hidden; only its localized copy in NDMTYPE_TL is meant to be
             // seen.
-            ugData.DisplayLayout.Bands[0].Columns["NDMTYPE"].Hidden = true;
+            ugData.DisplayLayout.Bands[0].Columns["LT_NotifyDeliveryLog_Label_EventKey"].Hidden = true;
             ugData.DisplayLayout.Bands[0].Columns["NDMTYPE_TL"].Header.Caption = Util._ControlText.GetLocalizedText("PropertyNHotQueMessageType");
             ugData.DisplayLayout.Override.AllowRowFiltering = DefaultableBoolean.True;
-            ugData.DisplayLayout.Bands[0].Columns["DETAIL"].CellMultiLine = DefaultableBoolean.True;
-            ugData.DisplayLayout.Bands[0].Columns["DETAIL"].AutoSizeEdit = DefaultableBoolean.True;   
-            ugData.DisplayLayout.Bands[0].Columns["DETAIL"].VertScrollBar = true;
-            ugData.DisplayLayout.Bands[0].Columns["TDATE"].EditorComponent = gdtpDateEdit;
+            ugData.DisplayLayout.Bands[0].Columns["LT_NotifyDeliveryLog_Label_ErrorMessage"].CellMultiLine = DefaultableBoolean.True;
+            ugData.DisplayLayout.Bands[0].Columns["LT_NotifyDeliveryLog_Label_ErrorMessage"].AutoSizeEdit = DefaultableBoolean.True;   
+            ugData.DisplayLayout.Bands[0].Columns["LT_NotifyDeliveryLog_Label_ErrorMessage"].VertScrollBar = true;
+            ugData.DisplayLayout.Bands[0].Columns["LT_NotifyDeliveryLog_Label_DeliveryDate"].EditorComponent = gdtpDateEdit;
 
             AddUltraGridValueList();
 
@@ -187,9 +187,9 @@ namespace GarroNex
         /// </summary>
         private void InitializeRow(object sender, Infragistics.Win.UltraWinGrid.InitializeRowEventArgs e)
         {
-            // Each row fills the added column by localizing the NDMTYPE cell, which is cast to
+            // Each row fills the added column by localizing the event key cell, which is cast to
             // string. The key stays in its hidden column while users see the translated text.
-            e.Row.Cells["NDMTYPE_TL"].Value = Util._ControlText.GetLocalizedText((string)e.Row.Cells["NDMTYPE"].Value);
+            e.Row.Cells["NDMTYPE_TL"].Value = Util._ControlText.GetLocalizedText((string)e.Row.Cells["LT_NotifyDeliveryLog_Label_EventKey"].Value);
         }//eoe
 
         /// <summary>
@@ -204,11 +204,11 @@ namespace GarroNex
             vlist.ValueListItems.Add(NotifyDeliveryMethods.Memo, Util._ControlText.GetLocalizedText("NotifyQueueQueue"));
             vlist.ValueListItems.Add(NotifyDeliveryMethods.SMS, Util._ControlText.GetLocalizedText("NotifyQueueLarms"));
             vlist.ValueListItems.Add(NotifyDeliveryMethods.SMTP, Util._ControlText.GetLocalizedText("GlobalCommonEmail"));
-            // DELIVERY shows the localized name of each delivery method instead of its stored
+            // The delivery method column shows the localized name of each delivery method instead of its stored
             // value.
-            ugData.DisplayLayout.Bands[0].Columns["DELIVERY"].ValueList = ugData.DisplayLayout.ValueLists["NewStatus"];
-            ugData.DisplayLayout.Bands[0].Columns["DELIVERY"].Style = ColumnStyle.DropDownValidate;
-            ugData.DisplayLayout.Bands[0].Columns["DELIVERY"].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;            
+            ugData.DisplayLayout.Bands[0].Columns["LT_O_NotifySubscriptionDelivery"].ValueList = ugData.DisplayLayout.ValueLists["NewStatus"];
+            ugData.DisplayLayout.Bands[0].Columns["LT_O_NotifySubscriptionDelivery"].Style = ColumnStyle.DropDownValidate;
+            ugData.DisplayLayout.Bands[0].Columns["LT_O_NotifySubscriptionDelivery"].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;            
         }//eoe
 
         Infragistics.Win.UIElement _LastRightSelectedUIElement;
@@ -237,7 +237,7 @@ namespace GarroNex
                     {
                         UtilGridColumnSelector t = new UtilGridColumnSelector();
                         //Ignore the following columns thru adding them to HideColumn Dictionary
-                        t.HideColumns.Add("NDMTYPE", 0);
+                        t.HideColumns.Add("LT_NotifyDeliveryLog_Label_EventKey", 0);
                         t.BandToEdit = band;
                         System.Windows.Forms.DialogResult result = t.ShowDialog(this);
                     }

@@ -801,8 +801,8 @@ namespace GarroNex
             {
                 // Num and Item only bind for events whose time frame the user chooses. Other
                 // events keep whatever the object holds.
-                Util.BindField(_NumFrequency, "Value", _subscriptionToEdit, "Num");
-                Util.BindField(_ComboItem, "Value", _subscriptionToEdit, "Item");
+                Util.BindField(_NumFrequency, "Value", _subscriptionToEdit, "PendingSpan");
+                Util.BindField(_ComboItem, "Value", _subscriptionToEdit, "PendingSpanUnit");
             }
 
             //Status binding only for WO events

@@ -259,7 +259,7 @@ namespace GarroNex
             thegrid.DisplayLayout.Bands[0].Columns[Constants.FIELD_EVENTTYPE].Hidden = true;
             // The date column uses the hidden date picker as its cell editor. The picker itself
             // stays invisible on the form.
-            thegrid.DisplayLayout.Bands[0].Columns["DATETIMEVALUE"].EditorComponent = this.TheDateTime;
+            thegrid.DisplayLayout.Bands[0].Columns["LT_NotifySubscription_Label_Created"].EditorComponent = this.TheDateTime;
             thegrid.DisplayLayout.Bands[0].Columns[Constants.nameVALUE].Header.Caption = Util._ControlText.GetLocalizedText("FORM_NOTIFY_SUBSCRIPTION_VARIABLE_NAME");                                     
             this.thegrid.DisplayLayout.Override.AllowRowFiltering = Infragistics.Win.DefaultableBoolean.False;
             Util.Localize(this);

@@ -1136,10 +1136,10 @@ namespace GarroNex
 			Util.BindField(uteName, "Text",m_SourcePart,"Name");
 			Util.BindField(uteNotes, "Text",m_SourcePart,"Notes");
 			Util.BindField(uteModel, "Text",m_SourcePart,"Model");
-			Util.BindField(uteWholesalerPartNumber, "Text",m_SourcePart,"WholesalerPartNumber");
-			Util.BindField(uteAlternativeWholesalerPartNumber, "Text",m_SourcePart,"AlternativePartNumber");
-			Util.BindField(uteManufacturerPartNumber, "Text",m_SourcePart,"ManufacturerPartNumber");
-			Util.BindField(unedSellPrice, "Value",m_SourcePart,"ItemPriceBilling");
+			Util.BindField(uteWholesalerPartNumber, "Text",m_SourcePart,"WholesalerNumber");
+			Util.BindField(uteAlternativeWholesalerPartNumber, "Text",m_SourcePart,"AlternativeWholesalerNumber");
+			Util.BindField(uteManufacturerPartNumber, "Text",m_SourcePart,"ManufacturerNumber");
+			Util.BindField(unedSellPrice, "Value",m_SourcePart,"Retail");
 			Util.BindField(unedMinimumOrderQuantity, "Value",m_SourcePart,"QuantityMinimum");
 			Util.BindField(gcmbManufacturer, "Value",m_SourcePart,"ManufacturerID");
 			Util.BindField(gcmbAlternativeWholesaler, "Value",m_SourcePart,"AlternativeWholesalerID");
@@ -1148,7 +1148,7 @@ namespace GarroNex
 			Util.BindField(gcmbPartCategory, "Value",m_SourcePart,"PartCategoryID");
 			Util.BindField(gcmbUnitOfMeasure, "Value",m_SourcePart,"UnitOfMeasureID");
 			Util.BindField(ucheActive, "Checked",m_SourcePart,"Active");
-			Util.BindField(utchkSerializedTracking, "Checked",m_SourcePart,"SerializedTracking");
+			Util.BindField(utchkSerializedTracking, "Checked",m_SourcePart,"TrackSerialNumber");
 			// Binds the hidden off-screen checkbox to ModificationVerify so the binding layer
 			// reads that property along with the visible fields; the checkbox sits at a negative X
 			// and is never seen.

@@ -767,12 +767,12 @@ namespace GarroNex
             m_object.GetBrokenRulesCollection().ListChanged += new System.ComponentModel.ListChangedEventHandler(OnBrokenRulesCollectionChanged);
 
             Util.BindField(edName, "Text", m_object, "Name");
-            Util.BindField(ultraTextEditor1, "Text", m_object, "Note");
+            Util.BindField(ultraTextEditor1, "Text", m_object, "Notes");
             Util.BindField(edWeb, "Text", m_object, "Web");
             Util.BindField(edOverseer, "Value", m_object, "ProjectOverseerID");
             Util.BindField(ultraComboEditor, "Value", m_object, "RegionID");
-            Util.BindField(_checkNotifyOnMention, "Checked", m_object, "NotifyOnMention");
-            Util.BindField(edDateEnded, "Value", m_object, "DateEnded");
+            Util.BindField(_checkNotifyOnMention, "Checked", m_object, "Active");
+            Util.BindField(edDateEnded, "Value", m_object, "DateCompleted");
             Util.BindField(edDateStarted, "Value", m_object, "DateStarted");
             Util.BindField(UnusedCheckBox, "Checked", m_object, "NoPurge");
 

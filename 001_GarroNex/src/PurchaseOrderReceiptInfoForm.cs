@@ -699,7 +699,7 @@ namespace GarroNex
       Util.BindField(ultraTextEditorInvoiceNumber, "Text", _PurchaseOrderReceiptToEdit, "InvoiceNumber");
       Util.BindField(ultraTextEditorSupplierName, "Text", _PurchaseOrderReceiptToEdit, "SupplierName");
       Util.BindField(this.ultraGridItems, "DataSource", _PurchaseOrderReceiptToEdit, "Items");
-      Util.BindField(ultraGZDateTimePickerDateReceived, "GZValue", _PurchaseOrderReceiptToEdit, "DateReceived");
+      Util.BindField(ultraGZDateTimePickerDateReceived, "GZValue", _PurchaseOrderReceiptToEdit, "ReceivedDate");
       Util.BindField(checkDispatched, "CheckState", _PurchaseOrderReceiptToEdit, "Dispatched");
       ultraGridItems.EventManager.SetEnabled(Infragistics.Win.UltraWinGrid.GridEventIds.CellClickAction, true);
 

@@ -207,13 +207,13 @@ namespace GarroNex
 
             Util.Localize(this);
             // This must come before the column setup below, because Bands[0] only has the
-            // "AllowDelete" column once a list is bound.
+            // "LT_Region_Label_Name" column once a list is bound.
             RefreshGrid(false);
 
 
 
             //set style of grid
-            ultraGrid.DisplayLayout.Bands[0].Columns["AllowDelete"].Style = Infragistics.Win.UltraWinGrid.ColumnStyle.Button;
+            ultraGrid.DisplayLayout.Bands[0].Columns["LT_Region_Label_Name"].Style = Infragistics.Win.UltraWinGrid.ColumnStyle.Button;
 
             // Cells are read only. The buttons still fire ClickCellButton, and Enter or Space is
             // handled in Grid_KeyUp.

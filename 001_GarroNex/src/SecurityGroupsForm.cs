@@ -200,9 +200,9 @@ namespace GarroNex
             Util.Localize(this);
             RefreshData(false);
 
-            // This runs after data is bound and needs a column keyed "NameValueButton". The cell
+            // This runs after data is bound and needs a column keyed "LT_O_SecurityGroup". The cell
             // button raises ClickCellButton.
-            this.ultraGrid1.DisplayLayout.Bands[0].Columns["NameValueButton"].Style = Infragistics.Win.UltraWinGrid.ColumnStyle.Button;
+            this.ultraGrid1.DisplayLayout.Bands[0].Columns["LT_O_SecurityGroup"].Style = Infragistics.Win.UltraWinGrid.ColumnStyle.Button;
             foreach (Infragistics.Win.UltraWinGrid.UltraGridColumn col in this.ultraGrid1.DisplayLayout.Bands[0].Columns)
             {
                 // With ActivateOnly, cells can take focus for keyboard opening but cannot be

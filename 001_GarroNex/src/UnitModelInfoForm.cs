@@ -723,8 +723,8 @@ namespace GarroNex
 			Util.BindField(chkIsLocked, "Checked", u, "IsLocked");
 			Util.BindField(chkStockLevelOn, "Checked", u, "StockLevelOn");
 			Util.BindField(chkDefaultMarkup, "Checked", u, "DefaultMarkup");
-			Util.BindField(uDttmUnitAvailable, "Value", u, "UnitAvailable");
-			Util.BindField(uDttmUnitDiscontinued, "Value", u, "UnitDiscontinued");
+			Util.BindField(uDttmUnitAvailable, "Value", u, "IntroducedDate");
+			Util.BindField(uDttmUnitDiscontinued, "Value", u, "DiscontinuedDate");
 			// The picoMagic checkbox sits off-screen at x = -336 and is bound to IsDirty, so the
 			// record's dirty state passes through the binding machinery with no visible control.
 			Util.BindField(picoMagic, "Checked", u, "IsDirty");

@@ -17,7 +17,7 @@ namespace GarroNex.Tests.Desktop
         readonly DesktopFixture fx;
         public JobsBRecordTests(DesktopFixture fx) { this.fx = fx; fx.MainWindow(); }
 
-        [Fact(Skip = "Load stops at BindField(Manufacturer): UnitModel lacks 9 members this form binds (Manufacturer, HTMLString, ManufacturerCode, Location, IsLocked, StockLevelOn, DefaultMarkup, UnitAvailable, UnitDiscontinued)")]
+        [Fact(Skip = "Load stops at BindField(Manufacturer): UnitModel lacks 7 members this form binds (Manufacturer, HTMLString, ManufacturerCode, Location, IsLocked, StockLevelOn, DefaultMarkup; another version's fields, no column holds them)")]
         public void UnitModelEditorShowsSavesAndNamesMissingName()
         {
             UnitModel m = UnitModel.NewItem();
@@ -75,7 +75,7 @@ namespace GarroNex.Tests.Desktop
             Assert.Equal("second", LoanItem.GetItem(li.ID).Notes);
         }
 
-        [Fact(Skip = "Load stops at BindField(SerialNumber): Part lacks SerialNumber, Model, WholesalerPartNumber, AlternativePartNumber, ManufacturerPartNumber, ItemPriceBilling, QuantityMinimum, SerializedTracking, ModificationVerify")]
+        [Fact(Skip = "Load stops at BindField(SerialNumber): Part lacks SerialNumber, Model, QuantityMinimum, ModificationVerify (another version's fields, no column holds them)")]
         public void PartEditorShowsAndSaves()
         {
             Part p = Part.NewItem();
@@ -124,7 +124,7 @@ namespace GarroNex.Tests.Desktop
             Assert.Equal(changed, Project.GetItem(p.ID).Name);
         }
 
-        [Fact(Skip = "Load stops at BindField(Note): Project has Notes, and no Web, NotifyOnMention, DateEnded, NoPurge; the broken-rule feedback after it never runs")]
+        [Fact(Skip = "Load stops at BindField(Web): Project has no Web and no NoPurge (no column holds them); the broken-rule feedback after it never runs")]
         public void ProjectEditorNamesMissingName()
         {
             Edit<ProjectInfoForm>(fx, RootObjectTypes.Project, AyaBizUtils.NewObjectGuid, f =>
@@ -152,7 +152,7 @@ namespace GarroNex.Tests.Desktop
             Assert.Equal("second", PurchaseOrder.GetItem(po.ID).Notes);
         }
 
-        [Fact(Skip = "refused: the administrator group of schema.sql holds no Object.PurchaseOrderReceipt right (and the form binds InvoiceNumber, SupplierName, DateReceived, Dispatched, which the receipt lacks)")]
+        [Fact(Skip = "refused: the administrator group of schema.sql holds no Object.PurchaseOrderReceipt right; past it, the form binds InvoiceNumber, SupplierName, Dispatched, which the receipt lacks")]
         public void PurchaseOrderReceiptEditorShowsAndSaves()
         {
             Vendor v = Vendor.NewItem();

@@ -38,7 +38,7 @@ namespace GarroNex.Tests.Desktop
             return DesktopFixture.Field<UltraGrid>(f, grid).Rows.Count;
         }
 
-        [Fact(Skip = "RegionsForm_Load reads grid column AllowDelete, which the region list lacks")]
+        [Fact]
         public void RegionsScreenListsRegions()
         {
             Form f = Navigate("glAcctg", "ExplorerBarItem_0");
@@ -46,13 +46,15 @@ namespace GarroNex.Tests.Desktop
             Assert.True(fx.Ui(() => Rows(f, "ultraGrid")) >= 1);
         }
 
-        [Fact(Skip = "SecurityGroupsForm_Load reads grid column NameValueButton, which the list lacks")]
+        [Fact]
         public void SecurityGroupsScreenListsGroups()
         {
-            Assert.IsType<SecurityGroupsForm>(Navigate("glAcctg", "ExplorerBarItem_5"));
+            Form f = Navigate("glAcctg", "ExplorerBarItem_5");
+            Assert.IsType<SecurityGroupsForm>(f);
+            Assert.Equal(SecurityGroupList.GetList("").Count, fx.Ui(() => Rows(f, "ultraGrid1")));
         }
 
-        [Fact(Skip = "LocalesForm.OnLoad reads grid column SPECIAL, which the locale list lacks")]
+        [Fact]
         public void LocalesScreenListsLocales()
         {
             Form f = Navigate("glAcctg", "ExplorerBarItem_9");
@@ -60,15 +62,23 @@ namespace GarroNex.Tests.Desktop
             Assert.True(fx.Ui(() => Rows(f, "ultraGrid")) >= 1);
         }
 
-        [Fact(Skip = "CustomizableObjectsForm_Load reads grid column Fields, which the list lacks")]
+        [Fact]
         public void CustomFieldsScreenListsObjects()
         {
+            // The list holds each object whose Custom1 label has a text: one is added for this test.
+            LocalizedText t = LocalizedText.NewItem();
+            t.Key = "JBcf" + Guid.NewGuid().ToString("N").Substring(0, 8) + ".Label.Custom1";
+            t.Locale = "English";
+            t.DisplayText = "JB custom";
+            t.Save();
             Form f = Navigate("glAcctg", "ExplorerBarItem_7");
             Assert.IsType<CustomizableObjectsForm>(f);
-            Assert.True(fx.Ui(() => Rows(f, "m_grid")) >= 1);
+            int rows = fx.Ui(() => Rows(f, "m_grid"));
+            Assert.True(rows >= 1);
+            Assert.Equal(CustomizableObjectList.GetList().Count, rows);
         }
 
-        [Fact(Skip = "NotifySubscriptionsForm.OnFormLoad reads grid column DATETIMEVALUE, which the subscription list lacks")]
+        [Fact]
         public void NotifySubscriptionsAndDeliveryLogScreensShow()
         {
             Assert.IsType<NotifySubscriptionsForm>(Navigate("GarroNex_1", "NotifySubscriptions"));
@@ -123,7 +133,7 @@ namespace GarroNex.Tests.Desktop
                 f => Assert.Contains(g.Created, DesktopFixture.DialogText(f)));
         }
 
-        [Fact(Skip = "refused: the administrator group of schema.sql holds no Object.NotifySubscription right; the form also binds Num, Item, Enabled, which the subscription lacks")]
+        [Fact(Skip = "refused: the administrator group of schema.sql holds no Object.NotifySubscription right; past it, the form binds Enabled, which the subscription lacks")]
         public void NotifySubscriptionEditorOpensNew()
         {
             Edit<NotifySubscriptionInfoForm>(fx, RootObjectTypes.NotifySubscription, AyaBizUtils.NewObjectGuid, f => Assert.NotNull(f.NotifySubscriptionToEdit));
