@@ -192,7 +192,7 @@ namespace GarroNex
                 Util.FetchGridLayout(listKey, "", grid);
 
             string reportKey = (string)StaticValue("ReportKey", "");
-            if (AyaBizUtils.Right("Report.Rights") < 2 || reportKey == "")
+            if (AyaBizUtils.Right("Object.Report") < 2 || reportKey == "")
                 toolbarsManager.Tools["PrintButton"].SharedProps.Visible = false;
             else
             {

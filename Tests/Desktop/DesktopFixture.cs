@@ -287,12 +287,21 @@ namespace GarroNex.Tests.Desktop
             return true;
         }
 
+        // Closes the windows the tests left open and ends the UI thread's loop before the run ends,
+        // so that none paints (and reads the database) while the runner shuts down.
         public void Dispose()
         {
             try
             {
-                if (marshal != null)
-                    marshal.BeginInvoke((MethodInvoker)delegate { Application.ExitThread(); });
+                if (marshal != null && uiThread.IsAlive)
+                    marshal.BeginInvoke((MethodInvoker)delegate
+                    {
+                        List<Form> open = new List<Form>();
+                        foreach (Form f in Application.OpenForms) if (!f.InvokeRequired) open.Add(f);
+                        foreach (Form f in open) f.Dispose();
+                        Application.ExitThread();
+                    });
+                uiThread.Join(30000);
             }
             catch { }
         }

@@ -180,24 +180,25 @@ namespace GarroNex.Tests.MBI
         public void DaySchedule_TodayPreviousNext()
         {
             Workorder wo = MbiKit.NewScheduledWorkorder(DateTime.Today.AddHours(1), "Http schedule client");
-            string number = ">" + wo.WorkorderService.ServiceNumber + "<";
+            // the link's text: the number, after the access key "[n]&nbsp;" when the item starts within the hour
+            Regex number = new Regex("(>|&nbsp;)" + wo.WorkorderService.ServiceNumber + "</a>");
             SignInTech();
             MbiKit.SetTechSchedulable(true);
             try
             {
                 string html = Send("schedule.aspx").Body;
                 Assert.Contains(">" + DateTime.Today.ToShortDateString() + "<", html);
-                Assert.Contains(number, html);
+                Assert.Matches(number, html);
                 Assert.Contains("Http schedule client", html);
                 html = Send("schedule.aspx", Postback(html, "btnPrev", "<")).Body;
                 Assert.Contains(">" + DateTime.Today.AddDays(-1).ToShortDateString() + "<", html);
-                Assert.DoesNotContain(number, html);
+                Assert.DoesNotMatch(number, html);
                 html = Send("schedule.aspx", Postback(html, "btnNext", ">")).Body;
                 html = Send("schedule.aspx", Postback(html, "btnNext", ">")).Body;
                 Assert.Contains(">" + DateTime.Today.AddDays(1).ToShortDateString() + "<", html);
                 html = Send("schedule.aspx", Postback(html, "btnToday", Regex.Match(html, "name=\"btnToday\" value=\"([^\"]*)\"").Groups[1].Value)).Body;
                 Assert.Contains(">" + DateTime.Today.ToShortDateString() + "<", html);
-                Assert.Contains(number, html);
+                Assert.Matches(number, html);
             }
             finally { MbiKit.SetTechSchedulable(false); }
         }
