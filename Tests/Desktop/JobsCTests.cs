@@ -1,5 +1,4 @@
 using System;
-using System.Diagnostics;
 using System.IO;
 using System.Linq;
 using System.Reflection;
@@ -15,7 +14,7 @@ using static GarroNex.Tests.Desktop.JobsBKit;
 namespace GarroNex.Tests.Desktop
 {
     // Warehouses, inventory adjustments, users, attached files, the licence view, the check for
-    // updates, the plug-in menu, report printing, the main window's search box and hotkeys, each
+    // updates, the plug-in menu, report printing and the main window's search box, each
     // reached as the program reaches it (Form1's tools and keys, MainGrid, Util.EditRecord), or
     // shown stopping where the program as shipped stops.
     [Collection("Desktop")]
@@ -292,46 +291,6 @@ namespace GarroNex.Tests.Desktop
                 DesktopFixture.Call(main, "OnSearchKeyDown", search, new KeyEventArgs(Keys.Return));
             }));
             Assert.IsType<FormatException>(e.InnerException.InnerException);
-        }
-
-        [Fact]
-        public void NewClientHotkeyOpensTheClientEditor()
-        {
-            // Control+Shift+C typed on the main window (Form1.ProcessCmdKey, Util.HotKeys) opens a
-            // new client's editor. The keys are typed through the X server (xdotool, with the
-            // pointer over the main window), since the hotkeys read the keyboard's modifier state,
-            // and the UI thread's own message loop takes them.
-            bool opened = false, isNew = false, closing = false;
-            int tries = 0;
-            fx.OnDialog = f =>
-            {
-                if (!(f is ClientInfoForm)) return false;
-                if (!opened) isNew = ((ClientInfoForm)f).ClientToEdit.IsNew;
-                opened = true;
-                // closed from a posted call, as JobsBKit.Modal closes its forms
-                if (!closing && f.Visible && !f.IsDisposed)
-                {
-                    closing = true;
-                    f.BeginInvoke((MethodInvoker)delegate
-                    {
-                        try { if (++tries > 8) f.Dispose(); else f.DialogResult = DialogResult.Cancel; }
-                        finally { closing = false; }
-                    });
-                }
-                return true;
-            };
-            fx.DialogAnswer = DialogResult.No;
-            try
-            {
-                System.Drawing.Point c = fx.Ui(() => main.PointToScreen(new System.Drawing.Point(main.ClientSize.Width / 2, main.ClientSize.Height / 2)));
-                Process.Start(new ProcessStartInfo("xdotool", "mousemove " + c.X + " " + c.Y + " sleep 0.3 key --delay 50 ctrl+shift+c") { UseShellExecute = false }).WaitForExit();
-                DateTime until = DateTime.Now.AddSeconds(30);
-                while (DateTime.Now < until && (!opened || fx.Ui(() => Application.OpenForms.Cast<Form>().Any(f => f is ClientInfoForm))))
-                    System.Threading.Thread.Sleep(200);
-            }
-            finally { fx.OnDialog = null; fx.DialogAnswer = DialogResult.Cancel; }
-            Assert.True(opened, "no client editor opened; UI errors: " + NewErrors(0));
-            Assert.True(isNew);
         }
     }
 }

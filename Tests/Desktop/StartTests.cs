@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Diagnostics;
 using System.Linq;
 using System.Windows.Forms;
 using GARRATO.GarroNex.BLL;
@@ -147,6 +148,52 @@ namespace GarroNex.Tests.Desktop
             Assert.Empty(desk.UiErrors);
             Assert.NotNull(opened);
             Assert.Contains(name, opened);
+        }
+
+        [Fact]
+        public void NewClientHotkeyOpensTheClientEditor()
+        {
+            Form1 main = desk.MainWindow();
+            // Control+Shift+C typed on the main window (Form1.ProcessCmdKey, Util.HotKeys) opens a
+            // new client's editor. The keys are typed through the X server (xdotool, with the
+            // pointer over the main window), since the hotkeys read the keyboard's modifier state,
+            // and the UI thread's own message loop takes them.
+            bool opened = false, isNew = false, closing = false;
+            int tries = 0;
+            desk.OnDialog = f =>
+            {
+                if (!(f is ClientInfoForm)) return false;
+                if (!opened) isNew = ((ClientInfoForm)f).ClientToEdit.IsNew;
+                opened = true;
+                // closed from a posted call, as JobsBKit.Modal closes its forms
+                if (!closing && f.Visible && !f.IsDisposed)
+                {
+                    closing = true;
+                    f.BeginInvoke((MethodInvoker)delegate
+                    {
+                        try { if (++tries > 8) f.Dispose(); else f.DialogResult = DialogResult.Cancel; }
+                        finally { closing = false; }
+                    });
+                }
+                return true;
+            };
+            desk.DialogAnswer = DialogResult.No;
+            try
+            {
+                // the main window on top and given the X input focus (windows other tests left may cover it)
+                string window = desk.Ui(() => { main.TopMost = true; main.Activate(); return main.Handle.ToInt64().ToString(); });
+                for (int attempt = 0; attempt < 3 && !opened; attempt++)
+                {
+                    System.Drawing.Point c = desk.Ui(() => main.PointToScreen(new System.Drawing.Point(main.ClientSize.Width / 2, main.ClientSize.Height / 2)));
+                    Process.Start(new ProcessStartInfo("xdotool", "mousemove " + c.X + " " + c.Y + " windowfocus " + window + " sleep 0.3 key --delay 50 ctrl+shift+c") { UseShellExecute = false }).WaitForExit();
+                    DateTime until = DateTime.Now.AddSeconds(10);
+                    while (DateTime.Now < until && (!opened || desk.Ui(() => Application.OpenForms.Cast<Form>().Any(f => f is ClientInfoForm))))
+                        System.Threading.Thread.Sleep(200);
+                }
+            }
+            finally { desk.OnDialog = null; desk.DialogAnswer = DialogResult.Cancel; desk.Ui(() => main.TopMost = false); }
+            Assert.True(opened, "no client editor opened; UI errors: " + string.Join(" | ", desk.UiErrors.Select(x => x.Message)));
+            Assert.True(isNew);
         }
     }
 }
