@@ -116,6 +116,13 @@ End Class
 Public Class Browser
     Public ReadOnly Cookies As New CookieContainer()
 
+    ' A fresh browser signed in as the administrator.
+    Public Shared Function Admin() As Browser
+        Dim b As New Browser()
+        Assert.True(b.SignIn("admin", "admin"))
+        Return b
+    End Function
+
     Public Class Reply
         Public Status As HttpStatusCode
         Public Location As String

@@ -12,12 +12,6 @@ Public Class WebAuditJobTests
         Me.app = app
     End Sub
 
-    Private Shared Function Admin() As Browser
-        Dim b As New Browser()
-        Assert.True(b.SignIn("admin", "admin"))
-        Return b
-    End Function
-
     Private Function NewUnit(serial As String) As Unit
         app.UseAdmin()
         Dim c As Client = Client.NewItem()
@@ -126,7 +120,7 @@ Public Class WebAuditJobTests
         m.Subject = "Memo 9021"
         m.Message = "please reply"
         m = CType(m.Save(), Memo)
-        Dim b = Admin()
+        Dim b = Browser.Admin()
         ' the memo list shows the subject (a bound column with the program's bare format "g")
         Assert.Contains("Memo 9021", b.Get("maingrid.aspx?l=MemoList").Body)
         Dim r = b.Get("MemoEdit.aspx?id=" & m.ID.ToString())
@@ -146,7 +140,7 @@ Public Class WebAuditJobTests
         Dim c As Client = Client.NewItem()
         c.Name = "Filtered Client 6262"
         c.Save()
-        Dim b = Admin()
+        Dim b = Browser.Admin()
         Dim r = b.Get("maingrid.aspx?l=ClientList")
         Assert.Contains("showfiltermenu(event,&#39;LT_O_Client&#39;)", r.Body)
         Dim manager As String = Regex.Match(r.Body, "window\.__rad\['([^']+)'\]=\{ajaxRequest:").Groups(1).Value
@@ -164,7 +158,7 @@ Public Class WebAuditJobTests
     ' carries a value the compiled page holds blank, so no memo is sent
     <Fact>
     Public Sub MemoCompose_KeepsTheText_SendMenuValueBlank_NothingSent()
-        Dim b = Admin()
+        Dim b = Browser.Admin()
         Dim r = b.Get("memocomposer.aspx")
         Assert.Equal(HttpStatusCode.OK, r.Status)
         Dim page As String = Regex.Match(r.Body, "action=""(memocomposer\.aspx[^""]*)""").Groups(1).Value.Replace("&amp;", "&")
@@ -183,7 +177,7 @@ Public Class WebAuditJobTests
     <Fact>
     Public Sub ServiceBankSave_InsertLinkCommandBlank_OpensNoForm()
         Dim u = NewUnit("SB-6060")
-        Dim b = Admin()
+        Dim b = Browser.Admin()
         Dim page As String = "servicebankedit.aspx?FKtype=" & CInt(RootObjectTypes.Unit).ToString() & "&FKID=" & u.ID.ToString()
         Dim r = b.Get(page)
         Assert.Equal(HttpStatusCode.OK, r.Status)
@@ -202,7 +196,7 @@ Public Class WebAuditJobTests
     <Fact>
     Public Sub MeterReadingSave_InsertLinkCarriesAPlaceholderCommand_OpensNoForm()
         Dim u = NewUnit("MR-7070")
-        Dim b = Admin()
+        Dim b = Browser.Admin()
         Dim page As String = "UnitMeterReadings.aspx?id=" & u.ID.ToString()
         Dim r = b.Get(page)
         Assert.Equal(HttpStatusCode.OK, r.Status)
@@ -237,7 +231,7 @@ Public Class WebAuditJobTests
         f.SetContent(png)
         f.Save()
 
-        Dim b = Admin()
+        Dim b = Browser.Admin()
         Dim r = b.Get("wiki.aspx" & TypeAndID.ToAyaURLQueryParameter(RootObjectTypes.Client, c.ID))
         Assert.Equal(HttpStatusCode.OK, r.Status)
         Dim link As String = System.Net.WebUtility.HtmlDecode(Regex.Match(r.Body, "<a href=""(AyaFileHandler\.ashx\?id=[^""]+)"">photo5533\.png").Groups(1).Value)
@@ -254,13 +248,13 @@ Public Class WebAuditJobTests
     ' global settings: the client portal's settings are saved and shown again
     <Fact>
     Public Sub GlobalSettings_SavesThePortalSettings()
-        Dim b = Admin()
+        Dim b = Browser.Admin()
         Dim r = b.Get("GlobalSet.aspx")
         Assert.Equal(HttpStatusCode.OK, r.Status)
         r = b.Send("GlobalSet.aspx", Browser.PostBack(r.Body, "cbrpts", Guid.Empty.ToString(), "edCSRText", "Call us 7788", "ckWoWiki", "on", "btnSave", ""))
         Assert.Equal(HttpStatusCode.OK, r.Status)
         Assert.Contains("UI.Label.Done", r.Body)
-        r = Admin().Get("GlobalSet.aspx")
+        r = Browser.Admin().Get("GlobalSet.aspx")
         Assert.Contains("Call us 7788</textarea>", r.Body)
         Assert.Contains("id=""ckWoWiki"" type=""checkbox"" name=""ckWoWiki"" checked=""checked""", r.Body)
     End Sub

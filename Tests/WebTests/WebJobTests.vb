@@ -11,12 +11,6 @@ Public Class WebJobTests
         Me.app = app
     End Sub
 
-    Private Shared Function Admin() As Browser
-        Dim b As New Browser()
-        Assert.True(b.SignIn("admin", "admin"))
-        Return b
-    End Function
-
     <Fact>
     Public Sub Login_LicenceCheckRefusesTheForm_WrongPasswordRefused_PagesNeedLogin()
         Dim b As New Browser()
@@ -40,14 +34,14 @@ Public Class WebJobTests
 
     <Fact>
     Public Sub Navigation_ShowsTheMenuOfTheSignedInUser()
-        Dim r = Admin().Get("nav.aspx")
+        Dim r = Browser.Admin().Get("nav.aspx")
         Assert.Equal(HttpStatusCode.OK, r.Status)
         Assert.Contains("help.aspx?topic=", r.Body)
     End Sub
 
     <Fact>
     Public Sub Dashboard_Shows()
-        Dim r = Admin().Get("dashboard.aspx")
+        Dim r = Browser.Admin().Get("dashboard.aspx")
         Assert.Equal(HttpStatusCode.OK, r.Status)
         Assert.Contains("<form", r.Body)
         Assert.Contains("__VIEWSTATE", r.Body)
@@ -58,7 +52,7 @@ Public Class WebJobTests
         Dim c As Client = Client.NewItem()
         c.Name = "Gridtest Plumbing 4711"
         c = CType(c.Save(), Client)
-        Dim b = Admin()
+        Dim b = Browser.Admin()
         Dim r = b.Get("maingrid.aspx?l=ClientList")
         Assert.Equal(HttpStatusCode.OK, r.Status)
         Assert.Contains("Gridtest Plumbing 4711", r.Body)
@@ -75,7 +69,7 @@ Public Class WebJobTests
 
     <Fact>
     Public Sub MainGrid_EachRecordType_ShowsItsList()
-        Dim b = Admin()
+        Dim b = Browser.Admin()
         For Each l In {"ClientList", "HeadOfficeList", "ProjectList", "UnitList", "UnitModelList", "LoanItemList", "WorkorderServiceList",
                        "WorkorderQuoteList", "WorkorderPMList", "PartList", "MemoList", "ScheduleMarkerList", "ClientServiceRequestList",
                        "UserList", "VendorList", "ContractList", "PurchaseOrderList", "PartWarehouseInventoryList"}
@@ -87,7 +81,7 @@ Public Class WebJobTests
 
     <Fact>
     Public Sub TimeZoneOffset_SavesTheUsersOffset()
-        Dim b = Admin()
+        Dim b = Browser.Admin()
         Dim r = b.Get("timezoneoffset.aspx")
         Assert.Equal(HttpStatusCode.OK, r.Status)
         Assert.Contains("name=""edTimeZoneOffset""", r.Body)
@@ -99,7 +93,7 @@ Public Class WebJobTests
 
     <Fact>
     Public Sub GlobalSettings_Shows()
-        Dim r = Admin().Get("GlobalSet.aspx")
+        Dim r = Browser.Admin().Get("GlobalSet.aspx")
         Assert.Equal(HttpStatusCode.OK, r.Status)
         Assert.Contains("name=""btnSave""", r.Body)
         Assert.Contains("name=""ckWoWiki""", r.Body)
@@ -107,7 +101,7 @@ Public Class WebJobTests
 
     <Fact>
     Public Sub MemoComposer_Shows()
-        Dim r = Admin().Get("memocomposer.aspx")
+        Dim r = Browser.Admin().Get("memocomposer.aspx")
         Assert.Equal(HttpStatusCode.OK, r.Status)
         Assert.Contains("name=""edSubject""", r.Body)
     End Sub
@@ -115,7 +109,7 @@ Public Class WebJobTests
     ' rule: the client portal's pages are for client and head-office accounts; staff are denied
     <Fact>
     Public Sub ClientPortal_DeniesStaffAccounts()
-        Dim b = Admin()
+        Dim b = Browser.Admin()
         For Each page In {"clientworkorders.aspx", "ClientClientServiceRequests.aspx"}
             Assert.Equal(HttpStatusCode.Forbidden, b.Get(page).Status)
         Next
@@ -124,7 +118,7 @@ Public Class WebJobTests
     ' key, so the page is refused (WebScheduleTests in Tests/ show the views from behind that check)
     <Fact>
     Public Sub Schedule_RefusedByTheScheduleControlsLicenceCheck()
-        Dim r = Admin().Get("schedule.aspx")
+        Dim r = Browser.Admin().Get("schedule.aspx")
         Assert.Equal(HttpStatusCode.InternalServerError, r.Status)
         Assert.Contains("LicenseException", r.Body)
         Assert.Contains("Not Licensed", r.Body)
@@ -143,7 +137,7 @@ Public Class WebJobTests
     <Fact>
     Public Sub MeterReadings_ShowsTheUnitsReadings()
         Dim u = NewUnit("MR-5150")
-        Dim r = Admin().Get("UnitMeterReadings.aspx?id=" & u.ID.ToString())
+        Dim r = Browser.Admin().Get("UnitMeterReadings.aspx?id=" & u.ID.ToString())
         Assert.Equal(HttpStatusCode.OK, r.Status)
         Assert.Contains("MR-5150", r.Body)
         Assert.Contains("rgMasterTable", r.Body)
@@ -152,7 +146,7 @@ Public Class WebJobTests
     <Fact>
     Public Sub ServiceBank_ShowsTheUnitsServiceBank()
         Dim u = NewUnit("SB-2112")
-        Dim r = Admin().Get("servicebankedit.aspx?FKtype=" & CInt(RootObjectTypes.Unit).ToString() & "&FKID=" & u.ID.ToString())
+        Dim r = Browser.Admin().Get("servicebankedit.aspx?FKtype=" & CInt(RootObjectTypes.Unit).ToString() & "&FKID=" & u.ID.ToString())
         Assert.Equal(HttpStatusCode.OK, r.Status)
         Assert.Contains("rgMasterTable", r.Body)
     End Sub

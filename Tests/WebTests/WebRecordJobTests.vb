@@ -11,12 +11,6 @@ Public Class WebRecordJobTests
         Me.app = app
     End Sub
 
-    Private Shared Function Admin() As Browser
-        Dim b As New Browser()
-        Assert.True(b.SignIn("admin", "admin"))
-        Return b
-    End Function
-
     Private Function NewClient(name As String) As Client
         app.UseAdmin()
         Dim c As Client = Client.NewItem()
@@ -27,7 +21,7 @@ Public Class WebRecordJobTests
     <Fact>
     Public Sub WorkorderNew_FindsTheClient_AndOpensTheNewServiceWorkorder()
         Dim c = NewClient("Wonew Heating 3141")
-        Dim b = Admin()
+        Dim b = Browser.Admin()
         Dim r = b.Get("workordernew.aspx")
         Assert.Equal(HttpStatusCode.OK, r.Status)
         r = b.Send("workordernew.aspx", Browser.PostBack(r.Body, "edSearch", "Wonew Heating 3141", "btnSearch.x", "2", "btnSearch.y", "2"))
@@ -49,7 +43,7 @@ Public Class WebRecordJobTests
         p.PartNumber = "PN-8086"
         p.Name = "Gasket 8086"
         p = CType(p.Save(), Part)
-        Dim r = Admin().Get("partinventoryview.aspx?id=" & p.ID.ToString())
+        Dim r = Browser.Admin().Get("partinventoryview.aspx?id=" & p.ID.ToString())
         Assert.Equal(HttpStatusCode.OK, r.Status)
         Assert.Contains("<h1>PartStockView</h1><table border = ""0"">Gasket 8086<tr>", r.Body)
     End Sub
@@ -62,7 +56,7 @@ Public Class WebRecordJobTests
         rt.Name = "Shop labour 1618"
         rt.Charge = 85.5D
         rates = CType(rates.Save(), Rates)
-        Dim r = Admin().Get("rates.aspx")
+        Dim r = Browser.Admin().Get("rates.aspx")
         Assert.Equal(HttpStatusCode.OK, r.Status)
         Assert.Contains("Shop labour 1618", r.Body)
         Assert.Contains("85.50", r.Body)
@@ -70,7 +64,7 @@ Public Class WebRecordJobTests
 
     <Fact>
     Public Sub Help_ShowsVersionAndSupportInfo()
-        Dim r = Admin().Get("help.aspx?topic=Client")
+        Dim r = Browser.Admin().Get("help.aspx?topic=Client")
         Assert.Equal(HttpStatusCode.OK, r.Status)
         Assert.Contains("&nbsp;Version ", r.Body)
         Assert.Contains("Runtime: ", r.Body)
@@ -78,7 +72,7 @@ Public Class WebRecordJobTests
 
     <Fact>
     Public Sub Signature_IsDrawnFromItsCode()
-        Dim r = Admin().Get("sign.aspx?id=" & Uri.EscapeDataString("{width=300height=100captured=2026:1:2:3:4:5}X10,10 20,20 30,25"))
+        Dim r = Browser.Admin().Get("sign.aspx?id=" & Uri.EscapeDataString("{width=300height=100captured=2026:1:2:3:4:5}X10,10 20,20 30,25"))
         Assert.Equal(HttpStatusCode.OK, r.Status)
         Assert.Equal("image/png", r.ContentType)
         Assert.Equal("PNG", r.Body.Substring(1, 3))
@@ -108,7 +102,7 @@ Public Class WebRecordJobTests
         w.SetContent("Wiki text 2718 [AyaImage:" & img.ID.ToString() & "]")
         w.Save()
 
-        Dim b = Admin()
+        Dim b = Browser.Admin()
         Dim r = b.Get("wiki.aspx" & TypeAndID.ToAyaURLQueryParameter(RootObjectTypes.Client, c.ID))
         Assert.Equal(HttpStatusCode.OK, r.Status)
         Assert.Contains("Wiki text 2718", r.Body)
@@ -148,7 +142,7 @@ Public Class WebRecordJobTests
         End Using
         rpt.Save()
 
-        Dim b = Admin()
+        Dim b = Browser.Admin()
         Dim page As String = "UnitMeterReadings.aspx?id=" & u.ID.ToString()
         Dim r = b.Get(page)
         Dim arg As String = Regex.Match(r.Body, "__doPostBack\(&#39;mnu&#39;,&#39;([0-9:]+)&#39;\)"">Readings report 1729").Groups(1).Value
@@ -171,12 +165,6 @@ Public Class WebStoppedJobTests
         Me.app = app
     End Sub
 
-    Private Shared Function Admin() As Browser
-        Dim b As New Browser()
-        Assert.True(b.SignIn("admin", "admin"))
-        Return b
-    End Function
-
     ' the client, head office, unit model and work order edit pages name their master page by a hidden
     ' string (A.M.A(52694)); its placeholder names no file, so the host refuses the page
     <Theory>
@@ -185,7 +173,7 @@ Public Class WebStoppedJobTests
     <InlineData("unitmodeledit.aspx")>
     <InlineData("workorderedit.aspx")>
     Public Sub EditPage_MasterPageNamedByAHiddenString_IsNotFound(page As String)
-        Dim r = Admin().Get(page)
+        Dim r = Browser.Admin().Get(page)
         Assert.Equal(HttpStatusCode.InternalServerError, r.Status)
         Assert.Contains("The file &#39;/[52694]&#39; does not exist.", r.Body)
     End Sub
@@ -197,7 +185,7 @@ Public Class WebStoppedJobTests
     <InlineData("loanitemedit.aspx")>
     <InlineData("schedulemarkeredit.aspx")>
     Public Sub EditPage_WithABlankMasterPage_MeetsNoControls(page As String)
-        Dim r = Admin().Get(page)
+        Dim r = Browser.Admin().Get(page)
         Assert.Equal(HttpStatusCode.InternalServerError, r.Status)
         Assert.Contains("System.NullReferenceException", r.Body)
     End Sub
@@ -207,7 +195,7 @@ Public Class WebStoppedJobTests
     <InlineData("projectedit.aspx")>
     <InlineData("ClientNotesEdit.aspx")>
     Public Sub EditPage_RightNamedByAHiddenString_IsDenied(page As String)
-        Assert.Equal(HttpStatusCode.Forbidden, Admin().Get(page).Status)
+        Assert.Equal(HttpStatusCode.Forbidden, Browser.Admin().Get(page).Status)
     End Sub
 
     ' the memo page reads the memo's id under a hidden query key (A.M.A(22856)), which no link carries
@@ -219,7 +207,7 @@ Public Class WebStoppedJobTests
         m.Subject = "Memo 6174"
         m.Message = "text"
         m = CType(m.Save(), Memo)
-        Dim r = Admin().Get("memoedit.aspx?id=" & m.ID.ToString())
+        Dim r = Browser.Admin().Get("memoedit.aspx?id=" & m.ID.ToString())
         Assert.Equal(HttpStatusCode.InternalServerError, r.Status)
         Assert.Contains("System.NullReferenceException", r.Body)
     End Sub
@@ -228,7 +216,7 @@ Public Class WebStoppedJobTests
     ' columns by hidden strings, which match no column of the recipients' table
     <Fact>
     Public Sub MemoRecipients_ChooserColumnsNamedByHiddenStrings_AreNotFound()
-        Dim b = Admin()
+        Dim b = Browser.Admin()
         Dim r = b.Get("memocomposer.aspx")
         Assert.Equal(HttpStatusCode.OK, r.Status)
         Dim chooser As String = Regex.Match(r.Body, "memosend\.aspx\?id=[0-9a-f-]{36}").Value
