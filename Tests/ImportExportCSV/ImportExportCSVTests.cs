@@ -8,6 +8,7 @@ using System.Windows.Forms;
 using GarroNex.PlugIn;
 using GARRATO.GarroNex.BLL;
 using Xunit;
+using static GarroNex.Tests.PluginDialogs;
 
 namespace GarroNex.Tests.ImportExportCSV
 {
@@ -57,15 +58,6 @@ namespace GarroNex.Tests.ImportExportCSV
             string f = Path.Combine(dir, name);
             File.WriteAllText(f, string.Join("\r\n", lines) + "\r\n");
             return f;
-        }
-
-        static IEnumerable<Control> All(Control c)
-        {
-            foreach (Control k in c.Controls)
-            {
-                yield return k;
-                foreach (Control x in All(k)) yield return x;
-            }
         }
 
         // Runs a host command; each dialog that opens is handed to the next step (a dialog left

@@ -12,6 +12,7 @@ using GarroNex.PlugIn;
 using GARRATO.GarroNex.BLL;
 using PeachtreeAccounting;
 using Xunit;
+using static GarroNex.Tests.PluginDialogs;
 
 namespace GarroNex.Tests.PTI
 {
@@ -71,28 +72,8 @@ namespace GarroNex.Tests.PTI
             ss.Save();
             preStatus = WorkorderStatus.GetIDFromName(pre.Name);
             postStatus = WorkorderStatus.GetIDFromName(post.Name);
-            Set(PDat, "PreWOStatus", AskStatus(preStatus, true));
-            Set(PDat, "PostWOStatus", AskStatus(postStatus, false));
-        }
-
-        // The pre-flight check's status step: the plug-in's work order status dialog as its
-        // ValidateSettings opens it, with the stored status, answered OK; the status it returns.
-        static Guid AskStatus(Guid stored, bool pre)
-        {
-            Type t = util.Assembly.GetType("GarroNex.PlugIn.PTI.SetWOStatus", true);
-            Form f = (Form)Activator.CreateInstance(t);
-            t.GetProperty("SelectedStatus").SetValue(f, stored, null);
-            t.GetProperty("PreStatus").SetValue(f, pre, null);
-            Dialogs(() => f.ShowDialog(), d =>
-            {
-                if (d != f) return false;
-                All(d).OfType<Button>().First(b => b.Text.Replace("&", "") == "OK").PerformClick();
-                return true;
-            });
-            Guid chosen = (Guid)t.GetProperty("SelectedStatus").GetValue(f, null);
-            f.Dispose();
-            Assert.Equal(stored, chosen);
-            return chosen;
+            Set(PDat, "PreWOStatus", AskStatus(util.Assembly.GetType("GarroNex.PlugIn.PTI.SetWOStatus", true), preStatus, true));
+            Set(PDat, "PostWOStatus", AskStatus(util.Assembly.GetType("GarroNex.PlugIn.PTI.SetWOStatus", true), postStatus, false));
         }
 
         // The refresh command until it stops at the same step again (each cache table is made on
@@ -157,15 +138,6 @@ namespace GarroNex.Tests.PTI
         }
 
         static void ClearPT() { foreach (DataTable t in new[] { PTClients, PTVendors, PTItems }) t.Clear(); }
-
-        static IEnumerable<Control> All(Control c)
-        {
-            foreach (Control k in c.Controls)
-            {
-                yield return k;
-                foreach (Control x in All(k)) yield return x;
-            }
-        }
 
         static string Message(Form f)
         {

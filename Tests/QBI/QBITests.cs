@@ -10,6 +10,7 @@ using GarroNex.PlugIn;
 using GARRATO.GarroNex.BLL;
 using Interop.QBFC7;
 using Xunit;
+using static GarroNex.Tests.PluginDialogs;
 
 namespace GarroNex.Tests.QBI
 {
@@ -80,8 +81,8 @@ namespace GarroNex.Tests.QBI
             qbi.Name = "QBI test";
             qbi.AppVersion = "7.6";
             object qdat = Activator.CreateInstance(util.Assembly.GetType("GarroNex.PlugIn.QBI.QBIDataEx"));
-            Set(qdat, "PreWOStatus", AskStatus(preStatus, true));
-            Set(qdat, "PostWOStatus", AskStatus(postStatus, false));
+            Set(qdat, "PreWOStatus", AskStatus(util.Assembly.GetType("GarroNex.PlugIn.QBI.SetWOStatus", true), preStatus, true));
+            Set(qdat, "PostWOStatus", AskStatus(util.Assembly.GetType("GarroNex.PlugIn.QBI.SetWOStatus", true), postStatus, false));
             Set(qdat, "TermsDefault", terms);
             Set(qdat, "QBInventoryIncomeAccountReference", income);
             Set(qdat, "QBInventoryCOGSAccountRef", cogs);
@@ -94,26 +95,6 @@ namespace GarroNex.Tests.QBI
             // is kept, so the next refresh fills it.
             firstRefreshError = Assert.ThrowsAny<Exception>(() => Refresh());
             Refresh();
-        }
-
-        // The pre-flight check's status step: the plug-in's work order status dialog as its
-        // ValidateSettings opens it, with the stored status, answered OK; the status it returns.
-        static Guid AskStatus(Guid stored, bool pre)
-        {
-            Type t = util.Assembly.GetType("GarroNex.PlugIn.QBI.SetWOStatus", true);
-            Form f = (Form)Activator.CreateInstance(t);
-            t.GetProperty("SelectedStatus").SetValue(f, stored, null);
-            t.GetProperty("PreStatus").SetValue(f, pre, null);
-            Dialogs(() => f.ShowDialog(), d =>
-            {
-                if (d != f) return false;
-                All(d).OfType<Button>().First(b => b.Text.Replace("&", "") == "OK").PerformClick();
-                return true;
-            });
-            Guid chosen = (Guid)t.GetProperty("SelectedStatus").GetValue(f, null);
-            f.Dispose();
-            Assert.Equal(stored, chosen);
-            return chosen;
         }
 
         static void Set(object o, string name, object value) { o.GetType().GetProperty(name).SetValue(o, value, null); }
@@ -137,64 +118,6 @@ namespace GarroNex.Tests.QBI
         static Integration QBI { get { return (Integration)UF("QBI"); } }
         static object QDat { get { return UF("QDat"); } }
         static bool IsLinked(Guid id) { return (bool)U("IsLinked", id); }
-
-        static IEnumerable<Control> All(Control c)
-        {
-            foreach (Control k in c.Controls)
-            {
-                yield return k;
-                foreach (Control x in All(k)) yield return x;
-            }
-        }
-
-        static string Message(Form f)
-        {
-            FieldInfo t = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance);
-            return f.Text + ": " + (t != null ? t.GetValue(f) : string.Join(" ", All(f).Select(c => c.Text)));
-        }
-
-        static bool Press(Form f, string caption)
-        {
-            Button b = All(f).OfType<Button>().FirstOrDefault(x => x.Text.Replace("&", "") == caption);
-            if (b == null) return false;
-            b.PerformClick();
-            return true;
-        }
-
-        static bool Ok(Form f) { return Press(f, "OK") || Press(f, "Yes"); }
-
-        // Runs a command; each modal window that opens goes to answer (false: not handled), then
-        // message boxes are answered OK / Yes; returns what each window said.
-        static List<string> Dialogs(Action command, Func<Form, bool> answer = null)
-        {
-            List<string> seen = new List<string>(), problems = new List<string>();
-            HashSet<Form> handled = new HashSet<Form>();
-            Timer t = new Timer();
-            t.Interval = 150;
-            t.Tick += (s, e) =>
-            {
-                Form f = Application.OpenForms.Cast<Form>().LastOrDefault(x => x.Visible && x.Modal && !handled.Contains(x));
-                if (f == null) return;
-                t.Stop();
-                handled.Add(f);
-                try
-                {
-                    seen.Add(f.Name + " " + Message(f));
-                    if (!((answer != null && answer(f)) || (f.GetType().Name.Contains("MessageBox") && Ok(f))))
-                    {
-                        problems.Add("unexpected window " + f.Name + " " + Message(f));
-                        f.Close();
-                    }
-                }
-                catch (Exception ex) { problems.Add(ex.ToString()); f.Close(); }
-                t.Start();
-            };
-            t.Start();
-            try { command(); }
-            finally { t.Stop(); t.Dispose(); }
-            Assert.Empty(problems);
-            return seen;
-        }
 
         static Client NewClient(string name)
         {

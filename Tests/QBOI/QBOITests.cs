@@ -15,6 +15,7 @@ using Intuit.Ipp.DataService;
 using Intuit.Ipp.QueryFilter;
 using Intuit.Ipp.Security;
 using Xunit;
+using static GarroNex.Tests.PluginDialogs;
 
 namespace GarroNex.Tests.QBOI
 {
@@ -91,8 +92,8 @@ namespace GarroNex.Tests.QBOI
             // plug-in's status dialog, the terms in the plug-in's data (QDat) as its dialog sets them.
             U("IntegrationObjectCheck");
             object qdat = UF("QDat");
-            qdat.GetType().GetProperty("PreWOStatus").SetValue(qdat, AskStatus(preStatus, true), null);
-            qdat.GetType().GetProperty("PostWOStatus").SetValue(qdat, AskStatus(postStatus, false), null);
+            qdat.GetType().GetProperty("PreWOStatus").SetValue(qdat, AskStatus(util.Assembly.GetType("GarroNex.PlugIn.QBOI.SetWOStatus", true), preStatus, true), null);
+            qdat.GetType().GetProperty("PostWOStatus").SetValue(qdat, AskStatus(util.Assembly.GetType("GarroNex.PlugIn.QBOI.SetWOStatus", true), postStatus, false), null);
             qdat.GetType().GetProperty("TermsDefault").SetValue(qdat, Query<Term>("SELECT * FROM Term").Single().Id, null);
             U("SaveQBIData");
 
@@ -103,25 +104,6 @@ namespace GarroNex.Tests.QBOI
             Assert.Equal("OK", r.ToString());
         }
 
-        // The pre-flight check's status step: the plug-in's work order status dialog as its
-        // ValidateSettings opens it, with the stored status, answered OK; the status it returns.
-        static Guid AskStatus(Guid stored, bool pre)
-        {
-            Type t = util.Assembly.GetType("GarroNex.PlugIn.QBOI.SetWOStatus", true);
-            Form f = (Form)Activator.CreateInstance(t);
-            t.GetProperty("SelectedStatus").SetValue(f, stored, null);
-            t.GetProperty("PreStatus").SetValue(f, pre, null);
-            Dialogs(() => f.ShowDialog(), d =>
-            {
-                if (d != f) return false;
-                All(d).OfType<Button>().First(b => b.Text.Replace("&", "") == "OK").PerformClick();
-                return true;
-            });
-            Guid chosen = (Guid)t.GetProperty("SelectedStatus").GetValue(f, null);
-            f.Dispose();
-            Assert.Equal(stored, chosen);
-            return chosen;
-        }
 
         static List<T> Query<T>(string q) where T : IntuitEntity
         {
@@ -150,75 +132,6 @@ namespace GarroNex.Tests.QBOI
         }
 
         static bool IsLinked(Guid id) { return (bool)U("IsLinked", id); }
-
-        static IEnumerable<Control> All(Control c)
-        {
-            foreach (Control k in c.Controls)
-            {
-                yield return k;
-                foreach (Control x in All(k)) yield return x;
-            }
-        }
-
-        static string Message(Form f)
-        {
-            FieldInfo t = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance);
-            return f.Text + ": " + (t != null ? t.GetValue(f) : string.Join(" ", All(f).Select(c => c.Text)));
-        }
-
-        static bool IsMessageBox(Form f) { return f.GetType().Name.Contains("MessageBox"); }
-
-        // Presses the dialog's button with that caption (message boxes, SetBase dialogs).
-        static bool Press(Form f, string caption)
-        {
-            Button b = All(f).OfType<Button>().FirstOrDefault(x => x.Text.Replace("&", "") == caption);
-            if (b == null) return false;
-            b.PerformClick();
-            return true;
-        }
-
-        static bool Ok(Form f) { return Press(f, "OK") || Press(f, "Yes"); }
-
-        static readonly List<string> seen = new List<string>();
-
-        // Runs a command; each modal window that opens goes to answer (false: not handled), then
-        // message boxes are answered OK / Yes and recorded; any other window fails the test.
-        static List<string> Dialogs(Action command, Func<Form, bool> answer = null)
-        {
-            seen.Clear();
-            List<string> problems = new List<string>();
-            HashSet<Form> handled = new HashSet<Form>();
-            DateTime until = DateTime.Now.AddSeconds(120);
-            Timer t = new Timer();
-            t.Interval = 150;
-            t.Tick += (s, e) =>
-            {
-                Form f = Application.OpenForms.Cast<Form>().LastOrDefault(x => x.Visible && x.Modal && !handled.Contains(x));
-                if (f == null) return;
-                t.Stop();
-                handled.Add(f);
-                try
-                {
-                    seen.Add(f.Name + " " + Message(f));
-                    if (DateTime.Now > until || !((answer != null && answer(f)) || (IsMessageBox(f) && Ok(f))))
-                    {
-                        problems.Add("unexpected window " + f.Name + " " + Message(f) + " [" + string.Join("|", All(f).Select(c => c.GetType().Name + ":" + c.Text)) + "]");
-                        f.Close();
-                    }
-                }
-                catch (Exception ex)
-                {
-                    problems.Add(ex.ToString());
-                    f.Close();
-                }
-                t.Start();
-            };
-            t.Start();
-            try { command(); }
-            finally { t.Stop(); t.Dispose(); }
-            Assert.Empty(problems);
-            return new List<string>(seen);
-        }
 
         // Clicks a tool (by key) on a window's toolbars and menus.
         static void Tool(Form f, string key)
