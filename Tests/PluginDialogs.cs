@@ -3,12 +3,15 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Reflection;
 using System.Windows.Forms;
+using GARRATO.GarroNex.BLL;
+using GarroNex.PlugIn;
+using Infragistics.Win.UltraWinToolbars;
 using Xunit;
 
 namespace GarroNex.Tests
 {
-    // The accounting plug-in tests' driver of the windows a plug-in opens: a timer, pumped by the
-    // modal loops of the test's own thread, answers each modal window as it shows.
+    // The plug-in tests' driver of the windows a plug-in opens: a timer, pumped by the modal loops
+    // of the test's own thread, answers each modal window as it shows; and the host's plug-in menu.
     static class PluginDialogs
     {
         public static IEnumerable<Control> All(Control c)
@@ -75,6 +78,31 @@ namespace GarroNex.Tests
             finally { t.Stop(); t.Dispose(); }
             Assert.Empty(problems);
             return seen;
+        }
+
+        // A host window's plug-in menu as Util.PluginInsertMenu builds it (Form1: RootObjectTypes.Nothing,
+        // no record; WorkorderForm: the work order's RootObjectType and the work order) with the plug-in
+        // loaded; the plug-in's entry must be on it. Returns the menu's data, which PluginMenuToolClick
+        // asks the plug-in's options with and PluginMenuOptionClick sends the chosen command with.
+        public static Util.PluginMenuOptionData HostMenu(IGarroNexPlugin plugin, RootObjectTypes type, object record)
+        {
+            FieldInfo loaded = typeof(Util).GetField("GarroNexPlugins", BindingFlags.NonPublic | BindingFlags.Static);
+            object before = loaded.GetValue(null);
+            bool wasLoaded = Util.pluginsLoaded;
+            loaded.SetValue(null, new List<IGarroNexPlugin> { plugin });
+            Util.pluginsLoaded = true;
+            try
+            {
+                using (UltraToolbarsManager tbm = new UltraToolbarsManager())
+                {
+                    tbm.Toolbars.Add("main");
+                    Util.PluginInsertMenu(tbm, new Util.PluginMenuOptionData(true, type, record, null));
+                    PopupMenuTool menu = tbm.Tools.OfType<PopupMenuTool>().Single();
+                    Assert.Equal(plugin.PluginName, menu.Tools.Cast<ToolBase>().Single().SharedProps.Caption);
+                    return (Util.PluginMenuOptionData)menu.SharedProps.Tag;
+                }
+            }
+            finally { loaded.SetValue(null, before); Util.pluginsLoaded = wasLoaded; }
         }
 
         // The pre-flight check's status step: the plug-in's work order status dialog (type dialog)

@@ -236,7 +236,6 @@ namespace GARRATO.GarroNex.BLL
         [Description("LT:ScheduleMarker.Label.FollowUp")]
         FollowUp = 80,
         IntegrationModule = 81,
-        All = 82,
         [Description("LT:O.Maintenance")]
         Maintenance = 83,
     }

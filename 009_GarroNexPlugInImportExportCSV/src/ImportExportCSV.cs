@@ -148,9 +148,9 @@ namespace GarroNex.PlugIn.ImportExportCSV
             // Initialize returned false above, it stays null. Any menu method that then calls
             // Contains on it would throw a NullReferenceException.
             ObjectsWeCanDealWith = new List<RootObjectTypes>();
-            // All stands for the system-wide menu hook rather than a record type. It is what makes
-            // the import entries in SingleObjectMenuOptions reachable.
-            ObjectsWeCanDealWith.Add(RootObjectTypes.All); //Enabling All will offer menu selections to import all xxxxx objects where xxxxx is the object type name
+            // Nothing is the type the host's main window passes for its system-wide menu rather than
+            // a record type. It is what makes the import entries in SingleObjectMenuOptions reachable.
+            ObjectsWeCanDealWith.Add(RootObjectTypes.Nothing); //Enabling Nothing will offer menu selections to import all xxxxx objects where xxxxx is the object type name
             ObjectsWeCanDealWith.Add(RootObjectTypes.Part);
             // Unit is added only when not in Lite mode, because units need a client. Keep this in
             // step with the Lite check in SingleObjectMenuOptions.
@@ -203,7 +203,7 @@ namespace GarroNex.PlugIn.ImportExportCSV
         //
         public bool MultipleObjectsMenuShow(RootObjectTypes objectType)
         {
-            // Multiple selection uses the same gate. All passes here, but
+            // Multiple selection uses the same gate. Nothing passes here, but
             // MultipleObjectsMenuOptions then returns null for it.
             return ObjectsWeCanDealWith.Contains<RootObjectTypes>(objectType);
 
@@ -233,7 +233,7 @@ namespace GarroNex.PlugIn.ImportExportCSV
             {
                 // These keys must match the case labels in CommandSelectedForSingleObject exactly.
                 // A key with no matching case falls through to default and does nothing.
-                case RootObjectTypes.All:
+                case RootObjectTypes.Nothing:
                     //<system-wide>
                     //Return menu items for the import of all objects
                     ret.Add(new GarroNexPluginMenuItem("MAIN_CLIENTS", "Clients"));
@@ -289,8 +289,8 @@ namespace GarroNex.PlugIn.ImportExportCSV
             if (!ObjectsWeCanDealWith.Contains<RootObjectTypes>(objectType))
                 return null;
 
-            // All has no meaning for a multi-selection, so no menu is offered for it.
-            if (objectType == RootObjectTypes.All)
+            // Nothing has no meaning for a multi-selection, so no menu is offered for it.
+            if (objectType == RootObjectTypes.Nothing)
                 return null; //Not valid
 
             List<GarroNexPluginMenuItem> ret = new List<GarroNexPluginMenuItem>();

@@ -97,11 +97,14 @@ namespace GarroNex.Tests.ImportExportCSV
             Assert.Equal(steps.Length, i);
         }
 
-        // Runs one import from the system-wide menu and answers its result log.
+        // Runs one import as the main window's plug-in menu offers it (Form1: RootObjectTypes.Nothing)
+        // and answers its result log.
         string Import(string commandKey, string file)
         {
+            var menu = HostMenu(plugin, RootObjectTypes.Nothing, null);
+            Assert.Contains(plugin.SingleObjectMenuOptions(menu.oType, menu.oAyaObject), m => m.CommandKey == commandKey);
             string log = null;
-            WithDialogs(() => plugin.CommandSelectedForSingleObject(commandKey, RootObjectTypes.All, null), f =>
+            WithDialogs(() => plugin.CommandSelectedForSingleObject(commandKey, menu.oType, menu.oAyaObject), f =>
             {
                 All(f).First(c => c.Name == "txtFile").Text = file;
                 ((Button)All(f).First(c => c.Name == "btnImport")).PerformClick();
@@ -300,13 +303,13 @@ namespace GarroNex.Tests.ImportExportCSV
         [Fact]
         public void DuplicateImportOptions()
         {
-            Assert.DoesNotContain(plugin.SingleObjectMenuOptions(RootObjectTypes.All, null), m => m.CommandKey == "OPTIONS");
+            Assert.DoesNotContain(plugin.SingleObjectMenuOptions(RootObjectTypes.Nothing, null), m => m.CommandKey == "OPTIONS");
             Client c = NewClient("Dupe " + u);
             string f = WriteCsv("dupe.csv", ClientHeader, ClientRow(c.Name, "Capital City", "555-0199", ""));
             Has(Import("MAIN_CLIENTS", f), "Added 0, updated 0, skipped 1, errors 0");
 
             Type util = plugin.GetType().Assembly.GetType("GarroNex.PlugIn.ImportExportCSV.Util", true);
-            WithDialogs(() => plugin.CommandSelectedForSingleObject("OPTIONS", RootObjectTypes.All, null), d =>
+            WithDialogs(() => plugin.CommandSelectedForSingleObject("OPTIONS", RootObjectTypes.Nothing, null), d =>
             {
                 object o = All(d).OfType<PropertyGrid>().Single().SelectedObject;
                 o.GetType().GetProperty("ClientPhoneNumbers").SetValue(o, true, null);
