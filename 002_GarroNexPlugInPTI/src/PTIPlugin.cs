@@ -170,8 +170,9 @@ namespace GarroNex.PlugIn.PTI
 			AyaLocal.Util.GlobalSettings = GARRATO.GarroNex.BLL.AyaBizUtils.GlobalSettings;
 			//Load only the root objects that plugin is interested in so as not to waste time on "flowthrough"
 			objectTypes = new List<GARRATO.GarroNex.BLL.RootObjectTypes>();
-			//workorder
-			objectTypes.Add(GARRATO.GarroNex.BLL.RootObjectTypes.Workorder);
+			//main window and service workorder form (the types the host passes)
+			objectTypes.Add(GARRATO.GarroNex.BLL.RootObjectTypes.Nothing);
+			objectTypes.Add(GARRATO.GarroNex.BLL.RootObjectTypes.WorkorderService);
 			// objectTypes is only created on this successful path. If Initialize returned false
 			// earlier and the menu methods were still called, they would throw
 			// NullReferenceException.
@@ -193,7 +194,7 @@ namespace GarroNex.PlugIn.PTI
 		///</summary>
 		public bool SingleObjectMenuShow(GARRATO.GarroNex.BLL.RootObjectTypes objectType)
 			{
-			// Only work orders get a menu, for both single-object and list views.
+			// Only the main window and service work orders get a menu, for both single-object and list views.
 			if (objectTypes.Contains(objectType))
 				return true;
 			else
@@ -222,8 +223,8 @@ namespace GarroNex.PlugIn.PTI
 		///</summary>
 		public List<GarroNex.PlugIn.GarroNexPluginMenuItem> SingleObjectMenuOptions(GARRATO.GarroNex.BLL.RootObjectTypes objectType, object garroNexObject)
 			{
-			// The refusal message is shown each time the menu is built for a work order while the
-			// plug-in is not allowed.
+			// The refusal message is shown each time the menu is built for the main window or a
+			// service work order while the plug-in is not allowed.
 			if (!objectTypes.Contains(objectType))
 				return null;
 
@@ -244,7 +245,8 @@ namespace GarroNex.PlugIn.PTI
 			List<GarroNex.PlugIn.GarroNexPluginMenuItem> ret = new List<GarroNex.PlugIn.GarroNexPluginMenuItem>();
 			switch (objectType)
 				{
-				case GARRATO.GarroNex.BLL.RootObjectTypes.Workorder:
+				case GARRATO.GarroNex.BLL.RootObjectTypes.Nothing:
+				case GARRATO.GarroNex.BLL.RootObjectTypes.WorkorderService:
 					ret.Add(new GarroNex.PlugIn.GarroNexPluginMenuItem(StringTable.Get(20138), StringTable.Get(20147), PTIResources.PTI32, PTIResources.PTI16));
 					// The first item is added whenever PreFlightCheck returned true, and reaching
 					// this point requires that, so preFlightPassed is already true here and both
@@ -266,7 +268,7 @@ namespace GarroNex.PlugIn.PTI
 		public List<GarroNex.PlugIn.GarroNexPluginMenuItem> MultipleObjectsMenuOptions(GARRATO.GarroNex.BLL.RootObjectTypes objectType)
 			{
 			// No list commands are offered, even though MultipleObjectsMenuShow returns true for
-			// work orders.
+			// the registered types.
 			return null;
 			}
 

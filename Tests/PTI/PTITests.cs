@@ -18,7 +18,7 @@ namespace GarroNex.Tests.PTI
 {
     // Plug-in 002 (Peachtree) loaded from the host's plug-in folder, against the Peachtree stand-in's
     // in-memory company (Connect.Company) and the database of DatabaseFixture. The database is
-    // unlicensed, so the plug-in refuses its work order menu; each job is run from behind that check
+    // unlicensed, so the plug-in refuses its menus; each job is run from behind that check
     // through the plug-in's own Util, Map, MainForm and FixInvoiceProblems. Its cache readers find
     // records and fields by hidden-string names ("{#n}"), which name nothing the stand-in exports, and
     // its import files carry such names, so the stand-in can't read them: those steps are asserted as
@@ -85,7 +85,7 @@ namespace GarroNex.Tests.PTI
             for (int i = 0; i < 6; i++)
             {
                 Exception e = null;
-                Dialogs(() => e = Record.Exception(() => plugin.CommandSelectedForSingleObject("[20164]", RootObjectTypes.Workorder, null)));
+                Dialogs(() => e = Record.Exception(() => plugin.CommandSelectedForSingleObject("[20164]", RootObjectTypes.Nothing, null)));
                 seen.Add(e);
                 if (e == null || (i > 0 && e.StackTrace == seen[i - 1].StackTrace)) break;
             }
@@ -237,12 +237,13 @@ namespace GarroNex.Tests.PTI
             finally { map.Dispose(); }
         }
 
-        // The main window as the plug-in's menu command opens it; errors its handlers raise are kept.
+        // The plug-in's main window as its command on the program's main-window menu opens it;
+        // errors its handlers raise are kept.
         static Form OpenMain(List<Exception> errors)
         {
             System.Threading.ThreadExceptionEventHandler h = (s, e) => errors.Add(e.Exception);
             Application.ThreadException += h;
-            try { Dialogs(() => plugin.CommandSelectedForSingleObject("[20138]", RootObjectTypes.Workorder, null)); }
+            try { Dialogs(() => plugin.CommandSelectedForSingleObject("[20138]", RootObjectTypes.Nothing, null)); }
             finally { Application.ThreadException -= h; }
             return Application.OpenForms.Cast<Form>().Single(f => f.GetType().Name == "MainForm");
         }
@@ -290,14 +291,8 @@ namespace GarroNex.Tests.PTI
         [Fact]
         public void OpenMainWindow()
         {
-            // The licence check refuses the work order menu, and the plug-in's id is a hidden string.
-            List<GarroNexPluginMenuItem> menu = new List<GarroNexPluginMenuItem>();
-            Assert.Contains(Dialogs(() => menu = plugin.SingleObjectMenuOptions(RootObjectTypes.Workorder, null)), s => s.Contains("[19982]"));
-            Assert.Null(menu);
-            Assert.Throws<FormatException>(() => plugin.PluginID);
-
-            // Behind it, the menu command opens the main window (with no maps it would ask for
-            // the first one in the map window first: so a client is linked here).
+            // With no maps the main window would ask for the first one in the map window first:
+            // so a client is linked here.
             ClearPT();
             Row(PTClients, "MC-" + u, "PTI main " + u);
             ArrayList errs = new ArrayList();
@@ -306,6 +301,18 @@ namespace GarroNex.Tests.PTI
             Guid c = PTI.Maps["MC-" + u, RootObjectTypes.Client].RootObjectID;
             Part p = Part.NewItem(); p.PartNumber = "PTM-" + u; p = (Part)p.Save();
             Workorder w = NewWorkorder(c, p.ID, 5m);
+
+            // The program's main-window and service work order plug-in menus (as Form1 and
+            // WorkorderForm build them) list the plug-in and stop at its id, a hidden string; its
+            // options for each are refused by the licence check. Behind it, the command opens the
+            // plug-in's main window.
+            foreach (Tuple<RootObjectTypes, object> host in new[] { Tuple.Create(RootObjectTypes.Nothing, (object)null), Tuple.Create(w.RootObjectType, (object)w) })
+            {
+                Assert.Throws<FormatException>(() => HostMenu(plugin, host.Item1, host.Item2));
+                List<GarroNexPluginMenuItem> menu = new List<GarroNexPluginMenuItem>();
+                Assert.Contains(Dialogs(() => menu = plugin.SingleObjectMenuOptions(host.Item1, host.Item2)), s => s.Contains("[19982]"));
+                Assert.Null(menu);
+            }
             U("PopulateAyaListCache");
             List<Exception> errors = new List<Exception>();
             Form main = OpenMain(errors);
@@ -356,7 +363,7 @@ namespace GarroNex.Tests.PTI
             pt.Add(PeachwIEObj.peachwIEObjCustomerList, 0, "CR-" + u, 1, "Refresh " + u);
             try
             {
-                Exception e = Record.Exception(() => Dialogs(() => plugin.CommandSelectedForSingleObject("[20164]", RootObjectTypes.Workorder, null)));
+                Exception e = Record.Exception(() => Dialogs(() => plugin.CommandSelectedForSingleObject("[20164]", RootObjectTypes.Nothing, null)));
                 Assert.IsAssignableFrom<System.Xml.XPath.XPathException>(e);
                 Assert.Contains("{#30417}", LastLog());
                 Assert.Contains("CR-" + u, File.ReadAllText(Path.Combine(Path.GetTempPath(), "pt_customer.xml")));
