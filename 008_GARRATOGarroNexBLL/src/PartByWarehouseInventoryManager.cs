@@ -71,7 +71,8 @@ namespace GARRATO.GarroNex.BLL
 
 
         /// <summary>
-        /// This is called from The domain objects init and
+        /// This is called from the saves that move stock (purchase order,
+        /// receipt, work order part, inventory adjustment) before they read and update it and
         /// doesn't return anything, merely ensures the corresponding part/warehouse
         /// inventory record exists)
         /// </summary>

@@ -778,6 +778,7 @@ namespace GARRATO.GarroNex.BLL
                             foreach (PurchaseOrderItem purchordlineitem in mOrderItems)
                             {
                                 //Get the wh/part inventory item
+                                PartByWarehouseInventoryManager.EnsureItem(purchordlineitem.PartID, purchordlineitem.PartWarehouseID, t);
                                 PartByWarehouseInventoryValuesFetcher pfetcher = PartByWarehouseInventoryValuesFetcher.GetItem(purchordlineitem.PartID, purchordlineitem.PartWarehouseID, t);
                                 
                                 // If this PO Order Item is linked to a part request, we need to update the value of the WOItemPartRequest.PurchaseOrderItem to

@@ -279,6 +279,7 @@ namespace GARRATO.GarroNex.BLL
                     {
                         if (!(I.QuantityReceived < 0M || I.QuantityReceived == 0M))
                         {
+                            PartByWarehouseInventoryManager.EnsureItem(I.PartID, I.PartWarehouseID, tx);
                             PartByWarehouseInventoryValuesFetcher f = PartByWarehouseInventoryValuesFetcher.GetItem(I.PartID, I.PartWarehouseID, tx);
                             Guid g = Guid.Empty;
                             decimal fqtyreceived = 0M;

@@ -722,6 +722,7 @@ namespace GARRATO.GarroNex.BLL
             if (!AyaBizUtils.GlobalSettings.UseInventory) return;
 
             //applies now check the qty by warehouse and subtract the difference
+            PartByWarehouseInventoryManager.EnsureItem(partID, partWarehouseID, transaction);
             decimal newLevel = PartByWarehouseInventoryValuesFetcher.GetItem(partID, partWarehouseID, transaction).QuantityOnHand;
             newLevel = newLevel - quantity;
 

@@ -4,7 +4,7 @@ using Xunit;
 
 namespace GarroNex.Tests.BLL
 {
-    // Vendors, parts, units, loan items, purchase orders and their receipts.
+    // Vendors, parts, units, loan items, purchase orders and their receipts, and the stock they move.
     [Collection("Database")]
     public class InventoryTests
     {
@@ -71,6 +71,7 @@ namespace GarroNex.Tests.BLL
             po.Status = PurchaseOrderStatus.OpenOrdered;
             po = (PurchaseOrder)po.Save();
             Assert.Equal(5m, PurchaseOrder.GetItem(po.ID).OrderItems[0].QuantityOrdered);
+            Assert.Equal(5m, Stock(p.ID).QuantityOnOrder);
 
             PurchaseOrderReceipt r = PurchaseOrderReceipt.NewItem();
             r.VendorID = v.ID;
@@ -83,6 +84,36 @@ namespace GarroNex.Tests.BLL
             PurchaseOrder f = PurchaseOrder.GetItem(po.ID);
             Assert.Equal(PurchaseOrderStatus.ClosedFullReceived, f.Status);
             Assert.Equal(5m, f.OrderItems[0].QuantityReceived);
+            Assert.Equal(5m, Stock(p.ID).QuantityOnHand);
+            Assert.Equal(0m, Stock(p.ID).QuantityOnOrder);
+        }
+
+        static PartByWarehouseInventoryValuesFetcher Stock(Guid partID)
+        {
+            return PartByWarehouseInventoryValuesFetcher.GetItem(partID, PartWarehouse.DefaultWarehouseID);
+        }
+
+        [Fact]
+        public void PartUsedOnServiceWorkorderLeavesStockAndRemovedComesBack()
+        {
+            Part p = Part.NewItem();
+            p.PartNumber = "WO-" + Guid.NewGuid();
+            p = (Part)p.Save();
+            Workorder w = Workorder.NewItem(WorkorderTypes.Service);
+            w.ClientID = WorkorderTests.NewClient().ID;
+            WorkorderItem wi = w.WorkorderItems[0];
+            wi.Summary = "Stock";
+            WorkorderItemPart wp = wi.Parts.Add(wi);
+            wp.PartID = p.ID;
+            wp.Quantity = 3;
+            wp.Used = true;
+            w = (Workorder)w.Save();
+            Assert.Equal(-3m, Stock(p.ID).QuantityOnHand);
+
+            w.WorkorderItems[0].Parts.Remove(w.WorkorderItems[0].Parts[0]);
+            w.Save();
+            Assert.Equal(0, Workorder.GetItem(w.ID).WorkorderItems[0].Parts.Count);
+            Assert.Equal(0m, Stock(p.ID).QuantityOnHand);
         }
     }
 }
