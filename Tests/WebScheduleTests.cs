@@ -1,6 +1,7 @@
 using System;
 using System.ComponentModel;
 using System.IO;
+using System.Linq;
 using System.Reflection;
 using System.Runtime.Serialization;
 using System.Web;
@@ -25,7 +26,42 @@ namespace GarroNex.Tests
 	{
 		private const string Subject = "Boiler service 4711";
 		private const string AllDaySubject = "Site survey 0815";
+		private const string NightSubject = "Night shift 2200";
+		private const string AfternoonSubject = "Pump check 1500";
+		private const string MorningSubject = "Valve check 0900";
+		private const string SinceYesterdaySubject = "Roof repair 1d";
+		private const string LongSubject = "Yard rebuild 200d";
+		private static readonly string[] Subjects = { Subject, AllDaySubject, NightSubject, AfternoonSubject, MorningSubject, SinceYesterdaySubject, LongSubject };
 		private static readonly DateTime Day = new DateTime( 2024, 3, 14 );
+
+		private static void Add( WebScheduleInfo info, string subject, DateTime start, TimeSpan duration )
+		{
+			Appointment appointment = new Appointment( info );
+			appointment.DataKey = subject;
+			appointment.Subject = subject;
+			appointment.StartDateTimeUtc = new SmartDate( start );
+			appointment.Duration = duration;
+			info.Activities.Add( appointment );
+		}
+
+		/// <summary>The day and month views as 011's schedule page builds them, over the given info.</summary>
+		private static string RenderSchedulePage( WebScheduleInfo info, out string monthHtml )
+		{
+			WebDayView dayView = BehindLicenceCheck<WebDayView>();
+			dayView.ID = "WebDayView1";
+			dayView.WebScheduleInfoID = "info";
+			dayView.NavigationButtonsVisible = false;
+			dayView.TimeSlotInterval = TimeSlotInterval.TenMinutes;
+			dayView.CaptionHeaderVisible = false;
+			WebMonthView monthView = BehindLicenceCheck<WebMonthView>();
+			monthView.ID = "WebMonthView1";
+			monthView.WebScheduleInfoID = "info";
+			monthView.WeekNumbersVisible = false;
+			monthView.NavigationButtonsVisible = false;
+			string html = RenderPage( dayView, monthView, info );
+			monthHtml = Between( html, "id=\"WebMonthView1_main\"", "<script" );
+			return Between( html, "ig_mark=\"WebDayView1\"", "<script" );
+		}
 
 		private static WebScheduleInfo InfoWithAppointments()
 		{
@@ -144,7 +180,43 @@ namespace GarroNex.Tests
 			Assert.Null( ActivityTextOfDay( html, "2024,2,15" ) );
 		}
 
-		/// <summary>The subject shown in the day cell under the heading of the given date, or null for an empty day.</summary>
+		[Fact]
+		public void ScheduleActiveAtATimeOfDay_ShowsANightItemOnTheDaysItSpans()
+		{
+			WebScheduleInfo info = InfoWithAppointments();
+			// the schedule page makes the working date and time the active day
+			info.ActiveDayUtc = new SmartDate( Day.AddHours( 14.5 ) );
+			Add( info, NightSubject, Day.AddHours( 22 ), TimeSpan.FromHours( 4 ) );
+
+			string monthHtml;
+			string dayHtml = RenderSchedulePage( info, out monthHtml );
+
+			Assert.Contains( NightSubject, dayHtml );
+			Assert.Equal( Subject + "|" + NightSubject, ActivityTextOfDay( monthHtml, "2024,2,14" ) );
+			Assert.Equal( NightSubject, ActivityTextOfDay( monthHtml, "2024,2,15" ) );
+			Assert.Null( ActivityTextOfDay( monthHtml, "2024,2,16" ) );
+		}
+
+		[Fact]
+		public void ScheduleShowsTheItemsOfADayByTheirStartTimes()
+		{
+			WebScheduleInfo info = new WebScheduleInfo();
+			info.ID = "info";
+			info.EnableReminders = false;
+			info.ActiveDayUtc = new SmartDate( Day.AddHours( 8 ) );
+			// in the order a fetch may bring them; of the items running over several days one began 200 days before
+			Add( info, AfternoonSubject, Day.AddHours( 15 ), TimeSpan.FromHours( 1 ) );
+			Add( info, MorningSubject, Day.AddHours( 9 ), TimeSpan.FromHours( 1 ) );
+			Add( info, SinceYesterdaySubject, Day.AddHours( -16 ), TimeSpan.FromDays( 2 ) );
+			Add( info, LongSubject, Day.AddDays( -200 ), TimeSpan.FromDays( 202 ) );
+
+			string monthHtml;
+			string dayHtml = RenderSchedulePage( info, out monthHtml );
+
+			Assert.Equal( string.Join( "|", LongSubject, SinceYesterdaySubject, MorningSubject, AfternoonSubject ), Shown( dayHtml ) );
+		}
+
+		/// <summary>The subjects shown in the day cell under the heading of the given date, in their order, or null for an empty day.</summary>
 		private static string ActivityTextOfDay( string html, string date )
 		{
 			int heading = html.IndexOf( "date=\"" + date + "\"", StringComparison.Ordinal );
@@ -154,10 +226,14 @@ namespace GarroNex.Tests
 			int cellsRow = html.IndexOf( "<tr", html.IndexOf( "</tr>", heading, StringComparison.Ordinal ), StringComparison.Ordinal );
 			string row = html.Substring( cellsRow, html.IndexOf( "</tr>", cellsRow, StringComparison.Ordinal ) - cellsRow );
 			string cell = row.Split( new[] { "uie=\"DAY\"" }, StringSplitOptions.None )[column];
-			foreach ( string subject in new[] { Subject, AllDaySubject } )
-				if ( cell.Contains( subject ) )
-					return subject;
-			return null;
+			return Shown( cell );
+		}
+
+		/// <summary>The subjects the html shows, in their order, or null when it shows none.</summary>
+		private static string Shown( string html )
+		{
+			string shown = string.Join( "|", Subjects.Where( html.Contains ).OrderBy( html.IndexOf ) );
+			return shown.Length == 0 ? null : shown;
 		}
 
 		[Fact]

@@ -179,7 +179,7 @@ namespace Infragistics.WebUI.WebSchedule
 		{
 			if ( x is Activity )
 			{
-				int y1 = (int)((((Activity)x).StartDateTime.Value.Ticks - ((Activity)y).StartDateTime.Value.Ticks)/60000);
+				int y1 = ((Activity)x).StartDateTime.Value.CompareTo(((Activity)y).StartDateTime.Value);
 
 				if ( !this.ascendSort )
 					return -y1;

@@ -240,6 +240,7 @@ namespace Infragistics.WebUI.WebSchedule
 			}
 
 			activities.Add(activity);
+			activities.Sort(true);
 		}
 
 		private int DateToIndex (SmartDate date) 

@@ -428,7 +428,7 @@ namespace Infragistics.WebUI.WebSchedule
 		internal SmartDate CalculateFirstVisibleDay(SmartDate date)
 		{
 			SmartDate value = new SmartDate();
-			value.Value = date.Value;
+			value.Value = date.Value.Date;
 			value.Day = 1;
 			value = value.AddDays(-10);
 
