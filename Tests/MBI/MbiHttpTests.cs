@@ -288,7 +288,9 @@ namespace GarroNex.Tests.MBI
             Assert.Contains("name=\"" + GarroNexMBI.SignatureCapture.SigWebSignature + "\"", html);
             string code = "{width=300height=100captured=2026:12:14:10:30:0}X10,10 20,15 30,30X50,50 60,60";
             Reply r = Send("sign.aspx?id=" + wo.ID, Postback(html, GarroNexMBI.SignatureCapture.SigWebSignature, code, "btnOK", "OK"));
+            // back to the list page (the schedule), not the login page
             Assert.Equal(HttpStatusCode.Found, r.Status);
+            Assert.Equal("/schedule.aspx", r.Location);
             db.Use();
             AySignature sig = Workorder.GetItem(wo.ID).WorkorderService.Signature;
             Assert.True(sig.HasSignature);

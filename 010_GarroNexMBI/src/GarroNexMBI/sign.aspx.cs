@@ -28,7 +28,7 @@ namespace GarroNexMBI
         }
         protected void btnCancel_Click(object sender, EventArgs e)
         {
-            util.Redirect(Session, Response, util.BaseURL);
+            util.Redirect(Session, Response, "");
         }
 
         protected void btnOK_Click(object sender, EventArgs e)
@@ -46,7 +46,7 @@ namespace GarroNexMBI
                     wo.Save();
                 }
             }
-            util.Redirect(Session, Response, util.BaseURL);
+            util.Redirect(Session, Response, "");
         }
     }
 }
