@@ -39,9 +39,9 @@ Partial Class GenericList
                 Case "LabelVendorServiceTypes"
                     iRight = CType(AyaBizUtils.Right(RootObjectTypes.Vendor), SecurityLevelTypes)
                 Case Else
-                    ' The key must contain "Kind", otherwise IndexOf returns -1 and Substring
-                    ' throws. A key of "XKinds" yields "X".
-                    iRight = CType(AyaBizUtils.Right(ROOTOBJECT_SERVICECODE & sLocaleKey.Substring(0, sLocaleKey.IndexOf("Kind"))), SecurityLevelTypes)
+                    ' The key must contain ".", otherwise IndexOf returns -1 and Substring
+                    ' throws. A key of "X.Label.List" yields "X".
+                    iRight = CType(AyaBizUtils.Right(ROOTOBJECT_SERVICECODE & sLocaleKey.Substring(0, sLocaleKey.IndexOf("."))), SecurityLevelTypes)
 
             End Select
 

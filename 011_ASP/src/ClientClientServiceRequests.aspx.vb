@@ -121,7 +121,7 @@ Partial Public Class ClientClientServiceRequests
             hyp = TryCast(item(column).Controls(0), System.Web.UI.WebControls.HyperLink)
 
             If id <> Guid.Empty Then
-                hyp.NavigateUrl = "ClientClientServiceRequest.aspx?id=" & id.ToString
+                hyp.NavigateUrl = "clientservicerequestedit.aspx?id=" & id.ToString
                 hyp.Target = "_top"
             End If
 
@@ -135,7 +135,7 @@ Partial Public Class ClientClientServiceRequests
                 If Util.IntegrationData.ClientWorkorderReportID <> Guid.Empty Then
                     'Only enable link to report if one has been defined
                     If AyaBizUtils.Right(AyaBizUtils.RIGHTS_RELATED_CWO) > 1 Then
-                        hyp.NavigateUrl = "ClientWorkorderPrintOut.aspx?id=" & id.ToString
+                        hyp.NavigateUrl = "clientworkorderview.aspx?id=" & id.ToString
                         hyp.Target = "_top"
                     End If 'Right is not denied
                 End If 'report defined

@@ -38,7 +38,7 @@ Partial Public Class ClientWorkorderView
         'the user id will be passed along with the CACHEKEY
         If (Not reportData Is Nothing) Then
             Cache.Insert(Util.CurrentUserID.ToString & reportKey, reportData, Nothing, Cache.NoAbsoluteExpiration, TimeSpan.FromMinutes(2))
-            Response.Redirect("Components/PrintWorkorder.aspx?QueryBuilderType=" & Const_qbtWorkorder & "&ID=" & rep.ID.ToString & "&CK=" & Util.CurrentUserID.ToString & reportKey)
+            Response.Redirect("reportview.aspx?ReportId=" & rep.ID.ToString & "&ReportDataSetKey=" & Util.CurrentUserID.ToString & reportKey)
         Else
             Response.Write("<div style='margin-top: 200px; margin-left:100px;font-size:16px'>Error:<br>Report can not be generated because of missing data</div>")
         End If

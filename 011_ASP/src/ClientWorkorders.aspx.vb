@@ -71,7 +71,7 @@ Partial Public Class ClientWorkorders
         If Util.CurrentUser.IsClientOrHeadOfficeAccount Then
             ' A right level below 2, or an account that is neither client nor head office, reaches
             ' Denied.
-            Dim nWoCl As Integer = BLL.AyaBizUtils.Right("clwoe")
+            Dim nWoCl As Integer = BLL.AyaBizUtils.Right(BLL.AyaBizUtils.RIGHTS_RELATED_CWO)
             If nWoCl >= 2 Then Exit Sub
         End If
         Util.Denied(Context)
@@ -144,7 +144,7 @@ Partial Public Class ClientWorkorders
                     Dim col As Telerik.Web.UI.GridColumn = e.Item.OwnerTableView.Columns.FindByUniqueName("woov")
                     Dim hl As WebControls.HyperLink = TryCast(DirectCast(di, Telerik.Web.UI.GridEditableItem)(col).Controls(0), WebControls.HyperLink)
                     'row url item
-                    hl.NavigateUrl = "printitem.aspx?ot=wo&id=" & nWoID.ToString
+                    hl.NavigateUrl = "clientworkorderview.aspx?id=" & nWoID.ToString
                     ' Both links use the same target name, so they open in the same named browser
                     ' window.
                     hl.Target = A.M.A(12577)

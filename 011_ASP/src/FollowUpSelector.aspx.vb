@@ -48,12 +48,12 @@ Partial Public Class FollowUpSelector
         ' A new follow-up starts at the current working time and lasts one hour.
         obj.StopDate = DBUtil.CurrentWorkingDateTime.AddHours(1)
 
-        ' The new marker is not saved here. FollowUp.aspx gets it from the cache under its ID, and
+        ' The new marker is not saved here. The marker page gets it from the cache under its ID, and
         ' the entry expires two minutes after its last access.
-        Cache.Insert(cStrScheduleMarkerCache & obj.ID.ToString, obj, Nothing, System.Web.Caching.Cache.NoAbsoluteExpiration, TimeSpan.FromMinutes(2))
+        Cache.Insert(Util.SESSION_SCHEDULEMARKER & obj.ID.ToString, obj, Nothing, System.Web.Caching.Cache.NoAbsoluteExpiration, TimeSpan.FromMinutes(2))
 
         ' Passing True ends this response, so nothing after the redirect runs.
-        Response.Redirect("~/Scheduler/FollowUp.aspx?" & WebConstants.QSParam.Action & "=" & WebConstants.QSAction.Edit & "&" & WebConstants.QSParam.ID & "=" & obj.ID.ToString, True)
+        Response.Redirect("~/schedulemarkeredit.aspx?" & WebConstants.QSParam.Action & "=" & WebConstants.QSAction.Edit & "&" & WebConstants.QSParam.ID & "=" & obj.ID.ToString, True)
 
     End Sub
 

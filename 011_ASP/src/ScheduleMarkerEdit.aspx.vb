@@ -254,16 +254,17 @@ Partial Public Class ScheduleMarkerEdit
     End Sub
 
     Private Sub CatchMessage()
-        ' Only Request messages from the master page are acted on; all other message types are
+        ' Only tool bar clicks from the master page are acted on; all other message types are
         ' ignored.
         Select Case Master.AyMessage.MessageType
-            Case AYMessageType.Request  'A request message is coming from master page
+            Case AYMessageType.ToolBarClick  'A tool bar click is coming from master page
             Case Else
                 Return
         End Select
         Select Case Master.AyMessage.Message
 
             Case Util.DODELETE
+                GARRATO.GarroNex.BLL.ScheduleMarker.DeleteItem(CurrentScheduleMarker.ID)
                 DoDelete()
             Case Util.DOSAVE
                 DoSave()
@@ -272,8 +273,6 @@ Partial Public Class ScheduleMarkerEdit
                 ' open showing the errors.
                 If DoSave() Then DoDelete()
             Case Util.DOREFRESH
-                ' Refresh removes the stored record by ID before clearing the session and closing.
-                GARRATO.GarroNex.BLL.ScheduleMarker.DeleteItem(CurrentScheduleMarker.ID)
                 DoDelete()
             Case Util.DONEW
                 If DoSave() Then
@@ -281,7 +280,7 @@ Partial Public Class ScheduleMarkerEdit
                     ' would otherwise reuse the saved marker instead of creating a new one.
                     Session.Remove(Util.SESSION_SCHEDULEMARKER)
                     mScheduleMarker = Nothing
-                    Response.Redirect("~/ScheduleMarker/ScheduleMarkerEdit.aspx")
+                    Response.Redirect("~/schedulemarkeredit.aspx")
                 End If
             Case Util.DOHISTORY
                 Util.PopupAlert(Page, Util.RecordHistoryText(CurrentScheduleMarker.Creator, CurrentScheduleMarker.Modifier, CurrentScheduleMarker.Created, CurrentScheduleMarker.Modified))

@@ -31,7 +31,7 @@ Partial Class ServiceBankEdit
                 Util.GetBizObjectName(CType(Int32.Parse(Request.QueryString("FKtype").ToString), GARRATO.GarroNex.BLL.RootObjectTypes).ToString, New Guid(Request.QueryString("FKID").ToString))
             'Reports menu
             'If user level is less than 2 then remove report menu
-            If AyaBizUtils.Right("reportdesigner") < 2 Then
+            If AyaBizUtils.Right("Object.Report") < 2 Then
                 ' Items(0) is treated as the reports menu both here and in ReportFillList below.
                 mnu.Items(0).Visible = False
                 ' Return only skips filling the report list, because nothing else follows in this
@@ -156,10 +156,10 @@ Partial Class ServiceBankEdit
 #Region "REPORTS"
     Protected Sub mnu_ItemClick(sender As Object, e As Telerik.Web.UI.RadMenuEventArgs)
         'Reports menu
-        If CType(e.Item, ControlItem).Value.StartsWith("report") Then
+        If CType(e.Item, ControlItem).Value.StartsWith(WebConstants.cReportCodeBase) Then
             'Fiddle with the page to click button to force print dialog
             Dim a() As String = CType(e.Item, ControlItem).Value.Split(","c)
-            ' The item value is expected in the form "report,<id>", and the second comma-separated
+            ' The item value is expected in the form "RPT,<id>", and the second comma-separated
             ' part is passed on; a value with no comma throws IndexOutOfRangeException. The data
             ' is fetched again instead of being taken from the grid, so it reflects the stored
             ' list at the moment of the click.

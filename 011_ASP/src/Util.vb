@@ -689,8 +689,8 @@ Public Class Util
     End Property
 
     Public Shared Function GetBizObjectLocaleKey(ByVal list As Object) As String
-        Dim v As Object = AyaBizUtils.GetBizObjectStaticPropertyValue(list, "LocaleKey")
-        Return ObjectToString(v)
+        ' the editable collections hold their locale key (e.g. "Priority.Label.List") as an instance property
+        Return ObjectToString(list.GetType().GetProperty("LocaleKey").GetValue(list, Nothing))
     End Function
 #End Region
 

@@ -175,7 +175,7 @@ Public Class WorkorderNew
             End With
         End If
 
-        Cache.Insert("WORKORDERNEW" & newWorkorder.ID.ToString, newWorkorder, Nothing, Web.Caching.Cache.NoAbsoluteExpiration, TimeSpan.FromMinutes(2))
+        Cache.Insert(CSK.CurrentWorkorder & newWorkorder.ID.ToString, newWorkorder, Nothing, Web.Caching.Cache.NoAbsoluteExpiration, TimeSpan.FromMinutes(2))
         Response.Redirect("~" & "/workorder.aspx?id=" & newWorkorder.ID.ToString, True)
 
     End Sub

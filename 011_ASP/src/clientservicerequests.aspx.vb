@@ -132,8 +132,8 @@ Partial Class ClientServiceRequests
             If gncell.Value <> Guid.Empty Then
                 ' A work order link needs both a configured client work order report and a
                 ' Workorder right above 1.
-                If Util.IntegrationData.ClientWorkorderReportID <> Guid.Empty AndAlso AyaBizUtils.Right("Workorder") > 1 Then
-                    HyperLink.NavigateUrl = "clientworkorder.aspx?id=" & gncell.Value.ToString
+                If Util.IntegrationData.ClientWorkorderReportID <> Guid.Empty AndAlso AyaBizUtils.Right(AyaBizUtils.RIGHTS_RELATED_CWO) > 1 Then
+                    HyperLink.NavigateUrl = "clientworkorderview.aspx?id=" & gncell.Value.ToString
                     HyperLink.Target = "_blank"
                 End If
             End If

@@ -138,8 +138,8 @@ Partial Class dashboard
 
     ''' <summary>
     ''' Maps the item's root object type name to an edit page. Example: "Client" with ID G gives
-    ''' "clientedit.aspx?id=G". Any other name X gives "X.aspx", with "?id=" added only for a
-    ''' non-empty ID.
+    ''' "clientedit.aspx?id=G"; a scheduled user opens its work order. Any other name X gives
+    ''' "XEdit.aspx", with "?id=" added only for a non-empty ID.
     ''' </summary>
     Private Shared Function GetUrl(ByVal id As TypeAndID) As String
         Dim ret As String = ""
@@ -150,16 +150,16 @@ Partial Class dashboard
 
             Case "Equipment"
                 ret = "equipmentedit.aspx?id=" & id.ID.ToString
-            Case "REL_ANY_TYPE_Workorder"
+            Case "WorkorderItemScheduledUser"
 
                 ' Work order links use the ID of the work order returned by the lookup, not the
                 ' item's own ID.
                 ret = "workorderedit.aspx?id=" & GARRATO.GarroNex.BLL.Workorder.GetWorkorderByRelativeNoMRU(id.RootObjectType, id.ID).ID.ToString
             Case Else
                 If id.ID = Guid.Empty Then
-                    ret = myroot & ".aspx"
+                    ret = myroot & "Edit.aspx"
                 Else
-                    ret = myroot & ".aspx?id=" & id.ID.ToString
+                    ret = myroot & "Edit.aspx?id=" & id.ID.ToString
                 End If
 
         End Select
@@ -169,7 +169,7 @@ Partial Class dashboard
     Protected Sub btnNewWo_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         ' If the browser blocks the popup, window.open returns null and the current window
         ' navigates to the editor instead.
-        Response.Write("<script language='javascript'>var w = window.open('workorderedit.aspx','_blank');  if ((w == null) || (typeof(w) == 'undefined')) { window.location='workorderedit.aspx'; }</script>")
+        Response.Write("<script language='javascript'>var w = window.open('workordernew.aspx','_blank');  if ((w == null) || (typeof(w) == 'undefined')) { window.location='workordernew.aspx'; }</script>")
     End Sub
 
     Protected Sub btnNewClient_Click(ByVal sender As Object, ByVal e As System.EventArgs)

@@ -203,10 +203,10 @@ Partial Public Class maingrid
                 ' The combo value must be a GUID string, or New Guid throws.
                 Dim filterID = New Guid(cmbFilters.SelectedValue)
 
-                ' A new ViewXML is built and the list reloaded from the database only when the
-                ' selected filter differs from the last view. Otherwise the stored ViewXML is
-                ' reused.
-                If ulv.FilterID <> filterID Then
+                ' A new ViewXML is built and the list reloaded from the database when the selected
+                ' filter differs from the last view or the view has no XML yet (a user with no
+                ' stored view). Otherwise the stored ViewXML is reused.
+                If ulv.FilterID <> filterID OrElse String.IsNullOrEmpty(ulv.ViewXML) Then
                     ulv.FilterID = filterID
 
                     'Ok, so stupid, but we need to save the current column layout in case we are changing to a filter that is not the no filter
@@ -887,9 +887,9 @@ Partial Public Class maingrid
 
 
     Protected Sub tbMain_ItemClick(sender As Object, e As RadMenuEventArgs)
-        ' Report items have values starting with "ReportTemplates" and are handled before the
-        ' Select.
-        If e.Item.Value.StartsWith("ReportTemplates") Then
+        ' Report items have the report code value ("RPT,<id>", Util.ReportFillList) and are
+        ' handled before the Select.
+        If e.Item.Value.StartsWith(_REPORTTEMPLATE_SELECT_LISTITEM) Then
             RunReport(e.Item.Value)
             Return
 
@@ -1005,7 +1005,7 @@ Partial Public Class maingrid
         ' and passes it to the report.
         If vals2(0) = _REPORTTEMPLATE_SELECT_LISTITEM Then
 
-            Dim ROPtypeName As String = Convert.ToString(AyaBizUtils.GetBizObjectStaticPropertyValue(_DataList, "ListKey"))
+            Dim ROPtypeName As String = QueryString_ListType
             Dim cmbDDL As DropDownList = cmbGridLimit
             Util.Report(Page, vals2(1), _CacheKey_ListPrefix & ROPtypeName, ListFactory.GetList(ROPtypeName, _GridXMLLayout, Convert.ToInt32(cmbDDL.SelectedValue)))
         Else

@@ -60,9 +60,9 @@ Public Class WebAuditJobTests
 
     ' a head-office account: the login handler would send it to its portal by hidden-string addresses
     ' (behind the licence check); signed in behind that check, staff pages deny it and its portal's
-    ' work orders check the right "clwoe" that no group holds
+    ' work orders check the client work order right, which its group lacks
     <Fact>
-    Public Sub HeadOfficeAccount_SignsIn_StaffPagesDenied_PortalWorkordersNeedAMissingRight()
+    Public Sub HeadOfficeAccount_SignsIn_StaffPagesDenied_PortalWorkordersNeedTheWorkorderRight()
         app.UseAdmin()
         Dim h As HeadOffice = HeadOffice.NewItem()
         h.Name = "Head Office 3377"
@@ -133,13 +133,15 @@ Public Class WebAuditJobTests
 
     ' the main grid's column filter: the column's filter menu (asked for through the ajax manager, whose
     ' id is a hidden string's placeholder as the page renders it) lists the column's values; choosing one
-    ' merges the filter into the user's stored grid view, which a user who never stored one lacks
+    ' filters the list, also for a user who never stored a grid view
     <Fact>
-    Public Sub MainGrid_ColumnFilter_ListsTheValues_ChoosingOneNeedsAStoredGridView()
+    Public Sub MainGrid_ColumnFilter_ListsTheValues_ChoosingOneFiltersTheList()
         app.UseAdmin()
-        Dim c As Client = Client.NewItem()
-        c.Name = "Filtered Client 6262"
-        c.Save()
+        For Each name In {"Filtered Client 6262", "Unfiltered Client 6263"}
+            Dim c As Client = Client.NewItem()
+            c.Name = name
+            c.Save()
+        Next
         Dim b = Browser.Admin()
         Dim r = b.Get("maingrid.aspx?l=ClientList")
         Assert.Contains("showfiltermenu(event,&#39;LT_O_Client&#39;)", r.Body)
@@ -150,8 +152,10 @@ Public Class WebAuditJobTests
         Dim item As Match = Regex.Match(r.Body, "__doPostBack\(&#39;([^&]+)&#39;,&#39;([0-9]+)&#39;\)"">Filtered Client 6262</a>")
         Assert.True(item.Success)
         r = b.Send("maingrid.aspx?l=ClientList", Browser.PostBack(r.Body, "__EVENTTARGET", item.Groups(1).Value, "__EVENTARGUMENT", item.Groups(2).Value))
-        Assert.Equal(HttpStatusCode.InternalServerError, r.Status)
-        Assert.Contains("UpdateSortFilterXML oldxml field empty", r.Body)
+        Assert.Equal(HttpStatusCode.OK, r.Status)
+        Dim grid As String = Regex.Match(r.Body, "rgMasterTable.*?</table>", RegexOptions.Singleline).Value
+        Assert.Contains(">Filtered Client 6262<", grid)
+        Assert.DoesNotContain("Unfiltered Client 6263", grid)
     End Sub
 
     ' memo compose: the composer keeps the typed subject and message, but its menu's one item (send)

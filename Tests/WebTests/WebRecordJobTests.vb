@@ -128,31 +128,105 @@ Public Class WebRecordJobTests
         m.Description = "Oil check 1729"
         m.MeterDate = DateTime.Now
         m.Save()
+        NewReport("Readings report 1729", UnitMeterReadingList.ReportKey, "LT_UnitMeterReading_Label_Description")
+        Dim r = ReportFromMenu(Browser.Admin(), "UnitMeterReadings.aspx?id=" & u.ID.ToString(), "Readings report 1729")
+        Assert.Equal(HttpStatusCode.OK, r.Status)
+        Assert.Contains("Oil check 1729", r.Body)
+    End Sub
+
+    ' a report of the given key whose layout shows one field of its data
+    Friend Shared Function NewReport(name As String, key As String, field As String) As Report
         Dim layout As New DevExpress.XtraReports.UI.XtraReport()
         Dim band As New DevExpress.XtraReports.UI.DetailBand()
         layout.Bands.Add(band)
-        band.Controls.Add(New DevExpress.XtraReports.UI.XRLabel() With {.DataField = "LT_UnitMeterReading_Label_Description"})
+        band.Controls.Add(New DevExpress.XtraReports.UI.XRLabel() With {.DataField = field})
         Dim rpt As Report = Report.NewItem()
-        rpt.Name = "Readings report 1729"
-        rpt.ReportKey = UnitMeterReadingList.ReportKey
+        rpt.Name = name
+        rpt.ReportKey = key
         Using ms As New MemoryStream()
             layout.SaveLayout(ms)
             ms.Position = 0
             rpt.SetReportContent(ms)
         End Using
-        rpt.Save()
+        Return CType(rpt.Save(), Report)
+    End Function
 
-        Dim b = Browser.Admin()
-        Dim page As String = "UnitMeterReadings.aspx?id=" & u.ID.ToString()
+    ' picks the named report in the page's report menu and opens the report viewer the page sends the browser to
+    Private Shared Function ReportFromMenu(b As Browser, page As String, report As String) As Browser.Reply
         Dim r = b.Get(page)
-        Dim arg As String = Regex.Match(r.Body, "__doPostBack\(&#39;mnu&#39;,&#39;([0-9:]+)&#39;\)"">Readings report 1729").Groups(1).Value
-        Assert.NotEqual("", arg)
-        r = b.Send(page, Browser.PostBack(r.Body, "__EVENTTARGET", "mnu", "__EVENTARGUMENT", arg))
+        Dim item As Match = Regex.Match(r.Body, "__doPostBack\(&#39;([^&]+)&#39;,&#39;([0-9:]+)&#39;\)"">" & report)
+        Assert.True(item.Success, report)
+        r = b.Send(page, Browser.PostBack(r.Body, "__EVENTTARGET", item.Groups(1).Value, "__EVENTARGUMENT", item.Groups(2).Value))
         Dim viewer As String = Regex.Match(r.Body, "window\.open\(""/([^""]*ReportView\.aspx[^""]*)""").Groups(1).Value
         Assert.Contains("ReportDataSetKey=", viewer)
-        r = b.Get(viewer)
+        Return b.Get(viewer)
+    End Function
+
+    ' a main list's report menu (filled with the report code values) opens the viewer over the list
+    <Fact>
+    Public Sub MainGrid_ReportMenu_ShowsTheListInTheReport()
+        NewClient("Listed Client 4242")
+        NewReport("Client list report 4242", ClientList.ReportKey, "LT_O_Client")
+        Dim r = ReportFromMenu(Browser.Admin(), "maingrid.aspx?l=ClientList", "Client list report 4242")
         Assert.Equal(HttpStatusCode.OK, r.Status)
-        Assert.Contains("Oil check 1729", r.Body)
+        Assert.Contains("Listed Client 4242", r.Body)
+    End Sub
+
+    ' the service bank page's report menu (under the report right, with the report code values) opens
+    ' the viewer over the bank's entries (none here: the compiled page's grid columns are blank, so an
+    ' entry's row would stop the page's binding)
+    <Fact>
+    Public Sub ServiceBank_ReportMenu_OpensTheReport()
+        Dim c = NewClient("Banked Client 5757")
+        NewReport("Bank report 5757", ServiceBankList.ReportKey, "LT_ServiceBank_Label_Description")
+        Dim r = ReportFromMenu(Browser.Admin(), "servicebankedit.aspx?FKtype=" & CInt(RootObjectTypes.Client).ToString() & "&FKID=" & c.ID.ToString(), "Bank report 5757")
+        Assert.Equal(HttpStatusCode.OK, r.Status)
+        Assert.Contains("Bank report 5757", r.Body)
+        Assert.Contains("<h2>ServiceBankList</h2>", r.Body)
+    End Sub
+
+    ' the dashboard links each record to the page the app serves for it: a scheduled work order item
+    ' to its work order (whose page stops at its hidden master page name), a service request to its page
+    <Fact>
+    Public Sub Dashboard_RecordLinks_ReachTheRecordsPages()
+        Dim c = NewClient("Dashboard Client 6565")
+        Dim wo As Workorder = Workorder.NewItem(WorkorderTypes.Service)
+        wo.ClientID = c.ID
+        Dim su As WorkorderItemScheduledUser = wo.WorkorderItems(0).ScheduledUsers.Add(wo.WorkorderItems(0))
+        su.StartDate = DateTime.Now.AddDays(-1)
+        su.StopDate = DateTime.Now.AddDays(-1).AddHours(1)
+        wo = CType(wo.Save(), Workorder)
+        Dim csr As ClientServiceRequest = ClientServiceRequest.NewItem(c.ID)
+        csr.Title = "Dashboard request 6565"
+        csr = CType(csr.Save(), ClientServiceRequest)
+        Dim b = Browser.Admin()
+        Dim body = b.Get("dashboard.aspx").Body
+        Dim links = Regex.Matches(body, "<a  href=""([^""]+)"" target=_blank >").Cast(Of Match)().Select(Function(m) m.Groups(1).Value).ToList()
+        Assert.Contains("workorderedit.aspx?id=" & wo.ID.ToString(), links)
+        Assert.Contains("ClientServiceRequestEdit.aspx?id=" & csr.ID.ToString(), links)
+        For Each link In links
+            Dim r = b.Get(link)
+            If link.StartsWith("workorderedit.aspx") Then
+                Assert.Contains("The file &#39;/[52694]&#39; does not exist.", r.Body)
+            Else
+                Assert.True(r.Status = HttpStatusCode.OK, link & ": " & r.Status.ToString())
+            End If
+        Next
+        Assert.Contains("Dashboard request 6565", b.Get("ClientServiceRequestEdit.aspx?id=" & csr.ID.ToString()).Body)
+    End Sub
+
+    ' the dashboard's new work order button opens the new work order page
+    <Fact>
+    Public Sub Dashboard_NewWorkorder_OpensTheNewWorkorderPage()
+        Dim b = Browser.Admin()
+        Dim r = b.Get("dashboard.aspx")
+        Dim button As String = Regex.Match(r.Body, "<input type=""submit"" name=""([^""]+)""").Groups(1).Value
+        r = b.Send("dashboard.aspx", Browser.PostBack(r.Body, button, ""))
+        Dim page As String = Regex.Match(r.Body, "window\.open\('([^']+)'").Groups(1).Value
+        Assert.Equal("workordernew.aspx", page)
+        r = b.Get(page)
+        Assert.Equal(HttpStatusCode.OK, r.Status)
+        Assert.Contains("name=""edSearch""", r.Body)
     End Sub
 End Class
 
@@ -188,6 +262,37 @@ Public Class WebStoppedJobTests
         Dim r = Browser.Admin().Get(page)
         Assert.Equal(HttpStatusCode.InternalServerError, r.Status)
         Assert.Contains("System.NullReferenceException", r.Body)
+    End Sub
+
+    ' a new follow-up of a record (the follow-up selector's New) opens the schedule marker page, which
+    ' takes the unsaved marker from the cache under the key it reads (else it would fetch it from the
+    ' database, which has none) and stops at its blank master page as above, at the follow-up's button
+    <Fact>
+    Public Sub FollowUp_New_OpensTheScheduleMarkerPage()
+        app.UseAdmin()
+        Dim c As Client = Client.NewItem()
+        c.Name = "Follow-up Client 3030"
+        c = CType(c.Save(), Client)
+        Dim b = Browser.Admin()
+        Dim page As String = "followupselector.aspx?id=" & c.ID.ToString() & "&type=" & CInt(RootObjectTypes.Client).ToString()
+        Dim r = b.Get(page)
+        Assert.Equal(HttpStatusCode.OK, r.Status)
+        r = b.Send(page, Browser.PostBack(r.Body, "btnNew.x", "2", "btnNew.y", "2"))
+        Assert.Equal(HttpStatusCode.Found, r.Status)
+        Assert.Matches("^/schedulemarkeredit\.aspx\?action=edit&id=[0-9a-f-]{36}$", r.Location)
+        r = b.Get(r.Location.TrimStart("/"c))
+        Assert.Equal(HttpStatusCode.InternalServerError, r.Status)
+        Assert.Contains("System.NullReferenceException", r.Body)
+        Assert.Contains("at ScheduleMarkerEdit.SetControlValues", r.Body)
+    End Sub
+
+    ' the pick list (business list) page looks its grid's colour columns up by names the compiled page
+    ' holds as hidden strings, so it stops before it reads the list's locale key for its right
+    <Fact>
+    Public Sub BusinessList_ColourColumnsNamedByHiddenStrings_AreNotFound()
+        Dim r = Browser.Admin().Get("BusinessList.aspx?mode=Priority")
+        Assert.Equal(HttpStatusCode.InternalServerError, r.Status)
+        Assert.Contains("Cannot find a column with UniqueName &#39;fontcolor&#39;", r.Body)
     End Sub
 
     ' the project and client notes pages check rights named by hidden strings, which no user holds
@@ -226,18 +331,23 @@ Public Class WebStoppedJobTests
         Assert.Contains("Cannot find column 41180.", r.Body)
     End Sub
 
-    ' a client account: its work orders check the right "clwoe" that no security group has; its service
-    ' requests page looks its menu items up by values the compiled page holds blank
+    ' a client account: its work orders page passes the client work order right, then looks its menu
+    ' items up by values the compiled page holds blank (as its service requests pages do); the printout
+    ' its rows link to (the detailed report the administrator chose for the portal) fetches the detailed
+    ' work order data, whose schema (WorkorderServiceDetailedSchema.xsd) the business layer does not ship
     <Fact>
-    Public Sub ClientPortal_ClientAccount_WorkordersDenied_ServiceRequestsMenuBlank()
+    Public Sub ClientPortal_ClientAccount_MenusBlank_PrintoutStopsAtTheMissingReportSchema()
         app.UseAdmin()
         Dim c As Client = Client.NewItem()
         c.Name = "Portal Client 1123"
         c = CType(c.Save(), Client)
+        Dim wo As Workorder = Workorder.NewItem(WorkorderTypes.Service)
+        wo.ClientID = c.ID
+        wo = CType(wo.Save(), Workorder)
         Dim g As SecurityGroup = SecurityGroup.NewItem()
         g.Name = "Portal group 1123"
         For Each right As UserRight In g.Rights
-            If right.Right = "Object.ClientServiceRequest" OrElse right.Right = "Object.WorkorderService" Then right.SecurityLevel = SecurityLevelTypes.ReadWrite
+            If right.Right = "Object.ClientServiceRequest" OrElse right.Right = "Object.WorkorderService" OrElse right.Right = "Object.Report" Then right.SecurityLevel = SecurityLevelTypes.ReadWrite
         Next
         g = CType(g.Save(), SecurityGroup)
         Dim u As User = User.NewItem()
@@ -250,13 +360,23 @@ Public Class WebStoppedJobTests
         u.Login = "portal1123"
         u.Password = "pw1123"
         u.Save()
+        Dim rpt = WebRecordJobTests.NewReport("Portal printout 1123", WorkorderServiceDetailedReportData.ReportKey, "LT_O_Client")
+        Dim admin = Browser.Admin()
+        Dim r = admin.Get("GlobalSet.aspx")
+        admin.Send("GlobalSet.aspx", Browser.PostBack(r.Body, "cbrpts", rpt.ID.ToString(), "edCSRText", "", "btnSave", ""))
+
         Dim b As New Browser()
         Assert.True(b.SignIn("portal1123", "pw1123"))
-        Assert.Equal(HttpStatusCode.Forbidden, b.Get("clientworkorders.aspx").Status)
+        r = b.Get("clientworkorders.aspx")
+        Assert.Equal(HttpStatusCode.InternalServerError, r.Status)
+        Assert.Contains("at ClientWorkorders.Page_Load", r.Body)
         For Each page In {"ClientServiceRequests.aspx", "ClientClientServiceRequests.aspx"}
-            Dim r = b.Get(page)
+            r = b.Get(page)
             Assert.Equal(HttpStatusCode.InternalServerError, r.Status)
             Assert.Contains("System.NullReferenceException", r.Body)
         Next
+        r = b.Get("clientworkorderview.aspx?id=" & wo.ID.ToString())
+        Assert.Equal(HttpStatusCode.InternalServerError, r.Status)
+        Assert.Contains("at GARRATO.GarroNex.BLL.WorkorderServiceDetailedReportData.DataPortal_Fetch", r.Body)
     End Sub
 End Class
