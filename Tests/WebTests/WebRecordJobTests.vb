@@ -135,10 +135,17 @@ Public Class WebRecordJobTests
     End Sub
 
     ' a report of the given key whose layout shows one field of its data
-    Friend Shared Function NewReport(name As String, key As String, field As String) As Report
+    Friend Shared Function NewReport(name As String, key As String, field As String, Optional member As String = Nothing) As Report
         Dim layout As New DevExpress.XtraReports.UI.XtraReport()
         Dim band As New DevExpress.XtraReports.UI.DetailBand()
-        layout.Bands.Add(band)
+        If member Is Nothing Then
+            layout.Bands.Add(band)
+        Else
+            ' the data set of a detailed report has several tables: a detail report band shows the member's rows
+            Dim detail As New DevExpress.XtraReports.UI.DetailReportBand() With {.DataMember = member}
+            layout.Bands.Add(detail)
+            detail.Bands.Add(band)
+        End If
         band.Controls.Add(New DevExpress.XtraReports.UI.XRLabel() With {.DataField = field})
         Dim rpt As Report = Report.NewItem()
         rpt.Name = name
@@ -334,9 +341,9 @@ Public Class WebStoppedJobTests
     ' a client account: its work orders page passes the client work order right, then looks its menu
     ' items up by values the compiled page holds blank (as its service requests pages do); the printout
     ' its rows link to (the detailed report the administrator chose for the portal) fetches the detailed
-    ' work order data, whose schema (WorkorderServiceDetailedSchema.xsd) the business layer does not ship
+    ' work order data and shows it in the report viewer
     <Fact>
-    Public Sub ClientPortal_ClientAccount_MenusBlank_PrintoutStopsAtTheMissingReportSchema()
+    Public Sub ClientPortal_ClientAccount_MenusBlank_PrintoutShowsTheWorkorder()
         app.UseAdmin()
         Dim c As Client = Client.NewItem()
         c.Name = "Portal Client 1123"
@@ -360,7 +367,7 @@ Public Class WebStoppedJobTests
         u.Login = "portal1123"
         u.Password = "pw1123"
         u.Save()
-        Dim rpt = WebRecordJobTests.NewReport("Portal printout 1123", WorkorderServiceDetailedReportData.ReportKey, "LT_O_Client")
+        Dim rpt = WebRecordJobTests.NewReport("Portal printout 1123", WorkorderServiceDetailedReportData.ReportKey, "LT_O_Client", "WorkorderHeader")
         Dim admin = Browser.Admin()
         Dim r = admin.Get("GlobalSet.aspx")
         admin.Send("GlobalSet.aspx", Browser.PostBack(r.Body, "cbrpts", rpt.ID.ToString(), "edCSRText", "", "btnSave", ""))
@@ -376,7 +383,10 @@ Public Class WebStoppedJobTests
             Assert.Contains("System.NullReferenceException", r.Body)
         Next
         r = b.Get("clientworkorderview.aspx?id=" & wo.ID.ToString())
-        Assert.Equal(HttpStatusCode.InternalServerError, r.Status)
-        Assert.Contains("at GARRATO.GarroNex.BLL.WorkorderServiceDetailedReportData.DataPortal_Fetch", r.Body)
+        Assert.Equal(HttpStatusCode.Found, r.Status)
+        Assert.StartsWith("/reportview.aspx?ReportId=" & rpt.ID.ToString(), r.Location)
+        r = b.Get(r.Location.Substring(1))
+        Assert.Equal(HttpStatusCode.OK, r.Status)
+        Assert.Contains("Portal Client 1123", r.Body)
     End Sub
 End Class
