@@ -159,7 +159,14 @@ namespace DevExpress.XtraPrinting
             DataSet ds = src as DataSet;
             if (ds != null)
             {
-                if (first != "" && ds.Tables.Contains(first)) l.Add(ds.Tables[first]);
+                if (first != "" && ds.Tables.Contains(first))
+                {
+                    // a member path through relations ("Header.Header_Item") stands for the last child table
+                    DataTable t = ds.Tables[first];
+                    foreach (string rel in member.Split('.'))
+                        if (ds.Relations.Contains(rel)) t = ds.Relations[rel].ChildTable;
+                    l.Add(t);
+                }
                 else foreach (DataTable t in ds.Tables) l.Add(t);
                 return l;
             }
