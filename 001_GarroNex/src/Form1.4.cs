@@ -636,11 +636,10 @@ namespace GarroNex
 
                 case var groupCase10 when groupCase10 == "glAcctg":
                     {
-                        // The indicator is a fixed string here, so the result of Right is the same
-                        // on every call. When that result is below 2, a request for
-                        // ExplorerBarItem_4 is turned into an empty key, and the first visible
-                        // item is picked instead.
-                        string CurrentUserTypeIndicator = "GarroNex_1";
+                        // Global settings (ExplorerBarItem_4) need the global right: below 2 a
+                        // request for it is turned into an empty key, and the first visible item
+                        // is picked instead.
+                        string CurrentUserTypeIndicator = "Object.Global";
                         var CC = AyaBizUtils.Right(CurrentUserTypeIndicator);
                         if (CC < 2)
                         {

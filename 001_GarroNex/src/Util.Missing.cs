@@ -142,6 +142,9 @@ namespace GarroNex
                 case RootObjectTypes.WikiPage:
                     { WikiInfoForm e = new WikiInfoForm(false); e.WikiPageToEdit = WikiPage.GetItem(ID); f = e; }
                     break;
+                case RootObjectTypes.Memo:
+                    { MemoReaderForm e = new MemoReaderForm(); e.MemoToRead = MemoFetcher.GetItem(ID, User.CurrentUserLanguage); f = e; }
+                    break;
                 case RootObjectTypes.AyaFile:
                     OpenAyaFileAndUpdateWhenClosed(ID);
                     return true;
@@ -216,10 +219,10 @@ namespace GarroNex
             f.Show();
         }
 
-        /// <summary>Puts the record's program link (TypeAndID text) on the clipboard.</summary>
+        /// <summary>Puts the record's program link (GarroNex:type,id) on the clipboard.</summary>
         public static void CopyGarroNexUrl(TypeAndID tid)
         {
-            Clipboard.SetText(tid.ToString());
+            Clipboard.SetText(tid.ToAyaURL());
         }
         #endregion
 
@@ -273,6 +276,8 @@ namespace GarroNex
         /// <summary>Adds the localize keys of a control and of everything inside it to a form's list.</summary>
         static void LocalizeHelperAddKey(string formName, Control C)
         {
+            if (!LocalizeHelper.ContainsKey(formName))
+                LocalizeHelper.Add(formName, new List<string>());
             if (C == null) return;
             if (C is Infragistics.Win.UltraWinExplorerBar.UltraExplorerBar)
             {

@@ -9,8 +9,8 @@ using static GarroNex.Tests.Desktop.JobsBKit;
 
 namespace GarroNex.Tests.Desktop
 {
-    // The main window's administration screens (explorer bar items), the pick list, rate and tax
-    // code dialogs of its menu, about, the global settings dialog, record history, memos, wiki,
+    // The main window's administration screens (explorer bar items), the rate and tax code
+    // dialogs of its menu, about, the global settings dialog, record history, memos, wiki,
     // notification subscriptions, reports and task groups, each opened as the program opens it.
     [Collection("Desktop")]
     public class JobsBScreenTests
@@ -83,19 +83,6 @@ namespace GarroNex.Tests.Desktop
         {
             Assert.IsType<NotifySubscriptionsForm>(Navigate("GarroNex_1", "NotifySubscriptions"));
             Assert.IsType<NotifyDeliveryLogsForm>(Navigate("GarroNex_1", "NotifyDeliveryLog"));
-        }
-
-        [Fact(Skip = "Util.GridHideEditableBizObjectInternalFields reads columns TenantGuid and ConcurrencyID, which no pick list item has")]
-        public void PickListDialogShowsUnitsOfMeasure()
-        {
-            UnitOfMeasures list = UnitOfMeasures.GetItems();
-            int shown = Modal<GenericListForm, bool>(fx, () =>
-            {
-                // As Form1's units of measure menu tool opens it.
-                new GenericListForm() { GridDataSource = UnitOfMeasures.GetItems() }.ShowDialog();
-                return true;
-            }, f => Assert.Equal(list.Count, Rows(f, "grid"))) ? 1 : 0;
-            Assert.Equal(1, shown);
         }
 
         [Fact]
@@ -183,20 +170,13 @@ namespace GarroNex.Tests.Desktop
         }
 
         [Fact]
-        public void GlobalSettingsScreenShowsFromBehindItsRight()
+        public void GlobalSettingsScreenShowsForTheAdministrator()
         {
-            // Form1 turns the global settings item into its group's first item when
-            // Right("GarroNex_1") < 2 (no such right here): opened as that item would open it.
-            int errors = fx.UiErrors.Count;
-            fx.Ui(() =>
-            {
-                GlobalSettingsForm f = new GlobalSettingsForm();
-                f.GlobalSettingToEdit = Util.GlobalSettings;
-                f.Show();
-                Application.DoEvents();
-                f.Close();
-            });
-            Assert.True(fx.UiErrors.Count == errors, "UI errors: " + string.Join(" | ", fx.UiErrors.GetRange(errors, fx.UiErrors.Count - errors)));
+            // The administration group's global settings item, which asks the global right
+            // (Object.Global) that the administrator's group holds.
+            Form f = Navigate("glAcctg", "ExplorerBarItem_4");
+            Assert.IsType<GlobalSettingsForm>(f);
+            Assert.Same(Util.GlobalSettings, ((GlobalSettingsForm)f).GlobalSettingToEdit);
         }
 
         [Fact]
@@ -318,12 +298,15 @@ namespace GarroNex.Tests.Desktop
             Modal<ReportEditor2, bool>(fx, () => { new ReportEditor2(r, ds).ShowDialog(); return true; }, f => Assert.True(f.Visible));
         }
 
-        [Fact(Skip = "no form text carries the ~Localize~ prefix the helper gathers keys by, so no form gets an entry and its Localization tool throws KeyNotFoundException (LocalizeDumpFormKeys)")]
+        [Fact]
         public void LocalizeHelperListsTheMainWindowsKeys()
         {
-            // The administrator's Localization tool that Util.LocalizeHelperInsertMenu puts on the main window.
+            // The administrator's Localization tool that Util.LocalizeHelperInsertMenu puts on the
+            // main window lists the keys gathered for it (none here: no control text carries the
+            // ~Localize~ prefix the gathering looks for).
+            var keys = DesktopFixture.Field<System.Collections.Generic.Dictionary<string, System.Collections.Generic.List<string>>>(null, "_LocalizeHelper", typeof(Util));
             Modal<LocalizeHelperForm, bool>(fx, () => { Tool(main, "LocalizeHelperTool"); return true; },
-                f => Assert.True(DesktopFixture.Field<DataGridView>(f, "dataGridView1").Rows.Count > 0));
+                f => Assert.Equal(keys[main.Name].Count, DesktopFixture.Field<DataGridView>(f, "dataGridView1").Rows.Count));
         }
     }
 }

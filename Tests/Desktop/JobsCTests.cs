@@ -43,12 +43,13 @@ namespace GarroNex.Tests.Desktop
         }
 
         [Fact]
-        public void WarehouseListStopsAtTheInternalFieldsItHides()
+        public void WarehouseListHidesTheInternalFieldsAndStopsAtAHiddenKey()
         {
-            // Form1's warehouse tool (A.W.A(57775)) opens the pick list dialog over the warehouses;
-            // giving it the list hides the columns TenantGuid and ConcurrencyID
-            // (Util.GridHideEditableBizObjectInternalFields), which no object of this business
-            // layer has, so the dialog stops there before it shows.
+            // Form1's warehouse tool (A.W.A(57775)) opens the pick list dialog over the warehouses.
+            // Giving it the list hides the internal columns the warehouses have
+            // (Util.GridHideEditableBizObjectInternalFields); then the dialog cuts its right's name
+            // from the list's key at a hidden separator (A.W.A(78267)), which the key does not
+            // hold, so it stops there before it shows.
             GenericListForm f = null;
             Exception e = Assert.ThrowsAny<Exception>(() => fx.Ui(() =>
             {
@@ -56,9 +57,9 @@ namespace GarroNex.Tests.Desktop
                 f.GridDataSource = PartWarehouses.GetItems(true);
                 f.ShowDialog();
             }));
+            Assert.IsType<ArgumentOutOfRangeException>(e.InnerException);
+            Assert.True(fx.Ui(() => DesktopFixture.Field<UltraGrid>(f, "grid").DisplayLayout.Bands[0].Columns["ID"].Hidden));
             fx.Ui(() => f.Dispose());
-            Assert.IsType<ArgumentException>(e.InnerException);
-            Assert.Contains("TenantGuid", e.InnerException.Message);
         }
 
         [Fact]
