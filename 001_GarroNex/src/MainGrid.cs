@@ -271,10 +271,10 @@ namespace GarroNex
             return p == null ? fallback : p.GetValue(null, null);
         }
 
-        /// <summary>ID of a row's record, read from the list's ID column.</summary>
-        private Guid RowID(UltraGridRow r)
+        /// <summary>ID of a row's record, read from the list's ID column (or the one another ID property names).</summary>
+        private Guid RowID(UltraGridRow r, string idProperty = "IDField")
         {
-            string idField = (string)StaticValue("IDField", "");
+            string idField = (string)StaticValue(idProperty, "");
             if (r == null || idField == "" || !r.Band.Columns.Exists(idField))
                 return Guid.Empty;
             object v = r.Cells[idField].Value;
@@ -295,6 +295,9 @@ namespace GarroNex
             foreach (UltraGridColumn c in e.Layout.Bands[0].Columns)
             {
                 c.CellActivation = Activation.NoEdit;
+                // A cell that names a record is a button: a click opens it, a right click shows its menu.
+                if (c.DataType == typeof(GridNameValueCellItem))
+                    c.Style = Infragistics.Win.UltraWinGrid.ColumnStyle.Button;
                 if (Util.PrivateColumns != null && Util.PrivateColumns.Contains(c.Key))
                     c.Hidden = true;
             }
@@ -390,7 +393,18 @@ namespace GarroNex
                     if (Util.ReportHandleToolClickIsSummary(e.Tool))
                         Util.ReportHandleToolClick(e.Tool, (string)StaticValue("ReportKey", ""), grid.DataSource);
                     else
-                        Util.ReportHandleToolClick(e.Tool, (string)StaticValue("DetailedReportKey", ""), grid.DataSource);
+                    {
+                        // The detailed layouts read the detailed data of the records the rows show.
+                        string detailedKey = (string)StaticValue("DetailedReportKey", "");
+                        List<Guid> ids = new List<Guid>();
+                        foreach (UltraGridRow r in grid.Rows)
+                        {
+                            Guid id = RowID(r, "IDFieldDetailed");
+                            if (id != Guid.Empty && !ids.Contains(id))
+                                ids.Add(id);
+                        }
+                        Util.ReportHandleToolClick(e.Tool, detailedKey, ListFactory.GetList(detailedKey, "", -1, ids));
+                    }
                     break;
             }
         }

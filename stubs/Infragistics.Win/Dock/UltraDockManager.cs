@@ -268,9 +268,14 @@ namespace Infragistics.Win.UltraWinDock
         public UltraDockManager Owner { get; set; }
     }
 
-    /// <summary>The edge strip that shows tabs of unpinned panes; panes stay pinned here, so it stays empty.</summary>
+    /// <summary>
+    /// The edge strip that shows tabs of unpinned panes; panes stay pinned here, so it stays empty
+    /// and hidden (under Mono an empty strip of no height ahead of a form's MdiClient left the
+    /// MdiClient drawn over the form's other panels).
+    /// </summary>
     public class UnpinnedTabArea : Panel
     {
+        public UnpinnedTabArea() { Visible = false; }
         public UltraDockManager Owner { get; set; }
     }
 
