@@ -92,13 +92,12 @@ namespace GarroNex.Tests.Desktop
             string copied = fx.Ui(() =>
             {
                 // Right click on the client's name cell in the client list: its context menu.
+                ListRow("glMaster", "ExplorerBarItem_0", c.Name);
                 UltraGridRow row = ListRow("glMaster", "ExplorerBarItem_0", c.Name);
                 Assert.NotNull(row);
                 UltraGridCell cell = row.Cells.Cast<UltraGridCell>().First(x => Convert.ToString(x.Value) == c.Name);
-                // A list shown again comes back with every column hidden (Util.FetchGridLayout
-                // replays the view's COLUMNITEM table, which the view saved as z elements lacks):
-                // the name column is shown as the Columns tool would.
-                cell.Column.Hidden = false;
+                // Shown again, the list keeps its columns.
+                Assert.False(cell.Column.Hidden);
                 cell.Activate();
                 Rectangle r = cell.GetUIElement().Rect;
                 DesktopFixture.Call(main.frmMainGrid, "grid_MouseDown", Grid, new MouseEventArgs(MouseButtons.Right, 1, r.X + r.Width / 2, r.Y + r.Height / 2, 0));
