@@ -834,7 +834,7 @@ namespace GarroNex
 			_FormGrid.DataSource = _FormBizObj;
 
 			// The data source must be set before this call, because it reads Bands[0] columns such
-			// as Sets, DeliveryMethod and MessageFormat.
+			// as EventWindows, DeliveryMethod and MessageFormat.
 			InitGridAndLoad();
 			
 
@@ -900,7 +900,7 @@ namespace GarroNex
 			//Grab the curlayout item if it exists
 			Util.FetchGridLayout("NotifyDeliverySettingsForm", "", _FormGrid);
 			//Any grid specific code			
-			_FormGrid.DisplayLayout.Bands[0].Columns["Sets"].Hidden = true;
+			_FormGrid.DisplayLayout.Bands[0].Columns["EventWindows"].Hidden = true;
 
 			//custom ui
 			SetupCustomGridUI();
@@ -1035,9 +1035,9 @@ namespace GarroNex
 			UpdateSetObjects();
 
 
-			// The hidden "Sets" cell holds the row's EventWindowSet. If it is null, _CurrentEWS
+			// The hidden "EventWindows" cell holds the row's EventWindowSet. If it is null, _CurrentEWS
 			// keeps the previous row's set, so the panel still shows and edits that set.
-			EventWindowSet ews = (EventWindowSet)_FormGrid.ActiveRow.Cells["Sets"].Value;
+			EventWindowSet ews = (EventWindowSet)_FormGrid.ActiveRow.Cells["EventWindows"].Value;
 			if (ews != null)
 			{
 				_CurrentEWS = ews;

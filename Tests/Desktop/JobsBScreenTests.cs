@@ -227,7 +227,27 @@ namespace GarroNex.Tests.Desktop
         [Fact]
         public void NotifyDeliverySettingsDialogShows()
         {
-            Modal<NotifyDeliverySettingsForm, bool>(fx, () => { new NotifyDeliverySettingsForm().ShowDialog(); return true; }, f => Assert.True(f.Visible));
+            // A delivery setting of the signed-in user with its own event windows: the grid lists it
+            // and selecting its row shows its windows in the day boxes.
+            NotifyDeliverySettings s = NotifyDeliverySettings.GetItems(User.CurrentThreadUserID);
+            NotifyDeliverySetting n = s.Add();
+            n.Name = Name("delivery");
+            n.Address = "jb@example.com";
+            n.EventWindows.AnyTime = false;
+            n.EventWindows.SetEvent((int)DayOfWeek.Monday, true, false, DateTime.Today.AddHours(8), DateTime.Today.AddHours(17));
+            s.Save();
+            int errors = fx.UiErrors.Count;
+            Modal<NotifyDeliverySettingsForm, bool>(fx, () => { new NotifyDeliverySettingsForm().ShowDialog(); return true; }, f =>
+            {
+                UltraGrid g = DesktopFixture.Field<UltraGrid>(f, "_FormGrid");
+                foreach (UltraGridRow r in g.Rows)
+                    if (n.Name.Equals(r.Cells["Name"].Value)) g.ActiveRow = r;
+                Assert.NotNull(g.ActiveRow);
+                Assert.False(((Infragistics.Win.UltraWinEditors.UltraCheckEditor)C(f, "cbAnyTime")).Checked);
+                Assert.False(((Infragistics.Win.UltraWinEditors.UltraCheckEditor)C(f, "cbMon")).Checked);
+                Assert.True(((Infragistics.Win.UltraWinEditors.UltraCheckEditor)C(f, "cbTue")).Checked);
+            });
+            Assert.True(fx.UiErrors.Count == errors, "UI errors: " + string.Join(" | ", fx.UiErrors.GetRange(errors, fx.UiErrors.Count - errors)));
         }
 
         [Fact]

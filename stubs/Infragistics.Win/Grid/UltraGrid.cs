@@ -150,7 +150,8 @@ namespace Infragistics.Win.UltraWinGrid
             dgv.RowEnter += (s, e) => { if (e.RowIndex >= 0 && e.RowIndex < dgv.Rows.Count && BeforeRowActivate != null) { UltraGridRow r = RowOf(dgv.Rows[e.RowIndex]); if (r != null) BeforeRowActivate(this, new RowEventArgs(r)); } };
             dgv.CurrentCellChanged += (s, e) =>
             {
-                int row = dgv.CurrentCell == null ? -1 : dgv.CurrentCell.RowIndex;
+                // The add row is no active row (ActiveRow is null on it): moving onto it activates none.
+                int row = dgv.CurrentRow == null || dgv.CurrentRow.IsNewRow ? -1 : dgv.CurrentRow.Index;
                 if (row != lastActiveRow) { lastActiveRow = row; if (row >= 0 && AfterRowActivate != null) AfterRowActivate(this, EventArgs.Empty); }
                 UltraGridCell c = dgv.CurrentCell == null ? null : CellOf(dgv.CurrentCell);
                 if (c != null && AfterCellActivate != null) AfterCellActivate(this, new CellEventArgs(c));
