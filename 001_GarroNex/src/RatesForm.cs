@@ -324,7 +324,7 @@ namespace GarroNex
 
 			//UNIT COST CHARGE DESCRIPTION
 			valueList = grid.DisplayLayout.ValueLists.Add("UnitChargeDescriptionList");
-			GenericNVList localizedDescriptions = GenericNVList.GetList(UtilCoreLookupDataEngine.LookupNames.UnitChargeDescriptionsNameValue, "Description", "ID", true, false, false);
+			GenericNVList localizedDescriptions = GenericNVList.GetList(UtilCoreLookupDataEngine.LookupNames.UnitChargeDescriptionsNameValue, "aID", "aName", true, false, false);
 			// Guid.Empty is the "no selection" entry, so a rate with no description still shows a
 			// valid DropDownValidate choice.
 			valueList.ValueListItems.Add(Guid.Empty, Util.NoSelectionString); 
@@ -334,16 +334,16 @@ namespace GarroNex
 				// string throws here.
 				valueList.ValueListItems.Add(new Guid(((DictionaryEntry)localizedDescriptions.BindableList[i]).Key.ToString()), ((DictionaryEntry)localizedDescriptions.BindableList[i]).Value.ToString());
 			}
-			grid.DisplayLayout.Bands[0].Columns["UnitChargeDescriptionID"].ValueList =
+			grid.DisplayLayout.Bands[0].Columns["RateUnitChargeDescriptionID"].ValueList =
 				grid.DisplayLayout.ValueLists["UnitChargeDescriptionList"];
-			grid.DisplayLayout.Bands[0].Columns["UnitChargeDescriptionID"].Style =
+			grid.DisplayLayout.Bands[0].Columns["RateUnitChargeDescriptionID"].Style =
 				ColumnStyle.DropDownValidate;
-			grid.DisplayLayout.Bands[0].Columns["UnitChargeDescriptionID"].AutoCompleteMode =
+			grid.DisplayLayout.Bands[0].Columns["RateUnitChargeDescriptionID"].AutoCompleteMode =
 				Infragistics.Win.AutoCompleteMode.SuggestAppend;
 
 			//Unit cost
 			valueList = grid.DisplayLayout.ValueLists.Add("UnitCostList");
-			localizedDescriptions = GenericNVList.GetList(UtilCoreLookupDataEngine.LookupNames.UnitCostDescriptionsNameValue, "Description", "ID", true, false, false);
+			localizedDescriptions = GenericNVList.GetList(UtilCoreLookupDataEngine.LookupNames.UnitCostDescriptionsNameValue, "aID", "aName", true, false, false);
 			valueList.ValueListItems.Add(Guid.Empty, Util.NoSelectionString); 
 			for (int i = 0; i < localizedDescriptions.Count; i++)
 			{

@@ -88,8 +88,28 @@ namespace GarroNex.Tests.Desktop
         [Fact]
         public void RatesDialogListsRates()
         {
-            Modal<RatesForm, bool>(fx, () => { new RatesForm().ShowDialog(); return true; },
-                f => Assert.Equal(Rates.GetItems(false).Count, Rows(f, "grid")));
+            // A rate with a unit charge description: the grid shows the rate with the description's
+            // name from the unit charge list its load reads from the database.
+            RateUnitChargeDescriptions ds = RateUnitChargeDescriptions.GetItems();
+            RateUnitChargeDescription d = ds.Add();
+            d.Name = Name("hour");
+            ds.Save();
+            Rates rates = Rates.GetItems(true);
+            Rate rate = rates.Add();
+            rate.Name = Name("rate");
+            rate.RateUnitChargeDescriptionID = d.ID;
+            rates.Save();
+            int errors = fx.UiErrors.Count;
+            string shown = null;
+            Modal<RatesForm, bool>(fx, () => { new RatesForm().ShowDialog(); return true; }, f =>
+            {
+                foreach (UltraGridRow r in DesktopFixture.Field<UltraGrid>(f, "grid").Rows)
+                    if (rate.Name.Equals(r.Cells["Name"].Value)) shown = r.Cells["RateUnitChargeDescriptionID"].Text;
+            });
+            Assert.Equal(d.Name, shown);
+            // Past that list the load stops at the unit cost description column, a member of another
+            // version's rate that this one lacks (README).
+            Assert.Equal("Key not found: UnitCostDescriptionID", string.Join(" | ", fx.UiErrors.GetRange(errors, fx.UiErrors.Count - errors).ConvertAll(e => e.Message)));
         }
 
         [Fact]
