@@ -271,12 +271,10 @@ namespace GarroNex
         {
             foreach (UltraGridBand ub in Grid.DisplayLayout.Bands)
             {
-                // These four columns are read with the indexer and no Exists check, so every band
-                // in the grid must contain them. The three below are hidden only where they exist.
-                ub.Columns["TenantGuid"].Hidden = true;
-                ub.Columns["Deleted"].Hidden = true;
-                ub.Columns["ID"].Hidden = true;
-                ub.Columns["ConcurrencyID"].Hidden = true;
+                if (ub.Columns.Exists("TenantGuid")) ub.Columns["TenantGuid"].Hidden = true;
+                if (ub.Columns.Exists("Deleted")) ub.Columns["Deleted"].Hidden = true;
+                if (ub.Columns.Exists("ID")) ub.Columns["ID"].Hidden = true;
+                if (ub.Columns.Exists("ConcurrencyID")) ub.Columns["ConcurrencyID"].Hidden = true;
 
                 if (ub.Columns.Exists("NameValuePairs")) ub.Columns["NameValuePairs"].Hidden = true;
                 if (ub.Columns.Exists("Notify")) ub.Columns["Notify"].Hidden = true;
