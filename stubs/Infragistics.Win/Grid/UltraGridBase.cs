@@ -159,9 +159,21 @@ namespace Infragistics.Win.UltraWinGrid
                 {
                     List<PropertyDescriptor> sub = new List<PropertyDescriptor>(path) { p };
                     // a typed list (a DataView) answers the child list's columns (a relation's child table) itself
-                    PropertyDescriptorCollection cp = (typed != null ? typed.GetItemProperties(sub.ToArray()) : null) ?? ListBindingHelper.GetListItemProperties(p.PropertyType);
+                    PropertyDescriptorCollection cp = (typed != null ? typed.GetItemProperties(sub.ToArray()) : null) ?? ChildItemProperties(p.PropertyType);
                     AddBand(bands, p.Name, cp, band, depth + 1, typed, sub);
                 }
+        }
+
+        /// <summary>The item properties of a child list type: those of the type its int indexer returns
+        /// (Mono's ListBindingHelper takes a Type given to it for the list itself).</summary>
+        static PropertyDescriptorCollection ChildItemProperties(Type listType)
+        {
+            for (Type t = listType; t != null; t = t.BaseType)
+            {
+                System.Reflection.PropertyInfo ix = t.GetProperty("Item", System.Reflection.BindingFlags.Public | System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.DeclaredOnly, null, null, new[] { typeof(int) }, null);
+                if (ix != null && ix.PropertyType != typeof(object)) return TypeDescriptor.GetProperties(ix.PropertyType);
+            }
+            return ListBindingHelper.GetListItemProperties(listType);
         }
 
         /// <summary>The child list a row's item holds under the given band key.</summary>
