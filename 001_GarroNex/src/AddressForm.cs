@@ -823,18 +823,15 @@ namespace GarroNex
 			// the end of this method shows the rules that are already broken at load time.
 			_address.GetBrokenRulesCollection().ListChanged+=new System.ComponentModel.ListChangedEventHandler(_Address_ListChanged);
             this.Text = Util._ControlText.GetLocalizedText("EditAddress");
-            Util.BindField(this.ultraTextEditor1, "Text", _address, "Street");
-            Util.BindField(this.addressStateTypeComboBox, "Text", _address, "StateType");
-            Util.BindField(this.addressCityTypeComboBox, "Text", _address, "CityType");
-            Util.BindField(this.addressRegionTypeComboBox, "Text", _address, "RegionType");
-            Util.BindField(this.addressCountryTypeComboBox, "Text", _address, "CountryType");
-            Util.BindField(this.ultraTextEditor2, "Text", _address, "Zip");
+            Util.BindField(this.ultraTextEditor1, "Text", _address, "DeliveryAddress");
+            Util.BindField(this.addressStateTypeComboBox, "Text", _address, "StateProv");
+            Util.BindField(this.addressCityTypeComboBox, "Text", _address, "City");
+            Util.BindField(this.addressCountryTypeComboBox, "Text", _address, "Country");
+            Util.BindField(this.ultraTextEditor2, "Text", _address, "Postal");
             Util.BindField(this.ultraTextEditor3, "Text", _address, "Latitude");
             Util.BindField(this.ultraTextEditor4, "Text", _address, "Longitude");
-            Util.BindField(this.ultraComboEditor1, "SelectedValue", _address, "LatitudeHemisphere");
-            Util.BindField(this.ultraComboEditor2, "SelectedValue", _address, "LongitudeHemisphere");
-            // The hidden checkBox holds UnitHasTheAddress; checkBox2 is the one shown to the user.
-            Util.BindField(this.checkBox, "Checked", _address, "UnitHasTheAddress");
+            Util.BindField(this.ultraComboEditor1, "Value", _address, "LatHemisphere");
+            Util.BindField(this.ultraComboEditor2, "Value", _address, "LongHemisphere");
             _Address_ListChanged(null,null);
         }
         private void _Address_ListChanged(object sender, System.ComponentModel.ListChangedEventArgs e)
@@ -865,7 +862,7 @@ namespace GarroNex
         }
 
         /// <summary>
-        /// Hemisphere items store the enum value, and BindFields binds SelectedValue to them. The
+        /// Hemisphere items store the enum value, and BindFields binds Value to them. The
         /// city, state, region and country lists show the Name member, but their Text stays free
         /// because they are not limited to the list.
         /// </summary>

@@ -261,7 +261,7 @@ namespace GarroNex
                 c.Text = Util._ControlText.GetLocalizedText(c.Text);
             Util.Localize(this);
 
-            if (AyaBizUtils.Right("Report.Rights") < 2)
+            if (AyaBizUtils.Right("Object.Report") < 2)
                 toolbarsManager.Tools["PrintButton"].SharedProps.Visible = false;
             else
                 Util.ReportFillList(toolbarsManager.Tools["ReportsGenericButtonList"], ClientList.ReportKey, ClientListDetailed.ReportKey);

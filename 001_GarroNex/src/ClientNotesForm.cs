@@ -217,7 +217,7 @@ namespace GarroNex
             //Retrieve user grid and form visual preferences
             Util.LoadFormCustomization("ClientNotesForm", this, null, false);
             //Inhibit print menu for low rights users
-            if (AyaBizUtils.Right("ClientNotes") < (int)AyaBizUtils.RightsLevels.ReadOnly)
+            if (AyaBizUtils.Right("Object.Client") < (int)AyaBizUtils.RightsLevels.ReadOnly)
             {
                 toolbarsManager.Tools["Print"].SharedProps.Visible = false;
             }
@@ -243,7 +243,7 @@ namespace GarroNex
                 {
                     // A null ID, such as the add-new template row, is skipped so the Guid cast
                     // cannot fail.
-                    object o = gri.Cells["ClientNoteID"].Value;
+                    object o = gri.Cells["ID"].Value;
                     if (o != null)
                     {
                         if ((Guid)o == clientNoteIdToDisplay)
@@ -318,9 +318,9 @@ namespace GarroNex
         {
             //Editing allowed options for grid
             gridNotes.DisplayLayout.Override.HeaderClickAction = HeaderClickAction.SortSingle;
-            // Adding, deleting and editing are all controlled together by the ClientNotesLocked
-            // right rather than the ClientNotes right.
-            if (AyaBizUtils.Right("ClientNotesLocked") < (int)AyaBizUtils.RightsLevels.ReadWrite)
+            // Adding, deleting and editing are all controlled together by the client right, which
+            // ClientNote checks.
+            if (AyaBizUtils.Right("Object.Client") < (int)AyaBizUtils.RightsLevels.ReadWrite)
             {
                 gridNotes.DisplayLayout.Override.AllowAddNew = AllowAddNew.No;
                 gridNotes.DisplayLayout.Override.AllowDelete = Infragistics.Win.DefaultableBoolean.False;
@@ -347,23 +347,15 @@ namespace GarroNex
             gridNotes.DisplayLayout.Bands[0].Columns["ClientID"].Hidden = true;
 
             gridNotes.DisplayLayout.Bands[0].Columns["Notes"].CellActivation = Activation.AllowEdit;
-            // Notes are edited through the hosted date picker control via the container editor
+            // Note dates are edited through the hosted date picker control via the container editor
             // created in Load, so that editor must exist before SetupUI runs.
-            gridNotes.DisplayLayout.Bands[0].Columns["Notes"].Editor = containerEditor;
+            gridNotes.DisplayLayout.Bands[0].Columns["NoteDate"].Editor = containerEditor;
 
-            gridNotes.DisplayLayout.Bands[0].Columns["RevisedDate"].Hidden = false;
+            gridNotes.DisplayLayout.Bands[0].Columns["NoteDate"].Hidden = false;
             gridNotes.DisplayLayout.Bands[0].Columns["ClientNoteTypeID"].Hidden = false;
-            // The type column is shown but disabled, so its values come from vl1 and cannot be
-            // picked in the grid.
+            // The type column is shown but disabled, so its values come from the type list that
+            // SetupValueLists builds and cannot be picked in the grid.
             gridNotes.DisplayLayout.Bands[0].Columns["ClientNoteTypeID"].CellActivation = Activation.Disabled;
-
-            ValueList vl1 = new ValueList();
-            UserPickList ul = UserPickList.GetList(false);
-            foreach (UserPickList.UserPickListInfo ui in ul)
-                vl1.ValueListItems.Add(ui.ID, ui.Name);
-            vl1.SortStyle = ValueListSortStyle.Ascending;
-            gridNotes.DisplayLayout.Bands[0].Columns["ClientNoteTypeID"].ValueList = vl1;
-            gridNotes.DisplayLayout.Bands[0].Columns["ClientNoteTypeID"].Style = Infragistics.Win.UltraWinGrid.ColumnStyle.DropDownList;
 
             SetupValueLists(); //grid only
 
@@ -371,30 +363,25 @@ namespace GarroNex
             Util.SetTextColumnsNullable(gridNotes);
 
             gridNotes.DisplayLayout.Bands[0].Columns["ClientNoteTypeID"].Header.Caption = Util._ControlText.GetLocalizedText("type");
-            gridNotes.DisplayLayout.Bands[0].Columns["RevisedDate"].Header.Caption = Util._ControlText.GetLocalizedText("date");
+            gridNotes.DisplayLayout.Bands[0].Columns["NoteDate"].Header.Caption = Util._ControlText.GetLocalizedText("date");
 
         }
 
         private void SetupValueLists()
         {
             // The lists are cleared first because this method runs again after the type list is
-            // edited, and re-adding a "Visibility" key would otherwise clash.
+            // edited, and re-adding a "ClientNoteTypeID" key would otherwise clash.
             gridNotes.DisplayLayout.ValueLists.Clear();
-            // add Visibility list 
-            ValueList vlVisibility = gridNotes.DisplayLayout.ValueLists.Add("Visibility");
-            GenericNVList glVisibility = GenericNVList.GetList("ClientNoteVisibility", "GarroNex.BLL.Lists", "GarroNex.BLL.Lists.ClientNoteVisibility", true, false, false);
+            // add the note type list
+            ValueList vlTypes = gridNotes.DisplayLayout.ValueLists.Add("ClientNoteTypeID");
             //Add the empty selection so the value can be cleared in the combo in edit mode
-            ValueListItem vliEmptyS = vlVisibility.ValueListItems.Add(Guid.Empty, Util.NoSelectionString);
-            for (int i = 0; i < glVisibility.Count; i++)
-            {
-                // Each list key is a Guid in string form; new Guid throws FormatException if any
-                // key is not in a valid Guid format.
-                ValueListItem vli = vlVisibility.ValueListItems.Add(new Guid(((System.Collections.DictionaryEntry)glVisibility.BindableList[i]).Key.ToString()), ((System.Collections.DictionaryEntry)glVisibility.BindableList[i]).Value.ToString());
-            }
+            ValueListItem vliEmptyS = vlTypes.ValueListItems.Add(Guid.Empty, Util.NoSelectionString);
+            foreach (ClientNoteType t in ClientNoteTypes.GetItems())
+                vlTypes.ValueListItems.Add(t.ID, t.Name);
+            vlTypes.SortStyle = ValueListSortStyle.Ascending;
             //Set the valuelist to the column
-            gridNotes.DisplayLayout.Bands[0].Columns["Visibility"].ValueList = gridNotes.DisplayLayout.ValueLists["Visibility"];
-            gridNotes.DisplayLayout.Bands[0].Columns["Visibility"].Style = Infragistics.Win.UltraWinGrid.ColumnStyle.DropDownList;
-            gridNotes.DisplayLayout.Bands[0].Columns["Visibility"].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
+            gridNotes.DisplayLayout.Bands[0].Columns["ClientNoteTypeID"].ValueList = gridNotes.DisplayLayout.ValueLists["ClientNoteTypeID"];
+            gridNotes.DisplayLayout.Bands[0].Columns["ClientNoteTypeID"].Style = Infragistics.Win.UltraWinGrid.ColumnStyle.DropDownList;
             return;
         }
 
@@ -447,13 +434,13 @@ namespace GarroNex
 
         /// <summary>
         /// The returned list follows the grid's selection order; the cast assumes each selected row
-        /// has a non-null ClientNoteID.
+        /// has a non-null ID.
         /// </summary>
         public List<Guid> SelectedIDs()
         {
             List<Guid> aoids = new List<Guid>();
             foreach (UltraGridRow row in gridNotes.Selected.Rows)
-                aoids.Add((Guid)row.Cells["ClientNoteID"].Value);
+                aoids.Add((Guid)row.Cells["ID"].Value);
             return aoids;
         }
 

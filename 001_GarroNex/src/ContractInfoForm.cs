@@ -1015,7 +1015,7 @@ namespace GarroNex
             TM.Tools["ContractInfoForm_Toolbars_Dock_Area_Left_Toolbar_Tools_SaveAndExit"].SharedProps.Visible = (!cpr);
             TM.Tools["ContractInfoForm_Toolbars_Dock_Area_Left_Toolbar_Tools_SaveOnly"].SharedProps.Visible = (!cpr);
             TM.Tools["ContractInfoForm_Toolbars_Dock_Area_Left_Toolbar_Tools_Exit"].SharedProps.Visible = false;
-            TM.Tools["ContractInfoForm_Toolbars_Dock_Area_Left_Toolbar_Tools_FollowUp"].SharedProps.Visible = AyaBizUtils.Right("WORKORD") > 1;
+            TM.Tools["ContractInfoForm_Toolbars_Dock_Area_Left_Toolbar_Tools_FollowUp"].SharedProps.Visible = AyaBizUtils.Right("Object.ScheduleMarker") > 1;
             TM.Tools["ContractInfoForm_Toolbars_Dock_Area_Left_Toolbar_Tools_Wiki"].SharedProps.Visible = biz.CanWiki;
             TM.Tools["ContractInfoForm_Toolbars_Dock_Area_Left_Toolbar_Tools_ShowDocs"].SharedProps.Visible = !AyaBizUtils.Lite;
 

@@ -268,8 +268,8 @@ namespace GarroNex
 
 			//Localize and configure the Custom columns grid
 			Util.GridHideEditableBizObjectInternalFields(uOCF);
-			uOCF.DisplayLayout.Bands[0].Columns["Name"].Hidden = true;
-			uOCF.DisplayLayout.Bands[0].Columns["Active"].CellActivation = Activation.NoEdit;
+			uOCF.DisplayLayout.Bands[0].Columns["ObjectName"].Hidden = true;
+			uOCF.DisplayLayout.Bands[0].Columns["Visible"].CellActivation = Activation.NoEdit;
 			Util.GridPreLocalize("ObjectCustomFields", uOCF.DisplayLayout.Bands[0]);
 			Util.LocalizeGrid(uOCF);
 			Util.Localize(ultraToolbarsManager1);
@@ -277,10 +277,8 @@ namespace GarroNex
             
 
 			//Configure the translations grid
-			uLT.DisplayLayout.Bands[0].Columns["HarmonyString"].CellActivation = Activation.NoEdit;
 			uLT.DisplayLayout.Bands[0].Columns["Key"].Hidden=true;
-			uLT.DisplayLayout.Bands[0].Columns["ActiveString"].CellActivation = Activation.NoEdit;
-			// Must run before LocalizeGrid so that the FFDenum column already shows the drop-down
+			// Must run before LocalizeGrid so that the FieldType column already shows the drop-down
 			// of localized type names when the grid is localized.
 			BuildDataTypeList();
 			Util.GridPreLocalize("LocalizedTexts", uLT.DisplayLayout.Bands[0]);
@@ -291,8 +289,6 @@ namespace GarroNex
 			uLT.Rows[0].Height = uOCF.Rows[0].Height;
 
 			//make the translation column order like the definitions grid
-			uLT.DisplayLayout.Bands[0].Columns["HarmonyString"].Header.VisiblePosition = 3;
-			uLT.DisplayLayout.Bands[0].Columns["ActiveString"].Header.VisiblePosition = 2;
 			uLT.DisplayLayout.Bands[0].Columns["Key"].Header.VisiblePosition = 0;
 
 			//Liberalize the required columns
@@ -300,13 +296,13 @@ namespace GarroNex
 
 			//configure buttons if not superuser
 			//Admin only
-			ultraToolbarsManager1.Tools["SaveAndExit"].SharedProps.Visible = AyaBizUtils.Right("TaskAccess") > 2;
-			ultraToolbarsManager1.Tools["SaveOnly"].SharedProps.Visible = AyaBizUtils.Right("TaskAccess") > 2;
-			ultraToolbarsManager1.Tools["Close"].SharedProps.Visible = AyaBizUtils.Right("TaskAccess") <= 2;
+			ultraToolbarsManager1.Tools["SaveAndExit"].SharedProps.Visible = AyaBizUtils.Right("Object.LocalizedText") > 2;
+			ultraToolbarsManager1.Tools["SaveOnly"].SharedProps.Visible = AyaBizUtils.Right("Object.LocalizedText") > 2;
+			ultraToolbarsManager1.Tools["Close"].SharedProps.Visible = AyaBizUtils.Right("Object.LocalizedText") <= 2;
 
 			//field admin only
-			uLT.DisplayLayout.Override.AllowUpdate = (AyaBizUtils.Right("TaskAccess") < 3) ? DefaultableBoolean.False : DefaultableBoolean.True;
-			uOCF.DisplayLayout.Override.AllowUpdate = (AyaBizUtils.Right("TaskAccess") < 3) ? DefaultableBoolean.False : DefaultableBoolean.True;
+			uLT.DisplayLayout.Override.AllowUpdate = (AyaBizUtils.Right("Object.LocalizedText") < 3) ? DefaultableBoolean.False : DefaultableBoolean.True;
+			uOCF.DisplayLayout.Override.AllowUpdate = (AyaBizUtils.Right("Object.LocalizedText") < 3) ? DefaultableBoolean.False : DefaultableBoolean.True;
 
 		}
 		#endregion
@@ -432,9 +428,9 @@ namespace GarroNex
 			VLI = DataTypes.ValueListItems.Add(FormFieldDataTypes.TimeOnly, Util._ControlText.GetLocalizedText("fdtTime"));
 			VLI = DataTypes.ValueListItems.Add(FormFieldDataTypes.Currency, Util._ControlText.GetLocalizedText("fdtCurrency"));
 			//assign the combo
-			uOCF.DisplayLayout.Bands[0].Columns["FFDenum"].ValueList = uOCF.DisplayLayout.ValueLists["DataTypes"];
-			uOCF.DisplayLayout.Bands[0].Columns["FFDenum"].Style = Infragistics.Win.UltraWinGrid.ColumnStyle.DropDownList;
-			uOCF.DisplayLayout.Bands[0].Columns["FFDenum"].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
+			uOCF.DisplayLayout.Bands[0].Columns["FieldType"].ValueList = uOCF.DisplayLayout.ValueLists["DataTypes"];
+			uOCF.DisplayLayout.Bands[0].Columns["FieldType"].Style = Infragistics.Win.UltraWinGrid.ColumnStyle.DropDownList;
+			uOCF.DisplayLayout.Bands[0].Columns["FieldType"].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
 		}
 		#endregion
 

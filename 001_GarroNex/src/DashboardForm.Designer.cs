@@ -197,7 +197,7 @@ namespace GarroNex
             this.memosDataGridView.ReadOnly = true;
             this.memosDataGridView.Size = new System.Drawing.Size(354, 105);
             this.memosDataGridView.TabIndex = 1;
-            this.memosDataGridView.Tag = "Memos";
+            this.memosDataGridView.Tag = "MyNewMemos";
             // 
             // label7
             // 
@@ -443,7 +443,7 @@ namespace GarroNex
             this.compNewServiceRequestsDataGrid.ReadOnly = true;
             this.compNewServiceRequestsDataGrid.Size = new System.Drawing.Size(354, 98);
             this.compNewServiceRequestsDataGrid.TabIndex = 1;
-            this.compNewServiceRequestsDataGrid.Tag = "CompNewServiceRequests";
+            this.compNewServiceRequestsDataGrid.Tag = "CompanyNewServiceRequests";
             // 
             // label6
             // 
@@ -526,7 +526,7 @@ namespace GarroNex
             this.compScheduledGrid.ReadOnly = true;
             this.compScheduledGrid.Size = new System.Drawing.Size(354, 98);
             this.compScheduledGrid.TabIndex = 1;
-            this.compScheduledGrid.Tag = "CompScheduled";
+            this.compScheduledGrid.Tag = "CompanyNext";
             // 
             // label11
             // 
@@ -568,7 +568,7 @@ namespace GarroNex
             this.compOverdueServiceRatesGrid.ReadOnly = true;
             this.compOverdueServiceRatesGrid.Size = new System.Drawing.Size(354, 98);
             this.compOverdueServiceRatesGrid.TabIndex = 1;
-            this.compOverdueServiceRatesGrid.Tag = "CompOverdueServiceRates";
+            this.compOverdueServiceRatesGrid.Tag = "CompanyOverdue";
             // 
             // label12
             // 
@@ -610,7 +610,7 @@ namespace GarroNex
             this.compNotAssignedGrid.ReadOnly = true;
             this.compNotAssignedGrid.Size = new System.Drawing.Size(354, 98);
             this.compNotAssignedGrid.TabIndex = 1;
-            this.compNotAssignedGrid.Tag = "CompNotAssigned";
+            this.compNotAssignedGrid.Tag = "CompanyNotAssigned";
             // 
             // label9
             // 

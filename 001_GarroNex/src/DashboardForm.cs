@@ -290,7 +290,7 @@ namespace GarroNex
             dgv.Columns[0].Visible = false;
 
             dgv.Columns[1].Name = "NAME";
-            dgv.Columns[1].DataPropertyName="NAME";
+            dgv.Columns[1].DataPropertyName="item";
 
 
             // This handler is attached on every call, so this method must run only once per grid;
@@ -394,9 +394,9 @@ namespace GarroNex
                 {
                     case "MyOverdue":
                     case "MyScheduled":
-                    case "CompNotAssigned":
-                    case "CompOverdueServiceRates":
-                    case "CompScheduled":
+                    case "CompanyNotAssigned":
+                    case "CompanyOverdue":
+                    case "CompanyNext":
                         Util._MainForm.ForceNavPaneTreesUpdate();
                         // The navigation trees are updated before the criteria are substituted and
                         // the node is selected, so the selection lands on a current tree.
@@ -405,12 +405,12 @@ namespace GarroNex
                         Util._MainForm.UltraExplorerBar1.SelectedGroup = Util._MainForm.UltraExplorerBar1.Groups["Service"];
                         Util._MainForm.MainServiceTree.Nodes["ServiceRecords"].Nodes["Workorders"].Nodes["WorkorderServiceListNode"].Selected = true;
                         break;
-                    case "CompNewServiceRequests":
+                    case "CompanyNewServiceRequests":
                         Util._GridLayouts["ClientServiceRequestList"].SubstituteCriteria = myData.ListCriteria[myGridCalling.Tag.ToString()];
                         Util._MainForm.SelectServiceNodeToLoad("Clients", "Site new service requests", true);
                         Util._MainForm.UltraExplorerBar1.SelectedGroup = Util._MainForm.UltraExplorerBar1.Groups["Clients"];
                         break;
-                    case "Memos":
+                    case "MyNewMemos":
                         Util._GridLayouts["MemoList"].SubstituteCriteria = myData.ListCriteria[myGridCalling.Tag.ToString()];
                         Util._MainForm.SelectServiceNodeToLoad("Memo", "New memos sent to last job role/department", true);
                         Util._MainForm.UltraExplorerBar1.SelectedGroup = Util._MainForm.UltraExplorerBar1.Groups["Memo"];

@@ -1138,7 +1138,7 @@ namespace GarroNex
 
             // Report rights below 2 hide printing entirely; otherwise the report list is filled
             // for both summary and detailed reports.
-            if (AyaBizUtils.Right("Report.Rights") < 2)
+            if (AyaBizUtils.Right("Object.Report") < 2)
                 PrimaryEditorToolbarsManager.Tools["PrintButton"].SharedProps.Visible = false;
             else
             {
@@ -1429,7 +1429,7 @@ namespace GarroNex
             else
             {
                 //no contract set, only create a new one if allowed
-                if (AyaBizUtils.Right("Contract.Rights") < 3)
+                if (AyaBizUtils.Right("Object.Contract") < 3)
                     return;
 
                 frmCI.ContractToEdit = Contract.NewItem();
@@ -1519,7 +1519,7 @@ namespace GarroNex
             // The Close button is always hidden; closing uses the window, the hotkey or the save
             // actions.
             PrimaryEditorToolbarsManager.Tools["ToolbarButtonClose"].SharedProps.Visible = false;
-            PrimaryEditorToolbarsManager.Tools["ToolbarButtonFollowUp"].SharedProps.Visible = AyaBizUtils.Right("FollowUp.Rights") > 1;
+            PrimaryEditorToolbarsManager.Tools["ToolbarButtonFollowUp"].SharedProps.Visible = AyaBizUtils.Right("Object.ScheduleMarker") > 1;
             PrimaryEditorToolbarsManager.Tools["ToolbarButtonWiki"].SharedProps.Visible = m_HeadOfficeToEdit.CanWiki;
             // Documents are hidden in the Lite edition.
             PrimaryEditorToolbarsManager.Tools["ToolbarButtonDocuments"].SharedProps.Visible = !AyaBizUtils.Lite;

@@ -360,8 +360,8 @@ namespace GarroNex
 			UltraGridCell BodyCell=null;
 			foreach(UltraGridRow row in this.UltraGrid.Rows)
 			{
-				BodyCell=(UltraGridCell)row.Cells["EN"];
-				// Culture-aware, case-sensitive match against the editable EN column only.
+				BodyCell=(UltraGridCell)row.Cells["DisplayText"];
+				// Culture-aware, case-sensitive match against the editable DisplayText column only.
 				// Non-matching cells are reset to normal colours, so each search clears the
 				// previous highlights.
 				bNotFound=(cinfo.LastIndexOf(BodyCell.Value.ToString(),findtxt)==-1);
@@ -377,7 +377,7 @@ namespace GarroNex
 			UltraGridCell BodyCell=null;
 			foreach(UltraGridRow row in this.UltraGrid.Rows)
 			{
-				BodyCell=(UltraGridCell)row.Cells["EN"];
+				BodyCell=(UltraGridCell)row.Cells["DisplayText"];
 				// The match test is culture-aware but the replacement below is ordinal
 				// String.Replace, so a culture match with no ordinal equal leaves the cell
 				// highlighted yet unchanged.
@@ -409,15 +409,15 @@ namespace GarroNex
 		private void SetEditingMode()
 		{
 			//delete only with full rights and never for the default locale
-			((Infragistics.Win.UltraWinToolbars.ButtonTool)(this.ultraToolbarsManager.Tools["Delete"])).SharedProps.Visible=(_LocaleName!="DEFAULT") ? (AyaBizUtils.Right("Object.Localization")==4) : false;
+			((Infragistics.Win.UltraWinToolbars.ButtonTool)(this.ultraToolbarsManager.Tools["Delete"])).SharedProps.Visible=(_LocaleName!="English") ? (AyaBizUtils.Right("Object.LocalizedText")==4) : false;
 			//read only without edit rights or for the default locale
-			bool bReadOnly=(AyaBizUtils.Right("Object.Localization")<3) ? true : (_LocaleName=="DEFAULT");
+			bool bReadOnly=(AyaBizUtils.Right("Object.LocalizedText")<3) ? true : (_LocaleName=="English");
 			((Infragistics.Win.UltraWinToolbars.ButtonTool)(this.ultraToolbarsManager.Tools["Save"])).SharedProps.Visible=!bReadOnly;
 			((Infragistics.Win.UltraWinToolbars.ButtonTool)(this.ultraToolbarsManager.Tools["Find"])).SharedProps.Visible=!bReadOnly;
 			((Infragistics.Win.UltraWinToolbars.ButtonTool)(this.ultraToolbarsManager.Tools["File"])).SharedProps.Visible=!bReadOnly;
 			((Infragistics.Win.UltraWinToolbars.ButtonTool)(this.ultraToolbarsManager.Tools["Close"])).SharedProps.Visible=false;
 			((Infragistics.Win.UltraWinToolbars.ButtonTool)(this.ultraToolbarsManager.Tools["Help"])).SharedProps.Visible=!bReadOnly;
-			// Read-only applies to the whole grid; only EN is editable otherwise, as set in
+			// Read-only applies to the whole grid; only DisplayText is editable otherwise, as set in
 			// FormSetup.
 			this.UltraGrid.DisplayLayout.Override.AllowUpdate=bReadOnly ? DefaultableBoolean.False : DefaultableBoolean.True;
 		}
@@ -602,29 +602,28 @@ namespace GarroNex
 			//Useful method to hide bizobject internal fields from the grid in case grid is being
 			//used in an editable situation
 			Util.GridHideEditableBizObjectInternalFields(this.UltraGrid);
-			// Locale and DTS are hidden because they repeat on every row and are not edited here.
+			// Locale is hidden because it repeats on every row and is not edited here.
 			UltraGrid.DisplayLayout.Bands[0].Columns["Locale"].Hidden=true;
-			UltraGrid.DisplayLayout.Bands[0].Columns["DTS"].Hidden=true;
 			
 			this.UltraGrid.DisplayLayout.Override.HeaderClickAction=Infragistics.Win.UltraWinGrid.HeaderClickAction.SortSingle;
 			this.UltraGrid.DisplayLayout.Override.AllowAddNew=Infragistics.Win.UltraWinGrid.AllowAddNew.No;
 			this.UltraGrid.DisplayLayout.Bands[0].Override.RowSelectors=DefaultableBoolean.False;
 			this.UltraGrid.DisplayLayout.CaptionAppearance.TextHAlign=Infragistics.Win.HAlign.Left;
 
-			// Description can be focused and copied but not changed; only EN text is written back.
-			this.UltraGrid.DisplayLayout.Bands[0].Columns["Description"].CellActivation = Activation.ActivateOnly;
-			this.UltraGrid.DisplayLayout.Bands[0].Columns["EN"].CellActivation = Activation.AllowEdit;
-			this.UltraGrid.DisplayLayout.Bands[0].ScrollTipField="Description";
-			this.UltraGrid.DisplayLayout.Bands[0].Columns["EN"].CellMultiLine=DefaultableBoolean.True;
-			this.UltraGrid.DisplayLayout.Bands[0].Columns["EN"].AutoSizeEdit=DefaultableBoolean.True;
-			this.UltraGrid.DisplayLayout.Bands[0].Columns["EN"].VertScrollBar=true;
-			this.UltraGrid.DisplayLayout.Bands[0].Columns["EN"].Nullable=Infragistics.Win.UltraWinGrid.Nullable.Disallow;
+			// Key can be focused and copied but not changed; only DisplayText is written back.
+			this.UltraGrid.DisplayLayout.Bands[0].Columns["Key"].CellActivation = Activation.ActivateOnly;
+			this.UltraGrid.DisplayLayout.Bands[0].Columns["DisplayText"].CellActivation = Activation.AllowEdit;
+			this.UltraGrid.DisplayLayout.Bands[0].ScrollTipField="Key";
+			this.UltraGrid.DisplayLayout.Bands[0].Columns["DisplayText"].CellMultiLine=DefaultableBoolean.True;
+			this.UltraGrid.DisplayLayout.Bands[0].Columns["DisplayText"].AutoSizeEdit=DefaultableBoolean.True;
+			this.UltraGrid.DisplayLayout.Bands[0].Columns["DisplayText"].VertScrollBar=true;
+			this.UltraGrid.DisplayLayout.Bands[0].Columns["DisplayText"].Nullable=Infragistics.Win.UltraWinGrid.Nullable.Disallow;
 			//safe fallback so we don't write something enormous
-			this.UltraGrid.DisplayLayout.Bands[0].Columns["EN"].MaxLength=255;
+			this.UltraGrid.DisplayLayout.Bands[0].Columns["DisplayText"].MaxLength=255;
 			
 
-			UltraGrid.DisplayLayout.Bands[0].Columns["Description"].Header.Caption=Util._ControlText.GetLocalizedText("DESCRIPTION");
-			UltraGrid.DisplayLayout.Bands[0].Columns["EN"].Header.Caption=Util._ControlText.GetLocalizedText("STRING");
+			UltraGrid.DisplayLayout.Bands[0].Columns["Key"].Header.Caption=Util._ControlText.GetLocalizedText("DESCRIPTION");
+			UltraGrid.DisplayLayout.Bands[0].Columns["DisplayText"].Header.Caption=Util._ControlText.GetLocalizedText("STRING");
 		
 			
 

@@ -179,7 +179,7 @@ namespace GarroNex
 		{
             helpProvider.HelpNamespace = Util.BaseHelpUrl + "/GarroNex_Back_End_Features.htm#Locales/Languages";
             Util.LoadFormCustomization("LocalesForm", this, toolbarsManager, true);
-			((ToolsCollectionBase)this.toolbarsManager.Tools)["ButtonNew"].SharedProps.Visible = GARRATO.GarroNex.BLL.AyaBizUtils.Right("LOCALE") > 2;
+			((ToolsCollectionBase)this.toolbarsManager.Tools)["ButtonNew"].SharedProps.Visible = GARRATO.GarroNex.BLL.AyaBizUtils.Right("Object.LocalizedText") > 2;
 			ultraGrid.DisplayLayout.CaptionAppearance.TextHAlign = HAlign.Left;
 			this.ultraGrid.DisplayLayout.Override.HeaderClickAction = HeaderClickAction.SortSingle;
 			Util.Localize(this);
@@ -189,7 +189,7 @@ namespace GarroNex
 			//Special button
             ultraGrid.DisplayLayout.Bands[0].Columns["Locale"].Style = ColumnStyle.Button;
             ultraGrid.DisplayLayout.Bands[0].Columns["Locale"].Header.Caption = Util._ControlText.GetLocalizedText("Edit");
-            ((ToolsCollectionBase)this.toolbarsManager.Tools)["ButtonImport"].SharedProps.Visible = GARRATO.GarroNex.BLL.AyaBizUtils.Right("LOCALE") > 2;
+            ((ToolsCollectionBase)this.toolbarsManager.Tools)["ButtonImport"].SharedProps.Visible = GARRATO.GarroNex.BLL.AyaBizUtils.Right("Object.LocalizedText") > 2;
 			Util.GridStyler(this.ultraGrid);
 		}
 		private void RefreshData(bool RefreshFromCache)

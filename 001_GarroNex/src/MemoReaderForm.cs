@@ -266,7 +266,7 @@ public class MemoReaderForm : System.Windows.Forms.Form {
         this.memoToRead,null));
 
       //Get the reports
-      if(AyaBizUtils.Right("report")<(int)SecurityLevelTypes.ReadOnly)
+      if(AyaBizUtils.Right("Object.Report")<(int)SecurityLevelTypes.ReadOnly)
         UltraToolbarsManager1.Tools["PopupMenuTool1"].SharedProps.Visible=false;
       else{
         UltraToolbarsManager1.Tools["PopupMenuTool1"].SharedProps.Visible=true;

@@ -110,7 +110,7 @@ namespace GarroNex
             }
 
             //hide print if unable to print
-            if (AyaBizUtils.Right("NETPRINTREPORTRIGHTS") < 2)
+            if (AyaBizUtils.Right("Object.Report") < 2)
             {   //limited but not print
                 contextualContextMenu.Tools["printt"].SharedProps.Visible = false;
             }

@@ -436,7 +436,7 @@ namespace GarroNex
 
             // Rights below ReadOnly mean no access at all. The form closes before any binding, so
             // no other setup runs.
-            if (AyaBizUtils.Right(RootObjectTypes.NotifySubscription) < (int)SecurityLevelTypes.ReadOnly)
+            if (AyaBizUtils.Right("Object.Notification") < (int)SecurityLevelTypes.ReadOnly)
             {
                 System.Windows.Forms.MessageBox.Show(string.Format(Util._ControlText.GetLocalizedText("TextMsg_Error_NoRightsForAction"), Util._ControlText.GetLocalizedText("RootObjectType_" + RootObjectTypes.NotifySubscription.ToString() + "_plural")));
                 Close();
@@ -773,17 +773,17 @@ namespace GarroNex
             {
                 // Editors stay editable for any right above ReadOnly. Rights below ReadOnly never
                 // reach here, because OnFormLoad closes first.
-                _NumFrequency.ReadOnly = (AyaBizUtils.Right(RootObjectTypes.NotifySubscription) == (int)SecurityLevelTypes.ReadOnly);
-                _ComboItem.ReadOnly = (AyaBizUtils.Right(RootObjectTypes.NotifySubscription) == (int)SecurityLevelTypes.ReadOnly);
+                _NumFrequency.ReadOnly = (AyaBizUtils.Right("Object.Notification") == (int)SecurityLevelTypes.ReadOnly);
+                _ComboItem.ReadOnly = (AyaBizUtils.Right("Object.Notification") == (int)SecurityLevelTypes.ReadOnly);
             }
         }
 
         private void UpdateTools()
         {
             //Control security
-            _UTBMmanager.Tools["DeleteAndExit"].SharedProps.Visible = (AyaBizUtils.Right(RootObjectTypes.NotifySubscription) == (int)SecurityLevelTypes.ReadWriteDelete);
+            _UTBMmanager.Tools["DeleteAndExit"].SharedProps.Visible = (AyaBizUtils.Right("Object.Notification") == (int)SecurityLevelTypes.ReadWriteDelete);
             // Read-only users see no tool that could write or delete the record.
-            bool ready_only = AyaBizUtils.Right(RootObjectTypes.NotifySubscription) == (int)SecurityLevelTypes.ReadOnly;
+            bool ready_only = AyaBizUtils.Right("Object.Notification") == (int)SecurityLevelTypes.ReadOnly;
             _UTBMmanager.Tools["SaveAndExit"].SharedProps.Visible = !ready_only;
             _UTBMmanager.Tools["DeleteAndExit"].SharedProps.Visible = !ready_only;
             _UTBMmanager.Tools["SaveOnly"].SharedProps.Visible = !ready_only;
@@ -814,8 +814,6 @@ namespace GarroNex
             //Grid binding
             Util.BindField(_GridDetail, "DataSource", _subscriptionToEdit, "Deliveries");
             
-            //Binding auto enabled state
-            Util.BindField(_CboxAutoEnabled, "Checked", _subscriptionToEdit, "Enabled");
 
             //Activate databinding
             OnListChanged(null, null);
@@ -840,13 +838,11 @@ namespace GarroNex
             Util.FetchGridLayout("NotifySubscriptionInfoForm_GridDetail", "", _GridDetail);
 
             Util.GridHideEditableBizObjectInternalFields(_GridDetail);
-            // ID is hidden after the generic pass because that helper does not cover it.
-            _GridDetail.DisplayLayout.Bands[0].Columns["ID"].Hidden = true;
-            _GridDetail.DisplayLayout.Bands[0].Columns["NotifyDeliverySettingID"].Header.Caption = Util._ControlText.GetLocalizedText("O.NotifyDeliverySetting");
+            _GridDetail.DisplayLayout.Bands[0].Columns["NotifyDeliveryMethodID"].Header.Caption = Util._ControlText.GetLocalizedText("O.NotifyDeliverySetting");
             _GridDetail.DisplayLayout.Bands[0].AddButtonCaption = Util._ControlText.GetLocalizedText("NotifySubscriptionInfoForm_NewDeliveryMethodToolTip");
             _GridDetail.DisplayLayout.AddNewBox.Style = Infragistics.Win.UltraWinGrid.AddNewBoxStyle.Compact;
 
-            // Also populates the NotifyDeliverySettingID value list. The column would otherwise
+            // Also populates the NotifyDeliveryMethodID value list. The column would otherwise
             // show raw IDs.
             RefreshDeliverGrid();
         }
@@ -897,9 +893,9 @@ namespace GarroNex
                 Infragistics.Win.ValueListItem vli = list.ValueListItems.Add(item.ID, item.Name);
             }
             // DropDownValidate lets the cell accept only IDs present in the list built above.
-            _GridDetail.DisplayLayout.Bands[0].Columns["NotifyDeliverySettingID"].ValueList = _GridDetail.DisplayLayout.ValueLists["Delivery"];
-            _GridDetail.DisplayLayout.Bands[0].Columns["NotifyDeliverySettingID"].Style = Infragistics.Win.UltraWinGrid.ColumnStyle.DropDownValidate;
-            _GridDetail.DisplayLayout.Bands[0].Columns["NotifyDeliverySettingID"].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
+            _GridDetail.DisplayLayout.Bands[0].Columns["NotifyDeliveryMethodID"].ValueList = _GridDetail.DisplayLayout.ValueLists["Delivery"];
+            _GridDetail.DisplayLayout.Bands[0].Columns["NotifyDeliveryMethodID"].Style = Infragistics.Win.UltraWinGrid.ColumnStyle.DropDownValidate;
+            _GridDetail.DisplayLayout.Bands[0].Columns["NotifyDeliveryMethodID"].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
         }
         #endregion
 

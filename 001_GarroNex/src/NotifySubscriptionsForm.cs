@@ -273,7 +273,7 @@ namespace GarroNex
                 column.CellActivation = Activation.NoEdit;
             }           
             // The reports menu is shown only at report right level 2 or higher.
-            if(AyaBizUtils.Right("REPORT") >= 2)
+            if(AyaBizUtils.Right("Object.Report") >= 2)
                 this.ultraToolbarsManager1.Tools["DOWNLOADED_REPORTS"].SharedProps.Visible = true;
             else
                 this.ultraToolbarsManager1.Tools["DOWNLOADED_REPORTS"].SharedProps.Visible = false;

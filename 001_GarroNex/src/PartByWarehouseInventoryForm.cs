@@ -286,7 +286,7 @@ public class PartByWarehouseInventoryForm : System.Windows.Forms.Form
     {
         // get the current create right to determine what the 
         // save and new button will be
-        bool bCanCreate = AyaBizUtils.Right("iv") >= (int)GARRATO.GarroNex.BLL.SecurityLevelTypes.ReadWrite;
+        bool bCanCreate = AyaBizUtils.Right("Object.PartByWarehouseInventory") >= (int)GARRATO.GarroNex.BLL.SecurityLevelTypes.ReadWrite;
 
         //Se save buttons
         _toolbars.Tools["save-exit"].SharedProps.Visible = bCanCreate;
@@ -418,8 +418,6 @@ public class PartByWarehouseInventoryForm : System.Windows.Forms.Form
         //hide common grid columns that don't need to be seen
         //(eg. ID, CreatedOn, ModifiedOn)
         Util.GridHideEditableBizObjectInternalFields(_grid);
-        //hide hidden fields
-        _grid.DisplayLayout.Bands[0].Columns["hidden"].Hidden = true;
 
         Util.LocalizeGrid(_grid);
 
@@ -433,17 +431,13 @@ public class PartByWarehouseInventoryForm : System.Windows.Forms.Form
 
 
          //DYNAMIC columns captions
-        _grid.DisplayLayout.Bands[0].Columns["name"].Header.Caption = Util._ControlText.GetLocalizedText("@8952"); //Warehouse
+        _grid.DisplayLayout.Bands[0].Columns["PartWarehouseID"].Header.Caption = Util._ControlText.GetLocalizedText("@8952"); //Warehouse
 
              
         //SetField which user can change/set 
-         _grid.DisplayLayout.Bands[0].Columns["name"].CellActivation = Activation.NoEdit;
-         _grid.DisplayLayout.Bands[0].Columns["custom"].CellActivation = Activation.NoEdit;
-         _grid.DisplayLayout.Bands[0].Columns["inventory"].CellActivation = Activation.NoEdit;
-         _grid.DisplayLayout.Bands[0].Columns["min"].CellActivation = Activation.NoEdit;
-
-
-        _grid.DisplayLayout.Bands[0].Columns["custom"].CellAppearance.FontData.Bold = DefaultableBoolean.True;
+         _grid.DisplayLayout.Bands[0].Columns["PartWarehouseID"].CellActivation = Activation.NoEdit;
+         _grid.DisplayLayout.Bands[0].Columns["QuantityOnHand"].CellActivation = Activation.NoEdit;
+         _grid.DisplayLayout.Bands[0].Columns["MinStockLevel"].CellActivation = Activation.NoEdit;
 
 
 
@@ -454,30 +448,6 @@ public class PartByWarehouseInventoryForm : System.Windows.Forms.Form
 
 
 
-        //DYNAMIC ADD value lists as appropriate, AFTER Gridload etc
-        //Valuelist ADD
-        ValueList listcustom = _grid.DisplayLayout.ValueLists.Add("custom");
-
-        GenericNVList vl = GenericNVList.GetList(
-        " select 0 KEY, @0624 VALUE_TEXT from DUAL " +
-        " union " +
-        " select 1 KEY, @0623 VALUE_TEXT from DUAL " +
-            "", "", "VALUE_TEXT", true, false, false);
-
-        //populate the value list
-        for (int i = 0; i < vl.Count; i++)
-        {
-            // Each item uses the row's key, parsed as a Guid, and the row's text as the display
-            // value. new Guid throws FormatException if a key is not in Guid form.
-            ValueListItem item = listcustom.ValueListItems.Add(new Guid(((System.Collections.DictionaryEntry)vl.BindableList[i]).Key.ToString()), ((System.Collections.DictionaryEntry)vl.BindableList[i]).Value.ToString()); //duplicate values but unique keys
-        }
-
-        //Add a valuelist to column usage
-        _grid.DisplayLayout.Bands[0].Columns["name"].ValueList = _grid.DisplayLayout.ValueLists["custom"];
-
-        //Add a dropdown button
-        _grid.DisplayLayout.Bands[0].Columns["name"].Style = ColumnStyle.DropDownValidate;
-        _grid.DisplayLayout.Bands[0].Columns["name"].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
          
     }
 

@@ -1359,7 +1359,6 @@ namespace GarroNex
             Util.BindField(gridParts, "DataSource", purchaseOrder, "OrderItems");
             Util.BindField(zzstatusCreatedByAction, "Value", purchaseOrder, "OrderedDate");
             Util.BindField(zzstatusChangedByAction, "Value", purchaseOrder, "ExpectedReceiveDate");
-            Util.BindField(chkActive, "Checked", purchaseOrder, "Active");
 
             // Called once directly so that broken rules present at load are shown before any
             // change.

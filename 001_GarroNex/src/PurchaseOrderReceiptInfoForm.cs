@@ -412,7 +412,7 @@ namespace GarroNex
       this.Icon = global::GarroNex.Properties.Resources.PurchaseOrderReceipt16icon;
 
       //Security
-      if(AyaBizUtils.Right(GARRATO.GarroNex.BLL.RootObjectTypes.PurchaseOrderReceipt)<2)
+      if(AyaBizUtils.Right(GARRATO.GarroNex.BLL.RootObjectTypes.PurchaseOrder)<2)
       {
         // The form is closed before any data binding happens when access is refused.
         DialogResult Res =  MessageBox.Show(string.Format(Util._ControlText.GetLocalizedText("Permission error on {0} - you do not have rights to open this record"), Util._ControlText.GetLocalizedText("Purchase orders")));
@@ -477,7 +477,7 @@ namespace GarroNex
 
       // The print menu is shown only when the user has more than read-level rights on the receipt
       // list.
-      if(AyaBizUtils.Right(GARRATO.GarroNex.BLL.RootObjectTypes.PurchaseOrderReceipt)>1)
+      if(AyaBizUtils.Right(GARRATO.GarroNex.BLL.RootObjectTypes.PurchaseOrder)>1)
       {
         this.ultraToolbarsManager1.Tools["poptlFile"].SharedProps.Visible = true;
         Util.ReportFillList((ListTool)this.ultraToolbarsManager1.Tools["listToolReports"], GARRATO.GarroNex.BLL.PurchaseOrderReceiptList.ReportKey, GARRATO.GarroNex.BLL.PurchaseOrderReceiptDetailedReportData.ReportKey);
@@ -655,8 +655,8 @@ namespace GarroNex
     {
       // Deleting needs the top rights level, and editing needs level 3 or more. View-only mode
       // overrides both.
-      bool bAllowDelete = AyaBizUtils.Right(GARRATO.GarroNex.BLL.RootObjectTypes.PurchaseOrderReceipt) == 4;
-      bool bReadOnly = AyaBizUtils.Right(GARRATO.GarroNex.BLL.RootObjectTypes.PurchaseOrderReceipt) < 3;
+      bool bAllowDelete = AyaBizUtils.Right(GARRATO.GarroNex.BLL.RootObjectTypes.PurchaseOrder) == 4;
+      bool bReadOnly = AyaBizUtils.Right(GARRATO.GarroNex.BLL.RootObjectTypes.PurchaseOrder) < 3;
       if(this._ViewOnlyMode)
       {
         bReadOnly = true;
@@ -696,11 +696,8 @@ namespace GarroNex
       // Cell click handling is switched off while the data source is replaced and switched back on
       // afterwards. SetupGrid does the same.
       ultraGridItems.EventManager.SetEnabled(Infragistics.Win.UltraWinGrid.GridEventIds.CellClickAction, false);
-      Util.BindField(ultraTextEditorInvoiceNumber, "Text", _PurchaseOrderReceiptToEdit, "InvoiceNumber");
-      Util.BindField(ultraTextEditorSupplierName, "Text", _PurchaseOrderReceiptToEdit, "SupplierName");
       Util.BindField(this.ultraGridItems, "DataSource", _PurchaseOrderReceiptToEdit, "Items");
-      Util.BindField(ultraGZDateTimePickerDateReceived, "GZValue", _PurchaseOrderReceiptToEdit, "ReceivedDate");
-      Util.BindField(checkDispatched, "CheckState", _PurchaseOrderReceiptToEdit, "Dispatched");
+      Util.BindField(ultraGZDateTimePickerDateReceived, "Value", _PurchaseOrderReceiptToEdit, "ReceivedDate");
       ultraGridItems.EventManager.SetEnabled(Infragistics.Win.UltraWinGrid.GridEventIds.CellClickAction, true);
 
     }
@@ -1031,8 +1028,6 @@ namespace GarroNex
       this.ultraGridItems.DisplayLayout.Bands[0].Columns["PurchaseOrderID"].Hidden = true;
 
       //Detail columns
-      this.ultraGridItems.DisplayLayout.Bands[1].Columns["TypeName"].Hidden = true;
-      this.ultraGridItems.DisplayLayout.Bands[1].Columns["IconRaw"].Hidden = true;
       this.ultraGridItems.DisplayLayout.Bands[1].Columns["PurchaseOrderReceiptItemID"].Hidden = true;
       this.ultraGridItems.DisplayLayout.Bands[1].Columns["PartWarehouseID"].Hidden = true;
       this.ultraGridItems.DisplayLayout.Bands[1].Columns["WorkorderItemPartID"].Hidden = true;
@@ -1055,9 +1050,6 @@ namespace GarroNex
 
       //hide internal column
       this.ultraGridItems.DisplayLayout.Bands[0].Columns["PartID"].Hidden = true;
-
-      this.ultraGridItems.DisplayLayout.Bands[0].Columns["QuantityAndPartsOutstanding"].Format = "{0}/{3}/{6}";
-      this.ultraGridItems.DisplayLayout.Bands[0].Columns["QuantityAndPartsOutstanding"].CellAppearance.TextHAlign = Infragistics.Win.HAlign.Right;
 
       //decimal
       if(!this.ultraGridItems.DisplayLayout.Bands[0].Columns.Exists("QuantityOutstanding"))

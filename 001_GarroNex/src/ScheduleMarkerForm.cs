@@ -778,6 +778,9 @@ namespace GarroNex
         {
             ((CSLA.Core.BindableCollectionBase)bRecord.GetBrokenRulesCollection()).ListChanged += new ListChangedEventHandler(BrokenRules_ListChanged);
 
+            //ARGB
+            bgColorColorPicker.Color = Color.FromArgb(bRecord.ARGB);
+
             //Name
             Util.BindField(nameTextBox, "Text", bRecord, "Name");
 
@@ -793,8 +796,6 @@ namespace GarroNex
             //IsOutOfOffice
             Util.BindField(checkEditor1, "Checked", bRecord, "IsOutOfOffice");
 
-            //ARGB
-            bgColorColorPicker.Color = Color.FromArgb(bRecord.ARGB);
             //equipmentMove?
             Util.BindField(equipmentMoveCheckBox, "Checked", bRecord, "HandleEquipmentMove");
 

@@ -501,7 +501,6 @@ namespace GarroNex
 
 			Util.BindField(txtName, "Text", this.bizSecurityGroup, "Name");
 			Util.BindField(this.UltraGrid1, "DataSource", this.bizSecurityGroup, "Rights");
-			Util.BindField(this.chkIsModuleAccessGroup, "Checked", this.bizSecurityGroup, "IsModuleAccessGroup");
 
 			// Called once by hand so the error marks match the object's rules before any list
 			// change is raised.

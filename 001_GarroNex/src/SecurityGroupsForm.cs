@@ -189,7 +189,7 @@ namespace GarroNex
             Util.LoadFormCustomization("SecurityGroupsForm", this, this.ultraToolbarsManager, true);
 
             // The New button is shown only when the SecurityGroup right is greater than 2.
-            this.ultraToolbarsManager.Tools["NewButton"].SharedProps.Visible = AyaBizUtils.Right("SecurityGroup") > 2;
+            this.ultraToolbarsManager.Tools["NewButton"].SharedProps.Visible = AyaBizUtils.Right("Object.SecurityGroup") > 2;
             // An empty list is bound first so that band 0 and its columns exist before
             // localization and before RefreshData reads that band for the sort and filter
             // settings.

@@ -292,12 +292,11 @@ namespace GarroNex
         {
             //CSLA forms databinding
             this.bankedService.GetBrokenRulesCollection().ListChanged += new ListChangedEventHandler(BrokenRulesCollectionChanged);
-            Util.BindField(this.gzNote, "Text", this.bankedService, "gzNote");
-            Util.BindField(this.gzAmount, "Value", this.bankedService, "gzCurrencyAmount");
-            Util.BindField(this.gzServiceBankHours, "Value", this.bankedService, "gzServiceBankHours");
-            Util.BindField(this.gzServiceBankDays, "Value", this.bankedService, "gzServiceBankDays");
-            Util.BindField(this.gzCreated, "Value", this.bankedService, "gzCreated");
-            Util.BindField(this.gzArchived, "Checked", this.bankedService, "gzArchived");
+            Util.BindField(this.gzNote, "Text", this.bankedService, "Description");
+            Util.BindField(this.gzAmount, "Value", this.bankedService, "Currency");
+            Util.BindField(this.gzServiceBankHours, "Value", this.bankedService, "Hours");
+            Util.BindField(this.gzServiceBankDays, "Value", this.bankedService, "Incidents");
+            Util.BindField(this.gzCreated, "Value", this.bankedService, "EffectiveDate");
             
             //force update broken rules list
             this.BrokenRulesCollectionChanged(null, null);

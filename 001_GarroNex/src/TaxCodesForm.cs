@@ -231,9 +231,9 @@ namespace GarroNex
                 }
             }
 
-            // Reports are offered only at a WORKORDER_SUB right of 2 or more; below that the
+            // Reports are offered only at a report right of 2 or more; below that the
             // Reports menu is hidden and its list is never filled.
-            if (AyaBizUtils.Right("WORKORDER_SUB") < 2)
+            if (AyaBizUtils.Right("Object.Report") < 2)
             {
                 this.ultraToolbarsManager1.Tools["BANK_BUTTON_Reports"].SharedProps.Visible = false;
             }

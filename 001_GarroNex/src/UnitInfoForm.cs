@@ -1004,9 +1004,9 @@ namespace GarroNex
             //Localize
 			Util.Localize(this);
 
-            if (AyaBizUtils.Right("trial") >= (int)SecurityLevelTypes.ReadOnly)
+            if (AyaBizUtils.Right("Object.Report") >= (int)SecurityLevelTypes.ReadOnly)
             {
-                // Report printing is shown only when the "trial" right is at least ReadOnly.
+                // Report printing is shown only when the report right is at least ReadOnly.
                 toolbarsManagerMain.Tools["popreports.menu"].SharedProps.Visible = true;
                 Util.ReportFillList(toolbarsManagerMain.Tools["popReport.print"], UnitList.ReportKey, UnitList.DetailedReportKey);
             }
@@ -1221,7 +1221,7 @@ namespace GarroNex
 		{
 			// The address editor opens read only for users below ReadWrite on units. Its
 			// UnitHasAddress result is always written back, even if the user changed nothing.
-			AddressForm af = new AddressForm(true, true, AyaBizUtils.Right("unit") < (int)SecurityLevelTypes.ReadWrite);
+			AddressForm af = new AddressForm(true, true, AyaBizUtils.Right("Object.Unit") < (int)SecurityLevelTypes.ReadWrite);
 			af.AddressToEdit = mEditObject.GoToAddress;
 			af.ShowDialog();
 			mEditObject.UnitHasOwnAddress = af.UnitHasAddress;
@@ -1259,7 +1259,7 @@ namespace GarroNex
             {
                 // With no model selected, the button creates a new model, which needs ReadWrite on
                 // unit models. Otherwise it does nothing.
-                if (AyaBizUtils.Right("unitModel") < (int)SecurityLevelTypes.ReadWrite) return;
+                if (AyaBizUtils.Right("Object.UnitModel") < (int)SecurityLevelTypes.ReadWrite) return;
                 unit.UnitModelToEdit = UnitModel.NewItem();
             }
 			// The editor is kept hidden until ShowDialog displays it.
@@ -1288,7 +1288,7 @@ namespace GarroNex
             else
             {
                 // A new client can only be created with ReadWrite on clients.
-                if (AyaBizUtils.Right("client") < (int)SecurityLevelTypes.ReadWrite) return;
+                if (AyaBizUtils.Right("Object.Client") < (int)SecurityLevelTypes.ReadWrite) return;
                 cif.ClientToEdit = Client.NewItem();
             }
 			cif.Visible=false;
@@ -1314,7 +1314,7 @@ namespace GarroNex
             else
             {
                 // A new vendor can only be created with ReadWrite on vendors.
-                if (AyaBizUtils.Right("vendor") < (int)SecurityLevelTypes.ReadWrite) return;
+                if (AyaBizUtils.Right("Object.Vendor") < (int)SecurityLevelTypes.ReadWrite) return;
                 vif.VendorToEdit = Vendor.NewItem();
             }
 			vif.Visible=false;
@@ -1337,7 +1337,7 @@ namespace GarroNex
 
             // Read-only users skip this block, so the enable rules below never turn controls back
             // on that SetSecurityLevel turned off.
-            if (AyaBizUtils.Right("unit") > (int)SecurityLevelTypes.ReadOnly)
+            if (AyaBizUtils.Right("Object.Unit") > (int)SecurityLevelTypes.ReadOnly)
             {
                 //Warranty
                 if (!chkOverrideModelWarranty.Checked)
@@ -1440,9 +1440,9 @@ namespace GarroNex
 		{
 			// Only the top level, ReadWriteDelete, gives delete rights. Anything below ReadWrite
 			// counts as read only.
-			bool full=AyaBizUtils.Right("unit")==(int)SecurityLevelTypes.ReadWriteDelete;
+			bool full=AyaBizUtils.Right("Object.Unit")==(int)SecurityLevelTypes.ReadWriteDelete;
 			//read only user?
-			bool ro=AyaBizUtils.Right("unit")<(int)SecurityLevelTypes.ReadWrite;
+			bool ro=AyaBizUtils.Right("Object.Unit")<(int)SecurityLevelTypes.ReadWrite;
 
 			toolbarsManagerMain.Tools["delete.toolbar"].SharedProps.Visible=full;
 
@@ -1466,7 +1466,7 @@ namespace GarroNex
 			// Close is always hidden, and the window's own close box is the way to close without
 			// saving.
 			toolbarsManagerMain.Tools["close.toolbar"].SharedProps.Visible=false;
-		    toolbarsManagerMain.Tools["followup.toolbar"].SharedProps.Visible=AyaBizUtils.Right("followup") > (int)SecurityLevelTypes.NoAccess;
+		    toolbarsManagerMain.Tools["followup.toolbar"].SharedProps.Visible=AyaBizUtils.Right("Object.ScheduleMarker") > (int)SecurityLevelTypes.NoAccess;
 			toolbarsManagerMain.Tools["wiki.toolbar"].SharedProps.Visible=mEditObject.CanWiki;
 			toolbarsManagerMain.Tools["docs.toolbar"].SharedProps.Visible=!AyaBizUtils.Lite;
 

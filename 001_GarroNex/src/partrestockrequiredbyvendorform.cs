@@ -238,7 +238,7 @@ namespace GarroNex
                 // column, so an unedited row orders exactly the suggested amount. This runs after
                 // binding to _restockParts, because rows only exist once the real data source is
                 // set.
-                row.Cells["Warehouse2"].Value = (decimal)row.Cells["QuantityRestock"].Value;
+                row.Cells["Warehouse2"].Value = (decimal)row.Cells["REQUIRED"].Value;
             }
             this.Visible = true;
         }
@@ -289,9 +289,9 @@ namespace GarroNex
                             PurchaseOrderItem poi = _purchaseOrderToEdit.OrderItems.Add(_purchaseOrderToEdit);
                             poi.PartID = (Guid)row.Cells["PartID"].Value;
                             poi.PartWarehouseID = (Guid)row.Cells["PartWarehouseID"].Value;
-                            poi.PurchaseOrderCost = (decimal)row.Cells["RetailCost"].Value;
+                            poi.PurchaseOrderCost = (decimal)row.Cells["PartCost"].Value;
                             // The quantity ordered is the user's edited value, not
-                            // QuantityRestock.
+                            // REQUIRED.
                             poi.QuantityOrdered = (decimal)row.Cells["Warehouse2"].Value;
                         }
 
@@ -340,8 +340,8 @@ namespace GarroNex
             
             this.ultraGridMain.DisplayLayout.Bands[0].Columns["PartWarehouseID"].Hidden = true;
             this.ultraGridMain.DisplayLayout.Bands[0].Columns["PartID"].Hidden = true;
-            this.ultraGridMain.DisplayLayout.Bands[0].Columns["QuantityRestock"].Hidden = true;
-            this.ultraGridMain.DisplayLayout.Bands[0].Columns["RetailCost"].Hidden = true;
+            this.ultraGridMain.DisplayLayout.Bands[0].Columns["REQUIRED"].Hidden = true;
+            this.ultraGridMain.DisplayLayout.Bands[0].Columns["PartCost"].Hidden = true;
 
 
             //localize the grid.
@@ -383,10 +383,6 @@ namespace GarroNex
             this.ultraGridMain.DisplayLayout.Bands[0].Columns["Warehouse2"].Style = Infragistics.Win.UltraWinGrid.ColumnStyle.Default;
             this.ultraGridMain.DisplayLayout.Bands[0].Columns["Warehouse2"].CellAppearance.FontData.Bold = Infragistics.Win.DefaultableBoolean.True;
             this.ultraGridMain.DisplayLayout.Bands[0].Columns["Warehouse2"].Format = "n1";
-
-            this.ultraGridMain.DisplayLayout.Bands[0].Columns["Warehouse1"].Format = "n1";
-            this.ultraGridMain.DisplayLayout.Bands[0].Columns["Warehouse3"].Format = "n1";
-            this.ultraGridMain.DisplayLayout.Bands[0].Columns["Called"].Format = "n1";
         }
 	}
 }

@@ -27,6 +27,8 @@ namespace GarroNex.Tests.Desktop
             Edit<ClientInfoForm>(fx, RootObjectTypes.Client, c.ID, f =>
             {
                 Showing(c.Name, C(f, "txtName"));
+                // The report right the administrator holds offers printing.
+                Assert.True(ToolShown(f, "PrintButton"));
                 Enter(C(f, "txtName"), "Text", changed);
                 Tool(f, "ToolbarButtonSaveAndExit");
             });
@@ -35,6 +37,35 @@ namespace GarroNex.Tests.Desktop
 
             Edit<ClientInfoForm>(fx, RootObjectTypes.Client, AyaBizUtils.NewObjectGuid, f =>
                 Assert.Equal(RuleMsg("Error.Object.RequiredFieldEmpty,Client.Label.Name"), Error(f, C(f, "txtName"))));
+        }
+
+        [Fact]
+        public void AddressDialogShowsAndSavesTheClientsAddress()
+        {
+            Client c = Client.NewItem();
+            c.Name = Name("address client");
+            c.GoToAddress.DeliveryAddress = "1 Main St";
+            c.GoToAddress.City = "Springfield";
+            c = (Client)c.Save();
+            int errors = fx.UiErrors.Count;
+            // As the client editor's Go-to address button opens it (ClientInfoForm.EditAddress).
+            Modal<AddressForm, bool>(fx, () =>
+            {
+                AddressForm af = new AddressForm(true, false, AyaBizUtils.Right("Object.Client") < 3);
+                af.AddressToEdit = c.GoToAddress;
+                af.CopyToAddressToEdit = c.MailToAddress;
+                af.ShowDialog();
+                return true;
+            }, f =>
+            {
+                Showing("1 Main St", C(f, "ultraTextEditor1"));
+                Showing("Springfield", C(f, "addressCityTypeComboBox"));
+                Enter(C(f, "ultraTextEditor2"), "Text", "54321");
+                Tool(f, "Ok");
+            });
+            c.Save();
+            Assert.Equal("54321", Client.GetItem(c.ID).GoToAddress.Postal);
+            NoErrorsSince(fx, errors);
         }
 
         [Fact]
@@ -66,19 +97,28 @@ namespace GarroNex.Tests.Desktop
             Client c = Client.NewItem();
             c.Name = Name("notes client");
             c = (Client)c.Save();
+            ClientNoteTypes types = ClientNoteTypes.GetItems();
+            ClientNoteType t = types.Add();
+            t.Name = Name("note type");
+            types.Save();
             ClientNotes notes = ClientNotes.GetItems(c.ID);
             ClientNote n = notes.Add();
             n.ClientID = c.ID;
             n.Notes = Name("note");
+            n.NoteDate = DateTime.Today;
+            n.ClientNoteTypeID = t.ID;
             notes.Save();
             string added = Name("note");
-            int shown = -1;
+            int shown = -1, errors = fx.UiErrors.Count;
             // Opened as the client editor's and the main grid's ClientNotes tool open it.
             Modal<ClientNotesForm, bool>(fx, () => { ClientNotesForm cn = new ClientNotesForm(); cn.ClientID = c.ID; cn.ShowDialog(); return true; }, f =>
             {
                 Infragistics.Win.UltraWinGrid.UltraGrid g = DesktopFixture.Field<Infragistics.Win.UltraWinGrid.UltraGrid>(f, "gridNotes");
                 shown = g.Rows.Count;
                 Assert.Equal(n.Notes, g.Rows[0].Cells["Notes"].Value);
+                Assert.Equal(DateTime.Today, g.Rows[0].Cells["NoteDate"].Value);
+                Assert.Equal(t.Name, g.Rows[0].Cells["ClientNoteTypeID"].Text);
+                Assert.True(ToolShown(f, "Print"));
                 ClientNote m = DesktopFixture.Field<ClientNotes>(f, "clientNotes").Add();
                 m.ClientID = c.ID;
                 m.Notes = added;
@@ -86,6 +126,7 @@ namespace GarroNex.Tests.Desktop
             });
             Assert.Equal(1, shown);
             Assert.Equal(2, ClientNotes.GetItems(c.ID).Count);
+            NoErrorsSince(fx, errors);
         }
 
         [Fact]
@@ -131,15 +172,17 @@ namespace GarroNex.Tests.Desktop
                 return a.ShowDialog() == System.Windows.Forms.DialogResult.OK;
             }, a =>
             {
+                Enter(C(a, "gzNote"), "Text", "JB banked");
                 Enter(C(a, "gzAmount"), "Value", 12.5m);
+                Enter(C(a, "gzServiceBankHours"), "Value", 3m);
                 ((System.Windows.Forms.Button)C(a, "btnSave")).PerformClick();
             });
-            Assert.Contains(fx.UiErrors.GetRange(errors, fx.UiErrors.Count - errors), x => x.Message.Contains("'gzNote'"));
-            // The dialog binds properties the service bank record lacks (gzNote, gzCurrencyAmount ...):
-            // binding stops at the first, so the record saves without what was entered.
+            NoErrorsSince(fx, errors);
             ServiceBankList l = ServiceBankList.GetList(RootObjectTypes.Client, c.ID, "");
             Assert.Equal(1, l.Count);
-            Assert.Equal(0m, l[0].LT_ServiceBank_Label_Currency);
+            Assert.Equal("JB banked", l[0].LT_ServiceBank_Label_Description);
+            Assert.Equal(12.5m, l[0].LT_ServiceBank_Label_Currency);
+            Assert.Equal(3m, l[0].LT_ServiceBank_Label_Hours);
         }
 
         [Fact]

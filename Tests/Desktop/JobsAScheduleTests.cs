@@ -21,6 +21,7 @@ namespace GarroNex.Tests.Desktop
             m.SourceID = User.AdministratorID;
             m.StartDate = DateTime.Today.AddHours(9);
             m.StopDate = DateTime.Today.AddHours(10);
+            m.ARGB = System.Drawing.Color.SteelBlue.ToArgb();
             m = (ScheduleMarker)m.Save();
             string changed = Name("marker");
             Edit<ScheduleMarkerForm>(fx, RootObjectTypes.ScheduleMarker, m.ID, f =>
@@ -30,6 +31,8 @@ namespace GarroNex.Tests.Desktop
                 Tool(f, "CTSaveExit");
             });
             Assert.Equal(changed, ScheduleMarker.GetItem(m.ID).Name);
+            // The colour picker shows the marker's colour before the bindings, so the save keeps it.
+            Assert.Equal(System.Drawing.Color.SteelBlue.ToArgb(), ScheduleMarker.GetItem(m.ID).ARGB);
 
             // The editor binds IsOutOfOffice, which a schedule marker lacks: binding stops there,
             // before the broken-rule feedback, so a new marker shows no message.
@@ -56,12 +59,16 @@ namespace GarroNex.Tests.Desktop
         [Fact]
         public void DashboardOpensFromMainWindowAndListsNewRequests()
         {
+            // Three new requests fill the company's list up to its "more" row.
             Client c = Client.NewItem();
             c.Name = Name("dash client");
             c = (Client)c.Save();
-            ClientServiceRequest r = ClientServiceRequest.NewItem(c.ID);
-            r.Title = Name("dash request");
-            r.Save();
+            for (int i = 0; i < 3; i++)
+            {
+                ClientServiceRequest r = ClientServiceRequest.NewItem(c.ID);
+                r.Title = Name("dash request");
+                r.Save();
+            }
             Form1 main = fx.MainWindow();
             object dash = fx.Ui(() =>
             {
@@ -69,13 +76,25 @@ namespace GarroNex.Tests.Desktop
                 return DesktopFixture.Field<DashboardForm>(main, "CurrentDashboardForm");
             });
             Assert.NotNull(dash);
-            int rows = fx.Ui(() =>
+            string[] rows = null;
+            Exception more = null;
+            fx.Ui(() =>
             {
                 DashboardForm d = DesktopFixture.Field<DashboardForm>(main, "CurrentDashboardForm");
                 DesktopFixture.Call(d, "btnRefreshDashboard_Click", d, EventArgs.Empty);
-                return DesktopFixture.Field<System.Windows.Forms.DataGridView>(d, "compNewServiceRequestsDataGrid").Rows.Count;
+                System.Windows.Forms.DataGridView g = DesktopFixture.Field<System.Windows.Forms.DataGridView>(d, "compNewServiceRequestsDataGrid");
+                rows = new string[g.Rows.Count];
+                for (int i = 0; i < rows.Length; i++) rows[i] = (string)g.Rows[i].Cells[1].FormattedValue;
+                // The "more" row finds the dashboard's criteria for the request list; setting them
+                // on the administrator's unsaved view of that list stops (README).
+                try { DesktopFixture.Call(d, "grid_CellClick", g, new System.Windows.Forms.DataGridViewCellEventArgs(1, rows.Length - 1)); }
+                catch (System.Reflection.TargetInvocationException e) { more = e.InnerException; }
             });
-            Assert.True(rows > 0);
+            Assert.Equal(4, rows.Length);
+            Assert.DoesNotContain("", rows);
+            Assert.Equal(fx.Ui(() => DesktopFixture.Field<LocalizedTextTable>(null, "_ControlText", typeof(Util)).GetLocalizedText("LocationNone")), rows[3]);
+            Assert.IsType<ApplicationException>(more);
+            Assert.Contains("SubstituteCriteria", more.Message);
         }
     }
 }

@@ -9,8 +9,8 @@ using Xunit;
 namespace GarroNex.Tests.Desktop
 {
     // Drivers the JobsB tests share: open a modal screen as the program does and act on it once it
-    // shows, enter a value into a bound control, click a toolbar tool, read the error a form's
-    // error provider shows for a control.
+    // shows, enter a value into a bound control, click a toolbar tool or see whether it shows, read
+    // the error a form's error provider shows for a control.
     static class JobsBKit
     {
         /// <summary>
@@ -77,6 +77,12 @@ namespace GarroNex.Tests.Desktop
         {
             FieldInfo fi = typeof(Form).GetField("shown_raised", BindingFlags.Instance | BindingFlags.NonPublic);
             return fi == null || (bool)fi.GetValue(f);
+        }
+
+        /// <summary>Asserts that the UI thread had no error since the given count.</summary>
+        public static void NoErrorsSince(DesktopFixture fx, int from)
+        {
+            Assert.True(fx.UiErrors.Count == from, "UI errors:" + Errors(fx, from));
         }
 
         /// <summary>The UI thread's errors since the given count, for a failure's message.</summary>
@@ -151,13 +157,21 @@ namespace GarroNex.Tests.Desktop
         /// <summary>Clicks the tool with this key on the form's toolbars manager that holds it.</summary>
         public static void Tool(Form f, string key)
         {
+            typeof(ToolBase).GetMethod("RaiseClick", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(FindTool(f, key), new object[] { null });
+        }
+
+        /// <summary>Whether the form shows the tool with this key (its rights and state allow it).</summary>
+        public static bool ToolShown(Form f, string key)
+        {
+            return FindTool(f, key).SharedProps.Visible;
+        }
+
+        static ToolBase FindTool(Form f, string key)
+        {
             foreach (FieldInfo fi in f.GetType().GetFields(BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public))
             {
                 UltraToolbarsManager m = fi.GetValue(f) as UltraToolbarsManager;
-                if (m == null || !m.Tools.Exists(key)) continue;
-                ToolBase t = m.Tools[key];
-                typeof(ToolBase).GetMethod("RaiseClick", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(t, new object[] { null });
-                return;
+                if (m != null && m.Tools.Exists(key)) return m.Tools[key];
             }
             throw new ArgumentException("No tool " + key + " on " + f.GetType().Name);
         }

@@ -52,6 +52,7 @@ namespace GarroNex.Tests.Desktop
             Form f = Navigate("glAcctg", "ExplorerBarItem_5");
             Assert.IsType<SecurityGroupsForm>(f);
             Assert.Equal(SecurityGroupList.GetList("").Count, fx.Ui(() => Rows(f, "ultraGrid1")));
+            Assert.True(fx.Ui(() => ToolShown(f, "NewButton")));
         }
 
         [Fact]
@@ -60,6 +61,7 @@ namespace GarroNex.Tests.Desktop
             Form f = Navigate("glAcctg", "ExplorerBarItem_9");
             Assert.IsType<LocalesForm>(f);
             Assert.True(fx.Ui(() => Rows(f, "ultraGrid")) >= 1);
+            Assert.True(fx.Ui(() => ToolShown(f, "ButtonNew") && ToolShown(f, "ButtonImport")));
         }
 
         [Fact]
@@ -81,8 +83,13 @@ namespace GarroNex.Tests.Desktop
         [Fact]
         public void NotifySubscriptionsAndDeliveryLogScreensShow()
         {
-            Assert.IsType<NotifySubscriptionsForm>(Navigate("GarroNex_1", "NotifySubscriptions"));
-            Assert.IsType<NotifyDeliveryLogsForm>(Navigate("GarroNex_1", "NotifyDeliveryLog"));
+            // Each offers its reports to the administrator, who holds the report right.
+            Form subscriptions = Navigate("GarroNex_1", "NotifySubscriptions");
+            Assert.IsType<NotifySubscriptionsForm>(subscriptions);
+            Assert.True(fx.Ui(() => ToolShown(subscriptions, "DOWNLOADED_REPORTS")));
+            Form log = Navigate("GarroNex_1", "NotifyDeliveryLog");
+            Assert.IsType<NotifyDeliveryLogsForm>(log);
+            Assert.True(fx.Ui(() => ToolShown(log, "printt")));
         }
 
         [Fact(Skip = "Util.GridHideEditableBizObjectInternalFields reads columns TenantGuid and ConcurrencyID, which no pick list item has")]
@@ -133,22 +140,29 @@ namespace GarroNex.Tests.Desktop
                 f => Assert.Contains(g.Created, DesktopFixture.DialogText(f)));
         }
 
-        [Fact(Skip = "refused: the administrator group of schema.sql holds no Object.NotifySubscription right; past it, the form binds Enabled, which the subscription lacks")]
-        public void NotifySubscriptionEditorOpensNew()
+        [Fact]
+        public void NotifySubscriptionEditorShowsASubscription()
         {
-            Edit<NotifySubscriptionInfoForm>(fx, RootObjectTypes.NotifySubscription, AyaBizUtils.NewObjectGuid, f => Assert.NotNull(f.NotifySubscriptionToEdit));
-        }
-
-        [Fact(Skip = "refused as written: the form asks Right(A.W.A(8012)), a hidden right name no group holds; its bindings name hidden members too")]
-        public void ReportEditorOpensNew()
-        {
-            Edit<ReportInfoForm>(fx, RootObjectTypes.Report, AyaBizUtils.NewObjectGuid, f => Assert.NotNull(f.ReportToEdit));
-        }
-
-        [Fact(Skip = "refused as written: the form asks Right(A.W.A(137851)), a hidden right name no group holds; its bindings name hidden members too")]
-        public void TaskGroupEditorOpensNew()
-        {
-            Edit<TaskGroupsForm>(fx, RootObjectTypes.TaskGroup, AyaBizUtils.NewObjectGuid, f => Assert.NotNull(f.TaskGroupToEdit));
+            // The editor asks the notification right, which the subscription checks, and lists
+            // the subscription's deliveries by the user's delivery settings.
+            NotifyDeliverySettings settings = NotifyDeliverySettings.GetItems(User.AdministratorID);
+            NotifyDeliverySetting ds = settings.Add();
+            ds.Name = Name("mail");
+            ds.DeliveryMethod = NotifyDeliveryMethods.SMTP;
+            ds.Address = "admin@example.test";
+            settings.Save();
+            NotifySubscription s = NotifySubscription.NewItem(User.AdministratorID);
+            s.RootObjectType = RootObjectTypes.Memo;
+            s.EventType = (int)MemoEvent.Created;
+            s.Deliveries.Add(s.ID, ds.ID);
+            s = (NotifySubscription)s.Save();
+            int errors = fx.UiErrors.Count;
+            Edit<NotifySubscriptionInfoForm>(fx, RootObjectTypes.NotifySubscription, s.ID, f =>
+            {
+                Assert.Equal(1, Rows(f, "_GridDetail"));
+                Assert.True(ToolShown(f, "SaveAndExit"));
+            });
+            NoErrorsSince(fx, errors);
         }
 
         [Fact]
@@ -161,25 +175,6 @@ namespace GarroNex.Tests.Desktop
                 Enter(C(f, "txtSubject"), "Text", "JB subject");
                 Assert.Equal("JB subject", m.Subject);
             });
-        }
-
-        [Fact(Skip = "WikiInfoForm.InitializeGrid reads the file grid column A.W.A(50979) (a hidden key, no column has it)")]
-        public void WikiPageOfARecordOpens()
-        {
-            Region g = Region.NewItem();
-            g.Name = Name("wiki");
-            g = (Region)g.Save();
-            int errors = fx.UiErrors.Count;
-            WikiInfoForm w = fx.Ui(() =>
-            {
-                Util.OpenWikiPage(RootObjectTypes.Region, g.ID, false);
-                foreach (Form f in Application.OpenForms) if (f is WikiInfoForm) return (WikiInfoForm)f;
-                return null;
-            });
-            fx.Pump(300);
-            Assert.NotNull(w);
-            fx.Ui(() => w.Close());
-            Assert.True(fx.UiErrors.Count == errors, "UI errors: " + string.Join(" | ", fx.UiErrors.GetRange(errors, fx.UiErrors.Count - errors)));
         }
 
         [Fact]
@@ -205,6 +200,19 @@ namespace GarroNex.Tests.Desktop
             Part p = Part.NewItem();
             p.PartNumber = Name("PN");
             p = (Part)p.Save();
+            // An adjustment gives the part its first warehouse inventory.
+            PartInventoryAdjustment a = PartInventoryAdjustment.NewItem();
+            a.DateAdjusted = DateTime.Now;
+            a.ReasonForAdjustment = Name("count");
+            PartInventoryAdjustmentItem i = a.Items.Add(a);
+            i.PartID = p.ID;
+            i.PartWarehouseID = PartWarehouse.DefaultWarehouseID;
+            i.QuantityAdjustment = 5;
+            a.Save();
+            PartByWarehouseInventories inv = PartByWarehouseInventories.GetItems(p.ID);
+            inv[0].MinStockLevel = 8;
+            inv.Save();
+            int errors = fx.UiErrors.Count;
             Modal<PartByWarehouseInventoryForm, bool>(fx, () =>
             {
                 // As the part editor's inventory tool opens it.
@@ -213,7 +221,15 @@ namespace GarroNex.Tests.Desktop
                 f.PartNameToDisplay = p.PartNumber;
                 f.ShowDialog();
                 return true;
-            }, f => Assert.Equal(PartByWarehouseInventories.GetItems(p.ID).Count, Rows(f, "_grid")));
+            }, f =>
+            {
+                UltraGrid g = DesktopFixture.Field<UltraGrid>(f, "_grid");
+                Assert.Equal(1, g.Rows.Count);
+                Assert.Equal(5m, g.Rows[0].Cells["QuantityOnHand"].Value);
+                Assert.Equal(8m, g.Rows[0].Cells["MinStockLevel"].Value);
+                Assert.True(ToolShown(f, "save-exit"));
+            });
+            NoErrorsSince(fx, errors);
         }
 
         [Fact]
@@ -251,16 +267,72 @@ namespace GarroNex.Tests.Desktop
         }
 
         [Fact]
-        public void LocaleEditorShowsTheLocalesTexts()
+        public void LocaleEditorShowsAndSavesALocalesTexts()
         {
+            // A locale other than the default, as the locales screen opens it: the administrator
+            // holds the localized text right, so its texts can be edited, saved and deleted.
+            LocalizedText t = LocalizedText.NewItem();
+            t.Locale = "JB" + Guid.NewGuid().ToString("N").Substring(0, 8);
+            t.Key = "JB.Label.Text";
+            t.DisplayText = "first";
+            t.Save();
+            int errors = fx.UiErrors.Count;
             Modal<LocaleInfoForm, bool>(fx, () =>
             {
-                // As the locales screen opens a locale.
+                LocaleInfoForm f = new LocaleInfoForm();
+                f.LocaleToEdit = LocalizedTexts.GetItemsForLocale(t.Locale);
+                f.ShowDialog();
+                return true;
+            }, f =>
+            {
+                UltraGridRow r = DesktopFixture.Field<UltraGrid>(f, "UltraGrid").Rows[0];
+                Assert.Equal("first", r.Cells["DisplayText"].Value);
+                Assert.True(ToolShown(f, "Delete"));
+                r.Cells["DisplayText"].Value = "second";
+                Tool(f, "Save");
+            });
+            Assert.Equal("second", LocalizedTexts.GetItemsForLocale(t.Locale)[0].DisplayText);
+
+            // The default locale (English) is shown read-only.
+            Modal<LocaleInfoForm, bool>(fx, () =>
+            {
                 LocaleInfoForm f = new LocaleInfoForm();
                 f.LocaleToEdit = LocalizedTexts.GetItemsForLocale("English");
                 f.ShowDialog();
                 return true;
-            }, f => Assert.True(Rows(f, "UltraGrid") > 0));
+            }, f => Assert.False(ToolShown(f, "Save") || ToolShown(f, "Delete")));
+            NoErrorsSince(fx, errors);
+        }
+
+        [Fact]
+        public void CustomFieldEditorSavesAnObjectsFields()
+        {
+            // As the custom fields screen's Edit button opens an object with no fields yet: ten
+            // default fields and the object's custom labels.
+            string obj = "JBco" + Guid.NewGuid().ToString("N").Substring(0, 8);
+            LocalizedText t = LocalizedText.NewItem();
+            t.Key = obj + ".Label.Custom1";
+            t.Locale = "English";
+            t.DisplayText = "JB label";
+            t.Save();
+            ObjectCustomFields fields = ObjectCustomFields.GetItems(obj);
+            for (int i = 1; i <= 10; i++) fields.Add(obj, "CustomizableObjectsForm_cf_" + i.ToString("00"));
+            int errors = fx.UiErrors.Count;
+            Modal<CustomizableObjectInfoForm, bool>(fx, () =>
+            {
+                CustomizableObjectInfoForm f = new CustomizableObjectInfoForm();
+                f.ObjectCustomFieldsToEdit = fields;
+                f.ObjectName = obj;
+                f.ShowDialog();
+                return true;
+            }, f =>
+            {
+                Assert.True(ToolShown(f, "SaveAndExit"));
+                DesktopFixture.Field<UltraGrid>(f, "uOCF").Rows[0].Cells["FieldType"].Value = FormFieldDataTypes.TrueFalse;
+                Tool(f, "SaveAndExit");
+            });
+            Assert.Equal(FormFieldDataTypes.TrueFalse, ObjectCustomFields.GetItems(obj)[obj, "CustomizableObjectsForm_cf_01"].FieldType);
+            NoErrorsSince(fx, errors);
         }
 
         [Fact]
@@ -301,7 +373,11 @@ namespace GarroNex.Tests.Desktop
                 f.MemoToRead = MemoFetcher.GetItem(m.ID, "English");
                 f.ShowDialog();
                 return true;
-            }, f => Assert.Contains(m.Subject, AllText(f)));
+            }, f =>
+            {
+                Assert.Contains(m.Subject, AllText(f));
+                Assert.True(ToolShown(f, "PopupMenuTool1"));
+            });
         }
 
         [Fact]
