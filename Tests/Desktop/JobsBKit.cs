@@ -193,6 +193,19 @@ namespace GarroNex.Tests.Desktop
             return (string)DesktopFixture.Call(typeof(Util), "BrokenRuleMsg", description);
         }
 
+        /// <summary>Saves an inventory adjustment of a part in the default warehouse (its first stock there).</summary>
+        public static PartInventoryAdjustment Adjust(Part p, decimal quantity)
+        {
+            PartInventoryAdjustment a = PartInventoryAdjustment.NewItem();
+            a.DateAdjusted = DateTime.Now;
+            a.ReasonForAdjustment = Name("count");
+            PartInventoryAdjustmentItem i = a.Items.Add(a);
+            i.PartID = p.ID;
+            i.PartWarehouseID = PartWarehouse.DefaultWarehouseID;
+            i.QuantityAdjustment = quantity;
+            return (PartInventoryAdjustment)a.Save();
+        }
+
         /// <summary>A unique text for a test's record.</summary>
         public static string Name(string what)
         {

@@ -82,14 +82,7 @@ namespace GarroNex.Tests.Desktop
             p.WholesalerID = v.ID;
             p.Cost = 2.5m;
             p = (Part)p.Save();
-            PartInventoryAdjustment a = PartInventoryAdjustment.NewItem();
-            a.DateAdjusted = DateTime.Now;
-            a.ReasonForAdjustment = Name("count");
-            PartInventoryAdjustmentItem i = a.Items.Add(a);
-            i.PartID = p.ID;
-            i.PartWarehouseID = PartWarehouse.DefaultWarehouseID;
-            i.QuantityAdjustment = 1;
-            a.Save();
+            Adjust(p, 1);
             PartByWarehouseInventories inv = PartByWarehouseInventories.GetItems(p.ID);
             inv[0].MinStockLevel = 10;
             inv.Save();

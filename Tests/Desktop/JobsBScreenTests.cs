@@ -201,14 +201,7 @@ namespace GarroNex.Tests.Desktop
             p.PartNumber = Name("PN");
             p = (Part)p.Save();
             // An adjustment gives the part its first warehouse inventory.
-            PartInventoryAdjustment a = PartInventoryAdjustment.NewItem();
-            a.DateAdjusted = DateTime.Now;
-            a.ReasonForAdjustment = Name("count");
-            PartInventoryAdjustmentItem i = a.Items.Add(a);
-            i.PartID = p.ID;
-            i.PartWarehouseID = PartWarehouse.DefaultWarehouseID;
-            i.QuantityAdjustment = 5;
-            a.Save();
+            Adjust(p, 5);
             PartByWarehouseInventories inv = PartByWarehouseInventories.GetItems(p.ID);
             inv[0].MinStockLevel = 8;
             inv.Save();

@@ -68,14 +68,7 @@ namespace GarroNex.Tests.Desktop
             Part p = Part.NewItem();
             p.PartNumber = Name("PN");
             p = (Part)p.Save();
-            PartInventoryAdjustment a = PartInventoryAdjustment.NewItem();
-            a.DateAdjusted = DateTime.Now;
-            a.ReasonForAdjustment = Name("count");
-            PartInventoryAdjustmentItem i = a.Items.Add(a);
-            i.PartID = p.ID;
-            i.PartWarehouseID = PartWarehouse.DefaultWarehouseID;
-            i.QuantityAdjustment = 5;
-            a = (PartInventoryAdjustment)a.Save();
+            PartInventoryAdjustment a = Adjust(p, 5);
             int dialogs = fx.Dialogs.Count, errors = fx.UiErrors.Count;
             fx.Ui(() =>
             {
