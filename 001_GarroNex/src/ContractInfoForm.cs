@@ -957,14 +957,12 @@ namespace GarroNex
 
             //name
             Util.BindField(this.baseName, "Text", biz, "Name");
-            //sequence number
-            Util.BindField(this.baseSequenceNumber, "Value", biz, "SequenceNumber");
             //Note
-            Util.BindField(this.baseNote, "Text", biz, "Note");
+            Util.BindField(this.baseNote, "Text", biz, "Notes");
             //Active
-            Util.BindField(this.chkUID1, "Checked", biz, "IsActive");
+            Util.BindField(this.chkUID1, "Checked", biz, "Active");
             //rate sheet terms
-            Util.BindField(this.baseTermsAndConditionsCustomerPriceList, "Checked", biz, "TermsAndConditionsCustomerPriceList");
+            Util.BindField(this.baseTermsAndConditionsCustomerPriceList, "Checked", biz, "ContractRatesOnly");
             //region
             Util.BindField(this.boundRegionID, "Value", biz, "RegionID");
             //rates grid

@@ -132,17 +132,49 @@ namespace GarroNex.Tests.Desktop
         [Fact]
         public void ContractEditorShowsAndSaves()
         {
+            Rates rates = Rates.GetItems(true);
+            Rate rate = rates.Add();
+            rate.Name = Name("contract rate");
+            rate.ContractRate = true;
+            rates.Save();
             Contract k = Contract.NewItem();
             k.Name = Name("contract");
+            k.Notes = "JB contract notes";
+            k.Rates.Add(k).RateID = rate.ID;
             k = (Contract)k.Save();
             string changed = Name("contract");
+            int errors = fx.UiErrors.Count;
             Edit<ContractInfoForm>(fx, RootObjectTypes.Contract, k.ID, f =>
             {
                 Showing(k.Name, C(f, "baseName"));
+                Showing("JB contract notes", C(f, "baseNote"));
+                Assert.True(((Infragistics.Win.UltraWinEditors.UltraCheckEditor)C(f, "chkUID1")).Checked);
+                Assert.Equal(rate.ID, DesktopFixture.Field<Infragistics.Win.UltraWinGrid.UltraGrid>(f, "grdRates").Rows[0].Cells["RateID"].Value);
                 Enter(C(f, "baseName"), "Text", changed);
+                Enter(C(f, "baseNote"), "Text", "JB changed notes");
+                // Clicked as a user does: the focus leaves the form's off-screen Active box, which
+                // binds Active too and would write its value back when it loses the focus.
+                C(f, "chkUID1").Focus();
+                Enter(C(f, "chkUID1"), "Checked", false);
+                Enter(C(f, "baseTermsAndConditionsCustomerPriceList"), "Checked", true);
                 Tool(f, "ContractInfoForm_Toolbars_Dock_Area_Left_Toolbar_Tools_SaveAndExit");
             });
-            Assert.Equal(changed, Contract.GetItem(k.ID).Name);
+            Contract saved = Contract.GetItem(k.ID);
+            Assert.Equal(changed, saved.Name);
+            Assert.Equal("JB changed notes", saved.Notes);
+            Assert.False(saved.Active);
+            Assert.True(saved.ContractRatesOnly);
+
+            // A new contract without its region shows the business layer's broken-rule message.
+            Edit<ContractInfoForm>(fx, RootObjectTypes.Contract, AyaBizUtils.NewObjectGuid, f =>
+            {
+                Enter(C(f, "boundRegionID"), "Value", Guid.Empty);
+                Assert.Equal(RuleMsg("Error.Object.RequiredFieldEmpty,O.Region"), Error(f, C(f, "boundRegionID")));
+            });
+            // Past its fields the load stops at the rates grid's ServiceBankUsePercent column, which
+            // the contract rate lacks, before the idle pass that ends the editor (README).
+            Assert.Equal("Key not found: ServiceBankUsePercent | Key not found: ServiceBankUsePercent",
+                string.Join(" | ", fx.UiErrors.GetRange(errors, fx.UiErrors.Count - errors).ConvertAll(e => e.Message)));
         }
 
         [Fact]
