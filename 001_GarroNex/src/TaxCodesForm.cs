@@ -294,13 +294,6 @@ namespace GarroNex
 
             //localize grid caption and column headings
             Util.LocalizeGrid(this.ultraGrid1);
-
-            //set up the format column
-            this.ultraGrid1.DisplayLayout.Bands[0].Columns["Rate"].Format = Util.Resources.DecimalEntryMaskFormat;
-            this.ultraGrid1.DisplayLayout.Bands[0].Columns["Rate"].CellAppearance.TextHAlign = Infragistics.Win.HAlign.Right;
-            //
-            this.ultraGrid1.DisplayLayout.Bands[0].Columns["Min"].Format = Util.Resources.DecimalEntryMaskFormat;
-            this.ultraGrid1.DisplayLayout.Bands[0].Columns["Min"].CellAppearance.TextHAlign = Infragistics.Win.HAlign.Right;
             #endregion
         }
         #endregion

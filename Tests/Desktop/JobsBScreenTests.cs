@@ -120,9 +120,33 @@ namespace GarroNex.Tests.Desktop
         }
 
         [Fact]
-        public void TaxCodesDialogShows()
+        public void TaxCodesDialogShowsAndSaves()
         {
-            Modal<TaxCodesForm, bool>(fx, () => { new TaxCodesForm().ShowDialog(); return true; }, f => { });
+            TaxCodes codes = TaxCodes.GetItems();
+            TaxCode t = codes.Add();
+            t.Name = Name("tax");
+            t.TaxA = 0.07m;
+            codes.Save();
+            string added = Name("tax");
+            object shown = null;
+            int errors = fx.UiErrors.Count;
+            // As the main window's menu opens it; a row added to its list is saved when it closes.
+            Modal<TaxCodesForm, bool>(fx, () => { new TaxCodesForm().ShowDialog(); return true; }, f =>
+            {
+                foreach (UltraGridRow r in DesktopFixture.Field<UltraGrid>(f, "ultraGrid1").Rows)
+                    if (t.Name.Equals(r.Cells["Name"].Value)) shown = r.Cells["TaxA"].Value;
+                // The report menu is offered at the report right the administrator holds.
+                Assert.True(ToolShown(f, "BANK_BUTTON_Reports"));
+                TaxCode n = DesktopFixture.Field<TaxCodes>(f, "TaxCodesVariable").Add();
+                n.Name = added;
+                n.TaxB = 0.05m;
+                f.Close();
+            });
+            Assert.Equal(0.07m, shown);
+            NoErrorsSince(fx, errors);
+            TaxCode saved = null;
+            foreach (TaxCode c in TaxCodes.GetItems()) if (c.Name == added) saved = c;
+            Assert.Equal(0.05m, saved.TaxB);
         }
 
         [Fact]
