@@ -308,8 +308,8 @@ namespace GarroNex
 			Util.LocalizeGrid(grid);
 
 			// Currency format uses the current culture, e.g. 12.5 shows as $12.50 under en-US.
-			grid.DisplayLayout.Bands[0].Columns["UnitCharge"].Format = "c";
-			grid.DisplayLayout.Bands[0].Columns["UnitCharge"].CellAppearance.TextHAlign = HAlign.Right;
+			grid.DisplayLayout.Bands[0].Columns["Charge"].Format = "c";
+			grid.DisplayLayout.Bands[0].Columns["Charge"].CellAppearance.TextHAlign = HAlign.Right;
 			grid.DisplayLayout.Bands[0].Columns["Cost"].Format = "c";
 			grid.DisplayLayout.Bands[0].Columns["Cost"].CellAppearance.TextHAlign = HAlign.Right;
 		}
@@ -349,12 +349,6 @@ namespace GarroNex
 			{
 				valueList.ValueListItems.Add(new Guid(((DictionaryEntry)localizedDescriptions.BindableList[i]).Key.ToString()), ((DictionaryEntry)localizedDescriptions.BindableList[i]).Value.ToString());
 			}
-			grid.DisplayLayout.Bands[0].Columns["UnitCostDescriptionID"].ValueList =
-				grid.DisplayLayout.ValueLists["UnitCostList"];
-			grid.DisplayLayout.Bands[0].Columns["UnitCostDescriptionID"].Style =
-				ColumnStyle.DropDownValidate;
-			grid.DisplayLayout.Bands[0].Columns["UnitCostDescriptionID"].AutoCompleteMode =
-				Infragistics.Win.AutoCompleteMode.SuggestAppend;
 
 			//Rate type
 			valueList = grid.DisplayLayout.ValueLists.Add("RateTypeList");
@@ -374,7 +368,7 @@ namespace GarroNex
 			valueList = grid.DisplayLayout.ValueLists.Add("ClientGroupsList");
 			// Client groups get no empty entry, so a cell value not in this list will not pass
 			// DropDownValidate.
-			localizedDescriptions = GenericNVList.GetList(UtilCoreLookupDataEngine.LookupNames.ClientGroupsGrouped, "Description", "ID", true, true, true);
+			localizedDescriptions = GenericNVList.GetList(UtilCoreLookupDataEngine.LookupNames.ClientGroupsGrouped, "aID", "aName", true, true, false);
 			for (int i = 0; i < localizedDescriptions.Count; i++)
 			{
 				valueList.ValueListItems.Add(new Guid(((DictionaryEntry)localizedDescriptions.BindableList[i]).Key.ToString()), ((DictionaryEntry)localizedDescriptions.BindableList[i]).Value.ToString());
@@ -395,7 +389,6 @@ namespace GarroNex
 			if (AyaBizUtils.Lite)
 			{
 				grid.DisplayLayout.Bands[0].Columns["ClientGroupID"].Hidden = true;
-				grid.DisplayLayout.Bands[0].Columns["UnitCostDescriptionID"].Hidden = true;
 				grid.DisplayLayout.Bands[0].Columns["RateType"].Hidden = true;
 				grid.DisplayLayout.Bands[0].Columns["RateType"].Hidden = true;
 				grid.DisplayLayout.Bands[0].Columns["AccountNumber"].Hidden = true;

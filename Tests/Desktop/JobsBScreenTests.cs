@@ -93,30 +93,45 @@ namespace GarroNex.Tests.Desktop
         }
 
         [Fact]
-        public void RatesDialogListsRates()
+        public void RatesDialogListsAndSavesRates()
         {
-            // A rate with a unit charge description: the grid shows the rate with the description's
-            // name from the unit charge list its load reads from the database.
+            // A rate with a unit charge description and a client group: the grid shows the rate
+            // with their names from the lists its load reads from the database.
             RateUnitChargeDescriptions ds = RateUnitChargeDescriptions.GetItems();
             RateUnitChargeDescription d = ds.Add();
             d.Name = Name("hour");
             ds.Save();
+            ClientGroups gs = ClientGroups.GetItems();
+            ClientGroup g = gs.Add();
+            g.Name = Name("group");
+            gs.Save();
             Rates rates = Rates.GetItems(true);
             Rate rate = rates.Add();
             rate.Name = Name("rate");
             rate.RateUnitChargeDescriptionID = d.ID;
+            rate.ClientGroupID = g.ID;
             rates.Save();
             int errors = fx.UiErrors.Count;
-            string shown = null;
+            string unit = null, group = null;
             Modal<RatesForm, bool>(fx, () => { new RatesForm().ShowDialog(); return true; }, f =>
             {
                 foreach (UltraGridRow r in DesktopFixture.Field<UltraGrid>(f, "grid").Rows)
-                    if (rate.Name.Equals(r.Cells["Name"].Value)) shown = r.Cells["RateUnitChargeDescriptionID"].Text;
+                    if (rate.Name.Equals(r.Cells["Name"].Value))
+                    {
+                        unit = r.Cells["RateUnitChargeDescriptionID"].Text;
+                        group = r.Cells["ClientGroupID"].Text;
+                        r.Cells["Charge"].Value = 42.5m;
+                    }
+                // The report menu is offered at the rate right the administrator holds.
+                Assert.True(ToolShown(f, "Toolbar.Popup.Caption"));
+                f.Close();
             });
-            Assert.Equal(d.Name, shown);
-            // Past that list the load stops at the unit cost description column, a member of another
-            // version's rate that this one lacks (README).
-            Assert.Equal("Key not found: UnitCostDescriptionID", string.Join(" | ", fx.UiErrors.GetRange(errors, fx.UiErrors.Count - errors).ConvertAll(e => e.Message)));
+            Assert.Equal(d.Name, unit);
+            Assert.Equal(g.Name, group);
+            NoErrorsSince(fx, errors);
+            decimal charge = 0;
+            foreach (Rate r in Rates.GetItems(true)) if (r.ID == rate.ID) charge = r.Charge;
+            Assert.Equal(42.5m, charge);
         }
 
         [Fact]
