@@ -761,7 +761,7 @@ Partial Public Class maingrid
 
             Dim dataItem As GridDataItem = TryCast(e.Item, GridDataItem)
             For Each coloritem As KeyValuePair(Of String, String) In _DictHasColorFieldPointers
-                If coloritem.Value <> "MarkAsSelected" Then
+                If coloritem.Value <> "FIXED" Then
 
                     'For each of these fields, if active then a color border is shown
                     Dim iBorderColor As Integer = Util.ParseInt(dataItem(coloritem.Value).Text)
@@ -783,7 +783,7 @@ Partial Public Class maingrid
                     Select Case coloritem.Key
                         ' Only Priority gets a background colour. A priority not listed here
                         ' leaves c as the empty colour.
-                        Case "Priority"
+                        Case "LT_ClientServiceRequest_Label_Priority"
                             Select Case DirectCast(DataBinder.GetPropertyValue(e.Item.DataItem, coloritem.Key), ClientServiceRequestPriority)
                                 Case ClientServiceRequestPriority.NotUrgent
                                     c = System.Drawing.Color.Green

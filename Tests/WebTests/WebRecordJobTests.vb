@@ -235,6 +235,21 @@ Public Class WebRecordJobTests
         Assert.Equal(HttpStatusCode.OK, r.Status)
         Assert.Contains("name=""edSearch""", r.Body)
     End Sub
+
+    ' the service request list colours each row's priority cell by its priority (the list marks the
+    ' column as a fixed colour, with no colour column of its own)
+    <Fact>
+    Public Sub MainGrid_ServiceRequestList_ShowsTheRequest_PriorityColoured()
+        Dim c = NewClient("Request Client 4242")
+        Dim csr As ClientServiceRequest = ClientServiceRequest.NewItem(c.ID)
+        csr.Title = "Urgent request 4242"
+        csr.Priority = ClientServiceRequestPriority.Emergency
+        csr.Save()
+        Dim r = Browser.Admin().Get("maingrid.aspx?l=ClientServiceRequestList")
+        Assert.Equal(HttpStatusCode.OK, r.Status)
+        Assert.Contains("Urgent request 4242", r.Body)
+        Assert.Matches("background-color:Red;[^>]*>\s*Emergency", r.Body)
+    End Sub
 End Class
 
 ' The jobs that a hidden string or a right the database never holds stops: each test asserts what the code does.
