@@ -70,7 +70,7 @@ Public Class UnitMeterReadings
                 ' The link opens the parent work order, found from the work order item, in a new
                 ' window.
                 Dim WorkorderID As Guid = WorkorderIDFetcher.GetWorkorderByRelative(RootObjectTypes.WorkorderItem, value.Value)
-                link.NavigateUrl = "~/Workorder/Workorder.aspx?" & WebConstants.QSParam.ID & "=" & WorkorderID.ToString
+                link.NavigateUrl = "~/workorder.aspx?" & WebConstants.QSParam.ID & "=" & WorkorderID.ToString
                 link.Text = value.Display
                 link.Target = WebConstants.cStrTarget_Blank
             Else

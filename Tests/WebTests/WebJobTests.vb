@@ -143,6 +143,27 @@ Public Class WebJobTests
         Assert.Contains("rgMasterTable", r.Body)
     End Sub
 
+    ' a reading taken on a work order links to that work order's page (which stops at its master page
+    ' name, README)
+    <Fact>
+    Public Sub MeterReadings_WorkorderLink_OpensTheWorkordersPage()
+        Dim u = NewUnit("MR-6262")
+        Dim wo As Workorder = Workorder.NewItem(WorkorderTypes.Service)
+        wo.ClientID = u.ClientID
+        wo = CType(wo.Save(), Workorder)
+        Dim m As UnitMeterReading = UnitMeterReading.NewItem()
+        m.UnitID = u.ID
+        m.Meter = 6262
+        m.MeterDate = DateTime.Now
+        m.WorkorderItemID = wo.WorkorderItems(0).ID
+        m.Save()
+        Dim b = Browser.Admin()
+        Dim r = b.Get("UnitMeterReadings.aspx?id=" & u.ID.ToString())
+        Dim link As String = System.Text.RegularExpressions.Regex.Match(r.Body, "<a href=""/?([^""]*)"" target=""_blank""").Groups(1).Value
+        Assert.Equal("workorder.aspx?id=" & wo.ID.ToString(), link)
+        Assert.Contains("The file &#39;/[52694]&#39; does not exist.", b.Get(link).Body)
+    End Sub
+
     <Fact>
     Public Sub ServiceBank_ShowsTheUnitsServiceBank()
         Dim u = NewUnit("SB-2112")
