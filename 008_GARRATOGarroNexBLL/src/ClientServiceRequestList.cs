@@ -37,7 +37,7 @@ namespace GARRATO.GarroNex.BLL
             [SqlColumnName("AUNIT.ASERIAL", "ACLIENTSERVICEREQUEST.AUNITID")]
             public GridNameValueCellItem LT_Unit_Label_Serial { get { return mSerial; } }
             [Display(DisplayType.Button, RootObjectType = RootObjectTypes.WorkorderItem, CompareAs = CompareType.StringToInt32)]
-            [SqlColumnName("aWorkorderService.aServiceNumber", "aWorkorder.aID")]
+            [SqlColumnName("aWorkorderService.aServiceNumber", "aWorkorderItem.aWorkorderID")]
             public GridNameValueCellItem LT_O_Workorder { get { return mWorkorder; } }
             [SqlColumnName("aClientServiceRequest.ACLIENTREF")]
             [Display(DisplayType.Text)]

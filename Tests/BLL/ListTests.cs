@@ -6,7 +6,7 @@ using Xunit;
 
 namespace GarroNex.Tests.BLL
 {
-    // The main grids' lists (ListFactory, as the web main grid asks them, row limit included), search, and database erase.
+    // The main grids' lists (ListFactory, as the web main grid asks them, row limit and column filter included), search, and database erase.
     [Collection("Database")]
     public class ListTests
     {
@@ -34,6 +34,28 @@ namespace GarroNex.Tests.BLL
             Assert.Contains(((ICollection)ListFactory.GetList("ClientList", "", -1)).Cast<ClientList.ClientListInfo>(), i => i.LT_O_Client.Value == c.ID);
             Assert.Equal(1, ClientList.GetListForSingleItem(c.ID).Count);
             Assert.Contains(SearchResultList.GetList(word).Cast<SearchResultList.SearchResultListInfo>(), r => r.RootObjectID == c.ID);
+        }
+
+        [Fact]
+        public void ServiceRequestListFiltersByItsWorkorderColumn()
+        {
+            // As the web main grid filters a column: its distinct value, type and SQL column into the criteria XML.
+            Client c = WorkorderTests.NewClient();
+            ClientServiceRequest r = ClientServiceRequest.NewItem(c.ID);
+            r.Title = "Leak";
+            r = (ClientServiceRequest)r.Save();
+            Workorder w = r.AcceptToNewWorkorder();
+
+            object list = ListFactory.GetList("ClientServiceRequestList", "", -1);
+            const string col = "LT_O_Workorder";
+            var value = GridFilterHelper.GetUniqueColumnValues(col, list).First(kv => ((GridNameValueCellItem)kv.Value).Value == w.ID);
+            var sa = (SqlColumnNameAttribute)typeof(ClientServiceRequestList.ClientServiceRequestListInfo).GetProperty(col).GetCustomAttributes(typeof(SqlColumnNameAttribute), true)[0];
+            string xml = GridFilterHelper.UpdateSortFilterXML("<GRIDCRITERIA></GRIDCRITERIA>", col,
+                new System.Collections.Generic.List<GridFilterHelper.AyFilterItem> { new GridFilterHelper.AyFilterItem("=", value.Key, value.Value) },
+                GridFilterHelper.GetColumnDataType(col, list.GetType()), sa);
+
+            var found = ((ICollection)ListFactory.GetList("ClientServiceRequestList", xml, -1)).Cast<ClientServiceRequestList.ClientServiceRequestListInfo>().ToList();
+            Assert.Equal(r.ID, Assert.Single(found).LT_O_ClientServiceRequest.Value);
         }
 
         [Fact]
