@@ -462,7 +462,9 @@ namespace GARRATO.GarroNex.BLL
 
 
 			iOrderLoc = q.LastIndexOf("ORDER BY", StringComparison.InvariantCultureIgnoreCase);
-			iWhereLoc = q.LastIndexOf(" WHERE ", StringComparison.InvariantCultureIgnoreCase);
+			//the WHERE may follow a line break or tab as well as a space
+			System.Text.RegularExpressions.Match mWhere = System.Text.RegularExpressions.Regex.Match(q, @"\sWHERE\s", System.Text.RegularExpressions.RegexOptions.IgnoreCase | System.Text.RegularExpressions.RegexOptions.RightToLeft);
+			iWhereLoc = mWhere.Success ? mWhere.Index : -1;
 
 			if (iOrderLoc < iWhereLoc)
 			{

@@ -10,7 +10,8 @@ namespace GarroNex.Tests.BLL
     [Collection("Database")]
     public class ListTests
     {
-        public ListTests(DatabaseFixture db) { db.Use(); }
+        readonly DatabaseFixture db;
+        public ListTests(DatabaseFixture db) { this.db = db; db.Use(); }
 
         [Theory]
         [InlineData("ClientList")] [InlineData("HeadOfficeList")] [InlineData("ContractList")] [InlineData("ProjectList")]
@@ -56,6 +57,48 @@ namespace GarroNex.Tests.BLL
 
             var found = ((ICollection)ListFactory.GetList("ClientServiceRequestList", xml, -1)).Cast<ClientServiceRequestList.ClientServiceRequestListInfo>().ToList();
             Assert.Equal(r.ID, Assert.Single(found).LT_O_ClientServiceRequest.Value);
+        }
+
+        [Fact]
+        public void ListsWithTheirWhereOnANewLineTakeTheRegionFilterOfAUserOutsideTheDefaultRegion()
+        {
+            Region rg = Region.NewItem();
+            rg.Name = "Region " + Guid.NewGuid();
+            rg = (Region)rg.Save();
+            Client c = Client.NewItem();
+            c.Name = "Regional " + Guid.NewGuid();
+            c.RegionID = rg.ID;
+            c = (Client)c.Save();
+            Workorder w = Workorder.NewItem(WorkorderTypes.Service);
+            w.ClientID = c.ID;
+            WorkorderItem wi = w.WorkorderItems[0];
+            WorkorderItemMiscExpense x = wi.Expenses.Add(wi);
+            x.Name = "Parking";
+            x.UserID = User.AdministratorID;
+            w = (Workorder)w.Save();
+
+            SecurityGroup g = SecurityGroup.NewItem();
+            g.Name = "All " + Guid.NewGuid();
+            for (int i = 0; i < g.Rights.Count; i++) g.Rights[i].SecurityLevel = SecurityLevelTypes.ReadWriteDelete;
+            g = (SecurityGroup)g.Save();
+            string login = "r" + Guid.NewGuid().ToString("N").Substring(0, 8);
+            User u = User.NewItem();
+            u.FirstName = "Reggie";
+            u.LastName = "Onal";
+            u.Initials = "RO";
+            u.Login = login;
+            u.Password = "secret";
+            u.MemberOfGroup = g.ID;
+            u.RegionID = rg.ID;
+            u = (User)u.Save();
+            try
+            {
+                AyaBizUtils.Login(login, "secret");
+                Assert.Contains(((ICollection)ListFactory.GetList("WorkorderServiceExpenseList", "", -1)).Cast<WorkorderServiceExpenseList.WorkorderServiceExpenseListInfo>(), i => i.LT_Workorder_Label_ID == w.ID);
+                Assert.IsAssignableFrom<ICollection>(ListFactory.GetList("WorkorderServiceCustomList", "", -1));
+                Assert.IsAssignableFrom<ICollection>(ListFactory.GetList("WorkorderQuoteScheduledUserList", "", -1));
+            }
+            finally { db.Use(); }
         }
 
         [Fact]
