@@ -754,7 +754,7 @@ namespace GarroNex
 
 			//Basic setup
             UltraGrid1.DisplayLayout.Bands[0].Columns["ObjectName"].CellActivation = Activation.ActivateOnly;
-            UltraGrid1.DisplayLayout.Bands[0].Columns["RightString"].CellActivation = Activation.ActivateOnly;
+            UltraGrid1.DisplayLayout.Bands[0].Columns["Right"].CellActivation = Activation.ActivateOnly;
             UltraGrid1.DisplayLayout.Bands[0].Columns["SecurityLevel"].CellActivation = Activation.AllowEdit;
              
             //Setup valuelist and convert the enum to a localized value
@@ -774,7 +774,7 @@ namespace GarroNex
         private void UltraGrid1_InitializeRow(object sender, Infragistics.Win.UltraWinGrid.InitializeRowEventArgs e)
         {
             //Display the right string text so translation works.
-            e.Row.Cells["ObjectName"].Value = Util._ControlText.GetLocalizedText(((string)(e.Row.Cells["RightString"].Value)).Replace("ObjectName", "")); 
+            e.Row.Cells["ObjectName"].Value = Util._ControlText.GetLocalizedText(((string)(e.Row.Cells["Right"].Value)).Replace("ObjectName", "")); 
         }
         #endregion
 

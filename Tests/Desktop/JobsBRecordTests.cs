@@ -151,13 +151,19 @@ namespace GarroNex.Tests.Desktop
             g.Name = Name("group");
             g = (SecurityGroup)g.Save();
             string changed = Name("group");
+            int errors = fx.UiErrors.Count;
             Edit<SecurityGroupInfoForm>(fx, RootObjectTypes.SecurityGroup, g.ID, f =>
             {
                 Showing(g.Name, C(f, "txtName"));
+                // The rights grid lists each right by its localized object name (the right's Right column).
+                var rows = DesktopFixture.Field<Infragistics.Win.UltraWinGrid.UltraGrid>(f, "UltraGrid1").Rows;
+                Assert.Equal(g.Rights.Count, rows.Count);
+                Assert.Equal(DesktopFixture.Field<LocalizedTextTable>(null, "_ControlText", typeof(Util)).GetLocalizedText(g.Rights[0].Right), rows[0].Cells["ObjectName"].Value);
                 Enter(C(f, "txtName"), "Text", changed);
                 Tool(f, "Save");
             });
             Assert.Equal(changed, SecurityGroup.GetItem(g.ID).Name);
+            NoErrorsSince(fx, errors);
         }
 
         [Fact]
