@@ -409,7 +409,6 @@ namespace GarroNex
             myMemo.GetBrokenRulesCollection().ListChanged += new System.ComponentModel.ListChangedEventHandler(this.BrokenRuleFeedbackHandler);
             Util.BindField(txtSubject, "Text", myMemo, "Subject");
             Util.BindField(txtMessage, "Text", myMemo, "Message");
-            Util.BindField(this.ReadConfirmation, "Checked", myMemo, "ReadConfirmation");
             // A first call shows rules already broken before any list change fires.
             BrokenRuleFeedbackHandler(null, null);
         }

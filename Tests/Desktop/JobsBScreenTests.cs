@@ -212,15 +212,24 @@ namespace GarroNex.Tests.Desktop
         }
 
         [Fact]
-        public void MemoComposerShows()
+        public void MemoComposerSendsAMemo()
         {
-            // As the memo reader's reply tool opens it, with a new memo.
+            // As the memo reader's reply tool opens it, with a new memo to the signed-in user.
             Memo m = Memo.NewItem();
+            m.ToID = User.CurrentThreadUserID;
+            string subject = Name("subject");
+            int errors = fx.UiErrors.Count;
             Modal<MemoComposerForm, bool>(fx, () => { new MemoComposerForm() { MemoToEdit = m }.ShowDialog(); return true; }, f =>
             {
-                Enter(C(f, "txtSubject"), "Text", "JB subject");
-                Assert.Equal("JB subject", m.Subject);
+                Enter(C(f, "txtSubject"), "Text", subject);
+                Enter(C(f, "txtMessage"), "Text", "JB message");
+                Tool(f, "SaveAndExit");
             });
+            NoErrorsSince(fx, errors);
+            bool sent = false;
+            foreach (MemoList.MemoListInfo i in MemoList.GetList(""))
+                sent |= i.LT_Memo_Label_Subject.Display == subject && i.LT_Memo_Label_Message == "JB message";
+            Assert.True(sent);
         }
 
         [Fact]
