@@ -793,12 +793,6 @@ namespace GarroNex
             //StopDate
             Util.BindField(stopDate, "Value", bRecord, "StopDate");
 
-            //IsOutOfOffice
-            Util.BindField(checkEditor1, "Checked", bRecord, "IsOutOfOffice");
-
-            //equipmentMove?
-            Util.BindField(equipmentMoveCheckBox, "Checked", bRecord, "HandleEquipmentMove");
-
             // This is called directly so error marks reflect the new record immediately, before
             // any rule change fires the event.
             BrokenRules_ListChanged(null, null);

@@ -24,6 +24,7 @@ namespace GarroNex.Tests.Desktop
             m.ARGB = System.Drawing.Color.SteelBlue.ToArgb();
             m = (ScheduleMarker)m.Save();
             string changed = Name("marker");
+            int errors = fx.UiErrors.Count;
             Edit<ScheduleMarkerForm>(fx, RootObjectTypes.ScheduleMarker, m.ID, f =>
             {
                 Showing(m.Name, C(f, "nameTextBox"));
@@ -34,12 +35,10 @@ namespace GarroNex.Tests.Desktop
             // The colour picker shows the marker's colour before the bindings, so the save keeps it.
             Assert.Equal(System.Drawing.Color.SteelBlue.ToArgb(), ScheduleMarker.GetItem(m.ID).ARGB);
 
-            // The editor binds IsOutOfOffice, which a schedule marker lacks: binding stops there,
-            // before the broken-rule feedback, so a new marker shows no message.
-            int errors = fx.UiErrors.Count;
+            // A new marker's load reaches the broken-rule feedback: its empty name shows the rule.
             Edit<ScheduleMarkerForm>(fx, RootObjectTypes.ScheduleMarker, AyaBizUtils.NewObjectGuid, f =>
-                Assert.Equal("", Error(f, C(f, "nameTextBox"))));
-            Assert.Contains(fx.UiErrors.GetRange(errors, fx.UiErrors.Count - errors), x => x.Message.Contains("'IsOutOfOffice'"));
+                Assert.Equal(RuleMsg("Error.Object.RequiredFieldEmpty,ScheduleMarker.Label.Name"), Error(f, C(f, "nameTextBox"))));
+            NoErrorsSince(fx, errors);
         }
 
         [Fact]

@@ -39,7 +39,7 @@ namespace Infragistics.Win.UltraWinToolbars
         }
 
         public string Caption { get => caption; set { caption = value; Changed(); } }
-        public bool Enabled { get => enabled; set { enabled = value; Changed(); } }
+        public bool Enabled { get => enabled; set { if (enabled == value) return; enabled = value; Changed(); } }
         public bool Visible { get => visible; set { visible = value; Changed(); } }
         public string ToolTipText { get => toolTipText; set { toolTipText = value; Changed(); } }
         public string ToolTipTitle { get; set; }
