@@ -186,11 +186,9 @@ namespace GarroNex
             grid.Text = Text;
 
             // The empty list gives the grid its columns, so the saved layout (with the user's
-            // sorts and filters) can be put back before the real fetch reads them. A view saved
-            // here holds no column order (its XML has z elements, not COLUMNITEM rows), and its
-            // replay would hide every column, so only a view with a column order is replayed.
+            // sorts and filters) can be put back before the real fetch reads them.
             grid.DataSource = listType == null ? null : CallStatic("GetEmptyList");
-            if (listType != null && (!Util._GridLayouts.Contains(listKey) || Util._GridLayouts[listKey].ViewOrder.Rows.Count > 0))
+            if (listType != null)
                 Util.FetchGridLayout(listKey, "", grid);
 
             string reportKey = (string)StaticValue("ReportKey", "");

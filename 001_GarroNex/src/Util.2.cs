@@ -228,10 +228,11 @@ namespace GarroNex
         // 恢复Grid的布局状态
         public static void FetchGridLayout(String GridKey, String GridSubKey, UltraGrid Grid)
         {
-            // When the key is already in the in-memory view table, the stored column order is
-            // replayed and the persisted layout record is never read; the else branch loads the
+            // When the in-memory view table holds a column order for the key, it is replayed and
+            // the persisted layout record is never read; otherwise (no view, or a view saved by
+            // SaveGridLayout, whose XML holds no COLUMNITEM rows) the else branch loads the
             // persisted layout instead.
-            if (_GridLayouts.Contains(GridKey))
+            if (_GridLayouts.Contains(GridKey) && _GridLayouts[GridKey].ViewOrder.Rows.Count > 0)
             {
                 Int32 i = 0;
 
