@@ -7,6 +7,15 @@ export MONO_IOMAP=all
 dotnet build GarroNex.sln -v q -nologo || exit 1
 runner=$(ls ~/.nuget/packages/xunit.runner.console/*/tools/net48/xunit.console.exe | tail -1)
 total=0; failed=0; skipped=0; rc=0
+# With no display, the runs share one X server, started here and waited for (it writes its display
+# number once it takes connections) and ended on exit.
+if [ -z "$DISPLAY" ]; then
+  xfd=$(mktemp); Xvfb -displayfd 3 -screen 0 1280x1024x24 -nolisten tcp 3>"$xfd" 2>/dev/null & xpid=$!
+  trap 'kill $xpid 2>/dev/null; wait $xpid; rm -f "$xfd"' EXIT
+  for i in $(seq 300); do [ -s "$xfd" ] && break; sleep 0.1; done
+  [ -s "$xfd" ] || { echo "Xvfb did not start"; exit 1; }
+  export DISPLAY=:$(head -1 "$xfd")
+fi
 # The desktop start tests run in a process of their own: the program's start installs
 # application-wide handlers that the other suites must not inherit; the licence check's exit, in another.
 start=GarroNex.Tests.Desktop.StartTests; exit=$start.AdminSignsInAndTheLicenceCheckRefusesWithNoKey
@@ -15,8 +24,7 @@ for run in "Tests/bin/GarroNex.Tests.dll -noclass $start" "Tests/bin/GarroNex.Te
            "Tests/WebTests/bin/GarroNex.WebTests.dll"; do
   set -- $run; dll=$1; shift
   [ -f "$dll" ] || continue
-  if [ -n "$DISPLAY" ]; then out=$(mono "$runner" "$dll" "$@" -noshadow -parallel none 2>&1); r=$?
-  else out=$(xvfb-run -a mono "$runner" "$dll" "$@" -noshadow -parallel none 2>&1); r=$?; fi
+  out=$(mono "$runner" "$dll" "$@" -noshadow -parallel none 2>&1); r=$?
   echo "$out"
   line=$(echo "$out" | grep -E "Total: [0-9]+" | tail -1)
   t=$(echo "$line" | sed -E 's/.*Total: ([0-9]+).*/\1/'); f=$(echo "$line" | sed -E 's/.*Failed: ([0-9]+).*/\1/')
