@@ -22,8 +22,9 @@ Partial Public Class maingrid
     Private Const _COLVIEWFILTERTAG As String = "WHEREITEMS"
     Private Const _COLVIEWFILTERITEMTAG As String = "WHEREITEM"
 
-    ' filter menu commands: an operator, or an operator and one of the special compare values
-    Private Const _OPEQUAL As String = "="
+    ' filter menu commands: an operator, or an operator and one of the special compare values, which
+    ' together make the code GridFilterHelper knows ("[TODAY]", ">0", "=0" ...)
+    Private Const _OPEQUAL As String = ""
     Private Const _OPNOTEQUAL As String = "<>"
     Private Const _OPGREATERTHAN As String = ">"
     Private Const _OPGREATERTHANOREQUAL As String = ">="
@@ -48,8 +49,8 @@ Partial Public Class maingrid
     Private Const _DATETIME_NEXT7DAYS_CODE As String = "[NEXT WEEK]"
     Private Const _DATETIME_LAST14DAYS_CODE As String = "[LAST 14 DAYS]"
     Private Const _DATETIME_NEXT14DAYS_CODE As String = "[14DAYWINDOW]"
-    Private Const _DECIMAL_GREATERTHANZERO_CODE As String = ">0"
-    Private Const _DECIMAL_LESSTHANZERO_CODE As String = "<0"
+    Private Const _DECIMAL_GREATERTHANZERO_CODE As String = "0"
+    Private Const _DECIMAL_LESSTHANZERO_CODE As String = "0"
     Private Const _DECIMAL_ZEROVALUE_CODE As String = "=0"
     Private Const _DECIMAL_GREATERTHANZERO_DISPLAY As String = " 0"
     Private Const _DECIMAL_LESSTHANZERO_DISPLAY As String = " 0"

@@ -131,8 +131,24 @@ Public Class WebAuditJobTests
         Assert.False(MemoFetcher.GetItem(m.ID, User.GetItem(User.CurrentThreadUserID).DefaultLanguage).Viewed)
     End Sub
 
-    ' the main grid's column filter: the column's filter menu (asked for through the ajax manager, whose
-    ' id is a hidden string's placeholder as the page renders it) lists the column's values; choosing one
+    ''' <summary>Opens a column's filter menu on a main list (asked for through the ajax manager, whose id is a
+    ''' hidden string's placeholder as the page renders it), chooses the item of that text, returns the grid.</summary>
+    Private Shared Function ChooseColumnFilter(b As Browser, list As String, column As String, itemText As String) As String
+        Dim page As String = "maingrid.aspx?l=" & list
+        Dim r = b.Get(page)
+        Assert.Contains("showfiltermenu(event,&#39;" & column & "&#39;)", r.Body)
+        Dim manager As String = Regex.Match(r.Body, "window\.__rad\['([^']+)'\]=\{ajaxRequest:").Groups(1).Value
+        Assert.NotEqual("", manager)
+        r = b.Send(page, Browser.PostBack(r.Body, "__EVENTTARGET", manager, "__EVENTARGUMENT", "f:" & column))
+        Assert.Equal(HttpStatusCode.OK, r.Status)
+        Dim item As Match = Regex.Match(r.Body, "__doPostBack\(&#39;([^&]+)&#39;,&#39;([0-9]+)&#39;\)"">" & Regex.Escape(itemText) & "</a>")
+        Assert.True(item.Success, itemText)
+        r = b.Send(page, Browser.PostBack(r.Body, "__EVENTTARGET", item.Groups(1).Value, "__EVENTARGUMENT", item.Groups(2).Value))
+        Assert.Equal(HttpStatusCode.OK, r.Status)
+        Return Regex.Match(r.Body, "rgMasterTable.*?</table>", RegexOptions.Singleline).Value
+    End Function
+
+    ' the main grid's column filter: the column's filter menu lists the column's values; choosing one
     ' filters the list, also for a user who never stored a grid view
     <Fact>
     Public Sub MainGrid_ColumnFilter_ListsTheValues_ChoosingOneFiltersTheList()
@@ -142,20 +158,55 @@ Public Class WebAuditJobTests
             c.Name = name
             c.Save()
         Next
-        Dim b = Browser.Admin()
-        Dim r = b.Get("maingrid.aspx?l=ClientList")
-        Assert.Contains("showfiltermenu(event,&#39;LT_O_Client&#39;)", r.Body)
-        Dim manager As String = Regex.Match(r.Body, "window\.__rad\['([^']+)'\]=\{ajaxRequest:").Groups(1).Value
-        Assert.NotEqual("", manager)
-        r = b.Send("maingrid.aspx?l=ClientList", Browser.PostBack(r.Body, "__EVENTTARGET", manager, "__EVENTARGUMENT", "f:LT_O_Client"))
-        Assert.Equal(HttpStatusCode.OK, r.Status)
-        Dim item As Match = Regex.Match(r.Body, "__doPostBack\(&#39;([^&]+)&#39;,&#39;([0-9]+)&#39;\)"">Filtered Client 6262</a>")
-        Assert.True(item.Success)
-        r = b.Send("maingrid.aspx?l=ClientList", Browser.PostBack(r.Body, "__EVENTTARGET", item.Groups(1).Value, "__EVENTARGUMENT", item.Groups(2).Value))
-        Assert.Equal(HttpStatusCode.OK, r.Status)
-        Dim grid As String = Regex.Match(r.Body, "rgMasterTable.*?</table>", RegexOptions.Singleline).Value
+        Dim grid As String = ChooseColumnFilter(Browser.Admin(), "ClientList", "LT_O_Client", "Filtered Client 6262")
         Assert.Contains(">Filtered Client 6262<", grid)
         Assert.DoesNotContain("Unfiltered Client 6263", grid)
+    End Sub
+
+    ' the main grid's quick filters send the codes the filter helper knows: a number column's "> 0" and
+    ' "= 0", a date column's "= today" find the rows they name
+    <Fact>
+    Public Sub MainGrid_QuickFilters_NumberAndDate_FindTheRowsTheyName()
+        app.UseAdmin()
+        For Each cost In {0D, 7.5D}
+            Dim p As Part = Part.NewItem()
+            p.PartNumber = "QF-" & cost.ToString()
+            p.Name = "Quick " & cost.ToString() & " 7171"
+            p.Cost = cost
+            p.Save()
+        Next
+        Dim b = Browser.Admin()
+        Dim grid As String = ChooseColumnFilter(b, "PartList", "LT_Part_Label_Cost", "&gt; 0")
+        Assert.Contains("Quick 7.5 7171", grid)
+        Assert.DoesNotContain("Quick 0 7171", grid)
+        grid = ChooseColumnFilter(b, "PartList", "LT_Part_Label_Cost", "= 0")
+        Assert.Contains("Quick 0 7171", grid)
+        Assert.DoesNotContain("Quick 7.5 7171", grid)
+        Dim c As Client = Client.NewItem()
+        c.Name = "Quick date client 7272"
+        c = CType(c.Save(), Client)
+        Dim csr As ClientServiceRequest = ClientServiceRequest.NewItem(c.ID)
+        csr.Title = "Quick date request 7272"
+        csr.Status = ClientServiceRequestStatus.Closed ' off the dashboard, which shows the three oldest open requests
+        csr.Save()
+        grid = ChooseColumnFilter(b, "ClientServiceRequestList", "LT_Common_Label_Created", "= DateToday ")
+        Assert.Contains("Quick date request 7272", grid)
+    End Sub
+
+    ' a listed date (shown to the second) finds the rows stored within that second
+    <Fact>
+    Public Sub MainGrid_ColumnFilter_AListedDateFindsItsRows()
+        app.UseAdmin()
+        Dim c As Client = Client.NewItem()
+        c.Name = "Listed date client 7373"
+        c = CType(c.Save(), Client)
+        Dim csr As ClientServiceRequest = ClientServiceRequest.NewItem(c.ID)
+        csr.Title = "Listed date request 7373"
+        csr.Status = ClientServiceRequestStatus.Closed
+        csr.Save()
+        Dim shown As String = ClientServiceRequestList.GetListForClient(c.ID)(0).LT_Common_Label_Created.ToString()
+        Dim grid As String = ChooseColumnFilter(Browser.Admin(), "ClientServiceRequestList", "LT_Common_Label_Created", shown)
+        Assert.Contains("Listed date request 7373", grid)
     End Sub
 
     ' memo compose: the composer keeps the typed subject and message, but its menu's one item (send)
