@@ -38,6 +38,19 @@ namespace GarroNex.Tests.BLL
         }
 
         [Fact]
+        public void SearchFindsAnAttachedDocument()
+        {
+            string word = "Zq" + Guid.NewGuid().ToString("N").Substring(0, 10);
+            Client c = Client.NewItem();
+            c.Name = "Documented " + Guid.NewGuid();
+            AssignedDoc d = c.Docs.Add(RootObjectTypes.Client, c.ID, RootObjectTypes.Client); // as the editors' file drop adds it
+            d.Description = word + " wiring.pdf";
+            d.URL = "/srv/docs/wiring.pdf";
+            c.Save();
+            Assert.Contains(SearchResultList.GetList(word).Cast<SearchResultList.SearchResultListInfo>(), r => r.RootObjectID == d.ID && r.AncestorRootObjectID == c.ID);
+        }
+
+        [Fact]
         public void ServiceRequestListFiltersByItsWorkorderColumn()
         {
             // As the web main grid filters a column: its distinct value, type and SQL column into the criteria XML.

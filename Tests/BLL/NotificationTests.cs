@@ -11,7 +11,7 @@ using Xunit;
 namespace GarroNex.Tests.BLL
 {
     // A notification subscription (memo received, by e-mail) and its delivery by the generator through the
-    // mail replacement to an SMTP listener that the test runs on the loopback.
+    // mail replacement to an SMTP listener that the test runs on the loopback; a client's notification with a report attached.
     [Collection("Database")]
     public class NotificationTests
     {
@@ -106,6 +106,60 @@ namespace GarroNex.Tests.BLL
 
                     NotifySubscription.DeleteItem(s.ID);
                     Assert.ThrowsAny<Exception>(() => NotifySubscription.GetItem(s.ID));
+                }
+                finally
+                {
+                    g = AyaBizUtils.GlobalSettings;
+                    g.UseNotification = false;
+                    AyaBizUtils.GlobalSettings = (Global)g.Save();
+                }
+            }
+        }
+
+        [Fact]
+        public void ClosedWorkorderIsMailedToItsClientWithTheRegionsReport()
+        {
+            using (var smtp = new SmtpListener())
+            {
+                Global g = AyaBizUtils.GlobalSettings;
+                g.UseNotification = true;
+                g.NotifySMTPHost = "127.0.0.1:" + smtp.Port;
+                AyaBizUtils.GlobalSettings = (Global)g.Save();
+                try
+                {
+                    Report rep = Report.NewItem();
+                    rep.Name = "Closed work order";
+                    rep.ReportKey = "WorkorderServiceDetailed";
+                    rep = (Report)rep.Save();
+                    Region r = Region.NewItem();
+                    r.Name = "Region " + Guid.NewGuid();
+                    r.ClientNotification = true;
+                    r.NotifyWOClosed = true;
+                    r.NotifyWOClosedMSG = "Work order [WorkorderService.Label.ServiceNumber] is closed";
+                    r.NotifyWOClosedAttachWO = true;
+                    r.NotifyWOClosedRPT = rep.ID;
+                    r.ReplyToEmail = "office@example.test";
+                    r = (Region)r.Save();
+                    Client c = Client.NewItem();
+                    c.Name = "Notified " + Guid.NewGuid();
+                    c.RegionID = r.ID;
+                    c.Email = "client@example.test";
+                    c.SendNotifications = true;
+                    c = (Client)c.Save();
+                    Workorder w = Workorder.NewItem(WorkorderTypes.Service);
+                    w.ClientID = c.ID;
+                    w = (Workorder)w.Save();
+                    w.Closed = true;
+                    w.Save();
+
+                    AyaBizUtils.TG = true;
+                    try { GenProcessClientNotifications.DeliverNotifications(); }
+                    finally { AyaBizUtils.TG = false; }
+
+                    string mail;
+                    Assert.True(smtp.Mail.TryTake(out mail, 10000), "no mail reached the listener");
+                    Assert.Contains("client@example.test", mail);
+                    Assert.Contains(".pdf", mail);
                 }
                 finally
                 {
