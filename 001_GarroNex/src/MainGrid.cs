@@ -200,6 +200,10 @@ namespace GarroNex
                 Util.ReportFillList(toolbarsManager.Tools["ReportsGenericButtonList"], reportKey, (string)StaticValue("DetailedReportKey", ""));
             }
 
+            // The list's plug-in menu: Util.PluginMenuOptionClick sends its commands with this
+            // grid's type, selected IDs and list.
+            Util.PluginInsertMenu(toolbarsManager, new Util.PluginMenuOptionData(false, BaseObjectType, this, null));
+
             grid.BeginUpdate();
             BindData(false);
             Visible = true;

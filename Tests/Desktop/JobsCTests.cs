@@ -228,6 +228,41 @@ namespace GarroNex.Tests.Desktop
         }
 
         [Fact]
+        public void ListOffersThePluginMenuWithItsTypeAndSelection()
+        {
+            // With a plug-in loaded, the main window's client list (MainGrid) carries the plug-in
+            // menu for its records; PluginMenuOptionClick sends a chosen command with the grid's
+            // type, selected IDs and list object, which the menu's data holds.
+            Client c = Client.NewItem();
+            c.Name = Name("plug-in list client");
+            c = (Client)c.Save();
+            IGarroNexPlugin csv = null;
+            foreach (Type t in Assembly.LoadFrom(Path.Combine(DatabaseFixture.RepoRoot, "bin", "plugins", "GarroNex.PlugIn.ImportExportCSV.dll")).GetTypes())
+                if (typeof(IGarroNexPlugin).IsAssignableFrom(t)) csv = (IGarroNexPlugin)Activator.CreateInstance(t);
+            UltraToolbarsManager tbm = DesktopFixture.Field<UltraToolbarsManager>(main.frmMainGrid, "toolbarsManager");
+            try
+            {
+                fx.Ui(() =>
+                {
+                    Assert.True(csv.Initialize(typeof(Form1).Assembly.GetName().Version, ControlText));
+                    Plugins.Add(csv);
+                    Util.pluginsLoaded = true;
+                    UltraGridRow row = ListRow("glMaster", "ExplorerBarItem_0", c.Name);
+                    DesktopFixture.Field<UltraGrid>(main.frmMainGrid, "grid").ActiveRow = row;
+                    Util.PluginMenuOptionData pmod = (Util.PluginMenuOptionData)tbm.Tools[DesktopFixture.Hidden(165822)].SharedProps.Tag;
+                    Assert.False(pmod.bIsSingleObject);
+                    Assert.Equal(RootObjectTypes.Client, pmod.oType);
+                    MainGrid mg = Assert.IsType<MainGrid>(pmod.oAyaObject);
+                    Assert.Equal(c.ID, mg.SelectedIDList.Single());
+                });
+            }
+            finally
+            {
+                fx.Ui(() => { Util.PluginRemoveMenu(tbm); Util.UnloadPluginsEx(); });
+            }
+        }
+
+        [Fact]
         public void ReportOfAListPrintsThroughThePreview()
         {
             Vendor v = Vendor.NewItem();
