@@ -986,6 +986,8 @@ public class Region : BusinessBase
 		DBCommandWrapper deleteCommandAddress = DBUtil.GetCommandFromSQL("DELETE FROM AADDRESS WHERE aRootObjectID = @ID;");
 		deleteCommandAddress.AddInParameter("@ID", DbType.Guid, crit.ID);
 		#endregion
+		DBCommandWrapper deleteCommandNotify = DBUtil.GetCommandFromSQL("DELETE FROM AREGIONNOTIFYSTAT WHERE AREGIONID = @ID;");
+		deleteCommandNotify.AddInParameter("@ID", DbType.Guid, crit.ID);
 		using (IDbConnection cn = DBUtil.DB.GetConnection())
 		{
 			cn.Open();
@@ -993,6 +995,7 @@ public class Region : BusinessBase
 			try
 			{
 				DBUtil.RemoveDocs(tr, RootObjectTypes.Region, crit.ID);//No restrictions on regions, but clients must not have any so fine
+				DBUtil.DB.ExecuteNonQuery(deleteCommandNotify, tr);
 				DBUtil.DB.ExecuteNonQuery(deleteCommand, tr);
 				DBUtil.DB.ExecuteNonQuery(deleteCommandAddress, tr);
 

@@ -82,6 +82,19 @@ namespace GarroNex.Tests.BLL
         }
 
         [Fact]
+        public void RegionWithWorkorderStatusNotificationIsDeleted()
+        {
+            // As the region editor adds a row to its status notification grid.
+            Region r = Region.NewItem();
+            r.Name = "Region " + Guid.NewGuid();
+            r.WoStatusNotifyItems.Add(r).NotifyWOStatusID = Guid.NewGuid();
+            r = (Region)r.Save();
+            Assert.Equal(1, Region.GetItem(r.ID).WoStatusNotifyItems.Count);
+            Region.DeleteItem(r.ID);
+            Assert.ThrowsAny<Exception>(() => Region.GetItem(r.ID));
+        }
+
+        [Fact]
         public void ProjectWithoutNameIsRefused()
         {
             Project p = Project.NewItem();
