@@ -54,11 +54,13 @@ namespace GarroNex
             scheduleControl.Controls.Add(lvAppointments);
             scheduleControl.VisibleIntervalChanged += new EventHandler(scheduleControl_VisibleIntervalChanged);
             split.Dock = DockStyle.Fill;
-            split.SplitterDistance = 180;
+            split.FixedPanel = FixedPanel.Panel1;
             split.Panel1.Controls.Add(lbUsers);
             split.Panel2.Controls.Add(scheduleControl);
             ClientSize = new Size(800, 500);
             Controls.Add(split);
+            // Once the split has the form's size: set on the split's default size it did not hold.
+            split.SplitterDistance = 180;
             FormBorderStyle = FormBorderStyle.None;
             Name = "ScheduleFormEx";
             Text = "ScheduleFormEx";
@@ -134,7 +136,7 @@ namespace GarroNex
             foreach (UserListScheduleable.UserListScheduleableInfo u in UserListScheduleable.GetList())
             {
                 if (u.Active)
-                    lbUsers.Items.Add(new UserItem(u.ID, u.FullName), true);
+                    lbUsers.Items.Add(new UserItem(u.ID, u.FullName, u.RegionID), true);
             }
             loadingUsers = false;
             RefreshAppointments();
@@ -168,6 +170,10 @@ namespace GarroNex
             {
                 foreach (AppointmentList.AppointmentListInfo a in AppointmentList.GetList(start, end, u.ID))
                 {
+                    // The list holds every marker of the days: one for a user or a region shows only in its users' schedules.
+                    if ((a.AppliesToObjectType == RootObjectTypes.User && a.AppliesToObjectID != u.ID && a.AppliesToObjectID != Guid.Empty && a.AppliesToObjectID != ScheduleMarker.ScheduleMarkerGlobalSourceID)
+                        || (a.AppliesToObjectType == RootObjectTypes.Region && a.AppliesToObjectID != u.RegionID))
+                        continue;
                     ListViewItem li = new ListViewItem(a.StartDateTime.ToString());
                     li.SubItems.Add(a.EndDateTime.ToString());
                     li.SubItems.Add(u.Name);
@@ -218,10 +224,12 @@ namespace GarroNex
         {
             public readonly Guid ID;
             public readonly string Name;
-            public UserItem(Guid id, string name)
+            public readonly Guid RegionID;
+            public UserItem(Guid id, string name, Guid regionID)
             {
                 ID = id;
                 Name = name;
+                RegionID = regionID;
             }
             public override string ToString()
             {

@@ -1,6 +1,8 @@
 using System;
+using System.Linq;
 using GARRATO.GarroNex.BLL;
 using GarroNex;
+using GarroNex.Tests.MBI;
 using Xunit;
 using static GarroNex.Tests.Desktop.JobsBKit;
 
@@ -53,6 +55,78 @@ namespace GarroNex.Tests.Desktop
             Assert.NotNull(view);
             // Unlicensed: no user is scheduleable, so the view lists no one.
             Assert.Empty(fx.Ui(() => main.frmMainSchedule.VisibleUsers));
+        }
+
+        [Fact]
+        public void ScheduleViewShowsEachMarkerInTheSchedulesOfItsUsers()
+        {
+            // Two scheduleable users (behind the licence, for this test only), the second in a region of its own.
+            DateTime day = DateTime.Today.AddDays(500);
+            Region r = Region.NewItem();
+            r.Name = Name("sched region");
+            r = (Region)r.Save();
+            User u = User.NewItem();
+            u.FirstName = "Second";
+            u.LastName = Name("tech");
+            u.Login = Name("l").Replace(" ", "");
+            u.Password = "x";
+            u.Initials = "ST";
+            u.MemberOfGroup = new Guid("{FF0DE42A-0EA0-429B-9643-64355703E8D1}");
+            u.RegionID = r.ID;
+            u = (User)u.Save();
+            MbiKit.NewScheduledWorkorder(day.AddHours(10), Name("sched client"));
+            string mine = Marker(day, ScheduleMarkerSourceTypes.User, MbiKit.TechID), region = Marker(day, ScheduleMarkerSourceTypes.Regional, r.ID),
+                all = Marker(day, ScheduleMarkerSourceTypes.Global, ScheduleMarker.ScheduleMarkerGlobalSourceID);
+            Form1 main = fx.MainWindow();
+            string[] rows = null;
+            MbiKit.SetTechSchedulable(true);
+            MbiKit.Sql("UPDATE AUSER SET AUSERTYPE=2 WHERE AID=@ID", u.ID);
+            try
+            {
+                fx.Ui(() =>
+                {
+                    CloseScheduleView(main);
+                    DesktopFixture.Call(main, "SelectServiceNodeToLoad", "glCust", "", false);
+                    DesktopFixture.Field<System.Windows.Forms.MonthCalendar>(main, "dateNavigator").SetSelectionRange(day, day);
+                    System.Windows.Forms.ListView lv = DesktopFixture.Field<System.Windows.Forms.ListView>(main.frmMainSchedule, "lvAppointments");
+                    rows = new string[lv.Items.Count];
+                    for (int i = 0; i < rows.Length; i++) rows[i] = lv.Items[i].SubItems[2].Text + "|" + lv.Items[i].SubItems[3].Text;
+                });
+                fx.Pump(200);
+                // the appointments get the room the users' list leaves them
+                Assert.True(fx.Ui(() => DesktopFixture.Field<System.Windows.Forms.ListView>(main.frmMainSchedule, "lvAppointments").Width
+                    > 2 * DesktopFixture.Field<System.Windows.Forms.CheckedListBox>(main.frmMainSchedule, "lbUsers").Width));
+            }
+            finally
+            {
+                MbiKit.SetTechSchedulable(false);
+                MbiKit.Sql("UPDATE AUSER SET AUSERTYPE=3 WHERE AID=@ID", u.ID);
+                fx.Ui(() => CloseScheduleView(main));
+            }
+            string tech = "Mobile Tech|", second = "Second " + u.LastName + "|";
+            Assert.Equal(new[] { tech + mine, tech + all, second + region, second + all }.OrderBy(x => x),
+                rows.Where(x => !x.Contains("WO#")).OrderBy(x => x));
+            Assert.Contains(rows, x => x.StartsWith(tech + "WO#"));
+        }
+
+        static string Marker(DateTime day, ScheduleMarkerSourceTypes type, Guid source)
+        {
+            ScheduleMarker m = ScheduleMarker.NewItem();
+            m.Name = Name(type.ToString());
+            m.ScheduleMarkerSourceType = type;
+            m.SourceID = source;
+            m.StartDate = day.AddHours(13);
+            m.StopDate = day.AddHours(14);
+            return ((ScheduleMarker)m.Save()).Name;
+        }
+
+        // As the main window does on logging out: the view is closed and made anew on the next visit.
+        static void CloseScheduleView(Form1 main)
+        {
+            if (main.frmMainSchedule == null) return;
+            DesktopFixture.Field<DevExpress.XtraScheduler.DateNavigator>(main, "dateNavigator").SchedulerControl = null;
+            main.frmMainSchedule.Close();
+            main.frmMainSchedule = null;
         }
 
         [Fact]
