@@ -2557,11 +2557,11 @@ namespace GARRATO.GarroNex.BLL
                 foreach (WorkorderItemPart wp in wi.Parts)
                 {
                     WorkorderItemPart w4 = w3.Parts.Add(w3);
-                    w4.Cost = wp.Cost;
                     w4.Description = wp.Description;
                     w4.Discount = wp.Discount;
                     w4.DiscountType = wp.DiscountType;
                     w4.PartID = wp.PartID;
+                    w4.Cost = wp.Cost;
                     w4.PartWarehouseID = wp.PartWarehouseID;
                     w4.Price = wp.Price;
                     if (useInventory)
@@ -2712,11 +2712,11 @@ namespace GARRATO.GarroNex.BLL
                 foreach (WorkorderItemPart wp in wi.Parts)
                 {
                     WorkorderItemPart w4 = w3.Parts.Add(w3);
-                    w4.Cost = wp.Cost;
                     w4.Description = wp.Description;
                     w4.Discount = wp.Discount;
                     w4.DiscountType = wp.DiscountType;
                     w4.PartID = wp.PartID;
+                    w4.Cost = wp.Cost;
                     w4.PartWarehouseID = wp.PartWarehouseID;
                     w4.Price = wp.Price;
                     if (useInventory)

@@ -70,6 +70,37 @@ namespace GarroNex.Tests.BLL
         }
 
         [Fact]
+        public void QuoteAndPreventiveMaintenanceMakeServiceWorkordersWithTheirPartCost()
+        {
+            Client c = NewClient();
+            Part p = Part.NewItem();
+            p.PartNumber = "P-" + Guid.NewGuid();
+            p.Cost = 5m;
+            p = (Part)p.Save();
+            Guid[] sources = new Guid[2];
+            foreach (WorkorderTypes t in new[] { WorkorderTypes.Quote, WorkorderTypes.PreventiveMaintenance })
+            {
+                Workorder w = Workorder.NewItem(t);
+                w.ClientID = c.ID;
+                if (t == WorkorderTypes.PreventiveMaintenance)
+                {
+                    w.WorkorderPreventiveMaintenance.Active = true;
+                    w.WorkorderPreventiveMaintenance.NextServiceDate = DateTime.Now.AddDays(1);
+                }
+                WorkorderItemPart wp = w.WorkorderItems[0].Parts.Add(w.WorkorderItems[0]);
+                wp.PartID = p.ID;
+                wp.Quantity = 1;
+                wp.Cost = 3m;
+                sources[t == WorkorderTypes.Quote ? 0 : 1] = ((Workorder)w.Save()).ID;
+            }
+            // as the web main list's quote and PM commands make them
+            Workorder fromQuote = (Workorder)Workorder.NewServiceWorkorderFromQuote(sources[0]).Save();
+            Workorder fromPM = (Workorder)Workorder.NewServiceWorkorderFromPM(sources[1]).Save();
+            Assert.Equal(3m, Workorder.GetItem(fromQuote.ID).WorkorderItems[0].Parts[0].Cost);
+            Assert.Equal(3m, Workorder.GetItem(fromPM.ID).WorkorderItems[0].Parts[0].Cost);
+        }
+
+        [Fact]
         public void DuePreventiveMaintenanceGeneratesAServiceWorkorder()
         {
             Client c = NewClient();
