@@ -662,7 +662,7 @@ namespace GarroNex
             this.labelEnd.Size = new System.Drawing.Size(125, 18);
             this.labelEnd.TabIndex = 97;
             this.labelEnd.Tag = "";
-            this.labelEnd.Text = "Start Time";
+            this.labelEnd.Text = "End Time";
             this.labelEnd.WrapText = false;
             // 
             // labelStart
@@ -676,7 +676,7 @@ namespace GarroNex
             this.labelStart.Size = new System.Drawing.Size(125, 18);
             this.labelStart.TabIndex = 96;
             this.labelStart.Tag = "";
-            this.labelStart.Text = "End Time";
+            this.labelStart.Text = "Start Time";
             this.labelStart.WrapText = false;
             // 
             // labelAnytime
@@ -852,6 +852,8 @@ namespace GarroNex
 			{
 				//save any grid edit in progress so it is in the object as well and ready for business rules processing below
 				_FormGrid.UpdateData();
+				//and the shown row's event window times, which only a checkbox or row change stores otherwise
+				UpdateSetObjects();
 
 				if (_FormBizObj.IsDirty)
 				{

@@ -328,6 +328,42 @@ namespace GarroNex.Tests.Desktop
         }
 
         [Fact]
+        public void NotifyDeliverySettingsDialogSavesADaysTimes()
+        {
+            // A delivery setting active on Tuesdays from 8 to 17: its row selected, times typed
+            // under the columns headed Start Time and End Time and the dialog closed, which saves
+            // it; reopened, the Tuesday pickers show the times.
+            NotifyDeliverySettings s = NotifyDeliverySettings.GetItems(User.CurrentThreadUserID);
+            NotifyDeliverySetting n = s.Add();
+            n.Name = Name("delivery");
+            n.Address = "jb@example.com";
+            n.EventWindows.AnyTime = false;
+            n.EventWindows.SetEvent((int)DayOfWeek.Tuesday, false, true, DateTime.Today.AddHours(8), DateTime.Today.AddHours(17));
+            s.Save();
+            DateTime start = DateTime.Today.AddHours(7.25), end = DateTime.Today.AddHours(18.5);
+            string shown = null;
+            for (int pass = 0; pass < 2; pass++)
+                Modal<NotifyDeliverySettingsForm, bool>(fx, () => { new NotifyDeliverySettingsForm().ShowDialog(); return true; }, f =>
+                {
+                    UltraGrid g = DesktopFixture.Field<UltraGrid>(f, "_FormGrid");
+                    foreach (UltraGridRow r in g.Rows)
+                        if (n.Name.Equals(r.Cells["Name"].Value)) g.ActiveRow = r;
+                    if (pass == 1) { shown = C(f, "dpTueStart").Text + " - " + C(f, "dpTueEnd").Text; return; }
+                    foreach (Control l in DesktopFixture.All(f))
+                        foreach (string p in new[] { "dpTueStart", "dpTueEnd" })
+                            if ((l.Text == "Start Time" || l.Text == "End Time") && C(f, p).Left >= l.Left && C(f, p).Left < l.Right)
+                                Enter(C(f, p), "Value", l.Text == "Start Time" ? start : end);
+                    f.Close();
+                });
+            EventWindowSet.EventWindow saved = null;
+            foreach (NotifyDeliverySetting x in NotifyDeliverySettings.GetItems(User.CurrentThreadUserID))
+                if (x.ID == n.ID) saved = x.EventWindows.Events[(int)DayOfWeek.Tuesday];
+            Assert.Equal(start.TimeOfDay, saved.StartTime.TimeOfDay);
+            Assert.Equal(end.TimeOfDay, saved.EndTime.TimeOfDay);
+            Assert.Equal(start.ToLongTimeString() + " - " + end.ToLongTimeString(), shown);
+        }
+
+        [Fact]
         public void LocaleEditorShowsAndSavesALocalesTexts()
         {
             // A locale other than the default, as the locales screen opens it: the administrator

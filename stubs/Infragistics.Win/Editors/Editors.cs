@@ -361,7 +361,9 @@ namespace Infragistics.Win.UltraWinEditors
         public event CancelEventHandler BeforeDropDown;
         public DateTimePicker DateTimePicker { get { return picker; } }
         public string FormatString { get { return picker.CustomFormat; } set { picker.CustomFormat = value; picker.Format = string.IsNullOrEmpty(value) ? DateTimePickerFormat.Short : DateTimePickerFormat.Custom; } }
-        public string MaskInput { get; set; }
+        string mask;
+        /// <summary>The input mask: one with no day or year part (a time mask) shows and edits the time.</summary>
+        public string MaskInput { get { return mask; } set { mask = value; if (!string.IsNullOrEmpty(value) && value.IndexOfAny(new[] { 'd', 'y' }) < 0) picker.Format = DateTimePickerFormat.Time; } }
         public bool AllowNull { get { return picker.ShowCheckBox; } set { picker.ShowCheckBox = value; } }
         public Infragistics.Win.ButtonDisplayStyle DropDownButtonDisplayStyle { get; set; }
         public DateTime MinDate { get { return picker.MinDate; } set { picker.MinDate = value; } }
