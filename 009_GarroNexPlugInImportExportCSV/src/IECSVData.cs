@@ -1256,6 +1256,19 @@ namespace GarroNex.PlugIn.ImportExportCSV
                     this._UnitWarrantyLength=XmlConvert.ToBoolean(doc.SelectSingleNode("/ImportExportCSVSettings" + "/UnitWarrantyLength").InnerText);
                 }
 
+                if(doc.SelectSingleNode("/ImportExportCSVSettings" + "/RateDescription")!=null)
+                {
+                    this._RateDescription=XmlConvert.ToBoolean(doc.SelectSingleNode("/ImportExportCSVSettings" + "/RateDescription").InnerText);
+                    this._RateAccountNumber=XmlConvert.ToBoolean(doc.SelectSingleNode("/ImportExportCSVSettings" + "/RateAccountNumber").InnerText);
+                    this._RateCost=XmlConvert.ToBoolean(doc.SelectSingleNode("/ImportExportCSVSettings" + "/RateCost").InnerText);
+                    this._RateCharge=XmlConvert.ToBoolean(doc.SelectSingleNode("/ImportExportCSVSettings" + "/RateCharge").InnerText);
+                    this._RateContractRate=XmlConvert.ToBoolean(doc.SelectSingleNode("/ImportExportCSVSettings" + "/RateContractRate").InnerText);
+                    this._RateType=XmlConvert.ToBoolean(doc.SelectSingleNode("/ImportExportCSVSettings" + "/RateType").InnerText);
+                    this._RateUnitChargeDescription=XmlConvert.ToBoolean(doc.SelectSingleNode("/ImportExportCSVSettings" + "/RateUnitChargeDescription").InnerText);
+                    this._RateClientGroup=XmlConvert.ToBoolean(doc.SelectSingleNode("/ImportExportCSVSettings" + "/RateClientGroup").InnerText);
+                    this._RateRegion=XmlConvert.ToBoolean(doc.SelectSingleNode("/ImportExportCSVSettings" + "/RateRegion").InnerText);
+                }
+
                 //upgrade path.
                 if (doc.SelectSingleNode("/ImportExportCSVSettings" + "/ClientLastMapping")!=null)
                     this._ClientLastMapping = doc.SelectSingleNode("/ImportExportCSVSettings" + "/ClientLastMapping").InnerText;

@@ -325,6 +325,27 @@ namespace GarroNex.Tests.ImportExportCSV
             Assert.Equal("Springfield", d2.MailToAddress.City);
         }
 
+        // A rate field chosen in the options is read back from the integration record when the
+        // options are next loaded (a new start of the program), so a duplicate rate gets it.
+        [Fact]
+        public void DuplicateRateOptionsKeptInTheRecord()
+        {
+            string a = "Kept " + u;
+            Has(Import("MAIN_RATES", WriteCsv("r1.csv", "Name,Description,AccountNumber,Cost,Charge", Csv(a, "", "", "1", "2"))), "Added 1");
+            Type util = plugin.GetType().Assembly.GetType("GarroNex.PlugIn.ImportExportCSV.Util", true);
+            WithDialogs(() => plugin.CommandSelectedForSingleObject("OPTIONS", RootObjectTypes.Nothing, null), d =>
+            {
+                object o = All(d).OfType<PropertyGrid>().Single().SelectedObject;
+                o.GetType().GetProperty("RateCharge").SetValue(o, true, null);
+                ((Button)All(d).First(x => x.Text == "OK")).PerformClick();
+            });
+            util.GetField("Options").SetValue(null, null);
+            util.GetField("LicensedMode").SetValue(null, true);
+            try { Has(Import("MAIN_RATES", WriteCsv("r2.csv", "Name,Description,AccountNumber,Cost,Charge", Csv(a, "", "", "1", "7.5"))), "Added 0, updated 1"); }
+            finally { util.GetField("LicensedMode").SetValue(null, false); }
+            Assert.Equal(7.5m, Rates.GetItems(false)[a].Charge);
+        }
+
         [Fact]
         public void ExportSelectedClients()
         {
