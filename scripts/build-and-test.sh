@@ -4,6 +4,8 @@
 set -o pipefail
 cd "$(dirname "$0")/.."
 export MONO_IOMAP=all
+# A native crash ends the process at once (Mono's crash reporter, which this turns off, can hang).
+export MONO_DEBUG=no-gdb-backtrace
 dotnet build GarroNex.sln -v q -nologo || exit 1
 runner=$(ls ~/.nuget/packages/xunit.runner.console/*/tools/net48/xunit.console.exe | tail -1)
 total=0; failed=0; skipped=0; rc=0
@@ -26,6 +28,13 @@ for run in "Tests/bin/GarroNex.Tests.dll -noclass $start" "Tests/bin/GarroNex.Te
   [ -f "$dll" ] || continue
   out=$(mono "$runner" "$dll" "$@" -noshadow -parallel none 2>&1); r=$?
   echo "$out"
+  # libgdiplus can abort in a font's finalizer (a double free in fontconfig), seldom and at no fixed
+  # test: a run that a signal ended before its summary runs once more
+  if [ $r -gt 128 ] && ! echo "$out" | grep -qE "Total: [0-9]+"; then
+    echo "(the run ended on signal $((r - 128)); running it again)"
+    out=$(mono "$runner" "$dll" "$@" -noshadow -parallel none 2>&1); r=$?
+    echo "$out"
+  fi
   line=$(echo "$out" | grep -E "Total: [0-9]+" | tail -1)
   t=$(echo "$line" | sed -E 's/.*Total: ([0-9]+).*/\1/'); f=$(echo "$line" | sed -E 's/.*Failed: ([0-9]+).*/\1/')
   e=$(echo "$line" | sed -E 's/.*Errors: ([0-9]+).*/\1/'); k=$(echo "$line" | sed -E 's/.*Skipped: ([0-9]+).*/\1/')
