@@ -38,7 +38,8 @@ namespace GarroNex.Tests.MBI
             {
                 lock (Gate)
                 {
-                    if (techID == Guid.Empty)
+                    // made anew where the database erase test removed it
+                    if (techID == Guid.Empty || Sql("UPDATE AUSER SET AACTIVE=AACTIVE WHERE AID=@ID", techID) == 0)
                     {
                         User u = User.NewItem();
                         u.FirstName = "Mobile";
@@ -63,7 +64,7 @@ namespace GarroNex.Tests.MBI
         }
 
         /// <summary>Runs SQL with one id parameter against the tests' database.</summary>
-        public static void Sql(string sql, Guid id)
+        public static int Sql(string sql, Guid id)
         {
             XmlDocument d = new XmlDocument();
             d.Load(Path.Combine(Path.GetDirectoryName(typeof(GARRATO.Profile.GarroNexConnectionSettings).Assembly.Location), "config.txt"));
@@ -72,7 +73,7 @@ namespace GarroNex.Tests.MBI
                 c.Open();
                 FbCommand cm = new FbCommand(sql, c);
                 cm.Parameters.AddWithValue("@ID", "{" + id.ToString().ToUpperInvariant() + "}");
-                cm.ExecuteNonQuery();
+                return cm.ExecuteNonQuery();
             }
         }
 
