@@ -26,15 +26,14 @@ for run in "Tests/bin/GarroNex.Tests.dll -noclass $start" "Tests/bin/GarroNex.Te
            "Tests/WebTests/bin/GarroNex.WebTests.dll"; do
   set -- $run; dll=$1; shift
   [ -f "$dll" ] || continue
-  out=$(mono "$runner" "$dll" "$@" -noshadow -parallel none 2>&1); r=$?
-  echo "$out"
   # libgdiplus can abort in a font's finalizer (a double free in fontconfig), seldom and at no fixed
   # test: a run that a signal ended before its summary runs once more
-  if [ $r -gt 128 ] && ! echo "$out" | grep -qE "Total: [0-9]+"; then
-    echo "(the run ended on signal $((r - 128)); running it again)"
+  for try in 1 2; do
     out=$(mono "$runner" "$dll" "$@" -noshadow -parallel none 2>&1); r=$?
     echo "$out"
-  fi
+    [ $try = 1 ] && [ $r -gt 128 ] && ! echo "$out" | grep -qE "Total: [0-9]+" || break
+    echo "(the run ended on signal $((r - 128)); running it again)"
+  done
   line=$(echo "$out" | grep -E "Total: [0-9]+" | tail -1)
   t=$(echo "$line" | sed -E 's/.*Total: ([0-9]+).*/\1/'); f=$(echo "$line" | sed -E 's/.*Failed: ([0-9]+).*/\1/')
   e=$(echo "$line" | sed -E 's/.*Errors: ([0-9]+).*/\1/'); k=$(echo "$line" | sed -E 's/.*Skipped: ([0-9]+).*/\1/')

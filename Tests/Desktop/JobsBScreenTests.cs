@@ -301,25 +301,38 @@ namespace GarroNex.Tests.Desktop
             Assert.Equal(1, UnitMeterReadingList.GetList(u.ID, "").Count);
         }
 
-        [Fact]
-        public void NotifyDeliverySettingsDialogShows()
+        // A delivery setting of the signed-in user, by mail, with one day's event window set.
+        static NotifyDeliverySetting NewDeliverySetting(DayOfWeek day, bool anyTimeOfDay, bool active)
         {
-            // A delivery setting of the signed-in user with its own event windows: the grid lists it
-            // and selecting its row shows its windows in the day boxes.
             NotifyDeliverySettings s = NotifyDeliverySettings.GetItems(User.CurrentThreadUserID);
             NotifyDeliverySetting n = s.Add();
             n.Name = Name("delivery");
             n.Address = "jb@example.com";
             n.EventWindows.AnyTime = false;
-            n.EventWindows.SetEvent((int)DayOfWeek.Monday, true, false, DateTime.Today.AddHours(8), DateTime.Today.AddHours(17));
+            n.EventWindows.SetEvent((int)day, anyTimeOfDay, active, DateTime.Today.AddHours(8), DateTime.Today.AddHours(17));
             s.Save();
+            return n;
+        }
+
+        // Selects the setting's row in the delivery settings dialog's grid; the row, or null.
+        static UltraGridRow SelectDeliverySetting(Form f, string name)
+        {
+            UltraGrid g = DesktopFixture.Field<UltraGrid>(f, "_FormGrid");
+            foreach (UltraGridRow r in g.Rows)
+                if (name.Equals(r.Cells["Name"].Value)) g.ActiveRow = r;
+            return g.ActiveRow;
+        }
+
+        [Fact]
+        public void NotifyDeliverySettingsDialogShows()
+        {
+            // A delivery setting of the signed-in user with its own event windows: the grid lists it
+            // and selecting its row shows its windows in the day boxes.
+            NotifyDeliverySetting n = NewDeliverySetting(DayOfWeek.Monday, true, false);
             int errors = fx.UiErrors.Count;
             Modal<NotifyDeliverySettingsForm, bool>(fx, () => { new NotifyDeliverySettingsForm().ShowDialog(); return true; }, f =>
             {
-                UltraGrid g = DesktopFixture.Field<UltraGrid>(f, "_FormGrid");
-                foreach (UltraGridRow r in g.Rows)
-                    if (n.Name.Equals(r.Cells["Name"].Value)) g.ActiveRow = r;
-                Assert.NotNull(g.ActiveRow);
+                Assert.NotNull(SelectDeliverySetting(f, n.Name));
                 Assert.False(((Infragistics.Win.UltraWinEditors.UltraCheckEditor)C(f, "cbAnyTime")).Checked);
                 Assert.False(((Infragistics.Win.UltraWinEditors.UltraCheckEditor)C(f, "cbMon")).Checked);
                 Assert.True(((Infragistics.Win.UltraWinEditors.UltraCheckEditor)C(f, "cbTue")).Checked);
@@ -333,21 +346,13 @@ namespace GarroNex.Tests.Desktop
             // A delivery setting active on Tuesdays from 8 to 17: its row selected, times typed
             // under the columns headed Start Time and End Time and the dialog closed, which saves
             // it; reopened, the Tuesday pickers show the times.
-            NotifyDeliverySettings s = NotifyDeliverySettings.GetItems(User.CurrentThreadUserID);
-            NotifyDeliverySetting n = s.Add();
-            n.Name = Name("delivery");
-            n.Address = "jb@example.com";
-            n.EventWindows.AnyTime = false;
-            n.EventWindows.SetEvent((int)DayOfWeek.Tuesday, false, true, DateTime.Today.AddHours(8), DateTime.Today.AddHours(17));
-            s.Save();
+            NotifyDeliverySetting n = NewDeliverySetting(DayOfWeek.Tuesday, false, true);
             DateTime start = DateTime.Today.AddHours(7.25), end = DateTime.Today.AddHours(18.5);
             string shown = null;
             for (int pass = 0; pass < 2; pass++)
                 Modal<NotifyDeliverySettingsForm, bool>(fx, () => { new NotifyDeliverySettingsForm().ShowDialog(); return true; }, f =>
                 {
-                    UltraGrid g = DesktopFixture.Field<UltraGrid>(f, "_FormGrid");
-                    foreach (UltraGridRow r in g.Rows)
-                        if (n.Name.Equals(r.Cells["Name"].Value)) g.ActiveRow = r;
+                    SelectDeliverySetting(f, n.Name);
                     if (pass == 1) { shown = C(f, "dpTueStart").Text + " - " + C(f, "dpTueEnd").Text; return; }
                     foreach (Control l in DesktopFixture.All(f))
                         foreach (string p in new[] { "dpTueStart", "dpTueEnd" })
