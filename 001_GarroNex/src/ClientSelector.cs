@@ -261,7 +261,7 @@ namespace GarroNex
 				
 			// The template combo is hidden in Lite, so its selection is read only in the full
 			// edition.
-			if(!AyaBizUtils.Lite)
+			if(!AyaBizUtils.Lite && cboTemplates.SelectedItem != null)
                 m_SelectedTemplate = (System.Guid)cboTemplates.SelectedItem.DataValue;
 		}
 
@@ -332,11 +332,12 @@ namespace GarroNex
 					cboClients.Items.Add(ci.ID, ci.Name);
 			}
 
+			System.Guid keepClientID = m_SelectedClientID;
 			if(cboClients.Items.Count > 0)
 				cboClients.SelectedIndex = 0;
 		
-			if(m_SelectedClientID != System.Guid.Empty)
-				Util.ComboSelectGuid(cboClients, m_SelectedClientID);
+			if(keepClientID != System.Guid.Empty)
+				Util.ComboSelectGuid(cboClients, keepClientID);
 
 			//-- And the templates if present
 			cboTemplates.Items.Clear();
@@ -356,7 +357,7 @@ namespace GarroNex
 			{
 				Util.ComboSelectGuid(cboTemplates, TemplateServiceResolver.ResolveTemplate( m_SelectedClientID, User.CurrentThreadUserID));
 			}
-			else
+			else if(cboTemplates.Items.Count > 0)
 				cboTemplates.SelectedIndex = 0;
 
             // Cleared last so selection changes raised while the combos were filled during the
