@@ -333,15 +333,15 @@ namespace GarroNex
 			switch (actionToPerform)
 			{
 				case RecordActionType.SaveAndExit:
-					// Save is reached only when at least one collection is savable. Both get
-					// ApplyEdit before either Save, then mOCF is saved before mLT, so a failure in
-					// mOCF.Save leaves mLT unsaved and the form open.
-					if (mOCF.IsSavable || mLT.IsSavable)
+					// Save is reached only when at least one collection is savable and neither has
+					// edits breaking its rules. Both get ApplyEdit before either Save, then mOCF is
+					// saved before mLT, so a failure in mOCF.Save leaves mLT unsaved and the form open.
+					if ((mOCF.IsSavable || mLT.IsSavable) && (mOCF.IsValid || !mOCF.IsDirty) && (mLT.IsValid || !mLT.IsDirty))
 					{
 						mLT.ApplyEdit();
 						mOCF.ApplyEdit();
-						mOCF.Save();
-						mLT.Save();
+						if (mOCF.IsSavable) mOCF.Save();
+						if (mLT.IsSavable) mLT.Save();
 						// Set before Close so the Closing handler does not prompt a second time
 						// for changes that were just saved.
 						mFormIsClosing = true;
@@ -357,7 +357,7 @@ namespace GarroNex
 					}
 					else
 					{		
-						// Reached when something is dirty but neither collection is savable. Yes
+						// Reached when something dirty breaks its rules. Yes
 						// discards the edits and closes, while any other answer keeps the form
 						// open.
 						if (Util.PromptForBrokenRulesCancelSave() == DialogResult.Yes)
@@ -374,8 +374,10 @@ namespace GarroNex
 					{
 						mLT.ApplyEdit();
 						mOCF.ApplyEdit();
-						mOCF.Save();
-						mLT.Save();
+						mOCF = (ObjectCustomFields)mOCF.Save();
+						mLT = (LocalizedTexts)mLT.Save();
+						uOCF.DataSource = mOCF;
+						uLT.DataSource = mLT;
 						return true;
 					}
 					else return true;//no changes so all is well
