@@ -380,6 +380,7 @@ namespace GarroNex
         {
             // The new document is added straight to AD; the grid shows it through its binding.
             GARRATO.GarroNex.BLL.AssignedDoc nextDoc = AD.Add(RootType, OID, ExRootType);
+            e.Cancel = true;
         }
 
         private void ultraGridForFormInfo_InitializeRow(object sender, Infragistics.Win.UltraWinGrid.InitializeRowEventArgs e)
