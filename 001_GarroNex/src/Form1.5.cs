@@ -129,8 +129,8 @@ namespace GarroNex {
 		/// </summary>
         private void OnUpdateTimerElapsed(object sender, ElapsedEventArgs e) {
             // The timer is stopped for the whole pass so a slow generation or delivery run cannot
-            // overlap the next tick; it is restarted only at the end, so an exception thrown here
-            // leaves it stopped.
+            // overlap the next tick; it is restarted at the end, or before a generation or delivery
+            // exception propagates.
             startupTimer.Stop();
             if (AyaBizUtils.GarroNexConnectionSetting.SingleUserConnection) {
                 try {
@@ -146,6 +146,9 @@ namespace GarroNex {
                     }
                 }
                 catch {
+                    System.Windows.Forms.Cursor.Current = Cursors.Default;
+                    startupTimer.Interval = 300000d;
+                    startupTimer.Start();
                     throw;
                 }
                 finally {
@@ -225,8 +228,8 @@ namespace GarroNex {
                     }
                 }
             }
-            // The cursor is restored only on this path; an exception above skips this line and the
-            // restart below.
+            // The cursor is restored here on the normal path; an exception while building the alert
+            // skips this line and the restart below.
             System.Windows.Forms.Cursor.Current = Cursors.Default;
             startupTimer.Start();
         }
