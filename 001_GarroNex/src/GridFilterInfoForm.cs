@@ -186,6 +186,7 @@ namespace GarroNex
             this.cbSecurityGroup.Name = "zm_bsdml";
             this.cbSecurityGroup.Size = new System.Drawing.Size(399, 24);
             this.cbSecurityGroup.TabIndex = 97;
+            this.cbSecurityGroup.ValueChanged += new System.EventHandler(this.cbSecurityGroup_ValueChanged);
             // 
             // ckSecurityGroupOnly
             // 
@@ -693,7 +694,7 @@ namespace GarroNex
                     ckSecurityGroupOnly.Checked = true;
                     mGridFilter.OnlyUserID = Guid.Empty;
                     // The group is read from the combo at the moment the box is checked; picking a
-                    // different group afterwards does not update the record through this form.
+                    // different group afterwards is written by the combo's ValueChanged handler.
                     mGridFilter.OnlySecurityGroupID = (Guid)cbSecurityGroup.Value;
                     break;
 
@@ -717,6 +718,13 @@ namespace GarroNex
             if (bSettingChecks)
                 return;
             SummaryRadioToPropertyHack("aad");
+        }
+
+        private void cbSecurityGroup_ValueChanged(object sender, EventArgs e)
+        {
+            if (bSettingChecks || !ckSecurityGroupOnly.Checked || !(cbSecurityGroup.Value is Guid))
+                return;
+            mGridFilter.OnlySecurityGroupID = (Guid)cbSecurityGroup.Value;
         }
 
         private void ckOnlyMe_CheckedChanged(object sender, EventArgs e)
