@@ -1699,9 +1699,9 @@ namespace GarroNex
                     if (m_HeadOfficeToEdit.IsSavable)
                     {
                         m_HeadOfficeToEdit.ApplyEdit();
-                        // Only SaveOnly keeps the object returned by Save() and rebinds to it,
-                        // because the form stays open on this record; the other save paths close
-                        // or replace the record and ignore the returned object.
+                        // SaveOnly and PromptToSave keep the object returned by Save() and rebind
+                        // to it, because the form may stay open on this record; the paths that close
+                        // or replace the record ignore the returned object.
                         m_HeadOfficeToEdit = (HeadOffice)m_HeadOfficeToEdit.Save();
                         // Rebinding also re-wires the broken-rules ListChanged handler and refills
                         // the custom fields grid for the new instance.
@@ -1725,7 +1725,8 @@ namespace GarroNex
                             if (m_HeadOfficeToEdit.IsSavable)
                             {
                                 m_HeadOfficeToEdit.ApplyEdit();
-                                m_HeadOfficeToEdit.Save();
+                                m_HeadOfficeToEdit = (HeadOffice)m_HeadOfficeToEdit.Save();
+                                initBindings();
                                 m_bChangesMade = true;
                                 return true;
                             }
