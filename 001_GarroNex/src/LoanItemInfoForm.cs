@@ -996,6 +996,7 @@ namespace GarroNex
 						// Keeps the object returned by Save, so further edits and saves on this
 						// form continue from the saved state.
 						m_LoanItem=(LoanItem)m_LoanItem.Save();
+						BindControlsToMySubordinateObject();
 						m_ChangesMade=true;
 						return true;
 					}
