@@ -549,9 +549,10 @@ namespace GarroNex
 								_LocalizedTexts.ApplyEdit();
 								LocalizedTexts dummy;
 								
-								// Only called on the way to closing or exporting, so the returned
-								// copy is not kept.
-								dummy=(LocalizedTexts)_LocalizedTexts.Save();
+								// Save returns a new object, so the field and the grid source must
+								// both switch to it in case the form stays open.
+								_LocalizedTexts=(LocalizedTexts)_LocalizedTexts.Save();
+								this.UltraGrid.DataSource=_LocalizedTexts;
 								_RecordChangesMade=true;
 								return true;
 							}
