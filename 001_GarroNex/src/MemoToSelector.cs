@@ -257,9 +257,12 @@ namespace GarroNex
             // Application.Idle is a static event, so the handler is removed here; otherwise the
             // form stays referenced after closing.
             Application.Idle -= Idle_1_CreateEventHandler;
-            // This runs on every close, whichever button was used, so the table always reflects
-            // the grid when the dialog returns.
-            PushSelected();
+            // This runs only when OK ended the dialog, so Cancel or closing the window leaves
+            // the table as it was.
+            if (DialogResult == DialogResult.OK)
+            {
+                PushSelected();
+            }
 
             Util.SaveGridLayout(global::A.W.A(100701), "", "", this.UltraGrid1);
             Util.SaveFormCustomization(global::A.W.A(100701), this, ultraToolbarsManager1, false);
