@@ -407,6 +407,8 @@ namespace GarroNex
 			pStatusNoteFilter.Visible = false;
 
 			//but show them according to selected
+			if (ecReport.SelectedItem == null)
+				return;
 			Guid itemval = (Guid)ecReport.SelectedItem.DataValue;
 			// An empty ID selection leaves the previous event type and root type in place; only
 			// the status panel is hidden.
