@@ -268,10 +268,10 @@ namespace GarroNex
             Util.Localize(this);
 
 
-            RefreshData();
             // Application.Idle is a static event. The handler is removed again in Closing so it
             // does not keep this form alive.
             Application.Idle += new EventHandler(Application_Idle);
+            RefreshData();
         }
 
         private void DeliveryMethodSelector_Closing(object sender, System.ComponentModel.CancelEventArgs e)
@@ -279,6 +279,8 @@ namespace GarroNex
             Application.Idle -= new EventHandler(Application_Idle);
             // Closing without a pick always reports Cancel, whichever way the form was closed,
             // including the window's close box.
+            if (this.DialogResult != DialogResult.OK)
+                _ID = System.Guid.Empty;
             if (_ID == System.Guid.Empty)
                 this.DialogResult = DialogResult.Cancel;
             
@@ -409,6 +411,8 @@ namespace GarroNex
         {
             // Records the picked delivery setting. This is the value the OK button hands back
             // through SelectedNotifySubscriptionDeliveryID.
+            if (_comboSub.SelectedItem == null)
+                return;
             _ID = (System.Guid)_comboSub.SelectedItem.DataValue;
         }
 
