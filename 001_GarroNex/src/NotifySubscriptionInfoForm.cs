@@ -785,7 +785,7 @@ namespace GarroNex
             // Read-only users see no tool that could write or delete the record.
             bool ready_only = AyaBizUtils.Right("Object.Notification") == (int)SecurityLevelTypes.ReadOnly;
             _UTBMmanager.Tools["SaveAndExit"].SharedProps.Visible = !ready_only;
-            _UTBMmanager.Tools["DeleteAndExit"].SharedProps.Visible = !ready_only;
+            _UTBMmanager.Tools["DeleteAndExit"].SharedProps.Visible &= !ready_only;
             _UTBMmanager.Tools["SaveOnly"].SharedProps.Visible = !ready_only;
         }
 
