@@ -1322,7 +1322,8 @@ namespace GarroNex
 							{
 								#region save
 							m_SourcePart.ApplyEdit();
-							BusinessBase r = m_SourcePart.Save();
+							m_SourcePart = (Part) m_SourcePart.Save();
+							SetupBindings();
 							m_ChangesMade = true;
 							return true;
 								#endregion save
