@@ -183,7 +183,7 @@ namespace GarroNex
                 UltraGridCell cell = ultraGridlist.ActiveCell;
                 // Only cells whose value is exactly GridNameValueCellItem open a record. Setting
                 // Handled stops the grid from acting on the same key.
-                if(cell!=null)
+                if(cell!=null && cell.Value!=null)
                     if (cell.Value.GetType().ToString() == "GARRATO.GarroNex.BLL.GridNameValueCellItem")
                     {
                         e.Handled = true;
