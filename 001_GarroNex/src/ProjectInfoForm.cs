@@ -747,8 +747,10 @@ namespace GarroNex
 
             //No edit allowed, lock stuff down (Dogma: Don't care if save tools are there or not)
             edName.Enabled = !bNoEditAllowed;
-            // The region combo and the NoPurge checkbox are not in this lock list, so they stay
-            // enabled at read-only rights.
+            // The region combo and the NoPurge checkbox are in this lock list, so they are
+            // disabled at read-only rights.
+            ultraComboEditor.Enabled = !bNoEditAllowed;
+            UnusedCheckBox.Enabled = !bNoEditAllowed;
             ultraTextEditor1.Enabled = !bNoEditAllowed;
             edWeb.Enabled = !bNoEditAllowed;
             edOverseer.Enabled = !bNoEditAllowed;
