@@ -451,7 +451,7 @@ global::A.W.A(171232)
                 this.BuildSentences(nSentences, minWords, maxWords);
 
                 // add a new line after sentence
-                if (p > 1 && p < numberParagraphs - 1)
+                if (p < numberParagraphs - 1)
                     m_randomText.Append(global::A.W.A(168359));
             }
 
