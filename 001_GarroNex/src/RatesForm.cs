@@ -205,8 +205,8 @@ namespace GarroNex
 			if (AyaBizUtils.Right(RootObjectTypes.Rate) < 2)
 			{
 				MessageBox.Show(string.Format(Util._ControlText.GetLocalizedText("NotAuthorized"), Util._ControlText.GetLocalizedText("froog_rate_list_name_singular")));
-				// Close during Load leaves bizCollection null, so Closing will reach its IsDirty
-				// check with no collection.
+				// Close during Load leaves bizCollection null, which Closing checks before
+				// touching the collection.
 				Close();
 				return;
 			}
@@ -255,6 +255,8 @@ namespace GarroNex
 
 		private void RatesForm_Closing(object sender, System.ComponentModel.CancelEventArgs e)
 		{
+			if (bizCollection == null)
+				return;
 			grid.UpdateData();  //commit any changes in cells to data model
 
 			// UpdateData must run before the dirty check: cell edits still in the grid are not in
@@ -274,16 +276,21 @@ namespace GarroNex
 				}
 				else
 				{
-					// ChangesMade is set before Save, so it reports true even when Save throws and
-					// the error is only reported.
-					_madeChanges = true;
+					// ChangesMade is set only after Save succeeds; a failed Save is reported and
+					// the close goes on only if the user then agrees to discard the edits.
 					try
 					{
 						bizCollection.Save();
+						_madeChanges = true;
 					}
 					catch (Exception ex)
 					{
 						Util.ReportSQLError(ex);
+						if (Util.PromptForBrokenRulesCancelSave() != DialogResult.Yes)
+						{
+							e.Cancel = true;
+							return;
+						}
 					}
 				}
 			}
