@@ -1021,8 +1021,8 @@ namespace GarroNex
 			Util.BindField(this.ECBXQuoteReport, "Value", Region, "QuoteReportID");
 			Util.BindField(this.ECBXNotifyStatus, "Value", Region, "NotifyStatusID");
 			Util.BindField(this.EATBXQuoteText, "Text", Region, "QuoteText");
-			// The grid is bound through this column path to the region's WoStatusNotifyItems list.
-			Util.BindField(this.UltraWinGrid, "DisplayLayout.Bands[0].Columns[\"EmailSubject\"].PromptChar", Region, "WoStatusNotifyItems");
+			// The grid is bound to the region's WoStatusNotifyItems list.
+			this.UltraWinGrid.DataSource=Region.WoStatusNotifyItems;
 			Util.BindField(this.EABakean, "Checked", Region, "BaKeanEnabled");
 
 			//initially display broken rules if necessary
@@ -1277,7 +1277,7 @@ namespace GarroNex
 			{
 				if(rpli.Active)
 					ECBXServiceReport.Items.Add(rpli.ID, rpli.Name);			
-				else if(rpli.ID==(this.Region.NotifyWOStatusID))
+				else if(rpli.ID==(this.Region.NotifyWOClosedRPT))
 				{
 					//If deactivated and currently selected, add it as a deactivated item
 					Infragistics.Win.ValueListItem vli=ECBXServiceReport.Items.Add(rpli.ID, rpli.Name);
@@ -1292,7 +1292,7 @@ namespace GarroNex
 			{
 				if(rpli.Active)
 					ECBXQuoteReport.Items.Add(rpli.ID, rpli.Name);			
-				else if(rpli.ID==(this.Region.NotifyWOStatusID))
+				else if(rpli.ID==(this.Region.NotifyQuoteStatusRPT))
 				{
 					//If deactivated and currently selected, add it as a deactivated item
 					Infragistics.Win.ValueListItem vli=ECBXQuoteReport.Items.Add(rpli.ID, rpli.Name);
