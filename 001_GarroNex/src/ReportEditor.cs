@@ -280,7 +280,7 @@ namespace GarroNex
                             wo.SetReportContent(ms);
                             if (wo.IsSavable)
                                 {
-                                CSLA.BusinessBase t = wo.Save();
+                                wo = (Report)(wo.Save());
                                 xrDesignPanel1.ReportState = ReportState.Saved;
                                 mChangesMade = true;
                                 return true;
