@@ -437,7 +437,8 @@ namespace GarroNex
 						if (_reportToEdit.IsSavable)
 						{
 							_reportToEdit.ApplyEdit();
-							CSLA.BusinessBase b = _reportToEdit.Save();
+							_reportToEdit = (Report)_reportToEdit.Save();
+							LoadControlBindings();
 							_madeChanges = true;
 						}
 						else
