@@ -351,6 +351,7 @@ namespace GarroNex
                         }
                         else
                         {
+                            this.DialogResult = DialogResult.None;
                             return false;
                         }
                     }
