@@ -515,7 +515,22 @@ namespace GarroNex
 				}
 				case RootObjectTypes.WorkorderItemTravel:
 				{
-					workorder = Workorder.GetWorkorderByRelative(RootObjectTypes.WorkorderItemTravel, item.Value);
+					try
+					{
+						workorder = Workorder.GetWorkorderByRelative(RootObjectTypes.WorkorderItemTravel, item.Value);
+					}
+					catch (Exception ex)
+					{
+						if (ex.InnerException != null)
+						{
+							DialogResult result = MessageBox.Show(ex.InnerException.Message);
+						}
+						else
+						{
+							DialogResult result = MessageBox.Show(ex.Message);
+						}
+						return;
+					}
 					foreach (WorkorderItem workorderItem in workorder.WorkorderItems)
 					{
 						if (tWiID == System.Guid.Empty)
