@@ -661,7 +661,7 @@ namespace GarroNex
       if (gDat != Guid.Empty)
       {
         //Save first if need be:
-        bool bCancel = SaveChanges(RecordActionType.SaveOnly);
+        bool bCancel = (_TaskGroup.IsSavable || !_TaskGroup.IsDirty || Util.PromptForBrokenRulesCancelSave() == DialogResult.Yes) && SaveChanges(RecordActionType.SaveOnly);
         // false means the user cancelled or kept broken edits, so the current group stays loaded.
         if (!bCancel)
           return;
