@@ -383,14 +383,14 @@ namespace GarroNex
             }
             else
             {
-                // A row that already exists is kept in the grid here, so the delete stays undoable
-                // until the user commits on close. A new, unsaved row falls through and is removed
-                // at once.
+                // A row that already exists is removed from the grid here and held by the collection
+                // as deleted, so it is removed from the database by the save on close. A new, unsaved
+                // row falls through and is removed at once.
                 if (!((BusinessBase)e.Rows[0].ListObject).IsNew)
                 {
-                    e.Cancel = true; //canceling this because we will delete it when saving changes
-                    //before being *asked* if we want to commit the changes or not.
-                    //(This allows a delete to be undone until the user commits their work when closing the window)
+                    e.Cancel = false; //the grid removes it from the collection, which marks it deleted
+                    //so that saving changes on close deletes it.
+                    //(The delete is committed when the user closes the window)
                     MessageBox.Show(string.Format(Util._ControlText.GetLocalizedText("RecordIsBeingMarkedForDeletion"), Util._ControlText.GetLocalizedText("BANK")), "", MessageBoxButtons.OK, MessageBoxIcon.Error);
                 }
             }
