@@ -1662,11 +1662,12 @@ namespace GarroNex
                     if (mEditObject.IsSavable)
                     {
                         mEditObject.ApplyEdit();
-                        // Only SaveOnly keeps the object returned by Save(); the form stays open,
+                        // SaveOnly and PromptToSave keep the object returned by Save(); the form can stay open,
                         // so later edits, banking and meter readings must work on the saved copy.
-                        // SaveAndExit, SaveAndNew and PromptToSave drop that return value because
+                        // SaveAndExit and SaveAndNew drop that return value because
                         // the form closes or gets a new object right after.
                         mEditObject = (Unit)mEditObject.Save();
+                        HookupControls();//rebind to the saved object
                         mChangesMade = true;
                         return true;
                     }
@@ -1687,7 +1688,8 @@ namespace GarroNex
                             if (mEditObject.IsSavable)
                             {
                                 mEditObject.ApplyEdit();
-                                mEditObject.Save();
+                                mEditObject = (Unit)mEditObject.Save();
+                                HookupControls();//rebind to the saved object
                                 mChangesMade = true;
                                 return true;
                             }
