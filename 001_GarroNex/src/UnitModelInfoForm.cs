@@ -889,6 +889,8 @@ namespace GarroNex
 								u.ApplyEdit();
 								GARRATO.GarroNex.BLL.UnitModel uSaved;
 								uSaved=(GARRATO.GarroNex.BLL.UnitModel)u.Save();
+								u=uSaved;
+								BindRecord();//refresh screen with new data
 								_isDirty=true;
 								return true;
 							}
