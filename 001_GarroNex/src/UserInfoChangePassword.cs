@@ -177,7 +177,7 @@ namespace GarroNex
 			this.uLConfirmCaption.Size = new System.Drawing.Size(346, 18);
 			this.uLConfirmCaption.TabIndex = 96;
 			this.uLConfirmCaption.Tag = "";
-			this.uLConfirmCaption.Text = "UC_NPW";
+			this.uLConfirmCaption.Text = "UC_CPW";
 			this.uLConfirmCaption.WrapText = false;
 			// 
 			// _login
@@ -196,7 +196,7 @@ namespace GarroNex
 			this.uLConfirmPassword.Size = new System.Drawing.Size(355, 18);
 			this.uLConfirmPassword.TabIndex = 94;
 			this.uLConfirmPassword.Tag = "";
-			this.uLConfirmPassword.Text = "UC_CPW";
+			this.uLConfirmPassword.Text = "UC_Login";
 			this.uLConfirmPassword.WrapText = false;
 			// 
 			// _dockTop
