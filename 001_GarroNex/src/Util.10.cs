@@ -118,6 +118,16 @@ namespace GarroNex
             [DllImport("Shell32", EntryPoint = "ExtractIconEx", CharSet = System.Runtime.InteropServices.CharSet.Auto)]
             internal static extern int ExtractIconEx([MarshalAs(UnmanagedType.LPTStr)] string lpszFile, int nIconIndex, IntPtr[] phiconLarge, IntPtr[] phiconSmall, int nIcons);
 
+            [DllImport("User32", EntryPoint = "DestroyIcon")]
+            private static extern bool DestroyIcon(IntPtr hIcon);
+
+            private static Icon OwnedIcon(IntPtr hIcon)
+            {
+                Icon ic = (Icon)Icon.FromHandle(hIcon).Clone();
+                DestroyIcon(hIcon);
+                return ic;
+            }
+
             /// <summary>
             /// Get icon list from file
             /// </summary>
@@ -147,7 +157,7 @@ namespace GarroNex
                 Icon[] icons = new Icon[nIcons];
                 for (int i = 0; i < nIcons; i++)
                 {
-                    icons[i] = Icon.FromHandle(shIcons[i]);
+                    icons[i] = OwnedIcon(shIcons[i]);
                 }
                 return icons;
             }
@@ -183,7 +193,7 @@ namespace GarroNex
                 {
                     int r = ExtractIconEx(Filename, Index, null, phIcon, 1);
                 }
-                return Icon.FromHandle(phIcon[0]);
+                return OwnedIcon(phIcon[0]);
             }
 
 
@@ -239,11 +249,13 @@ namespace GarroNex
 
                     if (Size == IconSize.Small)
                     {
-                        return Icon.FromHandle(small[0]);
+                        DestroyIcon(large[0]);
+                        return OwnedIcon(small[0]);
                     }
                     else
                     {
-                        return Icon.FromHandle(large[0]);
+                        DestroyIcon(small[0]);
+                        return OwnedIcon(large[0]);
                     }
 
 
