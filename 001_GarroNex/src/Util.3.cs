@@ -175,7 +175,10 @@ namespace GarroNex
 						aWriter.WriteStartElement("fop");
 						aWriter.WriteAttributeString("op", filter.LogicalOperator.ToString());
 						aWriter.WriteAttributeString("k", filter.Column.Key);
-						foreach (Infragistics.Win.UltraWinGrid.FilterCondition condition in filter.FilterConditions)
+						ArrayList conditionsCopy = new ArrayList();
+						foreach (Infragistics.Win.UltraWinGrid.FilterCondition c in filter.FilterConditions)
+							conditionsCopy.Add(c);
+						foreach (Infragistics.Win.UltraWinGrid.FilterCondition condition in conditionsCopy)
 						{
 							if (condition.CompareValue != null)
 							{
@@ -257,7 +260,7 @@ namespace GarroNex
 										condition.ComparisionOperator == Infragistics.Win.UltraWinGrid.FilterComparisionOperator.Equals ||
 										condition.ComparisionOperator == Infragistics.Win.UltraWinGrid.FilterComparisionOperator.NotEquals))
 									{
-										GridNameValueCellItem dbv = (GridNameValueCellItem)condition.CompareValue;
+										object dbv = condition.CompareValue;
 										string sqlColName = GetSqlValueColumnNameAttribute(filter.Column);
 										if (sqlColName == "")
 										{
@@ -272,7 +275,7 @@ namespace GarroNex
 										aWriter.WriteAttributeString("n", Convert.ToString(condition.CompareValue));
 										aWriter.WriteAttributeString("t", "System.Boolean");
 										// The value goes out upper-cased and wrapped in brackets.
-										aWriter.WriteAttributeString("v", "[" + dbv.Value.ToString().ToUpper() + "]");
+										aWriter.WriteAttributeString("v", "[" + dbv.ToString().ToUpper() + "]");
 									}
 									else
 									{
@@ -325,8 +328,8 @@ namespace GarroNex
                                                 sqlColName = "LI.[ONSITE]";
                                                 break;
                                         }
-                                        if (sqlColName.IndexOf("UD.") == 0)
-                                            sqlColName = sqlColName.Replace("UD.", "UD.[");
+                                        if (sqlColName.IndexOf("UD.") == 0 && sqlColName.IndexOf("[") == -1)
+                                            sqlColName = sqlColName.Replace("UD.", "UD.[") + "]";
                                         //if first char is not '[' put it back in
                                         if (!sqlColName.StartsWith("[")) sqlColName = "[" + sqlColName;
                                         //add closing bracket after the table part unless an alias follows
