@@ -424,10 +424,12 @@ namespace GarroNex
             bool bACS = AyaBizUtils.AllowAutomaticClosedWorkorderStatus;
 
             // Both flags are process-wide and are turned off only for the length of the plugin
-            // call, then set back. An exception thrown by a plugin leaves them off, because the
-            // restore is not in a finally block.
+            // call, then set back. The restore is in a finally block, so an exception thrown by a
+            // plugin does not leave them off.
             AyaBizUtils.AllowAutomaticMRUOnUpdate = false;
             AyaBizUtils.AllowAutomaticClosedWorkorderStatus = false;
+            try
+            {
 
             foreach (IGarroNexPlugin pi in GarroNexPlugins)
             {
@@ -468,9 +470,13 @@ namespace GarroNex
 
 
 
+            }
+            finally
+            {
             //Restore
             AyaBizUtils.AllowAutomaticMRUOnUpdate = bAMRU;
             AyaBizUtils.AllowAutomaticClosedWorkorderStatus = bACS;
+            }
         }
         /// <summary>
         /// Returns an empty string when plugin loading was never run, and a fixed message when it
