@@ -221,7 +221,7 @@ namespace GarroNex
             System.Collections.ArrayList removeTools = new System.Collections.ArrayList();
             foreach (ToolBase t in T.Tools)
             {
-                if (t.Key.StartsWith("ShowAllLocalize") == true)
+                if (t.Key.StartsWith("ShowAllLocalize") == true || t.Key == "ShowAllSpecialMenu")
                     removeTools.Add(t);
             }
             foreach (ToolBase t in removeTools)
