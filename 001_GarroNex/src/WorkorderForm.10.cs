@@ -128,10 +128,14 @@ namespace GarroNex
 		private void myGridBeforeRowsDeletedHandler(System.Object objectSent, Infragistics.Win.UltraWinGrid.BeforeRowsDeletedEventArgs e)
 		{
 			//If it's marked closed it can't be deleted
-			if ((bool)e.Rows[0].Cells["Closed"].Value == true)
+			foreach (UltraGridRow r in e.Rows)
 			{
-				Util.PromptWithIconOKOnlyFromLocaleKey("noworkorderitemtaskDeletePermission", MessageBoxIcon.Error);
-				e.Cancel = true;
+				if ((bool)r.Cells["Closed"].Value == true)
+				{
+					Util.PromptWithIconOKOnlyFromLocaleKey("noworkorderitemtaskDeletePermission", MessageBoxIcon.Error);
+					e.Cancel = true;
+					return;
+				}
 			}
 		}
 
