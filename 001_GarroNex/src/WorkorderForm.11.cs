@@ -449,6 +449,11 @@ namespace GarroNex
             // back to a pick list entry. The quote loop runs after the work order loop, so if both
             // lists held the same id, the quote summary would win. If no entry matches, the
             // previous summary text stays.
+            if (ultraComboClient.SelectedItem == null)
+            {
+                selectedWorkorderID = System.Guid.Empty;
+                return;
+            }
             selectedWorkorderID = (Guid)ultraComboClient.SelectedItem.DataValue;
 
             foreach (GARRATO.GarroNex.BLL.WorkorderPickList.WorkorderPickListInfo info2 in this.workorderList)
