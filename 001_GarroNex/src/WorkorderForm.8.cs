@@ -98,12 +98,12 @@
   
   				foreach(WorkorderItem wochecki in workorder.WorkorderItems)
   				{
-  					foreach(WorkorderItemLabor wourow in wochecki.Labors)
+  					foreach(WorkorderItemMiscExpense wourow in wochecki.Expenses)
   					{
-  						// An inactive user skipped above who is still assigned to a labor row on
+  						// An inactive user skipped above who is still assigned to an expense row on
   						// any item gets added back in gray, so that row shows a name rather than
-  						// failing DropDownValidate. The search covers labor rows across every item
-  						// of the workorder, not expense rows.
+  						// failing DropDownValidate. The search covers expense rows across every item
+  						// of the workorder.
   						ValueListItem oh = uvlist1.FindByDataValue(wourow.UserID);
   						if(oh == null)
   						{
