@@ -518,7 +518,7 @@ namespace GarroNex
             this.chbLaborScheduled.TabIndex = 154;
             this.chbLaborScheduled.TabStop = false;
             this.chbLaborScheduled.Tag = "";
-            this.chbLaborScheduled.Text = "Parts to be ordered";
+            this.chbLaborScheduled.Text = "Labor scheduled";
             this.chbLaborScheduled.CheckedChanged += new System.EventHandler(this._ctrl_ButtonClosedByUser_ValueChanged);
             // 
             // chbBillable
