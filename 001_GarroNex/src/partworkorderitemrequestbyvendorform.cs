@@ -258,8 +258,8 @@ namespace GarroNex
                     foreach (UltraGridRow row in grid.Rows)
                     {
                         // Only ticked rows become purchase order lines; unticked rows are ignored.
-                        // The cast assumes Apply holds a bool on every row; a null value throws.
-                        bool apply = (bool)row.Cells["Apply"].Value;
+                        // A row whose Apply cell holds no bool value counts as unticked.
+                        bool apply = row.Cells["Apply"].Value is bool && (bool)row.Cells["Apply"].Value;
                         if (apply)
                         {
                             // Each ticked row adds a new line, so saving twice against the same
