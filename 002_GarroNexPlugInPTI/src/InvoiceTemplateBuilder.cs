@@ -628,7 +628,7 @@ namespace GarroNex.PlugIn.PTI
             this.ultraLabel9.Name = "ultraLabel9";
             this.ultraLabel9.Size = new System.Drawing.Size (762, 26);
             this.ultraLabel9.TabIndex = 42;
-            this.ultraLabel9.Text = "Travel";
+            this.ultraLabel9.Text = "Outside Service";
             // 
             // ultraLabel7
             // 
@@ -640,7 +640,7 @@ namespace GarroNex.PlugIn.PTI
             this.ultraLabel7.Name = "ultraLabel7";
             this.ultraLabel7.Size = new System.Drawing.Size (762, 26);
             this.ultraLabel7.TabIndex = 40;
-            this.ultraLabel7.Text = "Outside Service";
+            this.ultraLabel7.Text = "Travel";
             // 
             // ultraLabel6
             // 
