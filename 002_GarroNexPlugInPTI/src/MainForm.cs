@@ -596,7 +596,7 @@ namespace GarroNex.PlugIn.PTI
 			}
 			else
 			{
-				string[] aFiles = Directory.GetFiles(Util.TempFilePath, @"^wip*\*.*");
+				string[] aFiles = Directory.GetFiles(Util.TempFilePath, "wip*.*");
 				foreach (string strFile in aFiles)  File.Delete(strFile);
 			}
 
@@ -877,9 +877,9 @@ namespace GarroNex.PlugIn.PTI
 				}
 
 				if ((bool)e.Row.Cells["selected"].Value == true)
-					e.Row.Cells["Number"].Appearance.Image = Util.AyaImage("exclamation");
-				else
 					e.Row.Cells["Number"].Appearance.Image = Util.AyaImage("accept");
+				else
+					e.Row.Cells["Number"].Appearance.Image = Util.AyaImage("exclamation");
 			}
 		}
 
