@@ -1526,12 +1526,13 @@ namespace GarroNex.PlugIn.PTI
 								//Try to find an existing match
 								foreach (System.Data.DataRow qbrow in Util.PTClients.Rows)
 								{
-									// Every Peachtree row with the same name produces its own
-									// AddImport call, and each call saves at once.
+									// Only the first Peachtree row with the same name is linked,
+									// and the map is saved at once.
 									if (qbrow["name"].ToString() == dr.Name)
 									{
 										f.Step = dr.Name;
 										AddImport(dr.ID, mAyaType, qbrow["id"].ToString(), dr.Name);
+										break;
 									}
 								}
 							}
@@ -1554,6 +1555,7 @@ namespace GarroNex.PlugIn.PTI
 										continue;
 									f.Step = dr.Name;
 									this.AddImport(dr.ID, mAyaType, qbrow["id"].ToString(), dr.Name);
+									break;
 								}
 							}
 							break;
@@ -1576,6 +1578,7 @@ namespace GarroNex.PlugIn.PTI
 										{
 											f.Step = dr.Name;
 											this.AddImport(dr.ID, mAyaType, qbrow["id"].ToString(), dr.Name);
+											break;
 										}
 									}
 								}
@@ -1605,6 +1608,7 @@ namespace GarroNex.PlugIn.PTI
 									{
 										f.Step = dr.Name;
 										this.AddImport(dr.ID, mAyaType, qbrow["id"].ToString(), dr.Name);
+										break;
 									}
 								}
 							}
