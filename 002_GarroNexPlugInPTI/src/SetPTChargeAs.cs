@@ -93,7 +93,7 @@ namespace GarroNex.PlugIn.PTI
             this.ultraComboEditor1.DataSource = this.ptItems;
             // An empty id means no stored choice, so the first item is preselected; an empty table
             // leaves no index 0 to select.
-            if (selectedPTItemId == "")
+            if (selectedPTItemId == "" && ultraComboEditor1.Items.Count > 0)
             {
                 this.ultraComboEditor1.SelectedIndex = 0;
             }
