@@ -2822,11 +2822,12 @@ namespace GarroNex.PlugIn.PTI
                     //Loan Items
                     foreach (WorkorderItem wi in aw.WorkorderItems)
                     {
-                        // Every loan is billed, even with zero charges. ScanLinksOK only flags the
-                        // loan charge-as setting when some charge is nonzero.
+                        // Only loans with nonzero charges are billed, matching ScanLinksOK, which
+                        // only flags the loan charge-as setting when some charge is nonzero.
                         foreach (WorkorderItemLoan wil in wi.Loans)
                         {
-                            InvoiceAddLine(dtInvoiceList, PDat.WorkorderItemLoanChargeAs, 1, wil.Charges);
+                            if (wil.Charges != 0)
+                                InvoiceAddLine(dtInvoiceList, PDat.WorkorderItemLoanChargeAs, 1, wil.Charges);
                         }
                     }
 
@@ -3174,7 +3175,7 @@ namespace GarroNex.PlugIn.PTI
                 {
                     alErrors.Add("{#37158}" + PTI.Maps[aw.ClientID].Name);
                     invoiceGenerated = false;
-                    // Returning here leaves the XmlTextWriter open and the file incomplete.
+                    // Returning here abandons the file without importing it.
                     // Because invoiceGenerated is false, the finally block updates no workorders.
                     return;
                 }
@@ -3193,10 +3194,9 @@ namespace GarroNex.PlugIn.PTI
                 else if ((bool)dClient["{#29681}"])
                 {
                     dtDue = DateTime.Today.AddMonths(1);
-                    // iDueDays is used as a day-of-month here. A value of 0, or a day past the end
-                    // of next month such as 31 in a 30-day month, throws
-                    // ArgumentOutOfRangeException.
-                    dtDue = new DateTime(dtDue.Year, dtDue.Month, iDueDays);
+                    // iDueDays is used as a day-of-month here, kept within the days of next
+                    // month, so 31 in a 30-day month becomes the 30th and 0 becomes the 1st.
+                    dtDue = new DateTime(dtDue.Year, dtDue.Month, Math.Min(Math.Max(iDueDays, 1), DateTime.DaysInMonth(dtDue.Year, dtDue.Month)));
                     sTerms = "{#37269}" + dtDue.ToString("yyyyMMdd");
                 }
                 else
@@ -3437,6 +3437,8 @@ namespace GarroNex.PlugIn.PTI
             finally
             {
                 Node = null;
+                if (oWriter != null && oWriter.WriteState != WriteState.Closed)
+                    oWriter.Close();
 
                 //Update the workorders that were invoiced
                 if (invoiceGenerated)
