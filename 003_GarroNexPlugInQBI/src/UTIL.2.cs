@@ -273,6 +273,7 @@ namespace GarroNex.PlugIn.QBI
             // the template table under the same condition.
             if (QVersion >= 3)
             {
+                bool askTemplate = isNew;
                 if (QDat.QBInvoiceTemplate != null && QDat.QBInvoiceTemplate != "")
                 {
                     // A single-row template table clears the stored template instead of keeping
@@ -284,13 +285,14 @@ namespace GarroNex.PlugIn.QBI
                     else if (!(QBInvoiceTemplates.Rows.Contains(QDat.QBInvoiceTemplate)))
                     {
                         DialogResult r = MessageBox.Show("The template that you selected is not present in the company file you are currently accessing.  Please select a new template or refresh your cache.");
+                        askTemplate = true;
                     }
                 }
 
                 SetQBInvoiceTemplate F;
                 // The dialog is skipped when the table has exactly one row, even for new settings,
                 // leaving QBInvoiceTemplate as it was.
-                if (QBInvoiceTemplates.Rows.Count != 1 && isNew)
+                if (QBInvoiceTemplates.Rows.Count != 1 && askTemplate)
                 {
                     F = new SetQBInvoiceTemplate();
                     F.DialogTitle = "Select a Quickbooks Invoice Template (Optional)";
