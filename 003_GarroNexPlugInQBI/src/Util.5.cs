@@ -322,17 +322,17 @@ namespace GarroNex.PlugIn.QBI
  
  
 					if (Lines.GetLength(0) > 0)
-						AddVendor.VendorAddress.Addr1.SetValue(Truncate(21, Lines[0].TrimEnd()));
+						AddVendor.VendorAddress.Addr1.SetValue(Truncate(41, Lines[0].TrimEnd()));
  
 					if (Lines.GetLength(0) > 1)
-						AddVendor.VendorAddress.Addr2.SetValue(Truncate(21, Lines[1].TrimEnd()));
+						AddVendor.VendorAddress.Addr2.SetValue(Truncate(41, Lines[1].TrimEnd()));
  
 					if (Lines.GetLength(0) > 2)
-						AddVendor.VendorAddress.Addr3.SetValue(Truncate(21, Lines[2].TrimEnd()));
+						AddVendor.VendorAddress.Addr3.SetValue(Truncate(41, Lines[2].TrimEnd()));
  
 					if (QVersion > 1.1)
 						if (Lines.GetLength(0) > 3)
-							AddVendor.VendorAddress.Addr4.SetValue(Truncate(21, Lines[3].TrimEnd()));
+							AddVendor.VendorAddress.Addr4.SetValue(Truncate(41, Lines[3].TrimEnd()));
 				}
  
 				AddVendor.VendorAddress.City.SetValue(Truncate(31, ayaVendor.MailToAddress.City));
