@@ -41,6 +41,7 @@ namespace GarroNex.PlugIn.QBI
 			}
             Interop.QBFC7.QBSessionManager QBSMgr = new Interop.QBFC7.QBSessionManager();
             bool blnInsession = false;
+            bool blnConnected = false;
             try
             {
                 Interop.QBFC7.IMsgSetRequest requestMsgSet = getLatestMsgSetRequest(QBSMgr);
@@ -66,6 +67,7 @@ namespace GarroNex.PlugIn.QBI
                 // The connection is opened only after the request is fully built, so an error
                 // while building never leaves a session open.
                 QBSMgr.OpenConnection2("", Resources.StringTable.GetString(10000), Interop.QBFC7.ENConnectionType.ctLocalQBDLaunchUI);
+                blnConnected = true;
                 QBSMgr.BeginSession("", Interop.QBFC7.ENOpenMode.omDontCare);
                 blnInsession = true;
                 Interop.QBFC7.IMsgSetResponse responseMsgSet = QBSMgr.DoRequests(requestMsgSet);
@@ -84,6 +86,7 @@ namespace GarroNex.PlugIn.QBI
                 QBSMgr.EndSession();
                 blnInsession = false;
                 QBSMgr.CloseConnection();
+                blnConnected = false;
                 drQB[Resources.StringTable.GetString(8335)] = strServiceListID;
                 itemTable.Rows.Add(drQB);
                 // The map is added and saved only after the item exists, so a rate is never mapped
@@ -101,6 +104,9 @@ namespace GarroNex.PlugIn.QBI
                 if (blnInsession)
                 {
                     QBSMgr.EndSession();
+                }
+                if (blnConnected)
+                {
                     QBSMgr.CloseConnection();
                 }
                 // The inner exception is preferred when present, since it usually carries the more
