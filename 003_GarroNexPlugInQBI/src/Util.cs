@@ -157,10 +157,10 @@ namespace GarroNex.PlugIn.QBI
         {
             //See that we can connect to the QB company file
             pfstat EC = QBValidate();
-            if (EC == pfstat.Cancel)
+            if (EC == pfstat.Cancel || EC == pfstat.Failed)
             {
                 IntegrationLog.Log(QBID, StringTable.GetString(25090));
-                return pfstat.Cancel;
+                return EC;
             }
 
             IntegrationLog.Log(QBID, StringTable.GetString(25226) + QCountry + StringTable.GetString(25279) + QVersion.ToString() + StringTable.GetString(25304) + QCompanyFile);
