@@ -177,7 +177,7 @@ namespace GarroNex.PlugIn.QBOI
             // With no selection, the first item is forced so the selection getters have an item to
             // read; an empty table leaves nothing to select.
             int selectedIndex = this.ultraComboEditor1.SelectedIndex;
-            if (selectedIndex == -1)
+            if (selectedIndex == -1 && this.ultraComboEditor1.Items.Count > 0)
             {
                 this.ultraComboEditor1.SelectedIndex = 0;
             }
