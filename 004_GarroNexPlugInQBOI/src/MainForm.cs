@@ -530,7 +530,7 @@ namespace GarroNex.PlugIn.QBOI
 			this.Text = A.QB.A(11391) + Util.QCompanyName;
 			this.PrepareGrid();
 			// With no mappings yet, the mapping dialog opens before the first fill. An Abort
-			// result closes the form, though FillGrid below still runs in this handler.
+			// result closes the form and skips the fill below.
 			if (Util.QBOIntegration.Maps.Count == 0)
 			{
 				DialogResult dialogResult = MessageBox.Show(A.QB.A(11422), A.QB.A(11564), MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
@@ -539,6 +539,7 @@ namespace GarroNex.PlugIn.QBOI
 				if (dialogResult2 == DialogResult.Abort)
 				{
 					base.Close();
+					return;
 				}
 			}
 			this.FillGrid();
@@ -696,7 +697,8 @@ namespace GarroNex.PlugIn.QBOI
 				{
 					// ScanLinksOK decides readiness per order and adds to misMatches and
 					// partPriceOverrides, which the fix-problems dialog later reads. misMatches is
-					// cleared on each fill, but partPriceOverrides is not cleared here.
+					// cleared on each fill; partPriceOverrides keeps the prices the user chose to
+					// keep there, so the refill after that dialog no longer flags them.
 					bool flag = Util.ScanLinksOK(current.ID, this.misMatches, this.partPriceOverrides);
 					DataRow dataRow = this.FindClientRow(current.ClientID);
 					waiting.Step = A.QB.A(12738) + current.ServiceNumber;
