@@ -265,7 +265,7 @@ namespace GarroNex.PlugIn.QBOI
             double val = 0.0f;
             // Tries the current culture first, then the invariant culture, so "1234.56" still
             // parses where the comma is the decimal separator.
-            if (!double.TryParse(s, out val))
+            if (!double.TryParse(s, NumberStyles.Float, CultureInfo.CurrentCulture, out val))
             {
                 try
                 {
