@@ -7,6 +7,7 @@ using GARRATO.Data;
 using System.Text.RegularExpressions;
 using System.ComponentModel;
 using System.Security;
+using System.Globalization;
 
 namespace GARRATO.GarroNex.BLL
 {
@@ -572,7 +573,7 @@ namespace GARRATO.GarroNex.BLL
 			switch(CoOrdinateType)
 			{
 				case CoordinateTypes.DecimalDegrees:
-					s=Math.Abs(mLongitude).ToString();
+					s=Math.Abs(mLongitude).ToString(CultureInfo.InvariantCulture);
 					break;
 				case CoordinateTypes.DegreesDecimalMinutes:
 					s=DecimalDegreesToDMText(mLongitude,IncludeSeparatorCharacters);
@@ -592,7 +593,7 @@ namespace GARRATO.GarroNex.BLL
 			switch(CoOrdinateType)
 			{
 				case CoordinateTypes.DecimalDegrees:
-					s=Math.Abs(mLatitude).ToString();
+					s=Math.Abs(mLatitude).ToString(CultureInfo.InvariantCulture);
 					break;
 				case CoordinateTypes.DegreesDecimalMinutes:
 					s=DecimalDegreesToDMText(mLatitude,IncludeSeparatorCharacters);
@@ -752,11 +753,11 @@ namespace GARRATO.GarroNex.BLL
 				//if there wasn't 1,2, or 3 matches in total, invalid data in
 				if(m.Count<1 || m.Count >3)
 					throw new System.FormatException("StringToDecimalDegrees:(" + strCoordinate + ") INVALID INPUT");
-				s=decimal.Parse(m[0].Value);
+				s=decimal.Parse(m[0].Value, CultureInfo.InvariantCulture);
 				if(m.Count>1)
-					s+=(decimal.Parse(m[1].Value)/60);
+					s+=(decimal.Parse(m[1].Value, CultureInfo.InvariantCulture)/60);
 				if(m.Count>2)
-					s+=(decimal.Parse(m[2].Value)/3600);
+					s+=(decimal.Parse(m[2].Value, CultureInfo.InvariantCulture)/3600);
 				if(strCoordinate[0]=='-')
 					s = 0 - s;
 				return s;
