@@ -363,8 +363,10 @@ namespace GARRATO.GarroNex.BLL
                                 info.mSubject = info.mSubject.Replace(s.Value, DBUtil.ToLocal(dr.GetSmartDate("aStopDate")).ToString());
                                 break;
                             case "[O.WorkorderItemScheduledUser]":
-                                if (dr.GetGuid("aUserID") != Guid.Empty)
+                                if (dr.GetGuid("aUserID") != Guid.Empty && AyaBizUtils.GlobalSettings != null)
                                     info.mSubject = info.mSubject.Replace(s.Value, (users[dr.GetGuid("aUserID")]).Name(AyaBizUtils.GlobalSettings.DefaultScheduleableUserNameDisplayFormat));
+                                else if (dr.GetGuid("aUserID") != Guid.Empty)
+                                    info.mSubject = info.mSubject.Replace(s.Value, (users[dr.GetGuid("aUserID")]).Name(Global.GetItem().DefaultScheduleableUserNameDisplayFormat));
                                 else
                                     info.mSubject = info.mSubject.Replace(s.Value, "-?-");
                                 break;
