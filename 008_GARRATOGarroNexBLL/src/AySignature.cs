@@ -79,6 +79,11 @@ namespace GARRATO.GarroNex.BLL
                 if (this.mSignatureCode != value)
                 {
                     this.mSignatureCode = value;
+                    if (this.bmSig != null)
+                    {
+                        this.bmSig.Dispose();
+                        this.bmSig = null;
+                    }
                     this.Parse();
                 }
             }
@@ -302,8 +307,8 @@ namespace GARRATO.GarroNex.BLL
             {
                 //decimals, not integers
                 return new System.Drawing.Point(
-                    Convert.ToInt32(Math.Round(Convert.ToDouble(p[0]))),
-                    Convert.ToInt32(Math.Round(Convert.ToDouble(p[1])))
+                    Convert.ToInt32(Math.Round(Convert.ToDouble(p[0], System.Globalization.CultureInfo.InvariantCulture))),
+                    Convert.ToInt32(Math.Round(Convert.ToDouble(p[1], System.Globalization.CultureInfo.InvariantCulture)))
                     );
             }
 
