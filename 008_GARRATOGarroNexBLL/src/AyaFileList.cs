@@ -360,7 +360,7 @@ namespace GARRATO.GarroNex.BLL
                 {
                     if (o.mFile.Value == ItemID)
                     {
-                        return o.ToString();
+                        return o.LT_O_AyaFile.Display;
                     }
 
                 }
