@@ -79,7 +79,7 @@ namespace GARRATO.GarroNex.BLL
                 foreach (ClientClientServiceRequestListInfo s in List)
                 {
                     if (s.mID == ItemID)
-                        return s.ToString();
+                        return s.mTitle;
                 }
 
                 return "Missing: " + ItemID.ToString();
