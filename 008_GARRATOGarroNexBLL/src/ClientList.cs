@@ -263,7 +263,7 @@ namespace GARRATO.GarroNex.BLL
 			{
 				foreach (ClientListInfo i in List)
 					if (i.mClient.Value == ItemID)
-						return i.ToString();
+						return i.mClient.Display;
 				return "Missing: " + ItemID.ToString();
 			}
 		}
