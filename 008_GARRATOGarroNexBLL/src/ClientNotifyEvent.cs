@@ -174,6 +174,9 @@ namespace GARRATO.GarroNex.BLL
                     }//switch
                 }//foreach
 
+            //content below is | delimited so the message text must not contain that character
+            msg = msg.Replace("|", "¦");
+
             if (string.IsNullOrEmpty(msg))
                 //done processing Nothing left?
                 return;
