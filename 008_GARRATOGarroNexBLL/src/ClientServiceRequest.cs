@@ -678,10 +678,12 @@ namespace GARRATO.GarroNex.BLL
                     "WHERE AWORKORDER.AID=@WorkorderID "
                 );
                 cmd.AddInParameter("@WorkorderID", System.Data.DbType.Guid, _WorkorderID);
-                SafeDataReader sdr = new SafeDataReader(DBUtil.DB.ExecuteReader(cmd));
                 List<Guid> clientserviceids = new List<Guid>();
-                while (sdr.Read())
-                    clientserviceids.Add(sdr.GetGuid("AID"));
+                using (SafeDataReader sdr = new SafeDataReader(DBUtil.DB.ExecuteReader(cmd)))
+                {
+                    while (sdr.Read())
+                        clientserviceids.Add(sdr.GetGuid("AID"));
+                }
                 foreach (Guid ID in clientserviceids)
                 {
                     if (ID != Guid.Empty)
