@@ -718,6 +718,7 @@ namespace GARRATO.GarroNex.BLL
 							dr.Close();
 							throw new AyConcurrencyException(string.Format(LocalizedTextTable.GetLocalizedTextDirect("Error.DB.RecordModifiedExternally"), table, u2));
 						}
+						throw new AyConcurrencyException(string.Format(LocalizedTextTable.GetLocalizedTextDirect("Error.DB.RecordModifiedExternally"), table, u.ToString()));
 					}
 				}
 			}
