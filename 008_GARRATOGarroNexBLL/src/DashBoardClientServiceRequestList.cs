@@ -58,7 +58,7 @@ namespace GARRATO.GarroNex.BLL
             {
                 foreach (DashBoardClientServiceRequestListInfo info in this.List)
                 {
-                    if (info.mID == ItemID) { return info.ToString(); }
+                    if (info.mID == ItemID) { return info.mTitle; }
                 }
                 return "Missing: " + ItemID.ToString();
             }
