@@ -83,7 +83,7 @@ namespace GARRATO.GarroNex.BLL
 								" WHERE (AMEMO.ATOID = @ID) ";
 
 				if (!crit.Count)
-					sCommand += "ORDER BY AMEMO.ACREATED ";
+					sCommand += "ORDER BY AMEMO.ACREATED DESC ";
 
 
 				if (!crit.Count)
