@@ -202,6 +202,8 @@ namespace GARRATO.GarroNex.BLL
 					item.mPriorityARGB = 0;
 					item.mBackColorARGB = dr.GetInt32("AARGB");
 					InnerList.Add(item);
+					if (crit.MaximumItemsToRetrieve > 0 && InnerList.Count >= crit.MaximumItemsToRetrieve)
+						break;
 				}
 			}
 			finally
