@@ -101,7 +101,8 @@ namespace GARRATO.GarroNex.BLL
                 }
                 catch (Exception ex)
                 {
-                    rval.Add(ex.Message, null);
+                    if (!rval.ContainsKey(ex.Message))
+                        rval.Add(ex.Message, null);
                 }
             }
             return rval;
@@ -201,6 +202,7 @@ namespace GARRATO.GarroNex.BLL
 
             //Add the column
             StringBuilder sbWhereItemGroup = new StringBuilder();
+            sbWhereItemGroup.Append("<WHEREITEMGROUP GROUPLOGICALOPERATOR=\"And\" UI=\"" + columnname + "\">\r\n");
             foreach (AyFilterItem fi in filteritems)
             {
 
@@ -356,8 +358,6 @@ namespace GARRATO.GarroNex.BLL
                 //<WHEREITEMGROUP GROUPLOGICALOPERATOR="And" UI="v5Case_Label_Date_Opened">
                 //  <WHEREITEM COMPAREOPERATOR="EntirelyWithin" CM="xCase.DateOpened" UI="v5Case_Label_Date_Opened" TYPE="System.DateTime" UICOMPAREVALUE="[INTHELAST3MONTHS]" COMPAREVALUE="[INTHELAST3MONTHS]" />
                 //</WHEREITEMGROUP>
-
-                sbWhereItemGroup.Append("<WHEREITEMGROUP GROUPLOGICALOPERATOR=\"And\" UI=\"" + columnname + "\">\r\n");
 
                 string qt = "\"";
                 sbWhereItemGroup.Append("<WHEREITEM COMPAREOPERATOR=");
