@@ -24,7 +24,9 @@ namespace GARRATO.GarroNex.BLL
 
 		public override bool Equals(object obj)
 		{
-			return ((GridRelativeTimeCellItem) obj).Display == this.Display;
+			GridRelativeTimeCellItem other = obj as GridRelativeTimeCellItem;
+			if (other == null) return false;
+			return other.Display == this.Display;
 		}
 
 		public override string ToString()
