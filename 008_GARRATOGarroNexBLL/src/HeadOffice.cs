@@ -1037,7 +1037,7 @@ namespace GARRATO.GarroNex.BLL
 			//an empty expiry date is stored as far in the future
 			if(mContractExpires.IsEmpty)
 				mContractExpires.Date=new DateTime(2100,1,1);
-			cm.AddInParameter("@ContractExpires",DbType.DateTime,mContractExpires.DBValue);
+			cm.AddInParameter("@ContractExpires",DbType.DateTime,DBUtil.ToUTC(mContractExpires).DBValue);
 
 			cm.AddLargeStringInParameter("@ContactNotes",mContactNotes);
 			cm.AddInParameter("@Contact",DbType.String,mContact);
