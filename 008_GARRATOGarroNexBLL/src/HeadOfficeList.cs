@@ -32,7 +32,7 @@ namespace GARRATO.GarroNex.BLL
                 foreach (HeadOfficeListInfo child in this.List)
                 {
                     if (child.mHeadOffice.Value == ItemID)
-                        return child.ToString();
+                        return child.mHeadOffice.Display;
                 }
                 return "Missing: " + ItemID.ToString();
             }
