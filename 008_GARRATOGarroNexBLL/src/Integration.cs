@@ -484,7 +484,7 @@ namespace GARRATO.GarroNex.BLL
                 cmd = DBUtil.GetCommandFromSQL(@"UPDATE aIntegration SET aID=@ID, 
             AACTIVE=@Active,aModified=@Modified,aModifier=@CurrentUserID,
             aName=@Name, aLastConnect=@LastConnect,aIObject=@IObject,aIObjectSize=@IObjectSize,
-            AAPPID=@AppID,AAPPVERSION=@AppVersion,aSyncCheckPoint=@SyncCheckPoint WHERE AAPPID=@AppID");
+            AAPPID=@AppID,AAPPVERSION=@AppVersion,aSyncCheckPoint=@SyncCheckPoint WHERE aID=@ID");
             }
 
             cmd.AddInParameter("@ID", DbType.Guid, mID);
