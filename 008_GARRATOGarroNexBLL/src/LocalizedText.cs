@@ -31,6 +31,9 @@ namespace GARRATO.GarroNex.BLL
         private string mKey;
         private string mDisplayText;
         private string mDisplayTextCustom;
+        //locale and key as last read from or written to the database
+        private string mOriginalLocale;
+        private string mOriginalKey;
 
         ///<summary>Localized display text, never empty and at most 255 characters</summary>
         public string DisplayText
@@ -288,6 +291,8 @@ namespace GARRATO.GarroNex.BLL
             Key = dr.GetString("aKey");
             DisplayText = dr.GetString("aDisplayText");
             mDisplayTextCustom = dr.GetString("aDisplayTextCustom");
+            mOriginalLocale = mLocale;
+            mOriginalKey = mKey;
             bReadOnly = AyaBizUtils.Right("Object.LocalizedText") < 3;
             //Make sure the status is set as old now that object is loaded from the DB
             MarkOld();
@@ -321,6 +326,8 @@ namespace GARRATO.GarroNex.BLL
                 Key = dr.GetString("aKey");
                 DisplayText = dr.GetString("aDisplayText");
                 DisplayTextCustom = dr.GetString("aDisplayTextCustom");
+                mOriginalLocale = mLocale;
+                mOriginalKey = mKey;
 
 
 
@@ -389,7 +396,9 @@ namespace GARRATO.GarroNex.BLL
                 }
                 else
                 {
-                    cmd = DBUtil.GetCommandFromSQL("UPDATE aLocalizedText SET aLocale=@Locale, aKey=@Key, aDisplayText=@DisplayText, aDisplayTextCustom=@DisplayTextCustom, aModifier=@CurrentUserID, aModified=@Modified WHERE aLocale=@Locale AND aKey=@Key");
+                    cmd = DBUtil.GetCommandFromSQL("UPDATE aLocalizedText SET aLocale=@Locale, aKey=@Key, aDisplayText=@DisplayText, aDisplayTextCustom=@DisplayTextCustom, aModifier=@CurrentUserID, aModified=@Modified WHERE aLocale=@OriginalLocale AND aKey=@OriginalKey");
+                    cmd.AddInParameter("@OriginalLocale", System.Data.DbType.String, mOriginalLocale);
+                    cmd.AddInParameter("@OriginalKey", System.Data.DbType.String, mOriginalKey);
                 }
 
                 cmd.AddInParameter("@Locale", System.Data.DbType.String, mLocale);
@@ -411,6 +420,8 @@ namespace GARRATO.GarroNex.BLL
                         //Notify Csla that object has been saved
                         MarkOld();
                         tr.Commit();
+                        mOriginalLocale = mLocale;
+                        mOriginalKey = mKey;
                     }
                     catch
                     {
@@ -473,7 +484,9 @@ namespace GARRATO.GarroNex.BLL
                 }
                 else
                 {
-                    cmd = DBUtil.GetCommandFromSQL("UPDATE aLocalizedText SET aLocale=@Locale, aKey=@Key, aDisplayText=@DisplayText, aDisplayTextCustom=@DisplayTextCustom, aModifier=@CurrentUserID, aModified=@Modified WHERE aLocale=@Locale AND aKey=@Key");
+                    cmd = DBUtil.GetCommandFromSQL("UPDATE aLocalizedText SET aLocale=@Locale, aKey=@Key, aDisplayText=@DisplayText, aDisplayTextCustom=@DisplayTextCustom, aModifier=@CurrentUserID, aModified=@Modified WHERE aLocale=@OriginalLocale AND aKey=@OriginalKey");
+                    cmd.AddInParameter("@OriginalLocale", System.Data.DbType.String, mOriginalLocale);
+                    cmd.AddInParameter("@OriginalKey", System.Data.DbType.String, mOriginalKey);
                 }
 
                 cmd.AddInParameter("@Locale", System.Data.DbType.String, mLocale);
@@ -487,6 +500,8 @@ namespace GARRATO.GarroNex.BLL
                 DBUtil.DB.ExecuteNonQuery(cmd, tr);
                 //Notify Csla that object has been saved
                 MarkOld();
+                mOriginalLocale = mLocale;
+                mOriginalKey = mKey;
                 mModified.Date = dtNow;
             }
             //If this feature is deployed on the server, forcibly rebuild the stoplist so the server uses this new version
