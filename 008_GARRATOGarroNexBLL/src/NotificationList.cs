@@ -141,7 +141,7 @@ namespace GARRATO.GarroNex.BLL
                 											"FROM aNotifyEvent LEFT OUTER JOIN aNotifySubscription " +
 												            "     ON aNotifyEvent.aRootObjectType = aNotifySubscription.aRootObjectType " +
                 										    "     AND aNotifyEvent.aEventType = aNotifySubscription.aEventType " +
-                                                            "     AND aNotifyEvent.aGuidValue = aNotifySubscription.aGuidValue " +
+                                                            "     AND ((aNotifyEvent.aGuidValue = aNotifySubscription.aGuidValue) OR (aNotifyEvent.aGuidValue IS NULL AND aNotifySubscription.aGuidValue IS NULL)) " +
                                                             "WHERE (aNotifyEvent.AAPPLIESTOUSERID = @GUIDEMPTY) ");
                 cmd.AddInParameter("@GUIDEMPTY", DbType.Guid, Guid.Empty);
                 dr = new SafeDataReader(DBUtil.DB.ExecuteReader(cmd));
