@@ -85,7 +85,8 @@ namespace GARRATO.GarroNex.BLL
                     }
                 case RootObjectTypes.ScheduleMarker:
                     {
-                        SafeDataReader dr = DBUtil.GetReaderFromSQLString("SELECT aSourceID, aScheduleMarkerSourceType, aCreated, aModified, aCreator, aModifier, aName, aNotes FROM aScheduleMarker WHERE (aID = @ID)", crit.TheObject.ID);
+                        using (SafeDataReader dr = DBUtil.GetReaderFromSQLString("SELECT aSourceID, aScheduleMarkerSourceType, aCreated, aModified, aCreator, aModifier, aName, aNotes FROM aScheduleMarker WHERE (aID = @ID)", crit.TheObject.ID))
+                        {
                         if (!dr.Read())
                         {
                             this.mRegionID = Region.DefaultRegionID;
@@ -102,12 +103,14 @@ namespace GARRATO.GarroNex.BLL
                             this.mRegionID = Region.DefaultRegionID;
                             return;
                         }
+                        }
                     }
                 case RootObjectTypes.ServiceBank:
                     {
                         SafeDataReader dr = DBUtil.GetReaderFromSQLString("SELECT aSourceRootObjectID,  aSourceRootObjectType, AAPPLIESTOROOTOBJECTID,  AAPPLIESTOROOTOBJECTTYPE FROM aServiceBank WHERE (aID = @ID)", crit.TheObject.ID);
                         if (!dr.Read())
                         {
+                            dr.Close();
                             this.mRegionID = Region.DefaultRegionID;
                             return;
                         }
@@ -124,6 +127,7 @@ namespace GARRATO.GarroNex.BLL
                             ParentObjectType = (RootObjectTypes)dr.GetInt16("aSourceRootObjectType");
                         }
 
+                        dr.Close();
                         this.mRegionID = ObjectRegionIDFetcher.ObjectRegion(new TypeAndID(ParentObjectType, ParentObject));
                         return;
                     }
@@ -143,7 +147,8 @@ namespace GARRATO.GarroNex.BLL
                     {
                         Guid WO = WorkorderIDFetcher.GetWorkorderByRelative(crit.TheObject.RootObjectType, crit.TheObject.ID);
 
-                        SafeDataReader dr = DBUtil.GetReaderFromSQLString("SELECT aClient.aRegionID AS ACLIENTREGION FROM aWorkorder  LEFT OUTER JOIN aClient ON aWorkorder.aClientID = aClient.aID WHERE (aWorkorder.aID = @ID)", WO);
+                        using (SafeDataReader dr = DBUtil.GetReaderFromSQLString("SELECT aClient.aRegionID AS ACLIENTREGION FROM aWorkorder  LEFT OUTER JOIN aClient ON aWorkorder.aClientID = aClient.aID WHERE (aWorkorder.aID = @ID)", WO))
+                        {
                         if (!dr.Read())
                         {
                             this.mRegionID = Region.DefaultRegionID;
@@ -152,6 +157,7 @@ namespace GARRATO.GarroNex.BLL
 
                         this.mRegionID = dr.GetGuid("ACLIENTREGION");
                         return;
+                        }
                     }
                 default:
                     this.mRegionID = Region.DefaultRegionID;
