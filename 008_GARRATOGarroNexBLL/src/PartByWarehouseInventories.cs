@@ -69,6 +69,7 @@ namespace GARRATO.GarroNex.BLL
 
 		protected override object OnAddNew() {
 			PartByWarehouseInventory item = PartByWarehouseInventory.NewItem();
+			item.PartID=mPartID;//new records should have this set to owning id
 			List.Add(item);
 			return item;
 		}
