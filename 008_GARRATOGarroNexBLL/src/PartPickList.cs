@@ -317,7 +317,7 @@ namespace GARRATO.GarroNex.BLL
                     //search term
                     if (!String.IsNullOrEmpty(crit.SearchTerm))
                     {
-                        string term = crit.SearchTerm.Replace("'", "''");
+                        string term = crit.SearchTerm.Replace("'", "''").ToLowerInvariant();
                         //the order here is important as controls how sort is displayed
                         SQL = " WHERE (LOWER(aPart.aName) LIKE '%" + term + "%')" +
                                 " OR (LOWER(aPart.aPartNumber) LIKE '%" + term + "%')" +
