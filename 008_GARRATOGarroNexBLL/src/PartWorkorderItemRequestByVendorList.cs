@@ -79,7 +79,7 @@ namespace GARRATO.GarroNex.BLL
                         + " LEFT OUTER JOIN AWORKORDER ON "
                         + "(AWORKORDERITEM.AWORKORDERID=AWORKORDER.AID) "
                         + " LEFT OUTER JOIN AUSER ON "
-                        + "(AWORKORDERITEM.ACREATOR=AUSER.AID) "
+                        + "(AWORKORDERITEMPARTREQUEST.ACREATOR=AUSER.AID) "
                         + " LEFT OUTER JOIN AREGION ON "
                         + "(AUSER.AREGIONID=AREGION.AID) "
                         + "WHERE (aWorkorderItemPartRequest.aPurchaseOrderItemID IS NULL AND AWORKORDER.ACLOSED = @FALSE) AND (aPart.aWholesalerID = @ID OR APART.AALTERNATIVEWHOLESALERID = @ID) ");
