@@ -235,7 +235,7 @@ namespace GARRATO.GarroNex.BLL
                 DBCommandWrapper cmd = DBUtil.DB.GetSqlStringCommandWrapper(strSQL);
                 if (!fetchAll)
                 {
-                    cmd.AddInParameter("@SEARCHTERM", DbType.String, "%" + crit.SearchTerm + "%");
+                    cmd.AddInParameter("@SEARCHTERM", DbType.String, ("%" + crit.SearchTerm + "%").ToLowerInvariant());
                 }
                 dr = new SafeDataReader(DBUtil.DB.ExecuteReader(cmd));
                 int i = dr.GetOrdinal("AID");
