@@ -514,6 +514,9 @@ FROM   APURCHASEORDER
                         if (!tcli.TaxAExempt)
                         {
                             taxa = tcli.TaxA * netTotal;
+                        }
+                        if (!tcli.TaxBExempt)
+                        {
                             if (!tcli.TaxOnTax)
                                 taxb = tcli.TaxB * netTotal;
                             else
