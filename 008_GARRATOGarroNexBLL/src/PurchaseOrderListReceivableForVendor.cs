@@ -42,7 +42,7 @@ namespace GARRATO.GarroNex.BLL
 				{
 					if (Item.mID == ItemID)
 					{
-						return Item.ToString();
+						return Item.mPONumber.ToString();
 					}
 				}
 				return "Missing: " + ItemID.ToString();
