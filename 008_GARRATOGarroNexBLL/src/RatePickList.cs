@@ -199,8 +199,8 @@ namespace GARRATO.GarroNex.BLL
                 }
                 if (!string.IsNullOrEmpty(crit.SearchTerm))
                 {
-                    cmd.AddInParameter("@NAMETERM", DbType.String, "%" + crit.SearchTerm + "%");
-                    cmd.AddInParameter("@ACCOUNTTERM", DbType.String, "%" + crit.SearchTerm + "%");
+                    cmd.AddInParameter("@NAMETERM", DbType.String, "%" + crit.SearchTerm.ToLower() + "%");
+                    cmd.AddInParameter("@ACCOUNTTERM", DbType.String, "%" + crit.SearchTerm.ToLower() + "%");
                 }
                 dr = new SafeDataReader(DBUtil.DB.ExecuteReader(cmd));
 
