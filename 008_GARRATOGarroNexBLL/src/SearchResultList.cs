@@ -279,6 +279,8 @@ namespace GARRATO.GarroNex.BLL
             //Restrict by object?
             if (crit.IDList != null)
             {
+                if (crit.IDList.Count == 0)
+                    return;
                 StringBuilder idsb = new StringBuilder();
                 idsb.Append(" AND (aSearchKey.aSourceObjectID in (");
                 foreach (Guid g in crit.IDList)
