@@ -554,6 +554,7 @@ namespace GARRATO.GarroNex.BLL
                     decimal newIncidentBalance = 0;
                     decimal newCurrencyBalance = 0;
                     decimal newHourBalance = 0;
+                    mCreated = new SmartDate(DBUtil.CurrentWorkingDateTime);
 
                     //Find out most recent incidents balance
                     DBCommandWrapper command = DBUtil.DB.GetSqlStringCommandWrapper(@"SELECT TOP 1 
