@@ -81,7 +81,7 @@ public class ServiceBankListRI: CSLA.ReadOnlyCollectionBase
             {
                 if (child.mID == ItemID)
                 {
-                    return child.ToString();
+                    return child.mDescription;
                 }
             }
             return "Missing: " + ItemID.ToString();
