@@ -238,8 +238,10 @@ public class UIGridLayout: BusinessBase
                 mLayoutSize = dr.GetInt32("aLayoutSize");
                 mUserID = crit.UserID;
                 GridKey = crit.GridKey;
+                mGridSubKey = crit.GridSubKey;
                 mLayoutContent = new byte[mLayoutSize];
                 dr.GetBytes("aLayoutContent", 0, mLayoutContent, 0, mLayoutContent.Length);
+                MarkOld();
             }
         }
         finally
@@ -247,7 +249,6 @@ public class UIGridLayout: BusinessBase
             if (dr != null)
                 dr.Close();
         }
-        MarkOld();
     }
 
 
