@@ -265,7 +265,7 @@ public class UIGridLayoutShared: BusinessBase
 
         if (IsNew)
         {
-            command = DBUtil.GetCommandFromSQL("INSERT INTO aUIGridLayoutShared (aGridKey,  aName, aLayoutSize, aLayoutContent, aCreated,aModified,aCreator,aModifier) VALUES (@GridKey, @Name,@LayoutSize,@LayoutContent,@Created,@Modified,@CurrentUserID, @CurrentUserID)");
+            command = DBUtil.GetCommandFromSQL("INSERT INTO aUIGridLayoutShared (aID, aGridKey,  aName, aLayoutSize, aLayoutContent, aCreated,aModified,aCreator,aModifier) VALUES (@ID, @GridKey, @Name,@LayoutSize,@LayoutContent,@Created,@Modified,@CurrentUserID, @CurrentUserID)");
         }
         else
         {
