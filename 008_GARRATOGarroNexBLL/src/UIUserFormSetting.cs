@@ -18,6 +18,8 @@ public class UIUserFormSetting: BusinessBase
 	private Guid mUserID;
     private string mFormName;
     private string mLayout;         //WEB UI XML this replaces the fFormName-Layout.
+    private Guid mOriginalUserID;
+    private string mOriginalFormName;
 	
 	#endregion
 
@@ -133,6 +135,8 @@ public class UIUserFormSetting: BusinessBase
             mFormName = dr.GetString("aFormName");
             if (AyaBizUtils.GlobalX.DBSchemaVersion > 82)
                 mLayout = dr.GetString("ALAYOUT");
+            mOriginalUserID = mUserID;
+            mOriginalFormName = mFormName;
             MarkOld();
         }
 
@@ -163,12 +167,19 @@ public class UIUserFormSetting: BusinessBase
             }
             else
             {
-                command = DBUtil.GetCommandFromSQL("UPDATE aUIUserFormSetting SET aUserID=@UserID, aFormName=@FormName, aLayout=@Layout WHERE aUserID=@UserID AND aFormName=@FormName");
+                command = DBUtil.GetCommandFromSQL("UPDATE aUIUserFormSetting SET aUserID=@UserID, aFormName=@FormName, aLayout=@Layout WHERE aUserID=@OrigUserID AND aFormName=@OrigFormName");
             }
             command.AddInParameter("@UserID", DbType.Guid, mUserID);
             command.AddInParameter("@FormName", DbType.String, mFormName);
             command.AddInParameter("@Layout", DbType.String, mLayout);
+            if (!IsNew)
+            {
+                command.AddInParameter("@OrigUserID", DbType.Guid, mOriginalUserID);
+                command.AddInParameter("@OrigFormName", DbType.String, mOriginalFormName);
+            }
             DBUtil.DB.ExecuteNonQuery(command, tr);
+            mOriginalUserID = mUserID;
+            mOriginalFormName = mFormName;
             MarkOld();//<-important! makes props not read only
 
         }
