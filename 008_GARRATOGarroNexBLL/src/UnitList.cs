@@ -676,7 +676,7 @@ namespace GARRATO.GarroNex.BLL
                 LEFT OUTER JOIN aUnitModelCategory ON aUnitModel.aUnitModelCategoryID = aUnitModelCategory.aID 
                 LEFT OUTER JOIN AVendor APurchaseFromVendors ON aChildUnits.aPurchasedFromID = APurchaseFromVendors.aID 
                 LEFT OUTER JOIN AVendor AUnitModelVendors ON aUnitModel.AVendorID = AUnitModelVendors.aID 
-                inner JOIN aRegion ON aClient.aRegionID = aRegion.aID " + columnCriteria + @" 
+                LEFT OUTER JOIN aRegion ON aClient.aRegionID = aRegion.aID " + columnCriteria + @" 
                  " + order;
 
 
