@@ -108,7 +108,7 @@ public class UnitMeterReadingListRI: CSLA.ReadOnlyCollectionBase
                 crit.UnitID);
             bool SetTotal = true;
 
-            while (dr.Read())
+            while ((crit.MaxRecords <= 0 || InnerList.Count < crit.MaxRecords) && dr.Read())
             {
                 UnitMeterReadingListInfo tmp = new UnitMeterReadingListInfo();
                 if (dr.GetGuid("AWORKORDERITEMID") != Guid.Empty)
