@@ -136,7 +136,7 @@ namespace GARRATO.GarroNex.BLL
             {
                 foreach (UnitModelListInfo i in this.List)
                 {
-                    if (i.mModelNumber.Value == ItemID) return i.ToString();
+                    if (i.mModelNumber.Value == ItemID) return i.mName.Display;
                 }
                 return "Missing: " + ItemID.ToString();
             }
