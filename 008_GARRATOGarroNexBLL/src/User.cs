@@ -162,6 +162,7 @@ namespace GARRATO.GarroNex.BLL
 				{
 					mtempPassword = value;
 					base.BrokenRules.Assert("PasswordRequired", "Error.Object.RequiredFieldEmpty,User.Label.Password", "Password", (value.Length == 0));
+					base.BrokenRules.Assert("LoginRequired", "Error.Object.RequiredFieldEmpty,User.Label.Login", "Login", (mtempLogin.Length == 0));
 					MarkDirty();
 					//set hashes
 					SetHashes();
