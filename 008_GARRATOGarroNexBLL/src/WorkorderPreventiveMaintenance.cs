@@ -440,7 +440,7 @@ namespace GARRATO.GarroNex.BLL
             sr.Extract = ear.Extract;
             sr.Rank = ear.Ranking;
             sr.AncestorRootObjectID = ID;
-            sr.AncestorRootObjectType = RootObjectTypes.WorkorderQuote;
+            sr.AncestorRootObjectType = RootObjectTypes.WorkorderPreventiveMaintenance;
             return sr;
         }
 
