@@ -66,7 +66,7 @@ namespace GARRATO.GarroNex.BLL
 				lastServiceNum = DBUtil.GetScalarFromSQLString("SELECT MAX(aServiceNumber) FROM aWorkorderService");
 				if (lastServiceNum == null || lastServiceNum == DBNull.Value) lastServiceNum = 0;
 				int current = (int)lastServiceNum;
-				if (_newStartID < current)
+				if (_newStartID <= current)
 				{
 					throw new ApplicationException(string.Format(LocalizedTextTable.GetLocalizedTextDirect("Error.AutoIncrement.NumberTooLow"), ((Int32)(current + 1)).ToString()));
 				}
