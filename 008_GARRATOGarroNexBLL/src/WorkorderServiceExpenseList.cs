@@ -401,7 +401,7 @@ namespace GARRATO.GarroNex.BLL
 			/// <returns></returns>
 			public bool Equals(WorkorderServiceExpenseListInfo obj)
 			{
-				return mWorkorder.Value.Equals(obj.mWorkorder.Value);
+				return mWorkorderItemMiscExpenseID.Equals(obj.mWorkorderItemMiscExpenseID);
 			}
 		}
 		#endregion
