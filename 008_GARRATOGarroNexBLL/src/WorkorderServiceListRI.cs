@@ -463,7 +463,7 @@ namespace GARRATO.GarroNex.BLL
 		"WHERE (aWorkorder.aWorkorderType = 1) AND AADDRESS.AADDRESSTYPE=2 ";
 
 			//Only return a max of so many recs?
-			if (crit.MaxRecords > 0)
+			if (crit.MaxRecords > 0 && crit.UnitID == Guid.Empty)
 			{
 				q = q.Replace("~MAXRECS~", "TOP " + crit.MaxRecords.ToString());
 			}
@@ -533,6 +533,8 @@ namespace GARRATO.GarroNex.BLL
                         rec.mPhysicalPostalCode = dr.GetString("APOSTAL");
 
 						base.InnerList.Add(rec);
+						if (crit.MaxRecords > 0 && base.InnerList.Count >= crit.MaxRecords)
+							break;
 					}//end unitpicklist check
 
 				}//end while
