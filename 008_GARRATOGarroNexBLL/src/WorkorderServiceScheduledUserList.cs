@@ -381,7 +381,7 @@ namespace GARRATO.GarroNex.BLL
             get
             {
                 foreach (WorkorderServiceScheduledUserListInfo item in List)
-                        if (item.mWorkorder.Value == ItemID) return item.ToString();
+                        if (item.mWorkorderItemScheduledUserID == ItemID) return item.mWorkorderItemSummary;
                 return "Missing: " + ItemID.ToString();
 
             }
