@@ -112,7 +112,7 @@ namespace GARRATO.GarroNex.BLL
         //Returns in format RootObjectType,GUID  e.g. for Customer.ID, RootObjectType.Customer.  1,sjdkffksj4498sjdfkj
         public string ToAyaURLHyperlink()
         {
-            return "<a href=\"GarroNex:" + ((int)mRootObjectType).ToString() + "," + mID.ToString() + "\">" + NameFetcher.GetItem(this) + "</a>";
+            return "<a href=\"GarroNex:" + ((int)mRootObjectType).ToString() + "," + mID.ToString() + "\">" + System.Security.SecurityElement.Escape(NameFetcher.GetItem(this).ToString()) + "</a>";
         }
 
 
