@@ -49,6 +49,7 @@ namespace GarroNexMBI
             }
 
             WorkorderStatusPickList statuses = WorkorderStatusPickList.GetList();
+            stat.Items.Clear();
             foreach (WorkorderStatusPickList.WorkorderStatusPickListInfo wp in statuses)
             {
                 if (!wp.Active && wp.ID != woi.WorkorderStatusID)
