@@ -62,7 +62,7 @@ namespace Infragistics.WebUI.Shared.Render
 			}
 
 			foreach (UIElement uie in uiElements)
-				this.list.Add( uie.Container );
+				this.Add( uie );
 		}
 
 		public void Clear()
@@ -89,7 +89,7 @@ namespace Infragistics.WebUI.Shared.Render
 		internal UIElementEnumerator( IUIHierarchyNodeList list )
 		{
 			this.list = list;
-			this.enumerator = list.GetEnumerator();
+			this.enumerator = list == null ? null : list.GetEnumerator();
 		
 		}
 
@@ -97,12 +97,13 @@ namespace Infragistics.WebUI.Shared.Render
 
 		public bool MoveNext()
 		{
-			return this.enumerator.MoveNext();
+			return this.enumerator != null && this.enumerator.MoveNext();
 		}
 
 		public void Reset()
 		{ 
-			this.enumerator.Reset();
+			if (this.enumerator != null)
+				this.enumerator.Reset();
 		}
 	}
 }
