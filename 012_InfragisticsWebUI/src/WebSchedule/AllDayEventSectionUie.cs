@@ -179,9 +179,7 @@ namespace Infragistics.WebUI.WebSchedule
 
 								Activity ActivityTask = (Activity)nodeTask.Node.Target;
 
-								int totalTaskDays = ActivityTask.Duration.Days + 1;
-
-								if (task.Days == totalTaskDays)
+								if (ActivityTask.EndDateTime.CompareTo(this.Context.VisibleDays[day].AddDays(1)) <= 0)
 								{
 									task.Finished = true;
 								}
@@ -225,9 +223,8 @@ namespace Infragistics.WebUI.WebSchedule
 							tasks.Add(task);
 
 							Activity activity = (Activity)nodeTask.Node.Target;
-							int days = activity.Duration.Days + 1;
 
-							if (task.Days == days)
+							if (activity.EndDateTime.CompareTo(this.Context.VisibleDays[day].AddDays(1)) <= 0)
 							{
 								task.Finished = true;
 							}
