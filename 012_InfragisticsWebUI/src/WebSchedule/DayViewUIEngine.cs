@@ -174,7 +174,7 @@ namespace Infragistics.WebUI.WebSchedule
 			if(Context.View.webScheduleInfo.EnableMultiResourceView && appointment.Resource.LoopedStyle != null)
 				style = AppendStyle(style,appointment.Resource.LoopedStyle);
 
-			if(!string.IsNullOrEmpty(appointment.ResourceKey) && appointment.Resource.Style.IsEmpty())
+			if(!string.IsNullOrEmpty(appointment.ResourceKey) && !appointment.Resource.Style.IsEmpty())
 				style = AppendStyle(style,appointment.Resource.Style);			
 
 			RenderStyle(sink,style);
