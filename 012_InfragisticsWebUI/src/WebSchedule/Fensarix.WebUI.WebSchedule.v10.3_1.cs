@@ -384,7 +384,7 @@ namespace Infragistics.WebUI.WebSchedule
 		private string activeResourceName;
 
 		private void InitializeKeyFields(string extendedDataKey) {
-			int lastUnderscoreIndex = extendedDataKey.IndexOf('_');
+			int lastUnderscoreIndex = extendedDataKey.LastIndexOf('_');
 
 			if (lastUnderscoreIndex > 0) {
 				this.dataKey = extendedDataKey.Substring(0, lastUnderscoreIndex);
