@@ -115,7 +115,7 @@ namespace Infragistics.WebUI.WebSchedule
 
 			// Label start tag
 			writer.RenderBeginTag( HtmlTextWriterTag.Label );
-			writer.Write( resource.Name );
+			writer.WriteEncodedText( resource.Name );
 
 			// Label close tag
 			writer.RenderEndTag();
