@@ -135,10 +135,9 @@ namespace Infragistics.WebUI.WebSchedule
 					dayOfWeekMask = (RecurrenceDayOfWeekMask)( (int)value >> 1 );
 					if ( (value & RecurrenceDayOfWeekMask.Sunday) != 0 )
 						dayOfWeekMask |= RecurrenceDayOfWeekMask.Saturday;
-					else if ( (value & RecurrenceDayOfWeekMask.Saturday) != 0 ) // clear Saturday
+					else if ( (value & RecurrenceDayOfWeekMask.Saturday) != 0 ) // Saturday moves to Friday
 					{
-						dayOfWeekMask = (RecurrenceDayOfWeekMask)( (int)value << 1 );
-						dayOfWeekMask = (RecurrenceDayOfWeekMask)( (int)dayOfWeekMask - 127 );
+						dayOfWeekMask = (RecurrenceDayOfWeekMask)( (int)value >> 1 );
 					}
 				}
 				else if ( this.rootActivity.StartDateTime.DayOfWeek < this.rootActivity.StartDateTimeUtc.DayOfWeek )
