@@ -230,6 +230,7 @@ namespace Infragistics.WebUI.WebSchedule
 				throw new ArgumentException("Can't remove special 'UnAssigned' resource");
 
 			base.RemoveAt(index);
+			BumpVersion();
 		}
 
 		/// <summary>
