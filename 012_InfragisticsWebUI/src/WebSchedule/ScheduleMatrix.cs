@@ -50,7 +50,7 @@ namespace Infragistics.WebUI.WebSchedule
 				ResourceMatrix resourceMatrix = this.GetMatrixByResource( resourceKey );
 
 				if (resourceMatrix == null) 
-					return;
+					continue;
 
 				if (activity.IsRecurring) 
 				{
