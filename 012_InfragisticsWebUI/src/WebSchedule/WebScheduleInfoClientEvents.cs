@@ -266,7 +266,7 @@ namespace Infragistics.WebUI.WebSchedule
 
         protected override bool IsAutoPostBack(int indexOfClientEventName)
         {
-            if (indexOfClientEventName == 2)
+            if (indexOfClientEventName == 0 || indexOfClientEventName == 1)
             {
                 return ((WebScheduleInfo)this.Owner).ActiveDayEventsRegistered();				
 			}
