@@ -617,6 +617,10 @@ namespace Infragistics.WebUI.Data
 				this.ShouldSerializeReminderIntervalMember() ||
 				this.ShouldSerializeShowTimeAsMember() ||
 				this.ShouldSerializeRecurrenceKeyMember() ||
+				this.ShouldSerializeStatusMember() ||
+				this.ShouldSerializeVarianceKeyMember() ||
+				this.ShouldSerializeResourceKeyMember() ||
+				this.ShouldSerializeRecurrencePatternMember() ||
 				this.ShouldSerializeOriginalStartDateTimeUtcMember() ||
 				this.ShouldSerializeStartDateTimeUtcMember();
 		}
