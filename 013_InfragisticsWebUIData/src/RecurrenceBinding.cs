@@ -20,6 +20,7 @@ namespace Infragistics.WebUI.Data
 		private const string MonthOfYearId = "MonthOfYear";
 		
 		private const string RecurrenceDayOfMonthId = "DayOfMonth";
+		private const string RecurrenceDayOfMonthKey = "RecurrenceDayOfMonth";
 		private const string EndDateUtcId = "EndDateUtc";
 		private const string EditTypeId = "EditType";
 		private const string LastReminderDateTimeUtcId = "LastReminderDateTimeUtc";
@@ -329,12 +330,12 @@ namespace Infragistics.WebUI.Data
 		{
 			get
 			{
-				return GetValue (RecurrenceDayOfMonthId, RecurrenceDayOfMonthId);
+				return GetValue (RecurrenceDayOfMonthKey, RecurrenceDayOfMonthId);
 			} 
 
 			set
 			{
-				SetValue (RecurrenceDayOfMonthId, value);
+				SetValue (RecurrenceDayOfMonthKey, value);
 			} 
 		} 
 
