@@ -380,7 +380,7 @@ namespace Infragistics.WebUI.Data
 			{
                 // Data bind
 				DataSourceView viewObject = GetDataSourceView( this.VarianceDataSourceID, this.VarianceBinding.DataMember );
-                if (viewObject.CanDelete)
+                if (viewObject.CanDelete && this._currentActivity != null)
                 {
                     IDictionary keys = new System.Collections.Hashtable();
                     keys.Add(this.VarianceBinding.VarianceKeyMember, this._currentActivity.VarianceKey.ToString());
@@ -390,7 +390,7 @@ namespace Infragistics.WebUI.Data
             // Check datasource object
             else if (this.VarianceDataSource != null && this._currentActivity != null)
             {
-                DeleteAppointmentDataRows(this._currentActivity.VarianceKey.ToString(), this.VarianceDataSource, VarianceBinding.DataKeyMember, this.VarianceBinding.DataMember);
+                DeleteAppointmentDataRows(this._currentActivity.VarianceKey.ToString(), this.VarianceDataSource, VarianceBinding.VarianceKeyMember, this.VarianceBinding.DataMember);
             }
             
 		}
@@ -447,7 +447,7 @@ namespace Infragistics.WebUI.Data
 		protected override void FetchVariances(FetchVariancesContext context)
 		{
 			// fetch variances
-			Fetch( this.VarianceDataSourceID, this.VarianceDataSource, this.AppointmentBinding.DataMember );
+			Fetch( this.VarianceDataSourceID, this.VarianceDataSource, this.VarianceBinding.DataMember );
 		}
 
 		protected override void FetchResource(FetchResourcesContext context)
@@ -1073,6 +1073,9 @@ namespace Infragistics.WebUI.Data
 				}
 			}
 
+			if ( variance == null )
+				return null;
+
 			if ( allDayEventPD != null )
 			{
 				object allDayEvent = allDayEventPD.GetValue( record );
@@ -1190,7 +1193,7 @@ namespace Infragistics.WebUI.Data
 			}
 			if ( originalStart == null || originalStart == System.DBNull.Value )
 				variance = null;
-			if ( variance != null &&  variance.ResourceKey != WebScheduleInfo.ActiveResource.DataKey &&
+			if ( variance != null &&  !WebScheduleInfo.ActiveResource.DataKey.Equals( variance.ResourceKey ) &&
 							!this.WebScheduleInfo.EnableMultiResourceView )
 				variance = null;
 
@@ -1388,14 +1391,14 @@ namespace Infragistics.WebUI.Data
 				throw new NotSupportedException();
 			}
 
-			if (list.Count < 1)
+			if (list.Count < 1 && sourceType != DataSourceType.DataSet && ! (list is DataView ))
 				throw new Exception(SR.GetString("LE_WebScheduleGenericDataProvider_DataSourceEmpty"));
 
-			Type type = list[0].GetType();
+			Type type = list.Count > 0 ? list[0].GetType() : null;
 
 			// dataset support is a special case since creating a new activity instance 
 			// doesn't really add it to the table
-			ConstructorInfo ctorInfo = type.GetConstructor(Type.EmptyTypes);
+			ConstructorInfo ctorInfo = type == null ? null : type.GetConstructor(Type.EmptyTypes);
 			if ( ctorInfo == null && sourceType != DataSourceType.DataSet && ! (list is DataView ) )
 				throw new Exception( SR.GetString("LE_WebScheduleGenericDataProvider_NoItemConstructor", type.Name ) );
 
@@ -1421,39 +1424,40 @@ namespace Infragistics.WebUI.Data
 
 		private void PopulateActivity( object dataRow, Appointment activity )
 		{
+			AppointmentBinding binding = ( activity is AppointmentVariance ) ? (AppointmentBinding)this.VarianceBinding : this.AppointmentBinding;
 			// use reflection to set values
 			PropertyDescriptorCollection pdc = TypeDescriptor.GetProperties( dataRow );
 			foreach ( PropertyDescriptor pd in pdc )
 			{
-				if ( pd.Name == this.AppointmentBinding.DataKeyMember )
+				if ( pd.Name == binding.DataKeyMember && activity.DataKey != null && activity.DataKey.ToString() != string.Empty )
 					pd.SetValue( dataRow, int.Parse( activity.DataKey.ToString() ) );
-				if ( pd.Name == this.AppointmentBinding.VarianceKeyMember )
+				if ( pd.Name == binding.VarianceKeyMember )
 				{
 					Guid varKey = activity.VarianceKey;
 					if ( varKey.Equals( Guid.Empty ) )
 						activity.VarianceKey = Guid.NewGuid();
 					pd.SetValue( dataRow, activity.VarianceKey.ToString() );
 				}
-				else if ( pd.Name == this.AppointmentBinding.SubjectMember )
+				else if ( pd.Name == binding.SubjectMember )
 					pd.SetValue( dataRow, activity.Subject );
-				else if ( pd.Name == this.AppointmentBinding.AllDayEventMember )
+				else if ( pd.Name == binding.AllDayEventMember )
 					pd.SetValue( dataRow, activity.AllDayEvent );
-				else if ( pd.Name == this.AppointmentBinding.DescriptionMember )
+				else if ( pd.Name == binding.DescriptionMember )
 					pd.SetValue( dataRow, activity.Description );
-				else if ( pd.Name == this.AppointmentBinding.DurationMember )
+				else if ( pd.Name == binding.DurationMember )
 					pd.SetValue( dataRow, (int)activity.Duration.TotalSeconds );
-				else if ( pd.Name == this.AppointmentBinding.EnableReminderMember )
+				else if ( pd.Name == binding.EnableReminderMember )
 					pd.SetValue( dataRow, activity.EnableReminder );
-				else if ( pd.Name == this.AppointmentBinding.ImportanceMember )
+				else if ( pd.Name == binding.ImportanceMember )
 					pd.SetValue( dataRow, (int)activity.Importance );
-				else if ( pd.Name == this.AppointmentBinding.LocationMember )
+				else if ( pd.Name == binding.LocationMember )
 					pd.SetValue( dataRow, activity.Location );
-				else if ( pd.Name == this.AppointmentBinding.OriginalStartDateTimeUtcMember )
+				else if ( pd.Name == binding.OriginalStartDateTimeUtcMember )
 				{
 					if ( activity.OriginalStartDateTimeUtc != null )
 						pd.SetValue( dataRow, activity.OriginalStartDateTimeUtc.Value );
 				}
-				else if ( pd.Name == this.AppointmentBinding.RecurrenceKeyMember )
+				else if ( pd.Name == binding.RecurrenceKeyMember )
 				{
 					if ( activity.RecurrenceKey == null )
 					{
@@ -1463,7 +1467,7 @@ namespace Infragistics.WebUI.Data
 						pd.SetValue( dataRow, int.Parse( activity.RecurrenceKey ) );
 					}
 				}
-				else if ( pd.Name == this.AppointmentBinding.RecurrencePatternMember )
+				else if ( pd.Name == binding.RecurrencePatternMember )
 				{
 					// update the recurrence pattern
 					if ( activity.Recurrence != null )
@@ -1473,15 +1477,15 @@ namespace Infragistics.WebUI.Data
 					}
 					pd.SetValue( dataRow, activity.RecurrencePattern );
 				}
-				else if ( pd.Name == this.AppointmentBinding.ReminderIntervalMember )
+				else if ( pd.Name == binding.ReminderIntervalMember )
 					pd.SetValue( dataRow, activity.ReminderInterval.TotalSeconds );
-				else if ( pd.Name == this.AppointmentBinding.ResourceKeyMember )
+				else if ( pd.Name == binding.ResourceKeyMember )
 					pd.SetValue( dataRow, activity.ResourceKey );
-				else if ( pd.Name == this.AppointmentBinding.ShowTimeAsMember )
+				else if ( pd.Name == binding.ShowTimeAsMember )
 					pd.SetValue( dataRow, (int)activity.ShowTimeAs );
-				else if ( pd.Name == this.AppointmentBinding.StartDateTimeUtcMember )
+				else if ( pd.Name == binding.StartDateTimeUtcMember )
 					pd.SetValue( dataRow, activity.StartDateTimeUtc.Value );
-				else if ( pd.Name == this.AppointmentBinding.StatusMember )
+				else if ( pd.Name == binding.StatusMember )
 					pd.SetValue( dataRow, (int)activity.Status );
 			}
 		}
