@@ -373,10 +373,13 @@ namespace GarroNex
         /// <param name="e"></param>
         private void TaxCodesBeforeRowsDeleted(object sender, Infragistics.Win.UltraWinGrid.BeforeRowsDeletedEventArgs e)
         {
-            // Only the first row in the delete batch is checked. The row's ID must hold a Guid,
-            // and that Guid is looked up against the global default tax codes; a default code is
-            // refused outright, with an error prompt.
-            if (AyaBizUtils.GlobalSettings.TaxCodeIsADefault((Guid)e.Rows[0].Cells["ID"].Value))
+            // Every row in the delete batch is checked. The row's ID must hold a Guid, and that
+            // Guid is looked up against the global default tax codes; a batch holding a default
+            // code is refused outright, with an error prompt.
+            bool isDefault = false;
+            foreach (Infragistics.Win.UltraWinGrid.UltraGridRow r in e.Rows)
+                if (AyaBizUtils.GlobalSettings.TaxCodeIsADefault((Guid)r.Cells["ID"].Value)) isDefault = true;
+            if (isDefault)
             {
                 Util.PromptWithIconOKOnlyFromLocaleKey("TaxCodeIsADefaultNoDelete", MessageBoxIcon.Error);
                 e.Cancel = true;
