@@ -165,6 +165,23 @@ namespace GarroNex.Tests.Desktop
         }
 
         [Fact]
+        public void TaxCodesDialogDeletesARowWhenItCloses()
+        {
+            TaxCodes codes = TaxCodes.GetItems();
+            TaxCode t = codes.Add();
+            t.Name = Name("tax");
+            codes.Save();
+            // A saved, non-default code deleted in the grid is gone once the dialog closes.
+            Modal<TaxCodesForm, bool>(fx, () => { using (TaxCodesForm d = new TaxCodesForm()) d.ShowDialog(); return true; }, f =>
+            {
+                foreach (UltraGridRow r in DesktopFixture.Field<UltraGrid>(f, "ultraGrid1").Rows)
+                    if (t.Name.Equals(r.Cells["Name"].Value)) { r.Delete(false); break; }
+                f.Close();
+            });
+            foreach (TaxCode c in TaxCodes.GetItems()) Assert.NotEqual(t.Name, c.Name);
+        }
+
+        [Fact]
         public void AboutShows()
         {
             Modal<About, bool>(fx, () => { new About().ShowDialog(); return true; }, f => Assert.True(f.Visible));
