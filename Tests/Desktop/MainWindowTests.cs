@@ -60,6 +60,20 @@ namespace GarroNex.Tests.Desktop
         }
 
         [Fact]
+        public void ListFilteredOnAYesNoColumnIsFetchedAgain()
+        {
+            fx.Ui(() =>
+            {
+                ListRow("glService", "ExplorerBarItem_2", "");
+                UltraGridColumn yesNo = Grid.DisplayLayout.Bands[0].Columns.Cast<UltraGridColumn>().First(c => c.DataType == typeof(bool) && !c.Hidden);
+                // A filter "equals true" on a yes/no column, then the list is fetched with it.
+                Grid.DisplayLayout.Bands[0].ColumnFilters[yesNo].FilterConditions.Add(FilterComparisionOperator.Equals, true);
+                main.frmMainGrid.BindData(true);
+                Assert.Contains("fcond", main.frmMainGrid.CurrentGridFilterCriteria);
+            });
+        }
+
+        [Fact]
         public void MemoListOpensTheMemoInTheReader()
         {
             Memo m = Memo.NewItem();
