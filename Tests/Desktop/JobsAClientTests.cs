@@ -218,6 +218,30 @@ namespace GarroNex.Tests.Desktop
         }
 
         [Fact]
+        public void ServiceBankAddRecordStaysOpenWhenItsBrokenEntryIsKept()
+        {
+            Client c = Client.NewItem();
+            c.Name = Name("bank client");
+            c = (Client)c.Save();
+            // Save with a note past its length; the broken-rules prompt is answered No (keep editing).
+            bool ok = Modal<ServiceBankAddRecord, bool>(fx, () =>
+            {
+                ServiceBankAddRecord a = new ServiceBankAddRecord();
+                ServiceBank t = ServiceBank.NewItem();
+                t.AppliesToRootObjectType = RootObjectTypes.Client;
+                t.AppliesToRootObjectID = c.ID;
+                a.ServiceBankToEdit = t;
+                return a.ShowDialog() == System.Windows.Forms.DialogResult.OK;
+            }, a =>
+            {
+                Enter(C(a, "gzNote"), "Text", new string('x', 256));
+                ((System.Windows.Forms.Button)C(a, "btnSave")).PerformClick();
+            });
+            Assert.False(ok);
+            Assert.Equal(0, ServiceBankList.GetList(RootObjectTypes.Client, c.ID, "").Count);
+        }
+
+        [Fact]
         public void ClientServiceRequestEditorShowsAndSaves()
         {
             Client c = Client.NewItem();
