@@ -663,6 +663,7 @@ namespace GarroNex.PlugIn.QBI
 
             QBSessionManager sessionManager = new QBSessionManagerClass();
             bool sessionBegun = false;
+            bool connected = false;
             try
             {
                 IMsgSetRequest request = getLatestMsgSetRequest(sessionManager);
@@ -674,8 +675,9 @@ namespace GarroNex.PlugIn.QBI
                 // Contains checks in ValidateSettings.
                 ItemQ.ORListQuery.ListFilter.ActiveStatus.SetValue(ENActiveStatus.asActiveOnly);
                 sessionManager.OpenConnection2("", StringTable.GetString(10000), ENConnectionType.ctLocalQBDLaunchUI);
+                connected = true;
                 // sessionBegun is set only after BeginSession succeeds, so the catch block ends a
-                // session only when one exists.
+                // session only when one exists; connected likewise closes only an open connection.
                 sessionManager.BeginSession("", ENOpenMode.omDontCare);
                 sessionBegun = true;
                 IMsgSetResponse response = sessionManager.DoRequests(request);
@@ -782,6 +784,7 @@ namespace GarroNex.PlugIn.QBI
                 sessionManager.EndSession();
                 sessionBegun = false;
                 sessionManager.CloseConnection();
+                connected = false;
             }
             catch (System.Exception e)
             {
@@ -789,6 +792,9 @@ namespace GarroNex.PlugIn.QBI
                 if (sessionBegun)
                 {
                     sessionManager.EndSession();
+                }
+                if (connected)
+                {
                     sessionManager.CloseConnection();
                 }
                 // The error is logged and then rethrown with its original stack. Rows added before

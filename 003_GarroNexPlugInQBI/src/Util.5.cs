@@ -53,6 +53,7 @@ namespace GarroNex.PlugIn.QBI
 			QBSessionManager QBSessionManager = new QBSessionManagerClass();
  
 			bool bOpenedSession = false;
+			bool bConnected = false;
  
 			try
 			{
@@ -169,9 +170,11 @@ namespace GarroNex.PlugIn.QBI
  
 				AddCustomer.TermsRef.ListID.SetValue(QDat.TermsDefault);
  
-				// bOpenedSession becomes true only after BeginSession succeeds, so the catch block
-				// ends and closes the session only when one is actually open.
+				// bOpenedSession becomes true only after BeginSession succeeds and bConnected after
+				// OpenConnection2, so the catch block ends only an open session and closes only an
+				// open connection.
 				QBSessionManager.OpenConnection2("", StringTable.GetString(10000), ENConnectionType.ctLocalQBDLaunchUI);
+				bConnected = true;
 				QBSessionManager.BeginSession("", ENOpenMode.omDontCare);
 				bOpenedSession = true;
  
@@ -193,6 +196,7 @@ namespace GarroNex.PlugIn.QBI
 				QBSessionManager.EndSession();
 				bOpenedSession = false;
 				QBSessionManager.CloseConnection();
+				bConnected = false;
  
 				dr[StringTable.GetString(8335)] = ListID;
 				customerTable.Rows.Add(dr);
@@ -212,6 +216,9 @@ namespace GarroNex.PlugIn.QBI
 				if (bOpenedSession == true)
 				{
 					QBSessionManager.EndSession();
+				}
+				if (bConnected)
+				{
 					QBSessionManager.CloseConnection();
 				}
  
@@ -280,6 +287,7 @@ namespace GarroNex.PlugIn.QBI
 			QBSessionManager QBSessionManager = new QBSessionManagerClass();
  
 			bool bOpenedSession = false;
+			bool bConnected = false;
  
 			try
 			{
@@ -344,6 +352,7 @@ namespace GarroNex.PlugIn.QBI
 				AddVendor.AccountNumber.SetValue(Truncate(99, ayaVendor.AccountNumber));
  
 				QBSessionManager.OpenConnection2("", StringTable.GetString(10000), ENConnectionType.ctLocalQBDLaunchUI);
+				bConnected = true;
 				QBSessionManager.BeginSession("", ENOpenMode.omDontCare);
 				bOpenedSession = true;
  
@@ -361,6 +370,7 @@ namespace GarroNex.PlugIn.QBI
 				QBSessionManager.EndSession();
 				bOpenedSession = false;
 				QBSessionManager.CloseConnection();
+				bConnected = false;
  
 				dr[StringTable.GetString(8335)] = ListID;
 				vendorTable.Rows.Add(dr);
@@ -380,6 +390,9 @@ namespace GarroNex.PlugIn.QBI
 				if (bOpenedSession == true)
 				{
 					QBSessionManager.EndSession();
+				}
+				if (bConnected)
+				{
 					QBSessionManager.CloseConnection();
 				}
  
@@ -441,6 +454,7 @@ namespace GarroNex.PlugIn.QBI
 			QBSessionManager QBSessionManager = new QBSessionManagerClass();
  
 			bool bOpenedSession = false;
+			bool bConnected = false;
  
 			try
 			{
@@ -475,6 +489,7 @@ namespace GarroNex.PlugIn.QBI
 				DataAdd.PurchaseCost.SetValue((double)ayaPart.Cost);
  
 				QBSessionManager.OpenConnection2("", StringTable.GetString(10000), ENConnectionType.ctLocalQBDLaunchUI);
+				bConnected = true;
 				QBSessionManager.BeginSession("", ENOpenMode.omDontCare);
 				bOpenedSession = true;
  
@@ -489,6 +504,7 @@ namespace GarroNex.PlugIn.QBI
 				QBSessionManager.EndSession();
 				bOpenedSession = false;
 				QBSessionManager.CloseConnection();
+				bConnected = false;
  
 				// Update integration map
 				inm.LastSync = DateTime.Now;
@@ -499,6 +515,9 @@ namespace GarroNex.PlugIn.QBI
 				if (bOpenedSession == true)
 				{
 					QBSessionManager.EndSession();
+				}
+				if (bConnected)
+				{
 					QBSessionManager.CloseConnection();
 				}
  
@@ -586,6 +605,7 @@ namespace GarroNex.PlugIn.QBI
 			QBSessionManager QBSessionManager = new QBSessionManagerClass();
  
 			bool bOpenedSession = false;
+			bool bConnected = false;
  
 			try
 			{
@@ -629,6 +649,7 @@ namespace GarroNex.PlugIn.QBI
 				}
  
 				QBSessionManager.OpenConnection2("", StringTable.GetString(10000), ENConnectionType.ctLocalQBDLaunchUI);
+				bConnected = true;
 				QBSessionManager.BeginSession("", ENOpenMode.omDontCare);
 				bOpenedSession = true;
  
@@ -646,6 +667,7 @@ namespace GarroNex.PlugIn.QBI
 				QBSessionManager.EndSession();
 				bOpenedSession = false;
 				QBSessionManager.CloseConnection();
+				bConnected = false;
  
 				dr[StringTable.GetString(8335)] = ListID;
 				itemTable.Rows.Add(dr);
@@ -665,6 +687,9 @@ namespace GarroNex.PlugIn.QBI
 				if (bOpenedSession == true)
 				{
 					QBSessionManager.EndSession();
+				}
+				if (bConnected)
+				{
 					QBSessionManager.CloseConnection();
 				}
  
