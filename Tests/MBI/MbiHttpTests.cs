@@ -279,6 +279,29 @@ namespace GarroNex.Tests.MBI
             Assert.Equal(statusID, Workorder.GetItem(wo.ID).WorkorderItems[0].WorkorderStatusID);
         }
 
+        // Opened straight (no schedule page to return to), the save shows the page again: each
+        // status listed once, the saved one selected.
+        [Fact]
+        public void Status_SavedWithNoPageToReturnTo()
+        {
+            db.Use();
+            WorkorderStatuses all = WorkorderStatuses.GetItems();
+            WorkorderStatus st = all.Add();
+            st.Active = true;
+            st.Name = "Http again " + Guid.NewGuid().ToString("N").Substring(0, 6);
+            all.Save();
+            Guid statusID = WorkorderStatusPickList.GetList().Cast<WorkorderStatusPickList.WorkorderStatusPickListInfo>().First(i => i.Name == st.Name).ID;
+            Workorder wo = MbiKit.NewScheduledWorkorder(DateTime.Today.AddHours(4), "Http status again client");
+            SignInTech();
+            string link = "status.aspx?id=" + wo.WorkorderItems[0].ID;
+            Reply r = Send(link, Postback(Send(link).Body, "stat", statusID.ToString()));
+            Assert.Equal(HttpStatusCode.OK, r.Status);
+            Assert.Single(Regex.Matches(r.Body, "value=\"" + statusID + "\"").Cast<Match>());
+            Assert.Contains("selected=\"selected\" value=\"" + statusID + "\"", r.Body);
+            db.Use();
+            Assert.Equal(statusID, Workorder.GetItem(wo.ID).WorkorderItems[0].WorkorderStatusID);
+        }
+
         [Fact]
         public void Signature_CaptureAndSave()
         {
