@@ -509,6 +509,30 @@ namespace GarroNex.Tests.PTI
             Assert.True(string.IsNullOrEmpty(f.WorkorderService.InvoiceNumber));
         }
 
+        // A loan with no charge is not billed, so no loan charge-as item is needed: the invoice is
+        // written as for the part alone.
+        [Fact]
+        public void InvoiceWithAFreeLoan()
+        {
+            ClearPT();
+            Row(PTClients, "LC-" + u, "Loan client " + u);
+            Row(PTItems, "LP-" + u, "Loan item " + u, 1, DateTime.Now, 20m, 10m, "Loan part " + u);
+            ArrayList errs = new ArrayList();
+            U("ImportPTCustomer", "LC-" + u, errs);
+            U("ImportPTPart", "LP-" + u, errs);
+            Assert.Empty(errs);
+            Workorder w = NewWorkorder(PTI.Maps["LC-" + u, RootObjectTypes.Client].RootObjectID, PTI.Maps["LP-" + u, RootObjectTypes.Part].RootObjectID, 20m);
+            LoanItem li = LoanItem.NewItem(); li.Name = "PTI loan " + u; li.Serial = "PTL-" + u; li = (LoanItem)li.Save();
+            WorkorderItemLoan ln = w.WorkorderItems[0].Loans.Add(w.WorkorderItems[0]);
+            ln.LoanItemID = li.ID; ln.OutDate = DateTime.Now;
+            w = (Workorder)w.Save();
+            U("PopulateAyaListCache");
+            Assert.True((bool)U("ScanLinksOK", w.ID, new ArrayList(), new ArrayList()));
+
+            U("Invoice", new ArrayList { w.ID }, errs);
+            Assert.Contains(">LP-" + u + "</sItemNum>", Unreadable((string)Assert.Single(errs)));
+        }
+
         [Fact]
         public void ShowLogAndFixProblems()
         {
