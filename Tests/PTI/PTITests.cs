@@ -533,6 +533,20 @@ namespace GarroNex.Tests.PTI
             Assert.Contains(">LP-" + u + "</sItemNum>", Unreadable((string)Assert.Single(errs)));
         }
 
+        // A company with no items yet: the settings' charge-as dialog opens empty and is cancelled.
+        [Fact]
+        public void ChargeAsDialogOpensWithNoPeachtreeItems()
+        {
+            Type t = util.Assembly.GetType("GarroNex.PlugIn.PTI.SetPTChargeAs", true);
+            Form f = (Form)Activator.CreateInstance(t);
+            Set(f, "PTItems", PTItems.Clone());
+            Set(f, "SelectedPTItem", "");
+            DialogResult dr = DialogResult.None;
+            try { Dialogs(() => dr = f.ShowDialog(), d => d == f && Close(d)); }
+            finally { f.Dispose(); }
+            Assert.Equal(DialogResult.Cancel, dr);
+        }
+
         [Fact]
         public void ShowLogAndFixProblems()
         {
