@@ -38,6 +38,28 @@ namespace GarroNex.Tests.BLL
         }
 
         [Fact]
+        public void HeadOfficeContractExpiryKeepsItsTimeInAnotherTimeZone()
+        {
+            var p = (CSLA.Security.BusinessPrincipal)System.Threading.Thread.CurrentPrincipal;
+            p.TimeZoneOffset = -5;
+            p.OverrideTimeZone = true;
+            try
+            {
+                HeadOffice h = HeadOffice.NewItem();
+                h.Name = "HO " + Guid.NewGuid();
+                h.ContractExpires = new DateTime(2030, 6, 1, 12, 0, 0);
+                h = (HeadOffice)h.Save();
+                Assert.Equal(new DateTime(2030, 6, 1, 12, 0, 0), (DateTime)HeadOffice.GetItem(h.ID).ContractExpires);
+                HeadOffice.DeleteItem(h.ID);
+            }
+            finally
+            {
+                p.TimeZoneOffset = 0;
+                p.OverrideTimeZone = false;
+            }
+        }
+
+        [Fact]
         public void ClientWithoutNameIsRefused()
         {
             Client c = Client.NewItem();

@@ -117,6 +117,49 @@ namespace GarroNex.Tests.BLL
         }
 
         [Fact]
+        public void ClientNotificationKeepsItsRecipientWhenTheSummaryHoldsABar()
+        {
+            Global g = AyaBizUtils.GlobalSettings;
+            g.UseNotification = true;
+            AyaBizUtils.GlobalSettings = (Global)g.Save();
+            try
+            {
+                Region r = Region.NewItem();
+                r.Name = "Region " + Guid.NewGuid();
+                r.ClientNotification = true;
+                r.NotifyNewWO = true;
+                r.NotifyNewWOMSG = "New work order: [Workorder.Label.Summary]";
+                r = (Region)r.Save();
+                Client c = Client.NewItem();
+                c.Name = "Notified " + Guid.NewGuid();
+                c.RegionID = r.ID;
+                c.Email = "client@example.test";
+                c.SendNotifications = true;
+                c = (Client)c.Save();
+                Workorder w = Workorder.NewItem(WorkorderTypes.Service);
+                w.ClientID = c.ID;
+                w.Summary = "Pump | valve";
+                w.Save();
+
+                Thread.Sleep(50);
+                foreach (ClientNotificationList.ClientNotificationListInfo i in ClientNotificationList.GetList())
+                    if (i.ClientID == c.ID)
+                    {
+                        Assert.Equal("client@example.test", ClientNotifyEvent.GetItem(i.ID).GetContentAsString.Split('|')[3]);
+                        ClientNotifyEvent.DeleteItem(i.ID);
+                        return;
+                    }
+                Assert.True(false, "no client notification was made");
+            }
+            finally
+            {
+                g = AyaBizUtils.GlobalSettings;
+                g.UseNotification = false;
+                AyaBizUtils.GlobalSettings = (Global)g.Save();
+            }
+        }
+
+        [Fact]
         public void ClosedWorkorderIsMailedToItsClientWithTheRegionsReport()
         {
             using (var smtp = new SmtpListener())
