@@ -350,7 +350,7 @@ namespace GARRATO.GarroNex.BLL
         {
             //Check to make sure data hasn't been externally modified first
             //if mModified date is null it probably is because it's new... I hope...
-            if (!base.IsNew) { CheckSafeToUpdate(mModified.Date, mLocale, mKey, null); }
+            if (!base.IsNew) { CheckSafeToUpdate(mModified.Date, mOriginalLocale, mOriginalKey, null); }
             if (base.IsDeleted)
             {
                 //This item is new and the user elected to delete it so fake it
@@ -359,8 +359,8 @@ namespace GARRATO.GarroNex.BLL
                 {
                     //Only delete it if it is NOT NEW 
                     DBCommandWrapper cmd = DBUtil.GetCommandFromSQL("DELETE FROM aLocalizedText WHERE aLocale=@Locale AND aKey=@Key");
-                    cmd.AddInParameter("@Locale", System.Data.DbType.String, mLocale);
-                    cmd.AddInParameter("@Key", System.Data.DbType.String, mKey);
+                    cmd.AddInParameter("@Locale", System.Data.DbType.String, mOriginalLocale);
+                    cmd.AddInParameter("@Key", System.Data.DbType.String, mOriginalKey);
                     using (System.Data.IDbConnection conn = DBUtil.DB.GetConnection())
                     {
                         conn.Open();
@@ -453,7 +453,7 @@ namespace GARRATO.GarroNex.BLL
             if (!this.IsDirty) { return; }
             //Check to make sure data hasn't been externally modified first
             //if mModified date is null it probably is because it's new... I hope...
-            if (!base.IsNew) { CheckSafeToUpdate(mModified.Date, mLocale, mKey, tr); }
+            if (!base.IsNew) { CheckSafeToUpdate(mModified.Date, mOriginalLocale, mOriginalKey, tr); }
 
             if (base.IsDeleted)
             {
@@ -463,8 +463,8 @@ namespace GARRATO.GarroNex.BLL
                 {
                     //Only delete it if it is NOT NEW 
                     DBCommandWrapper cmd = DBUtil.GetCommandFromSQL("DELETE FROM aLocalizedText WHERE aLocale=@Locale AND aKey=@Key");
-                    cmd.AddInParameter("@Locale", System.Data.DbType.String, mLocale);
-                    cmd.AddInParameter("@Key", System.Data.DbType.String, mKey);
+                    cmd.AddInParameter("@Locale", System.Data.DbType.String, mOriginalLocale);
+                    cmd.AddInParameter("@Key", System.Data.DbType.String, mOriginalKey);
                     DBUtil.DB.ExecuteNonQuery(cmd, tr);
                 }
 
