@@ -204,7 +204,7 @@ namespace GARRATO.GarroNex.BLL
 					string serialWHERE = string.Empty;
 					if (!String.IsNullOrEmpty(crit.SearchTerm))
 					{
-						string safeTerm = crit.SearchTerm.Replace("'", "''");
+						string safeTerm = crit.SearchTerm.Replace("'", "''").ToLowerInvariant();
 						serialWHERE = " WHERE (LOWER(ALOANITEM.ANAME) LIKE '%" + safeTerm + "%') OR (LOWER(ALOANITEM.ASERIAL) LIKE '%" + safeTerm + "%')";
 					}
                     dr = DBUtil.GetReaderFromSQLString("SELECT * FROM aLoanItem " + serialWHERE);

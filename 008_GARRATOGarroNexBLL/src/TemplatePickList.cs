@@ -151,7 +151,7 @@ namespace GARRATO.GarroNex.BLL
                 string searchclause = "";
                 if (!String.IsNullOrEmpty(crit.SearchTerm))
                 {
-                    searchclause = " AND (LOWER(AWORKORDER.ATEMPLATEDESCRIPTION) LIKE '%" + crit.SearchTerm.Replace("'", "''") + "%')";
+                    searchclause = " AND (LOWER(AWORKORDER.ATEMPLATEDESCRIPTION) LIKE '%" + crit.SearchTerm.Replace("'", "''").ToLowerInvariant() + "%')";
                 }
 
                 dr = DBUtil.GetReaderFromSQLString(

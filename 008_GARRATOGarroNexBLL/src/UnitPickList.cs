@@ -228,7 +228,7 @@ namespace GARRATO.GarroNex.BLL
                 {
                     if (!string.IsNullOrEmpty(crit.SearchTerm))
                     {
-                        string strSearch = crit.SearchTerm.Replace("'", "''");
+                        string strSearch = crit.SearchTerm.Replace("'", "''").ToLowerInvariant();
                         strFilter = " WHERE (LOWER(aUnit.aSerial) LIKE '%" + strSearch + "%')";
                         dr = DBUtil.GetReaderFromSQLString("SELECT aUnit.aSerial, aUnit.aClientID, aUnitModel.aName AS aModelName,aModelNumber, aVendor.aName AS aVendorName, aUnit.AACTIVE, aUnit.aUsesBanking, aUnit.aMetered, aUnit.aID, AUNIT.ADESCRIPTION FROM  AUNIT  LEFT OUTER JOIN AUNITMODEL ON (AUNIT.AUNITMODELID=AUNITMODEL.AID)  LEFT OUTER JOIN AVENDOR ON (AUNITMODEL.AVENDORID=AVENDOR.AID) " + strFilter + "ORDER BY aUnit.aSerial");
                     }
@@ -250,7 +250,7 @@ namespace GARRATO.GarroNex.BLL
                             //Filter results
                             if (!string.IsNullOrEmpty(crit.SearchTerm))
                             {
-                                string strSearch = crit.SearchTerm.Replace("'", "''");
+                                string strSearch = crit.SearchTerm.Replace("'", "''").ToLowerInvariant();
                                 strFilter = " AND ((LOWER(aUnit.aSerial) LIKE '%" + strSearch + "%') OR (LOWER(aUnitModel.aName) LIKE '%" + strSearch + "%') OR (LOWER(aUnitModel.aModelNumber) LIKE '%" + strSearch + "%') OR (LOWER(aVendor.aName) LIKE '%" + strSearch + "%'))";
                                 dr = DBUtil.GetReaderFromSQLString("SELECT aUnit.aSerial, aUnit.aClientID, aUnitModel.aName AS aModelName,aModelNumber, aVendor.aName AS aVendorName, aUnit.AACTIVE, aUnit.aUsesBanking, aUnit.aMetered, aUnit.aID, AUNIT.ADESCRIPTION  FROM  AUNIT  LEFT OUTER JOIN AUNITMODEL ON (AUNIT.AUNITMODELID=AUNITMODEL.AID)  LEFT OUTER JOIN AVENDOR ON (AUNITMODEL.AVENDORID=AVENDOR.AID) WHERE (aUnit.aClientID = @ID)" + strFilter + "ORDER BY aUnit.aSerial", crit.ClientID);
                             }
