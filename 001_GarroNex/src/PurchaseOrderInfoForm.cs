@@ -1912,9 +1912,11 @@ namespace GarroNex
                     if (false == ti.TaxAExempt)
                     {
                         // Tax A is a rate applied to the line cost. For example, a rate of 0.05 on
-                        // 30.00 gives tA 1.50. When the code is exempt from tax A, both taxes stay
-                        // 0, so tax B is never computed on its own.
+                        // 30.00 gives tA 1.50. When the code is exempt from tax A, tA stays 0.
                         tA = ti.TaxA * Cost;
+                    }
+                    if (false == ti.TaxBExempt)
+                    {
                         if (true == ti.TaxOnTax)
                         {
                             // With tax on tax, tax B is charged on cost plus tax A. For example,
