@@ -67,5 +67,30 @@ namespace GarroNex.Tests.BLL
             Assert.Contains("Error.Object.RequiredFieldEmpty,Client.Label.Name", c.BrokenRulesText);
             Assert.ThrowsAny<Exception>(() => c.Save());
         }
+
+        [Fact]
+        public void ServiceBankBalanceKeepsAnEntryBuiltEarlierButSavedLater()
+        {
+            Client c = WorkorderTests.NewClient();
+            ServiceBank a = Bank(c.ID, 1m);
+            System.Threading.Thread.Sleep(20);
+            ServiceBank b = Bank(c.ID, 2m);
+            b.Save();
+            System.Threading.Thread.Sleep(20);
+            a.Save();
+            ServiceBank z = (ServiceBank)Bank(c.ID, 4m).Save();
+            Assert.Equal(7m, ServiceBank.GetItem(z.ID).HoursBalance);
+        }
+
+        static ServiceBank Bank(Guid clientID, decimal hours)
+        {
+            ServiceBank t = ServiceBank.NewItem();
+            t.AppliesToRootObjectType = RootObjectTypes.Client;
+            t.AppliesToRootObjectID = clientID;
+            t.SourceRootObjectType = RootObjectTypes.Nothing;
+            t.Description = "Banked";
+            t.Hours = hours;
+            return t;
+        }
     }
 }

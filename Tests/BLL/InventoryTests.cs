@@ -1,4 +1,5 @@
 using System;
+using System.Linq;
 using GARRATO.GarroNex.BLL;
 using Xunit;
 
@@ -86,6 +87,44 @@ namespace GarroNex.Tests.BLL
             Assert.Equal(5m, f.OrderItems[0].QuantityReceived);
             Assert.Equal(5m, Stock(p.ID).QuantityOnHand);
             Assert.Equal(0m, Stock(p.ID).QuantityOnOrder);
+        }
+
+        [Fact]
+        public void PartPickListSearchFindsAPartNumberTypedAsItIsStored()
+        {
+            Part p = Part.NewItem();
+            p.PartNumber = "QV-" + Guid.NewGuid().ToString("N").ToUpperInvariant();
+            p = (Part)p.Save();
+            Assert.Contains(PartPickList.GetAllParts(p.PartNumber).Cast<PartPickList.PartPickListInfo>(), i => i.ID == p.ID);
+        }
+
+        [Fact]
+        public void PurchaseOrderDetailedListChargesTaxBOfACodeExemptOnlyFromTaxA()
+        {
+            TaxCodes tcs = TaxCodes.GetItems();
+            TaxCode t = tcs.Add();
+            t.Name = "B only " + Guid.NewGuid();
+            t.TaxA = 0.05m;
+            t.TaxB = 0.1m;
+            t.TaxAExempt = true;
+            tcs.Save();
+            Part p = Part.NewItem();
+            p.PartNumber = "TX-" + Guid.NewGuid();
+            p = (Part)p.Save();
+            Vendor v = Vendor.NewItem();
+            v.Name = "Tax vendor " + Guid.NewGuid();
+            v = (Vendor)v.Save();
+            PurchaseOrder po = PurchaseOrder.NewItem();
+            po.VendorID = v.ID;
+            PurchaseOrderItem poi = po.OrderItems.Add(po);
+            poi.PartID = p.ID;
+            poi.QuantityOrdered = 2;
+            poi.PurchaseOrderCost = 10m;
+            poi.PurchaseTaxCodeID = t.ID;
+            po = (PurchaseOrder)po.Save();
+            PurchaseOrderListDetailed l = PurchaseOrderListDetailed.GetListForSingleItem(po.ID);
+            Assert.Equal(2m, l[0].LT_TaxCode_Label_TaxB);
+            Assert.Equal(22m, l[0].LT_PurchaseOrderItem_Label_LineTotal);
         }
 
         static PartByWarehouseInventoryValuesFetcher Stock(Guid partID)

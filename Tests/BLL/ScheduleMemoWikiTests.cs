@@ -41,6 +41,28 @@ namespace GarroNex.Tests.BLL
         }
 
         [Fact]
+        public void MemoFromADeletedUserStillShowsItsSender()
+        {
+            User u = User.NewItem();
+            u.FirstName = "Gone";
+            u.LastName = "Sender";
+            u.Initials = "GS";
+            u.Login = "g" + Guid.NewGuid().ToString("N").Substring(0, 8);
+            u.Password = "secret";
+            u.MemberOfGroup = new Guid("{FF0DE42A-0EA0-429B-9643-64355703E8D1}");
+            u = (User)u.Save();
+            Memo m = Memo.NewItem();
+            m.ToID = User.AdministratorID;
+            m.FromID = u.ID;
+            m.Subject = "Bye";
+            m = (Memo)m.Save();
+            User.DeleteItem(u.ID);
+            MemoFetcher f = MemoFetcher.GetItem(m.ID, User.CurrentUserLanguage);
+            Assert.Equal("-", f.From);
+            Assert.Contains("Bye", f.ShortHeader);
+        }
+
+        [Fact]
         public void WikiPageOfAClientSaveFetchDelete()
         {
             Client c = WorkorderTests.NewClient();
