@@ -26,7 +26,7 @@ namespace GARRATO.GarroNex.BLL
                 foreach (UnitListInfo item in List)
                 {
                     if (item.mSerial.Value == ItemID)
-                        return item.ToString();
+                        return item.mSerial.Display;
 
                 }
                 return "Missing: " + ItemID.ToString();

@@ -65,7 +65,7 @@ public class UnitMeterReadingListRI: CSLA.ReadOnlyCollectionBase
         {
             foreach(UnitMeterReadingListInfo child in List)
                 if(child.mID == ItemID)
-                    return child.ToString();
+                    return child.mDescription;
             return "Missing: " + ItemID.ToString();
         }
     }

@@ -39,8 +39,8 @@ namespace GARRATO.GarroNex.BLL
 			{
 				foreach (WorkorderQuoteScheduledUserListInfo child in List)
 				{
-					if (child.mWorkorder.Value == ItemID)
-						return child.ToString();
+					if (child.mWorkorderItemScheduledUserID == ItemID)
+						return child.mWorkorderItemSummary;
 				}
 				return "Missing: " + ItemID.ToString();
 			}
@@ -369,7 +369,7 @@ namespace GARRATO.GarroNex.BLL
 			/// <param name="obj">Struct to evaluate</param>
 			public bool Equals(WorkorderQuoteScheduledUserListInfo obj)
 			{
-				return mWorkorder.Value.Equals(obj.mWorkorder.Value);
+				return mWorkorderItemScheduledUserID.Equals(obj.mWorkorderItemScheduledUserID);
 			}
 		}//end struct WorkorderQuoteScheduledUserListInfo
 

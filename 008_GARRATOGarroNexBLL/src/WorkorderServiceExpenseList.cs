@@ -34,7 +34,7 @@ namespace GARRATO.GarroNex.BLL
 			{
 				foreach (WorkorderServiceExpenseListInfo o in InnerList)
 					if (o.mWorkorder.Value == ItemID)
-						return o.ToString();
+						return o.mWorkorder.Display;
 				return "Missing: " + ItemID.ToString();
 			}
 		}

@@ -356,7 +356,7 @@ namespace GARRATO.GarroNex.BLL
 
             public bool Equals(WorkorderServiceScheduledUserListInfo obj)
             {
-                return (this.mWorkorder.Value.Equals(obj.mWorkorder.Value));
+                return (this.mWorkorderItemScheduledUserID.Equals(obj.mWorkorderItemScheduledUserID));
             }
         
         }
