@@ -101,6 +101,19 @@ namespace GarroNex.Tests.BLL
         }
 
         [Fact]
+        public void ServiceNumberStartAtTheHighestNumberInUseIsRefused()
+        {
+            Client c = NewClient();
+            Workorder w = Workorder.NewItem(WorkorderTypes.Service);
+            w.ClientID = c.ID;
+            int n = ((Workorder)w.Save()).WorkorderService.ServiceNumber;
+            Assert.ThrowsAny<Exception>(() => WorkorderService.SetVisibleIDNumber(n)); // as global settings set it
+            Workorder next = Workorder.NewItem(WorkorderTypes.Service);
+            next.ClientID = c.ID;
+            Assert.Equal(n + 1, ((Workorder)next.Save()).WorkorderService.ServiceNumber);
+        }
+
+        [Fact]
         public void DuePreventiveMaintenanceGeneratesAServiceWorkorder()
         {
             Client c = NewClient();
