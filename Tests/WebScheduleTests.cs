@@ -216,6 +216,29 @@ namespace GarroNex.Tests
 			Assert.Equal( string.Join( "|", LongSubject, SinceYesterdaySubject, MorningSubject, AfternoonSubject ), Shown( dayHtml ) );
 		}
 
+		[Fact]
+		public void ScheduleShowsTheItemsThatFollowAnItemOfAResourceItDoesNotShow()
+		{
+			WebScheduleInfo info = new WebScheduleInfo();
+			info.ID = "info";
+			info.EnableReminders = false;
+			info.ActiveDayUtc = new SmartDate( Day.AddHours( 8 ) );
+			Appointment ofOtherResource = new Appointment( info );
+			ofOtherResource.DataKey = AfternoonSubject;
+			ofOtherResource.Subject = AfternoonSubject;
+			ofOtherResource.ResourceKey = "R9";
+			ofOtherResource.StartDateTimeUtc = new SmartDate( Day.AddHours( 15 ) );
+			ofOtherResource.Duration = TimeSpan.FromHours( 1 );
+			info.Activities.Add( ofOtherResource );
+			Add( info, MorningSubject, Day.AddHours( 9 ), TimeSpan.FromHours( 1 ) );
+
+			string monthHtml;
+			string dayHtml = RenderSchedulePage( info, out monthHtml );
+
+			Assert.Equal( MorningSubject, Shown( dayHtml ) );
+			Assert.Equal( MorningSubject, ActivityTextOfDay( monthHtml, "2024,2,14" ) );
+		}
+
 		/// <summary>The subjects shown in the day cell under the heading of the given date, in their order, or null for an empty day.</summary>
 		private static string ActivityTextOfDay( string html, string date )
 		{
