@@ -1243,7 +1243,7 @@ namespace Infragistics.WebUI.Data
 					if ( variance.Recurrence != null )
 					{
 						variance.RecurrencePattern = this.EncodeRecurrence( variance.Recurrence );
-						arguments.Add( this.AppointmentBinding.RecurrencePatternMember, variance.RecurrencePattern );
+						arguments.Add( this.VarianceBinding.RecurrencePatternMember, variance.RecurrencePattern );
 					}
 
 					arguments.Add( this.VarianceBinding.VarianceKeyMember, variance.VarianceKey.ToString() );
