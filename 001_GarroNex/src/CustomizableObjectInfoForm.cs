@@ -374,8 +374,8 @@ namespace GarroNex
 					{
 						mLT.ApplyEdit();
 						mOCF.ApplyEdit();
-						mOCF = (ObjectCustomFields)mOCF.Save();
-						mLT = (LocalizedTexts)mLT.Save();
+						if (mOCF.IsSavable) mOCF = (ObjectCustomFields)mOCF.Save();
+						if (mLT.IsSavable) mLT = (LocalizedTexts)mLT.Save();
 						uOCF.DataSource = mOCF;
 						uLT.DataSource = mLT;
 						return true;
@@ -391,12 +391,12 @@ namespace GarroNex
 						if (msgBoxResult == DialogResult.Cancel) return false;
 						if (msgBoxResult == DialogResult.Yes)
 						{
-							if (mOCF.IsSavable || mLT.IsSavable)
+							if ((mOCF.IsSavable || mLT.IsSavable) && (mOCF.IsValid || !mOCF.IsDirty) && (mLT.IsValid || !mLT.IsDirty))
 							{
 								mLT.ApplyEdit();
 								mOCF.ApplyEdit();
-								mOCF.Save();
-								mLT.Save();
+								if (mOCF.IsSavable) mOCF.Save();
+								if (mLT.IsSavable) mLT.Save();
 								return true;
 							}
 							else if (mOCF.IsDirty || mLT.IsDirty)
