@@ -380,8 +380,8 @@ namespace GarroNex
         private void btnAddrSelect_Click(object sender, System.EventArgs e)
         {
             MemoToSelector frm = new MemoToSelector();
-            // The selector gets this same table instance, not a copy. Its ticks therefore persist
-            // whatever the dialog result, which is why r is not checked before the refresh.
+            // The selector gets this same table instance, not a copy, and writes its ticks into it
+            // only on OK; the refresh runs either way.
             frm.SelectedRecipients = activeContacts;
             System.Windows.Forms.DialogResult r = frm.ShowDialog();
             SetupPickListItems();
