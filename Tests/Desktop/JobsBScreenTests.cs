@@ -229,6 +229,30 @@ namespace GarroNex.Tests.Desktop
         }
 
         [Fact]
+        public void DeliverySelectorClosedByItsWindowPicksNothing()
+        {
+            // The subscription editor's new delivery row opens the selector; a setting picked and
+            // then left by closing the window is no pick, so no delivery is added.
+            NotifyDeliverySettings settings = NotifyDeliverySettings.GetItems(User.AdministratorID);
+            NotifyDeliverySetting ds = settings.Add();
+            ds.Name = Name("mail");
+            ds.DeliveryMethod = NotifyDeliveryMethods.SMTP;
+            ds.Address = "admin@example.test";
+            settings.Save();
+            NotifySubscriptionDeliverySelector sel = new NotifySubscriptionDeliverySelector();
+            sel.Subscription = NotifySubscription.NewItem(User.AdministratorID);
+            int errors = fx.UiErrors.Count;
+            Modal<NotifySubscriptionDeliverySelector, bool>(fx, () => { sel.ShowDialog(); return true; }, f =>
+            {
+                Enter(C(f, "_comboSub"), "Value", ds.ID);
+                Assert.Equal(ds.ID, f.SelectedNotifySubscriptionDeliveryID);
+                f.Close();
+            });
+            Assert.Equal(Guid.Empty, sel.SelectedNotifySubscriptionDeliveryID);
+            NoErrorsSince(fx, errors);
+        }
+
+        [Fact]
         public void MemoComposerSendsAMemo()
         {
             // As the memo reader's reply tool opens it, with a new memo to the signed-in user.
