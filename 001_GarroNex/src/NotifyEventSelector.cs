@@ -441,6 +441,8 @@ namespace GarroNex
 		{
 			// The status is not cleared when a different event is picked, so
 			// SelectedWorkorderStatus can still hold a value for an event that does not use it.
+			if (ecWorkorderStatusFilter.SelectedItem == null)
+				return;
 			_selectedWorkorderStatus = (Guid)ecWorkorderStatusFilter.SelectedItem.DataValue;
 		}
 	}//eoc
