@@ -479,6 +479,39 @@ namespace GarroNex.Tests.Desktop
         }
 
         [Fact]
+        public void CustomFieldEditorAsksWhenALabelBreaksItsRules()
+        {
+            // A field type changed while a label has lost its locale: Save and Exit asks whether to
+            // revert (answered No) and keeps the form open, saving neither list.
+            string obj = "JBco" + Guid.NewGuid().ToString("N").Substring(0, 8);
+            LocalizedText t = LocalizedText.NewItem();
+            t.Key = obj + ".Label.Custom1";
+            t.Locale = "English";
+            t.DisplayText = "JB label";
+            t.Save();
+            ObjectCustomFields fields = ObjectCustomFields.GetItems(obj);
+            for (int i = 1; i <= 10; i++) fields.Add(obj, "CustomizableObjectsForm_cf_" + i.ToString("00"));
+            fields = (ObjectCustomFields)fields.Save();
+            int errors = fx.UiErrors.Count;
+            Modal<CustomizableObjectInfoForm, bool>(fx, () =>
+            {
+                CustomizableObjectInfoForm f = new CustomizableObjectInfoForm();
+                f.ObjectCustomFieldsToEdit = fields;
+                f.ObjectName = obj;
+                f.ShowDialog();
+                return true;
+            }, f =>
+            {
+                DesktopFixture.Field<UltraGrid>(f, "uOCF").Rows[0].Cells["FieldType"].Value = FormFieldDataTypes.TrueFalse;
+                DesktopFixture.Field<LocalizedTexts>(f, "mLT")[0].Locale = "";
+                Tool(f, "SaveAndExit");
+                Assert.True(f.Visible);
+            });
+            Assert.NotEqual(FormFieldDataTypes.TrueFalse, ObjectCustomFields.GetItems(obj)[obj, "CustomizableObjectsForm_cf_01"].FieldType);
+            NoErrorsSince(fx, errors);
+        }
+
+        [Fact]
         public void ReportPreviewShowsTheListsData()
         {
             Vendor v = Vendor.NewItem();
