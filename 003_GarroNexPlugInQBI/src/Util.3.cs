@@ -38,6 +38,7 @@ namespace GarroNex.PlugIn.QBI
 			DataRow addRow = classTable.Rows.Add(new object[]{TRANSACTION_CLASS_NO_CLASS_SELECTED, ""});
 			QBSessionManager sessionManager = new QBSessionManagerClass();
 			bool sessionBegun = false;
+			bool connected = false;
 			try
 			{
 				IMsgSetRequest requestMsgSet = getLatestMsgSetRequest(sessionManager);
@@ -51,6 +52,7 @@ namespace GarroNex.PlugIn.QBI
 				// building needs no session cleanup. ctLocalQBDLaunchUI starts the accounting
 				// program if it is not already running.
 				sessionManager.OpenConnection2("", "GarroNex QBIntegration", ENConnectionType.ctLocalQBDLaunchUI);
+				connected = true;
 				sessionManager.BeginSession("", ENOpenMode.omDontCare);
 				// From here on the catch block has to end the session. EndSession is called before
 				// CloseConnection in both paths.
@@ -87,6 +89,7 @@ namespace GarroNex.PlugIn.QBI
 				// call EndSession a second time.
 				sessionBegun = false;
 				sessionManager.CloseConnection();
+				connected = false;
 			}
 			catch (Exception ex)
 			{
@@ -95,6 +98,9 @@ namespace GarroNex.PlugIn.QBI
 				if (sessionBegun)
 				{
 					sessionManager.EndSession();
+				}
+				if (connected)
+				{
 					sessionManager.CloseConnection();
 				}
 
@@ -136,12 +142,14 @@ namespace GarroNex.PlugIn.QBI
 
 			QBSessionManager sessionManager = new QBSessionManagerClass();
 			bool sessionBegun = false;
+			bool connected = false;
 			try
 			{
 				IMsgSetRequest requestMsgSet = getLatestMsgSetRequest(sessionManager);
 				requestMsgSet.Attributes.OnError = ENRqOnError.roeContinue;
 				ITemplateQuery quickBooksTemplateRq = requestMsgSet.AppendTemplateQueryRq();
 				sessionManager.OpenConnection2("", "GarroNex QBIntegration", ENConnectionType.ctLocalQBDLaunchUI);
+				connected = true;
 				sessionManager.BeginSession("", ENOpenMode.omDontCare);
 				sessionBegun = true;
 
@@ -189,6 +197,7 @@ namespace GarroNex.PlugIn.QBI
 				sessionManager.EndSession();
 				sessionBegun = false;
 				sessionManager.CloseConnection();
+				connected = false;
 			}
 			catch (Exception ex)
 			{
@@ -196,6 +205,9 @@ namespace GarroNex.PlugIn.QBI
 				if (sessionBegun)
 				{
 					sessionManager.EndSession();
+				}
+				if (connected)
+				{
 					sessionManager.CloseConnection();
 				}
 				throw;
@@ -212,6 +224,7 @@ namespace GarroNex.PlugIn.QBI
 			string editSequence = "";
 			QBSessionManager sessionManager = new QBSessionManagerClass();
 			bool sessionBegun = false;
+			bool connected = false;
 			try
 			{
 				IMsgSetRequest requestMsgSet = getLatestMsgSetRequest(sessionManager);
@@ -224,6 +237,7 @@ namespace GarroNex.PlugIn.QBI
 				customerQueryRq.ORCustomerListQuery.ListIDList.Add(customerListId);
 
 				sessionManager.OpenConnection2("", "GarroNex QBIntegration", ENConnectionType.ctLocalQBDLaunchUI);
+				connected = true;
 				sessionManager.BeginSession("", ENOpenMode.omDontCare);
 				sessionBegun = true;
 
@@ -252,6 +266,7 @@ namespace GarroNex.PlugIn.QBI
 				sessionManager.EndSession();
 				sessionBegun = false;
 				sessionManager.CloseConnection();
+				connected = false;
 			}
 			catch (Exception ex)
 			{
@@ -259,6 +274,9 @@ namespace GarroNex.PlugIn.QBI
 				if (sessionBegun)
 				{
 					sessionManager.EndSession();
+				}
+				if (connected)
+				{
 					sessionManager.CloseConnection();
 				}
 				throw;
@@ -305,6 +323,7 @@ namespace GarroNex.PlugIn.QBI
 		
 			QBSessionManager sessionManager = new QBSessionManagerClass();
 			bool sessionBegun = false;
+			bool connected = false;
 			try
 			{
 				IMsgSetRequest requestMsgSet = getLatestMsgSetRequest(sessionManager);
@@ -319,6 +338,7 @@ namespace GarroNex.PlugIn.QBI
 				customerQueryRq.ORCustomerListQuery.CustomerListFilter.ORNameFilter.NameRangeFilter.ToName.SetValue("~");
 
 				sessionManager.OpenConnection2("", "GarroNex QBIntegration", ENConnectionType.ctLocalQBDLaunchUI);
+				connected = true;
 				sessionManager.BeginSession("", ENOpenMode.omDontCare);
 				sessionBegun = true;
 
@@ -349,6 +369,7 @@ namespace GarroNex.PlugIn.QBI
 				sessionManager.EndSession();
 				sessionBegun = false;
 				sessionManager.CloseConnection();
+				connected = false;
 			}
 			catch (Exception ex)
 			{
@@ -356,6 +377,9 @@ namespace GarroNex.PlugIn.QBI
 				if (sessionBegun)
 				{
 					sessionManager.EndSession();
+				}
+				if (connected)
+				{
 					sessionManager.CloseConnection();
 				}
 				throw;
@@ -446,6 +470,7 @@ namespace GarroNex.PlugIn.QBI
 
 			QBSessionManager sessionManager = new QBSessionManagerClass();
 			bool sessionBegun = false;
+			bool connected = false;
 			try
 			{
 				IMsgSetRequest requestMsgSet = getLatestMsgSetRequest(sessionManager);
@@ -454,6 +479,7 @@ namespace GarroNex.PlugIn.QBI
 				vendorQueryRq.ORVendorListQuery.VendorListFilter.ActiveStatus.SetValue(ENActiveStatus.asActiveOnly);
 
 				sessionManager.OpenConnection2("", "GarroNex QBIntegration", ENConnectionType.ctLocalQBDLaunchUI);
+				connected = true;
 				sessionManager.BeginSession("", ENOpenMode.omDontCare);
 				sessionBegun = true;
 
@@ -483,6 +509,7 @@ namespace GarroNex.PlugIn.QBI
 				sessionManager.EndSession();
 				sessionBegun = false;
 				sessionManager.CloseConnection();
+				connected = false;
 			}
 			catch (Exception ex)
 			{
@@ -491,6 +518,9 @@ namespace GarroNex.PlugIn.QBI
 				if (sessionBegun)
 				{
 					sessionManager.EndSession();
+				}
+				if (connected)
+				{
 					sessionManager.CloseConnection();
 				}
 				throw;
@@ -589,12 +619,14 @@ namespace GarroNex.PlugIn.QBI
 
 			QBSessionManager sessionManager = new QBSessionManagerClass();
 			bool sessionBegun = false;
+			bool connected = false;
 			try
 			{
 				IMsgSetRequest requestMsgSet = getLatestMsgSetRequest(sessionManager);
 				requestMsgSet.Attributes.OnError = ENRqOnError.roeContinue;
 				ITermsQuery quickBooksTermsRq = requestMsgSet.AppendTermsQueryRq();
 				sessionManager.OpenConnection2("", "GarroNex QBIntegration", ENConnectionType.ctLocalQBDLaunchUI);
+				connected = true;
 				sessionManager.BeginSession("", ENOpenMode.omDontCare);
 				sessionBegun = true;
 
@@ -628,6 +660,7 @@ namespace GarroNex.PlugIn.QBI
 				sessionManager.EndSession();
 				sessionBegun = false;
 				sessionManager.CloseConnection();
+				connected = false;
 			}
 			catch (Exception ex)
 			{
@@ -635,6 +668,9 @@ namespace GarroNex.PlugIn.QBI
 				if (sessionBegun)
 				{
 					sessionManager.EndSession();
+				}
+				if (connected)
+				{
 					sessionManager.CloseConnection();
 				}
 				throw;
@@ -677,6 +713,7 @@ namespace GarroNex.PlugIn.QBI
 
 			sessionManager = new QBSessionManagerClass();
 			sessionBegun = false;
+			bool connected = false;
 			try
 			{
 				IMsgSetRequest requestMsgSet = getLatestMsgSetRequest(sessionManager);
@@ -684,6 +721,7 @@ namespace GarroNex.PlugIn.QBI
 				IAccountQuery quickBooksAccountRq = requestMsgSet.AppendAccountQueryRq();
 				quickBooksAccountRq.ORAccountListQuery.AccountListFilter.ActiveStatus.SetValue(ENActiveStatus.asActiveOnly);
 				sessionManager.OpenConnection2("", "GarroNex QBIntegration", ENConnectionType.ctLocalQBDLaunchUI);
+				connected = true;
 				sessionManager.BeginSession("", ENOpenMode.omDontCare);
 				sessionBegun = true;
 
@@ -717,6 +755,7 @@ namespace GarroNex.PlugIn.QBI
 				sessionManager.EndSession();
 				sessionBegun = false;
 				sessionManager.CloseConnection();
+				connected = false;
 			}
 			catch(Exception ex)
 			{
@@ -724,6 +763,9 @@ namespace GarroNex.PlugIn.QBI
 				if(sessionBegun)
 				{
 					sessionManager.EndSession();
+				}
+				if(connected)
+				{
 					sessionManager.CloseConnection();
 				}
 				throw;

@@ -501,6 +501,7 @@ namespace GarroNex.PlugIn.QBI
 
             QBSessionManager qbint = new QBSessionManagerClass();
             bool bSessionBegun = false;
+            bool bConnected = false;
 
             try
             {
@@ -610,10 +611,10 @@ namespace GarroNex.PlugIn.QBI
                 //OpenConnection2 is required in interop version 6.0, it replaces OpenConnection
                 //OpenConnection2's second parameter is the application name. it can not be blank
                 qbint.OpenConnection2("", Resources.StringTable.GetString(10000), ENConnectionType.ctLocalQBDLaunchUI);
+                bConnected = true;
                 qbint.BeginSession("", ENOpenMode.omDontCare);
-                // Set right after BeginSession, so the catch ends the session and closes the
-                // connection only when one was begun; a failure inside OpenConnection2 leaves the
-                // connection open.
+                // Set right after BeginSession, so the catch ends the session only when one was
+                // begun; bConnected likewise closes only an open connection.
                 bSessionBegun = true;
 
                 //Send the request and get the response from QuickBooks
@@ -636,6 +637,7 @@ namespace GarroNex.PlugIn.QBI
                 bSessionBegun = false;
 
                 qbint.CloseConnection();
+                bConnected = false;
 
                 //Update the list name incase it got changed
                 im.Name = strName;
@@ -647,6 +649,9 @@ namespace GarroNex.PlugIn.QBI
                 if (bSessionBegun)
                 {
                     qbint.EndSession();
+                }
+                if (bConnected)
+                {
                     qbint.CloseConnection();
                 }
                 if (er.InnerException != null) er = er.InnerException;

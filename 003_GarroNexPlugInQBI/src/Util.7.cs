@@ -23,10 +23,11 @@ namespace GarroNex.PlugIn.QBI
 			if (alWorkorders.Count == 0) return;
 			// create the session manager instance
 			Interop.QBFC7.QBSessionManager sessionManager = new Interop.QBFC7.QBSessionManagerClass();
-			// Tracks whether BeginSession succeeded; the catch block only ends the session and
-			// closes the connection when this is true, so failures before the connection opens
-			// skip that cleanup.
+			// Tracks whether BeginSession succeeded; the catch block only ends the session when
+			// this is true, and closes the connection only when connected is, so failures before
+			// the connection opens skip that cleanup.
 			bool started = false;
+			bool connected = false;
 			try
 			{
 				// create a message set request (with no filtering)
@@ -493,6 +494,7 @@ namespace GarroNex.PlugIn.QBI
 				}
 				// do the request
 				sessionManager.OpenConnection2("", StringTable.GetString(10000), Interop.QBFC7.ENConnectionType.ctLocalQBDLaunchUI);
+				connected = true;
 				// The connection opens only after the whole request is built, so building errors
 				// never leave a session open.
 				sessionManager.BeginSession("", Interop.QBFC7.ENOpenMode.omDontCare);
@@ -526,6 +528,7 @@ namespace GarroNex.PlugIn.QBI
 				// not trigger a second EndSession in the catch block.
 				started = false;
 				sessionManager.CloseConnection();
+				connected = false;
 
 				//Need to post that the invoice was generated
 				//change WO status and set transaction number
@@ -551,6 +554,9 @@ namespace GarroNex.PlugIn.QBI
 				if (started)
 				{
 					sessionManager.EndSession();
+				}
+				if (connected)
+				{
 					sessionManager.CloseConnection();
 				}
 

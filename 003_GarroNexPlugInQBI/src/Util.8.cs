@@ -86,6 +86,7 @@ namespace GarroNex.PlugIn.QBI
             string editSequence = "";
             QBSessionManager sessionManager = new QBSessionManagerClass();
             bool sessionBegun = false;
+            bool connected = false;
             try
             {
                 IMsgSetRequest requestMsgSet = getLatestMsgSetRequest(sessionManager);
@@ -96,6 +97,7 @@ namespace GarroNex.PlugIn.QBI
                 itemQueryRq.ORListQuery.ListIDList.Add(itemListID);
 
                 sessionManager.OpenConnection2("", "GarroNex QBIntegration", ENConnectionType.ctLocalQBDLaunchUI);
+                connected = true;
                 sessionManager.BeginSession("", ENOpenMode.omDontCare);
                 sessionBegun = true;
 
@@ -113,6 +115,7 @@ namespace GarroNex.PlugIn.QBI
                 sessionManager.EndSession();
                 sessionBegun = false;
                 sessionManager.CloseConnection();
+                connected = false;
             }
             catch (Exception ex)
             {
@@ -120,6 +123,9 @@ namespace GarroNex.PlugIn.QBI
                 if (sessionBegun)
                 {
                     sessionManager.EndSession();
+                }
+                if (connected)
+                {
                     sessionManager.CloseConnection();
                 }
                 throw;
@@ -143,6 +149,7 @@ namespace GarroNex.PlugIn.QBI
 
             QBSessionManager sessionManager = new QBSessionManagerClass();
             bool sessionBegun = false;
+            bool connected = false;
             try
             {
                 string editSequence = GetInventoryItemEditSequence(QBListID);
@@ -160,6 +167,7 @@ namespace GarroNex.PlugIn.QBI
                 itemMod.SalesPrice.SetValue((double)NewPrice);
 
                 sessionManager.OpenConnection2("", Resources.StringTable.GetString(10000), ENConnectionType.ctLocalQBDLaunchUI);
+                connected = true;
                 sessionManager.BeginSession("", ENOpenMode.omDontCare);
                 sessionBegun = true;
 
@@ -171,6 +179,7 @@ namespace GarroNex.PlugIn.QBI
                 sessionManager.EndSession();
                 sessionBegun = false;
                 sessionManager.CloseConnection();
+                connected = false;
 
                 // The cache follows only after QuickBooks took the change.
                 dr[Resources.StringTable.GetString(17172)] = NewPrice;
@@ -180,6 +189,9 @@ namespace GarroNex.PlugIn.QBI
                 if (sessionBegun)
                 {
                     sessionManager.EndSession();
+                }
+                if (connected)
+                {
                     sessionManager.CloseConnection();
                 }
                 IntegrationLog.Log(QBID, "Util.ChangeQBItemPrice Exception: " + CrackException(ex));
