@@ -242,7 +242,7 @@ namespace GarroNex.PlugIn.QBI
             if (s.Contains("\0"))
                 s = s.Replace("\0", "");
             double val;
-            if (!double.TryParse(s, out val))
+            if (!double.TryParse(s, NumberStyles.Float, CultureInfo.CurrentCulture, out val))
             {
                 try
                 {
