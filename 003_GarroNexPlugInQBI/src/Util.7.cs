@@ -356,7 +356,10 @@ namespace GarroNex.PlugIn.QBI
 											lineMemo = lineMemo.Replace(StringTable.GetString(3043), AyaRateList[labor.ServiceRateID].Name);
 
 										if (lineMemo.IndexOf(StringTable.GetString(3066)) != -1)
-											lineMemo = lineMemo.Replace(StringTable.GetString(3066), UserPickList.GetListOfOneSpecificUser(labor.UserID)[0].Name);
+										{
+											UserPickList upl = UserPickList.GetListOfOneSpecificUser(labor.UserID);
+											lineMemo = lineMemo.Replace(StringTable.GetString(3066), upl.Count==0 ? "-" : upl[0].Name);
+										}
 
 										if (lineMemo.IndexOf(StringTable.GetString(3095)) != -1)
 											lineMemo = lineMemo.Replace(StringTable.GetString(3095), labor.ServiceDetails);
@@ -391,7 +394,10 @@ namespace GarroNex.PlugIn.QBI
 											lineMemo = lineMemo.Replace(StringTable.GetString(3246), AyaRateList[travel.TravelRateID].Name);
 
 										if (lineMemo.IndexOf(StringTable.GetString(3283)) != -1)
-											lineMemo = lineMemo.Replace(StringTable.GetString(3283), UserPickList.GetListOfOneSpecificUser(travel.UserID)[0].Name);
+										{
+											UserPickList upl = UserPickList.GetListOfOneSpecificUser(travel.UserID);
+											lineMemo = lineMemo.Replace(StringTable.GetString(3283), upl.Count==0 ? "-" : upl[0].Name);
+										}
 
 										if (lineMemo.IndexOf(StringTable.GetString(3310)) != -1)
 											lineMemo = lineMemo.Replace(StringTable.GetString(3310), travel.TravelDetails);
@@ -448,7 +454,10 @@ namespace GarroNex.PlugIn.QBI
 											lineMemo = lineMemo.Replace(StringTable.GetString(3576), expense.Description);
 
 										if (lineMemo.IndexOf(StringTable.GetString(3603)) != -1)
-											lineMemo = lineMemo.Replace(StringTable.GetString(3603), UserPickList.GetListOfOneSpecificUser(expense.UserID)[0].Name);
+										{
+											UserPickList upl = UserPickList.GetListOfOneSpecificUser(expense.UserID);
+											lineMemo = lineMemo.Replace(StringTable.GetString(3603), upl.Count==0 ? "-" : upl[0].Name);
+										}
 
 										getInvoiceLine(invoiceAdd, lineMemo);
 									}
