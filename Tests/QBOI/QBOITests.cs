@@ -369,6 +369,35 @@ namespace GarroNex.Tests.QBOI
             Assert.Equal(postStatus, Workorder.GetItem(w3.ID).WorkorderService.WorkorderStatusID);
         }
 
+        // An expense entered by a user deleted since, with the expense template naming its user:
+        // the line names no one and the invoice is made.
+        [Fact]
+        public void InvoiceOfADeletedUsersExpense()
+        {
+            Client c = LinkedClient();
+            User s = User.NewItem();
+            s.FirstName = "Gone"; s.LastName = "Tech"; s.Initials = "GT"; s.Login = "g" + u; s.Password = "secret";
+            s.MemberOfGroup = new Guid("{FF0DE42A-0EA0-429B-9643-64355703E8D1}");
+            s = (User)s.Save();
+            Workorder w = Workorder.NewItem(WorkorderTypes.Service);
+            w.ClientID = c.ID;
+            w.WorkorderService.WorkorderStatusID = preStatus;
+            WorkorderItemMiscExpense e = w.WorkorderItems[0].Expenses.Add(w.WorkorderItems[0]);
+            e.Name = "Parking"; e.UserID = s.ID;
+            w.ServiceCompleted = true;
+            w = (Workorder)w.Save();
+            User.DeleteItem(s.ID);
+            object qdat = UF("QDat");
+            PropertyInfo t = qdat.GetType().GetProperty("InvoiceMiscExpenseTemplate");
+            t.SetValue(qdat, "By **MISC_EXPENSE_FIELD_4", null);
+            ArrayList errors = new ArrayList();
+            try { U("Invoice", new ArrayList { w.ID }, errors); }
+            finally { t.SetValue(qdat, "", null); }
+            Assert.Empty(errors);
+            string cid = Find<Customer>("DisplayName", c.Name).Id;
+            Assert.Contains(Query<Invoice>("SELECT * FROM Invoice WHERE CustomerRef = '" + cid + "'").Single().Line, l => l.Description == "By -");
+        }
+
         // A price that differs from the QuickBooks item's: the scan reports it. The problems dialog
         // (FixInvoiceProblems) keys its columns and resolutions by hidden strings, which name none of
         // the mismatch's fields nor the price dialog's choices, so it is run from behind: the price
