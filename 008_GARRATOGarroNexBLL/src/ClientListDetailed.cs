@@ -581,7 +581,7 @@ namespace GARRATO.GarroNex.BLL
                 foreach (ClientListDetailedInfo obj in InnerList)
                 {
                     if (obj.mClient.Value == ItemID)
-                        return obj.ToString();
+                        return obj.mClient.Display;
                 }
                 return "Missing: " + ItemID.ToString();
             }

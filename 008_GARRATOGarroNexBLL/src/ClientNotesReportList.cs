@@ -65,7 +65,7 @@ namespace GARRATO.GarroNex.BLL
             {
                 foreach (ClientNotesReportListInfo info in this.List)
                 {
-                    if (info.mID == ItemID) { return info.ToString(); }
+                    if (info.mID == ItemID) { return info.mNotes; }
                 }
                 return "Missing: " + ItemID.ToString();
             }

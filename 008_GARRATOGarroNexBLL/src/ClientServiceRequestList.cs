@@ -93,7 +93,7 @@ namespace GARRATO.GarroNex.BLL
                 foreach (ClientServiceRequestListInfo obj in this.List)
                 {
                     if (obj.mTitle.Value == ItemID)
-                        return obj.ToString();
+                        return obj.mTitle.Display;
                 }
                 return "Missing: " + ItemID.ToString();
             }

@@ -77,7 +77,7 @@ namespace GARRATO.GarroNex.BLL
                 foreach (ClientWorkorderListInfo obj in this.List)
                 {
                     if (obj.mWorkorder.Value == ItemID)
-                        return obj.ToString();
+                        return obj.mWorkorder.Display;
                 }
                 return "Missing: " + ItemID.ToString();
             }

@@ -77,7 +77,7 @@ namespace GARRATO.GarroNex.BLL
             {
                 foreach (ClientWorkorderListExInfo info in this.List)
                 {
-                    if (info.mID == ItemID) { return info.ToString(); }
+                    if (info.mID == ItemID) { return info.mWorkorder.ToString(); }
                 }
                 return "Missing: " + ItemID.ToString();
             }

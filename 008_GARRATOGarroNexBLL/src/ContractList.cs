@@ -39,7 +39,7 @@ namespace GARRATO.GarroNex.BLL
                 {
                     if (ContractItem.mName.Value == ItemID)
                     {
-                        return ContractItem.ToString();
+                        return ContractItem.mName.Display;
                     }
                 }
                 return "Missing: " + ItemID.ToString();

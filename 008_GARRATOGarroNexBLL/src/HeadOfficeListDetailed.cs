@@ -24,7 +24,7 @@ namespace GARRATO.GarroNex.BLL
                 foreach (HeadOfficeListDetailedInfo obj in List)
                 {
                     if (obj.mHeadOffice.Value == ItemID)
-                        return obj.ToString();
+                        return obj.mHeadOffice.Display;
                 }
                 return "Missing: " + ItemID.ToString();
             }

@@ -35,7 +35,7 @@ namespace GARRATO.GarroNex.BLL
             {
                 foreach (LoanItemListInfo e in this.List)
                     if (e.mName.Value == ItemID)
-                        return e.ToString();
+                        return e.mName.Display;
                 return "Missing: " + ItemID.ToString();
             }
         }

@@ -28,7 +28,7 @@ namespace GARRATO.GarroNex.BLL
             {
                 foreach (MemoListInfo info in List)
                     if (info.ID == ItemID)
-                        return info.ToString();
+                        return info.mSubject.Display;
                 return "Missing: " + ItemID.ToString();
             }
         }

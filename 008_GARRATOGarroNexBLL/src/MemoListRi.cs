@@ -27,7 +27,7 @@ namespace GARRATO.GarroNex.BLL
             {
                 foreach (MemoListRiInfo info in List)
                     if (info.ID == ItemID)
-                        return info.ToString();
+                        return info.mSubject;
                 return "Missing: " + ItemID.ToString();
             }
         }

@@ -79,7 +79,7 @@ namespace GARRATO.GarroNex.BLL
                 foreach (PartInventoryAdjustmentListInfo obj in List)
                 {
                     if (obj.mAdjustmentNumber.Value == ItemID)
-                        return obj.ToString();
+                        return obj.mAdjustmentNumber.Display;
                 }
                 return "Missing: " + ItemID.ToString();
             }

@@ -27,7 +27,7 @@ namespace GARRATO.GarroNex.BLL
                 {
                     if (obj.mAdjustmentNumber.Value == ItemID)
                     {
-                        return obj.ToString();
+                        return obj.mAdjustmentNumber.Display;
                     }
                 }
                 return "Missing: " + ItemID.ToString();

@@ -244,7 +244,7 @@ namespace GARRATO.GarroNex.BLL
                 {
                     if (info.mID == ItemID)
                     {
-                        return info.ToString();
+                        return info.mPartID.Display;
 
                     }
                 }

@@ -255,7 +255,7 @@ namespace GARRATO.GarroNex.BLL
                 foreach (PartListInfo obj in List)
                 {
                     if (obj.mPartNumber.Value == ItemID)
-                        return obj.ToString();
+                        return obj.mPartNumber.Display;
                 }
                 return "Missing: " + ItemID.ToString();
             }

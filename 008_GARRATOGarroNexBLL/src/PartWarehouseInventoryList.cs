@@ -65,7 +65,7 @@ namespace GARRATO.GarroNex.BLL
             {
                 foreach (PartWarehouseInventoryListInfo Item in List)
                     if (Item.mID == ItemID)
-                        return Item.ToString();
+                        return Item.mPartID.Display;
                 return "Missing: " + ItemID.ToString();
             }
         }

@@ -40,7 +40,7 @@ namespace GARRATO.GarroNex.BLL
                 {
                     if (obj.mName.Value == ItemID)
                     {
-                        return obj.ToString();
+                        return obj.mName.Display;
                     }
                 }
                 return "Missing: " + ItemID.ToString();

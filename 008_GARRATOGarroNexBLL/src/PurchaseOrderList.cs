@@ -209,7 +209,7 @@ namespace GARRATO.GarroNex.BLL
             {
                 foreach (PurchaseOrderListInfo item in List)
                     if (item.mPONumber.Value == ItemID)
-                        return item.ToString();
+                        return item.mPONumber.Display;
                 return "Missing: " + ItemID.ToString();
             }
         }

@@ -250,7 +250,7 @@ namespace GARRATO.GarroNex.BLL
             get
             {
                 foreach (PurchaseOrderListDetailedInfo Info in List)
-                    if (Info.mPONumber.Value == ItemID) return Info.ToString();
+                    if (Info.mPONumber.Value == ItemID) return Info.mPONumber.Display;
                 return "Missing: " + ItemID.ToString();
             }
         }

@@ -42,7 +42,7 @@ namespace GARRATO.GarroNex.BLL
                 foreach (ScheduleMarkerListInfo ri in this.List)
                 {
                     if (ri.mScheduleMarker.Value == ItemID)
-                        return ri.ToString();
+                        return ri.mScheduleMarker.Display;
                 }
                 return "Missing: " + ItemID.ToString();
             }

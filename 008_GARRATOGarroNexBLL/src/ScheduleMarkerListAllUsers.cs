@@ -41,7 +41,7 @@ namespace GARRATO.GarroNex.BLL
                 foreach (ScheduleMarkerListAllUsersInfo ri in this.List)
                 {
                     if (ri.mScheduleMarker.Value == ItemID)
-                        return ri.ToString();
+                        return ri.mScheduleMarker.Display;
                 }
                 return "Missing: " + ItemID.ToString();
             }

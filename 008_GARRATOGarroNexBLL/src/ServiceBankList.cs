@@ -110,7 +110,7 @@ using System;
           {
             if(rtLoop.mID == ItemID)
             {
-              return rtLoop.ToString();
+              return rtLoop.mDescription;
             }
           }
           return "Missing: " + ItemID.ToString();

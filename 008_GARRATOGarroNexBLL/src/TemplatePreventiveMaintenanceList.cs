@@ -72,7 +72,7 @@ namespace GARRATO.GarroNex.BLL
           {
               if (item.mPreventiveMaintenanceWorkorder.Value == ItemID)
               {
-                return item.ToString();
+                return item.mPreventiveMaintenanceWorkorder.Display;
               }
           }
           return "Missing: "+ItemID.ToString();

@@ -72,7 +72,7 @@ namespace GARRATO.GarroNex.BLL
           {
               if (item.mQuoteWorkorder.Value == ItemID)
               {
-                return item.ToString();
+                return item.mQuoteWorkorder.Display;
               }
           }
           return "Missing: "+ItemID.ToString();

@@ -232,7 +232,7 @@ namespace GARRATO.GarroNex.BLL
                 foreach (UnitMeterReadingListInfo n in List)
                 {
                     if (n.mID == ItemID)
-                        return n.ToString();
+                        return n.mDescription;
                 }
                 return "Missing: " + ItemID.ToString();
             }

@@ -170,7 +170,7 @@ namespace GARRATO.GarroNex.BLL
                 {
                     if (TestInfo.mInitials.Value == ItemID)
                     {
-                        return TestInfo.ToString();
+                        return TestInfo.mInitials.Display;
                     }
                 }
                 return "Missing: " + ItemID.ToString();

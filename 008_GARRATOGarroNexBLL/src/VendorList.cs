@@ -42,7 +42,7 @@ namespace GARRATO.GarroNex.BLL
                 foreach (VendorListInfo lItem in List)
 				{
 					if (lItem.mVendor.Value == ItemID)
-						return lItem.ToString();
+						return lItem.mVendor.Display;
 				}
 
 				return "Missing: " + ItemID.ToString();

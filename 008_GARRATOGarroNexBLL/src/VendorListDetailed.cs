@@ -41,7 +41,7 @@ namespace GARRATO.GarroNex.BLL
                 foreach (VendorListDetailedInfo lItem in List)
                 {
                     if (lItem.mVendor.Value == ItemID)
-                        return lItem.ToString();
+                        return lItem.mVendor.Display;
                 }
 
                 return "Missing: " + ItemID.ToString();

@@ -51,7 +51,7 @@ namespace GARRATO.GarroNex.BLL
                 foreach (WorkorderPMCustomListInfo obj in List)
                 {
                     if (obj.mWorkorder.Value.Equals(ItemID))
-                        return obj.ToString();
+                        return obj.mWorkorder.Display;
                 }
                 return "Missing: " + ItemID.ToString();
             }

@@ -176,7 +176,7 @@ namespace GARRATO.GarroNex.BLL
                 {
                     if (itm.mPMWorkorder.Value == ItemID)
                     {
-                        return itm.ToString();
+                        return itm.mPMWorkorder.Display;
                     }
                 }
                 return ("Missing: " + ItemID.ToString());

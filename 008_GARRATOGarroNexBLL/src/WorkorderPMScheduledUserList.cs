@@ -47,7 +47,7 @@ namespace GARRATO.GarroNex.BLL
                 foreach (WorkorderPMScheduledUserListInfo r in List)
                 {
                     if (r.mWorkorder.Value == ItemID)
-                        return r.ToString();
+                        return r.mWorkorder.Display;
                 }
                 return "Missing: " + ItemID.ToString();
             }

@@ -32,7 +32,7 @@ namespace GARRATO.GarroNex.BLL
                 {
                     if (Item.mWorkorder.Value == ItemID)
                     {
-                        return Item.ToString();
+                        return Item.mWorkorder.Display;
                     }
                 }
                 return "Missing: " + ItemID.ToString();

@@ -53,7 +53,7 @@ namespace GARRATO.GarroNex.BLL
 			    {
 				    if (item.mWorkorder.Value == ItemID)
 				    {
-					    return item.ToString();
+					    return item.mWorkorder.Display;
 				    }
 			    }
 			    return "Missing: " + ItemID.ToString();

@@ -28,7 +28,7 @@ namespace GARRATO.GarroNex.BLL
             {
                 foreach (WorkorderQuoteLaborListInfo item in List)
                     if (item.mWorkorder.Value == ItemID)
-                        return item.ToString();
+                        return item.mWorkorder.Display;
                 return "Missing: " + ItemID.ToString();
             }
         }

@@ -105,7 +105,7 @@ namespace GARRATO.GarroNex.BLL
                 //wo listlist
                 foreach (WorkorderQuoteListInfo oInfo in List)
                     if (oInfo.mQuoteWorkorder.Value == ItemID)
-                        return oInfo.ToString();
+                        return oInfo.mQuoteWorkorder.Display;
                 return "Missing: " + ItemID.ToString();
             }
         }

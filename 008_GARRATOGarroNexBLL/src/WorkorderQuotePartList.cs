@@ -39,7 +39,7 @@ namespace GARRATO.GarroNex.BLL
             {
                 foreach (WorkorderQuotePartListInfo item in List)
                     if (item.mWorkorder.Value == ItemID)
-                        return item.ToString();
+                        return item.mWorkorder.Display;
                 return "Missing: " + ItemID.ToString();
             }
         }

@@ -50,7 +50,7 @@ namespace GARRATO.GarroNex.BLL
             {
                 foreach (WorkorderQuoteTravelListInfo item in List)
                     if (item.mWorkorder.Value == ItemID)
-                        return item.ToString();
+                        return item.mWorkorder.Display;
                 return "Missing: " + ItemID.ToString();
             }
         }

@@ -273,7 +273,7 @@ namespace GARRATO.GarroNex.BLL
 				{
 					if (listItem.mWorkorder.Value == ItemID)
 					{
-						return listItem.ToString();
+						return listItem.mWorkorder.Display;
 					}
 				}
 				return "Missing: " + ItemID.ToString();

@@ -270,7 +270,7 @@ namespace GARRATO.GarroNex.BLL
                 {
                     if (d.mWorkorder.Value == ItemID)
                     {
-                        return d.ToString();
+                        return d.mWorkorder.Display;
                     }
                 }
                 return "Missing: " + ItemID.ToString();

@@ -39,7 +39,7 @@ namespace GARRATO.GarroNex.BLL
 				{
 					if (thisItem.mWorkorder.Value == ItemID)
 					{
-						return thisItem.ToString();
+						return thisItem.mWorkorder.Display;
 					}
 				}
 				return @"Missing: " + ItemID.ToString();

@@ -21,7 +21,7 @@ namespace GARRATO.GarroNex.BLL {
 		public string this[Guid ItemID] {
 			get { 
 				foreach(WorkorderServiceListInfo item in List)
-				if(item.mWorkorder.Value == ItemID) return item.ToString();
+				if(item.mWorkorder.Value == ItemID) return item.mWorkorder.Display;
 
 				return "Missing: " + ItemID.ToString();
 			}

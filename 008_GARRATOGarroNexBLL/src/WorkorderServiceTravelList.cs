@@ -445,7 +445,7 @@ namespace GARRATO.GarroNex.BLL
             {
                 foreach (WorkorderServiceTravelListInfo Item in this.List)
                 {
-                    if (Item.mWorkorder.Value == ItemID) return Item.ToString();
+                    if (Item.mWorkorder.Value == ItemID) return Item.mWorkorder.Display;
                 }
                     return "Missing: " + ItemID.ToString();
             }

@@ -94,7 +94,7 @@ namespace GARRATO.GarroNex.BLL
                 foreach (TemplateServiceListInfo x in List)
                 {
                     if (x.mServiceWorkorder.Value == ItemID)
-                        return x.ToString();
+                        return x.mServiceWorkorder.Display;
                 }
                 return "Missing: " + ItemID.ToString();
             }
