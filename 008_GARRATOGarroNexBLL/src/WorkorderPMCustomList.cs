@@ -681,7 +681,7 @@ namespace GARRATO.GarroNex.BLL
             /// <returns></returns>
             public bool Equals(WorkorderPMCustomListInfo obj)
             {
-                return (mWorkorder.Value.Equals(obj.mWorkorder.Value));
+                return (mWorkorderItemID.Equals(obj.mWorkorderItemID));
             }
 
         }

@@ -282,7 +282,7 @@ namespace GARRATO.GarroNex.BLL
 
             public bool Equals(WorkorderPMItemListInfo obj)
             {
-                return mWorkorder.Value.Equals(obj.mWorkorder.Value);
+                return mWorkorderItemID.Equals(obj.mWorkorderItemID);
             }
         }
 

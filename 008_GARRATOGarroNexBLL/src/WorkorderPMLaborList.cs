@@ -326,7 +326,7 @@ namespace GARRATO.GarroNex.BLL
 
             public bool Equals(WorkorderPMLaborListInfo obj)
             {
-                return mWorkorder.Value.Equals(obj.mWorkorder.Value);
+                return mWorkorderItemLaborID.Equals(obj.mWorkorderItemLaborID);
             }
         }
 

@@ -319,7 +319,7 @@ namespace GARRATO.GarroNex.BLL
 
             public bool Equals(WorkorderPMPartListInfo obj)
             {
-                return mWorkorder.Value.Equals(obj.mWorkorder.Value);
+                return mWorkorderItemPartID.Equals(obj.mWorkorderItemPartID);
             }
         }
 

@@ -419,7 +419,7 @@ namespace GARRATO.GarroNex.BLL
                 //determine key fields within the structure as to whether an object is eqal to this one
                 //this will be used if we human handle matching items, not usually used so I rarely take the time
 
-                if (mWorkorder.Value == obj.mWorkorder.Value)
+                if (mWorkorderItemScheduledUserID == obj.mWorkorderItemScheduledUserID)
                     return true;
 
                 return false;

@@ -329,7 +329,7 @@ namespace GARRATO.GarroNex.BLL
 
             public bool Equals(WorkorderPMTravelListInfo obj)
             {
-                return mWorkorder.Value.Equals(obj.mWorkorder.Value);
+                return mWorkorderItemTravelID.Equals(obj.mWorkorderItemTravelID);
             }
         }
 

@@ -301,7 +301,7 @@ ColorField = "WorkorderItemStatusARGB"
 
             public bool Equals(WorkorderQuoteCustomListInfo obj)
             {
-                return this.mWorkorder.Value.Equals(obj.mWorkorder.Value);
+                return this.mWorkorderItemID.Equals(obj.mWorkorderItemID);
             }
         }
 

@@ -584,7 +584,7 @@ namespace GARRATO.GarroNex.BLL
 			/// </returns>
 			public bool Equals(WorkorderQuoteItemListInfo obj)
 			{
-				return this.mWorkorder.Value.Equals(obj.mWorkorder.Value);
+				return this.mWorkorderItemID.Equals(obj.mWorkorderItemID);
 			}
 		}
 		#endregion

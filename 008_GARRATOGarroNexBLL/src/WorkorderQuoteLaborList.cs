@@ -325,7 +325,7 @@ namespace GARRATO.GarroNex.BLL
 
             public bool Equals(WorkorderQuoteLaborListInfo obj)
             {
-                return mWorkorder.Value.Equals(obj.mWorkorder.Value);
+                return mWorkorderItemLaborID.Equals(obj.mWorkorderItemLaborID);
             }
         }
 

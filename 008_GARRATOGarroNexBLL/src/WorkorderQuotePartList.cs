@@ -692,7 +692,7 @@ namespace GARRATO.GarroNex.BLL
 
             public Boolean Equals(WorkorderQuotePartListInfo obj)
             {
-                return (mWorkorder.Value.Equals(obj.mWorkorder.Value));
+                return (mWorkorderItemPartID.Equals(obj.mWorkorderItemPartID));
             }
         }
         #endregion

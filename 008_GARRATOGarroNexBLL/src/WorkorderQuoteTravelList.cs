@@ -428,7 +428,7 @@ namespace GARRATO.GarroNex.BLL
 
             public bool Equals(WorkorderQuoteTravelListInfo obj)
                 {
-                return mWorkorder.Value.Equals(obj.mWorkorder.Value );
+                return mWorkorderItemTravelID.Equals(obj.mWorkorderItemTravelID);
                 }
             }
 

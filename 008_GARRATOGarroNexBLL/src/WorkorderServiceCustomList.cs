@@ -258,7 +258,7 @@ namespace GARRATO.GarroNex.BLL
 			#endregion
 			public bool Equals(WorkorderServiceCustomListInfo obj)
 			{
-				return mWorkorder.Value.Equals(obj.mWorkorder.Value);
+				return mWorkorderItemID.Equals(obj.mWorkorderItemID);
 			}
 		}
 

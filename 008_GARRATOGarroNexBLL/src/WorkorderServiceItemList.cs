@@ -247,7 +247,7 @@ namespace GARRATO.GarroNex.BLL
             /// <returns></returns>
             public bool Equals(WorkorderServiceItemListInfo obj)
             {
-                return mWorkorder.Value.Equals(obj.mWorkorder.Value);
+                return mWorkorderItemID.Equals(obj.mWorkorderItemID);
             }
 
 

@@ -755,7 +755,7 @@ namespace GARRATO.GarroNex.BLL
 			
 			public bool Equals(WorkorderServiceLaborListInfo obj)
 			{
-				return this.mWorkorder.Value.Equals(obj.mWorkorder.Value);
+				return this.mWorkorderItemLaborID.Equals(obj.mWorkorderItemLaborID);
 			}
 		}
 		#endregion

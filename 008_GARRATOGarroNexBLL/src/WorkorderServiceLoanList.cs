@@ -317,7 +317,7 @@ namespace GARRATO.GarroNex.BLL
 
             public bool Equals(WorkorderServiceLoanListInfo obj)
             {
-                return mWorkorder.Value.Equals(obj.mWorkorder.Value);
+                return mWorkorderItemLoanID.Equals(obj.mWorkorderItemLoanID);
             }
         }
 

@@ -318,7 +318,7 @@ namespace GARRATO.GarroNex.BLL
 
             public bool Equals(WorkorderServicePartListInfo obj)
             {
-                return mWorkorder.Value.Equals(obj.mWorkorder.Value);
+                return mWorkorderItemPartID.Equals(obj.mWorkorderItemPartID);
             }
         }
 

@@ -433,7 +433,7 @@ namespace GARRATO.GarroNex.BLL
             /// <returns>True if objects are equal.</returns>
             public bool Equals(WorkorderServiceTravelListInfo obj)
             {
-                return this.mWorkorder.Value.Equals(obj.mWorkorder.Value);
+                return this.mWorkorderItemTravelID.Equals(obj.mWorkorderItemTravelID);
             }
         }
         #endregion
