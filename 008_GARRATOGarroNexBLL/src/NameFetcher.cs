@@ -178,7 +178,8 @@ namespace GARRATO.GarroNex.BLL
                         }
                     case RootObjectTypes.User:
                         {
-                            mName += UserPickList.GetListOfOneSpecificUser(crit.TID.ID)[0].Name;
+                            UserPickList upl = UserPickList.GetListOfOneSpecificUser(crit.TID.ID);
+                            mName += upl.Count==0 ? "-" : upl[0].Name;
                             break;
                         }
                     case RootObjectTypes.PurchaseOrder:
