@@ -54,6 +54,29 @@ namespace GarroNex.Tests.BLL
         }
 
         [Fact]
+        public void LaborOfADeletedUserStillNamesItsUser()
+        {
+            User u = User.NewItem();
+            u.FirstName = "Gone";
+            u.LastName = "Tech";
+            u.Initials = "GT";
+            u.Login = "t" + Guid.NewGuid().ToString("N").Substring(0, 8);
+            u.Password = "secret";
+            u.MemberOfGroup = new Guid("{FF0DE42A-0EA0-429B-9643-64355703E8D1}");
+            u = (User)u.Save();
+            Workorder w = Workorder.NewItem(WorkorderTypes.Service);
+            w.ClientID = NewClient().ID;
+            WorkorderItemLabor l = w.WorkorderItems[0].Labors.Add(w.WorkorderItems[0]);
+            l.UserID = u.ID;
+            l.ServiceRateQuantity = 1;
+            w = (Workorder)w.Save();
+            User.DeleteItem(u.ID);
+            // the work order's labor user picker names the selected user
+            Guid labor = Workorder.GetItem(w.ID).WorkorderItems[0].Labors[0].UserID;
+            Assert.Equal("-", PickListFactory.GetItemName(labor, "user"));
+        }
+
+        [Fact]
         public void QuoteAndPreventiveMaintenanceSaveFetch()
         {
             Client c = NewClient();
