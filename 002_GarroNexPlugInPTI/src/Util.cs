@@ -2960,7 +2960,8 @@ namespace GarroNex.PlugIn.PTI
                                         }
                                         if (sLaborTemplate.IndexOf("{#3100}") != -1)
                                         {
-                                            sLaborTemplate = sLaborTemplate.Replace("{#3100}", UserPickList.GetListOfOneSpecificUser(wil.UserID)[0].Name);
+                                            UserPickList upl = UserPickList.GetListOfOneSpecificUser(wil.UserID);
+                                            sLaborTemplate = sLaborTemplate.Replace("{#3100}", upl.Count==0 ? "-" : upl[0].Name);
                                         }
                                         if (sLaborTemplate.IndexOf("{#3129}") != -1)
                                         {
@@ -3001,7 +3002,8 @@ namespace GarroNex.PlugIn.PTI
                                         }
                                         if (sTravelTemplate.IndexOf("{#3317}") != -1)
                                         {
-                                            sTravelTemplate = sTravelTemplate.Replace("{#3317}", UserPickList.GetListOfOneSpecificUser(wit.UserID)[0].Name);
+                                            UserPickList upl = UserPickList.GetListOfOneSpecificUser(wit.UserID);
+                                            sTravelTemplate = sTravelTemplate.Replace("{#3317}", upl.Count==0 ? "-" : upl[0].Name);
                                         }
                                         if (sTravelTemplate.IndexOf("{#3344}") != -1)
                                         {
@@ -3071,7 +3073,8 @@ namespace GarroNex.PlugIn.PTI
                                         }
                                         if (sMiscExpenseTemplate.IndexOf("{#3637}") != -1)
                                         {
-                                            sMiscExpenseTemplate = sMiscExpenseTemplate.Replace("{#3637}", UserPickList.GetListOfOneSpecificUser(wim.UserID)[0].Name);
+                                            UserPickList upl = UserPickList.GetListOfOneSpecificUser(wim.UserID);
+                                            sMiscExpenseTemplate = sMiscExpenseTemplate.Replace("{#3637}", upl.Count==0 ? "-" : upl[0].Name);
                                         }
 
                                         InvoiceAddMemo(sbNotes, sMiscExpenseTemplate);
