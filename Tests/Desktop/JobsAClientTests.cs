@@ -92,6 +92,24 @@ namespace GarroNex.Tests.Desktop
         }
 
         [Fact]
+        public void NewWorkorderForAClientOffersThatClient()
+        {
+            Client c = Client.NewItem();
+            c.Name = Name("selector client");
+            c = (Client)c.Save();
+            object shown = null;
+            int errors = fx.UiErrors.Count;
+            // As the client's context menu starts it: the client selector opens with the client chosen.
+            Modal<ClientSelector, bool>(fx, () => { Util.NewWorkorder(new TypeAndID(RootObjectTypes.Client, c.ID)); return true; }, f =>
+            {
+                shown = DesktopFixture.Field<GARRATO.WinForm.Controls.GZUltraComboEditor>(f, "cboClients").Value;
+                f.Close();
+            });
+            Assert.Equal(c.ID, shown);
+            NoErrorsSince(fx, errors);
+        }
+
+        [Fact]
         public void ClientNotesShowAndSaveNotes()
         {
             Client c = Client.NewItem();

@@ -44,15 +44,20 @@ namespace GARRATO.WinForm.Controls
             set
             {
                 _allowEmptySelection = value;
-                if (value && _emptyValueListItem == null)
-                    _emptyValueListItem = Items.Add(Guid.Empty, "");
+                if (value && !Items.Contains(EmptyValueListItem))
+                    Items.Add(EmptyValueListItem);
             }
         }
 
-        /// <summary>The empty entry that AllowEmptySelection adds, or null.</summary>
+        /// <summary>The empty entry (value Guid.Empty) that AllowEmptySelection adds or a caller puts in the list.</summary>
         public ValueListItem EmptyValueListItem
         {
-            get { return _emptyValueListItem; }
+            get
+            {
+                if (_emptyValueListItem == null)
+                    _emptyValueListItem = new ValueListItem(Guid.Empty, "");
+                return _emptyValueListItem;
+            }
         }
 
         /// <summary>Empties the list, keeping the empty entry when AllowEmptySelection is on.</summary>
@@ -61,7 +66,7 @@ namespace GARRATO.WinForm.Controls
             Items.Clear();
             _emptyValueListItem = null;
             if (_allowEmptySelection)
-                _emptyValueListItem = Items.Add(Guid.Empty, "");
+                Items.Add(EmptyValueListItem);
         }
     }
 }

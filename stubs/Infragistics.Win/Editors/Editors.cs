@@ -149,7 +149,7 @@ namespace Infragistics.Win.UltraWinEditors
         public ValueListItem SelectedItem
         {
             get { return combo.SelectedItem as ValueListItem; }
-            set { combo.SelectedItem = value; if (value == null) combo.SelectedIndex = -1; }
+            set { combo.SelectedItem = value; if (value == null || combo.SelectedItem != value) combo.SelectedIndex = -1; }
         }
         public int SelectedIndex { get { return combo.SelectedIndex; } set { combo.SelectedIndex = value; } }
 
