@@ -9,7 +9,7 @@ namespace GarroNex
     // Members the work order form's files call and no file holds: the record action (save,
     // delete, prompt) that its toolbar, check boxes and closing run (after the sibling
     // WorkorderFormLite's RecordUpdate), the column of buttons that switch the detail panel
-    // (through SetPanelVisible, as WorkorderForm.2.cs of another version has it) and the colouring
+    // (through SetPanelVisible, as WorkorderForm.Panels.cs of another version has it) and the colouring
     // of hideable controls.
     // Each panel button carries the same hidden caption as the grid of the panel it shows,
     // which is how they are paired here.
