@@ -50,15 +50,15 @@ namespace Infragistics.WebUI.WebSchedule {
         #endregion BaseResourceName
 
         #region WebScheduleDesigner
-        public const string WebScheduleDesigner = "Fensarix.WebUI.WebSchedule.v10.3.Design, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb";
+        public const string WebScheduleDesigner = "Infragistics.WebUI.WebSchedule.v10.3.Design, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb";
         #endregion WebScheduleDesigner
 
         #region Design
-        public const string Design = "Fensarix.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb";
+        public const string Design = "Infragistics.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb";
         #endregion Design
 
         #region ClientSideEventEditor
-        public const string ClientSideEventEditor = "Infragistics.WebUI.Design.ClientSideEventEditor, Fensarix.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb";
+        public const string ClientSideEventEditor = "Infragistics.WebUI.Design.ClientSideEventEditor, Infragistics.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb";
         #endregion ClientSideEventEditor
     }
 }

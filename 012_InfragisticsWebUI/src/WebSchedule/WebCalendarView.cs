@@ -32,7 +32,7 @@ namespace Infragistics.WebUI.WebSchedule
 	[DefaultProperty("WebScheduleInfoID")]
 	[ToolboxData("<{0}:WebCalendarView runat=server></{0}:WebCalendarView>")]
 #if !SANDCASTLE
-	[Designer("Infragistics.WebUI.WebSchedule.Design.WebCalendarViewDesigner,Fensarix.WebUI.WebSchedule.v10.3.Design, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb")]
+	[Designer("Infragistics.WebUI.WebSchedule.Design.WebCalendarViewDesigner,Infragistics.WebUI.WebSchedule.v10.3.Design, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb")]
 #endif
 	public class WebCalendarView : WebScheduleViewBase, INamingContainer, Infragistics.WebUI.Shared.ISmartCallbackRender
 	{

@@ -35,7 +35,7 @@ namespace Infragistics.WebUI.WebSchedule
 		[LocalizedDescription("LC_WebCalendarViewClientEvents_P_Initialize")]
 		[DefaultValue("")]
 		[NotifyParentProperty(true)]
-		[Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Fensarix.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(UITypeEditor))]
+		[Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Infragistics.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(UITypeEditor))]
 		public string Initialize
 		{
 			get{return GetValue(clientNames[0], string.Empty);}
@@ -52,7 +52,7 @@ namespace Infragistics.WebUI.WebSchedule
         [Infragistics.WebUI.Design.ClientSideEventArgumentsAttribute("oCalendarView, oEvent, date")]
 		[DefaultValue("")]
 		[NotifyParentProperty(true)]
-		[Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Fensarix.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(UITypeEditor))]
+		[Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Infragistics.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(UITypeEditor))]
 		public string Navigate
 		{
 			get{return GetValue(clientNames[1], string.Empty);}
@@ -69,7 +69,7 @@ namespace Infragistics.WebUI.WebSchedule
         [Infragistics.WebUI.Design.ClientSideEventArgumentsAttribute("oCalendarView, oEvent, day")]
 		[DefaultValue("")]
 		[NotifyParentProperty(true)]
-		[Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Fensarix.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(UITypeEditor))]
+		[Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Infragistics.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(UITypeEditor))]
         
 		public string RenderDay
 		{
@@ -88,7 +88,7 @@ namespace Infragistics.WebUI.WebSchedule
         [Infragistics.WebUI.Design.ClientSideEventArgumentsAttribute("oCalendarView, oEvent, element")]
 		[DefaultValue("")]
 		[NotifyParentProperty(true)]
-		[Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Fensarix.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(UITypeEditor))]
+		[Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Infragistics.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(UITypeEditor))]
 		public string Click
 		{
 			get{return GetValue(clientNames[3], string.Empty);}
@@ -105,7 +105,7 @@ namespace Infragistics.WebUI.WebSchedule
         [Infragistics.WebUI.Design.ClientSideEventArgumentsAttribute("oCalendarView, oEvent, element")]
 		[DefaultValue("")]
 		[NotifyParentProperty(true)]
-		[Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Fensarix.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(UITypeEditor))]
+		[Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Infragistics.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(UITypeEditor))]
 		public string DblClick
 		{
 			get{return GetValue(clientNames[4], string.Empty);}
@@ -122,7 +122,7 @@ namespace Infragistics.WebUI.WebSchedule
         [Infragistics.WebUI.Design.ClientSideEventArgumentsAttribute("oCalendarView, oEvent, element")]
 		[DefaultValue("")]
 		[NotifyParentProperty(true)]
-		[Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Fensarix.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(UITypeEditor))]
+		[Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Infragistics.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(UITypeEditor))]
 		public string MouseDown
 		{
 			get{return GetValue(clientNames[5], string.Empty);}
@@ -139,7 +139,7 @@ namespace Infragistics.WebUI.WebSchedule
         [Infragistics.WebUI.Design.ClientSideEventArgumentsAttribute("oCalendarView, oEvent, element")]
 		[DefaultValue("")]
 		[NotifyParentProperty(true)]
-		[Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Fensarix.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(UITypeEditor))]
+		[Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Infragistics.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(UITypeEditor))]
 		public string MouseUp
 		{
 			get{return GetValue(clientNames[6], string.Empty);}

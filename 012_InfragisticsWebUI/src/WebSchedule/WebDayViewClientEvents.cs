@@ -30,7 +30,7 @@ namespace Infragistics.WebUI.WebSchedule
 		/// <summary>
 		/// Name of the javascript function that will be executed when the client side DayView has been initialized.
 		/// </summary>
-        [Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Fensarix.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(System.Drawing.Design.UITypeEditor))]
+        [Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Infragistics.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(System.Drawing.Design.UITypeEditor))]
         [LocalizedDescription("LC_WebDayViewClientEvents_P_Initialize")]
 		[DefaultValue( "" )]
 		[NotifyParentProperty( true )]
@@ -54,7 +54,7 @@ namespace Infragistics.WebUI.WebSchedule
         /// <summary>
 		/// Name of the javascript function that will be executed when the DayView navigates to the next days.
 		/// </summary>
-        [Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Fensarix.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(System.Drawing.Design.UITypeEditor))]
+        [Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Infragistics.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(System.Drawing.Design.UITypeEditor))]
         [LocalizedDescription("LC_WebDayViewClientEvents_P_NavigateNext")]
         [DefaultValue( "" )]
 		[NotifyParentProperty( true )]
@@ -78,7 +78,7 @@ namespace Infragistics.WebUI.WebSchedule
 		/// <summary>
 		/// Name of the javascript function that will be executed when the DayView navigates to the previous days.
 		/// </summary>
-        [Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Fensarix.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(System.Drawing.Design.UITypeEditor))]
+        [Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Infragistics.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(System.Drawing.Design.UITypeEditor))]
         [LocalizedDescription("LC_WebDayViewClientEvents_P_NavigatePrevious")]
         [DefaultValue( "" )]
 		[NotifyParentProperty( true )]
@@ -102,7 +102,7 @@ namespace Infragistics.WebUI.WebSchedule
 		/// <summary>
 		/// Name of the javascript function that will be executed when the cell has been clicked.
 		/// </summary>
-        [Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Fensarix.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(System.Drawing.Design.UITypeEditor))]
+        [Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Infragistics.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(System.Drawing.Design.UITypeEditor))]
         [LocalizedDescription("LC_WebDayViewClientEvents_P_Click")]
         [DefaultValue( "" )]
 		[NotifyParentProperty( true )]
@@ -126,7 +126,7 @@ namespace Infragistics.WebUI.WebSchedule
         /// <summary>
 		/// Name of the javascript function that will be executed when the cell has been double clicked.
 		/// </summary>
-        [Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Fensarix.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(System.Drawing.Design.UITypeEditor))]
+        [Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Infragistics.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(System.Drawing.Design.UITypeEditor))]
         [LocalizedDescription("LC_WebDayViewClientEvents_P_DblClick")]
         [DefaultValue( "" )]
 		[NotifyParentProperty( true )]
@@ -150,7 +150,7 @@ namespace Infragistics.WebUI.WebSchedule
         /// <summary>
 		/// Name of the javascript function that will be executed when a mouse button has been pressed on the cell.
 		/// </summary>
-        [Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Fensarix.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(System.Drawing.Design.UITypeEditor))]
+        [Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Infragistics.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(System.Drawing.Design.UITypeEditor))]
         [LocalizedDescription("LC_WebDayViewClientEvents_P_MouseDown")]
         [DefaultValue( "" )]
 		[NotifyParentProperty( true )]
@@ -174,7 +174,7 @@ namespace Infragistics.WebUI.WebSchedule
         /// <summary>
 		/// Name of the javascript function that will be executed when a mouse button has been released on the cell.
 		/// </summary>
-        [Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Fensarix.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(System.Drawing.Design.UITypeEditor))]
+        [Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Infragistics.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(System.Drawing.Design.UITypeEditor))]
         [LocalizedDescription("LC_WebDayViewClientEvents_P_MouseUp")]
         [DefaultValue( "" )]
 		[NotifyParentProperty( true )]

@@ -25,7 +25,7 @@ namespace Infragistics.WebUI.WebSchedule
 	[DefaultEvent("")]
 	[LicenseProvider(typeof(UltraLicenseProvider)), UltraLicense( "WebMonthView" )] 
     [ToolboxData("<{0}:WebMonthView runat='server'></{0}:WebMonthView>")]
-	[Designer("Infragistics.WebUI.WebSchedule.Design.WebMonthViewDesigner,Fensarix.WebUI.WebSchedule.v10.3.Design, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb")]
+	[Designer("Infragistics.WebUI.WebSchedule.Design.WebMonthViewDesigner,Infragistics.WebUI.WebSchedule.v10.3.Design, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb")]
 	public class WebMonthView : DayOrientedScheduleView, ISmartCallbackRender
 	{
 		private bool preRenderCalled = false;

@@ -25,7 +25,7 @@ namespace Infragistics.WebUI.WebSchedule
 													"mouseup"
 												};
 
-		private const string ClientSideEventEditorName = "Infragistics.WebUI.Design.ClientSideEventEditor, Fensarix.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb";
+		private const string ClientSideEventEditorName = "Infragistics.WebUI.Design.ClientSideEventEditor, Infragistics.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb";
 
 		internal WebMonthViewClientEvents(object owner, bool trackViewState) : base(owner, trackViewState)
 		{

@@ -38,7 +38,7 @@ namespace Infragistics.WebUI.WebSchedule
         [NotifyParentProperty(true)]
         [DefaultValue( "")]
         [LocalizedDescription("LC_WebScheduleInfo_P_ActiveDayChanging")]
-        [Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Fensarix.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(UITypeEditor))]
+        [Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Infragistics.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(UITypeEditor))]
         [ClientSideEventArguments("oScheduleInfo, oEvent, oldDate, newDate")]
         public string ActiveDayChanging
         {
@@ -61,7 +61,7 @@ namespace Infragistics.WebUI.WebSchedule
         [NotifyParentProperty(true)]
         [DefaultValue("")]
         [LocalizedDescription("LC_WebScheduleInfo_P_ActiveDayChanged")]
-        [Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Fensarix.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(UITypeEditor))]
+        [Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Infragistics.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(UITypeEditor))]
         [ClientSideEventArguments("oScheduleInfo, oEvent, newDate")]
         public string ActiveDayChanged
         {
@@ -84,7 +84,7 @@ namespace Infragistics.WebUI.WebSchedule
         [NotifyParentProperty(true)]
         [DefaultValue("")]
         [LocalizedDescription("LC_WebScheduleInfo_P_ActivityAdding")]
-        [Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Fensarix.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(UITypeEditor))]
+        [Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Infragistics.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(UITypeEditor))]
         [ClientSideEventArguments("oScheduleInfo, oEvent, oActivity, id")]
         public string ActivityAdding
         {
@@ -107,7 +107,7 @@ namespace Infragistics.WebUI.WebSchedule
         [NotifyParentProperty(true)]
         [DefaultValue("")]
         [LocalizedDescription("LC_WebScheduleInfo_P_ActivityDialogEdit")]
-        [Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Fensarix.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(UITypeEditor))]
+        [Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Infragistics.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(UITypeEditor))]
         [ClientSideEventArguments("oScheduleInfo, oEvent, oActivityEditProps")]
         public string ActivityDialogEdit
         {
@@ -130,7 +130,7 @@ namespace Infragistics.WebUI.WebSchedule
         [NotifyParentProperty(true)]
         [DefaultValue("")]
         [LocalizedDescription("LC_WebScheduleInfo_P_ActivityUpdating")]
-        [Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Fensarix.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(UITypeEditor))]
+        [Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Infragistics.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(UITypeEditor))]
         [ClientSideEventArguments("oScheduleInfo, oEvent, oActivityUpdateProps, oActivity, id")]
         public string ActivityUpdating
         {
@@ -154,7 +154,7 @@ namespace Infragistics.WebUI.WebSchedule
         [NotifyParentProperty(true)]
         [DefaultValue("")]
         [LocalizedDescription("LC_WebScheduleInfo_P_ActivityDeleting")]
-        [Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Fensarix.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(UITypeEditor))]
+        [Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Infragistics.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(UITypeEditor))]
         [ClientSideEventArguments("oScheduleInfo, oEvent, oActivity, id")]
         public string ActivityDeleting
         {
@@ -178,7 +178,7 @@ namespace Infragistics.WebUI.WebSchedule
         [NotifyParentProperty(true)]
         [DefaultValue("")]
         [LocalizedDescription("LC_WebScheduleInfo_P_ActivityDialogOpening")]
-        [Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Fensarix.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(UITypeEditor))]
+        [Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Infragistics.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(UITypeEditor))]
         [ClientSideEventArguments("oScheduleInfo, oEvent, oDialog, oActivity")]
         public string ActivityDialogOpening
         {
@@ -201,7 +201,7 @@ namespace Infragistics.WebUI.WebSchedule
         [NotifyParentProperty(true)]
         [DefaultValue("")]
         [LocalizedDescription("LC_WebScheduleInfo_P_ReminderDialogOpening")]
-        [Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Fensarix.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(UITypeEditor))]
+        [Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Infragistics.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(UITypeEditor))]
         [ClientSideEventArguments("oScheduleInfo, oEvent")]
         public string ReminderDialogOpening
         {
@@ -225,7 +225,7 @@ namespace Infragistics.WebUI.WebSchedule
         [NotifyParentProperty(true)]
         [DefaultValue("")]
         [LocalizedDescription("LC_WebScheduleInfoClientEvents_P_ARChanging")]
-        [Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Fensarix.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(UITypeEditor))]
+        [Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Infragistics.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(UITypeEditor))]
         [ClientSideEventArguments("oScheduleInfo, oEvent, newResKey")]
         public string ActiveResourceChanging
         {
@@ -248,7 +248,7 @@ namespace Infragistics.WebUI.WebSchedule
         [NotifyParentProperty(true)]
         [DefaultValue("")]
         [LocalizedDescription("LC_WebScheduleInfoClientEvents_P_ARChanged")]
-        [Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Fensarix.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(UITypeEditor))]
+        [Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Infragistics.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(UITypeEditor))]
         [ClientSideEventArguments("oScheduleInfo, oEvent")]
         public string ActiveResourceChanged
         {

@@ -186,7 +186,7 @@ namespace Infragistics.WebUI.WebSchedule
 		[LocalizedDescription("LD_WebScheduleViewBase_P_WebScheduleInfoId")]
 		[DefaultValue("")]
 		[LocalizedCategory("LC_Behavior")]
-		[Editor( "Infragistics.WebUI.WebSchedule.Design.WebScheduleInfoIDEditor, Fensarix.WebUI.WebSchedule.v10.3.Design, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof( System.Drawing.Design.UITypeEditor ) )]
+		[Editor( "Infragistics.WebUI.WebSchedule.Design.WebScheduleInfoIDEditor, Infragistics.WebUI.WebSchedule.v10.3.Design, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof( System.Drawing.Design.UITypeEditor ) )]
 		[EditorBrowsable( EditorBrowsableState.Never )]
 		public string WebScheduleInfoID
 		{

@@ -25,7 +25,7 @@ namespace Infragistics.WebUI.WebSchedule
 	[DefaultProperty("WebScheduleInfoID")]
 	[DefaultEvent("")]
 	[ParseChildren(true)]
-	[Designer("Infragistics.WebUI.WebSchedule.Design.WebWeekViewDesigner,Fensarix.WebUI.WebSchedule.v10.3.Design, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb")]
+	[Designer("Infragistics.WebUI.WebSchedule.Design.WebWeekViewDesigner,Infragistics.WebUI.WebSchedule.v10.3.Design, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb")]
 	[Infragistics.WebUI.Shared.UltraLicense("WebWeekView")]
 	[LicenseProviderAttribute(typeof(Infragistics.WebUI.Shared.UltraLicenseProvider))] 
 	public class WebWeekView : DayOrientedScheduleView, ISmartCallbackRender

@@ -25,7 +25,7 @@ namespace Infragistics.WebUI.WebSchedule
 		[DefaultValue("")]
 		[LocalizedDescription("LC_WebWeekViewClientEvents_P_Initialize")]
 		[NotifyParentProperty(true)]
-		[Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Fensarix.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(UITypeEditor))]
+		[Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Infragistics.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(UITypeEditor))]
 		[ClientSideEventArguments("oWeekView")]
 		public string Initialize
 		{
@@ -44,7 +44,7 @@ namespace Infragistics.WebUI.WebSchedule
 		[DefaultValue("")]
 		[LocalizedDescription("LC_WebWeekViewClientEvents_P_NavigateNext")]
 		[NotifyParentProperty(true)]
-		[Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Fensarix.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(UITypeEditor))]
+		[Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Infragistics.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(UITypeEditor))]
 		[ClientSideEventArguments("oWeekView, oEvent, numberOfDays")]
 		public string NavigateNext
 		{
@@ -63,7 +63,7 @@ namespace Infragistics.WebUI.WebSchedule
 		[DefaultValue("")]
 		[LocalizedDescription("LC_WebWeekViewClientEvents_P_NavigatePrevious")]
 		[NotifyParentProperty(true)]
-		[Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Fensarix.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(UITypeEditor))]
+		[Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Infragistics.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(UITypeEditor))]
 		[ClientSideEventArguments("oWeekView, oEvent, numberOfDays")]
 		public string NavigatePrevious
 		{
@@ -80,7 +80,7 @@ namespace Infragistics.WebUI.WebSchedule
 		[DefaultValue("")]
 		[LocalizedDescription("LC_WebWeekViewClientEvents_P_Click")]
 		[NotifyParentProperty(true)]
-		[Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Fensarix.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(UITypeEditor))]
+		[Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Infragistics.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(UITypeEditor))]
 		[ClientSideEventArguments("oWeekView, oEvent, element")]
 		public string Click
 		{
@@ -97,7 +97,7 @@ namespace Infragistics.WebUI.WebSchedule
 		[DefaultValue("")]
 		[LocalizedDescription("LC_WebWeekViewClientEvents_P_DblClick")]
 		[NotifyParentProperty(true)]
-		[Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Fensarix.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(UITypeEditor))]
+		[Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Infragistics.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(UITypeEditor))]
 		[ClientSideEventArguments("oWeekView, oEvent, element")]
 		public string DblClick
 		{
@@ -114,7 +114,7 @@ namespace Infragistics.WebUI.WebSchedule
 		[DefaultValue("")]
 		[LocalizedDescription("LC_WebWeekViewClientEvents_P_MouseDown")]
 		[NotifyParentProperty(true)]
-		[Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Fensarix.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(UITypeEditor))]
+		[Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Infragistics.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(UITypeEditor))]
 		[ClientSideEventArguments("oWeekView, oEvent, element")]
 		public string MouseDown
 		{
@@ -131,7 +131,7 @@ namespace Infragistics.WebUI.WebSchedule
 		[DefaultValue("")]
 		[LocalizedDescription("LC_WebWeekViewClientEvents_P_MouseUp")]
 		[NotifyParentProperty(true)]
-		[Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Fensarix.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(UITypeEditor))]
+		[Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Infragistics.WebUI.Design.v10.3, Version=10.3.20103.1013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(UITypeEditor))]
 		[ClientSideEventArguments("oWeekView, oEvent, element")]
 		public string MouseUp
 		{
