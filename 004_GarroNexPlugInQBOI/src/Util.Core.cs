@@ -187,12 +187,6 @@ namespace GarroNex.PlugIn.QBOI
             return Color.FromArgb(255 - col.R, 255 - col.G, 255 - col.B);
         }
 
-        /// <summary>Cuts a string to a maximum length; null gives an empty string.</summary>
-        public static string A(int nMaxLength, string sData)
-        {
-            return UtilLimitLength(nMaxLength, sData);
-        }
-
         /// <summary>The innermost exception's message, with its stack trace.</summary>
         public static string CrackException(Exception ex)
         {
@@ -618,14 +612,8 @@ namespace GarroNex.PlugIn.QBOI
 
         public static DataTable QBItems { get { return hp; } }
 
-        /// <summary>Reloads the item cache before a part is refreshed from it.</summary>
-        private static void A()
-        {
-            LoadQBItems();
-        }
-
         /// <summary>The current SyncToken of a customer, or "" when it is not found.</summary>
-        private static string A(string QBCustomerID)
+        private static string GetCustomerSyncToken(string QBCustomerID)
         {
             try
             {

@@ -131,7 +131,7 @@ namespace GarroNex.PlugIn.QBOI
                 no.Charge = (decimal)(vr[QDPCN_SalesPrice]);
                 no.ContractRate = false;
                 no.Cost = (decimal)(vr[QDPCN_PurchaseCost]);
-                no.Description = Util.A(255, vr[QDPCN_Description].ToString());
+                no.Description = UtilLimitLength(255, vr[QDPCN_Description].ToString());
                 no.RateUnitChargeDescriptionID = MostLikelyRateUnitChargeDescriptionID;	// Likely a one time
                 if (!no.IsSavable)
                 {
@@ -161,7 +161,7 @@ namespace GarroNex.PlugIn.QBOI
         /// </summary>
         public static void RefreshGarroNexPartFromQB(List<Guid> objectIDList)
         {
-            A();
+            LoadQBItems();
             foreach (Guid po in objectIDList)
             {
                 try
@@ -182,7 +182,7 @@ namespace GarroNex.PlugIn.QBOI
         /// </summary>
         public static void RefreshGarroNexPartFromQB(Part pe)
         {
-            A();
+            LoadQBItems();
 
             IntegrationMap m = QBOIntegration.Maps[pe.ID];
             if (m == null)
@@ -196,7 +196,7 @@ namespace GarroNex.PlugIn.QBOI
             if (ctname.Length > 255)
                 ctname = ctname.Substring(0, 255);
             pe.PartNumber = ctname;
-            pe.Name = Util.A(255, vr[QDPCN_Description].ToString());
+            pe.Name = UtilLimitLength(255, vr[QDPCN_Description].ToString());
             // The wholesaler comes from the item's QuickBooks data. New imports use the configured
             // default vendor instead.
             pe.WholesalerID = Util.AyaVendorForQBItem(m.ForeignID);
@@ -229,7 +229,7 @@ namespace GarroNex.PlugIn.QBOI
                 // Create the local object
                 Part rlobj = Part.NewItem();
                 rlobj.PartNumber = ctname;
-                rlobj.Name = Util.A(255, vr[QDPCN_Description].ToString());
+                rlobj.Name = UtilLimitLength(255, vr[QDPCN_Description].ToString());
                 rlobj.WholesalerID = Util._ImportPartToGarroNexDefaultVendorId;
                 rlobj.Retail = (decimal)(vr[QDPCN_SalesPrice]);
                 rlobj.Cost = (decimal)(vr[QDPCN_PurchaseCost]);
@@ -294,7 +294,7 @@ namespace GarroNex.PlugIn.QBOI
             {
 
                 //Get the sync token
-                string syncToken = A(m.ForeignID);
+                string syncToken = GetCustomerSyncToken(m.ForeignID);
                 // A QuickBooks update must carry the current sync token. Without one the user is
                 // told and nothing is sent.
                 if (string.IsNullOrEmpty(syncToken))
@@ -343,7 +343,7 @@ namespace GarroNex.PlugIn.QBOI
 
             // The name is shortened first and then cleaned. Colons become dashes and tabs and
             // newlines become spaces, so "Smith: Main\tSt" is sent as "Smith- Main St".
-            string nm = Util.A(100, A.Name);
+            string nm = UtilLimitLength(100, A.Name);
             //remove these as they aren't allowed in quickbooks in the name
             nm = nm.Replace(':', '-');
             nm = nm.Replace('\t', ' ');
@@ -355,18 +355,18 @@ namespace GarroNex.PlugIn.QBOI
             // A null first phone is sent as an empty string. The other phones are passed through
             // as they are.
             if (A.Phone1 != null)
-                B.PrimaryPhone.FreeFormNumber = Util.A(21, A.Phone1);
+                B.PrimaryPhone.FreeFormNumber = UtilLimitLength(21, A.Phone1);
             else
                 B.PrimaryPhone.FreeFormNumber = string.Empty;
 
             B.Fax = new TelephoneNumber();
-            B.Fax.FreeFormNumber = Util.A(21, A.Phone2);
+            B.Fax.FreeFormNumber = UtilLimitLength(21, A.Phone2);
 
             B.AlternatePhone = new TelephoneNumber();
-            B.AlternatePhone.FreeFormNumber = Util.A(21, A.Phone3);
+            B.AlternatePhone.FreeFormNumber = UtilLimitLength(21, A.Phone3);
 
             B.PrimaryEmailAddr = new EmailAddress();
-            B.PrimaryEmailAddr.Address = Util.A(100, A.Email);
+            B.PrimaryEmailAddr.Address = UtilLimitLength(100, A.Email);
 
             //Addresses
             bool billAddressExists = false;
@@ -377,46 +377,46 @@ namespace GarroNex.PlugIn.QBOI
                 // CRLF is turned into a single break and then split on '\n'. At most five lines
                 // are kept, so a seven-line street address loses lines 6 and 7. TrimEnd drops
                 // trailing spaces on each line.
-                string[] al = Util.A(2000, A.MailToAddress.DeliveryAddress).Replace(GarroNex.Util.Strings.crlf, GarroNex.Util.Strings._linebreak_).Split('\n');
+                string[] al = UtilLimitLength(2000, A.MailToAddress.DeliveryAddress).Replace(GarroNex.Util.Strings.crlf, GarroNex.Util.Strings._linebreak_).Split('\n');
                 var split = al.GetLength(0);
                 if (split > 0)
-                    B.BillAddr.Line1 = Util.A(500, al[0].TrimEnd());
+                    B.BillAddr.Line1 = UtilLimitLength(500, al[0].TrimEnd());
                 if (split > 1)
-                    B.BillAddr.Line2 = Util.A(500, al[1].TrimEnd());
+                    B.BillAddr.Line2 = UtilLimitLength(500, al[1].TrimEnd());
                 if (split > 2)
-                    B.BillAddr.Line3 = Util.A(500, al[2].TrimEnd());
+                    B.BillAddr.Line3 = UtilLimitLength(500, al[2].TrimEnd());
                 if (split > 3)
-                    B.BillAddr.Line4 = Util.A(500, al[3].TrimEnd());
+                    B.BillAddr.Line4 = UtilLimitLength(500, al[3].TrimEnd());
                 if (split > 4)
-                    B.BillAddr.Line5 = Util.A(500, al[4].TrimEnd());
+                    B.BillAddr.Line5 = UtilLimitLength(500, al[4].TrimEnd());
             }
-            B.BillAddr.City = Util.A(255, A.MailToAddress.City);
-            B.BillAddr.Country = Util.A(255, A.MailToAddress.Country);
-            B.BillAddr.PostalCode = Util.A(31, A.MailToAddress.Postal);
-            B.BillAddr.CountrySubDivisionCode = Util.A(255, A.MailToAddress.StateProv);
+            B.BillAddr.City = UtilLimitLength(255, A.MailToAddress.City);
+            B.BillAddr.Country = UtilLimitLength(255, A.MailToAddress.Country);
+            B.BillAddr.PostalCode = UtilLimitLength(31, A.MailToAddress.Postal);
+            B.BillAddr.CountrySubDivisionCode = UtilLimitLength(255, A.MailToAddress.StateProv);
 
             bool shipAddressExists = false;
             B.ShipAddr = new PhysicalAddress();
             if (A.GoToAddress.DeliveryAddress != "")
             {
                 shipAddressExists = true;
-                string[] al = Util.A(2000, A.GoToAddress.DeliveryAddress).Replace(GarroNex.Util.Strings.crlf, GarroNex.Util.Strings._linebreak_).Split('\n');
+                string[] al = UtilLimitLength(2000, A.GoToAddress.DeliveryAddress).Replace(GarroNex.Util.Strings.crlf, GarroNex.Util.Strings._linebreak_).Split('\n');
                 var split = al.GetLength(0);
                 if (split > 0)
-                    B.ShipAddr.Line1 = Util.A(500, al[0].TrimEnd());
+                    B.ShipAddr.Line1 = UtilLimitLength(500, al[0].TrimEnd());
                 if (split > 1)
-                    B.ShipAddr.Line2 = Util.A(500, al[1].TrimEnd());
+                    B.ShipAddr.Line2 = UtilLimitLength(500, al[1].TrimEnd());
                 if (split > 2)
-                    B.ShipAddr.Line3 = Util.A(500, al[2].TrimEnd());
+                    B.ShipAddr.Line3 = UtilLimitLength(500, al[2].TrimEnd());
                 if (split > 3)
-                    B.ShipAddr.Line4 = Util.A(500, al[3].TrimEnd());
+                    B.ShipAddr.Line4 = UtilLimitLength(500, al[3].TrimEnd());
                 if (split > 4)
-                    B.ShipAddr.Line5 = Util.A(500, al[4].TrimEnd());
+                    B.ShipAddr.Line5 = UtilLimitLength(500, al[4].TrimEnd());
             }
-            B.ShipAddr.City = Util.A(255, A.GoToAddress.City);
-            B.ShipAddr.Country = Util.A(255, A.GoToAddress.Country);
-            B.ShipAddr.PostalCode = Util.A(31, A.GoToAddress.Postal);
-            B.ShipAddr.CountrySubDivisionCode = Util.A(255, A.GoToAddress.StateProv);
+            B.ShipAddr.City = UtilLimitLength(255, A.GoToAddress.City);
+            B.ShipAddr.Country = UtilLimitLength(255, A.GoToAddress.Country);
+            B.ShipAddr.PostalCode = UtilLimitLength(31, A.GoToAddress.Postal);
+            B.ShipAddr.CountrySubDivisionCode = UtilLimitLength(255, A.GoToAddress.StateProv);
 
             //If both, then just leave and don't do anything more
             if (!(shipAddressExists && billAddressExists))
