@@ -64,7 +64,7 @@ namespace GarroNex.PlugIn.QBOI
         public static Translator strlTranslate = new Translator();
 
         //service context of the connected company
-        private static ServiceContext hk = null;
+        private static ServiceContext serviceContext = null;
 
         //QuickBooks online connection: company (realm) and tokens
         private static string QRealmId = "";
@@ -73,20 +73,20 @@ namespace GarroNex.PlugIn.QBOI
         private static DateTime QAccessTokenExpires = DateTime.MinValue;
 
         //Caches: customers, vendors, accounts, terms, tax codes, preferences, items
-        private static DataTable hs = null;
-        private static DataTable ht = null;
-        private static DataTable hu = null;
-        private static DataTable hv = null;
-        private static DataTable hw = null;
-        private static Preferences hx = null;
-        private static DataTable hp = null;
+        private static DataTable customerTable = null;
+        private static DataTable vendorTable = null;
+        private static DataTable accountTable = null;
+        private static DataTable termsTable = null;
+        private static DataTable taxCodeTable = null;
+        private static Preferences preferences = null;
+        private static DataTable itemTable = null;
 
         private static ClientPickList ayaClientList;
         private static VendorPickList ayaVendorList;
         private static RatePickList ayaRateList;
         private static PartPickList ayaPartList;
 
-        //Columns of the vendor cache (ht)
+        //Columns of the vendor cache (vendorTable)
         private const string QDCN_ListID = "ID";
         private const string QDCN_Name = "Name";
         private const string QDCN_BillAddressA = "BillingAddress";
@@ -101,7 +101,7 @@ namespace GarroNex.PlugIn.QBOI
         private const string QDCN_DE = "Date1";
         private const string QDCN_DL = "Date2";
 
-        //Columns of the item cache (hp, QBItems)
+        //Columns of the item cache (itemTable, QBItems)
         private const string QDPCN_ListID = "ID";
         private const string QDPCN_Name = "Name";
         private const string QDPCN_Type = "ItemType";
@@ -347,9 +347,9 @@ namespace GarroNex.PlugIn.QBOI
             }
             try
             {
-                hk = null;
+                serviceContext = null;
                 RefreshTokens();
-                var service = new QueryService<CompanyInfo>(hk);
+                var service = new QueryService<CompanyInfo>(serviceContext);
                 IList<CompanyInfo> ci = service.ExecuteIdsQuery("SELECT * FROM CompanyInfo").ToList();
                 if (ci.Count == 0)
                     throw new ApplicationException("No company information returned by QuickBooks Online");
@@ -408,7 +408,7 @@ namespace GarroNex.PlugIn.QBOI
         /// </summary>
         public static void RefreshTokens()
         {
-            if (hk != null && DateTime.Now < QAccessTokenExpires)
+            if (serviceContext != null && DateTime.Now < QAccessTokenExpires)
                 return;
             if (string.IsNullOrEmpty(QRefreshToken))
                 LoadTokens();
@@ -428,7 +428,7 @@ namespace GarroNex.PlugIn.QBOI
                 QRefreshToken = tr.RefreshToken;
                 SaveTokens();
             }
-            hk = new ServiceContext(QRealmId, IntuitServicesType.QBO, new OAuth2RequestValidator(QAccessToken));
+            serviceContext = new ServiceContext(QRealmId, IntuitServicesType.QBO, new OAuth2RequestValidator(QAccessToken));
         }
 
         #endregion
@@ -586,9 +586,9 @@ namespace GarroNex.PlugIn.QBOI
                 LoadTermsDataTable();
                 W.Step = "Populating QuickBooks Tax Code List";
                 LoadTaxCodesDataTable();
-                AddValueTextColumns(hs);
-                AddValueTextColumns(ht);
-                AddValueTextColumns(hp);
+                AddValueTextColumns(customerTable);
+                AddValueTextColumns(vendorTable);
+                AddValueTextColumns(itemTable);
             }
             finally
             {
@@ -608,9 +608,9 @@ namespace GarroNex.PlugIn.QBOI
             t.Columns.Add("Text", typeof(string), QDCN_Name);
         }
 
-        public static DataTable QBClients { get { return hs; } }
+        public static DataTable QBClients { get { return customerTable; } }
 
-        public static DataTable QBItems { get { return hp; } }
+        public static DataTable QBItems { get { return itemTable; } }
 
         /// <summary>The current SyncToken of a customer, or "" when it is not found.</summary>
         private static string GetCustomerSyncToken(string QBCustomerID)
@@ -618,7 +618,7 @@ namespace GarroNex.PlugIn.QBOI
             try
             {
                 RefreshTokens();
-                QueryService<Customer> qs = new QueryService<Customer>(hk);
+                QueryService<Customer> qs = new QueryService<Customer>(serviceContext);
                 string safeID = (QBCustomerID ?? string.Empty).Replace("\\", "\\\\").Replace("'", "\\'");
                 var res = qs.ExecuteIdsQuery("SELECT Id,SyncToken FROM Customer WHERE Id = '" + safeID + "'", QueryOperationType.query).ToList();
                 if (res.Count >= 1)
@@ -639,10 +639,10 @@ namespace GarroNex.PlugIn.QBOI
         {
             if (string.IsNullOrEmpty(QBItemID))
                 return Guid.Empty;
-            DataRow R = hp.Rows.Find(QBItemID);
+            DataRow R = itemTable.Rows.Find(QBItemID);
             if (R == null || R[QDPCN_WholesalerID] == null || R[QDPCN_WholesalerID].ToString() == "")
                 return Guid.Empty;
-            DataRow VR = ht.Rows.Find(R[QDPCN_WholesalerID].ToString());
+            DataRow VR = vendorTable.Rows.Find(R[QDPCN_WholesalerID].ToString());
             if (VR == null)
                 return Guid.Empty;
             if (!QBOIntegration.Maps.Contains(VR[QDCN_ListID].ToString(), RootObjectTypes.Vendor))
@@ -653,30 +653,30 @@ namespace GarroNex.PlugIn.QBOI
         private static void LoadQBItems()
         {
             RefreshTokens();
-            if (hp == null)
+            if (itemTable == null)
             {
-                hp = new DataTable("ItemsDataTable");
-                hp.Columns.Add(QDPCN_ListID, typeof(string));
-                hp.Columns.Add(QDPCN_Name, typeof(string));
-                hp.Columns.Add(QDPCN_Type, typeof(qbitemtype));
-                hp.Columns.Add(QDPCN_DL, typeof(DateTime));
-                hp.Columns.Add(QDPCN_SalesPrice, typeof(decimal));
-                hp.Columns.Add(QDPCN_PurchaseCost, typeof(decimal));
-                hp.Columns.Add(QDPCN_Description, typeof(string));
-                hp.Columns.Add(QDPCN_Taxable, typeof(bool));
-                hp.Columns.Add(QDPCN_TaxCode, typeof(string));
-                hp.Columns.Add(QDPCN_WholesalerID, typeof(string));
-                hp.PrimaryKey = new DataColumn[] { hp.Columns[0] };
-                hp.DefaultView.Sort = QDPCN_Name;
+                itemTable = new DataTable("ItemsDataTable");
+                itemTable.Columns.Add(QDPCN_ListID, typeof(string));
+                itemTable.Columns.Add(QDPCN_Name, typeof(string));
+                itemTable.Columns.Add(QDPCN_Type, typeof(qbitemtype));
+                itemTable.Columns.Add(QDPCN_DL, typeof(DateTime));
+                itemTable.Columns.Add(QDPCN_SalesPrice, typeof(decimal));
+                itemTable.Columns.Add(QDPCN_PurchaseCost, typeof(decimal));
+                itemTable.Columns.Add(QDPCN_Description, typeof(string));
+                itemTable.Columns.Add(QDPCN_Taxable, typeof(bool));
+                itemTable.Columns.Add(QDPCN_TaxCode, typeof(string));
+                itemTable.Columns.Add(QDPCN_WholesalerID, typeof(string));
+                itemTable.PrimaryKey = new DataColumn[] { itemTable.Columns[0] };
+                itemTable.DefaultView.Sort = QDPCN_Name;
             }
             else
-                hp.Clear();
+                itemTable.Clear();
 
             try
             {
                 bool done = false;
                 int pos = 0;
-                var service = new QueryService<Item>(hk);
+                var service = new QueryService<Item>(serviceContext);
                 while (!done)
                 {
                     IList<Item> results = service.ExecuteIdsQuery("SELECT * FROM Item WHERE Active = true STARTPOSITION " + pos.ToString() + " MAXRESULTS 1000").ToList();
@@ -698,9 +698,9 @@ namespace GarroNex.PlugIn.QBOI
                             case ItemTypeEnum.Assembly: t = qbitemtype.Assembly; break;
                             default: continue;
                         }
-                        if (hp.Rows.Contains(i.Id))
+                        if (itemTable.Rows.Contains(i.Id))
                             continue;
-                        hp.Rows.Add(
+                        itemTable.Rows.Add(
                             i.Id,
                             i.Name,
                             t,

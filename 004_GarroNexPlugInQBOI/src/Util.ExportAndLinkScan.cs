@@ -43,7 +43,7 @@ namespace GarroNex.PlugIn.QBOI
                 }
 
                 //============aya row
-                DataRow QBRow = ht.NewRow();
+                DataRow QBRow = vendorTable.NewRow();
                 QBRow[QDCN_Name] = QBVen.DisplayName;
                 QBRow[QDCN_ShipAddressA] = new Address();
                 QBRow[QDCN_BillAddressA] = new Address();
@@ -56,19 +56,19 @@ namespace GarroNex.PlugIn.QBOI
                 QBRow[QDCN_DL] = DateTime.MinValue;
                 QBRow[QDCN_EMail] = "";
 
-                // Tokens are refreshed right before the DataService is built from hk, so the call
+                // Tokens are refreshed right before the DataService is built from serviceContext, so the call
                 // uses current credentials.
                 RefreshTokens();
                 //============aya row
 
-                Intuit.Ipp.DataService.DataService service = new Intuit.Ipp.DataService.DataService(hk);
+                Intuit.Ipp.DataService.DataService service = new Intuit.Ipp.DataService.DataService(serviceContext);
                 Intuit.Ipp.Data.Vendor resultVen = service.Add<Intuit.Ipp.Data.Vendor>(QBVen);  //--QUICKBOOKS SDK ERROR IS MOST LIKELY HERE
 
                 // The Id returned by QuickBooks becomes the row key and, below, the map's
                 // ForeignID.
                 QBRow[QDCN_ListID] = resultVen.Id;
                 //============
-                ht.Rows.Add(QBRow);
+                vendorTable.Rows.Add(QBRow);
                 //==============
 
                 IntegrationMap iMap = QBOIntegration.Maps.Add(QBOIntegration);
@@ -79,7 +79,7 @@ namespace GarroNex.PlugIn.QBOI
                 iMap.ForeignID = resultVen.Id;
 
                 // The map is saved after the cached row is added. If the save throws, the error is
-                // recorded but the row stays in ht.
+                // recorded but the row stays in vendorTable.
                 QBOIntegration = (Integration)QBOIntegration.Save();
             }
             catch (Exception ex)
@@ -122,8 +122,8 @@ namespace GarroNex.PlugIn.QBOI
             if (iMap == null) { return; }
 
             //VERIFY THAT THIS ITEM EXISTS ON QUICKBOOKS, E.G. WHAT IF IT USED TO BE SYNC BUT SOMEONE REMOVED IT FROM QUICKBOOKS?
-            DataRow QBRow = hp.Rows.Find(iMap.ForeignID);
-            // Parts whose mapped ID is missing from the cached hp table are skipped silently. No
+            DataRow QBRow = itemTable.Rows.Find(iMap.ForeignID);
+            // Parts whose mapped ID is missing from the cached itemTable table are skipped silently. No
             // update is attempted.
             if (QBRow == null) { return; }
 
@@ -146,7 +146,7 @@ namespace GarroNex.PlugIn.QBOI
                 QBIS.SyncToken = QBST;
                 ConvertPartA2Q(A, QBIS);
                 RefreshTokens();
-                Intuit.Ipp.DataService.DataService service = new Intuit.Ipp.DataService.DataService(hk);
+                Intuit.Ipp.DataService.DataService service = new Intuit.Ipp.DataService.DataService(serviceContext);
                 Intuit.Ipp.Data.Item resultItem = service.Update<Intuit.Ipp.Data.Item>(QBIS);
                 // LastSync and the map name are updated only after the service accepts the update,
                 // so a failed call leaves the map unchanged.
@@ -223,7 +223,7 @@ namespace GarroNex.PlugIn.QBOI
                 ConvertPartA2Q(AyaPart, QBItem);
 
                 //table qbitempartsanddata--------------------------------
-                DataRow QBRow = hp.NewRow();
+                DataRow QBRow = itemTable.NewRow();
                 QBRow[QDPCN_Name] = QBItem.Name;
 
                 // The cached row is recorded as Inventory even when the item is created as
@@ -308,7 +308,7 @@ namespace GarroNex.PlugIn.QBOI
                 RefreshTokens();
 
                 //=========================
-                Intuit.Ipp.DataService.DataService service = new Intuit.Ipp.DataService.DataService(hk);
+                Intuit.Ipp.DataService.DataService service = new Intuit.Ipp.DataService.DataService(serviceContext);
                 // The cached row and the map entry are added only after Add succeeds. Both use the
                 // Id returned by QuickBooks, so the local cache and the links never point at an
                 // item that was not created.
@@ -316,7 +316,7 @@ namespace GarroNex.PlugIn.QBOI
 
                 QBRow[QDPCN_ListID] = resultItem.Id;
                 //============
-                hp.Rows.Add(QBRow);
+                itemTable.Rows.Add(QBRow);
                 //==============
 
                 IntegrationMap iMap = QBOIntegration.Maps.Add(QBOIntegration);
@@ -398,7 +398,7 @@ namespace GarroNex.PlugIn.QBOI
                 ConvertRateA2Q(AyaRate, QBItem);
                 //row TYPE value
                 //table qbitempartsanddata--------------------------------
-                DataRow QBRow = hp.NewRow();
+                DataRow QBRow = itemTable.NewRow();
                 QBRow[QDPCN_Name] = QBItem.Name;
 
                 QBRow[QDPCN_Type] = qbitemtype.Service;
@@ -436,12 +436,12 @@ namespace GarroNex.PlugIn.QBOI
                 //============
                 RefreshTokens();
                 //============
-                Intuit.Ipp.DataService.DataService service = new Intuit.Ipp.DataService.DataService(hk);
+                Intuit.Ipp.DataService.DataService service = new Intuit.Ipp.DataService.DataService(serviceContext);
                 Intuit.Ipp.Data.Item resultItem = service.Add<Intuit.Ipp.Data.Item>(QBItem);
 
                 QBRow[QDPCN_ListID] = resultItem.Id;
                 //============
-                hp.Rows.Add(QBRow);
+                itemTable.Rows.Add(QBRow);
                 //==============
 
                 IntegrationMap iMap = QBOIntegration.Maps.Add(QBOIntegration);

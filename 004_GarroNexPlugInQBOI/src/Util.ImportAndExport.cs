@@ -19,7 +19,7 @@ namespace GarroNex.PlugIn.QBOI
 
             // Rows.Find needs a primary key on the table. A QuickBooks ID with no row is reported
             // and skipped, so nothing is created and no map is added.
-            System.Data.DataRow vr = ht.Rows.Find(QuickBooksID);
+            System.Data.DataRow vr = vendorTable.Rows.Find(QuickBooksID);
             if (vr == null)
             {
                 alErrors.Add(Util.strlTranslate.Translate(43667) + QuickBooksID);
@@ -100,7 +100,7 @@ namespace GarroNex.PlugIn.QBOI
 
         public static void ImportQBRate(string QuickBooksID, RateTypes AsRateType, Guid MostLikelyRateUnitChargeDescriptionID, System.Collections.ArrayList alErrors)
         {
-            System.Data.DataRow vr = hp.Rows.Find(QuickBooksID);
+            System.Data.DataRow vr = itemTable.Rows.Find(QuickBooksID);
             if (vr == null)
             {
                 alErrors.Add(Util.strlTranslate.Translate(44133) + QuickBooksID);
@@ -188,7 +188,7 @@ namespace GarroNex.PlugIn.QBOI
             if (m == null)
                 return;
 
-            System.Data.DataRow vr = hp.Rows.Find(m.ForeignID);
+            System.Data.DataRow vr = itemTable.Rows.Find(m.ForeignID);
             if (vr == null)
                 return;
             string ctname = vr[1].ToString();
@@ -206,7 +206,7 @@ namespace GarroNex.PlugIn.QBOI
 
         public static void ImportQBPart(string QuickBooksID, System.Collections.ArrayList alErrors)
         {
-            System.Data.DataRow vr = hp.Rows.Find(QuickBooksID);
+            System.Data.DataRow vr = itemTable.Rows.Find(QuickBooksID);
             if (vr == null)
             {
                 alErrors.Add(strlTranslate.Translate(44575) + QuickBooksID);
@@ -286,7 +286,7 @@ namespace GarroNex.PlugIn.QBOI
             if (m == null)
                 return;
 
-            System.Data.DataRow vr = hs.Rows.Find(m.ForeignID);
+            System.Data.DataRow vr = customerTable.Rows.Find(m.ForeignID);
             if (vr == null)
                 return;
 
@@ -317,7 +317,7 @@ namespace GarroNex.PlugIn.QBOI
 
                 //service context
                 RefreshTokens();
-                DataService service = new DataService(hk);
+                DataService service = new DataService(serviceContext);
 
                 //do the update
                 var result = service.Update<Customer>(bill);
@@ -504,7 +504,7 @@ namespace GarroNex.PlugIn.QBOI
 
                 // The row is filled now but added to the table only after QuickBooks returns the
                 // new Id. A failed add therefore leaves the table unchanged.
-                System.Data.DataRow newrow = hs.NewRow();
+                System.Data.DataRow newrow = customerTable.NewRow();
                 newrow[1] = Bill.DisplayName;
                 newrow[QDCN_BillAddressA] = new Address();
                 newrow[QDCN_ShipAddressA] = new Address();
@@ -540,14 +540,14 @@ namespace GarroNex.PlugIn.QBOI
                 RefreshTokens();
 
                 //service context
-                DataService service = new DataService(hk);
+                DataService service = new DataService(serviceContext);
                 //do the add
                 var ent = service.Add<Customer>(Bill);
 
                 // The Id from QuickBooks is stored both in the row and as the map's ForeignID. A
                 // later refresh finds the customer through that Id.
                 newrow[QDCN_ListID] = ent.Id;
-                hs.Rows.Add(newrow);
+                customerTable.Rows.Add(newrow);
 
                 //And the integration map
                 IntegrationMap m = QBOIntegration.Maps.Add(QBOIntegration);

@@ -138,7 +138,7 @@ namespace GarroNex.PlugIn.QBOI
                 inv.Line = lines.ToArray();
 
                 RefreshTokens();
-                DataService service = new DataService(hk);
+                DataService service = new DataService(serviceContext);
                 Intuit.Ipp.Data.Invoice result = service.Add<Intuit.Ipp.Data.Invoice>(inv);
                 string refNumber = result.DocNumber ?? "";
 

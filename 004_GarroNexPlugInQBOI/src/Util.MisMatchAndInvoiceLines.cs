@@ -92,9 +92,9 @@ namespace GarroNex.PlugIn.QBOI
             //Sales item line
             l.Amount = LinePrice * Quantity;//Even for sales types, price has to be per total
             l.AmountSpecified = true;
-            // Throws if the list ID is not a row key in hp, because the indexers below are applied
+            // Throws if the list ID is not a row key in itemTable, because the indexers below are applied
             // to a null row.
-            DataRow drQBItemData = hp.Rows.Find(QBListID);
+            DataRow drQBItemData = itemTable.Rows.Find(QBListID);
             if (!string.IsNullOrWhiteSpace(Description))
                 l.Description = Description;
             else
@@ -196,7 +196,7 @@ namespace GarroNex.PlugIn.QBOI
                     UnitPrice = NewPrice
                 };
                 RefreshTokens();
-                DataService service = new DataService(hk);
+                DataService service = new DataService(serviceContext);
                 Item serviceResult = service.Update<Item>(itemToBeUpdated);
                 // The cached price is updated only after Update returns without throwing, so a
                 // failed call leaves the cache alone.
@@ -219,7 +219,7 @@ namespace GarroNex.PlugIn.QBOI
                 //Query and filter on the id to get the sync token
                 RefreshTokens();
                 //Construct query
-                QueryService<Item> itemQueryService = new QueryService<Item>(hk);
+                QueryService<Item> itemQueryService = new QueryService<Item>(serviceContext);
                 // Backslashes are escaped before single quotes so the quote escapes are not
                 // doubled, keeping the ID inside the quoted query literal.
                 string safeListID = (QBListID ?? string.Empty).Replace("\\", "\\\\").Replace("'", "\\'");

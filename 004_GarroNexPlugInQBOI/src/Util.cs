@@ -26,35 +26,35 @@ namespace GarroNex.PlugIn.QBOI
 
             //cache is it's own thing since it can be any # of customers
             //clear if exists
-            if (hs == null)
+            if (customerTable == null)
             {
                 // The table is built only once and is cleared on later loads, which keeps its
                 // schema and keeps the same instance for anyone holding a reference to it.
-                hs = new DataTable("CustomerDataTable");
-                hs.Columns.Add("ID", typeof(String)); //QB identifier
-                DataColumn dc = hs.Columns.Add("Name", typeof(String));
-                DataColumn dcBillAddr = hs.Columns.Add("BillingAddress", typeof(Address));
-                DataColumn dcShipAddr = hs.Columns.Add("ShippingAddress", typeof(Address));
-                hs.Columns.Add("Phone1", typeof(String));
-                DataColumn dcPhone2 = hs.Columns.Add("Phone2", typeof(String));
-                DataColumn dcFax = hs.Columns.Add("Fax", typeof(String));
-                hs.Columns.Add("Email", typeof(String));
-                DataColumn dcContact = hs.Columns.Add("Contact", typeof(String));
-                hs.Columns.Add("Date1", typeof(DateTime));
-                DataColumn dcDate2 = hs.Columns.Add("Date2", typeof(DateTime));
-                DataColumn dcAccountNumber = hs.Columns.Add("AccountNumber", typeof(String));
-                DataColumn dcTaxExempt = hs.Columns.Add("TaxExempt", typeof(bool));
-                DataColumn dcTaxProfile = hs.Columns.Add("TaxProfile", typeof(String));
+                customerTable = new DataTable("CustomerDataTable");
+                customerTable.Columns.Add("ID", typeof(String)); //QB identifier
+                DataColumn dc = customerTable.Columns.Add("Name", typeof(String));
+                DataColumn dcBillAddr = customerTable.Columns.Add("BillingAddress", typeof(Address));
+                DataColumn dcShipAddr = customerTable.Columns.Add("ShippingAddress", typeof(Address));
+                customerTable.Columns.Add("Phone1", typeof(String));
+                DataColumn dcPhone2 = customerTable.Columns.Add("Phone2", typeof(String));
+                DataColumn dcFax = customerTable.Columns.Add("Fax", typeof(String));
+                customerTable.Columns.Add("Email", typeof(String));
+                DataColumn dcContact = customerTable.Columns.Add("Contact", typeof(String));
+                customerTable.Columns.Add("Date1", typeof(DateTime));
+                DataColumn dcDate2 = customerTable.Columns.Add("Date2", typeof(DateTime));
+                DataColumn dcAccountNumber = customerTable.Columns.Add("AccountNumber", typeof(String));
+                DataColumn dcTaxExempt = customerTable.Columns.Add("TaxExempt", typeof(bool));
+                DataColumn dcTaxProfile = customerTable.Columns.Add("TaxProfile", typeof(String));
 
                 // The QuickBooks ID is the primary key, so Rows.Find works on it. Refresh and
                 // import both look up customers this way.
-                hs.PrimaryKey = new DataColumn[] { hs.Columns[0] };
+                customerTable.PrimaryKey = new DataColumn[] { customerTable.Columns[0] };
                 // Only the default view is sorted by Name. Rows are still held in the order they
                 // were added.
-                hs.DefaultView.Sort = "Name";
+                customerTable.DefaultView.Sort = "Name";
             }
             else
-                hs.Clear();
+                customerTable.Clear();
 
             //get the data and store it
             try
@@ -62,7 +62,7 @@ namespace GarroNex.PlugIn.QBOI
                 bool done = false;
                 int pos = 0;
 
-                var service = new QueryService<Customer>(hk);
+                var service = new QueryService<Customer>(serviceContext);
 
                 while (!done)
                 {
@@ -100,8 +100,8 @@ namespace GarroNex.PlugIn.QBOI
 
                         // A row whose Id is already present is skipped. Without this check
                         // Rows.Add would throw a ConstraintException on the primary key.
-                        if (!hs.Rows.Contains(cust.Id))
-                            hs.Rows.Add(
+                        if (!customerTable.Rows.Contains(cust.Id))
+                            customerTable.Rows.Add(
                               cust.Id,
                               cust.DisplayName,
                               CreateAddressFromIntuitPA(cust.BillAddr),
@@ -192,7 +192,7 @@ namespace GarroNex.PlugIn.QBOI
         #region Vendors
 
 
-        public static DataTable QBVendors { get { return ht; } }
+        public static DataTable QBVendors { get { return vendorTable; } }
 
         static void LoadVendorDataTable()
         {
@@ -200,33 +200,33 @@ namespace GarroNex.PlugIn.QBOI
             RefreshTokens();
             // The vendor table is created once and cleared on later loads, the same as the
             // customer table.
-            if (ht == null)
+            if (vendorTable == null)
             {
-                ht = new DataTable("VendorDataTable");
-                DataColumn dc = ht.Columns.Add("ID", typeof(String));
-                DataColumn dc1 = ht.Columns.Add("Name", typeof(String));
-                DataColumn dcBillAddr = ht.Columns.Add("BillingAddress", typeof(Address));
-                ht.Columns.Add("ShippingAddress", typeof(Address));
-                ht.Columns.Add("Phone1", typeof(String));
-                DataColumn dcPhone2 = ht.Columns.Add("Phone2", typeof(String));
-                ht.Columns.Add("Fax", typeof(String));
-                DataColumn dcEmail = ht.Columns.Add("Email", typeof(String));
-                ht.Columns.Add("Contact", typeof(String));
-                ht.Columns.Add("Date1", typeof(DateTime));
-                DataColumn dcDate2 = ht.Columns.Add("Date2", typeof(DateTime));
-                ht.Columns.Add("AccountNumber", typeof(String));
-                ht.PrimaryKey = new DataColumn[] { ht.Columns[0] };
-                ht.DefaultView.Sort = "Name";
+                vendorTable = new DataTable("VendorDataTable");
+                DataColumn dc = vendorTable.Columns.Add("ID", typeof(String));
+                DataColumn dc1 = vendorTable.Columns.Add("Name", typeof(String));
+                DataColumn dcBillAddr = vendorTable.Columns.Add("BillingAddress", typeof(Address));
+                vendorTable.Columns.Add("ShippingAddress", typeof(Address));
+                vendorTable.Columns.Add("Phone1", typeof(String));
+                DataColumn dcPhone2 = vendorTable.Columns.Add("Phone2", typeof(String));
+                vendorTable.Columns.Add("Fax", typeof(String));
+                DataColumn dcEmail = vendorTable.Columns.Add("Email", typeof(String));
+                vendorTable.Columns.Add("Contact", typeof(String));
+                vendorTable.Columns.Add("Date1", typeof(DateTime));
+                DataColumn dcDate2 = vendorTable.Columns.Add("Date2", typeof(DateTime));
+                vendorTable.Columns.Add("AccountNumber", typeof(String));
+                vendorTable.PrimaryKey = new DataColumn[] { vendorTable.Columns[0] };
+                vendorTable.DefaultView.Sort = "Name";
             }
             else
-                ht.Clear();
+                vendorTable.Clear();
 
             try
             {
                 bool done = false;
                 int pos = 0;
 
-                var service = new QueryService<Intuit.Ipp.Data.Vendor>(hk);
+                var service = new QueryService<Intuit.Ipp.Data.Vendor>(serviceContext);
 
                 while (!done)
                 {
@@ -247,7 +247,7 @@ namespace GarroNex.PlugIn.QBOI
 
                 // There is no Contains check here, so a repeated vendor Id would make Rows.Add
                 // throw a ConstraintException, and that exception is logged and rethrown.
-                ht.Rows.Add(
+                vendorTable.Rows.Add(
                   vend.Id,
                   vend.DisplayName,
                   CreateAddressFromIntuitPA(vend.BillAddr),
@@ -273,28 +273,28 @@ namespace GarroNex.PlugIn.QBOI
         }
         #endregion
         #region Accounts
-        public static DataTable QBAccounts { get { return hu; } }
+        public static DataTable QBAccounts { get { return accountTable; } }
         static void LoadAccountsDataTable()
         {
 
             RefreshTokens();
-            if (hu == null)
+            if (accountTable == null)
             {
-                hu = new DataTable("AccountsDataTable");
-                DataColumn dc1 = hu.Columns.Add("QuickBooksID", typeof(String));
-                DataColumn dc2 = hu.Columns.Add("Name", typeof(String));
-                DataColumn dc3 = hu.Columns.Add("AccountType", typeof(String));
-                hu.PrimaryKey = new DataColumn[] { hu.Columns[0] };
-                hu.DefaultView.Sort = "Name";
+                accountTable = new DataTable("AccountsDataTable");
+                DataColumn dc1 = accountTable.Columns.Add("QuickBooksID", typeof(String));
+                DataColumn dc2 = accountTable.Columns.Add("Name", typeof(String));
+                DataColumn dc3 = accountTable.Columns.Add("AccountType", typeof(String));
+                accountTable.PrimaryKey = new DataColumn[] { accountTable.Columns[0] };
+                accountTable.DefaultView.Sort = "Name";
             }
             else
-                hu.Clear();
+                accountTable.Clear();
             try
             {
                 bool done = false;
                 int pos = 0;
 
-                var service = new QueryService<Account>(hk);
+                var service = new QueryService<Account>(serviceContext);
 
                 while (!done)
                 {
@@ -312,7 +312,7 @@ namespace GarroNex.PlugIn.QBOI
                     {
                         // The display name is prefixed with the account type, so an account named
                         // Checking of type Bank shows as "Bank:Checking".
-                        hu.Rows.Add(
+                        accountTable.Rows.Add(
                                       a.Id,
                                       a.AccountType + ":" + a.Name,
                                       a.AccountType);
@@ -329,27 +329,27 @@ namespace GarroNex.PlugIn.QBOI
         #endregion
 
         #region Terms
-        public static DataTable QBTerms { get { return hv; } }
+        public static DataTable QBTerms { get { return termsTable; } }
         static void LoadTermsDataTable()
         {
 
             RefreshTokens();
-            if (hv == null)
+            if (termsTable == null)
             {
-                hv = new DataTable("TermsDataTable");
-                DataColumn dc1 = hv.Columns.Add("ID", typeof(String));
-                DataColumn dc2 = hv.Columns.Add("Name", typeof(String));
-                hv.PrimaryKey = new DataColumn[] { hv.Columns[0] };
-                hv.DefaultView.Sort = "Name";
+                termsTable = new DataTable("TermsDataTable");
+                DataColumn dc1 = termsTable.Columns.Add("ID", typeof(String));
+                DataColumn dc2 = termsTable.Columns.Add("Name", typeof(String));
+                termsTable.PrimaryKey = new DataColumn[] { termsTable.Columns[0] };
+                termsTable.DefaultView.Sort = "Name";
             }
             else
-                hv.Clear();
+                termsTable.Clear();
             try
             {
                 bool done = false;
                 int pos = 0;
 
-                var service = new QueryService<Term>(hk);
+                var service = new QueryService<Term>(serviceContext);
 
                 while (!done)
                 {
@@ -365,7 +365,7 @@ namespace GarroNex.PlugIn.QBOI
 
                     foreach (Term t in results)
                     {
-                        hv.Rows.Add(
+                        termsTable.Rows.Add(
                                       t.Id,
                                       t.Name);
                     }
@@ -382,28 +382,28 @@ namespace GarroNex.PlugIn.QBOI
 
         #region TaxCode
 
-        public static DataTable QBTaxCodes { get { return hw; } }
+        public static DataTable QBTaxCodes { get { return taxCodeTable; } }
         static void LoadTaxCodesDataTable()
         {
 
             RefreshTokens();
-            if (hw == null)
+            if (taxCodeTable == null)
             {
-                hw = new DataTable("TaxCodesDataTable");
-                DataColumn dc1 = hw.Columns.Add("QuickBooksID", typeof(String));
-                DataColumn dc2 = hw.Columns.Add("Name", typeof(String));
-                hw.PrimaryKey = new DataColumn[] { hw.Columns[0] };
-                hw.DefaultView.Sort = "Name";
+                taxCodeTable = new DataTable("TaxCodesDataTable");
+                DataColumn dc1 = taxCodeTable.Columns.Add("QuickBooksID", typeof(String));
+                DataColumn dc2 = taxCodeTable.Columns.Add("Name", typeof(String));
+                taxCodeTable.PrimaryKey = new DataColumn[] { taxCodeTable.Columns[0] };
+                taxCodeTable.DefaultView.Sort = "Name";
             }
             else
-                hw.Clear();
+                taxCodeTable.Clear();
 
             try
             {
                 bool done = false;
                 int pos = 0;
 
-                var service = new QueryService<Intuit.Ipp.Data.TaxCode>(hk);
+                var service = new QueryService<Intuit.Ipp.Data.TaxCode>(serviceContext);
 
                 // The fixed no-tax row is added only when QUSA is true, and it is added before
                 // querying. A returned tax code with the same Id would throw a ConstraintException
@@ -411,7 +411,7 @@ namespace GarroNex.PlugIn.QBOI
                 if (QUSA)
                 {
                     //Set fixed value for Non-Tax
-                    hw.Rows.Add(
+                    taxCodeTable.Rows.Add(
                           TAX_CODE_ID_NO_TAX,
                           "[No Tax]" //can't translate this since it's not an garronex setting, it's a permanent quickbooks concept
                           );
@@ -432,7 +432,7 @@ namespace GarroNex.PlugIn.QBOI
 
                     foreach (Intuit.Ipp.Data.TaxCode t in results)
                     {
-                        hw.Rows.Add(
+                        taxCodeTable.Rows.Add(
                                       t.Id,
                                       t.Name);
                     }
@@ -449,24 +449,24 @@ namespace GarroNex.PlugIn.QBOI
 
 
 
-        public static Preferences QBPreferences { get { return hx; } }
+        public static Preferences QBPreferences { get { return preferences; } }
 
         /// <summary>
-        /// This reads through hx, so it throws a NullReferenceException until LoadPreferences has
+        /// This reads through preferences, so it throws a NullReferenceException until LoadPreferences has
         /// run.
         /// </summary>
-        public static bool QBSupportsInventory { get { return hx.ProductAndServicesPrefs.QuantityOnHand; } }
+        public static bool QBSupportsInventory { get { return preferences.ProductAndServicesPrefs.QuantityOnHand; } }
 
         static void LoadPreferences()
         {
             RefreshTokens();
             try
             {
-                var service = new QueryService<Preferences>(hk);
+                var service = new QueryService<Preferences>(serviceContext);
                 IList<Preferences> pr = service.ExecuteIdsQuery("SELECT * FROM Preferences").ToList();
                 // Only the first Preferences record is used. An empty result throws
                 // ArgumentOutOfRangeException, which is logged and rethrown.
-                hx = pr[0];
+                preferences = pr[0];
             }
             catch (Exception ex)
             {
@@ -518,7 +518,7 @@ namespace GarroNex.PlugIn.QBOI
             // without any change.
             if (i == null)
                 return;//no QB reference to refresh from so exit
-            DataRow dr = hs.Rows.Find(i.ForeignID);
+            DataRow dr = customerTable.Rows.Find(i.ForeignID);
             if (dr == null)
                 return; //no info to refresh with so exit;		
             CopyQBCustomerInfoToGarroNexClient(dr, c);
@@ -537,13 +537,13 @@ namespace GarroNex.PlugIn.QBOI
 
         #region Import routines
         /// <summary>
-        /// This expects the customer cache to be loaded already, because it reads hs without
+        /// This expects the customer cache to be loaded already, because it reads customerTable without
         /// loading it. Problems are added to alErrors and never thrown.
         /// </summary>
         public static void ImportQBCustomer(string QuickBooksID, ArrayList alErrors)
         {
             //to find matching customers, first get the QB customer
-            DataRow drQBCustomerToImport = hs.Rows.Find(QuickBooksID);
+            DataRow drQBCustomerToImport = customerTable.Rows.Find(QuickBooksID);
             if (drQBCustomerToImport == null)
             {
                 alErrors.Add("QBcust:" + QuickBooksID); //should never happen but just in case
