@@ -52,7 +52,7 @@ namespace GarroNex
         private Infragistics.Win.UltraWinEditors.UltraTextEditor bxm;
         private Infragistics.Win.Misc.UltraLabel bxn;
         private System.Windows.Forms.Panel bxo;
-        private Infragistics.Win.UltraWinGrid.UltraGrid bxp;
+        private Infragistics.Win.UltraWinGrid.UltraGrid gridItems;
         private Infragistics.Win.Misc.UltraButton bxq;
         private Infragistics.Win.Misc.UltraButton bxr;
         private Infragistics.Win.Misc.UltraButton bxs;
@@ -80,12 +80,12 @@ namespace GarroNex
         private GARRATO.WinForm.Controls.GZDateTimePicker byo;
         private GARRATO.WinForm.Controls.GZDateTimePicker byp;
         private GARRATO.WinForm.Controls.GZUltraComboEditor byq;
-        private Infragistics.Win.UltraWinGrid.UltraGrid byr;
+        private Infragistics.Win.UltraWinGrid.UltraGrid gridLabor;
         private GARRATO.WinForm.Controls.GZUltraComboEditor bys;
         private Infragistics.Win.Misc.UltraButton byt;
         private GARRATO.WinForm.Controls.GZUltraComboEditor byu;
         private Infragistics.Win.Misc.UltraButton byv;
-        private Infragistics.Win.UltraWinGrid.UltraGrid byw;
+        private Infragistics.Win.UltraWinGrid.UltraGrid gridTravel;
         private GARRATO.WinForm.Controls.GZDateTimePicker byx;
         private Infragistics.Win.UltraWinGrid.UltraGrid byy;
         private Infragistics.Win.UltraWinGrid.UltraGrid byz;
@@ -206,9 +206,9 @@ namespace GarroNex
         private Guid cdm = Guid.Empty;
         private Workorder workorder;                         // the work order being edited
         private bool m_ChangesMade;                          // changes made
-        private bool cdt;                                    // layout of each grid done once
+        private bool m_laborLayoutCompleted;                 // layout of each grid done once
         private string cdu;                                  // bank balance tooltip
-        private bool cdv;
+        private bool m_travelLayoutCompleted;
         private bool cdw;
         private bool cdx;
         private bool cdy;

@@ -221,9 +221,9 @@ namespace GarroNex
             cbb = new Infragistics.Win.UltraWinEditors.UltraComboEditor();
             cbc = new Infragistics.Win.UltraWinEditors.UltraNumericEditor();
             bwf = new System.Windows.Forms.Panel();
-            bxp = new Infragistics.Win.UltraWinGrid.UltraGrid();
+            gridItems = new Infragistics.Win.UltraWinGrid.UltraGrid();
             bwg = new System.Windows.Forms.Panel();
-            byr = new Infragistics.Win.UltraWinGrid.UltraGrid();
+            gridLabor = new Infragistics.Win.UltraWinGrid.UltraGrid();
             bwh = new System.Windows.Forms.Panel();
             caq = new Infragistics.Win.UltraWinGrid.UltraGrid();
             byy = new Infragistics.Win.UltraWinGrid.UltraGrid();
@@ -269,7 +269,7 @@ namespace GarroNex
             cmbTaskGroup = new GARRATO.WinForm.Controls.GZUltraComboEditor();
             cag = new Infragistics.Win.Misc.UltraButton();
             bwm = new System.Windows.Forms.Panel();
-            byw = new Infragistics.Win.UltraWinGrid.UltraGrid();
+            gridTravel = new Infragistics.Win.UltraWinGrid.UltraGrid();
             bwn = new System.Windows.Forms.Panel();
             caj = new Infragistics.Win.UltraWinEditors.UltraTextEditor();
             byu = new GARRATO.WinForm.Controls.GZUltraComboEditor();
@@ -353,9 +353,9 @@ namespace GarroNex
             ((System.ComponentModel.ISupportInitialize)(this.cbb)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.cbc)).BeginInit();
             this.bwf.SuspendLayout();
-            ((System.ComponentModel.ISupportInitialize)(this.bxp)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.gridItems)).BeginInit();
             this.bwg.SuspendLayout();
-            ((System.ComponentModel.ISupportInitialize)(this.byr)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.gridLabor)).BeginInit();
             this.bwh.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.caq)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.byy)).BeginInit();
@@ -385,7 +385,7 @@ namespace GarroNex
             this.cad.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cmbTaskGroup)).BeginInit();
             this.bwm.SuspendLayout();
-            ((System.ComponentModel.ISupportInitialize)(this.byw)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.gridTravel)).BeginInit();
             this.bwn.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.caj)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.byu)).BeginInit();
@@ -1316,43 +1316,43 @@ namespace GarroNex
             // 
             // bwf
             // 
-            this.bwf.Controls.Add(this.bxp);
+            this.bwf.Controls.Add(this.gridItems);
             this.bwf.Dock = System.Windows.Forms.DockStyle.Top;
             this.bwf.Location = new System.Drawing.Point(0, 502);
             this.bwf.Name = global::A.W.A(34291);
             this.bwf.Size = new System.Drawing.Size(1014, 92);
             this.bwf.TabIndex = 5;
             // 
-            // bxp
+            // gridItems
             // 
-            this.bxp.Cursor = System.Windows.Forms.Cursors.Hand;
+            this.gridItems.Cursor = System.Windows.Forms.Cursors.Hand;
             UAL.FontData.BoldAsString = global::A.W.A(34306);
             UAL.TextHAlignAsString = global::A.W.A(2655);
-            this.bxp.DisplayLayout.CaptionAppearance = UAL;
-            this.bxp.DisplayLayout.Override.SelectTypeRow = Infragistics.Win.UltraWinGrid.SelectType.Single;
-            this.bxp.Dock = System.Windows.Forms.DockStyle.Fill;
-            this.bxp.Location = new System.Drawing.Point(0, 0);
-            this.bxp.Name = global::A.W.A(34315);
-            this.bxp.Size = new System.Drawing.Size(1014, 92);
-            this.bxp.TabIndex = 0;
-            this.bxp.Text = global::A.W.A(175490);
-            this.bxp.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.A);
-            this.bxp.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this.E_InitializeRow);
-            this.bxp.AfterRowsDeleted += new System.EventHandler(this.gridItems_ActivateFirstRow);
-            this.bxp.AfterRowResize += new Infragistics.Win.UltraWinGrid.RowEventHandler(this.B);
-            this.bxp.BeforeRowActivate += new Infragistics.Win.UltraWinGrid.RowEventHandler(this.gridItems_RowChanged);
-            this.bxp.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.gridItems_ClickCellButton);
-            this.bxp.BeforeAutoSizeEdit += new Infragistics.Win.UltraWinGrid.CancelableAutoSizeEditEventHandler(this.gridItems_BeforeAutoSizeEdit);
-            this.bxp.BeforeRowInsert += new Infragistics.Win.UltraWinGrid.BeforeRowInsertEventHandler(this.gridItems_BeforeRowInsert);
-            this.bxp.BeforeRowsDeleted += new Infragistics.Win.UltraWinGrid.BeforeRowsDeletedEventHandler(this.gridItems_BeforeRowsDeleted);
-            this.bxp.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this.gridItems_MouseEnterElement);
-            this.bxp.Enter += new System.EventHandler(this.WorkorderItemArea_Enter);
-            this.bxp.MouseDown += new System.Windows.Forms.MouseEventHandler(this.gridItems_MouseDown);
+            this.gridItems.DisplayLayout.CaptionAppearance = UAL;
+            this.gridItems.DisplayLayout.Override.SelectTypeRow = Infragistics.Win.UltraWinGrid.SelectType.Single;
+            this.gridItems.Dock = System.Windows.Forms.DockStyle.Fill;
+            this.gridItems.Location = new System.Drawing.Point(0, 0);
+            this.gridItems.Name = global::A.W.A(34315);
+            this.gridItems.Size = new System.Drawing.Size(1014, 92);
+            this.gridItems.TabIndex = 0;
+            this.gridItems.Text = global::A.W.A(175490);
+            this.gridItems.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.A);
+            this.gridItems.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this.E_InitializeRow);
+            this.gridItems.AfterRowsDeleted += new System.EventHandler(this.gridItems_ActivateFirstRow);
+            this.gridItems.AfterRowResize += new Infragistics.Win.UltraWinGrid.RowEventHandler(this.B);
+            this.gridItems.BeforeRowActivate += new Infragistics.Win.UltraWinGrid.RowEventHandler(this.gridItems_RowChanged);
+            this.gridItems.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.gridItems_ClickCellButton);
+            this.gridItems.BeforeAutoSizeEdit += new Infragistics.Win.UltraWinGrid.CancelableAutoSizeEditEventHandler(this.gridItems_BeforeAutoSizeEdit);
+            this.gridItems.BeforeRowInsert += new Infragistics.Win.UltraWinGrid.BeforeRowInsertEventHandler(this.gridItems_BeforeRowInsert);
+            this.gridItems.BeforeRowsDeleted += new Infragistics.Win.UltraWinGrid.BeforeRowsDeletedEventHandler(this.gridItems_BeforeRowsDeleted);
+            this.gridItems.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this.gridItems_MouseEnterElement);
+            this.gridItems.Enter += new System.EventHandler(this.WorkorderItemArea_Enter);
+            this.gridItems.MouseDown += new System.Windows.Forms.MouseEventHandler(this.gridItems_MouseDown);
             // 
             // bwg
             // 
             this.bwg.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle;
-            this.bwg.Controls.Add(this.byr);
+            this.bwg.Controls.Add(this.gridLabor);
             this.bwg.Dock = System.Windows.Forms.DockStyle.Top;
             this.bwg.Location = new System.Drawing.Point(212, 594);
             this.bwg.Name = global::A.W.A(175557);
@@ -1360,28 +1360,28 @@ namespace GarroNex
             this.bwg.TabIndex = 6;
             this.bwg.Visible = false;
             // 
-            // byr
+            // gridLabor
             // 
-            this.byr.Cursor = System.Windows.Forms.Cursors.Hand;
+            this.gridLabor.Cursor = System.Windows.Forms.Cursors.Hand;
             UAM.FontData.BoldAsString = global::A.W.A(34306);
             UAM.TextHAlignAsString = global::A.W.A(2655);
-            this.byr.DisplayLayout.CaptionAppearance = UAM;
-            this.byr.Dock = System.Windows.Forms.DockStyle.Fill;
-            this.byr.Location = new System.Drawing.Point(0, 0);
-            this.byr.Name = global::A.W.A(34721);
-            this.byr.Size = new System.Drawing.Size(800, 67);
-            this.byr.TabIndex = 0;
-            this.byr.Text = global::A.W.A(34740);
-            this.byr.AfterCellUpdate += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.B);
-            this.byr.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.gridLabor_InitializeLayout);
-            this.byr.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this.gridLabor_InitializeRow);
-            this.byr.AfterRowsDeleted += new System.EventHandler(this.gridLabor_SetRowAddBypass);
-            this.byr.BeforeRowActivate += new Infragistics.Win.UltraWinGrid.RowEventHandler(this.gridLabor_AfterRowEvent);
-            this.byr.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.byr_ClickCellButton);
-            this.byr.BeforeAutoSizeEdit += new Infragistics.Win.UltraWinGrid.CancelableAutoSizeEditEventHandler(this.gridLabor_BeforeAutoSizeEdit);
-            this.byr.BeforeRowInsert += new Infragistics.Win.UltraWinGrid.BeforeRowInsertEventHandler(this.gridLabor_BeforeRowInsert);
-            this.byr.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this.gridLabor_MouseEnterElement);
-            this.byr.Enter += new System.EventHandler(this.DetailAreaA_Enter);
+            this.gridLabor.DisplayLayout.CaptionAppearance = UAM;
+            this.gridLabor.Dock = System.Windows.Forms.DockStyle.Fill;
+            this.gridLabor.Location = new System.Drawing.Point(0, 0);
+            this.gridLabor.Name = global::A.W.A(34721);
+            this.gridLabor.Size = new System.Drawing.Size(800, 67);
+            this.gridLabor.TabIndex = 0;
+            this.gridLabor.Text = global::A.W.A(34740);
+            this.gridLabor.AfterCellUpdate += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.B);
+            this.gridLabor.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.gridLabor_InitializeLayout);
+            this.gridLabor.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this.gridLabor_InitializeRow);
+            this.gridLabor.AfterRowsDeleted += new System.EventHandler(this.gridLabor_SetRowAddBypass);
+            this.gridLabor.BeforeRowActivate += new Infragistics.Win.UltraWinGrid.RowEventHandler(this.gridLabor_AfterRowEvent);
+            this.gridLabor.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.gridLabor_ClickCellButton);
+            this.gridLabor.BeforeAutoSizeEdit += new Infragistics.Win.UltraWinGrid.CancelableAutoSizeEditEventHandler(this.gridLabor_BeforeAutoSizeEdit);
+            this.gridLabor.BeforeRowInsert += new Infragistics.Win.UltraWinGrid.BeforeRowInsertEventHandler(this.gridLabor_BeforeRowInsert);
+            this.gridLabor.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this.gridLabor_MouseEnterElement);
+            this.gridLabor.Enter += new System.EventHandler(this.DetailAreaA_Enter);
             // 
             // bwh
             // 
@@ -1927,7 +1927,7 @@ namespace GarroNex
             // 
             // bwm
             // 
-            this.bwm.Controls.Add(this.byw);
+            this.bwm.Controls.Add(this.gridTravel);
             this.bwm.Dock = System.Windows.Forms.DockStyle.Top;
             this.bwm.Location = new System.Drawing.Point(212, 1148);
             this.bwm.Name = global::A.W.A(179269);
@@ -1935,27 +1935,27 @@ namespace GarroNex
             this.bwm.TabIndex = 12;
             this.bwm.Visible = false;
             // 
-            // byw
+            // gridTravel
             // 
-            this.byw.Cursor = System.Windows.Forms.Cursors.Default;
+            this.gridTravel.Cursor = System.Windows.Forms.Cursors.Default;
             UAX.FontData.BoldAsString = global::A.W.A(34306);
             UAX.TextHAlignAsString = global::A.W.A(2655);
-            this.byw.DisplayLayout.CaptionAppearance = UAX;
-            this.byw.Dock = System.Windows.Forms.DockStyle.Fill;
-            this.byw.Location = new System.Drawing.Point(0, 0);
-            this.byw.Name = global::A.W.A(179288);
-            this.byw.Size = new System.Drawing.Size(802, 28);
-            this.byw.TabIndex = 1;
-            this.byw.Text = global::A.W.A(58889);
-            this.byw.AfterCellUpdate += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.E);
-            this.byw.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.byw_InitializeLayout);
-            this.byw.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this.byw_InitializeRow);
-            this.byw.AfterRowsDeleted += new System.EventHandler(this.OnDataChanged);
-            this.byw.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.byw_ClickCellButton);
-            this.byw.BeforeAutoSizeEdit += new Infragistics.Win.UltraWinGrid.CancelableAutoSizeEditEventHandler(this.byw_BeforeAutoSizeEdit);
-            this.byw.BeforeRowInsert += new Infragistics.Win.UltraWinGrid.BeforeRowInsertEventHandler(this.travelGrid_BeforeRowInsert);
-            this.byw.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this.byw_MouseEnterElement);
-            this.byw.Enter += new System.EventHandler(this.DetailAreaC_Enter);
+            this.gridTravel.DisplayLayout.CaptionAppearance = UAX;
+            this.gridTravel.Dock = System.Windows.Forms.DockStyle.Fill;
+            this.gridTravel.Location = new System.Drawing.Point(0, 0);
+            this.gridTravel.Name = global::A.W.A(179288);
+            this.gridTravel.Size = new System.Drawing.Size(802, 28);
+            this.gridTravel.TabIndex = 1;
+            this.gridTravel.Text = global::A.W.A(58889);
+            this.gridTravel.AfterCellUpdate += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.E);
+            this.gridTravel.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.gridTravel_InitializeLayout);
+            this.gridTravel.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this.gridTravel_InitializeRow);
+            this.gridTravel.AfterRowsDeleted += new System.EventHandler(this.OnDataChanged);
+            this.gridTravel.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.gridTravel_ClickCellButton);
+            this.gridTravel.BeforeAutoSizeEdit += new Infragistics.Win.UltraWinGrid.CancelableAutoSizeEditEventHandler(this.gridTravel_BeforeAutoSizeEdit);
+            this.gridTravel.BeforeRowInsert += new Infragistics.Win.UltraWinGrid.BeforeRowInsertEventHandler(this.travelGrid_BeforeRowInsert);
+            this.gridTravel.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this.gridTravel_MouseEnterElement);
+            this.gridTravel.Enter += new System.EventHandler(this.DetailAreaC_Enter);
             // 
             // bwn
             // 
@@ -2631,9 +2631,9 @@ namespace GarroNex
             ((System.ComponentModel.ISupportInitialize)(this.cbb)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.cbc)).EndInit();
             this.bwf.ResumeLayout(false);
-            ((System.ComponentModel.ISupportInitialize)(this.bxp)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.gridItems)).EndInit();
             this.bwg.ResumeLayout(false);
-            ((System.ComponentModel.ISupportInitialize)(this.byr)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.gridLabor)).EndInit();
             this.bwh.ResumeLayout(false);
             ((System.ComponentModel.ISupportInitialize)(this.caq)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.byy)).EndInit();
@@ -2668,7 +2668,7 @@ namespace GarroNex
             this.cad.PerformLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cmbTaskGroup)).EndInit();
             this.bwm.ResumeLayout(false);
-            ((System.ComponentModel.ISupportInitialize)(this.byw)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.gridTravel)).EndInit();
             this.bwn.ResumeLayout(false);
             this.bwn.PerformLayout();
             ((System.ComponentModel.ISupportInitialize)(this.caj)).EndInit();

@@ -15,8 +15,8 @@ namespace GarroNex
             // The indexer finds the item by the ID string. Everything below binds to currentWorkorderItem or to its
             // OutsideService, so currentWorkorderItem must be set first.
             currentWorkorderItem = workorder.WorkorderItems[workorderItemId];
-            Util.BindField(byr, global::A.W.A(11671), currentWorkorderItem, global::A.W.A(36162));
-			Util.BindField(byw, global::A.W.A(11671), currentWorkorderItem, global::A.W.A(181386));
+            Util.BindField(gridLabor, global::A.W.A(11671), currentWorkorderItem, global::A.W.A(36162));
+			Util.BindField(gridTravel, global::A.W.A(11671), currentWorkorderItem, global::A.W.A(181386));
 			Util.BindField(byy, global::A.W.A(11671), currentWorkorderItem, global::A.W.A(36175));
 			Util.BindField(caq, global::A.W.A(11671), currentWorkorderItem, global::A.W.A(181401));
 			Util.BindField(byz, global::A.W.A(11671), currentWorkorderItem, global::A.W.A(36186));
@@ -59,10 +59,10 @@ namespace GarroNex
 
 		    bool found = false;
 		    // When the item ID is not found, or none was given, the first item row is activated.
-		    // If bxp has no rows this throws.
+		    // If gridItems has no rows this throws.
 		    if (cdl != System.Guid.Empty)
 		    {
-		      foreach (UltraGridRow row in bxp.Rows)
+		      foreach (UltraGridRow row in gridItems.Rows)
 		      {
 		        if ((System.Guid)row.Cells[global::A.W.A(9769)].Value == cdl)
 		        {
@@ -73,7 +73,7 @@ namespace GarroNex
 		      }
 		    }
 		    if (!found)
-		      bxp.Rows[0].Activate();
+		      gridItems.Rows[0].Activate();
 
 		    // Each sub-item case does the same thing with its own grid: show the page, focus the
 		    // grid, activate the row whose ID is cdm, and otherwise the first row. An empty grid
@@ -82,11 +82,11 @@ namespace GarroNex
 		    {
 		      case RootObjectTypes.WorkorderItemLabor:
 		        SetPanelVisible(bwg);
-		        byr.Focus();
+		        gridLabor.Focus();
 		        found = false;
 		        if (cdm != System.Guid.Empty)
 		        {
-		          foreach (UltraGridRow row in byr.Rows)
+		          foreach (UltraGridRow row in gridLabor.Rows)
 		          {
 		            if ((System.Guid)row.Cells[global::A.W.A(9769)].Value == cdm)
 		            {
@@ -97,8 +97,8 @@ namespace GarroNex
 		          }
 		        }
 		        if (found) break;
-		        if (byr.Rows.Count <= 0) break;
-		        byr.Rows[0].Activate();
+		        if (gridLabor.Rows.Count <= 0) break;
+		        gridLabor.Rows[0].Activate();
 		        break;
 
 		      case RootObjectTypes.WorkorderItem:

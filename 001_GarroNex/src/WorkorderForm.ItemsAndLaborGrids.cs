@@ -23,7 +23,7 @@ namespace GarroNex
 
         void gridItems_BeforeAutoSizeEdit(object sender, CancelableAutoSizeEditEventArgs e)
         {
-            System.Drawing.Point pt = bxp.ActiveCell.GetUIElement().Rect.Location;
+            System.Drawing.Point pt = gridItems.ActiveCell.GetUIElement().Rect.Location;
             // The editor is sized to end 5 pixels short of the panel's right edge. For example,
             // with a panel 400 wide and the cell at x 120, the width is 275.
             e.StartWidth = bwf.Width - 5 - pt.X;
@@ -56,7 +56,7 @@ namespace GarroNex
             }
 
             //a workorder must keep at least one item
-            if (bxp.Rows.Count < 2)
+            if (gridItems.Rows.Count < 2)
             {
                 string sMessage = Util._ControlText.GetLocalizedText("WorkorderItem.Label.Error.LastItem");
                 MessageBox.Show(sMessage, "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
@@ -70,7 +70,7 @@ namespace GarroNex
         void gridItems_ActivateFirstRow(object sender, EventArgs e)
         {
             // This needs at least one row, which the last-item rule on deletes keeps in place.
-            bxp.ActiveRow = bxp.Rows[0];
+            gridItems.ActiveRow = gridItems.Rows[0];
         }
 
         void gridItems_RowChanged(object sender, RowEventArgs e)
@@ -89,7 +89,7 @@ namespace GarroNex
             {
                 // Delete goes through the grid's delete events, so the part-order and last-item
                 // checks still apply.
-                bool bDeleted = bxp.DisplayLayout.ActiveRow.Delete();
+                bool bDeleted = gridItems.DisplayLayout.ActiveRow.Delete();
             }
         }
 
@@ -100,7 +100,7 @@ namespace GarroNex
                 return;
             }
 
-            UltraGridBand oBand = Util.BandRightClicked(bxp, e);
+            UltraGridBand oBand = Util.BandRightClicked(gridItems, e);
             if (oBand == null)
             {
                 return;
@@ -144,9 +144,9 @@ namespace GarroNex
 
         void gridLabor_InitializeLayout(object sender, InitializeLayoutEventArgs e)
         {
-            // Layout is set up only once, since cdt is set at the end, and is skipped until the
+            // Layout is set up only once, since m_laborLayoutCompleted is set at the end, and is skipped until the
             // band has columns.
-            if (cdt || byr.DisplayLayout.Bands[0].Columns.Count == 0)
+            if (m_laborLayoutCompleted || gridLabor.DisplayLayout.Bands[0].Columns.Count == 0)
             {
                 return;
             }
@@ -154,75 +154,75 @@ namespace GarroNex
             bool bEditable = workorder.IsWorkorderItemChildEditable(GARRATO.GarroNex.BLL.RootObjectTypes.WorkorderItemLabor);
             bool bDeletable = workorder.IsWorkorderItemChildDeletable(GARRATO.GarroNex.BLL.RootObjectTypes.WorkorderItemLabor);
 
-            byr.DisplayLayout.Override.HeaderClickAction = HeaderClickAction.SortSingle;
-            byr.DisplayLayout.Override.AllowAddNew = AllowAddNew.FixedAddRowOnTop;
-            byr.DisplayLayout.ScrollBounds = ScrollBounds.ScrollToLastItem;
+            gridLabor.DisplayLayout.Override.HeaderClickAction = HeaderClickAction.SortSingle;
+            gridLabor.DisplayLayout.Override.AllowAddNew = AllowAddNew.FixedAddRowOnTop;
+            gridLabor.DisplayLayout.ScrollBounds = ScrollBounds.ScrollToLastItem;
 
-            Util.GridPreLocalize("WorkorderForm_gridLaborPartsExpenses", byr.DisplayLayout.Bands[0]);
-            Util.LocalizeHelperSuckOutKeys(this.Name, byr);
+            Util.GridPreLocalize("WorkorderForm_gridLaborPartsExpenses", gridLabor.DisplayLayout.Bands[0]);
+            Util.LocalizeHelperSuckOutKeys(this.Name, gridLabor);
 
-            Util.FetchGridLayout("WorkorderForm_gridLaborPartsExpenses", "", byr);
+            Util.FetchGridLayout("WorkorderForm_gridLaborPartsExpenses", "", gridLabor);
 
             // A bank column brought back by the saved layout is removed here, so ShowBankColumn
             // adds it again with its fixed settings. On non-service workorders it stays removed.
-            bool blah = byr.DisplayLayout.Bands[0].Columns.Exists("_linkbankimage");
+            bool blah = gridLabor.DisplayLayout.Bands[0].Columns.Exists("_linkbankimage");
             if (blah)
             {
-                byr.DisplayLayout.Bands[0].Columns.Remove("_linkbankimage");
+                gridLabor.DisplayLayout.Bands[0].Columns.Remove("_linkbankimage");
             }
 
 
             //  PROCESS COLUMNS
-            foreach (UltraGridColumn oCol in byr.DisplayLayout.Bands[0].Columns)
+            foreach (UltraGridColumn oCol in gridLabor.DisplayLayout.Bands[0].Columns)
             {
                 // Every column is hidden first, so only the columns unhidden below show, whatever
                 // the saved layout had.
                 oCol.Hidden = true;
             }
 
-            byr.DisplayLayout.Bands[0].Columns["Reporter"].Hidden = false;
+            gridLabor.DisplayLayout.Bands[0].Columns["Reporter"].Hidden = false;
 
-            byr.DisplayLayout.Bands[0].Columns["Taxable1"].Hidden = false;
+            gridLabor.DisplayLayout.Bands[0].Columns["Taxable1"].Hidden = false;
 
             // Templates hide the second and third tax columns.
-            byr.DisplayLayout.Bands[0].Columns["Taxable2"].Hidden = workorder.IsTemplate;
+            gridLabor.DisplayLayout.Bands[0].Columns["Taxable2"].Hidden = workorder.IsTemplate;
 
-            if (bEditable) byr.DisplayLayout.Bands[0].Columns["Taxable2"].Editor = ccn;
+            if (bEditable) gridLabor.DisplayLayout.Bands[0].Columns["Taxable2"].Editor = ccn;
 
-            byr.DisplayLayout.Bands[0].Columns["Taxable3"].Hidden = workorder.IsTemplate;
+            gridLabor.DisplayLayout.Bands[0].Columns["Taxable3"].Hidden = workorder.IsTemplate;
 
-            if (bEditable) byr.DisplayLayout.Bands[0].Columns["Taxable3"].Editor = ccn;
+            if (bEditable) gridLabor.DisplayLayout.Bands[0].Columns["Taxable3"].Editor = ccn;
 
-            byr.DisplayLayout.Bands[0].Columns["Description"].Hidden = false;
+            gridLabor.DisplayLayout.Bands[0].Columns["Description"].Hidden = false;
 
-            byr.DisplayLayout.Bands[0].Columns["Notes"].Hidden = false;
+            gridLabor.DisplayLayout.Bands[0].Columns["Notes"].Hidden = false;
             //Add this to mark notes column as able to wrap words
-            byr.DisplayLayout.Bands[0].Columns["Notes"].CellMultiLine = DefaultableBoolean.True;
-            byr.DisplayLayout.Bands[0].Columns["Notes"].AutoSizeEdit = DefaultableBoolean.True;
-            byr.DisplayLayout.Bands[0].Columns["Notes"].VertScrollBar = true;
+            gridLabor.DisplayLayout.Bands[0].Columns["Notes"].CellMultiLine = DefaultableBoolean.True;
+            gridLabor.DisplayLayout.Bands[0].Columns["Notes"].AutoSizeEdit = DefaultableBoolean.True;
+            gridLabor.DisplayLayout.Bands[0].Columns["Notes"].VertScrollBar = true;
 
-            byr.DisplayLayout.Bands[0].Columns["InsertDate"].Hidden = false;
+            gridLabor.DisplayLayout.Bands[0].Columns["InsertDate"].Hidden = false;
 
-            byr.DisplayLayout.Bands[0].Columns["UpdateDate"].Hidden = false;
+            gridLabor.DisplayLayout.Bands[0].Columns["UpdateDate"].Hidden = false;
 
-            byr.DisplayLayout.Bands[0].Columns["InsertDate"].Format = Util.GlobalSettings.DefaultDateTimeFormatGridView; 
-            byr.DisplayLayout.Bands[0].Columns["UpdateDate"].Format = Util.GlobalSettings.DefaultDateTimeFormatGridView; 
+            gridLabor.DisplayLayout.Bands[0].Columns["InsertDate"].Format = Util.GlobalSettings.DefaultDateTimeFormatGridView; 
+            gridLabor.DisplayLayout.Bands[0].Columns["UpdateDate"].Format = Util.GlobalSettings.DefaultDateTimeFormatGridView; 
             if (workorder.WorkorderType == GARRATO.GarroNex.BLL.WorkorderTypes.Service)
             {
                 // The cached balance text is cleared, so ShowBankColumn fetches the balance again.
                 cdu = null;
-                ShowBankColumn(byr);
+                ShowBankColumn(gridLabor);
             }
 
-            Util.LocalizeGrid(byr);
+            Util.LocalizeGrid(gridLabor);
 
             // Old pick lists are dropped before each column gets a fresh list.
-            byr.DisplayLayout.ValueLists.Clear();
+            gridLabor.DisplayLayout.ValueLists.Clear();
             FillRateValueList();
             //
             //  USER
             //
-            this.byr.DisplayLayout.Bands[0].Columns["Reporter"].ValueList = null;
+            this.gridLabor.DisplayLayout.Bands[0].Columns["Reporter"].ValueList = null;
             ValueList oVUser = new ValueList();
             // Guid.Empty is the first entry and stands for no selection.
             oVUser.ValueListItems.Add(Guid.Empty, Util.NoSelectionString);
@@ -262,14 +262,14 @@ namespace GarroNex
                 }
             }
 
-            this.byr.DisplayLayout.Bands[0].Columns["Reporter"].ValueList = oVUser;
-            this.byr.DisplayLayout.Bands[0].Columns["Reporter"].Style = Infragistics.Win.UltraWinGrid.ColumnStyle.DropDownValidate;
-            this.byr.DisplayLayout.Bands[0].Columns["Reporter"].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
+            this.gridLabor.DisplayLayout.Bands[0].Columns["Reporter"].ValueList = oVUser;
+            this.gridLabor.DisplayLayout.Bands[0].Columns["Reporter"].Style = Infragistics.Win.UltraWinGrid.ColumnStyle.DropDownValidate;
+            this.gridLabor.DisplayLayout.Bands[0].Columns["Reporter"].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
 
             //
             //  TAXCODE 1
             //
-            this.byr.DisplayLayout.Bands[0].Columns["Taxable1"].ValueList = null;
+            this.gridLabor.DisplayLayout.Bands[0].Columns["Taxable1"].ValueList = null;
             ValueList oVTax1 = new ValueList();
             oVTax1.ValueListItems.Add(Guid.Empty, Util.NoSelectionString);
             // All tax codes are listed, including inactive ones, which are greyed. The user list
@@ -280,16 +280,16 @@ namespace GarroNex
                 if (!oTax.Active) vli.Appearance.ForeColor = System.Drawing.SystemColors.GrayText;
             }
             oVTax1.SortStyle = ValueListSortStyle.Ascending;
-            this.byr.DisplayLayout.Bands[0].Columns["Taxable1"].ValueList = oVTax1;
-            this.byr.DisplayLayout.Bands[0].Columns["Taxable1"].Style = Infragistics.Win.UltraWinGrid.ColumnStyle.DropDownValidate;
-            this.byr.DisplayLayout.Bands[0].Columns["Taxable1"].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
+            this.gridLabor.DisplayLayout.Bands[0].Columns["Taxable1"].ValueList = oVTax1;
+            this.gridLabor.DisplayLayout.Bands[0].Columns["Taxable1"].Style = Infragistics.Win.UltraWinGrid.ColumnStyle.DropDownValidate;
+            this.gridLabor.DisplayLayout.Bands[0].Columns["Taxable1"].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
 
             //cleanup incase text or other are null
-            Util.SetTextColumnsNullable(byr);
+            Util.SetTextColumnsNullable(gridLabor);
 
-            Util.SetAccessOnGrid(!bEditable, byr, !bDeletable);
+            Util.SetAccessOnGrid(!bEditable, gridLabor, !bDeletable);
             // Marks the layout as done, so later InitializeLayout calls return early.
-            cdt = true;
+            m_laborLayoutCompleted = true;
         }
 
         /// <summary>
@@ -297,7 +297,7 @@ namespace GarroNex
         /// </summary>
         private void FillRateValueList()
         {
-            byr.DisplayLayout.Bands[0].Columns["Description"].ValueList = null;
+            gridLabor.DisplayLayout.Bands[0].Columns["Description"].ValueList = null;
             ValueList oVRate = new ValueList();
             oVRate.ValueListItems.Add(Guid.Empty, Util.NoSelectionString);
             //only selectable service rates
@@ -328,14 +328,14 @@ namespace GarroNex
                 }
             }
 
-            byr.DisplayLayout.Bands[0].Columns["Description"].ValueList = oVRate;
-            byr.DisplayLayout.Bands[0].Columns["Description"].Style = Infragistics.Win.UltraWinGrid.ColumnStyle.DropDownValidate;
-            byr.DisplayLayout.Bands[0].Columns["Description"].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
+            gridLabor.DisplayLayout.Bands[0].Columns["Description"].ValueList = oVRate;
+            gridLabor.DisplayLayout.Bands[0].Columns["Description"].Style = Infragistics.Win.UltraWinGrid.ColumnStyle.DropDownValidate;
+            gridLabor.DisplayLayout.Bands[0].Columns["Description"].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
         }
 
         void gridLabor_BeforeAutoSizeEdit(object sender, CancelableAutoSizeEditEventArgs e)
         {
-            System.Drawing.Point pt = byr.ActiveCell.GetUIElement().Rect.Location;
+            System.Drawing.Point pt = gridLabor.ActiveCell.GetUIElement().Rect.Location;
             // The editor width and height are capped at the panel edge minus a margin. For
             // example, with a panel 300 high and the cell at y 80, the height is 200.
             e.StartWidth = bwg.Width - 5 - pt.X;
@@ -369,7 +369,7 @@ namespace GarroNex
         {
             // Rows are marked only when the bank column exists, which is only for service
             // workorders.
-            if (byr.DisplayLayout.Bands[0].Columns.Exists("_linkbankimage"))
+            if (gridLabor.DisplayLayout.Bands[0].Columns.Exists("_linkbankimage"))
             {
                 if ((Guid)e.Row.Cells["ServiceBankID"].Value == Guid.Empty)
                 {

@@ -22,7 +22,7 @@ namespace GarroNex
 		/// </summary>
 		/// <param name="sender"></param>
 		/// <param name="e"></param>
-		private void byr_ClickCellButton(object sender, CellEventArgs e)
+		private void gridLabor_ClickCellButton(object sender, CellEventArgs e)
 		{
 			//BANKING
 			if (e.Cell.Column.Key == UltraGridUtil.grcst)
@@ -89,7 +89,7 @@ namespace GarroNex
 			{
 				// This deletes the active row, which is taken to be the row whose button was
 				// clicked.
-				byr.DisplayLayout.ActiveRow.Delete();
+				gridLabor.DisplayLayout.ActiveRow.Delete();
 			}
 		}
 		/// <summary>
@@ -97,7 +97,7 @@ namespace GarroNex
 		/// </summary>
 		/// <param name="sender"></param>
 		/// <param name="e"></param>
-		private void byw_ClickCellButton(object sender, CellEventArgs e)
+		private void gridTravel_ClickCellButton(object sender, CellEventArgs e)
 		{
 			//BANKING
 			if (e.Cell.Column.Key == UltraGridUtil.grcst)
@@ -156,7 +156,7 @@ namespace GarroNex
 			}
 			if (e.Cell.Column.Key == UltraGridUtil.grcdelete)
 			{
-				byw.DisplayLayout.ActiveRow.Delete();
+				gridTravel.DisplayLayout.ActiveRow.Delete();
 			}
 		}
 
@@ -187,81 +187,81 @@ namespace GarroNex
 
 		}
 
-		private void byw_InitializeLayout(object sender, InitializeLayoutEventArgs e)
+		private void gridTravel_InitializeLayout(object sender, InitializeLayoutEventArgs e)
 		{
-			// Layout is built only once; cdv is set at the end so later layout events are skipped.
+			// Layout is built only once; m_travelLayoutCompleted is set at the end so later layout events are skipped.
 			// A grid with no columns yet has nothing to set up.
-			if (cdv || byw.DisplayLayout.Bands[0].Columns.Count == 0)
+			if (m_travelLayoutCompleted || gridTravel.DisplayLayout.Bands[0].Columns.Count == 0)
 				return;
 			bool iscancel = workorder.IsWorkorderItemChildDeletable(RootObjectTypes.WorkorderItemTravel);
 			bool isedit = workorder.IsWorkorderItemChildEditable(RootObjectTypes.WorkorderItemTravel);
 
-			byw.DisplayLayout.Override.HeaderClickAction = HeaderClickAction.SortMulti;
-			byw.DisplayLayout.Override.AllowAddNew = AllowAddNew.FixedAddRowOnTop;
+			gridTravel.DisplayLayout.Override.HeaderClickAction = HeaderClickAction.SortMulti;
+			gridTravel.DisplayLayout.Override.AllowAddNew = AllowAddNew.FixedAddRowOnTop;
 
-			byw.DisplayLayout.ScrollBounds = ScrollBounds.ScrollToLastItem;
+			gridTravel.DisplayLayout.ScrollBounds = ScrollBounds.ScrollToLastItem;
 
-			Util.GridPreLocalize(UserFields.wotravellayout, byw.DisplayLayout.Bands[0]);
-			Util.LocalizeHelperSuckOutKeys(this.Name, byw);
+			Util.GridPreLocalize(UserFields.wotravellayout, gridTravel.DisplayLayout.Bands[0]);
+			Util.LocalizeHelperSuckOutKeys(this.Name, gridTravel);
 
 			// The saved user layout is loaded before the visibility changes below, so the fixed
 			// column rules win over whatever was saved.
-			Util.FetchGridLayout(UserFields.wotravellayout, "", byw);
+			Util.FetchGridLayout(UserFields.wotravellayout, "", gridTravel);
 
 			//Remove banking column if present
-			if (byw.DisplayLayout.Bands[0].Columns.Exists(UltraGridUtil.grcst))
-				byw.DisplayLayout.Bands[0].Columns.Remove(UltraGridUtil.grcst);
+			if (gridTravel.DisplayLayout.Bands[0].Columns.Exists(UltraGridUtil.grcst))
+				gridTravel.DisplayLayout.Bands[0].Columns.Remove(UltraGridUtil.grcst);
 
 			// Every column is hidden first and only the wanted ones are shown again, so any other
 			// column in the data source stays hidden.
-			foreach (UltraGridColumn col in byw.DisplayLayout.Bands[0].Columns)
+			foreach (UltraGridColumn col in gridTravel.DisplayLayout.Bands[0].Columns)
 				col.Hidden = true;
 
-			byw.DisplayLayout.Bands[0].Columns[UltraGridUtil.grtuser].Hidden = false;
+			gridTravel.DisplayLayout.Bands[0].Columns[UltraGridUtil.grtuser].Hidden = false;
 
 			// Templates have no real service, so the service type columns stay hidden for them.
-			byw.DisplayLayout.Bands[0].Columns[UltraGridUtil.grserviceType].Hidden = workorder.IsTemplate;
+			gridTravel.DisplayLayout.Bands[0].Columns[UltraGridUtil.grserviceType].Hidden = workorder.IsTemplate;
 			if (isedit)
-				byw.DisplayLayout.Bands[0].Columns[UltraGridUtil.grserviceType].Editor = ccn;
+				gridTravel.DisplayLayout.Bands[0].Columns[UltraGridUtil.grserviceType].Editor = ccn;
 
-			byw.DisplayLayout.Bands[0].Columns[UltraGridUtil.grserviceTypeID].Hidden = workorder.IsTemplate;
+			gridTravel.DisplayLayout.Bands[0].Columns[UltraGridUtil.grserviceTypeID].Hidden = workorder.IsTemplate;
 
 			if (isedit)
-				byw.DisplayLayout.Bands[0].Columns[UltraGridUtil.grserviceTypeID].Editor = ccn;
+				gridTravel.DisplayLayout.Bands[0].Columns[UltraGridUtil.grserviceTypeID].Editor = ccn;
 
-			byw.DisplayLayout.Bands[0].Columns[UltraGridUtil.grtserviceType].Hidden = false;
+			gridTravel.DisplayLayout.Bands[0].Columns[UltraGridUtil.grtserviceType].Hidden = false;
 
-			byw.DisplayLayout.Bands[0].Columns[UltraGridUtil.grtaxCodeId].Hidden = false;
+			gridTravel.DisplayLayout.Bands[0].Columns[UltraGridUtil.grtaxCodeId].Hidden = false;
 
-			byw.DisplayLayout.Bands[0].Columns[UltraGridUtil.grctemU].Hidden = false;
-			byw.DisplayLayout.Bands[0].Columns[UltraGridUtil.grctemU].CellMultiLine = DefaultableBoolean.True;
-			byw.DisplayLayout.Bands[0].Columns[UltraGridUtil.grctemU].AutoSizeEdit = DefaultableBoolean.True;
-			byw.DisplayLayout.Bands[0].Columns[UltraGridUtil.grctemU].VertScrollBar = true;
-			byw.DisplayLayout.Bands[0].Columns[UltraGridUtil.grctemU].MaxLength = 255;
+			gridTravel.DisplayLayout.Bands[0].Columns[UltraGridUtil.grctemU].Hidden = false;
+			gridTravel.DisplayLayout.Bands[0].Columns[UltraGridUtil.grctemU].CellMultiLine = DefaultableBoolean.True;
+			gridTravel.DisplayLayout.Bands[0].Columns[UltraGridUtil.grctemU].AutoSizeEdit = DefaultableBoolean.True;
+			gridTravel.DisplayLayout.Bands[0].Columns[UltraGridUtil.grctemU].VertScrollBar = true;
+			gridTravel.DisplayLayout.Bands[0].Columns[UltraGridUtil.grctemU].MaxLength = 255;
 
 
-			byw.DisplayLayout.Bands[0].Columns[UltraGridUtil.grthours].Hidden = false;
-			byw.DisplayLayout.Bands[0].Columns[UltraGridUtil.grttotal].Hidden = false;
-			byw.DisplayLayout.Bands[0].Columns[UltraGridUtil.grtExpense].Hidden = false;
+			gridTravel.DisplayLayout.Bands[0].Columns[UltraGridUtil.grthours].Hidden = false;
+			gridTravel.DisplayLayout.Bands[0].Columns[UltraGridUtil.grttotal].Hidden = false;
+			gridTravel.DisplayLayout.Bands[0].Columns[UltraGridUtil.grtExpense].Hidden = false;
 
-			byw.DisplayLayout.Bands[0].Columns[UltraGridUtil.grthours].Format = UltraGridUtil.gridNumberFormatString;
-			byw.DisplayLayout.Bands[0].Columns[UltraGridUtil.grttotal].Format = UltraGridUtil.gridNumberFormatString;
-			byw.DisplayLayout.Bands[0].Columns[UltraGridUtil.grtExpense].Format = UltraGridUtil.gridNumberFormatString;
+			gridTravel.DisplayLayout.Bands[0].Columns[UltraGridUtil.grthours].Format = UltraGridUtil.gridNumberFormatString;
+			gridTravel.DisplayLayout.Bands[0].Columns[UltraGridUtil.grttotal].Format = UltraGridUtil.gridNumberFormatString;
+			gridTravel.DisplayLayout.Bands[0].Columns[UltraGridUtil.grtExpense].Format = UltraGridUtil.gridNumberFormatString;
 
 			// Warranty work orders clear cdu and rebuild the numeric editors for this grid.
 			if (workorder.WorkorderType == WorkorderTypes.Service)
 			{
 				cdu = null;
-				ShowBankColumn(byw);
+				ShowBankColumn(gridTravel);
 			}
 
-			Util.LocalizeGrid(byw);
+			Util.LocalizeGrid(gridTravel);
 			// Value lists are rebuilt from scratch on every layout build, so old entries never
 			// remain.
-			byw.DisplayLayout.ValueLists.Clear();
+			gridTravel.DisplayLayout.ValueLists.Clear();
 
 
-			byw.DisplayLayout.Bands[0].Columns[UltraGridUtil.grtserviceType].ValueList = null;
+			gridTravel.DisplayLayout.Bands[0].Columns[UltraGridUtil.grtserviceType].ValueList = null;
 
 			ValueList rateList;
 			rateList = new Infragistics.Win.ValueList();
@@ -296,11 +296,11 @@ namespace GarroNex
 				}
 			}
 
-			byw.DisplayLayout.Bands[0].Columns[UltraGridUtil.grtserviceType].ValueList = rateList;
-			byw.DisplayLayout.Bands[0].Columns[UltraGridUtil.grtserviceType].Style = ColumnStyle.DropDownValidate;
-			byw.DisplayLayout.Bands[0].Columns[UltraGridUtil.grtserviceType].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
+			gridTravel.DisplayLayout.Bands[0].Columns[UltraGridUtil.grtserviceType].ValueList = rateList;
+			gridTravel.DisplayLayout.Bands[0].Columns[UltraGridUtil.grtserviceType].Style = ColumnStyle.DropDownValidate;
+			gridTravel.DisplayLayout.Bands[0].Columns[UltraGridUtil.grtserviceType].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
 
-			byw.DisplayLayout.Bands[0].Columns[UltraGridUtil.grtuser].ValueList = null;
+			gridTravel.DisplayLayout.Bands[0].Columns[UltraGridUtil.grtuser].ValueList = null;
 
 			ValueList userList;
 			userList = new Infragistics.Win.ValueList();
@@ -335,11 +335,11 @@ namespace GarroNex
 				}
 			}
 
-			byw.DisplayLayout.Bands[0].Columns[UltraGridUtil.grtuser].ValueList = userList;
-			byw.DisplayLayout.Bands[0].Columns[UltraGridUtil.grtuser].Style = ColumnStyle.DropDownValidate;
-			byw.DisplayLayout.Bands[0].Columns[UltraGridUtil.grtuser].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
+			gridTravel.DisplayLayout.Bands[0].Columns[UltraGridUtil.grtuser].ValueList = userList;
+			gridTravel.DisplayLayout.Bands[0].Columns[UltraGridUtil.grtuser].Style = ColumnStyle.DropDownValidate;
+			gridTravel.DisplayLayout.Bands[0].Columns[UltraGridUtil.grtuser].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
 
-			byw.DisplayLayout.Bands[0].Columns[UltraGridUtil.grtaxCodeId].ValueList = null;
+			gridTravel.DisplayLayout.Bands[0].Columns[UltraGridUtil.grtaxCodeId].ValueList = null;
 			ValueList taxCodeList;
 			taxCodeList = new Infragistics.Win.ValueList();
 			taxCodeList.ValueListItems.Add(System.Guid.Empty, Util.NoSelectionString);
@@ -356,19 +356,19 @@ namespace GarroNex
 			}
 			taxCodeList.SortStyle = ValueListSortStyle.Ascending;
 
-			byw.DisplayLayout.Bands[0].Columns[UltraGridUtil.grtaxCodeId].ValueList = taxCodeList;
-			byw.DisplayLayout.Bands[0].Columns[UltraGridUtil.grtaxCodeId].Style = ColumnStyle.DropDownValidate;
-			byw.DisplayLayout.Bands[0].Columns[UltraGridUtil.grtaxCodeId].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
+			gridTravel.DisplayLayout.Bands[0].Columns[UltraGridUtil.grtaxCodeId].ValueList = taxCodeList;
+			gridTravel.DisplayLayout.Bands[0].Columns[UltraGridUtil.grtaxCodeId].Style = ColumnStyle.DropDownValidate;
+			gridTravel.DisplayLayout.Bands[0].Columns[UltraGridUtil.grtaxCodeId].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
 
 
 
 
-			Util.SetTextColumnsNullable(byw);
+			Util.SetTextColumnsNullable(gridTravel);
 			// Editing and deleting come from separate permission checks; read-only access
 			// overrides the other settings.
-			Util.SetAccessOnGrid(!isedit, byw, !iscancel);//readonly forces other settings, hst readonly is the delete button disabled based on permission
+			Util.SetAccessOnGrid(!isedit, gridTravel, !iscancel);//readonly forces other settings, hst readonly is the delete button disabled based on permission
 
-			cdv = true;
+			m_travelLayoutCompleted = true;
 			return;
 		}
 
@@ -394,7 +394,7 @@ namespace GarroNex
 			ccm = true;
 		}
 
-		private void byw_BeforeAutoSizeEdit(object sender, CancelableAutoSizeEditEventArgs e)
+		private void gridTravel_BeforeAutoSizeEdit(object sender, CancelableAutoSizeEditEventArgs e)
 		{
 			//Set the actual width and height of the displayed MultiLineText editor window.
 			//Make 5 pix smaller than workorder form so it hugs the border of the child form
@@ -408,9 +408,9 @@ namespace GarroNex
 			e.MaxWidth = bwm.Width - 5;
 		}
 
-		private void byw_InitializeRow(object sender, InitializeRowEventArgs e)
+		private void gridTravel_InitializeRow(object sender, InitializeRowEventArgs e)
 		{
-			if (byw.DisplayLayout.Bands[0].Columns.Exists(UltraGridUtil.grcst))
+			if (gridTravel.DisplayLayout.Bands[0].Columns.Exists(UltraGridUtil.grcst))
 			{
 				if ((System.Guid)e.Row.Cells[UltraGridUtil.grcbanktransactionid].Value == System.Guid.Empty)
 				{
@@ -437,7 +437,7 @@ namespace GarroNex
 			Util.GridShowBrokenRulesErrorIcons(e);
 		}
 
-		private void byw_MouseEnterElement(object sender, UIElementEventArgs e)
+		private void gridTravel_MouseEnterElement(object sender, UIElementEventArgs e)
 		{
 			Util.GridShowBrokenRulesToolTip(e, toolTip1);
 		}

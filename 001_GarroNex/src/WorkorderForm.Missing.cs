@@ -27,7 +27,7 @@ namespace GarroNex
             bwt.Focus();
             try
             {
-                foreach (UltraGrid g in new UltraGrid[] { bxp, byr, byw, byy, byz, ultraGrid1, tasksugrid, caq, cav })
+                foreach (UltraGrid g in new UltraGrid[] { gridItems, gridLabor, gridTravel, byy, byz, ultraGrid1, tasksugrid, caq, cav })
                     g.UpdateData();
             }
             catch
@@ -203,7 +203,7 @@ namespace GarroNex
             bwc.Visible = workorder.WorkorderType == WorkorderTypes.Service || workorder.WorkorderType == WorkorderTypes.TemplateService;
             bwd.Visible = workorder.WorkorderType == WorkorderTypes.Quote || workorder.WorkorderType == WorkorderTypes.TemplateQuote;
             bwe.Visible = workorder.WorkorderType == WorkorderTypes.PreventiveMaintenance || workorder.WorkorderType == WorkorderTypes.TemplatePreventiveMaintenance;
-            bxp.DataSource = workorder.WorkorderItems;
+            gridItems.DataSource = workorder.WorkorderItems;
             if (currentWorkorderItem != null)
                 BindWorkorderItem(currentWorkorderItem.ID.ToString());
         }
@@ -252,13 +252,13 @@ namespace GarroNex
         /// </summary>
         private void D()
         {
-            foreach (UltraGrid g in new UltraGrid[] { byr, byw, byy, byz, ultraGrid1, tasksugrid, caq, cav })
+            foreach (UltraGrid g in new UltraGrid[] { gridLabor, gridTravel, byy, byz, ultraGrid1, tasksugrid, caq, cav })
                 g.UpdateData();
             ccm = true;
             if (!IsHandleCreated) return;
             BeginInvoke((MethodInvoker)delegate
             {
-                WorkorderItem wi = bxp.ActiveRow == null ? null : bxp.ActiveRow.ListObject as WorkorderItem;
+                WorkorderItem wi = gridItems.ActiveRow == null ? null : gridItems.ActiveRow.ListObject as WorkorderItem;
                 if (wi != null && wi != currentWorkorderItem)
                     BindWorkorderItem(wi.ID.ToString());
             });
@@ -357,7 +357,7 @@ namespace GarroNex
         private void FB()
         {
             cdf = WorkorderItemTypePickList.GetList();
-            if (!bxp.DisplayLayout.Bands[0].Columns.Exists("TypeID")) return;
+            if (!gridItems.DisplayLayout.Bands[0].Columns.Exists("TypeID")) return;
             ValueList vl = new ValueList();
             vl.ValueListItems.Add(Guid.Empty, Util.NoSelectionString);
             foreach (WorkorderItemTypePickList.WorkorderItemTypePickListInfo t in cdf)
@@ -370,14 +370,14 @@ namespace GarroNex
                 if (vl.FindByDataValue(wi.TypeID) == null)
                     vl.ValueListItems.Add(wi.TypeID, cdf[wi.TypeID].Name).Appearance.ForeColor = System.Drawing.SystemColors.GrayText;
             }
-            bxp.DisplayLayout.Bands[0].Columns["TypeID"].ValueList = vl;
-            bxp.DisplayLayout.Bands[0].Columns["TypeID"].Style = Infragistics.Win.UltraWinGrid.ColumnStyle.DropDownValidate;
+            gridItems.DisplayLayout.Bands[0].Columns["TypeID"].ValueList = vl;
+            gridItems.DisplayLayout.Bands[0].Columns["TypeID"].Style = Infragistics.Win.UltraWinGrid.ColumnStyle.DropDownValidate;
         }
 
         /// <summary>Priority pick list of the items grid, from ccu.</summary>
         private void DB()
         {
-            if (!bxp.DisplayLayout.Bands[0].Columns.Exists("PriorityID")) return;
+            if (!gridItems.DisplayLayout.Bands[0].Columns.Exists("PriorityID")) return;
             ValueList vl = new ValueList();
             vl.ValueListItems.Add(Guid.Empty, Util.NoSelectionString);
             foreach (PriorityPickList.PriorityPickListInfo p in ccu)
@@ -390,23 +390,23 @@ namespace GarroNex
                 if (vl.FindByDataValue(wi.PriorityID) == null)
                     vl.ValueListItems.Add(wi.PriorityID, ccu[wi.PriorityID].Name).Appearance.ForeColor = System.Drawing.SystemColors.GrayText;
             }
-            bxp.DisplayLayout.Bands[0].Columns["PriorityID"].ValueList = vl;
-            bxp.DisplayLayout.Bands[0].Columns["PriorityID"].Style = Infragistics.Win.UltraWinGrid.ColumnStyle.DropDownValidate;
+            gridItems.DisplayLayout.Bands[0].Columns["PriorityID"].ValueList = vl;
+            gridItems.DisplayLayout.Bands[0].Columns["PriorityID"].Style = Infragistics.Win.UltraWinGrid.ColumnStyle.DropDownValidate;
         }
 
         /// <summary>Items grid layout: the saved layout (named as SaveGridLayoutsOnClosing saves it) and the pick lists.</summary>
         private void A(object sender, InitializeLayoutEventArgs e)
         {
-            if (bxp.DisplayLayout.Bands[0].Columns.Count == 0) return;
-            bxp.DisplayLayout.Override.HeaderClickAction = HeaderClickAction.SortSingle;
-            bxp.DisplayLayout.Override.AllowAddNew = AllowAddNew.FixedAddRowOnTop;
-            bxp.DisplayLayout.ScrollBounds = ScrollBounds.ScrollToLastItem;
-            Util.FetchGridLayout("SG" + (workorder.IsTemplate ? "Template" : ""), "", bxp);
+            if (gridItems.DisplayLayout.Bands[0].Columns.Count == 0) return;
+            gridItems.DisplayLayout.Override.HeaderClickAction = HeaderClickAction.SortSingle;
+            gridItems.DisplayLayout.Override.AllowAddNew = AllowAddNew.FixedAddRowOnTop;
+            gridItems.DisplayLayout.ScrollBounds = ScrollBounds.ScrollToLastItem;
+            Util.FetchGridLayout("SG" + (workorder.IsTemplate ? "Template" : ""), "", gridItems);
             FB();
             DB();
-            Util.LocalizeGrid(bxp);
-            Util.SetTextColumnsNullable(bxp);
-            Util.SetAccessOnGrid(!workorder.IsWorkorderItemChildEditable(RootObjectTypes.WorkorderItem), bxp, !workorder.IsWorkorderItemChildDeletable(RootObjectTypes.WorkorderItem));
+            Util.LocalizeGrid(gridItems);
+            Util.SetTextColumnsNullable(gridItems);
+            Util.SetAccessOnGrid(!workorder.IsWorkorderItemChildEditable(RootObjectTypes.WorkorderItem), gridItems, !workorder.IsWorkorderItemChildDeletable(RootObjectTypes.WorkorderItem));
         }
 
         private void B(object sender, RowEventArgs e) { FormGridAutoCollapse(); }
@@ -442,8 +442,8 @@ namespace GarroNex
         private void Z(object sender, EventArgs e)
         {
             cdu = null;
-            if (cdt && workorder.WorkorderType == WorkorderTypes.Service) ShowBankColumn(byr);
-            if (cdv && workorder.WorkorderType == WorkorderTypes.Service) ShowBankColumn(byw);
+            if (m_laborLayoutCompleted && workorder.WorkorderType == WorkorderTypes.Service) ShowBankColumn(gridLabor);
+            if (m_travelLayoutCompleted && workorder.WorkorderType == WorkorderTypes.Service) ShowBankColumn(gridTravel);
         }
 
         /// <summary>Opens the picked unit, or a new one, and reloads the unit list when it changed.</summary>

@@ -190,8 +190,8 @@ namespace GarroNex
 
                     // Toggling the sort on each grid makes them reorder against the freshly saved
                     // rows.
-                    Util.FlipFlopSort(byr);
-                    Util.FlipFlopSort(byw);
+                    Util.FlipFlopSort(gridLabor);
+                    Util.FlipFlopSort(gridTravel);
                     Util.FlipFlopSort(byz);
                     Util.FlipFlopSort(ultraGrid1);
                     Util.FlipFlopSort(cav);
@@ -384,7 +384,7 @@ namespace GarroNex
                 }
 
                 // An item is not moved when it is the only one on this work order.
-                if (bxp.Rows.Count < 2)
+                if (gridItems.Rows.Count < 2)
                 {
                     MessageBox.Show(
                         Util._ControlText.GetLocalizedText(global::A.W.A(37530)), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);

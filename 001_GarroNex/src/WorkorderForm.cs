@@ -369,7 +369,7 @@ namespace GarroNex
 			string sBaseName = "SG";
 			// Template and normal workorders keep separate main grid layouts.
 			string bStr = (workorder.IsTemplate == true) ? "Template" : "";
-			Util.SaveGridLayout(sBaseName + bStr, "", "", bxp);
+			Util.SaveGridLayout(sBaseName + bStr, "", "", gridItems);
 
 			// A grid layout is saved only when its flag is set, so layouts for grids that were
 			// never set up are not overwritten.
@@ -379,8 +379,8 @@ namespace GarroNex
 			if (ced == true)
 				Util.SaveGridLayout("WOSchedUsers", "", "", cav);
 
-			if (cdt == true)
-				Util.SaveGridLayout("WOExpenses", "", "", byr);
+			if (m_laborLayoutCompleted == true)
+				Util.SaveGridLayout("WOExpenses", "", "", gridLabor);
 
 			if (cdw == true)
 				Util.SaveGridLayout("WOAssetList", "", "", byy);
@@ -394,8 +394,8 @@ namespace GarroNex
 			if (m_tasksLayoutCompleted == true)
 				Util.SaveGridLayout("WOPluginList", "", "", tasksugrid);
 
-			if (cdv == true)
-				Util.SaveGridLayout("WOTask", "", "", byw);
+			if (m_travelLayoutCompleted == true)
+				Util.SaveGridLayout("WOTask", "", "", gridTravel);
 		}
 
 		private void LoadLists()
@@ -475,15 +475,15 @@ namespace GarroNex
 		//Size the panel holding the main grid to its rows, up to a quarter of the form height
 		private void FormGridAutoCollapse()
 		{
-			if (bxp.Visible && bxp.Rows.Count > 0)
+			if (gridItems.Visible && gridItems.Rows.Count > 0)
 			{
 				int nVerticalAdjustmentHeight = 16;
 				int nMaxHeight = DisplayRectangle.Height / 4;
 				// Each row's height is taken from the first row and two extra rows are counted.
 				// Example: 10 rows of 20 px plus a 24 px header gives 20*12+24 = 264, capped at a
 				// quarter of the display height.
-				int nHeight = bxp.Rows[0].Height * (bxp.Rows.Count + 2);
-				nHeight += bxp.DisplayLayout.Bands[0].Header.Height;
+				int nHeight = gridItems.Rows[0].Height * (gridItems.Rows.Count + 2);
+				nHeight += gridItems.DisplayLayout.Bands[0].Header.Height;
 				if (nHeight > nMaxHeight)
 					nHeight = nMaxHeight;
 				bwf.Height = nHeight + nVerticalAdjustmentHeight;
