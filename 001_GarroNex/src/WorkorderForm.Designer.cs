@@ -141,7 +141,7 @@ namespace GarroNex
             Infragistics.Win.Appearance UEX = new Infragistics.Win.Appearance();
             Infragistics.Win.Appearance UEY = new Infragistics.Win.Appearance();
             Infragistics.Win.UltraWinToolbars.ButtonTool UEZ = new Infragistics.Win.UltraWinToolbars.ButtonTool(global::A.W.A(172643));
-            bwb = new System.Windows.Forms.Panel();
+            panelHeader = new System.Windows.Forms.Panel();
             bwr = new System.Windows.Forms.Panel();
             cbq = new Infragistics.Win.UltraWinEditors.UltraTextEditor();
             cbr = new Infragistics.Win.Misc.UltraLabel();
@@ -152,10 +152,10 @@ namespace GarroNex
             bxe = new Infragistics.Win.UltraWinEditors.UltraCheckEditor();
             byx = new GARRATO.WinForm.Controls.GZDateTimePicker();
             bwq = new System.Windows.Forms.Panel();
-            bxa = new GARRATO.WinForm.Controls.GZUltraComboEditor();
-            bxb = new Infragistics.Win.Misc.UltraButton();
-            bxc = new GARRATO.WinForm.Controls.GZUltraComboEditor();
-            bxd = new Infragistics.Win.Misc.UltraButton();
+            cmbProject = new GARRATO.WinForm.Controls.GZUltraComboEditor();
+            btnProjectEdit = new Infragistics.Win.Misc.UltraButton();
+            cmbCategory = new GARRATO.WinForm.Controls.GZUltraComboEditor();
+            btnCategoryList = new Infragistics.Win.Misc.UltraButton();
             bwx = new Infragistics.Win.UltraWinEditors.UltraTextEditor();
             bww = new Infragistics.Win.Misc.UltraLabel();
             bwp = new System.Windows.Forms.Panel();
@@ -167,12 +167,12 @@ namespace GarroNex
             cbv = new Infragistics.Win.Misc.UltraLabel();
             byh = new System.Windows.Forms.CheckBox();
             bws = new Infragistics.Win.UltraWinEditors.UltraTextEditor();
-            bwt = new Infragistics.Win.Misc.UltraButton();
-            bwc = new System.Windows.Forms.Panel();
+            btnClientInfo = new Infragistics.Win.Misc.UltraButton();
+            panelService = new System.Windows.Forms.Panel();
             bxh = new System.Windows.Forms.Panel();
             ccd = new Infragistics.Win.UltraWinEditors.UltraCheckEditor();
-            cai = new Infragistics.Win.UltraWinEditors.UltraCheckEditor();
-            cah = new Infragistics.Win.UltraWinEditors.UltraCheckEditor();
+            chkClosed = new Infragistics.Win.UltraWinEditors.UltraCheckEditor();
+            chkServiceCompleted = new Infragistics.Win.UltraWinEditors.UltraCheckEditor();
             bxg = new System.Windows.Forms.Panel();
             bxm = new Infragistics.Win.UltraWinEditors.UltraTextEditor();
             bxn = new Infragistics.Win.Misc.UltraLabel();
@@ -181,9 +181,9 @@ namespace GarroNex
             bxf = new System.Windows.Forms.Panel();
             car = new Infragistics.Win.Misc.UltraLabel();
             cas = new GARRATO.WinForm.Controls.GZDateTimePicker();
-            bxi = new GARRATO.WinForm.Controls.GZUltraComboEditor();
-            bxj = new Infragistics.Win.Misc.UltraButton();
-            bwd = new System.Windows.Forms.Panel();
+            cmbServiceStatus = new GARRATO.WinForm.Controls.GZUltraComboEditor();
+            btnServiceStatusList = new Infragistics.Win.Misc.UltraButton();
+            panelQuote = new System.Windows.Forms.Panel();
             byl = new System.Windows.Forms.Panel();
             cak = new Infragistics.Win.Misc.UltraLabel();
             byp = new GARRATO.WinForm.Controls.GZDateTimePicker();
@@ -198,7 +198,7 @@ namespace GarroNex
             caw = new GARRATO.WinForm.Controls.GZUltraComboEditor();
             byj = new System.Windows.Forms.Panel();
             cao = new Infragistics.Win.Misc.UltraLabel();
-            byq = new GARRATO.WinForm.Controls.GZUltraComboEditor();
+            cmbPreparedBy = new GARRATO.WinForm.Controls.GZUltraComboEditor();
             cap = new Infragistics.Win.Misc.UltraLabel();
             byi = new Infragistics.Win.UltraWinEditors.UltraTextEditor();
             bwe = new System.Windows.Forms.Panel();
@@ -225,8 +225,8 @@ namespace GarroNex
             bwg = new System.Windows.Forms.Panel();
             gridLabor = new Infragistics.Win.UltraWinGrid.UltraGrid();
             bwh = new System.Windows.Forms.Panel();
-            caq = new Infragistics.Win.UltraWinGrid.UltraGrid();
-            byy = new Infragistics.Win.UltraWinGrid.UltraGrid();
+            gridPartRequests = new Infragistics.Win.UltraWinGrid.UltraGrid();
+            gridParts = new Infragistics.Win.UltraWinGrid.UltraGrid();
             ccc = new System.Windows.Forms.Panel();
             cbz = new System.Windows.Forms.Label();
             ccb = new System.Windows.Forms.Button();
@@ -262,7 +262,7 @@ namespace GarroNex
             bzf = new Infragistics.Win.UltraWinEditors.UltraTextEditor();
             bze = new Infragistics.Win.Misc.UltraLabel();
             bwk = new System.Windows.Forms.Panel();
-            byz = new Infragistics.Win.UltraWinGrid.UltraGrid();
+            gridScheduledUsers = new Infragistics.Win.UltraWinGrid.UltraGrid();
             bwl = new System.Windows.Forms.Panel();
             tasksugrid = new Infragistics.Win.UltraWinGrid.UltraGrid();
             cad = new System.Windows.Forms.Panel();
@@ -277,22 +277,22 @@ namespace GarroNex
             bys = new GARRATO.WinForm.Controls.GZUltraComboEditor();
             byt = new Infragistics.Win.Misc.UltraButton();
             bwo = new System.Windows.Forms.Panel();
-            cat = new Infragistics.Win.Misc.UltraButton();
+            btnLoansPanel = new Infragistics.Win.Misc.UltraButton();
             btnSortCustomFields = new Infragistics.Win.Misc.UltraButton();
-            bxx = new Infragistics.Win.Misc.UltraButton();
-            bxw = new Infragistics.Win.Misc.UltraButton();
-            bxv = new Infragistics.Win.Misc.UltraButton();
-            bxu = new Infragistics.Win.Misc.UltraButton();
-            bxt = new Infragistics.Win.Misc.UltraButton();
-            bxs = new Infragistics.Win.Misc.UltraButton();
-            bxr = new Infragistics.Win.Misc.UltraButton();
-            bxq = new Infragistics.Win.Misc.UltraButton();
+            btnOutsideServicePanel = new Infragistics.Win.Misc.UltraButton();
+            btnExpensesPanel = new Infragistics.Win.Misc.UltraButton();
+            btnTasksPanel = new Infragistics.Win.Misc.UltraButton();
+            btnScheduledUsersPanel = new Infragistics.Win.Misc.UltraButton();
+            btnTravelPanel = new Infragistics.Win.Misc.UltraButton();
+            btnPartsPanel = new Infragistics.Win.Misc.UltraButton();
+            btnUnitPanel = new Infragistics.Win.Misc.UltraButton();
+            btnLaborPanel = new Infragistics.Win.Misc.UltraButton();
             bxo = new System.Windows.Forms.Panel();
             ultraGridCustomFields = new Infragistics.Win.UltraWinGrid.UltraGrid();
             bxz = new System.Windows.Forms.Splitter();
             bya = new System.Windows.Forms.Panel();
             cau = new System.Windows.Forms.Panel();
-            cav = new Infragistics.Win.UltraWinGrid.UltraGrid();
+            gridLoans = new Infragistics.Win.UltraWinGrid.UltraGrid();
             byg = new System.Windows.Forms.ErrorProvider(ccf);
             cbs = new System.Windows.Forms.HelpProvider();
             cbt = new Infragistics.Win.UltraWinToolTip.UltraToolTipManager(ccf);
@@ -301,7 +301,7 @@ namespace GarroNex
             byd = new Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea();
             bye = new Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea();
             utmGarroNex = new Infragistics.Win.UltraWinToolbars.UltraToolbarsManager(ccf);
-            this.bwb.SuspendLayout();
+            this.panelHeader.SuspendLayout();
             this.bwr.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cbq)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.bwy)).BeginInit();
@@ -309,26 +309,26 @@ namespace GarroNex
             ((System.ComponentModel.ISupportInitialize)(this.bxe)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.byx)).BeginInit();
             this.bwq.SuspendLayout();
-            ((System.ComponentModel.ISupportInitialize)(this.bxa)).BeginInit();
-            ((System.ComponentModel.ISupportInitialize)(this.bxc)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.cmbProject)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.cmbCategory)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.bwx)).BeginInit();
             this.bwp.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cce)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.cbu)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.cbx)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.bws)).BeginInit();
-            this.bwc.SuspendLayout();
+            this.panelService.SuspendLayout();
             this.bxh.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.ccd)).BeginInit();
-            ((System.ComponentModel.ISupportInitialize)(this.cai)).BeginInit();
-            ((System.ComponentModel.ISupportInitialize)(this.cah)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.chkClosed)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.chkServiceCompleted)).BeginInit();
             this.bxg.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.bxm)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.bxl)).BeginInit();
             this.bxf.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cas)).BeginInit();
-            ((System.ComponentModel.ISupportInitialize)(this.bxi)).BeginInit();
-            this.bwd.SuspendLayout();
+            ((System.ComponentModel.ISupportInitialize)(this.cmbServiceStatus)).BeginInit();
+            this.panelQuote.SuspendLayout();
             this.byl.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.byp)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.byo)).BeginInit();
@@ -337,7 +337,7 @@ namespace GarroNex
             ((System.ComponentModel.ISupportInitialize)(this.bym)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.caw)).BeginInit();
             this.byj.SuspendLayout();
-            ((System.ComponentModel.ISupportInitialize)(this.byq)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.cmbPreparedBy)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.byi)).BeginInit();
             this.bwe.SuspendLayout();
             this.caz.SuspendLayout();
@@ -357,8 +357,8 @@ namespace GarroNex
             this.bwg.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.gridLabor)).BeginInit();
             this.bwh.SuspendLayout();
-            ((System.ComponentModel.ISupportInitialize)(this.caq)).BeginInit();
-            ((System.ComponentModel.ISupportInitialize)(this.byy)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.gridPartRequests)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.gridParts)).BeginInit();
             this.ccc.SuspendLayout();
             this.aPanel1.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.ultraGrid1)).BeginInit();
@@ -379,7 +379,7 @@ namespace GarroNex
             ((System.ComponentModel.ISupportInitialize)(this.bzs)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.bzf)).BeginInit();
             this.bwk.SuspendLayout();
-            ((System.ComponentModel.ISupportInitialize)(this.byz)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.gridScheduledUsers)).BeginInit();
             this.bwl.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.tasksugrid)).BeginInit();
             this.cad.SuspendLayout();
@@ -395,22 +395,22 @@ namespace GarroNex
             ((System.ComponentModel.ISupportInitialize)(this.ultraGridCustomFields)).BeginInit();
             this.bya.SuspendLayout();
             this.cau.SuspendLayout();
-            ((System.ComponentModel.ISupportInitialize)(this.cav)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.gridLoans)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.byg)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.utmGarroNex)).BeginInit();
             this.SuspendLayout();
             // 
-            // bwb
+            // panelHeader
             // 
-            this.bwb.Controls.Add(this.bwr);
-            this.bwb.Controls.Add(this.bwq);
-            this.bwb.Controls.Add(this.bwp);
-            this.bwb.Dock = System.Windows.Forms.DockStyle.Top;
-            this.bwb.Location = new System.Drawing.Point(0, 0);
-            this.bwb.Name = global::A.W.A(32377);
-            this.bwb.Size = new System.Drawing.Size(1014, 131);
-            this.bwb.TabIndex = 0;
-            this.bwb.SizeChanged += new System.EventHandler(this.HeaderPanel_Resize);
+            this.panelHeader.Controls.Add(this.bwr);
+            this.panelHeader.Controls.Add(this.bwq);
+            this.panelHeader.Controls.Add(this.bwp);
+            this.panelHeader.Dock = System.Windows.Forms.DockStyle.Top;
+            this.panelHeader.Location = new System.Drawing.Point(0, 0);
+            this.panelHeader.Name = global::A.W.A(32377);
+            this.panelHeader.Size = new System.Drawing.Size(1014, 131);
+            this.panelHeader.TabIndex = 0;
+            this.panelHeader.SizeChanged += new System.EventHandler(this.HeaderPanel_Resize);
             // 
             // bwr
             // 
@@ -510,10 +510,10 @@ namespace GarroNex
             // bwq
             // 
             this.bwq.BackColor = System.Drawing.SystemColors.Control;
-            this.bwq.Controls.Add(this.bxa);
-            this.bwq.Controls.Add(this.bxb);
-            this.bwq.Controls.Add(this.bxc);
-            this.bwq.Controls.Add(this.bxd);
+            this.bwq.Controls.Add(this.cmbProject);
+            this.bwq.Controls.Add(this.btnProjectEdit);
+            this.bwq.Controls.Add(this.cmbCategory);
+            this.bwq.Controls.Add(this.btnCategoryList);
             this.bwq.Controls.Add(this.bwx);
             this.bwq.Controls.Add(this.bww);
             this.bwq.Dock = System.Windows.Forms.DockStyle.Left;
@@ -522,54 +522,54 @@ namespace GarroNex
             this.bwq.Size = new System.Drawing.Size(308, 131);
             this.bwq.TabIndex = 1;
             // 
-            // bxa
+            // cmbProject
             // 
-            this.bxa.Anchor = System.Windows.Forms.AnchorStyles.Top;
-            this.bxa.Location = new System.Drawing.Point(202, 53);
-            this.bxa.MaxDropDownItems = 25;
-            this.bxa.Name = global::A.W.A(117567);
-            this.bxa.Size = new System.Drawing.Size(105, 24);
-            this.bxa.TabIndex = 1;
-            this.bxa.Tag = global::A.W.A(125684);
-            this.bxa.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.FillProjectList);
+            this.cmbProject.Anchor = System.Windows.Forms.AnchorStyles.Top;
+            this.cmbProject.Location = new System.Drawing.Point(202, 53);
+            this.cmbProject.MaxDropDownItems = 25;
+            this.cmbProject.Name = global::A.W.A(117567);
+            this.cmbProject.Size = new System.Drawing.Size(105, 24);
+            this.cmbProject.TabIndex = 1;
+            this.cmbProject.Tag = global::A.W.A(125684);
+            this.cmbProject.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.FillProjectList);
             // 
-            // bxb
+            // btnProjectEdit
             // 
             UAC.TextHAlignAsString = global::A.W.A(2655);
-            this.bxb.Appearance = UAC;
-            this.bxb.Location = new System.Drawing.Point(3, 53);
-            this.bxb.Name = global::A.W.A(172992);
-            this.bxb.Size = new System.Drawing.Size(103, 24);
-            this.bxb.TabIndex = 2;
-            this.bxb.Tag = global::A.W.A(125684);
-            this.bxb.Text = global::A.W.A(117542);
-            this.bxb.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
-            this.bxb.WrapText = false;
-            this.bxb.Click += new System.EventHandler(this.ProjectEdit_Click);
+            this.btnProjectEdit.Appearance = UAC;
+            this.btnProjectEdit.Location = new System.Drawing.Point(3, 53);
+            this.btnProjectEdit.Name = global::A.W.A(172992);
+            this.btnProjectEdit.Size = new System.Drawing.Size(103, 24);
+            this.btnProjectEdit.TabIndex = 2;
+            this.btnProjectEdit.Tag = global::A.W.A(125684);
+            this.btnProjectEdit.Text = global::A.W.A(117542);
+            this.btnProjectEdit.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
+            this.btnProjectEdit.WrapText = false;
+            this.btnProjectEdit.Click += new System.EventHandler(this.ProjectEdit_Click);
             // 
-            // bxc
+            // cmbCategory
             // 
-            this.bxc.Anchor = System.Windows.Forms.AnchorStyles.Top;
-            this.bxc.Location = new System.Drawing.Point(202, 81);
-            this.bxc.Name = global::A.W.A(33067);
-            this.bxc.Size = new System.Drawing.Size(105, 24);
-            this.bxc.TabIndex = 3;
-            this.bxc.Tag = global::A.W.A(125684);
-            this.bxc.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.FillCategoryList);
+            this.cmbCategory.Anchor = System.Windows.Forms.AnchorStyles.Top;
+            this.cmbCategory.Location = new System.Drawing.Point(202, 81);
+            this.cmbCategory.Name = global::A.W.A(33067);
+            this.cmbCategory.Size = new System.Drawing.Size(105, 24);
+            this.cmbCategory.TabIndex = 3;
+            this.cmbCategory.Tag = global::A.W.A(125684);
+            this.cmbCategory.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.FillCategoryList);
             // 
-            // bxd
+            // btnCategoryList
             // 
             UAD.TextHAlignAsString = global::A.W.A(2655);
-            this.bxd.Appearance = UAD;
-            this.bxd.Location = new System.Drawing.Point(3, 77);
-            this.bxd.Name = global::A.W.A(33110);
-            this.bxd.Size = new System.Drawing.Size(103, 25);
-            this.bxd.TabIndex = 4;
-            this.bxd.Tag = global::A.W.A(125684);
-            this.bxd.Text = global::A.W.A(33155);
-            this.bxd.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
-            this.bxd.WrapText = false;
-            this.bxd.Click += new System.EventHandler(this.CategoryList_Click);
+            this.btnCategoryList.Appearance = UAD;
+            this.btnCategoryList.Location = new System.Drawing.Point(3, 77);
+            this.btnCategoryList.Name = global::A.W.A(33110);
+            this.btnCategoryList.Size = new System.Drawing.Size(103, 25);
+            this.btnCategoryList.TabIndex = 4;
+            this.btnCategoryList.Tag = global::A.W.A(125684);
+            this.btnCategoryList.Text = global::A.W.A(33155);
+            this.btnCategoryList.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
+            this.btnCategoryList.WrapText = false;
+            this.btnCategoryList.Click += new System.EventHandler(this.CategoryList_Click);
             // 
             // bwx
             // 
@@ -603,7 +603,7 @@ namespace GarroNex
             this.bwp.Controls.Add(this.cbv);
             this.bwp.Controls.Add(this.byh);
             this.bwp.Controls.Add(this.bws);
-            this.bwp.Controls.Add(this.bwt);
+            this.bwp.Controls.Add(this.btnClientInfo);
             this.bwp.Dock = System.Windows.Forms.DockStyle.Left;
             this.bwp.Location = new System.Drawing.Point(0, 0);
             this.bwp.Name = global::A.W.A(33293);
@@ -700,41 +700,41 @@ namespace GarroNex
             this.bws.Enter += new System.EventHandler(this.GrowHeaderPanels);
             this.bws.Leave += new System.EventHandler(this.ShrinkHeaderPanels);
             // 
-            // bwt
+            // btnClientInfo
             // 
-            this.bwt.Anchor = System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Left | System.Windows.Forms.AnchorStyles.Right;
+            this.btnClientInfo.Anchor = System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Left | System.Windows.Forms.AnchorStyles.Right;
             UAG.TextHAlignAsString = global::A.W.A(2655);
-            this.bwt.Appearance = UAG;
-            this.bwt.ButtonStyle = Infragistics.Win.UIElementButtonStyle.ButtonSoft;
-            this.bwt.Location = new System.Drawing.Point(3, 0);
-            this.bwt.Name = global::A.W.A(10373);
-            this.bwt.Size = new System.Drawing.Size(273, 24);
-            this.bwt.TabIndex = 146;
-            this.bwt.Tag = global::A.W.A(173017);
-            this.bwt.Text = global::A.W.A(10396);
-            this.bwt.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
-            this.bwt.WrapText = false;
-            this.bwt.Click += new System.EventHandler(this.ClientInfo_Click);
+            this.btnClientInfo.Appearance = UAG;
+            this.btnClientInfo.ButtonStyle = Infragistics.Win.UIElementButtonStyle.ButtonSoft;
+            this.btnClientInfo.Location = new System.Drawing.Point(3, 0);
+            this.btnClientInfo.Name = global::A.W.A(10373);
+            this.btnClientInfo.Size = new System.Drawing.Size(273, 24);
+            this.btnClientInfo.TabIndex = 146;
+            this.btnClientInfo.Tag = global::A.W.A(173017);
+            this.btnClientInfo.Text = global::A.W.A(10396);
+            this.btnClientInfo.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
+            this.btnClientInfo.WrapText = false;
+            this.btnClientInfo.Click += new System.EventHandler(this.ClientInfo_Click);
             // 
-            // bwc
+            // panelService
             // 
-            this.bwc.Controls.Add(this.bxh);
-            this.bwc.Controls.Add(this.bxg);
-            this.bwc.Controls.Add(this.bxf);
-            this.bwc.Dock = System.Windows.Forms.DockStyle.Top;
-            this.bwc.Location = new System.Drawing.Point(0, 131);
-            this.bwc.Name = global::A.W.A(33589);
-            this.bwc.Size = new System.Drawing.Size(1014, 82);
-            this.bwc.TabIndex = 2;
-            this.bwc.Visible = false;
-            this.bwc.SizeChanged += new System.EventHandler(this.ServicePanel_Resize);
+            this.panelService.Controls.Add(this.bxh);
+            this.panelService.Controls.Add(this.bxg);
+            this.panelService.Controls.Add(this.bxf);
+            this.panelService.Dock = System.Windows.Forms.DockStyle.Top;
+            this.panelService.Location = new System.Drawing.Point(0, 131);
+            this.panelService.Name = global::A.W.A(33589);
+            this.panelService.Size = new System.Drawing.Size(1014, 82);
+            this.panelService.TabIndex = 2;
+            this.panelService.Visible = false;
+            this.panelService.SizeChanged += new System.EventHandler(this.ServicePanel_Resize);
             // 
             // bxh
             // 
             this.bxh.BackColor = System.Drawing.SystemColors.Control;
             this.bxh.Controls.Add(this.ccd);
-            this.bxh.Controls.Add(this.cai);
-            this.bxh.Controls.Add(this.cah);
+            this.bxh.Controls.Add(this.chkClosed);
+            this.bxh.Controls.Add(this.chkServiceCompleted);
             this.bxh.Dock = System.Windows.Forms.DockStyle.Fill;
             this.bxh.Location = new System.Drawing.Point(586, 0);
             this.bxh.Name = global::A.W.A(33610);
@@ -756,30 +756,30 @@ namespace GarroNex
             this.ccd.Text = global::A.W.A(33658);
             this.ccd.CheckedChanged += new System.EventHandler(this.ClosedReadOnly_CheckedChanged);
             // 
-            // cai
+            // chkClosed
             // 
-            this.cai.Checked = true;
-            this.cai.CheckState = System.Windows.Forms.CheckState.Checked;
-            this.cai.Location = new System.Drawing.Point(3, 23);
-            this.cai.Name = global::A.W.A(33709);
-            this.cai.Size = new System.Drawing.Size(151, 18);
-            this.cai.TabIndex = 154;
-            this.cai.TabStop = false;
-            this.cai.Tag = global::A.W.A(173017);
-            this.cai.Text = global::A.W.A(33658);
-            this.cai.CheckedChanged += new System.EventHandler(this.Closed_CheckedChanged);
+            this.chkClosed.Checked = true;
+            this.chkClosed.CheckState = System.Windows.Forms.CheckState.Checked;
+            this.chkClosed.Location = new System.Drawing.Point(3, 23);
+            this.chkClosed.Name = global::A.W.A(33709);
+            this.chkClosed.Size = new System.Drawing.Size(151, 18);
+            this.chkClosed.TabIndex = 154;
+            this.chkClosed.TabStop = false;
+            this.chkClosed.Tag = global::A.W.A(173017);
+            this.chkClosed.Text = global::A.W.A(33658);
+            this.chkClosed.CheckedChanged += new System.EventHandler(this.Closed_CheckedChanged);
             // 
-            // cah
+            // chkServiceCompleted
             // 
-            this.cah.Checked = true;
-            this.cah.CheckState = System.Windows.Forms.CheckState.Checked;
-            this.cah.Location = new System.Drawing.Point(5, 0);
-            this.cah.Name = global::A.W.A(33726);
-            this.cah.Size = new System.Drawing.Size(149, 18);
-            this.cah.TabIndex = 153;
-            this.cah.Tag = global::A.W.A(125684);
-            this.cah.Text = global::A.W.A(33763);
-            this.cah.CheckedChanged += new System.EventHandler(this.ServiceCompleted_CheckedChanged);
+            this.chkServiceCompleted.Checked = true;
+            this.chkServiceCompleted.CheckState = System.Windows.Forms.CheckState.Checked;
+            this.chkServiceCompleted.Location = new System.Drawing.Point(5, 0);
+            this.chkServiceCompleted.Name = global::A.W.A(33726);
+            this.chkServiceCompleted.Size = new System.Drawing.Size(149, 18);
+            this.chkServiceCompleted.TabIndex = 153;
+            this.chkServiceCompleted.Tag = global::A.W.A(125684);
+            this.chkServiceCompleted.Text = global::A.W.A(33763);
+            this.chkServiceCompleted.CheckedChanged += new System.EventHandler(this.ServiceCompleted_CheckedChanged);
             // 
             // bxg
             // 
@@ -839,8 +839,8 @@ namespace GarroNex
             this.bxf.BackColor = System.Drawing.SystemColors.Control;
             this.bxf.Controls.Add(this.car);
             this.bxf.Controls.Add(this.cas);
-            this.bxf.Controls.Add(this.bxi);
-            this.bxf.Controls.Add(this.bxj);
+            this.bxf.Controls.Add(this.cmbServiceStatus);
+            this.bxf.Controls.Add(this.btnServiceStatusList);
             this.bxf.Dock = System.Windows.Forms.DockStyle.Left;
             this.bxf.Location = new System.Drawing.Point(0, 0);
             this.bxf.Name = global::A.W.A(34141);
@@ -868,43 +868,43 @@ namespace GarroNex
             this.cas.TabIndex = 145;
             this.cas.Tag = global::A.W.A(125684);
             // 
-            // bxi
+            // cmbServiceStatus
             // 
-            this.bxi.Anchor = System.Windows.Forms.AnchorStyles.Top;
-            this.bxi.AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
-            this.bxi.Location = new System.Drawing.Point(173, 0);
-            this.bxi.Name = global::A.W.A(34170);
-            this.bxi.Size = new System.Drawing.Size(105, 24);
-            this.bxi.TabIndex = 0;
-            this.bxi.Tag = global::A.W.A(125684);
-            this.bxi.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.FillServiceStatusList);
+            this.cmbServiceStatus.Anchor = System.Windows.Forms.AnchorStyles.Top;
+            this.cmbServiceStatus.AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
+            this.cmbServiceStatus.Location = new System.Drawing.Point(173, 0);
+            this.cmbServiceStatus.Name = global::A.W.A(34170);
+            this.cmbServiceStatus.Size = new System.Drawing.Size(105, 24);
+            this.cmbServiceStatus.TabIndex = 0;
+            this.cmbServiceStatus.Tag = global::A.W.A(125684);
+            this.cmbServiceStatus.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.FillServiceStatusList);
             // 
-            // bxj
+            // btnServiceStatusList
             // 
             UAH.TextHAlignAsString = global::A.W.A(2655);
-            this.bxj.Appearance = UAH;
-            this.bxj.Location = new System.Drawing.Point(3, 0);
-            this.bxj.Name = global::A.W.A(34209);
-            this.bxj.Size = new System.Drawing.Size(103, 24);
-            this.bxj.TabIndex = 1;
-            this.bxj.Tag = global::A.W.A(125684);
-            this.bxj.Text = global::A.W.A(34250);
-            this.bxj.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
-            this.bxj.WrapText = false;
-            this.bxj.Click += new System.EventHandler(this.ServiceStatusList_Click);
+            this.btnServiceStatusList.Appearance = UAH;
+            this.btnServiceStatusList.Location = new System.Drawing.Point(3, 0);
+            this.btnServiceStatusList.Name = global::A.W.A(34209);
+            this.btnServiceStatusList.Size = new System.Drawing.Size(103, 24);
+            this.btnServiceStatusList.TabIndex = 1;
+            this.btnServiceStatusList.Tag = global::A.W.A(125684);
+            this.btnServiceStatusList.Text = global::A.W.A(34250);
+            this.btnServiceStatusList.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
+            this.btnServiceStatusList.WrapText = false;
+            this.btnServiceStatusList.Click += new System.EventHandler(this.ServiceStatusList_Click);
             // 
-            // bwd
+            // panelQuote
             // 
-            this.bwd.Controls.Add(this.byl);
-            this.bwd.Controls.Add(this.byk);
-            this.bwd.Controls.Add(this.byj);
-            this.bwd.Dock = System.Windows.Forms.DockStyle.Top;
-            this.bwd.Location = new System.Drawing.Point(0, 213);
-            this.bwd.Name = global::A.W.A(173267);
-            this.bwd.Size = new System.Drawing.Size(1014, 136);
-            this.bwd.TabIndex = 3;
-            this.bwd.Visible = false;
-            this.bwd.SizeChanged += new System.EventHandler(this.QuotePanel_Resize);
+            this.panelQuote.Controls.Add(this.byl);
+            this.panelQuote.Controls.Add(this.byk);
+            this.panelQuote.Controls.Add(this.byj);
+            this.panelQuote.Dock = System.Windows.Forms.DockStyle.Top;
+            this.panelQuote.Location = new System.Drawing.Point(0, 213);
+            this.panelQuote.Name = global::A.W.A(173267);
+            this.panelQuote.Size = new System.Drawing.Size(1014, 136);
+            this.panelQuote.TabIndex = 3;
+            this.panelQuote.Visible = false;
+            this.panelQuote.SizeChanged += new System.EventHandler(this.QuotePanel_Resize);
             // 
             // byl
             // 
@@ -1046,7 +1046,7 @@ namespace GarroNex
             this.byj.AutoScroll = true;
             this.byj.BackColor = System.Drawing.SystemColors.Control;
             this.byj.Controls.Add(this.cao);
-            this.byj.Controls.Add(this.byq);
+            this.byj.Controls.Add(this.cmbPreparedBy);
             this.byj.Controls.Add(this.cap);
             this.byj.Controls.Add(this.byi);
             this.byj.Dock = System.Windows.Forms.DockStyle.Left;
@@ -1065,17 +1065,17 @@ namespace GarroNex
             this.cao.Text = global::A.W.A(173970);
             this.cao.WrapText = false;
             // 
-            // byq
+            // cmbPreparedBy
             // 
-            this.byq.Anchor = System.Windows.Forms.AnchorStyles.Top;
-            this.byq.AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
-            this.byq.LimitToList = true;
-            this.byq.Location = new System.Drawing.Point(230, 0);
-            this.byq.Name = global::A.W.A(174043);
-            this.byq.Size = new System.Drawing.Size(48, 24);
-            this.byq.TabIndex = 149;
-            this.byq.Tag = global::A.W.A(125684);
-            this.byq.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.FillPreparedByList);
+            this.cmbPreparedBy.Anchor = System.Windows.Forms.AnchorStyles.Top;
+            this.cmbPreparedBy.AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
+            this.cmbPreparedBy.LimitToList = true;
+            this.cmbPreparedBy.Location = new System.Drawing.Point(230, 0);
+            this.cmbPreparedBy.Name = global::A.W.A(174043);
+            this.cmbPreparedBy.Size = new System.Drawing.Size(48, 24);
+            this.cmbPreparedBy.TabIndex = 149;
+            this.cmbPreparedBy.Tag = global::A.W.A(125684);
+            this.cmbPreparedBy.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.FillPreparedByList);
             // 
             // cap
             // 
@@ -1386,8 +1386,8 @@ namespace GarroNex
             // bwh
             // 
             this.bwh.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle;
-            this.bwh.Controls.Add(this.caq);
-            this.bwh.Controls.Add(this.byy);
+            this.bwh.Controls.Add(this.gridPartRequests);
+            this.bwh.Controls.Add(this.gridParts);
             this.bwh.Controls.Add(this.ccc);
             this.bwh.Dock = System.Windows.Forms.DockStyle.Top;
             this.bwh.Location = new System.Drawing.Point(212, 663);
@@ -1397,45 +1397,45 @@ namespace GarroNex
             this.bwh.Visible = false;
             this.bwh.SizeChanged += new System.EventHandler(this.myPanelResizeHandler);
             // 
-            // caq
+            // gridPartRequests
             // 
-            this.caq.Cursor = System.Windows.Forms.Cursors.Hand;
+            this.gridPartRequests.Cursor = System.Windows.Forms.Cursors.Hand;
             UAN.FontData.BoldAsString = global::A.W.A(34306);
             UAN.TextHAlignAsString = global::A.W.A(2655);
-            this.caq.DisplayLayout.CaptionAppearance = UAN;
-            this.caq.DisplayLayout.Override.SelectTypeRow = Infragistics.Win.UltraWinGrid.SelectType.Single;
-            this.caq.Dock = System.Windows.Forms.DockStyle.Top;
-            this.caq.Location = new System.Drawing.Point(0, 134);
-            this.caq.Name = global::A.W.A(175576);
-            this.caq.Size = new System.Drawing.Size(800, 128);
-            this.caq.TabIndex = 3;
-            this.caq.Text = global::A.W.A(175609);
-            this.caq.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.myGridInitHandlerApp);
-            this.caq.AfterRowsDeleted += new System.EventHandler(this.myPartsVisibilityHandler);
-            this.caq.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.myPartsGridClickCellButtonHandler);
-            this.caq.BeforeRowsDeleted += new Infragistics.Win.UltraWinGrid.BeforeRowsDeletedEventHandler(this.myGridBeforeRowsDeletedHandler);
+            this.gridPartRequests.DisplayLayout.CaptionAppearance = UAN;
+            this.gridPartRequests.DisplayLayout.Override.SelectTypeRow = Infragistics.Win.UltraWinGrid.SelectType.Single;
+            this.gridPartRequests.Dock = System.Windows.Forms.DockStyle.Top;
+            this.gridPartRequests.Location = new System.Drawing.Point(0, 134);
+            this.gridPartRequests.Name = global::A.W.A(175576);
+            this.gridPartRequests.Size = new System.Drawing.Size(800, 128);
+            this.gridPartRequests.TabIndex = 3;
+            this.gridPartRequests.Text = global::A.W.A(175609);
+            this.gridPartRequests.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.myGridInitHandlerApp);
+            this.gridPartRequests.AfterRowsDeleted += new System.EventHandler(this.myPartsVisibilityHandler);
+            this.gridPartRequests.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.myPartsGridClickCellButtonHandler);
+            this.gridPartRequests.BeforeRowsDeleted += new Infragistics.Win.UltraWinGrid.BeforeRowsDeletedEventHandler(this.myGridBeforeRowsDeletedHandler);
             // 
-            // byy
+            // gridParts
             // 
-            this.byy.Cursor = System.Windows.Forms.Cursors.Default;
+            this.gridParts.Cursor = System.Windows.Forms.Cursors.Default;
             UAO.FontData.BoldAsString = global::A.W.A(34306);
             UAO.TextHAlignAsString = global::A.W.A(2655);
-            this.byy.DisplayLayout.CaptionAppearance = UAO;
-            this.byy.DisplayLayout.CaptionVisible = Infragistics.Win.DefaultableBoolean.False;
-            this.byy.Dock = System.Windows.Forms.DockStyle.Top;
-            this.byy.Location = new System.Drawing.Point(0, 20);
-            this.byy.Name = global::A.W.A(34463);
-            this.byy.Size = new System.Drawing.Size(800, 114);
-            this.byy.TabIndex = 2;
-            this.byy.Text = global::A.W.A(34482);
-            this.byy.AfterCellUpdate += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.PartsGrid_CellChange);
-            this.byy.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.PartsGrid_InitializeLayout);
-            this.byy.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this._gridPart_InitializeRow_SetRowAccess);
-            this.byy.AfterRowsDeleted += new System.EventHandler(this.MarkPartsChanged);
-            this.byy.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this._gridPart_AfterCellActivate_F2_Delete_Row_Handler);
-            this.byy.BeforeRowInsert += new Infragistics.Win.UltraWinGrid.BeforeRowInsertEventHandler(this.PartsGrid_BeforeRowInsert);
-            this.byy.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this._gridPart_MouseMove_ErrorTooltip);
-            this.byy.Enter += new System.EventHandler(this.PartsArea_Enter);
+            this.gridParts.DisplayLayout.CaptionAppearance = UAO;
+            this.gridParts.DisplayLayout.CaptionVisible = Infragistics.Win.DefaultableBoolean.False;
+            this.gridParts.Dock = System.Windows.Forms.DockStyle.Top;
+            this.gridParts.Location = new System.Drawing.Point(0, 20);
+            this.gridParts.Name = global::A.W.A(34463);
+            this.gridParts.Size = new System.Drawing.Size(800, 114);
+            this.gridParts.TabIndex = 2;
+            this.gridParts.Text = global::A.W.A(34482);
+            this.gridParts.AfterCellUpdate += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.PartsGrid_CellChange);
+            this.gridParts.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.PartsGrid_InitializeLayout);
+            this.gridParts.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this._gridPart_InitializeRow_SetRowAccess);
+            this.gridParts.AfterRowsDeleted += new System.EventHandler(this.MarkPartsChanged);
+            this.gridParts.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this._gridPart_AfterCellActivate_F2_Delete_Row_Handler);
+            this.gridParts.BeforeRowInsert += new Infragistics.Win.UltraWinGrid.BeforeRowInsertEventHandler(this.PartsGrid_BeforeRowInsert);
+            this.gridParts.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this._gridPart_MouseMove_ErrorTooltip);
+            this.gridParts.Enter += new System.EventHandler(this.PartsArea_Enter);
             // 
             // ccc
             // 
@@ -1831,7 +1831,7 @@ namespace GarroNex
             // bwk
             // 
             this.bwk.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle;
-            this.bwk.Controls.Add(this.byz);
+            this.bwk.Controls.Add(this.gridScheduledUsers);
             this.bwk.Dock = System.Windows.Forms.DockStyle.Top;
             this.bwk.Location = new System.Drawing.Point(212, 1091);
             this.bwk.Name = global::A.W.A(179014);
@@ -1839,25 +1839,25 @@ namespace GarroNex
             this.bwk.TabIndex = 10;
             this.bwk.Visible = false;
             // 
-            // byz
+            // gridScheduledUsers
             // 
-            this.byz.Cursor = System.Windows.Forms.Cursors.Default;
+            this.gridScheduledUsers.Cursor = System.Windows.Forms.Cursors.Default;
             UAS.FontData.BoldAsString = global::A.W.A(34306);
             UAS.TextHAlignAsString = global::A.W.A(2655);
-            this.byz.DisplayLayout.CaptionAppearance = UAS;
-            this.byz.Dock = System.Windows.Forms.DockStyle.Fill;
-            this.byz.Location = new System.Drawing.Point(0, 0);
-            this.byz.Name = global::A.W.A(34799);
-            this.byz.Size = new System.Drawing.Size(800, 31);
-            this.byz.TabIndex = 3;
-            this.byz.Text = global::A.W.A(19854);
-            this.byz.AfterCellUpdate += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.H);
-            this.byz.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this._gridSchedule_InitializeLayout_SetSpecialLayoutProperties);
-            this.byz.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this._gridSchedule_InitializeRow_SetRowAccess);
-            this.byz.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this._gridSchedule_AfterCellActivate_F2_Delete_Row_Handler);
-            this.byz.BeforeRowInsert += new Infragistics.Win.UltraWinGrid.BeforeRowInsertEventHandler(this._fgridSchedule_BeforeRowInsert_Catch_And_Cancel_Add_A_New_Row);
-            this.byz.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this._gridSchedule_MouseMove_ErrorTooltip);
-            this.byz.Enter += new System.EventHandler(this.DetailAreaB_Enter);
+            this.gridScheduledUsers.DisplayLayout.CaptionAppearance = UAS;
+            this.gridScheduledUsers.Dock = System.Windows.Forms.DockStyle.Fill;
+            this.gridScheduledUsers.Location = new System.Drawing.Point(0, 0);
+            this.gridScheduledUsers.Name = global::A.W.A(34799);
+            this.gridScheduledUsers.Size = new System.Drawing.Size(800, 31);
+            this.gridScheduledUsers.TabIndex = 3;
+            this.gridScheduledUsers.Text = global::A.W.A(19854);
+            this.gridScheduledUsers.AfterCellUpdate += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.H);
+            this.gridScheduledUsers.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this._gridSchedule_InitializeLayout_SetSpecialLayoutProperties);
+            this.gridScheduledUsers.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this._gridSchedule_InitializeRow_SetRowAccess);
+            this.gridScheduledUsers.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this._gridSchedule_AfterCellActivate_F2_Delete_Row_Handler);
+            this.gridScheduledUsers.BeforeRowInsert += new Infragistics.Win.UltraWinGrid.BeforeRowInsertEventHandler(this._fgridSchedule_BeforeRowInsert_Catch_And_Cancel_Add_A_New_Row);
+            this.gridScheduledUsers.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this._gridSchedule_MouseMove_ErrorTooltip);
+            this.gridScheduledUsers.Enter += new System.EventHandler(this.DetailAreaB_Enter);
             // 
             // bwl
             // 
@@ -2036,16 +2036,16 @@ namespace GarroNex
             // bwo
             // 
             this.bwo.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle;
-            this.bwo.Controls.Add(this.cat);
+            this.bwo.Controls.Add(this.btnLoansPanel);
             this.bwo.Controls.Add(this.btnSortCustomFields);
-            this.bwo.Controls.Add(this.bxx);
-            this.bwo.Controls.Add(this.bxw);
-            this.bwo.Controls.Add(this.bxv);
-            this.bwo.Controls.Add(this.bxu);
-            this.bwo.Controls.Add(this.bxt);
-            this.bwo.Controls.Add(this.bxs);
-            this.bwo.Controls.Add(this.bxr);
-            this.bwo.Controls.Add(this.bxq);
+            this.bwo.Controls.Add(this.btnOutsideServicePanel);
+            this.bwo.Controls.Add(this.btnExpensesPanel);
+            this.bwo.Controls.Add(this.btnTasksPanel);
+            this.bwo.Controls.Add(this.btnScheduledUsersPanel);
+            this.bwo.Controls.Add(this.btnTravelPanel);
+            this.bwo.Controls.Add(this.btnPartsPanel);
+            this.bwo.Controls.Add(this.btnUnitPanel);
+            this.bwo.Controls.Add(this.btnLaborPanel);
             this.bwo.Dock = System.Windows.Forms.DockStyle.Left;
             this.bwo.Location = new System.Drawing.Point(0, 594);
             this.bwo.Name = global::A.W.A(179607);
@@ -2053,18 +2053,18 @@ namespace GarroNex
             this.bwo.TabIndex = 14;
             this.bwo.SizeChanged += new System.EventHandler(this.D);
             // 
-            // cat
+            // btnLoansPanel
             // 
             UBA.TextHAlignAsString = global::A.W.A(2655);
-            this.cat.Appearance = UBA;
-            this.cat.ButtonStyle = Infragistics.Win.UIElementButtonStyle.WindowsVistaButton;
-            this.cat.Location = new System.Drawing.Point(-1, 249);
-            this.cat.Name = global::A.W.A(179634);
-            this.cat.Size = new System.Drawing.Size(201, 27);
-            this.cat.TabIndex = 9;
-            this.cat.Text = global::A.W.A(59001);
-            this.cat.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
-            this.cat.Click += new System.EventHandler(this.LoansPanelButton_Click);
+            this.btnLoansPanel.Appearance = UBA;
+            this.btnLoansPanel.ButtonStyle = Infragistics.Win.UIElementButtonStyle.WindowsVistaButton;
+            this.btnLoansPanel.Location = new System.Drawing.Point(-1, 249);
+            this.btnLoansPanel.Name = global::A.W.A(179634);
+            this.btnLoansPanel.Size = new System.Drawing.Size(201, 27);
+            this.btnLoansPanel.TabIndex = 9;
+            this.btnLoansPanel.Text = global::A.W.A(59001);
+            this.btnLoansPanel.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
+            this.btnLoansPanel.Click += new System.EventHandler(this.LoansPanelButton_Click);
             // 
             // btnSortCustomFields
             // 
@@ -2080,109 +2080,109 @@ namespace GarroNex
             this.btnSortCustomFields.Visible = false;
             this.btnSortCustomFields.Click += new System.EventHandler(this.CustomFieldsPanelButton_Click);
             // 
-            // bxx
+            // btnOutsideServicePanel
             // 
             UBC.TextHAlignAsString = global::A.W.A(2655);
-            this.bxx.Appearance = UBC;
-            this.bxx.ButtonStyle = Infragistics.Win.UIElementButtonStyle.Office2003ToolbarButton;
-            this.bxx.Location = new System.Drawing.Point(0, 194);
-            this.bxx.Name = global::A.W.A(179698);
-            this.bxx.Size = new System.Drawing.Size(202, 26);
-            this.bxx.TabIndex = 7;
-            this.bxx.Text = global::A.W.A(179741);
-            this.bxx.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
-            this.bxx.Click += new System.EventHandler(this.OutsideServicePanelButton_Click);
+            this.btnOutsideServicePanel.Appearance = UBC;
+            this.btnOutsideServicePanel.ButtonStyle = Infragistics.Win.UIElementButtonStyle.Office2003ToolbarButton;
+            this.btnOutsideServicePanel.Location = new System.Drawing.Point(0, 194);
+            this.btnOutsideServicePanel.Name = global::A.W.A(179698);
+            this.btnOutsideServicePanel.Size = new System.Drawing.Size(202, 26);
+            this.btnOutsideServicePanel.TabIndex = 7;
+            this.btnOutsideServicePanel.Text = global::A.W.A(179741);
+            this.btnOutsideServicePanel.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
+            this.btnOutsideServicePanel.Click += new System.EventHandler(this.OutsideServicePanelButton_Click);
             // 
-            // bxw
+            // btnExpensesPanel
             // 
             UBD.TextHAlignAsString = global::A.W.A(2655);
-            this.bxw.Appearance = UBD;
-            this.bxw.ButtonStyle = Infragistics.Win.UIElementButtonStyle.Office2003ToolbarButton;
-            this.bxw.Location = new System.Drawing.Point(0, 166);
-            this.bxw.Name = global::A.W.A(179816);
-            this.bxw.Size = new System.Drawing.Size(202, 27);
-            this.bxw.TabIndex = 6;
-            this.bxw.Text = global::A.W.A(59109);
-            this.bxw.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
-            this.bxw.Click += new System.EventHandler(this.ExpensesPanelButton_Click);
+            this.btnExpensesPanel.Appearance = UBD;
+            this.btnExpensesPanel.ButtonStyle = Infragistics.Win.UIElementButtonStyle.Office2003ToolbarButton;
+            this.btnExpensesPanel.Location = new System.Drawing.Point(0, 166);
+            this.btnExpensesPanel.Name = global::A.W.A(179816);
+            this.btnExpensesPanel.Size = new System.Drawing.Size(202, 27);
+            this.btnExpensesPanel.TabIndex = 6;
+            this.btnExpensesPanel.Text = global::A.W.A(59109);
+            this.btnExpensesPanel.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
+            this.btnExpensesPanel.Click += new System.EventHandler(this.ExpensesPanelButton_Click);
             // 
-            // bxv
+            // btnTasksPanel
             // 
             UBE.TextHAlignAsString = global::A.W.A(2655);
-            this.bxv.Appearance = UBE;
-            this.bxv.ButtonStyle = Infragistics.Win.UIElementButtonStyle.Office2003ToolbarButton;
-            this.bxv.Location = new System.Drawing.Point(0, 138);
-            this.bxv.Name = global::A.W.A(179847);
-            this.bxv.Size = new System.Drawing.Size(202, 27);
-            this.bxv.TabIndex = 5;
-            this.bxv.Text = global::A.W.A(179081);
-            this.bxv.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
-            this.bxv.Click += new System.EventHandler(this.TasksPanelButton_Click);
+            this.btnTasksPanel.Appearance = UBE;
+            this.btnTasksPanel.ButtonStyle = Infragistics.Win.UIElementButtonStyle.Office2003ToolbarButton;
+            this.btnTasksPanel.Location = new System.Drawing.Point(0, 138);
+            this.btnTasksPanel.Name = global::A.W.A(179847);
+            this.btnTasksPanel.Size = new System.Drawing.Size(202, 27);
+            this.btnTasksPanel.TabIndex = 5;
+            this.btnTasksPanel.Text = global::A.W.A(179081);
+            this.btnTasksPanel.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
+            this.btnTasksPanel.Click += new System.EventHandler(this.TasksPanelButton_Click);
             // 
-            // bxu
+            // btnScheduledUsersPanel
             // 
             UBF.TextHAlignAsString = global::A.W.A(2655);
-            this.bxu.Appearance = UBF;
-            this.bxu.ButtonStyle = Infragistics.Win.UIElementButtonStyle.Office2003ToolbarButton;
-            this.bxu.Location = new System.Drawing.Point(0, 111);
-            this.bxu.Name = global::A.W.A(179872);
-            this.bxu.Size = new System.Drawing.Size(202, 26);
-            this.bxu.TabIndex = 4;
-            this.bxu.Text = global::A.W.A(19854);
-            this.bxu.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
-            this.bxu.Click += new System.EventHandler(this.ScheduledUsersPanelButton_Click);
+            this.btnScheduledUsersPanel.Appearance = UBF;
+            this.btnScheduledUsersPanel.ButtonStyle = Infragistics.Win.UIElementButtonStyle.Office2003ToolbarButton;
+            this.btnScheduledUsersPanel.Location = new System.Drawing.Point(0, 111);
+            this.btnScheduledUsersPanel.Name = global::A.W.A(179872);
+            this.btnScheduledUsersPanel.Size = new System.Drawing.Size(202, 26);
+            this.btnScheduledUsersPanel.TabIndex = 4;
+            this.btnScheduledUsersPanel.Text = global::A.W.A(19854);
+            this.btnScheduledUsersPanel.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
+            this.btnScheduledUsersPanel.Click += new System.EventHandler(this.ScheduledUsersPanelButton_Click);
             // 
-            // bxt
+            // btnTravelPanel
             // 
             UBG.TextHAlignAsString = global::A.W.A(2655);
-            this.bxt.Appearance = UBG;
-            this.bxt.ButtonStyle = Infragistics.Win.UIElementButtonStyle.Office2003ToolbarButton;
-            this.bxt.Location = new System.Drawing.Point(0, 83);
-            this.bxt.Name = global::A.W.A(179915);
-            this.bxt.Size = new System.Drawing.Size(202, 27);
-            this.bxt.TabIndex = 3;
-            this.bxt.Text = global::A.W.A(58889);
-            this.bxt.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
-            this.bxt.Click += new System.EventHandler(this.TravelPanelButton_Click);
+            this.btnTravelPanel.Appearance = UBG;
+            this.btnTravelPanel.ButtonStyle = Infragistics.Win.UIElementButtonStyle.Office2003ToolbarButton;
+            this.btnTravelPanel.Location = new System.Drawing.Point(0, 83);
+            this.btnTravelPanel.Name = global::A.W.A(179915);
+            this.btnTravelPanel.Size = new System.Drawing.Size(202, 27);
+            this.btnTravelPanel.TabIndex = 3;
+            this.btnTravelPanel.Text = global::A.W.A(58889);
+            this.btnTravelPanel.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
+            this.btnTravelPanel.Click += new System.EventHandler(this.TravelPanelButton_Click);
             // 
-            // bxs
+            // btnPartsPanel
             // 
             UBH.TextHAlignAsString = global::A.W.A(2655);
-            this.bxs.Appearance = UBH;
-            this.bxs.ButtonStyle = Infragistics.Win.UIElementButtonStyle.Office2003ToolbarButton;
-            this.bxs.Location = new System.Drawing.Point(0, 55);
-            this.bxs.Name = global::A.W.A(179944);
-            this.bxs.Size = new System.Drawing.Size(202, 27);
-            this.bxs.TabIndex = 2;
-            this.bxs.Text = global::A.W.A(34482);
-            this.bxs.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
-            this.bxs.Click += new System.EventHandler(this.PartsPanelButton_Click);
+            this.btnPartsPanel.Appearance = UBH;
+            this.btnPartsPanel.ButtonStyle = Infragistics.Win.UIElementButtonStyle.Office2003ToolbarButton;
+            this.btnPartsPanel.Location = new System.Drawing.Point(0, 55);
+            this.btnPartsPanel.Name = global::A.W.A(179944);
+            this.btnPartsPanel.Size = new System.Drawing.Size(202, 27);
+            this.btnPartsPanel.TabIndex = 2;
+            this.btnPartsPanel.Text = global::A.W.A(34482);
+            this.btnPartsPanel.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
+            this.btnPartsPanel.Click += new System.EventHandler(this.PartsPanelButton_Click);
             // 
-            // bxr
+            // btnUnitPanel
             // 
             UBI.TextHAlignAsString = global::A.W.A(2655);
-            this.bxr.Appearance = UBI;
-            this.bxr.ButtonStyle = Infragistics.Win.UIElementButtonStyle.Office2003ToolbarButton;
-            this.bxr.Location = new System.Drawing.Point(0, 28);
-            this.bxr.Name = global::A.W.A(179969);
-            this.bxr.Size = new System.Drawing.Size(202, 26);
-            this.bxr.TabIndex = 1;
-            this.bxr.Text = global::A.W.A(179588);
-            this.bxr.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
-            this.bxr.Click += new System.EventHandler(this.UnitPanelButton_Click);
+            this.btnUnitPanel.Appearance = UBI;
+            this.btnUnitPanel.ButtonStyle = Infragistics.Win.UIElementButtonStyle.Office2003ToolbarButton;
+            this.btnUnitPanel.Location = new System.Drawing.Point(0, 28);
+            this.btnUnitPanel.Name = global::A.W.A(179969);
+            this.btnUnitPanel.Size = new System.Drawing.Size(202, 26);
+            this.btnUnitPanel.TabIndex = 1;
+            this.btnUnitPanel.Text = global::A.W.A(179588);
+            this.btnUnitPanel.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
+            this.btnUnitPanel.Click += new System.EventHandler(this.UnitPanelButton_Click);
             // 
-            // bxq
+            // btnLaborPanel
             // 
             UBJ.TextHAlignAsString = global::A.W.A(2655);
-            this.bxq.Appearance = UBJ;
-            this.bxq.ButtonStyle = Infragistics.Win.UIElementButtonStyle.Office2003ToolbarButton;
-            this.bxq.Location = new System.Drawing.Point(0, 0);
-            this.bxq.Name = global::A.W.A(179992);
-            this.bxq.Size = new System.Drawing.Size(202, 27);
-            this.bxq.TabIndex = 0;
-            this.bxq.Text = global::A.W.A(34740);
-            this.bxq.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
-            this.bxq.Click += new System.EventHandler(this.LaborPanelButton_Click);
+            this.btnLaborPanel.Appearance = UBJ;
+            this.btnLaborPanel.ButtonStyle = Infragistics.Win.UIElementButtonStyle.Office2003ToolbarButton;
+            this.btnLaborPanel.Location = new System.Drawing.Point(0, 0);
+            this.btnLaborPanel.Name = global::A.W.A(179992);
+            this.btnLaborPanel.Size = new System.Drawing.Size(202, 27);
+            this.btnLaborPanel.TabIndex = 0;
+            this.btnLaborPanel.Text = global::A.W.A(34740);
+            this.btnLaborPanel.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
+            this.btnLaborPanel.Click += new System.EventHandler(this.LaborPanelButton_Click);
             // 
             // bxo
             // 
@@ -2236,9 +2236,9 @@ namespace GarroNex
             this.bya.Controls.Add(this.bwo);
             this.bya.Controls.Add(this.bwf);
             this.bya.Controls.Add(this.bwe);
-            this.bya.Controls.Add(this.bwd);
-            this.bya.Controls.Add(this.bwc);
-            this.bya.Controls.Add(this.bwb);
+            this.bya.Controls.Add(this.panelQuote);
+            this.bya.Controls.Add(this.panelService);
+            this.bya.Controls.Add(this.panelHeader);
             this.bya.Cursor = System.Windows.Forms.Cursors.Default;
             this.bya.Dock = System.Windows.Forms.DockStyle.Fill;
             this.bya.Location = new System.Drawing.Point(0, 129);
@@ -2249,7 +2249,7 @@ namespace GarroNex
             // cau
             // 
             this.cau.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle;
-            this.cau.Controls.Add(this.cav);
+            this.cau.Controls.Add(this.gridLoans);
             this.cau.Dock = System.Windows.Forms.DockStyle.Top;
             this.cau.Location = new System.Drawing.Point(212, 1507);
             this.cau.Name = global::A.W.A(180125);
@@ -2257,27 +2257,27 @@ namespace GarroNex
             this.cau.TabIndex = 17;
             this.cau.Visible = false;
             // 
-            // cav
+            // gridLoans
             // 
-            this.cav.Cursor = System.Windows.Forms.Cursors.Default;
+            this.gridLoans.Cursor = System.Windows.Forms.Cursors.Default;
             UFB.FontData.BoldAsString = global::A.W.A(34306);
             UFB.TextHAlignAsString = global::A.W.A(2655);
-            this.cav.DisplayLayout.CaptionAppearance = UFB;
-            this.cav.DisplayLayout.GroupByBox.Hidden = true;
-            this.cav.Dock = System.Windows.Forms.DockStyle.Fill;
-            this.cav.Location = new System.Drawing.Point(0, 0);
-            this.cav.Name = global::A.W.A(180140);
-            this.cav.Size = new System.Drawing.Size(800, 72);
-            this.cav.TabIndex = 4;
-            this.cav.Text = global::A.W.A(59001);
-            this.cav.AfterCellUpdate += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.myLoanGridAfterCellUpdateHandler);
-            this.cav.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.myGridInitHandlerLoan);
-            this.cav.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this.E_InitializeRow);
-            this.cav.AfterRowsDeleted += new System.EventHandler(this.myLoanGridChangedHandler);
-            this.cav.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.E_ClickCell);
-            this.cav.BeforeAutoSizeEdit += new Infragistics.Win.UltraWinGrid.CancelableAutoSizeEditEventHandler(this.AfterUltraGridRowSizingStart);
-            this.cav.BeforeRowInsert += new Infragistics.Win.UltraWinGrid.BeforeRowInsertEventHandler(this.myLoanGridBeforeRowInsertHandler);
-            this.cav.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this.E_MouseEnterElement);
+            this.gridLoans.DisplayLayout.CaptionAppearance = UFB;
+            this.gridLoans.DisplayLayout.GroupByBox.Hidden = true;
+            this.gridLoans.Dock = System.Windows.Forms.DockStyle.Fill;
+            this.gridLoans.Location = new System.Drawing.Point(0, 0);
+            this.gridLoans.Name = global::A.W.A(180140);
+            this.gridLoans.Size = new System.Drawing.Size(800, 72);
+            this.gridLoans.TabIndex = 4;
+            this.gridLoans.Text = global::A.W.A(59001);
+            this.gridLoans.AfterCellUpdate += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.myLoanGridAfterCellUpdateHandler);
+            this.gridLoans.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.myGridInitHandlerLoan);
+            this.gridLoans.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this.E_InitializeRow);
+            this.gridLoans.AfterRowsDeleted += new System.EventHandler(this.myLoanGridChangedHandler);
+            this.gridLoans.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.E_ClickCell);
+            this.gridLoans.BeforeAutoSizeEdit += new Infragistics.Win.UltraWinGrid.CancelableAutoSizeEditEventHandler(this.AfterUltraGridRowSizingStart);
+            this.gridLoans.BeforeRowInsert += new Infragistics.Win.UltraWinGrid.BeforeRowInsertEventHandler(this.myLoanGridBeforeRowInsertHandler);
+            this.gridLoans.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this.E_MouseEnterElement);
             // 
             // byg
             // 
@@ -2568,7 +2568,7 @@ namespace GarroNex
             this.SizeChanged += new System.EventHandler(this.FormResize);
             this.DragDrop += new System.Windows.Forms.DragEventHandler(this.myDragDropHandler);
             this.DragEnter += new System.Windows.Forms.DragEventHandler(this.myDragEnterHandler);
-            this.bwb.ResumeLayout(false);
+            this.panelHeader.ResumeLayout(false);
             this.bwr.ResumeLayout(false);
             this.bwr.PerformLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cbq)).EndInit();
@@ -2578,8 +2578,8 @@ namespace GarroNex
             ((System.ComponentModel.ISupportInitialize)(this.byx)).EndInit();
             this.bwq.ResumeLayout(false);
             this.bwq.PerformLayout();
-            ((System.ComponentModel.ISupportInitialize)(this.bxa)).EndInit();
-            ((System.ComponentModel.ISupportInitialize)(this.bxc)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.cmbProject)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.cmbCategory)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.bwx)).EndInit();
             this.bwp.ResumeLayout(false);
             this.bwp.PerformLayout();
@@ -2587,11 +2587,11 @@ namespace GarroNex
             ((System.ComponentModel.ISupportInitialize)(this.cbu)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.cbx)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.bws)).EndInit();
-            this.bwc.ResumeLayout(false);
+            this.panelService.ResumeLayout(false);
             this.bxh.ResumeLayout(false);
             ((System.ComponentModel.ISupportInitialize)(this.ccd)).EndInit();
-            ((System.ComponentModel.ISupportInitialize)(this.cai)).EndInit();
-            ((System.ComponentModel.ISupportInitialize)(this.cah)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.chkClosed)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.chkServiceCompleted)).EndInit();
             this.bxg.ResumeLayout(false);
             this.bxg.PerformLayout();
             ((System.ComponentModel.ISupportInitialize)(this.bxm)).EndInit();
@@ -2599,8 +2599,8 @@ namespace GarroNex
             this.bxf.ResumeLayout(false);
             this.bxf.PerformLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cas)).EndInit();
-            ((System.ComponentModel.ISupportInitialize)(this.bxi)).EndInit();
-            this.bwd.ResumeLayout(false);
+            ((System.ComponentModel.ISupportInitialize)(this.cmbServiceStatus)).EndInit();
+            this.panelQuote.ResumeLayout(false);
             this.byl.ResumeLayout(false);
             this.byl.PerformLayout();
             ((System.ComponentModel.ISupportInitialize)(this.byp)).EndInit();
@@ -2612,7 +2612,7 @@ namespace GarroNex
             ((System.ComponentModel.ISupportInitialize)(this.caw)).EndInit();
             this.byj.ResumeLayout(false);
             this.byj.PerformLayout();
-            ((System.ComponentModel.ISupportInitialize)(this.byq)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.cmbPreparedBy)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.byi)).EndInit();
             this.bwe.ResumeLayout(false);
             this.caz.ResumeLayout(false);
@@ -2635,8 +2635,8 @@ namespace GarroNex
             this.bwg.ResumeLayout(false);
             ((System.ComponentModel.ISupportInitialize)(this.gridLabor)).EndInit();
             this.bwh.ResumeLayout(false);
-            ((System.ComponentModel.ISupportInitialize)(this.caq)).EndInit();
-            ((System.ComponentModel.ISupportInitialize)(this.byy)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.gridPartRequests)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.gridParts)).EndInit();
             this.ccc.ResumeLayout(false);
             this.ccc.PerformLayout();
             this.aPanel1.ResumeLayout(false);
@@ -2661,7 +2661,7 @@ namespace GarroNex
             ((System.ComponentModel.ISupportInitialize)(this.bzs)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.bzf)).EndInit();
             this.bwk.ResumeLayout(false);
-            ((System.ComponentModel.ISupportInitialize)(this.byz)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.gridScheduledUsers)).EndInit();
             this.bwl.ResumeLayout(false);
             ((System.ComponentModel.ISupportInitialize)(this.tasksugrid)).EndInit();
             this.cad.ResumeLayout(false);
@@ -2679,7 +2679,7 @@ namespace GarroNex
             ((System.ComponentModel.ISupportInitialize)(this.ultraGridCustomFields)).EndInit();
             this.bya.ResumeLayout(false);
             this.cau.ResumeLayout(false);
-            ((System.ComponentModel.ISupportInitialize)(this.cav)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.gridLoans)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.byg)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.utmGarroNex)).EndInit();
             this.ResumeLayout(false);

@@ -17,12 +17,12 @@ namespace GarroNex
             currentWorkorderItem = workorder.WorkorderItems[workorderItemId];
             Util.BindField(gridLabor, global::A.W.A(11671), currentWorkorderItem, global::A.W.A(36162));
 			Util.BindField(gridTravel, global::A.W.A(11671), currentWorkorderItem, global::A.W.A(181386));
-			Util.BindField(byy, global::A.W.A(11671), currentWorkorderItem, global::A.W.A(36175));
-			Util.BindField(caq, global::A.W.A(11671), currentWorkorderItem, global::A.W.A(181401));
-			Util.BindField(byz, global::A.W.A(11671), currentWorkorderItem, global::A.W.A(36186));
+			Util.BindField(gridParts, global::A.W.A(11671), currentWorkorderItem, global::A.W.A(36175));
+			Util.BindField(gridPartRequests, global::A.W.A(11671), currentWorkorderItem, global::A.W.A(181401));
+			Util.BindField(gridScheduledUsers, global::A.W.A(11671), currentWorkorderItem, global::A.W.A(36186));
 			Util.BindField(ultraGrid1, global::A.W.A(11671), currentWorkorderItem, global::A.W.A(181426));
 			Util.BindField(tasksugrid, global::A.W.A(11671), currentWorkorderItem, global::A.W.A(137991));
-			Util.BindField(cav, global::A.W.A(11671), currentWorkorderItem, global::A.W.A(181443));
+			Util.BindField(gridLoans, global::A.W.A(11671), currentWorkorderItem, global::A.W.A(181443));
 			Q();
 
 			Util.BindField(bys, global::A.W.A(3974), currentWorkorderItem, global::A.W.A(13436));
@@ -103,11 +103,11 @@ namespace GarroNex
 
 		      case RootObjectTypes.WorkorderItem:
 		        SetPanelVisible(bwk);
-		        byz.Focus();
+		        gridScheduledUsers.Focus();
 		        found = false;
 		        if (cdm != System.Guid.Empty)
 		        {
-		          foreach (UltraGridRow row in byz.Rows)
+		          foreach (UltraGridRow row in gridScheduledUsers.Rows)
 		          {
 		            if ((System.Guid)row.Cells[global::A.W.A(9769)].Value == cdm)
 		            {
@@ -118,17 +118,17 @@ namespace GarroNex
 		          }
 		        }
 		        if (found) break;
-		        if (byz.Rows.Count <= 0) break;
-		        byz.Rows[0].Activate();
+		        if (gridScheduledUsers.Rows.Count <= 0) break;
+		        gridScheduledUsers.Rows[0].Activate();
 		        break;
 
 		      case RootObjectTypes.WorkorderItemLoan:
 			    SetPanelVisible(cau);
-			    cav.Focus();
+			    gridLoans.Focus();
 			    found = false;
 		        if (cdm != System.Guid.Empty)
 		        {
-		          foreach (UltraGridRow row in cav.Rows)
+		          foreach (UltraGridRow row in gridLoans.Rows)
 		          {
 		            if ((System.Guid)row.Cells[global::A.W.A(9769)].Value == cdm)
 		            {
@@ -139,19 +139,19 @@ namespace GarroNex
 		          }
 		        }
 		        if (found) break;
-		        if (cav.Rows.Count <= 0) break;
-		        cav.Rows[0].Activate();
+		        if (gridLoans.Rows.Count <= 0) break;
+		        gridLoans.Rows[0].Activate();
 		        break;
 
 		      case RootObjectTypes.WorkorderItemPart:
 		        // Messages run HB before the page is shown. The other cases do not.
 		        RefreshPartListDropDown();
 		        SetPanelVisible(bwh);
-		        byy.Focus();
+		        gridParts.Focus();
 		        found = false;
 		        if (cdm != System.Guid.Empty)
 		        {
-		          foreach (UltraGridRow row in byy.Rows)
+		          foreach (UltraGridRow row in gridParts.Rows)
 		          {
 		            if ((System.Guid)row.Cells[global::A.W.A(9769)].Value == cdm)
 		            {
@@ -162,8 +162,8 @@ namespace GarroNex
 		          }
 		        }
 		        if (found) break;
-		        if (byy.Rows.Count <= 0) break;
-		        byy.Rows[0].Activate();
+		        if (gridParts.Rows.Count <= 0) break;
+		        gridParts.Rows[0].Activate();
 		        break;
 
 		      case RootObjectTypes.WorkorderItemMiscExpense:
@@ -266,7 +266,7 @@ namespace GarroNex
 
         private void FillCategoryList()
         {
-            Util.FillGZComboBoxWithNameIDList(global::A.W.A(36292), bxc, false, System.Guid.Empty, false);
+            Util.FillGZComboBoxWithNameIDList(global::A.W.A(36292), cmbCategory, false, System.Guid.Empty, false);
         }
 
         private void FillPMStatusList()
@@ -276,7 +276,7 @@ namespace GarroNex
 
         private void FillProjectList()
         {
-            Util.FillGZComboBoxWithNameIDList(global::A.W.A(117285), bxa, false, System.Guid.Empty, true);
+            Util.FillGZComboBoxWithNameIDList(global::A.W.A(117285), cmbProject, false, System.Guid.Empty, true);
         }
 
         private void FillRegionList()
@@ -286,15 +286,15 @@ namespace GarroNex
 
         private void FillServiceStatusList()
         {
-            Util.FillGZComboBoxWithNameIDList(global::A.W.A(36327), bxi, false, System.Guid.Empty, false);
+            Util.FillGZComboBoxWithNameIDList(global::A.W.A(36327), cmbServiceStatus, false, System.Guid.Empty, false);
         }
 
         private void FillPreparedByList()
         {
           // Clear first so calling this again does not add the same entries twice.
-          byq.Items.Clear();
+          cmbPreparedBy.Items.Clear();
 
-          Util.ComboBeginUpdate(byq);
+          Util.ComboBeginUpdate(cmbPreparedBy);
           foreach (UserPickList.UserPickListInfo item in ccz)
           {
             // Public, external and API users are never offered. An inactive user is skipped unless
@@ -305,17 +305,17 @@ namespace GarroNex
               item.Type == UserTypes.Client ||
               (item.Active == false && item.ID!=workorder.WorkorderQuote.PreparedByID))
               continue;
-            Infragistics.Win.ValueListItem nli = byq.Items.Add(item.ID, item.Name);
+            Infragistics.Win.ValueListItem nli = cmbPreparedBy.Items.Add(item.ID, item.Name);
           }
-          Util.ComboEndUpdate(byq);
+          Util.ComboEndUpdate(cmbPreparedBy);
         }
 
         private void FillListsForWorkorder()
         {
           // The true argument with the current ID seems to make sure the order's saved value is in
           // the list. Fill methods that pass false and Guid.Empty are used for a plain reload.
-          Util.FillGZComboBoxWithNameIDList(global::A.W.A(36292), bxc, true, workorder.WorkorderCategoryID, false);
-          Util.FillGZComboBoxWithNameIDList(global::A.W.A(117285), bxa, true, workorder.ProjectID, true);
+          Util.FillGZComboBoxWithNameIDList(global::A.W.A(36292), cmbCategory, true, workorder.WorkorderCategoryID, false);
+          Util.FillGZComboBoxWithNameIDList(global::A.W.A(117285), cmbProject, true, workorder.ProjectID, true);
           // The region list is filled only for templates.
           if (workorder.IsTemplate)
             Util.FillGZComboBoxWithNameIDList(global::A.W.A(9116), cbx, true, workorder.RegionID, true);
@@ -323,7 +323,7 @@ namespace GarroNex
           {
             case WorkorderTypes.Service:
             case WorkorderTypes.TemplateService:
-              Util.FillGZComboBoxWithNameIDList(global::A.W.A(36327), bxi, true, workorder.WorkorderService.WorkorderStatusID, false);
+              Util.FillGZComboBoxWithNameIDList(global::A.W.A(36327), cmbServiceStatus, true, workorder.WorkorderService.WorkorderStatusID, false);
               break;
 
             case WorkorderTypes.PreventiveMaintenance:
@@ -357,8 +357,8 @@ namespace GarroNex
                 // This looks up the preparer's name in ccz by the ID's string form, so it expects
                 // that user to be in ccz. The item is added and selected here, so a saved preparer
                 // still shows when FillPreparedByList is not called.
-                Infragistics.Win.ValueListItem nli1 = byq.Items.Add(workorder.WorkorderQuote.PreparedByID, ccz[workorder.WorkorderQuote.PreparedByID.ToString()].Name);
-                byq.SelectedItem = nli1;
+                Infragistics.Win.ValueListItem nli1 = cmbPreparedBy.Items.Add(workorder.WorkorderQuote.PreparedByID, ccz[workorder.WorkorderQuote.PreparedByID.ToString()].Name);
+                cmbPreparedBy.SelectedItem = nli1;
              
               }        
               
@@ -391,8 +391,8 @@ namespace GarroNex
         private void ProjectEdit_Click(object sender, System.EventArgs e)
         {
               ProjectInfoForm frm = new ProjectInfoForm();
-		      if ((bxa.Value != null) && ((System.Guid)bxa.Value != System.Guid.Empty))
-		        frm.ProjectToEdit = Project.GetItem((System.Guid)bxa.Value);
+		      if ((cmbProject.Value != null) && ((System.Guid)cmbProject.Value != System.Guid.Empty))
+		        frm.ProjectToEdit = Project.GetItem((System.Guid)cmbProject.Value);
 		      else
 		      {
 		        // With no project selected, a new one is created only when the user's right is at
@@ -410,7 +410,7 @@ namespace GarroNex
 	            // through empty makes the property really change, so the combo picks up the edited
 	            // or newly created project, even if its ID was already selected.
 	            workorder.ProjectID = System.Guid.Empty;
-		        Util.FillGZComboBoxWithNameIDList(global::A.W.A(117285), bxa, false, System.Guid.Empty, true);
+		        Util.FillGZComboBoxWithNameIDList(global::A.W.A(117285), cmbProject, false, System.Guid.Empty, true);
 			    workorder.ProjectID = frm.ProjectToEdit.ID;
               }
         }
@@ -419,7 +419,7 @@ namespace GarroNex
         {
 		      GenericListForm frm = new GenericListForm();
 		      WorkorderCategories wc = WorkorderCategories.GetItems();
-		      frm.SelectedRecordID = bxc.Value;
+		      frm.SelectedRecordID = cmbCategory.Value;
 		      frm.GridDataSource = wc;
 		      frm.ShowDialog();
 
@@ -428,7 +428,7 @@ namespace GarroNex
 			    // Like the project editor: the category goes to empty while the list is refilled,
 			    // then is set to the record picked in the list form.
 			    workorder.WorkorderCategoryID = System.Guid.Empty;
-			    Util.FillGZComboBoxWithNameIDList(global::A.W.A(36292), bxc, false, System.Guid.Empty, false);
+			    Util.FillGZComboBoxWithNameIDList(global::A.W.A(36292), cmbCategory, false, System.Guid.Empty, false);
 			    workorder.WorkorderCategoryID = (System.Guid)frm.SelectedRecordID;
 		    }
         }
@@ -437,7 +437,7 @@ namespace GarroNex
         {
               GenericListForm frm = new GenericListForm();
               WorkorderStatuses ws = WorkorderStatuses.GetItems();
-              frm.SelectedRecordID = bxi.Value;
+              frm.SelectedRecordID = cmbServiceStatus.Value;
               frm.GridDataSource = ws;
               DialogResult dr = frm.ShowDialog();
 
@@ -446,7 +446,7 @@ namespace GarroNex
                 // The status is cleared while the list reloads, then set to the row picked in the
                 // list form.
                 workorder.WorkorderService.WorkorderStatusID = System.Guid.Empty;
-                Util.FillGZComboBoxWithNameIDList(global::A.W.A(36327), bxi, false, System.Guid.Empty, false);
+                Util.FillGZComboBoxWithNameIDList(global::A.W.A(36327), cmbServiceStatus, false, System.Guid.Empty, false);
                 workorder.WorkorderService.WorkorderStatusID = (System.Guid)frm.SelectedRecordID;
               }
         }
@@ -476,7 +476,7 @@ namespace GarroNex
             if (workorder.IsTemplate)
 				return;
               bws.Height += 80;
-              bwb.Height += 80;
+              panelHeader.Height += 80;
         }
 
         private void ShrinkHeaderPanels(object sender, System.EventArgs e)
@@ -484,7 +484,7 @@ namespace GarroNex
             if (workorder.IsTemplate)
 				return;
               bws.Height -= 80;
-              bwb.Height -= 80;
+              panelHeader.Height -= 80;
         }
 
         private void HeaderPanel_Resize(object sender, System.EventArgs e)
@@ -494,7 +494,7 @@ namespace GarroNex
                 return;
 
               //Make them an even third of the panel and then into the sub-parts
-              int sup3rd = bwb.Width / 3;
+              int sup3rd = panelHeader.Width / 3;
               bwp.Width = sup3rd;
               bwq.Width = sup3rd;
               bwr.Width = sup3rd;
@@ -521,12 +521,12 @@ namespace GarroNex
               bww.Width = sub3rd - labelwidth;
               bwx.Left = sub3rd;
               bwx.Width = fieldwidth;
-              bxb.Width = sub3rd - labelwidth;
-              bxa.Left = sub3rd;
-              bxa.Width = fieldwidth;
-              bxd.Width = sub3rd - labelwidth;
-              bxc.Left = sub3rd;
-              bxc.Width = fieldwidth;
+              btnProjectEdit.Width = sub3rd - labelwidth;
+              cmbProject.Left = sub3rd;
+              cmbProject.Width = fieldwidth;
+              btnCategoryList.Width = sub3rd - labelwidth;
+              cmbCategory.Left = sub3rd;
+              cmbCategory.Width = fieldwidth;
               // From here on the fields are 8 pixels wider than the ones above; for a 900-pixel
               // panel that is 192 instead of 184.
               fieldwidth += 8;
@@ -547,7 +547,7 @@ namespace GarroNex
             if (WindowState == FormWindowState.Minimized)
               return;
             //Make them an even third of the panel and then into the sub-parts
-            int sup3rd = bwc.Width / 3;
+            int sup3rd = panelService.Width / 3;
             bxf.Width = sup3rd;
             bxg.Width = sup3rd;
             bxh.Width = sup3rd;
@@ -557,9 +557,9 @@ namespace GarroNex
             int fieldwidth = sup3rd - sub3rd;
             fieldwidth -= 16;
             int labelwidth = 16;
-            bxj.Width = sub3rd - labelwidth;
-            bxi.Left = sub3rd;
-            bxi.Width = fieldwidth;
+            btnServiceStatusList.Width = sub3rd - labelwidth;
+            cmbServiceStatus.Left = sub3rd;
+            cmbServiceStatus.Width = fieldwidth;
             car.Width = sub3rd - labelwidth;
             cas.Left = sub3rd;
             cas.Width = fieldwidth;
@@ -577,7 +577,7 @@ namespace GarroNex
               if (WindowState == FormWindowState.Minimized)
                   return;
               //Make everything an equal third
-              int sup3rd = bwd.Width / 3;
+              int sup3rd = panelQuote.Width / 3;
               byj.Width = sup3rd;
               byk.Width = sup3rd;
               byl.Width = sup3rd;
@@ -589,10 +589,10 @@ namespace GarroNex
               int labelwidth = 16;
 
               cao.Width = sub3rd - labelwidth;
-              byq.Left = sub3rd;
+              cmbPreparedBy.Left = sub3rd;
               // This field gets back the 16 pixels taken off fieldwidth, so for a 900-pixel panel
               // it is 200 wide while the other fields are 184.
-              byq.Width = fieldwidth+16;
+              cmbPreparedBy.Width = fieldwidth+16;
 
               can.Width = sub3rd - labelwidth;
               bym.Left = sub3rd;

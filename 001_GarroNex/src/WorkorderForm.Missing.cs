@@ -24,10 +24,10 @@ namespace GarroNex
         private bool RecordUpdate(RecordActionType actionType)
         {
             // Moving focus off the editors pushes a value still being typed into the work order.
-            bwt.Focus();
+            btnClientInfo.Focus();
             try
             {
-                foreach (UltraGrid g in new UltraGrid[] { gridItems, gridLabor, gridTravel, byy, byz, ultraGrid1, tasksugrid, caq, cav })
+                foreach (UltraGrid g in new UltraGrid[] { gridItems, gridLabor, gridTravel, gridParts, gridScheduledUsers, ultraGrid1, tasksugrid, gridPartRequests, gridLoans })
                     g.UpdateData();
             }
             catch
@@ -200,8 +200,8 @@ namespace GarroNex
         /// </summary>
         private void G()
         {
-            bwc.Visible = workorder.WorkorderType == WorkorderTypes.Service || workorder.WorkorderType == WorkorderTypes.TemplateService;
-            bwd.Visible = workorder.WorkorderType == WorkorderTypes.Quote || workorder.WorkorderType == WorkorderTypes.TemplateQuote;
+            panelService.Visible = workorder.WorkorderType == WorkorderTypes.Service || workorder.WorkorderType == WorkorderTypes.TemplateService;
+            panelQuote.Visible = workorder.WorkorderType == WorkorderTypes.Quote || workorder.WorkorderType == WorkorderTypes.TemplateQuote;
             bwe.Visible = workorder.WorkorderType == WorkorderTypes.PreventiveMaintenance || workorder.WorkorderType == WorkorderTypes.TemplatePreventiveMaintenance;
             gridItems.DataSource = workorder.WorkorderItems;
             if (currentWorkorderItem != null)
@@ -214,18 +214,18 @@ namespace GarroNex
         /// </summary>
         private void BB()
         {
-            cat.Visible = workorder.IsServiceWorkorder;
-            bxr.Visible = workorder.IsServiceWorkorder;
-            bxx.Visible = workorder.IsServiceWorkorder;
-            if (AyaBizUtils.Right(RootObjectTypes.WorkorderItemLabor) < 2) bxq.Visible = false;
-            if (AyaBizUtils.Right(RootObjectTypes.WorkorderItemUnit) < 2) bxr.Visible = false;
-            if (AyaBizUtils.Right(RootObjectTypes.WorkorderItemPart) < 2) bxs.Visible = false;
-            if (AyaBizUtils.Right(RootObjectTypes.WorkorderItemTravel) < 2) bxt.Visible = false;
-            if (AyaBizUtils.Right(RootObjectTypes.WorkorderItemScheduledUser) < 2) bxu.Visible = false;
-            if (AyaBizUtils.Right(RootObjectTypes.WorkorderItemTask) < 2) bxv.Visible = false;
-            if (AyaBizUtils.Right(RootObjectTypes.WorkorderItemMiscExpense) < 2) bxw.Visible = false;
-            if (AyaBizUtils.Right(RootObjectTypes.WorkorderItemOutsideService) < 2) bxx.Visible = false;
-            if (AyaBizUtils.Right(RootObjectTypes.WorkorderItemLoan) < 2) cat.Visible = false;
+            btnLoansPanel.Visible = workorder.IsServiceWorkorder;
+            btnUnitPanel.Visible = workorder.IsServiceWorkorder;
+            btnOutsideServicePanel.Visible = workorder.IsServiceWorkorder;
+            if (AyaBizUtils.Right(RootObjectTypes.WorkorderItemLabor) < 2) btnLaborPanel.Visible = false;
+            if (AyaBizUtils.Right(RootObjectTypes.WorkorderItemUnit) < 2) btnUnitPanel.Visible = false;
+            if (AyaBizUtils.Right(RootObjectTypes.WorkorderItemPart) < 2) btnPartsPanel.Visible = false;
+            if (AyaBizUtils.Right(RootObjectTypes.WorkorderItemTravel) < 2) btnTravelPanel.Visible = false;
+            if (AyaBizUtils.Right(RootObjectTypes.WorkorderItemScheduledUser) < 2) btnScheduledUsersPanel.Visible = false;
+            if (AyaBizUtils.Right(RootObjectTypes.WorkorderItemTask) < 2) btnTasksPanel.Visible = false;
+            if (AyaBizUtils.Right(RootObjectTypes.WorkorderItemMiscExpense) < 2) btnExpensesPanel.Visible = false;
+            if (AyaBizUtils.Right(RootObjectTypes.WorkorderItemOutsideService) < 2) btnOutsideServicePanel.Visible = false;
+            if (AyaBizUtils.Right(RootObjectTypes.WorkorderItemLoan) < 2) btnLoansPanel.Visible = false;
         }
 
         /// <summary>
@@ -235,12 +235,12 @@ namespace GarroNex
         private void Z()
         {
             cdi = true;
-            cah.Checked = workorder.ServiceCompleted;
-            cai.Checked = workorder.Closed;
+            chkServiceCompleted.Checked = workorder.ServiceCompleted;
+            chkClosed.Checked = workorder.Closed;
             ccd.Checked = workorder.Closed;
             cdi = false;
             ccd.Visible = workorder.Closed;
-            cai.Visible = !workorder.Closed;
+            chkClosed.Visible = !workorder.Closed;
             bxm.ReadOnly = !workorder.ServiceCompleted;
             PB();
         }
@@ -252,7 +252,7 @@ namespace GarroNex
         /// </summary>
         private void D()
         {
-            foreach (UltraGrid g in new UltraGrid[] { gridLabor, gridTravel, byy, byz, ultraGrid1, tasksugrid, caq, cav })
+            foreach (UltraGrid g in new UltraGrid[] { gridLabor, gridTravel, gridParts, gridScheduledUsers, ultraGrid1, tasksugrid, gridPartRequests, gridLoans })
                 g.UpdateData();
             ccm = true;
             if (!IsHandleCreated) return;
@@ -272,16 +272,16 @@ namespace GarroNex
         {
             int size = bwo.Width >= 48 ? 32 : (bwo.Width >= 32 ? 24 : 16);
             WorkorderItem wi = currentWorkorderItem;
-            bxq.Appearance.Image = GetImageForGrid("WOItemLaborDT", size, wi != null && wi.HasLabor);
-            bxr.Appearance.Image = GetImageForGrid("WOItemUnitDT", size, wi != null && wi.HasUnit);
-            bxs.Appearance.Image = GetImageForGrid("WOItemPartDT", size, wi != null && wi.HasParts);
-            bxt.Appearance.Image = GetImageForGrid("WOItemTravelDT", size, wi != null && wi.HasTravel);
-            bxu.Appearance.Image = GetImageForGrid("WOSchedUsers", size, wi != null && wi.HasScheduledUsers);
-            bxv.Appearance.Image = GetImageForGrid("WOTask", size, wi != null && wi.HasTasks);
-            bxw.Appearance.Image = GetImageForGrid("WOExpenses", size, wi != null && wi.HasExpenses);
-            bxx.Appearance.Image = GetImageForGrid("WOOutsideService", size, wi != null && wi.HasOutsideService);
+            btnLaborPanel.Appearance.Image = GetImageForGrid("WOItemLaborDT", size, wi != null && wi.HasLabor);
+            btnUnitPanel.Appearance.Image = GetImageForGrid("WOItemUnitDT", size, wi != null && wi.HasUnit);
+            btnPartsPanel.Appearance.Image = GetImageForGrid("WOItemPartDT", size, wi != null && wi.HasParts);
+            btnTravelPanel.Appearance.Image = GetImageForGrid("WOItemTravelDT", size, wi != null && wi.HasTravel);
+            btnScheduledUsersPanel.Appearance.Image = GetImageForGrid("WOSchedUsers", size, wi != null && wi.HasScheduledUsers);
+            btnTasksPanel.Appearance.Image = GetImageForGrid("WOTask", size, wi != null && wi.HasTasks);
+            btnExpensesPanel.Appearance.Image = GetImageForGrid("WOExpenses", size, wi != null && wi.HasExpenses);
+            btnOutsideServicePanel.Appearance.Image = GetImageForGrid("WOOutsideService", size, wi != null && wi.HasOutsideService);
             btnSortCustomFields.Appearance.Image = GetImageForGrid("WOCustomFields", size, m_hasAssignedCustomFields);
-            cat.Appearance.Image = GetImageForGrid("WOLoanItems", size, wi != null && wi.HasLoans);
+            btnLoansPanel.Appearance.Image = GetImageForGrid("WOLoanItems", size, wi != null && wi.HasLoans);
         }
 
         /// <summary>Unit combo: the client's units, an inactive one only when it is the item's.</summary>

@@ -14,51 +14,51 @@ namespace GarroNex
 		private void myGridInitHandlerApp(System.Object objectSent, Infragistics.Win.UltraWinGrid.InitializeLayoutEventArgs e)
 		{
 			//Prevent multiple grid initting, nothing to do if inventory isn't used or the grid isn't bound yet
-			if (!Util.GlobalSettings.UseInventory || cec || caq.DisplayLayout.Bands[0].Columns.Count == 0)
+			if (!Util.GlobalSettings.UseInventory || cec || gridPartRequests.DisplayLayout.Bands[0].Columns.Count == 0)
 				return;
 
-			caq.DisplayLayout.Override.HeaderClickAction = HeaderClickAction.SortMulti;
-			caq.DisplayLayout.Override.AllowAddNew = AllowAddNew.No;
-			caq.DisplayLayout.ScrollBounds = ScrollBounds.ScrollToLastItem;
-			Util.GridPreLocalize("WorkorderItemPartRequest", caq.DisplayLayout.Bands[0]);
-			Util.LocalizeHelperSuckOutKeys(this.Name, caq);
+			gridPartRequests.DisplayLayout.Override.HeaderClickAction = HeaderClickAction.SortMulti;
+			gridPartRequests.DisplayLayout.Override.AllowAddNew = AllowAddNew.No;
+			gridPartRequests.DisplayLayout.ScrollBounds = ScrollBounds.ScrollToLastItem;
+			Util.GridPreLocalize("WorkorderItemPartRequest", gridPartRequests.DisplayLayout.Bands[0]);
+			Util.LocalizeHelperSuckOutKeys(this.Name, gridPartRequests);
 
 			//LAYOUT
-			Util.FetchGridLayout("WorkorderItemPartRequests", "", caq);
+			Util.FetchGridLayout("WorkorderItemPartRequests", "", gridPartRequests);
 			// Every column starts hidden and disabled so that only the columns turned back on
 			// below are shown. The saved layout fetched above cannot reveal extra ones.
-			foreach (UltraGridColumn c in caq.DisplayLayout.Bands[0].Columns)
+			foreach (UltraGridColumn c in gridPartRequests.DisplayLayout.Bands[0].Columns)
 			{
 				c.Hidden = true;
 				c.CellActivation = Activation.Disabled;
 			}
 
-			caq.DisplayLayout.Bands[0].Columns["Warehouse"].Hidden = false;
-			caq.DisplayLayout.Bands[0].Columns["Name"].Hidden = false;
-			caq.DisplayLayout.Bands[0].Columns["Quantity"].Hidden = false;
-			caq.DisplayLayout.Bands[0].Columns["Received"].Hidden = false;
+			gridPartRequests.DisplayLayout.Bands[0].Columns["Warehouse"].Hidden = false;
+			gridPartRequests.DisplayLayout.Bands[0].Columns["Name"].Hidden = false;
+			gridPartRequests.DisplayLayout.Bands[0].Columns["Quantity"].Hidden = false;
+			gridPartRequests.DisplayLayout.Bands[0].Columns["Received"].Hidden = false;
 
-			caq.DisplayLayout.Bands[0].Columns["Quantity"].Format = "#,##0.00";
-			caq.DisplayLayout.Bands[0].Columns["Received"].Format = "#,##0.00";
+			gridPartRequests.DisplayLayout.Bands[0].Columns["Quantity"].Format = "#,##0.00";
+			gridPartRequests.DisplayLayout.Bands[0].Columns["Received"].Format = "#,##0.00";
 			// Received can be selected but not edited, unlike the other columns left disabled.
-			caq.DisplayLayout.Bands[0].Columns["Received"].CellActivation = Activation.NoEdit;
-			caq.DisplayLayout.Bands[0].Columns["Closed"].Hidden = false;
+			gridPartRequests.DisplayLayout.Bands[0].Columns["Received"].CellActivation = Activation.NoEdit;
+			gridPartRequests.DisplayLayout.Bands[0].Columns["Closed"].Hidden = false;
 
-			caq.DisplayLayout.Bands[0].Columns["Description"].Header.Caption = Util._ControlText.GetLocalizedText("WorkorderItemPartRequest.Label.Description");
-			caq.DisplayLayout.Bands[0].Columns["Description"].Hidden = false;
-			caq.DisplayLayout.Bands[0].Columns["Description"].CellActivation = Activation.NoEdit;
-			caq.DisplayLayout.Bands[0].Columns["Notes"].Header.Caption = Util._ControlText.GetLocalizedText("WorkorderItemPartRequest.Label.Notes");
-			caq.DisplayLayout.Bands[0].Columns["Notes"].Hidden = false;
-			caq.DisplayLayout.Bands[0].Columns["Notes"].CellActivation = Activation.NoEdit;
-			caq.DisplayLayout.Bands[0].Columns["Edit"].Header.Caption = Util._ControlText.GetLocalizedText("UI.Command.Edit");
-			caq.DisplayLayout.Bands[0].Columns["Edit"].Hidden = false;
-			caq.DisplayLayout.Bands[0].Columns["Edit"].Style = ColumnStyle.Button;
+			gridPartRequests.DisplayLayout.Bands[0].Columns["Description"].Header.Caption = Util._ControlText.GetLocalizedText("WorkorderItemPartRequest.Label.Description");
+			gridPartRequests.DisplayLayout.Bands[0].Columns["Description"].Hidden = false;
+			gridPartRequests.DisplayLayout.Bands[0].Columns["Description"].CellActivation = Activation.NoEdit;
+			gridPartRequests.DisplayLayout.Bands[0].Columns["Notes"].Header.Caption = Util._ControlText.GetLocalizedText("WorkorderItemPartRequest.Label.Notes");
+			gridPartRequests.DisplayLayout.Bands[0].Columns["Notes"].Hidden = false;
+			gridPartRequests.DisplayLayout.Bands[0].Columns["Notes"].CellActivation = Activation.NoEdit;
+			gridPartRequests.DisplayLayout.Bands[0].Columns["Edit"].Header.Caption = Util._ControlText.GetLocalizedText("UI.Command.Edit");
+			gridPartRequests.DisplayLayout.Bands[0].Columns["Edit"].Hidden = false;
+			gridPartRequests.DisplayLayout.Bands[0].Columns["Edit"].Style = ColumnStyle.Button;
 
-			Util.LocalizeGrid(caq);
+			Util.LocalizeGrid(gridPartRequests);
 
 			//value list PartWarehouse
-			caq.DisplayLayout.ValueLists.Clear();
-			ValueList v = caq.DisplayLayout.ValueLists.Add("PartWarehouses");
+			gridPartRequests.DisplayLayout.ValueLists.Clear();
+			ValueList v = gridPartRequests.DisplayLayout.ValueLists.Add("PartWarehouses");
 			// Guid.Empty is the "no selection" entry at the head of each list.
 			v.ValueListItems.Add((object)Guid.Empty, Util.NoSelectionString);
 
@@ -78,12 +78,12 @@ namespace GarroNex
 				}
 			}
 
-			caq.DisplayLayout.Bands[0].Columns["Warehouse"].ValueList = (IValueList)caq.DisplayLayout.ValueLists["PartWarehouses"];
-			caq.DisplayLayout.Bands[0].Columns["Warehouse"].Style = ColumnStyle.DropDownValidate;
-			caq.DisplayLayout.Bands[0].Columns["Warehouse"].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
+			gridPartRequests.DisplayLayout.Bands[0].Columns["Warehouse"].ValueList = (IValueList)gridPartRequests.DisplayLayout.ValueLists["PartWarehouses"];
+			gridPartRequests.DisplayLayout.Bands[0].Columns["Warehouse"].Style = ColumnStyle.DropDownValidate;
+			gridPartRequests.DisplayLayout.Bands[0].Columns["Warehouse"].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
 
 			//value list Part
-			caq.DisplayLayout.Bands[0].Columns["Name"].ValueList = (IValueList)null;
+			gridPartRequests.DisplayLayout.Bands[0].Columns["Name"].ValueList = (IValueList)null;
 			v = new ValueList();
 			v.ValueListItems.Add((object)Guid.Empty, Util.NoSelectionString);
 			foreach (GARRATO.GarroNex.BLL.PartPickList.PartPickListInfo p in ccx)
@@ -113,13 +113,13 @@ namespace GarroNex
 				}
 			}
 
-			caq.DisplayLayout.Bands[0].Columns["Name"].ValueList = (IValueList)v;
-			caq.DisplayLayout.Bands[0].Columns["Name"].Style = ColumnStyle.DropDownValidate;
-			caq.DisplayLayout.Bands[0].Columns["Name"].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
+			gridPartRequests.DisplayLayout.Bands[0].Columns["Name"].ValueList = (IValueList)v;
+			gridPartRequests.DisplayLayout.Bands[0].Columns["Name"].Style = ColumnStyle.DropDownValidate;
+			gridPartRequests.DisplayLayout.Bands[0].Columns["Name"].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
 
-			Util.SetTextColumnsNullable(caq);
+			Util.SetTextColumnsNullable(gridPartRequests);
 
-			Util.SetAccessOnGrid(!workorder.IsWorkorderItemChildEditable(RootObjectTypes.WorkorderItemPartRequest), caq, !workorder.IsWorkorderItemChildDeletable(RootObjectTypes.WorkorderItemPartRequest));
+			Util.SetAccessOnGrid(!workorder.IsWorkorderItemChildEditable(RootObjectTypes.WorkorderItemPartRequest), gridPartRequests, !workorder.IsWorkorderItemChildDeletable(RootObjectTypes.WorkorderItemPartRequest));
 			// Set last so that a failure partway through lets the next layout event run the setup
 			// again.
 			cec = true;
@@ -150,7 +150,7 @@ namespace GarroNex
 			// if such a column comes from elsewhere.
 			if (e.Cell.Column.Key == "Delete")
 			{
-				caq.DisplayLayout.ActiveRow.Delete();
+				gridPartRequests.DisplayLayout.ActiveRow.Delete();
 				return;
 			}
 
@@ -167,10 +167,10 @@ namespace GarroNex
 		{
 			// Keeps the 1:2 split set in ShowHidePartRequestGrid while the request grid is shown.
 			// When it is hidden the other grid fills the panel by docking.
-			if (caq.Visible)
+			if (gridPartRequests.Visible)
 			{
-				caq.Height = bwh.Height / 3;
-				byy.Height = bwh.Height / 3 * 2;
+				gridPartRequests.Height = bwh.Height / 3;
+				gridParts.Height = bwh.Height / 3 * 2;
 			}
 		}
 
@@ -183,17 +183,17 @@ namespace GarroNex
 			// effect.
 			if (workorder.IsServiceWorkorder && Util.GlobalSettings.UseInventory && currentWorkorderItem.PartRequests.Count > 0)
 			{
-				caq.Visible = true;
-				// byy is docked Top with a fixed height while the request grid takes the remaining
-				// third. For a 600 pixel panel, caq is 200 and byy is 400.
-				byy.Dock = System.Windows.Forms.DockStyle.Top;
-				caq.Height = bwh.Height / 3;
-				byy.Height = bwh.Height / 3 * 2;
+				gridPartRequests.Visible = true;
+				// gridParts is docked Top with a fixed height while the request grid takes the remaining
+				// third. For a 600 pixel panel, gridPartRequests is 200 and gridParts is 400.
+				gridParts.Dock = System.Windows.Forms.DockStyle.Top;
+				gridPartRequests.Height = bwh.Height / 3;
+				gridParts.Height = bwh.Height / 3 * 2;
 			}
 			else
 			{
-				caq.Visible = false;
-				byy.Dock = System.Windows.Forms.DockStyle.Fill;
+				gridPartRequests.Visible = false;
+				gridParts.Dock = System.Windows.Forms.DockStyle.Fill;
 			}
 		}
 		#endregion
@@ -214,56 +214,56 @@ namespace GarroNex
 		private void myGridInitHandlerLoan(System.Object objectSent, Infragistics.Win.UltraWinGrid.InitializeLayoutEventArgs e)
 		{
 			// Runs once per form and only after the grid has columns bound.
-			if (ced || cav.DisplayLayout.Bands[0].Columns.Count == 0)
+			if (ced || gridLoans.DisplayLayout.Bands[0].Columns.Count == 0)
 				return;
 
 			bool deletable = workorder.IsWorkorderItemChildDeletable(RootObjectTypes.WorkorderItemLoan);
 			bool editable = workorder.IsWorkorderItemChildEditable(RootObjectTypes.WorkorderItemLoan);
 
-			cav.DisplayLayout.Override.HeaderClickAction = HeaderClickAction.SortMulti;
-			cav.DisplayLayout.Override.AllowAddNew = AllowAddNew.FixedAddRowOnTop;
-			Util.GridPreLocalize("WorkorderItemLoan", cav.DisplayLayout.Bands[0]);
-			Util.LocalizeHelperSuckOutKeys(this.Name, cav);
-			Util.FetchGridLayout("WorkorderItemLoan", "", cav);
+			gridLoans.DisplayLayout.Override.HeaderClickAction = HeaderClickAction.SortMulti;
+			gridLoans.DisplayLayout.Override.AllowAddNew = AllowAddNew.FixedAddRowOnTop;
+			Util.GridPreLocalize("WorkorderItemLoan", gridLoans.DisplayLayout.Bands[0]);
+			Util.LocalizeHelperSuckOutKeys(this.Name, gridLoans);
+			Util.FetchGridLayout("WorkorderItemLoan", "", gridLoans);
 
-			foreach (UltraGridColumn c in cav.DisplayLayout.Bands[0].Columns)
+			foreach (UltraGridColumn c in gridLoans.DisplayLayout.Bands[0].Columns)
 				c.Hidden = true;
 
-			cav.DisplayLayout.Bands[0].Columns["Charges"].Hidden = false;
-			cav.DisplayLayout.Bands[0].Columns["Charges"].Format = "c";
-			cav.DisplayLayout.Bands[0].Columns["Charges"].CellAppearance.TextHAlign = HAlign.Right;
+			gridLoans.DisplayLayout.Bands[0].Columns["Charges"].Hidden = false;
+			gridLoans.DisplayLayout.Bands[0].Columns["Charges"].Format = "c";
+			gridLoans.DisplayLayout.Bands[0].Columns["Charges"].CellAppearance.TextHAlign = HAlign.Right;
 
-			cav.DisplayLayout.Bands[0].Columns["OutDate"].Hidden = false;
+			gridLoans.DisplayLayout.Bands[0].Columns["OutDate"].Hidden = false;
 			// The date editor ccn is attached only when loans are editable, so read-only grids
 			// keep the default editor.
 			if (editable)
-				cav.DisplayLayout.Bands[0].Columns["OutDate"].Editor = ccn;
+				gridLoans.DisplayLayout.Bands[0].Columns["OutDate"].Editor = ccn;
 
-			cav.DisplayLayout.Bands[0].Columns["DueDate"].Hidden = false;
+			gridLoans.DisplayLayout.Bands[0].Columns["DueDate"].Hidden = false;
 			if (editable)
-				cav.DisplayLayout.Bands[0].Columns["DueDate"].Editor = ccn;
+				gridLoans.DisplayLayout.Bands[0].Columns["DueDate"].Editor = ccn;
 
-			cav.DisplayLayout.Bands[0].Columns["ReturnDate"].Hidden = false;
+			gridLoans.DisplayLayout.Bands[0].Columns["ReturnDate"].Hidden = false;
 			if (editable)
-				cav.DisplayLayout.Bands[0].Columns["ReturnDate"].Editor = ccn;
+				gridLoans.DisplayLayout.Bands[0].Columns["ReturnDate"].Editor = ccn;
 
-			cav.DisplayLayout.Bands[0].Columns["Notes"].Hidden = false;
-			cav.DisplayLayout.Bands[0].Columns["Notes"].CellMultiLine = DefaultableBoolean.True;
-			cav.DisplayLayout.Bands[0].Columns["Notes"].AutoSizeEdit = DefaultableBoolean.True;
-			cav.DisplayLayout.Bands[0].Columns["Notes"].VertScrollBar = true;
+			gridLoans.DisplayLayout.Bands[0].Columns["Notes"].Hidden = false;
+			gridLoans.DisplayLayout.Bands[0].Columns["Notes"].CellMultiLine = DefaultableBoolean.True;
+			gridLoans.DisplayLayout.Bands[0].Columns["Notes"].AutoSizeEdit = DefaultableBoolean.True;
+			gridLoans.DisplayLayout.Bands[0].Columns["Notes"].VertScrollBar = true;
 
-			cav.DisplayLayout.Bands[0].Columns["TaxCodeID"].Hidden = false;
-			cav.DisplayLayout.Bands[0].Columns["LoanItemID"].Hidden = false;
-			cav.DisplayLayout.Bands[0].Columns["Rate"].Hidden = false;
-			cav.DisplayLayout.Bands[0].Columns["Quantity"].Hidden = false;
-			cav.DisplayLayout.Bands[0].Columns["Quantity"].Format = "#,##0.00";
+			gridLoans.DisplayLayout.Bands[0].Columns["TaxCodeID"].Hidden = false;
+			gridLoans.DisplayLayout.Bands[0].Columns["LoanItemID"].Hidden = false;
+			gridLoans.DisplayLayout.Bands[0].Columns["Rate"].Hidden = false;
+			gridLoans.DisplayLayout.Bands[0].Columns["Quantity"].Hidden = false;
+			gridLoans.DisplayLayout.Bands[0].Columns["Quantity"].Format = "#,##0.00";
 
-			Util.LocalizeGrid(cav);
+			Util.LocalizeGrid(gridLoans);
 			// Clears any lists from a previous binding before the lists below are added.
-			cav.DisplayLayout.ValueLists.Clear();
+			gridLoans.DisplayLayout.ValueLists.Clear();
 
 			//value list LoanItem - only active items not already out on loan
-			cav.DisplayLayout.Bands[0].Columns["LoanItemID"].ValueList = (IValueList)null;
+			gridLoans.DisplayLayout.Bands[0].Columns["LoanItemID"].ValueList = (IValueList)null;
 			ValueList v = new ValueList();
 			v.ValueListItems.Add((object)Guid.Empty, Util.NoSelectionString);
 			foreach (GARRATO.GarroNex.BLL.LoanItemPickList.LoanItemPickListInfo li in cdd)
@@ -292,12 +292,12 @@ namespace GarroNex
 				}
 			}
 
-			cav.DisplayLayout.Bands[0].Columns["LoanItemID"].ValueList = (IValueList)v;
-			cav.DisplayLayout.Bands[0].Columns["LoanItemID"].Style = ColumnStyle.DropDownValidate;
-			cav.DisplayLayout.Bands[0].Columns["LoanItemID"].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
+			gridLoans.DisplayLayout.Bands[0].Columns["LoanItemID"].ValueList = (IValueList)v;
+			gridLoans.DisplayLayout.Bands[0].Columns["LoanItemID"].Style = ColumnStyle.DropDownValidate;
+			gridLoans.DisplayLayout.Bands[0].Columns["LoanItemID"].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
 
 			//value list TaxCode
-			cav.DisplayLayout.Bands[0].Columns["TaxCodeID"].ValueList = (IValueList)null;
+			gridLoans.DisplayLayout.Bands[0].Columns["TaxCodeID"].ValueList = (IValueList)null;
 			ValueList taxCodes = new ValueList();
 			taxCodes.ValueListItems.Add((object)Guid.Empty, Util.NoSelectionString);
 			foreach (GARRATO.GarroNex.BLL.TaxCodeList.TaxCodeListInfo tc in taxcodecache)
@@ -308,12 +308,12 @@ namespace GarroNex
 					vi.Appearance.ForeColor = SystemColors.GrayText;
 			}
 			taxCodes.SortStyle = ValueListSortStyle.Ascending;
-			cav.DisplayLayout.Bands[0].Columns["TaxCodeID"].ValueList = (IValueList)taxCodes;
-			cav.DisplayLayout.Bands[0].Columns["TaxCodeID"].Style = ColumnStyle.DropDownValidate;
-			cav.DisplayLayout.Bands[0].Columns["TaxCodeID"].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
+			gridLoans.DisplayLayout.Bands[0].Columns["TaxCodeID"].ValueList = (IValueList)taxCodes;
+			gridLoans.DisplayLayout.Bands[0].Columns["TaxCodeID"].Style = ColumnStyle.DropDownValidate;
+			gridLoans.DisplayLayout.Bands[0].Columns["TaxCodeID"].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
 
 			//value list Rate
-			ValueList rates = cav.DisplayLayout.ValueLists.Add("LoanItemRates");
+			ValueList rates = gridLoans.DisplayLayout.ValueLists.Add("LoanItemRates");
 			rates.ValueListItems.Add((object)GARRATO.GarroNex.BLL.LoanItemRates.None, Util._ControlText.GetLocalizedText("LoanItem.Label.RateNone"));
 			rates.ValueListItems.Add((object)GARRATO.GarroNex.BLL.LoanItemRates.Hours, Util._ControlText.GetLocalizedText("LoanItem.Label.RateHour"));
 			rates.ValueListItems.Add((object)GARRATO.GarroNex.BLL.LoanItemRates.HalfDays, Util._ControlText.GetLocalizedText("LoanItem.Label.RateHalfDay"));
@@ -321,14 +321,14 @@ namespace GarroNex
 			rates.ValueListItems.Add((object)GARRATO.GarroNex.BLL.LoanItemRates.Weeks, Util._ControlText.GetLocalizedText("LoanItem.Label.RateWeek"));
 			rates.ValueListItems.Add((object)GARRATO.GarroNex.BLL.LoanItemRates.Months, Util._ControlText.GetLocalizedText("LoanItem.Label.RateMonth"));
 			rates.ValueListItems.Add((object)GARRATO.GarroNex.BLL.LoanItemRates.Years, Util._ControlText.GetLocalizedText("LoanItem.Label.RateYear"));
-			cav.DisplayLayout.Bands[0].Columns["Rate"].ValueList = (IValueList)cav.DisplayLayout.ValueLists["LoanItemRates"];
-			cav.DisplayLayout.Bands[0].Columns["Rate"].Style = ColumnStyle.DropDownValidate;
-			cav.DisplayLayout.Bands[0].Columns["Rate"].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
+			gridLoans.DisplayLayout.Bands[0].Columns["Rate"].ValueList = (IValueList)gridLoans.DisplayLayout.ValueLists["LoanItemRates"];
+			gridLoans.DisplayLayout.Bands[0].Columns["Rate"].Style = ColumnStyle.DropDownValidate;
+			gridLoans.DisplayLayout.Bands[0].Columns["Rate"].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
 
-			Util.SetTextColumnsNullable(cav);
+			Util.SetTextColumnsNullable(gridLoans);
 			// Access is applied after all column setup, so it overrides the per-column settings
 			// made above.
-			Util.SetAccessOnGrid(!editable, cav, !deletable);
+			Util.SetAccessOnGrid(!editable, gridLoans, !deletable);
 
 			//Finished doing setup
 			ced = true;

@@ -189,7 +189,7 @@ namespace GarroNex
 			// The hidden special column is the target of the F2 key; activating it deletes the
 			// active row.
 			if (e.Cell.Column.Key == "Special_F2Delete_For_Selecting_Grid_Row")
-				byy.DisplayLayout.ActiveRow.Delete();
+				gridParts.DisplayLayout.ActiveRow.Delete();
 		}
 
 		#endregion
@@ -200,57 +200,57 @@ namespace GarroNex
 		{
 			// The layout is set only once per form; the flag is raised at the end of this method.
 			if(cdy) return;
-			if(byz.DisplayLayout.Bands[0].Columns.Count == 0)return;//often this event will fire twice and then throw an error if this test is not done
+			if(gridScheduledUsers.DisplayLayout.Bands[0].Columns.Count == 0)return;//often this event will fire twice and then throw an error if this test is not done
 			//methods set rights so that filtered workorders are readonly
 			bool userCanDelete = workorder.IsWorkorderItemChildDeletable(RootObjectTypes.WorkorderItem);
 			bool userCanEdit = workorder.IsWorkorderItemChildEditable(RootObjectTypes.WorkorderItem);
 			//allow header sort
-			byz.DisplayLayout.Override.HeaderClickAction =
+			gridScheduledUsers.DisplayLayout.Override.HeaderClickAction =
 				Infragistics.Win.UltraWinGrid.HeaderClickAction.SortMulti;
 
 			//new rows are entered through a fixed add row on top
-			byz.DisplayLayout.Override.AllowAddNew =
+			gridScheduledUsers.DisplayLayout.Override.AllowAddNew =
 				Infragistics.Win.UltraWinGrid.AllowAddNew.FixedAddRowOnTop;
 
 			//turn off the display of totals always, only scroll to bottom
-			byz.DisplayLayout.ScrollBounds = Infragistics.Win.UltraWinGrid.ScrollBounds.ScrollToLastItem;
+			gridScheduledUsers.DisplayLayout.ScrollBounds = Infragistics.Win.UltraWinGrid.ScrollBounds.ScrollToLastItem;
 
 			//prelocalize default columns
-			Util.GridPreLocalize("WORKORDERITEMSCHEDULEDUSER", byz.DisplayLayout.Bands[0]);
+			Util.GridPreLocalize("WORKORDERITEMSCHEDULEDUSER", gridScheduledUsers.DisplayLayout.Bands[0]);
 
-            Util.LocalizeHelperSuckOutKeys(this.Name, byz);
+            Util.LocalizeHelperSuckOutKeys(this.Name, gridScheduledUsers);
 			// The saved user layout is loaded before all columns are hidden, so only the columns
 			// listed below can show no matter what was saved.
-			Util.FetchGridLayout(Util.LayoutClass.Workorder, "", byz);
+			Util.FetchGridLayout(Util.LayoutClass.Workorder, "", gridScheduledUsers);
 			//hide all the columns!
-			foreach (Infragistics.Win.UltraWinGrid.UltraGridColumn column in byz.DisplayLayout.Bands[0].Columns)
+			foreach (Infragistics.Win.UltraWinGrid.UltraGridColumn column in gridScheduledUsers.DisplayLayout.Bands[0].Columns)
 				column.Hidden = true;
 			//show allowed
-			byz.DisplayLayout.Bands[0].Columns["UserID"].Hidden = false;
-			byz.DisplayLayout.Bands[0].Columns["ServiceRateID"].Hidden = false;
+			gridScheduledUsers.DisplayLayout.Bands[0].Columns["UserID"].Hidden = false;
+			gridScheduledUsers.DisplayLayout.Bands[0].Columns["ServiceRateID"].Hidden = false;
 			
 			//setup notes
-			byz.DisplayLayout.Bands[0].Columns["Note"].Hidden = workorder.IsTemplate;
+			gridScheduledUsers.DisplayLayout.Bands[0].Columns["Note"].Hidden = workorder.IsTemplate;
 			if (userCanEdit)
-				byz.DisplayLayout.Bands[0].Columns["Note"].Editor = ccn;
-			byz.DisplayLayout.Bands[0].Columns["DriveTimeString"].Hidden = workorder.IsTemplate;
+				gridScheduledUsers.DisplayLayout.Bands[0].Columns["Note"].Editor = ccn;
+			gridScheduledUsers.DisplayLayout.Bands[0].Columns["DriveTimeString"].Hidden = workorder.IsTemplate;
 			if (userCanEdit)
-				byz.DisplayLayout.Bands[0].Columns["DriveTimeString"].Editor = ccn;
+				gridScheduledUsers.DisplayLayout.Bands[0].Columns["DriveTimeString"].Editor = ccn;
 			//setup mileage
-			byz.DisplayLayout.Bands[0].Columns["MileagePADtlString"].Hidden = false;
+			gridScheduledUsers.DisplayLayout.Bands[0].Columns["MileagePADtlString"].Hidden = false;
 			// MileagePADtlString is shown with the "N" number format.
-			byz.DisplayLayout.Bands[0].Columns["MileagePADtlString"].Format = "N";
+			gridScheduledUsers.DisplayLayout.Bands[0].Columns["MileagePADtlString"].Format = "N";
 			//Localize the above created columns
-			Util.LocalizeGrid(byz);
+			Util.LocalizeGrid(gridScheduledUsers);
 
 			//******************************************************************
 			//setup drop downs manually so we can sort them and include inactive items already in use
-			byz.DisplayLayout.ValueLists.Clear();
+			gridScheduledUsers.DisplayLayout.ValueLists.Clear();
 			UserSetupValueDropDownList();
 
 			Infragistics.Win.ValueListItem valueListItem;
 
-			byz.DisplayLayout.Bands[0].Columns["UserID"].ValueList = null;
+			gridScheduledUsers.DisplayLayout.Bands[0].Columns["UserID"].ValueList = null;
 			Infragistics.Win.ValueList valueList1 = new Infragistics.Win.ValueList();
 			// The empty-ID item is the no-selection entry, so a row with no technician still shows
 			// text.
@@ -286,24 +286,24 @@ namespace GarroNex
 			}
 			// Drop-down validate limits entry to values in the list, so the added grey items are
 			// needed for existing rows to pass.
-			byz.DisplayLayout.Bands[0].Columns["UserID"].ValueList = valueList1;
-			byz.DisplayLayout.Bands[0].Columns["UserID"].Style = Infragistics.Win.UltraWinGrid.ColumnStyle.DropDownValidate;
-			byz.DisplayLayout.Bands[0].Columns["UserID"].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
+			gridScheduledUsers.DisplayLayout.Bands[0].Columns["UserID"].ValueList = valueList1;
+			gridScheduledUsers.DisplayLayout.Bands[0].Columns["UserID"].Style = Infragistics.Win.UltraWinGrid.ColumnStyle.DropDownValidate;
+			gridScheduledUsers.DisplayLayout.Bands[0].Columns["UserID"].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
 			//----------------------------------------------------------
 			//set all the text based columns to "nullable" 
 			//see the method for more info
-			Util.SetTextColumnsNullable(byz);
+			Util.SetTextColumnsNullable(gridScheduledUsers);
 			//----------------------------------------------------------
 
 			//take care of user rights
-			Util.SetAccessOnGrid(!userCanEdit, byz, !userCanDelete);
+			Util.SetAccessOnGrid(!userCanEdit, gridScheduledUsers, !userCanDelete);
 			// Set last so a failure part way through lets the layout run again on the next event.
 			cdy = true;
 		}
 		private void UserSetupValueDropDownList()
 		{
 			//setup drop down for the rate - hours or miles - manually so we can sort it
-			byz.DisplayLayout.Bands[0].Columns["ServiceRateID"].ValueList = null;
+			gridScheduledUsers.DisplayLayout.Bands[0].Columns["ServiceRateID"].ValueList = null;
 			Infragistics.Win.ValueList valueList2 = new Infragistics.Win.ValueList();
 			Infragistics.Win.ValueListItem valueListItem;
 			valueList2.ValueListItems.Add(Guid.Empty, Util.NoSelectionString);
@@ -332,9 +332,9 @@ namespace GarroNex
 				}
 			}
 
-			byz.DisplayLayout.Bands[0].Columns["ServiceRateID"].ValueList = valueList2;
-			byz.DisplayLayout.Bands[0].Columns["ServiceRateID"].Style = Infragistics.Win.UltraWinGrid.ColumnStyle.DropDownValidate;
-			byz.DisplayLayout.Bands[0].Columns["ServiceRateID"].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
+			gridScheduledUsers.DisplayLayout.Bands[0].Columns["ServiceRateID"].ValueList = valueList2;
+			gridScheduledUsers.DisplayLayout.Bands[0].Columns["ServiceRateID"].Style = Infragistics.Win.UltraWinGrid.ColumnStyle.DropDownValidate;
+			gridScheduledUsers.DisplayLayout.Bands[0].Columns["ServiceRateID"].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
 		}
 		private void _fgridSchedule_BeforeRowInsert_Catch_And_Cancel_Add_A_New_Row(object sender, Infragistics.Win.UltraWinGrid.BeforeRowInsertEventArgs e)
 		{
@@ -358,7 +358,7 @@ namespace GarroNex
 		private void _gridSchedule_AfterCellActivate_F2_Delete_Row_Handler(object sender, Infragistics.Win.UltraWinGrid.CellEventArgs e)
 		{
 			if(e.Cell.Column.Key == "Special_F2Delete_For_Selecting_Grid_Row")
-				byz.DisplayLayout.ActiveRow.Delete();
+				gridScheduledUsers.DisplayLayout.ActiveRow.Delete();
 		}
 		#endregion
 	}

@@ -27,20 +27,20 @@ namespace GarroNex
             // Layout runs once. The flag is set at the end so grid rebinds do not rebuild columns.
             // It also waits until the band has columns, because every column lookup below would
             // fail on an empty band.
-            if (cdw || byy.DisplayLayout.Bands[0].Columns.Count == 0) return;
+            if (cdw || gridParts.DisplayLayout.Bands[0].Columns.Count == 0) return;
 
-            byy.DisplayLayout.Override.HeaderClickAction = HeaderClickAction.SortSingle;
-            byy.DisplayLayout.Override.AllowAddNew = AllowAddNew.FixedAddRowOnTop;
+            gridParts.DisplayLayout.Override.HeaderClickAction = HeaderClickAction.SortSingle;
+            gridParts.DisplayLayout.Override.AllowAddNew = AllowAddNew.FixedAddRowOnTop;
 
-            Util.GridPreLocalize(GarroNex.Util.A.L("824CEFE0FFFF2E49FFE7A37315D8167B18DCA92FFF96858D"), byy.DisplayLayout.Bands[0]);
+            Util.GridPreLocalize(GarroNex.Util.A.L("824CEFE0FFFF2E49FFE7A37315D8167B18DCA92FFF96858D"), gridParts.DisplayLayout.Bands[0]);
 
-            Util.LocalizeHelperSuckOutKeys(this.Name, byy);
+            Util.LocalizeHelperSuckOutKeys(this.Name, gridParts);
 
-            Util.FetchGridLayout(GarroNex.Util.A.L("4E717779"), "", byy);
-            byy.DisplayLayout.ScrollBounds = ScrollBounds.ScrollToLastItem;
+            Util.FetchGridLayout(GarroNex.Util.A.L("4E717779"), "", gridParts);
+            gridParts.DisplayLayout.ScrollBounds = ScrollBounds.ScrollToLastItem;
 
             //default all columns hidden
-            foreach (Infragistics.Win.UltraWinGrid.UltraGridColumn c in byy.DisplayLayout.Bands[0].Columns)
+            foreach (Infragistics.Win.UltraWinGrid.UltraGridColumn c in gridParts.DisplayLayout.Bands[0].Columns)
             {
                 // Everything starts hidden, and only the columns shown below are made visible, so
                 // fields the bound object adds later stay out of view.
@@ -51,77 +51,77 @@ namespace GarroNex
             // on. The cell change logic relies on the same condition.
             if (Util.GlobalSettings.UseInventory && workorder.IsServiceWorkorder)
             {
-                byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("5D83518C2726899DC75194D7")].Hidden = false;
-                byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("5F9A7EDE7EFCA499F7C78F41")].Hidden = false;
-                byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("5F9A7EDE7EFCA499F7C78F41")].Style = ColumnStyle.DropDownValidate;
-                byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("5F9A7EDE7EFCA499F7C78F41")].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
-                byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("5F9A7EDE7EFCA499F7C78F41")].CellActivation = Activation.AllowEdit;
+                gridParts.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("5D83518C2726899DC75194D7")].Hidden = false;
+                gridParts.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("5F9A7EDE7EFCA499F7C78F41")].Hidden = false;
+                gridParts.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("5F9A7EDE7EFCA499F7C78F41")].Style = ColumnStyle.DropDownValidate;
+                gridParts.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("5F9A7EDE7EFCA499F7C78F41")].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
+                gridParts.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("5F9A7EDE7EFCA499F7C78F41")].CellActivation = Activation.AllowEdit;
             }
 
             if (workorder.HasReservedParts)
             {
-                byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("600F57296C8A324ECBF7B5FB")].Hidden = false;
+                gridParts.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("600F57296C8A324ECBF7B5FB")].Hidden = false;
                 // Put first so the reserved quantity is the leftmost column whenever reserved
                 // parts exist.
-                byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("600F57296C8A324ECBF7B5FB")].Header.VisiblePosition = 0;
-                byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("600F57296C8A324ECBF7B5FB")].Format = GarroNex.Util.A.L("26E8A50309BFFF50E7");
-                byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("600F57296C8A324ECBF7B5FB")].CellActivation = Activation.NoEdit;
+                gridParts.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("600F57296C8A324ECBF7B5FB")].Header.VisiblePosition = 0;
+                gridParts.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("600F57296C8A324ECBF7B5FB")].Format = GarroNex.Util.A.L("26E8A50309BFFF50E7");
+                gridParts.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("600F57296C8A324ECBF7B5FB")].CellActivation = Activation.NoEdit;
                 if (workorder.FromQuoteID != Guid.Empty)
                 {
-                    byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("600F57296C8A324ECBF7B5FB")].Header.Caption = Util._ControlText.GetLocalizedText(GarroNex.Util.A.L("8482714017D6D4Af2BC66CD86CC9ECFC"));
+                    gridParts.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("600F57296C8A324ECBF7B5FB")].Header.Caption = Util._ControlText.GetLocalizedText(GarroNex.Util.A.L("8482714017D6D4Af2BC66CD86CC9ECFC"));
                 }
                 else
                 {
-                    byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("600F57296C8A324ECBF7B5FB")].Header.Caption = Util._ControlText.GetLocalizedText(GarroNex.Util.A.L("F1C48469F9C33C1E2D3B6E3D44749D47"));
+                    gridParts.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("600F57296C8A324ECBF7B5FB")].Header.Caption = Util._ControlText.GetLocalizedText(GarroNex.Util.A.L("F1C48469F9C33C1E2D3B6E3D44749D47"));
                 }
             }
-            byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("5FEDA913E84265A52DB00A53")].Hidden = false;
-            byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("5FEDA913E84265A52DB00A53")].MaxLength = 255;
+            gridParts.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("5FEDA913E84265A52DB00A53")].Hidden = false;
+            gridParts.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("5FEDA913E84265A52DB00A53")].MaxLength = 255;
 
-            byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("5F10A3CC8E2EA7500FE2F2F0")].Hidden = false;
-            byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("98796C0AE7B08F62BE8CD6CE")].Hidden = false;
-            byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("F702F1BA89317635BF23BD59")].Hidden = false;
-            byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("F702F1BA89317635BF23BD59")].Format = GarroNex.Util.A.L("26E8A50309BFFF50E7");
+            gridParts.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("5F10A3CC8E2EA7500FE2F2F0")].Hidden = false;
+            gridParts.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("98796C0AE7B08F62BE8CD6CE")].Hidden = false;
+            gridParts.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("F702F1BA89317635BF23BD59")].Hidden = false;
+            gridParts.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("F702F1BA89317635BF23BD59")].Format = GarroNex.Util.A.L("26E8A50309BFFF50E7");
 
             if (workorder.IsServiceWorkorder)
             {
-                byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("67EED9E5419E4764D1C53A0F")].Hidden = false;
+                gridParts.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("67EED9E5419E4764D1C53A0F")].Hidden = false;
             }
 
 
-            byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("B14C42C644E31DE53785112F")].Hidden = false;
-            byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("B14C42C644E31DE53785112F")].Format = GarroNex.Util.A.L("240C10F6310788C75FD7E7498F77");
-            byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("B14C42C644E31DE53785112F")].CellAppearance.TextHAlign = Infragistics.Win.HAlign.Right;
-            byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("7E7CE022D46A86B7C9AC13E3")].Hidden = false;
-            byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("7E7CE022D46A86B7C9AC13E3")].Format = GarroNex.Util.A.L("ADB117A01F8F30382E");
-            byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("7E7CE022D46A86B7C9AC13E3")].CellAppearance.TextHAlign = Infragistics.Win.HAlign.Right;
+            gridParts.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("B14C42C644E31DE53785112F")].Hidden = false;
+            gridParts.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("B14C42C644E31DE53785112F")].Format = GarroNex.Util.A.L("240C10F6310788C75FD7E7498F77");
+            gridParts.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("B14C42C644E31DE53785112F")].CellAppearance.TextHAlign = Infragistics.Win.HAlign.Right;
+            gridParts.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("7E7CE022D46A86B7C9AC13E3")].Hidden = false;
+            gridParts.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("7E7CE022D46A86B7C9AC13E3")].Format = GarroNex.Util.A.L("ADB117A01F8F30382E");
+            gridParts.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("7E7CE022D46A86B7C9AC13E3")].CellAppearance.TextHAlign = Infragistics.Win.HAlign.Right;
 
             //unbound column for entering a part by its UPC
-            if (byy.DisplayLayout.Bands[0].Columns.Exists(GarroNex.Util.A.L("D830B8771FDE5D8E09CA158A")))
+            if (gridParts.DisplayLayout.Bands[0].Columns.Exists(GarroNex.Util.A.L("D830B8771FDE5D8E09CA158A")))
             {
-                byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("D830B8771FDE5D8E09CA158A")].Header.Caption = Util._ControlText.GetLocalizedText(GarroNex.Util.A.L("D7224B33BA1C4E84030F72AF"));
+                gridParts.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("D830B8771FDE5D8E09CA158A")].Header.Caption = Util._ControlText.GetLocalizedText(GarroNex.Util.A.L("D7224B33BA1C4E84030F72AF"));
             }
             else
             {
                 // The scan column is unbound. It is added only when absent because the layout can
                 // be restored with it already present, and adding a key twice would fail.
-                Infragistics.Win.UltraWinGrid.UltraGridColumn parentcolumn = byy.DisplayLayout.Bands[0].Columns.Add(GarroNex.Util.A.L("D830B8771FDE5D8E09CA158A"), Util._ControlText.GetLocalizedText(GarroNex.Util.A.L("D7224B33BA1C4E84030F72AF")));
+                Infragistics.Win.UltraWinGrid.UltraGridColumn parentcolumn = gridParts.DisplayLayout.Bands[0].Columns.Add(GarroNex.Util.A.L("D830B8771FDE5D8E09CA158A"), Util._ControlText.GetLocalizedText(GarroNex.Util.A.L("D7224B33BA1C4E84030F72AF")));
             }
-            byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("D830B8771FDE5D8E09CA158A")].DataType = typeof(string);
-            byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("D830B8771FDE5D8E09CA158A")].Hidden = false;
-            byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("D830B8771FDE5D8E09CA158A")].CellAppearance.TextHAlign = Infragistics.Win.HAlign.Left;
-            byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("D830B8771FDE5D8E09CA158A")].CellActivation = Activation.AllowEdit;
+            gridParts.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("D830B8771FDE5D8E09CA158A")].DataType = typeof(string);
+            gridParts.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("D830B8771FDE5D8E09CA158A")].Hidden = false;
+            gridParts.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("D830B8771FDE5D8E09CA158A")].CellAppearance.TextHAlign = Infragistics.Win.HAlign.Left;
+            gridParts.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("D830B8771FDE5D8E09CA158A")].CellActivation = Activation.AllowEdit;
             //make it so that ENTER will work on barcode entry
             GridKeyActionMapping action = new GridKeyActionMapping(Keys.Enter, UltraGridAction.EnterEditMode, 0, UltraGridState.Row, 0, 0);
-            byy.KeyActionMappings.Add(action);
+            gridParts.KeyActionMappings.Add(action);
 
-            Util.LocalizeGrid(byy);
+            Util.LocalizeGrid(gridParts);
 
             // Value lists are cleared first so reloading the layout never adds a second list under
             // the same key.
-            byy.DisplayLayout.ValueLists.Clear();
+            gridParts.DisplayLayout.ValueLists.Clear();
             //296m:part warehouse dropdown
-            Infragistics.Win.ValueList valueList_PartWarehouse = byy.DisplayLayout.ValueLists.Add(GarroNex.Util.A.L("1F4078A3289EA70D87632D53"));
+            Infragistics.Win.ValueList valueList_PartWarehouse = gridParts.DisplayLayout.ValueLists.Add(GarroNex.Util.A.L("1F4078A3289EA70D87632D53"));
             // The empty Guid stands for "no selection". Every pick list here starts with it so
             // unset rows still show matching text.
             Infragistics.Win.ValueListItem vliPartWarehouseNothing = valueList_PartWarehouse.ValueListItems.Add(System.Guid.Empty, Util.NoSelectionString);
@@ -139,19 +139,19 @@ namespace GarroNex
                     vli.Appearance.ForeColor = System.Drawing.SystemColors.GrayText;
                 }
             }
-            byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("5D83518C2726899DC75194D7")].ValueList = byy.DisplayLayout.ValueLists[GarroNex.Util.A.L("1F4078A3289EA70D87632D53")];
-            byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("5D83518C2726899DC75194D7")].Style = ColumnStyle.DropDownValidate;
-            byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("5D83518C2726899DC75194D7")].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
+            gridParts.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("5D83518C2726899DC75194D7")].ValueList = gridParts.DisplayLayout.ValueLists[GarroNex.Util.A.L("1F4078A3289EA70D87632D53")];
+            gridParts.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("5D83518C2726899DC75194D7")].Style = ColumnStyle.DropDownValidate;
+            gridParts.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("5D83518C2726899DC75194D7")].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
 
             // part list drop down
             RefreshPartListDropDown();
 
-            byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("5F10A3CC8E2EA7500FE2F2F0")].Style = ColumnStyle.DropDownValidate;
-            byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("5F10A3CC8E2EA7500FE2F2F0")].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
+            gridParts.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("5F10A3CC8E2EA7500FE2F2F0")].Style = ColumnStyle.DropDownValidate;
+            gridParts.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("5F10A3CC8E2EA7500FE2F2F0")].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
 
             // Cleared before the new tax list is attached so the column never points at an old
             // list while it is rebuilt.
-            byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("98796C0AE7B08F62BE8CD6CE")].ValueList = null;
+            gridParts.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("98796C0AE7B08F62BE8CD6CE")].ValueList = null;
 
 
             //tax code dropdown
@@ -170,15 +170,15 @@ namespace GarroNex
             // with the rest.
             valueList_TaxCode.SortStyle = ValueListSortStyle.Ascending;
 
-            byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("98796C0AE7B08F62BE8CD6CE")].ValueList = valueList_TaxCode;
-            byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("98796C0AE7B08F62BE8CD6CE")].Style = ColumnStyle.DropDownValidate;
-            byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("98796C0AE7B08F62BE8CD6CE")].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
+            gridParts.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("98796C0AE7B08F62BE8CD6CE")].ValueList = valueList_TaxCode;
+            gridParts.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("98796C0AE7B08F62BE8CD6CE")].Style = ColumnStyle.DropDownValidate;
+            gridParts.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("98796C0AE7B08F62BE8CD6CE")].AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
 
-            Util.SetTextColumnsNullable(byy);
+            Util.SetTextColumnsNullable(gridParts);
 
             // The first argument makes the grid read-only when parts are not editable, and the
             // last blocks deletes separately.
-            Util.SetAccessOnGrid(!workorder.IsWorkorderItemChildEditable(RootObjectTypes.WorkorderItemPart), byy, !workorder.IsWorkorderItemChildDeletable(RootObjectTypes.WorkorderItemPart));
+            Util.SetAccessOnGrid(!workorder.IsWorkorderItemChildEditable(RootObjectTypes.WorkorderItemPart), gridParts, !workorder.IsWorkorderItemChildDeletable(RootObjectTypes.WorkorderItemPart));
 
             cdw = true;
         }
@@ -256,7 +256,7 @@ namespace GarroNex
         private void RefreshPartListDropDown()
         {
             //Populate part list dropdown
-            byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("5F10A3CC8E2EA7500FE2F2F0")].ValueList = null;
+            gridParts.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("5F10A3CC8E2EA7500FE2F2F0")].ValueList = null;
             Infragistics.Win.ValueList valueList3 = new Infragistics.Win.ValueList();
             Infragistics.Win.ValueListItem vliPartNothing = valueList3.ValueListItems.Add(System.Guid.Empty, Util.NoSelectionString);
             // Sorting is off while adding and turned on once at the end, so the list is sorted
@@ -284,7 +284,7 @@ namespace GarroNex
                 }
             }
 
-            byy.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("5F10A3CC8E2EA7500FE2F2F0")].ValueList = valueList3;
+            gridParts.DisplayLayout.Bands[0].Columns[GarroNex.Util.A.L("5F10A3CC8E2EA7500FE2F2F0")].ValueList = valueList3;
         }
         #endregion
 
@@ -309,7 +309,7 @@ namespace GarroNex
                 // CellChange is switched off while cells are written here so these assignments do
                 // not re-enter this handler. It must be switched back on before every exit from
                 // the block, or later edits in the grid stop raising the event.
-                byy.EventManager.SetEnabled(Infragistics.Win.UltraWinGrid.GridEventIds.CellChange, false);
+                gridParts.EventManager.SetEnabled(Infragistics.Win.UltraWinGrid.GridEventIds.CellChange, false);
                 e.Cell.Row.Cells[GarroNex.Util.A.L("B14C42C644E31DE53785112F")].Value = new decimal(0);
                 e.Cell.Row.Cells[GarroNex.Util.A.L("7E7CE022D46A86B7C9AC13E3")].Value = new decimal(0);
                 e.Cell.Row.Cells[GarroNex.Util.A.L("F702F1BA89317635BF23BD59")].Value = new decimal(0);
@@ -317,7 +317,7 @@ namespace GarroNex
                 e.Cell.Row.Cells[GarroNex.Util.A.L("5F9A7EDE7EFCA499F7C78F41")].ValueList = null;
                 e.Cell.Row.Cells[GarroNex.Util.A.L("5F9A7EDE7EFCA499F7C78F41")].Value = System.Guid.Empty;
                 e.Cell.Row.Cells[GarroNex.Util.A.L("5F9A7EDE7EFCA499F7C78F41")].Hidden = true;
-                byy.EventManager.SetEnabled(Infragistics.Win.UltraWinGrid.GridEventIds.CellChange, true);
+                gridParts.EventManager.SetEnabled(Infragistics.Win.UltraWinGrid.GridEventIds.CellChange, true);
                 return;
             }
 
@@ -345,7 +345,7 @@ namespace GarroNex
                                 // Events stay off from here to the re-enable line after the stock
                                 // check. An exception thrown before that point, other than in the
                                 // guarded stock lookup, would leave CellChange disabled.
-                                byy.EventManager.SetEnabled(Infragistics.Win.UltraWinGrid.GridEventIds.CellChange, false);
+                                gridParts.EventManager.SetEnabled(Infragistics.Win.UltraWinGrid.GridEventIds.CellChange, false);
                                 e.Cell.Row.Cells[GarroNex.Util.A.L("5F10A3CC8E2EA7500FE2F2F0")].Value = ppli.ID;
                                 e.Cell.Row.Cells[GarroNex.Util.A.L("F702F1BA89317635BF23BD59")].Value = new decimal(1.0);
                                 e.Cell.Row.Cells[GarroNex.Util.A.L("B14C42C644E31DE53785112F")].Value = ppli.Retail;
@@ -408,7 +408,7 @@ namespace GarroNex
                                         }
                                     }
                                 }
-                                byy.EventManager.SetEnabled(Infragistics.Win.UltraWinGrid.GridEventIds.CellChange, true);
+                                gridParts.EventManager.SetEnabled(Infragistics.Win.UltraWinGrid.GridEventIds.CellChange, true);
                                 ccl = true;
                             }
                             else

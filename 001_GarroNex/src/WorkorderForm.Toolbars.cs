@@ -42,7 +42,7 @@ namespace GarroNex
                 //Print
                 //Give focus control so textbox values are accepted
 
-                bool chp = bwt.Focus();
+                bool chp = btnClientInfo.Focus();
 
                 // Printing runs from the saved record by ID, so unsaved edits would not appear in
                 // the report; the user is told and nothing prints.
@@ -192,9 +192,9 @@ namespace GarroNex
                     // rows.
                     Util.FlipFlopSort(gridLabor);
                     Util.FlipFlopSort(gridTravel);
-                    Util.FlipFlopSort(byz);
+                    Util.FlipFlopSort(gridScheduledUsers);
                     Util.FlipFlopSort(ultraGrid1);
-                    Util.FlipFlopSort(cav);
+                    Util.FlipFlopSort(gridLoans);
                 }
             }
             else if (key == global::A.W.A(5090))
@@ -294,7 +294,7 @@ namespace GarroNex
                             currentWorkorderItem.SetAllPartsToUsedInService();
                             // Repaints the parts grid so the changed used state shows without a
                             // reload.
-                            byy.Invalidate();
+                            gridParts.Invalidate();
                             break;
                         }
                 }
@@ -452,8 +452,8 @@ namespace GarroNex
 
 
                 // Commits any pending cell edit before reading the active row's ID.
-                byz.UpdateData();
-                UltraGridRow ugr = byz.ActiveRow;
+                gridScheduledUsers.UpdateData();
+                UltraGridRow ugr = gridScheduledUsers.ActiveRow;
                 if (ugr == null) return;
 
                 Guid newid = workorder.CreateLaborFromScheduledUser(currentWorkorderItem.ID, (System.Guid)ugr.Cells[global::A.W.A(9769)].Value);
@@ -484,8 +484,8 @@ namespace GarroNex
             }
             else if (key == global::A.W.A(172929))
             {//new unit from part
-                byy.UpdateData();
-                UltraGridRow ugr = byy.ActiveRow;
+                gridParts.UpdateData();
+                UltraGridRow ugr = gridParts.ActiveRow;
                 if (ugr == null) return;
 
                 // A null unit means none could be generated from this part, so no editor opens.
@@ -582,10 +582,10 @@ namespace GarroNex
 
             // Completion is refused while part requests are on order or unordered, or loan items
             // are outstanding. The box is unticked and a message explains why.
-            if (workorder.HasPartRequestsOnOrder && cah.Checked)
+            if (workorder.HasPartRequestsOnOrder && chkServiceCompleted.Checked)
             {
                 cdi = true;
-                cah.Checked = !cah.Checked;//tick it back off
+                chkServiceCompleted.Checked = !chkServiceCompleted.Checked;//tick it back off
                 cdi = false;
 
                 DialogResult dr = MessageBox.Show(Util._ControlText.GetLocalizedText(global::A.W.A(37447)), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
@@ -593,10 +593,10 @@ namespace GarroNex
 
             }
 
-            if (workorder.HasPartRequestsUnOrdered && cah.Checked)
+            if (workorder.HasPartRequestsUnOrdered && chkServiceCompleted.Checked)
             {
                 cdi = true;
-                cah.Checked = !cah.Checked;//tick it back off
+                chkServiceCompleted.Checked = !chkServiceCompleted.Checked;//tick it back off
                 cdi = false;
 
                 DialogResult dr = MessageBox.Show(Util._ControlText.GetLocalizedText(global::A.W.A(38630)), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
@@ -605,10 +605,10 @@ namespace GarroNex
             }
             if (workorder.HasOutstandingLoanItems)
             {
-                if (cah.Checked)
+                if (chkServiceCompleted.Checked)
                 {
                     cdi = true;
-                    cah.Checked = !cah.Checked;//tick it back off
+                    chkServiceCompleted.Checked = !chkServiceCompleted.Checked;//tick it back off
                     cdi = false;
 
                     DialogResult dr = MessageBox.Show(Util._ControlText.GetLocalizedText(global::A.W.A(38717)), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
@@ -628,14 +628,14 @@ namespace GarroNex
                     if (dr__ != DialogResult.Yes)
                     {
                         cdi = true;
-                        cah.Checked = !cah.Checked;//tick it back off
+                        chkServiceCompleted.Checked = !chkServiceCompleted.Checked;//tick it back off
                         cdi = false;
                         return;
                     }
                     workorder.SetAllPartsUsed();
                 }
                 System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor;
-                workorder.ServiceCompleted = cah.Checked;
+                workorder.ServiceCompleted = chkServiceCompleted.Checked;
                 // The control bxm becomes editable only once service is completed.
                 bxm.ReadOnly = !workorder.ServiceCompleted;
                 // The save happens at once, so ticking the box commits the whole work order, not
@@ -659,9 +659,9 @@ namespace GarroNex
                 Workorder.Reopen(workorder.ID);
                 workorder.Closed = false;
                 //Refresh items to reflect actual state and visibility
-                cai.Checked = false;
+                chkClosed.Checked = false;
                 ccd.Visible = false;
-                cai.Visible = true;
+                chkClosed.Visible = true;
                 cdi = false;
                 Z();
                 return;
@@ -679,14 +679,14 @@ namespace GarroNex
             if (workorder.HasOutstandingLoanItems)
             {
                 cdi = true;
-                cai.Checked = !cai.Checked;//tick it back off
+                chkClosed.Checked = !chkClosed.Checked;//tick it back off
                 cdi = false; DialogResult dr = MessageBox.Show(Util._ControlText.GetLocalizedText(global::A.W.A(38717)), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
                 return;
             }
             if (workorder.HasPartRequestsOnOrder)
             {
                 cdi = true;
-                cai.Checked = !cai.Checked;//tick it back off
+                chkClosed.Checked = !chkClosed.Checked;//tick it back off
                 cdi = false;
                 MessageBox.Show(Util._ControlText.GetLocalizedText(global::A.W.A(37447)), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
                 return;
@@ -694,7 +694,7 @@ namespace GarroNex
             if (workorder.HasPartRequestsUnOrdered)
             {
                 cdi = true;
-                cai.Checked = !cai.Checked;//tick it back off
+                chkClosed.Checked = !chkClosed.Checked;//tick it back off
                 cdi = false;
                 DialogResult dr = MessageBox.Show(Util._ControlText.GetLocalizedText(global::A.W.A(38630)), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
                 return;
@@ -709,7 +709,7 @@ namespace GarroNex
                     if (dr__ != DialogResult.Yes)
                     {
                         cdi = true;
-                        cai.Checked = !cai.Checked;//tick it back off
+                        chkClosed.Checked = !chkClosed.Checked;//tick it back off
                         cdi = false;
                         return;
                     }
@@ -719,7 +719,7 @@ namespace GarroNex
                 // Closing always marks service completed as well, whatever state the
                 // service-completed box was in.
                 workorder.ServiceCompleted = true;
-                workorder.Closed = cai.Checked;
+                workorder.Closed = chkClosed.Checked;
                 if (originalStatusID != workorder.WorkorderService.WorkorderStatusID)
                 {
                     FillServiceStatusList();
@@ -727,7 +727,7 @@ namespace GarroNex
                 // Syncs the read-only closed box under the cdi guard so its own handler does not
                 // reopen the order.
                 cdi = true;
-                ccd.Checked = cai.Checked;
+                ccd.Checked = chkClosed.Checked;
                 cdi = false;
                 this.RecordUpdate(RecordActionType.SaveOnly);
                 Z();

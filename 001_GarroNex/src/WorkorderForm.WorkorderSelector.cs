@@ -40,7 +40,7 @@ namespace GarroNex
 		{
 			//delete row clicked?
 			if(e.Cell.Column.Key == global::A.W.A(37621))
-				this.cav.DisplayLayout.ActiveRow.Delete();
+				this.gridLoans.DisplayLayout.ActiveRow.Delete();
 		}
         //--------------------------------------------------------------
         protected override bool ProcessCmdKey(ref System.Windows.Forms.Message msg, System.Windows.Forms.Keys keyData)

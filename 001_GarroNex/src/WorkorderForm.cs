@@ -377,19 +377,19 @@ namespace GarroNex
 				Util.SaveGridLayout("WOI", "", "", ultraGrid1);
 
 			if (ced == true)
-				Util.SaveGridLayout("WOSchedUsers", "", "", cav);
+				Util.SaveGridLayout("WOSchedUsers", "", "", gridLoans);
 
 			if (m_laborLayoutCompleted == true)
 				Util.SaveGridLayout("WOExpenses", "", "", gridLabor);
 
 			if (cdw == true)
-				Util.SaveGridLayout("WOAssetList", "", "", byy);
+				Util.SaveGridLayout("WOAssetList", "", "", gridParts);
 
 			if (cec == true)
-				Util.SaveGridLayout("WOLoanItems", "", "", caq);
+				Util.SaveGridLayout("WOLoanItems", "", "", gridPartRequests);
 
 			if (cdy == true)
-				Util.SaveGridLayout("WOStdText", "", "", byz);
+				Util.SaveGridLayout("WOStdText", "", "", gridScheduledUsers);
 
 			if (m_tasksLayoutCompleted == true)
 				Util.SaveGridLayout("WOPluginList", "", "", tasksugrid);
@@ -458,9 +458,9 @@ namespace GarroNex
 			//Adjust window elements based on window size
 			int nVerticalAdjustmentHeight = 16;
 
-			bwb.Height = 120 + nVerticalAdjustmentHeight;
-			bwc.Height = 66 + nVerticalAdjustmentHeight;
-			bwd.Height = 114 + nVerticalAdjustmentHeight;
+			panelHeader.Height = 120 + nVerticalAdjustmentHeight;
+			panelService.Height = 66 + nVerticalAdjustmentHeight;
+			panelQuote.Height = 114 + nVerticalAdjustmentHeight;
 
 			FormGridAutoCollapse();
 
