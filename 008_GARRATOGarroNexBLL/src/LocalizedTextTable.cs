@@ -150,7 +150,7 @@ namespace GARRATO.GarroNex.BLL
     /// <summary>
     /// Localized text of an enum value (its LT: description key)
     /// </summary>
-    internal static string md(Enum Item)
+    internal static string GetEnumDescription(Enum Item)
     {
       return EnumDescConverter.GetEnumDescription(Item);
     }

@@ -134,7 +134,7 @@ namespace GARRATO.GarroNex.BLL
             }
             else
             {
-                throw new SecurityException(string.Format(LocalizedTextTable.md(BLLErrorIndex.NO_RIGHT), LocalizedTextTable.md(RootObjectTypes.Maintenance)));
+                throw new SecurityException(string.Format(LocalizedTextTable.GetEnumDescription(BLLErrorIndex.NO_RIGHT), LocalizedTextTable.GetEnumDescription(RootObjectTypes.Maintenance)));
             }
         }
 
@@ -159,7 +159,7 @@ namespace GARRATO.GarroNex.BLL
             }
             else
             {
-                throw new SecurityException(string.Format(LocalizedTextTable.md(BLLErrorIndex.NO_RIGHT), LocalizedTextTable.md(RootObjectTypes.Maintenance)));
+                throw new SecurityException(string.Format(LocalizedTextTable.GetEnumDescription(BLLErrorIndex.NO_RIGHT), LocalizedTextTable.GetEnumDescription(RootObjectTypes.Maintenance)));
             }
         }
         #endregion
