@@ -1,5 +1,5 @@
 ' Names the pieces of the work order page class call that no piece holds: the control IDs and
-' markup of the parts grid piece (WorkorderEdit.5.aspx.vb), written from their readers in the
+' markup of the parts grid piece (workorderedit_aspx.PartsGrid.vb), written from their readers in the
 ' code-behind, and three literals between the expense and loan page views (the same hidden
 ' strings as their twins between the other page views).
 Imports System.Web.UI
