@@ -21,10 +21,10 @@ Namespace ASP
 
         <DebuggerNonUserCode()>
         Private Sub BuildExpenseEditTemplate(ByVal container As Control)
-            Dim literal As LiteralControl = UJ()
+            Dim literal As LiteralControl = BuildExpenseEditLiteral1()
             Dim parser As IParserAccessor = container
             parser.AddParsedSubObject(literal)
-            Dim textBox As TextBox = ahm()
+            Dim textBox As TextBox = BuildExpenseEditTextBox()
             parser.AddParsedSubObject(textBox)
             Dim closingLiteral As LiteralControl = BuildExpenseEditLiteral2()
             parser.AddParsedSubObject(closingLiteral)
@@ -33,7 +33,7 @@ Namespace ASP
         <DebuggerNonUserCode()>
         Private Function BuildExpenseTemplateColumn3() As GridTemplateColumn
             Dim column As GridTemplateColumn = New GridTemplateColumn()
-            column.ItemTemplate = New CompiledBindableTemplateBuilder(New BuildTemplateMethod(AddressOf PC), Nothing)
+            column.ItemTemplate = New CompiledBindableTemplateBuilder(New BuildTemplateMethod(AddressOf BuildTextColumnItemTemplate), Nothing)
             column.EditItemTemplate = New CompiledBindableTemplateBuilder(New BuildTemplateMethod(AddressOf BuildExpenseEditTemplate), Nothing)
             column.HeaderText = ""
             column.UniqueName = ""
@@ -119,13 +119,13 @@ Namespace ASP
 
         <DebuggerNonUserCode()>
         Private Sub BuildExpenseColumns(ByVal columns As GridColumnCollection)
-            Dim editColumn As GridEditCommandColumn = ael()
+            Dim editColumn As GridEditCommandColumn = BuildExpenseEditCommandColumn()
             columns.Add(editColumn)
-            Dim templateColumn1 As GridTemplateColumn = akx()
+            Dim templateColumn1 As GridTemplateColumn = BuildExpenseTemplateColumn1()
             columns.Add(templateColumn1)
-            Dim templateColumn2 As GridTemplateColumn = ala()
+            Dim templateColumn2 As GridTemplateColumn = BuildExpenseTemplateColumn2()
             columns.Add(templateColumn2)
-            Dim boundColumn As GridBoundColumn = ajn()
+            Dim boundColumn As GridBoundColumn = BuildExpenseBoundColumn()
             columns.Add(boundColumn)
             Dim templateColumn3 As GridTemplateColumn = BuildExpenseTemplateColumn3()
             columns.Add(templateColumn3)
@@ -147,11 +147,11 @@ Namespace ASP
 
         <DebuggerNonUserCode()>
         Private Sub BuildExpenseTableView(ByVal tableView As GridTableView)
-            tableView.CommandItemTemplate = New CompiledTemplateBuilder(New BuildTemplateMethod(AddressOf KC))
+            tableView.CommandItemTemplate = New CompiledTemplateBuilder(New BuildTemplateMethod(AddressOf BuildExpenseCommandItemTemplate))
             tableView.RetrieveAllDataFields = False
             tableView.EditMode = GridEditMode.InPlace
             tableView.CommandItemDisplay = GridCommandItemDisplay.Bottom
-            E(tableView.EditFormSettings)
+            BuildExpenseEditFormSettings(tableView.EditFormSettings)
             BuildExpenseColumns(tableView.Columns)
         End Sub
 
@@ -162,7 +162,7 @@ Namespace ASP
             grid.ApplyStyleSheetSkin(Me)
             grid.ID = ""
             grid.AutoGenerateColumns = False
-            H(grid.ClientSettings)
+            BuildExpenseClientSettings(grid.ClientSettings)
             BuildExpenseTableView(grid.MasterTableView)
             AddHandler grid.ItemCommand, AddressOf gridExpense_ItemCommand
             AddHandler grid.ItemDataBound, AddressOf gridExpense_ItemDataBound
@@ -194,10 +194,10 @@ Namespace ASP
             pv7 = pageView
             pageView.ApplyStyleSheetSkin(Me)
             pageView.ID = ""
-            Dim literal1 As LiteralControl = FJ()
+            Dim literal1 As LiteralControl = BuildPv7Literal1()
             Dim parser As IParserAccessor = pageView
             parser.AddParsedSubObject(literal1)
-            Dim literal2 As LiteralControl = GJ()
+            Dim literal2 As LiteralControl = BuildPv7Literal2()
             parser.AddParsedSubObject(literal2)
             Dim grid As RadGrid = BuildGridExpense()
             parser.AddParsedSubObject(grid)

@@ -40,7 +40,7 @@ Partial Public Class workorderedit_aspx
         Public Const PartRequestsEnd As String = ""
     End Class
 
-    Private Function XJ() As LiteralControl
+    Private Function BuildPv7TrailingLiteral() As LiteralControl
         Return New LiteralControl(Global.A.M.A(45723))
     End Function
 

@@ -140,7 +140,7 @@ Namespace ASP
             ' not in a separate edit form. The template columns therefore supply both a view
             ' template and an edit template.
             tableView.EditMode = GridEditMode.InPlace
-            ' The command item template (XB) renders below the rows.
+            ' The command item template (BuildTravelLinkTemplate) renders below the rows.
             tableView.CommandItemDisplay = GridCommandItemDisplay.Bottom
             ConfigureEditFormSettings(tableView.EditFormSettings)
             ' Columns render left to right in the order they are added. Handlers look columns up
@@ -240,7 +240,7 @@ Namespace ASP
         ''' Builds the travel tab page view: literals, the travel grid, more literals, the bank
         ''' balance label and a closing literal, all in render order.
         ''' </summary>
-        Private Function ady() As RadPageView
+        Private Function BuildPv6() As RadPageView
             Dim pageView As New RadPageView()
             pv6 = pageView
             pageView.ApplyStyleSheetSkin(Me)
@@ -272,7 +272,7 @@ Namespace ASP
             Return pageView
         End Function
 
-        Private Function EJ() As LiteralControl
+        Private Function BuildPv6TrailingLiteral() As LiteralControl
             Dim literal As New LiteralControl(Global.A.M.A(45723))
             Dim traceData As Object() = New Object(4) {}
             traceData(0) = literal
@@ -283,7 +283,7 @@ Namespace ASP
             Return literal
         End Function
 
-        Private Function FJ() As LiteralControl
+        Private Function BuildPv7Literal1() As LiteralControl
             Dim literal As New LiteralControl(Global.A.M.A(49282))
             Dim traceData As Object() = New Object(4) {}
             traceData(0) = literal
@@ -294,7 +294,7 @@ Namespace ASP
             Return literal
         End Function
 
-        Private Function GJ() As LiteralControl
+        Private Function BuildPv7Literal2() As LiteralControl
             Dim literal As New LiteralControl(Global.A.M.A(49282))
             Dim traceData As Object() = New Object(4) {}
             traceData(0) = literal
@@ -308,7 +308,7 @@ Namespace ASP
         ''' <summary>
         ''' Users cannot resize columns in a grid configured with these settings.
         ''' </summary>
-        Private Sub H(ByVal settings As GridClientSettings)
+        Private Sub BuildExpenseClientSettings(ByVal settings As GridClientSettings)
             DisableColumnResize(settings.Resizing)
         End Sub
 
@@ -386,7 +386,7 @@ Namespace ASP
         ''' Builds the expense grid's command item: a literal, the add link, and a literal, appended
         ''' in this order.
         ''' </summary>
-        Private Sub KC(ByVal container As Control)
+        Private Sub BuildExpenseCommandItemTemplate(ByVal container As Control)
             Dim literal1 As LiteralControl = BuildExpenseCommandLiteral1()
             Dim parser As IParserAccessor = container
             parser.AddParsedSubObject(literal1)
@@ -413,7 +413,7 @@ Namespace ASP
             column.ButtonType = GridButtonColumnType.ImageButton
         End Sub
 
-        Private Sub E(ByVal settings As GridEditFormSettings)
+        Private Sub BuildExpenseEditFormSettings(ByVal settings As GridEditFormSettings)
             SetEditFormEditColumn(settings.EditColumn)
         End Sub
 
@@ -426,7 +426,7 @@ Namespace ASP
         ''' a 16px header width, so change both together to keep the row buttons and the edit form
         ''' buttons consistent.
         ''' </summary>
-        Private Function ael() As GridEditCommandColumn
+        Private Function BuildExpenseEditCommandColumn() As GridEditCommandColumn
             Dim column As New GridEditCommandColumn()
             column.UniqueName = Global.A.M.A(8939)
             column.CancelImageUrl = Global.A.M.A(49319)
@@ -542,7 +542,7 @@ Namespace ASP
             parser.AddParsedSubObject(literal2)
         End Sub
 
-        Private Function akx() As GridTemplateColumn
+        Private Function BuildExpenseTemplateColumn1() As GridTemplateColumn
             Dim column As New GridTemplateColumn()
             ' Item and edit templates differ: a Label shows the value while browsing and a
             ' RadComboBox replaces it in edit mode. The two use different IDs, so code must search
@@ -651,7 +651,7 @@ Namespace ASP
             parser.AddParsedSubObject(literal2)
         End Sub
 
-        Private Function ala() As GridTemplateColumn
+        Private Function BuildExpenseTemplateColumn2() As GridTemplateColumn
             Dim column As New GridTemplateColumn()
             ' Same pattern as the first combo column: a Label in view mode and a RadComboBox in
             ' edit mode, with no automatic value extraction.
@@ -666,7 +666,7 @@ Namespace ASP
         ''' A plain bound column, so it shows its data field as read-only text and adds no edit
         ''' controls.
         ''' </summary>
-        Private Function ajn() As GridBoundColumn
+        Private Function BuildExpenseBoundColumn() As GridBoundColumn
             Dim column As New GridBoundColumn()
             column.DataField = Global.A.M.A(7123)
             column.UniqueName = Global.A.M.A(7123)
@@ -716,7 +716,7 @@ Namespace ASP
         ''' This item template only shows the value in a Label. Any edit control for this column
         ''' comes from a separate edit template.
         ''' </summary>
-        Private Sub PC(ByVal container As Control)
+        Private Sub BuildTextColumnItemTemplate(ByVal container As Control)
             Dim literal1 As LiteralControl = BuildTextColumnItemOpen()
             Dim parser As IParserAccessor = container
             parser.AddParsedSubObject(literal1)
@@ -726,7 +726,7 @@ Namespace ASP
             parser.AddParsedSubObject(literal2)
         End Sub
 
-        Private Function UJ() As LiteralControl
+        Private Function BuildExpenseEditLiteral1() As LiteralControl
             Dim literal As New LiteralControl(Global.A.M.A(55083))
             literal.TemplateControl = Me
             Dim traceData As Object() = New Object(4) {}
@@ -738,7 +738,7 @@ Namespace ASP
             Return literal
         End Function
 
-        Private Function ahm() As TextBox
+        Private Function BuildExpenseEditTextBox() As TextBox
             Dim textBox As New TextBox()
             textBox.TemplateControl = Me
             textBox.ApplyStyleSheetSkin(Me)
