@@ -30,7 +30,7 @@ Partial Public Class workorderedit_aspx
         location(2) = 75787
         location(3) = 6559
         location(4) = False
-        Me.A(location)
+        Me.SetTraceData(location)
         Return control
     End Function
 
@@ -42,7 +42,7 @@ Partial Public Class workorderedit_aspx
         location(2) = 82346
         location(3) = 14
         location(4) = True
-        Me.A(location)
+        Me.SetTraceData(location)
         Return control
     End Function
 
@@ -54,7 +54,7 @@ Partial Public Class workorderedit_aspx
         location(2) = 82381
         location(3) = 14
         location(4) = True
-        Me.A(location)
+        Me.SetTraceData(location)
         Return control
     End Function
 
@@ -66,7 +66,7 @@ Partial Public Class workorderedit_aspx
         location(2) = 82441
         location(3) = 18
         location(4) = True
-        Me.A(location)
+        Me.SetTraceData(location)
         Return control
     End Function
 
@@ -78,7 +78,7 @@ Partial Public Class workorderedit_aspx
         location(2) = 82497
         location(3) = 22
         location(4) = True
-        Me.A(location)
+        Me.SetTraceData(location)
         Return control
     End Function
 
@@ -92,7 +92,7 @@ Partial Public Class workorderedit_aspx
         location(2) = 82519
         location(3) = 64
         location(4) = False
-        Me.A(location)
+        Me.SetTraceData(location)
         Return control
     End Function
 
@@ -104,7 +104,7 @@ Partial Public Class workorderedit_aspx
         location(2) = 82583
         location(3) = 18
         location(4) = True
-        Me.A(location)
+        Me.SetTraceData(location)
         Return control
     End Function
 
@@ -125,7 +125,7 @@ Partial Public Class workorderedit_aspx
         location(2) = 82459
         location(3) = 148
         location(4) = False
-        Me.A(location)
+        Me.SetTraceData(location)
         Return control
     End Function
 
@@ -137,7 +137,7 @@ Partial Public Class workorderedit_aspx
         location(2) = 82607
         location(3) = 14
         location(4) = True
-        Me.A(location)
+        Me.SetTraceData(location)
         Return control
     End Function
 
@@ -159,7 +159,7 @@ Partial Public Class workorderedit_aspx
         location(2) = 82395
         location(3) = 248
         location(4) = False
-        Me.A(location)
+        Me.SetTraceData(location)
         Return control
     End Function
 
@@ -171,7 +171,7 @@ Partial Public Class workorderedit_aspx
         location(2) = 82643
         location(3) = 10
         location(4) = True
-        Me.A(location)
+        Me.SetTraceData(location)
         Return control
     End Function
 
@@ -242,7 +242,7 @@ Partial Public Class workorderedit_aspx
         location(2) = 25909
         location(3) = 56767
         location(4) = False
-        Me.A(location)
+        Me.SetTraceData(location)
         Return control
     End Function
 
@@ -255,7 +255,7 @@ Partial Public Class workorderedit_aspx
         location(2) = 82676
         location(3) = 57
         location(4) = True
-        Me.A(location)
+        Me.SetTraceData(location)
         Return control
     End Function
 
@@ -271,7 +271,7 @@ Partial Public Class workorderedit_aspx
         location(2) = 82733
         location(3) = 47
         location(4) = False
-        Me.A(location)
+        Me.SetTraceData(location)
         Return control
     End Function
 
@@ -284,7 +284,7 @@ Partial Public Class workorderedit_aspx
         location(2) = 82780
         location(3) = 6
         location(4) = True
-        Me.A(location)
+        Me.SetTraceData(location)
         Return control
     End Function
 
@@ -300,7 +300,7 @@ Partial Public Class workorderedit_aspx
         location(2) = 82786
         location(3) = 47
         location(4) = False
-        Me.A(location)
+        Me.SetTraceData(location)
         Return control
     End Function
 
@@ -313,7 +313,7 @@ Partial Public Class workorderedit_aspx
         location(2) = 82833
         location(3) = 14
         location(4) = True
-        Me.A(location)
+        Me.SetTraceData(location)
         Return control
     End Function
 

@@ -175,7 +175,7 @@ Namespace ASP
             traceData(2) = 54071
             traceData(3) = 7575
             traceData(4) = False
-            Me.A(traceData)
+            Me.SetTraceData(traceData)
             Return grid
         End Function
 
@@ -186,7 +186,7 @@ Namespace ASP
             traceData(2) = 61646
             traceData(3) = 44
             traceData(4) = True
-            Me.A(traceData)
+            Me.SetTraceData(traceData)
             Return literal
         End Function
 
@@ -197,7 +197,7 @@ Namespace ASP
             traceData(2) = 61718
             traceData(3) = 18
             traceData(4) = True
-            Me.A(traceData)
+            Me.SetTraceData(traceData)
             Return literal
         End Function
 
@@ -221,7 +221,7 @@ Namespace ASP
             traceData(2) = 61736
             traceData(3) = 137
             traceData(4) = False
-            Me.A(traceData)
+            Me.SetTraceData(traceData)
             Return balanceLabel
         End Function
 
@@ -232,7 +232,7 @@ Namespace ASP
             traceData(2) = 61873
             traceData(3) = 38
             traceData(4) = True
-            Me.A(traceData)
+            Me.SetTraceData(traceData)
             Return literal
         End Function
 
@@ -268,7 +268,7 @@ Namespace ASP
             traceData(2) = 53976
             traceData(3) = 7957
             traceData(4) = False
-            Me.A(traceData)
+            Me.SetTraceData(traceData)
             Return pageView
         End Function
 
@@ -279,7 +279,7 @@ Namespace ASP
             traceData(2) = 61933
             traceData(3) = 14
             traceData(4) = True
-            Me.A(traceData)
+            Me.SetTraceData(traceData)
             Return literal
         End Function
 
@@ -290,7 +290,7 @@ Namespace ASP
             traceData(2) = 61992
             traceData(3) = 18
             traceData(4) = True
-            Me.A(traceData)
+            Me.SetTraceData(traceData)
             Return literal
         End Function
 
@@ -301,7 +301,7 @@ Namespace ASP
             traceData(2) = 62026
             traceData(3) = 18
             traceData(4) = True
-            Me.A(traceData)
+            Me.SetTraceData(traceData)
             Return literal
         End Function
 
@@ -322,7 +322,7 @@ Namespace ASP
             traceData(2) = 62587
             traceData(3) = 30
             traceData(4) = True
-            Me.A(traceData)
+            Me.SetTraceData(traceData)
             Return literal
         End Function
 
@@ -333,7 +333,7 @@ Namespace ASP
             traceData(2) = 62746
             traceData(3) = 77
             traceData(4) = True
-            Me.A(traceData)
+            Me.SetTraceData(traceData)
             Return literal
         End Function
 
@@ -356,7 +356,7 @@ Namespace ASP
             traceData(2) = 62617
             traceData(3) = 223
             traceData(4) = False
-            Me.A(traceData)
+            Me.SetTraceData(traceData)
             Return link
         End Function
 
@@ -378,7 +378,7 @@ Namespace ASP
             traceData(2) = 62840
             traceData(3) = 26
             traceData(4) = True
-            Me.A(traceData)
+            Me.SetTraceData(traceData)
             Return literal
         End Function
 
@@ -451,7 +451,7 @@ Namespace ASP
             traceData(2) = 64077
             traceData(3) = 38
             traceData(4) = True
-            Me.A(traceData)
+            Me.SetTraceData(traceData)
             Return literal
         End Function
 
@@ -465,7 +465,7 @@ Namespace ASP
             traceData(2) = 64115
             traceData(3) = 51
             traceData(4) = False
-            Me.A(traceData)
+            Me.SetTraceData(traceData)
             Return itemLabel
         End Function
 
@@ -477,7 +477,7 @@ Namespace ASP
             traceData(2) = 64166
             traceData(3) = 34
             traceData(4) = True
-            Me.A(traceData)
+            Me.SetTraceData(traceData)
             Return literal
         End Function
 
@@ -499,7 +499,7 @@ Namespace ASP
             traceData(2) = 64267
             traceData(3) = 38
             traceData(4) = True
-            Me.A(traceData)
+            Me.SetTraceData(traceData)
             Return literal
         End Function
 
@@ -516,7 +516,7 @@ Namespace ASP
             traceData(2) = 64305
             traceData(3) = 130
             traceData(4) = False
-            Me.A(traceData)
+            Me.SetTraceData(traceData)
             Return combo
         End Function
 
@@ -528,7 +528,7 @@ Namespace ASP
             traceData(2) = 64435
             traceData(3) = 34
             traceData(4) = True
-            Me.A(traceData)
+            Me.SetTraceData(traceData)
             Return literal
         End Function
 
@@ -562,7 +562,7 @@ Namespace ASP
             traceData(2) = 64711
             traceData(3) = 38
             traceData(4) = True
-            Me.A(traceData)
+            Me.SetTraceData(traceData)
             Return literal
         End Function
 
@@ -576,7 +576,7 @@ Namespace ASP
             traceData(2) = 64749
             traceData(3) = 50
             traceData(4) = False
-            Me.A(traceData)
+            Me.SetTraceData(traceData)
             Return itemLabel
         End Function
 
@@ -588,7 +588,7 @@ Namespace ASP
             traceData(2) = 64799
             traceData(3) = 34
             traceData(4) = True
-            Me.A(traceData)
+            Me.SetTraceData(traceData)
             Return literal
         End Function
 
@@ -610,7 +610,7 @@ Namespace ASP
             traceData(2) = 64900
             traceData(3) = 38
             traceData(4) = True
-            Me.A(traceData)
+            Me.SetTraceData(traceData)
             Return literal
         End Function
 
@@ -625,7 +625,7 @@ Namespace ASP
             traceData(2) = 64938
             traceData(3) = 129
             traceData(4) = False
-            Me.A(traceData)
+            Me.SetTraceData(traceData)
             Return combo
         End Function
 
@@ -637,7 +637,7 @@ Namespace ASP
             traceData(2) = 65067
             traceData(3) = 34
             traceData(4) = True
-            Me.A(traceData)
+            Me.SetTraceData(traceData)
             Return literal
         End Function
 
@@ -682,7 +682,7 @@ Namespace ASP
             traceData(2) = 65499
             traceData(3) = 38
             traceData(4) = True
-            Me.A(traceData)
+            Me.SetTraceData(traceData)
             Return literal
         End Function
 
@@ -696,7 +696,7 @@ Namespace ASP
             traceData(2) = 65537
             traceData(3) = 54
             traceData(4) = False
-            Me.A(traceData)
+            Me.SetTraceData(traceData)
             Return itemLabel
         End Function
 
@@ -708,7 +708,7 @@ Namespace ASP
             traceData(2) = 65591
             traceData(3) = 34
             traceData(4) = True
-            Me.A(traceData)
+            Me.SetTraceData(traceData)
             Return literal
         End Function
 
@@ -734,7 +734,7 @@ Namespace ASP
             traceData(2) = 65692
             traceData(3) = 38
             traceData(4) = True
-            Me.A(traceData)
+            Me.SetTraceData(traceData)
             Return literal
         End Function
 
@@ -758,7 +758,7 @@ Namespace ASP
             traceData(2) = 65730
             traceData(3) = 182
             traceData(4) = False
-            Me.A(traceData)
+            Me.SetTraceData(traceData)
             Return textBox
         End Function
     End Class

@@ -53,9 +53,6 @@ Partial Public Class workorderedit_aspx
     Private Sub SetPageInspectorTraceData(ByVal parameters As Object())
         SetTraceData(parameters)
     End Sub
-    Private Sub A(ByVal parameters As Object())
-        SetTraceData(parameters)
-    End Sub
 
     <System.Diagnostics.DebuggerNonUserCode()>
     Private Function BuildLiteral1() As Global.System.Web.UI.LiteralControl
