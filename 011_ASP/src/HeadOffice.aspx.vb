@@ -10,7 +10,7 @@ Partial Class HeadOfficeEdit
 
 
     Public mHeadOffice As HeadOffice
-    Private fn As Boolean
+    Private mShowCustomFields As Boolean
 
 
     ''' <summary>
@@ -60,7 +60,7 @@ Partial Class HeadOfficeEdit
 
         ' Custom field controls are built during Init so they exist before posted values are
         ' loaded. The result decides the column layout in Page_Load.
-        fn = Util.ShowCustomFields(A.M.A(97088), Nothing, CustomFields, phCustom, False, rc1.ID, rt1.ID)
+        mShowCustomFields = Util.ShowCustomFields(A.M.A(97088), Nothing, CustomFields, phCustom, False, rc1.ID, rt1.ID)
     End Sub
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -69,7 +69,7 @@ Partial Class HeadOfficeEdit
             ' the record named in the query string, or a new one when no ID is given.
             Session.Remove(A.M.A(97067))
 
-            If Not fn Then
+            If Not mShowCustomFields Then
                 divC1.Attributes.Add(A.M.A(45793), A.M.A(60951))
                 divC2.Attributes.Add(A.M.A(45793), A.M.A(60951))
             Else

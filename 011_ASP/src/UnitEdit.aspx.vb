@@ -39,14 +39,14 @@ Partial Public Class UnitEdit
             Return mUnit
         End Get
     End Property
-    Private fr As Boolean
+    Private mShowCustomFields As Boolean
     Protected Sub Page_Init()
         ' Rights below 2 are denied, 2 is read-only (Page_Load), and 3 or more may save
         ' (Page_LoadComplete).
         If Util.CurrentUser.IsClientOrHeadOfficeAccount OrElse (AyaBizUtils.Right("Object.Unit") < 2) Then Util.Denied(Context)
         ' Custom field controls are built during Init so they exist before posted values are
         ' loaded. The result only chooses the CSS class of the two column divs in Page_Load.
-        fr = Util.ShowCustomFields("Unit", Nothing, Me.CustomFields, Me.phCustom, False, Me.rc1.ID, Me.rt1.ID)
+        mShowCustomFields = Util.ShowCustomFields("Unit", Nothing, Me.CustomFields, Me.phCustom, False, Me.rc1.ID, Me.rt1.ID)
 
     End Sub
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As EventArgs)
@@ -54,7 +54,7 @@ Partial Public Class UnitEdit
             ' This must run before the first CurrentUnit read below. Otherwise a copy left in
             ' session for the same id would be shown instead of a fresh load.
             Session.Remove("UnitEDIT")
-            If Not fr Then
+            If Not mShowCustomFields Then
                 Me.divC1.Attributes.Add("class", "cWKPCallWin")
                 Me.divC2.Attributes.Add("class", "cWKPCallWin")
             Else
