@@ -32,7 +32,7 @@ Partial Public Class workorderedit_aspx
         Public Const DeleteCommand As String = "Delete"
         Public Const RemoveImageUrl As String = "~/images/trash.gif"
         Public Const RemoveColumn As String = "DeleteColumn"
-        Public Const MidnightNinetyNine As String = "{0:C}"
+        Public Const ContractItemPriceFormat As String = "{0:C}"
         Public Const PricePerQtyFormat As String = "{0:C}"
         Public Const CostFormat As String = "{0:C}"
         ' Missing markup around the part requests caption: blank.

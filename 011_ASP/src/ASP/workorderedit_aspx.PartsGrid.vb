@@ -112,7 +112,7 @@ Partial Public Class workorderedit_aspx
         ' The Decimal data type is what lets the format string apply numeric formatting to the
         ' price.
         acol.DataType = GetType(Decimal)
-        acol.DataFormatString = Strings.MidnightNinetyNine
+        acol.DataFormatString = Strings.ContractItemPriceFormat
 
         Return acol
     End Function
