@@ -6,12 +6,12 @@ using GARRATO.GarroNex.BLL;
 namespace GarroNex
 {
     // The form's constructor, Dispose and field declarations, which no file of the form held.
-    // Control fields take the types their designer method A() creates them with; the other
+    // Control fields take the types their designer method InitializeComponent() creates them with; the other
     // fields take the types the form's code assigns and reads.
     public partial class WorkorderForm : System.Windows.Forms.Form
     {
         #region Designer controls
-        private System.ComponentModel.IContainer ccf;
+        private System.ComponentModel.IContainer components;
         private System.Windows.Forms.Panel panelHeader;
         private System.Windows.Forms.Panel panelService;
         private System.Windows.Forms.Panel panelQuote;
@@ -62,14 +62,14 @@ namespace GarroNex
         private Infragistics.Win.Misc.UltraButton btnExpensesPanel;
         private Infragistics.Win.Misc.UltraButton btnOutsideServicePanel;
         private Infragistics.Win.Misc.UltraButton btnSortCustomFields;
-        private System.Windows.Forms.Splitter bxz;
-        private System.Windows.Forms.Panel bya;
-        private Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea byb;
-        private Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea byc;
-        private Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea byd;
-        private Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea bye;
+        private System.Windows.Forms.Splitter splitter;
+        private System.Windows.Forms.Panel panelMain;
+        private Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea dockAreaLeft;
+        private Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea dockAreaRight;
+        private Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea dockAreaTop;
+        private Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea dockAreaBottom;
         private Infragistics.Win.UltraWinToolbars.UltraToolbarsManager utmGarroNex;
-        private System.Windows.Forms.ErrorProvider byg;
+        private System.Windows.Forms.ErrorProvider errorProvider;
         private System.Windows.Forms.CheckBox byh;
         private Infragistics.Win.UltraWinEditors.UltraTextEditor byi;
         private System.Windows.Forms.Panel byj;
@@ -159,8 +159,8 @@ namespace GarroNex
         private Infragistics.Win.Misc.UltraLabel cbp;
         private Infragistics.Win.UltraWinEditors.UltraTextEditor cbq;
         private Infragistics.Win.Misc.UltraLabel cbr;
-        private System.Windows.Forms.HelpProvider cbs;
-        private Infragistics.Win.UltraWinToolTip.UltraToolTipManager cbt;
+        private System.Windows.Forms.HelpProvider helpProvider;
+        private Infragistics.Win.UltraWinToolTip.UltraToolTipManager toolTipManager;
         private Infragistics.Win.UltraWinEditors.UltraTextEditor cbu;
         private Infragistics.Win.Misc.UltraLabel cbv;
         private Infragistics.Win.Misc.UltraLabel cbw;
@@ -222,14 +222,14 @@ namespace GarroNex
 
         public WorkorderForm()
         {
-            A();
+            InitializeComponent();
         }
 
         protected override void Dispose(bool disposing)
         {
-            if (disposing && ccf != null)
+            if (disposing && components != null)
             {
-                ccf.Dispose();
+                components.Dispose();
             }
             base.Dispose(disposing);
         }

@@ -8,9 +8,9 @@ namespace GarroNex
         /// Required method for Designer support - do not modify 
         /// the contents of this method with the code editor.
         /// </summary>
-        private void A()
+        private void InitializeComponent()
         {
-            ccf = new System.ComponentModel.Container();
+            components = new System.ComponentModel.Container();
             Infragistics.Win.Appearance UAC = new Infragistics.Win.Appearance();
             Infragistics.Win.Appearance UAD = new Infragistics.Win.Appearance();
             Infragistics.Win.Appearance UAE = new Infragistics.Win.Appearance();
@@ -289,18 +289,18 @@ namespace GarroNex
             btnLaborPanel = new Infragistics.Win.Misc.UltraButton();
             bxo = new System.Windows.Forms.Panel();
             ultraGridCustomFields = new Infragistics.Win.UltraWinGrid.UltraGrid();
-            bxz = new System.Windows.Forms.Splitter();
-            bya = new System.Windows.Forms.Panel();
+            splitter = new System.Windows.Forms.Splitter();
+            panelMain = new System.Windows.Forms.Panel();
             cau = new System.Windows.Forms.Panel();
             gridLoans = new Infragistics.Win.UltraWinGrid.UltraGrid();
-            byg = new System.Windows.Forms.ErrorProvider(ccf);
-            cbs = new System.Windows.Forms.HelpProvider();
-            cbt = new Infragistics.Win.UltraWinToolTip.UltraToolTipManager(ccf);
-            byb = new Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea();
-            byc = new Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea();
-            byd = new Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea();
-            bye = new Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea();
-            utmGarroNex = new Infragistics.Win.UltraWinToolbars.UltraToolbarsManager(ccf);
+            errorProvider = new System.Windows.Forms.ErrorProvider(components);
+            helpProvider = new System.Windows.Forms.HelpProvider();
+            toolTipManager = new Infragistics.Win.UltraWinToolTip.UltraToolTipManager(components);
+            dockAreaLeft = new Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea();
+            dockAreaRight = new Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea();
+            dockAreaTop = new Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea();
+            dockAreaBottom = new Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea();
+            utmGarroNex = new Infragistics.Win.UltraWinToolbars.UltraToolbarsManager(components);
             this.panelHeader.SuspendLayout();
             this.bwr.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cbq)).BeginInit();
@@ -393,10 +393,10 @@ namespace GarroNex
             this.bwo.SuspendLayout();
             this.bxo.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.ultraGridCustomFields)).BeginInit();
-            this.bya.SuspendLayout();
+            this.panelMain.SuspendLayout();
             this.cau.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.gridLoans)).BeginInit();
-            ((System.ComponentModel.ISupportInitialize)(this.byg)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.errorProvider)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.utmGarroNex)).BeginInit();
             this.SuspendLayout();
             // 
@@ -2210,41 +2210,41 @@ namespace GarroNex
             this.ultraGridCustomFields.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this.ultraGridCustomFields_InitializeRow);
             this.ultraGridCustomFields.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this.E_MouseEnterElement);
             // 
-            // bxz
+            // splitter
             // 
-            this.bxz.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D;
-            this.bxz.Location = new System.Drawing.Point(202, 594);
-            this.bxz.MinSize = 50;
-            this.bxz.Name = global::A.W.A(49019);
-            this.bxz.Size = new System.Drawing.Size(10, 301);
-            this.bxz.TabIndex = 16;
-            this.bxz.TabStop = false;
+            this.splitter.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D;
+            this.splitter.Location = new System.Drawing.Point(202, 594);
+            this.splitter.MinSize = 50;
+            this.splitter.Name = global::A.W.A(49019);
+            this.splitter.Size = new System.Drawing.Size(10, 301);
+            this.splitter.TabIndex = 16;
+            this.splitter.TabStop = false;
             // 
-            // bya
+            // panelMain
             // 
-            this.bya.Controls.Add(this.cau);
-            this.bya.Controls.Add(this.bxo);
-            this.bya.Controls.Add(this.bwn);
-            this.bya.Controls.Add(this.bwm);
-            this.bya.Controls.Add(this.bwl);
-            this.bya.Controls.Add(this.bwk);
-            this.bya.Controls.Add(this.bwj);
-            this.bya.Controls.Add(this.aPanel1);
-            this.bya.Controls.Add(this.bwh);
-            this.bya.Controls.Add(this.bwg);
-            this.bya.Controls.Add(this.bxz);
-            this.bya.Controls.Add(this.bwo);
-            this.bya.Controls.Add(this.bwf);
-            this.bya.Controls.Add(this.bwe);
-            this.bya.Controls.Add(this.panelQuote);
-            this.bya.Controls.Add(this.panelService);
-            this.bya.Controls.Add(this.panelHeader);
-            this.bya.Cursor = System.Windows.Forms.Cursors.Default;
-            this.bya.Dock = System.Windows.Forms.DockStyle.Fill;
-            this.bya.Location = new System.Drawing.Point(0, 129);
-            this.bya.Name = global::A.W.A(180076);
-            this.bya.Size = new System.Drawing.Size(1014, 895);
-            this.bya.TabIndex = 0;
+            this.panelMain.Controls.Add(this.cau);
+            this.panelMain.Controls.Add(this.bxo);
+            this.panelMain.Controls.Add(this.bwn);
+            this.panelMain.Controls.Add(this.bwm);
+            this.panelMain.Controls.Add(this.bwl);
+            this.panelMain.Controls.Add(this.bwk);
+            this.panelMain.Controls.Add(this.bwj);
+            this.panelMain.Controls.Add(this.aPanel1);
+            this.panelMain.Controls.Add(this.bwh);
+            this.panelMain.Controls.Add(this.bwg);
+            this.panelMain.Controls.Add(this.splitter);
+            this.panelMain.Controls.Add(this.bwo);
+            this.panelMain.Controls.Add(this.bwf);
+            this.panelMain.Controls.Add(this.bwe);
+            this.panelMain.Controls.Add(this.panelQuote);
+            this.panelMain.Controls.Add(this.panelService);
+            this.panelMain.Controls.Add(this.panelHeader);
+            this.panelMain.Cursor = System.Windows.Forms.Cursors.Default;
+            this.panelMain.Dock = System.Windows.Forms.DockStyle.Fill;
+            this.panelMain.Location = new System.Drawing.Point(0, 129);
+            this.panelMain.Name = global::A.W.A(180076);
+            this.panelMain.Size = new System.Drawing.Size(1014, 895);
+            this.panelMain.TabIndex = 0;
             // 
             // cau
             // 
@@ -2279,58 +2279,58 @@ namespace GarroNex
             this.gridLoans.BeforeRowInsert += new Infragistics.Win.UltraWinGrid.BeforeRowInsertEventHandler(this.myLoanGridBeforeRowInsertHandler);
             this.gridLoans.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this.E_MouseEnterElement);
             // 
-            // byg
+            // errorProvider
             // 
-            this.byg.ContainerControl = this;
+            this.errorProvider.ContainerControl = this;
             // 
-            // cbt
+            // toolTipManager
             // 
-            this.cbt.ContainingControl = this;
-            this.cbt.DisplayStyle = Infragistics.Win.ToolTipDisplayStyle.Office2007;
+            this.toolTipManager.ContainingControl = this;
+            this.toolTipManager.DisplayStyle = Infragistics.Win.ToolTipDisplayStyle.Office2007;
             // 
-            // byb
+            // dockAreaLeft
             // 
-            this.byb.AccessibleRole = System.Windows.Forms.AccessibleRole.Grouping;
-            this.byb.BackColor = System.Drawing.SystemColors.Control;
-            this.byb.DockedPosition = Infragistics.Win.UltraWinToolbars.DockedPosition.Left;
-            this.byb.ForeColor = System.Drawing.SystemColors.ControlText;
-            this.byb.Location = new System.Drawing.Point(0, 129);
-            this.byb.Name = global::A.W.A(180157);
-            this.byb.Size = new System.Drawing.Size(0, 895);
-            this.byb.ToolbarsManager = this.utmGarroNex;
+            this.dockAreaLeft.AccessibleRole = System.Windows.Forms.AccessibleRole.Grouping;
+            this.dockAreaLeft.BackColor = System.Drawing.SystemColors.Control;
+            this.dockAreaLeft.DockedPosition = Infragistics.Win.UltraWinToolbars.DockedPosition.Left;
+            this.dockAreaLeft.ForeColor = System.Drawing.SystemColors.ControlText;
+            this.dockAreaLeft.Location = new System.Drawing.Point(0, 129);
+            this.dockAreaLeft.Name = global::A.W.A(180157);
+            this.dockAreaLeft.Size = new System.Drawing.Size(0, 895);
+            this.dockAreaLeft.ToolbarsManager = this.utmGarroNex;
             // 
-            // byc
+            // dockAreaRight
             // 
-            this.byc.AccessibleRole = System.Windows.Forms.AccessibleRole.Grouping;
-            this.byc.BackColor = System.Drawing.SystemColors.Control;
-            this.byc.DockedPosition = Infragistics.Win.UltraWinToolbars.DockedPosition.Right;
-            this.byc.ForeColor = System.Drawing.SystemColors.ControlText;
-            this.byc.Location = new System.Drawing.Point(1014, 129);
-            this.byc.Name = global::A.W.A(180234);
-            this.byc.Size = new System.Drawing.Size(0, 895);
-            this.byc.ToolbarsManager = this.utmGarroNex;
+            this.dockAreaRight.AccessibleRole = System.Windows.Forms.AccessibleRole.Grouping;
+            this.dockAreaRight.BackColor = System.Drawing.SystemColors.Control;
+            this.dockAreaRight.DockedPosition = Infragistics.Win.UltraWinToolbars.DockedPosition.Right;
+            this.dockAreaRight.ForeColor = System.Drawing.SystemColors.ControlText;
+            this.dockAreaRight.Location = new System.Drawing.Point(1014, 129);
+            this.dockAreaRight.Name = global::A.W.A(180234);
+            this.dockAreaRight.Size = new System.Drawing.Size(0, 895);
+            this.dockAreaRight.ToolbarsManager = this.utmGarroNex;
             // 
-            // byd
+            // dockAreaTop
             // 
-            this.byd.AccessibleRole = System.Windows.Forms.AccessibleRole.Grouping;
-            this.byd.BackColor = System.Drawing.SystemColors.Control;
-            this.byd.DockedPosition = Infragistics.Win.UltraWinToolbars.DockedPosition.Top;
-            this.byd.ForeColor = System.Drawing.SystemColors.ControlText;
-            this.byd.Location = new System.Drawing.Point(0, 0);
-            this.byd.Name = global::A.W.A(180313);
-            this.byd.Size = new System.Drawing.Size(1014, 129);
-            this.byd.ToolbarsManager = this.utmGarroNex;
+            this.dockAreaTop.AccessibleRole = System.Windows.Forms.AccessibleRole.Grouping;
+            this.dockAreaTop.BackColor = System.Drawing.SystemColors.Control;
+            this.dockAreaTop.DockedPosition = Infragistics.Win.UltraWinToolbars.DockedPosition.Top;
+            this.dockAreaTop.ForeColor = System.Drawing.SystemColors.ControlText;
+            this.dockAreaTop.Location = new System.Drawing.Point(0, 0);
+            this.dockAreaTop.Name = global::A.W.A(180313);
+            this.dockAreaTop.Size = new System.Drawing.Size(1014, 129);
+            this.dockAreaTop.ToolbarsManager = this.utmGarroNex;
             // 
-            // bye
+            // dockAreaBottom
             // 
-            this.bye.AccessibleRole = System.Windows.Forms.AccessibleRole.Grouping;
-            this.bye.BackColor = System.Drawing.SystemColors.Control;
-            this.bye.DockedPosition = Infragistics.Win.UltraWinToolbars.DockedPosition.Bottom;
-            this.bye.ForeColor = System.Drawing.SystemColors.ControlText;
-            this.bye.Location = new System.Drawing.Point(0, 1024);
-            this.bye.Name = global::A.W.A(180388);
-            this.bye.Size = new System.Drawing.Size(1014, 0);
-            this.bye.ToolbarsManager = this.utmGarroNex;
+            this.dockAreaBottom.AccessibleRole = System.Windows.Forms.AccessibleRole.Grouping;
+            this.dockAreaBottom.BackColor = System.Drawing.SystemColors.Control;
+            this.dockAreaBottom.DockedPosition = Infragistics.Win.UltraWinToolbars.DockedPosition.Bottom;
+            this.dockAreaBottom.ForeColor = System.Drawing.SystemColors.ControlText;
+            this.dockAreaBottom.Location = new System.Drawing.Point(0, 1024);
+            this.dockAreaBottom.Name = global::A.W.A(180388);
+            this.dockAreaBottom.Size = new System.Drawing.Size(1014, 0);
+            this.dockAreaBottom.ToolbarsManager = this.utmGarroNex;
             // 
             // utmGarroNex
             // 
@@ -2553,16 +2553,16 @@ namespace GarroNex
             this.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Inherit;
             this.AutoScroll = true;
             this.ClientSize = new System.Drawing.Size(1014, 1024);
-            this.Controls.Add(this.bya);
-            this.Controls.Add(this.byb);
-            this.Controls.Add(this.byc);
-            this.Controls.Add(this.bye);
-            this.Controls.Add(this.byd);
-            this.cbs.SetHelpKeyword(this, "");
-            this.cbs.SetHelpNavigator(this, System.Windows.Forms.HelpNavigator.Topic);
+            this.Controls.Add(this.panelMain);
+            this.Controls.Add(this.dockAreaLeft);
+            this.Controls.Add(this.dockAreaRight);
+            this.Controls.Add(this.dockAreaBottom);
+            this.Controls.Add(this.dockAreaTop);
+            this.helpProvider.SetHelpKeyword(this, "");
+            this.helpProvider.SetHelpNavigator(this, System.Windows.Forms.HelpNavigator.Topic);
             this.MinimumSize = new System.Drawing.Size(614, 591);
             this.Name = global::A.W.A(180516);
-            this.cbs.SetShowHelp(this, true);
+            this.helpProvider.SetShowHelp(this, true);
             this.Closing += new System.ComponentModel.CancelEventHandler(this.FormCancelEvent);
             this.Load += new System.EventHandler(this.FormLoadEvent);
             this.SizeChanged += new System.EventHandler(this.FormResize);
@@ -2677,10 +2677,10 @@ namespace GarroNex
             this.bwo.ResumeLayout(false);
             this.bxo.ResumeLayout(false);
             ((System.ComponentModel.ISupportInitialize)(this.ultraGridCustomFields)).EndInit();
-            this.bya.ResumeLayout(false);
+            this.panelMain.ResumeLayout(false);
             this.cau.ResumeLayout(false);
             ((System.ComponentModel.ISupportInitialize)(this.gridLoans)).EndInit();
-            ((System.ComponentModel.ISupportInitialize)(this.byg)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.errorProvider)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.utmGarroNex)).EndInit();
             this.ResumeLayout(false);
 

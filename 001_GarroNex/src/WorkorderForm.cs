@@ -21,7 +21,7 @@ namespace GarroNex
 
 		private void FormLoadEvent(object sender, System.EventArgs e)
 		{
-			cbs.HelpNamespace = Util.BaseHelpUrl + "wohelp/rights_to_workorders.htm";
+			helpProvider.HelpNamespace = Util.BaseHelpUrl + "wohelp/rights_to_workorders.htm";
 
 			//Immediate cursor feedback
 			System.Windows.Forms.Cursor.Current = Cursors.WaitCursor;
@@ -78,7 +78,7 @@ namespace GarroNex
 				ref splitterPos);
 
 			//Set the splitter position for this form
-			bxz.SplitPosition = splitterPos;
+			splitter.SplitPosition = splitterPos;
 
 			//Report Helper insert
             Util.PluginInsertMenu(utmGarroNex, new Util.PluginMenuOptionData(
@@ -263,7 +263,7 @@ namespace GarroNex
                     HideableChildFinder(c, HideAll);
             else
             {
-                // The visibility is read before A() recolours the control, so the button colour
+                // The visibility is read before ColorControl recolours the control, so the button colour
                 // matches the state the control had on entry.
                 bool visible = p.Visible;
 
@@ -358,7 +358,7 @@ namespace GarroNex
             //Save form customizations
             Util.SaveFormCustomization(
                 "WorkorderForm", this, utmGarroNex, false,
-                bxz.SplitPosition);
+                splitter.SplitPosition);
         }
 
         private void SaveGridLayoutsOnClosing()
