@@ -201,7 +201,7 @@ namespace GarroNex
             cmbPreparedBy = new GARRATO.WinForm.Controls.GZUltraComboEditor();
             cap = new Infragistics.Win.Misc.UltraLabel();
             byi = new Infragistics.Win.UltraWinEditors.UltraTextEditor();
-            bwe = new System.Windows.Forms.Panel();
+            panelPreventiveMaintenance = new System.Windows.Forms.Panel();
             caz = new System.Windows.Forms.Panel();
             cbm = new GARRATO.WinForm.Controls.GZUltraComboEditor();
             cbn = new Infragistics.Win.Misc.UltraButton();
@@ -220,20 +220,20 @@ namespace GarroNex
             cba = new Infragistics.Win.Misc.UltraLabel();
             cbb = new Infragistics.Win.UltraWinEditors.UltraComboEditor();
             cbc = new Infragistics.Win.UltraWinEditors.UltraNumericEditor();
-            bwf = new System.Windows.Forms.Panel();
+            panelItems = new System.Windows.Forms.Panel();
             gridItems = new Infragistics.Win.UltraWinGrid.UltraGrid();
-            bwg = new System.Windows.Forms.Panel();
+            panelLabor = new System.Windows.Forms.Panel();
             gridLabor = new Infragistics.Win.UltraWinGrid.UltraGrid();
-            bwh = new System.Windows.Forms.Panel();
+            panelParts = new System.Windows.Forms.Panel();
             gridPartRequests = new Infragistics.Win.UltraWinGrid.UltraGrid();
             gridParts = new Infragistics.Win.UltraWinGrid.UltraGrid();
             ccc = new System.Windows.Forms.Panel();
             cbz = new System.Windows.Forms.Label();
             ccb = new System.Windows.Forms.Button();
             cca = new System.Windows.Forms.Button();
-            aPanel1 = new System.Windows.Forms.Panel();
+            panelExpenses = new System.Windows.Forms.Panel();
             ultraGrid1 = new Infragistics.Win.UltraWinGrid.UltraGrid();
-            bwj = new System.Windows.Forms.Panel();
+            panelOutsideService = new System.Windows.Forms.Panel();
             bzd = new System.Windows.Forms.Panel();
             caa = new Infragistics.Win.Misc.UltraLabel();
             cab = new GARRATO.WinForm.Controls.GZDateTimePicker();
@@ -261,22 +261,22 @@ namespace GarroNex
             bzt = new Infragistics.Win.Misc.UltraButton();
             bzf = new Infragistics.Win.UltraWinEditors.UltraTextEditor();
             bze = new Infragistics.Win.Misc.UltraLabel();
-            bwk = new System.Windows.Forms.Panel();
+            panelScheduledUsers = new System.Windows.Forms.Panel();
             gridScheduledUsers = new Infragistics.Win.UltraWinGrid.UltraGrid();
-            bwl = new System.Windows.Forms.Panel();
+            panelTasks = new System.Windows.Forms.Panel();
             tasksugrid = new Infragistics.Win.UltraWinGrid.UltraGrid();
             cad = new System.Windows.Forms.Panel();
             cmbTaskGroup = new GARRATO.WinForm.Controls.GZUltraComboEditor();
             cag = new Infragistics.Win.Misc.UltraButton();
-            bwm = new System.Windows.Forms.Panel();
+            panelTravel = new System.Windows.Forms.Panel();
             gridTravel = new Infragistics.Win.UltraWinGrid.UltraGrid();
-            bwn = new System.Windows.Forms.Panel();
+            panelUnit = new System.Windows.Forms.Panel();
             caj = new Infragistics.Win.UltraWinEditors.UltraTextEditor();
             byu = new GARRATO.WinForm.Controls.GZUltraComboEditor();
             byv = new Infragistics.Win.Misc.UltraButton();
             bys = new GARRATO.WinForm.Controls.GZUltraComboEditor();
             byt = new Infragistics.Win.Misc.UltraButton();
-            bwo = new System.Windows.Forms.Panel();
+            panelButtons = new System.Windows.Forms.Panel();
             btnLoansPanel = new Infragistics.Win.Misc.UltraButton();
             btnSortCustomFields = new Infragistics.Win.Misc.UltraButton();
             btnOutsideServicePanel = new Infragistics.Win.Misc.UltraButton();
@@ -287,11 +287,11 @@ namespace GarroNex
             btnPartsPanel = new Infragistics.Win.Misc.UltraButton();
             btnUnitPanel = new Infragistics.Win.Misc.UltraButton();
             btnLaborPanel = new Infragistics.Win.Misc.UltraButton();
-            bxo = new System.Windows.Forms.Panel();
+            panelCustomFields = new System.Windows.Forms.Panel();
             ultraGridCustomFields = new Infragistics.Win.UltraWinGrid.UltraGrid();
             splitter = new System.Windows.Forms.Splitter();
             panelMain = new System.Windows.Forms.Panel();
-            cau = new System.Windows.Forms.Panel();
+            panelLoans = new System.Windows.Forms.Panel();
             gridLoans = new Infragistics.Win.UltraWinGrid.UltraGrid();
             errorProvider = new System.Windows.Forms.ErrorProvider(components);
             helpProvider = new System.Windows.Forms.HelpProvider();
@@ -339,7 +339,7 @@ namespace GarroNex
             this.byj.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cmbPreparedBy)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.byi)).BeginInit();
-            this.bwe.SuspendLayout();
+            this.panelPreventiveMaintenance.SuspendLayout();
             this.caz.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cbm)).BeginInit();
             this.cbo.SuspendLayout();
@@ -352,17 +352,17 @@ namespace GarroNex
             ((System.ComponentModel.ISupportInitialize)(this.cbf)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.cbb)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.cbc)).BeginInit();
-            this.bwf.SuspendLayout();
+            this.panelItems.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.gridItems)).BeginInit();
-            this.bwg.SuspendLayout();
+            this.panelLabor.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.gridLabor)).BeginInit();
-            this.bwh.SuspendLayout();
+            this.panelParts.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.gridPartRequests)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.gridParts)).BeginInit();
             this.ccc.SuspendLayout();
-            this.aPanel1.SuspendLayout();
+            this.panelExpenses.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.ultraGrid1)).BeginInit();
-            this.bwj.SuspendLayout();
+            this.panelOutsideService.SuspendLayout();
             this.bzd.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cab)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.bzz)).BeginInit();
@@ -378,23 +378,23 @@ namespace GarroNex
             ((System.ComponentModel.ISupportInitialize)(this.bzg)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.bzs)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.bzf)).BeginInit();
-            this.bwk.SuspendLayout();
+            this.panelScheduledUsers.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.gridScheduledUsers)).BeginInit();
-            this.bwl.SuspendLayout();
+            this.panelTasks.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.tasksugrid)).BeginInit();
             this.cad.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cmbTaskGroup)).BeginInit();
-            this.bwm.SuspendLayout();
+            this.panelTravel.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.gridTravel)).BeginInit();
-            this.bwn.SuspendLayout();
+            this.panelUnit.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.caj)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.byu)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.bys)).BeginInit();
-            this.bwo.SuspendLayout();
-            this.bxo.SuspendLayout();
+            this.panelButtons.SuspendLayout();
+            this.panelCustomFields.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.ultraGridCustomFields)).BeginInit();
             this.panelMain.SuspendLayout();
-            this.cau.SuspendLayout();
+            this.panelLoans.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.gridLoans)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.errorProvider)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.utmGarroNex)).BeginInit();
@@ -1100,18 +1100,18 @@ namespace GarroNex
             this.byi.TabIndex = 144;
             this.byi.Tag = global::A.W.A(125684);
             // 
-            // bwe
+            // panelPreventiveMaintenance
             // 
-            this.bwe.Controls.Add(this.caz);
-            this.bwe.Controls.Add(this.cbo);
-            this.bwe.Controls.Add(this.cay);
-            this.bwe.Dock = System.Windows.Forms.DockStyle.Top;
-            this.bwe.Location = new System.Drawing.Point(0, 349);
-            this.bwe.Name = global::A.W.A(174205);
-            this.bwe.Size = new System.Drawing.Size(1014, 153);
-            this.bwe.TabIndex = 4;
-            this.bwe.Visible = false;
-            this.bwe.SizeChanged += new System.EventHandler(this.Y);
+            this.panelPreventiveMaintenance.Controls.Add(this.caz);
+            this.panelPreventiveMaintenance.Controls.Add(this.cbo);
+            this.panelPreventiveMaintenance.Controls.Add(this.cay);
+            this.panelPreventiveMaintenance.Dock = System.Windows.Forms.DockStyle.Top;
+            this.panelPreventiveMaintenance.Location = new System.Drawing.Point(0, 349);
+            this.panelPreventiveMaintenance.Name = global::A.W.A(174205);
+            this.panelPreventiveMaintenance.Size = new System.Drawing.Size(1014, 153);
+            this.panelPreventiveMaintenance.TabIndex = 4;
+            this.panelPreventiveMaintenance.Visible = false;
+            this.panelPreventiveMaintenance.SizeChanged += new System.EventHandler(this.Y);
             // 
             // caz
             // 
@@ -1314,14 +1314,14 @@ namespace GarroNex
             this.cbc.TabIndex = 152;
             this.cbc.Tag = global::A.W.A(125684);
             // 
-            // bwf
+            // panelItems
             // 
-            this.bwf.Controls.Add(this.gridItems);
-            this.bwf.Dock = System.Windows.Forms.DockStyle.Top;
-            this.bwf.Location = new System.Drawing.Point(0, 502);
-            this.bwf.Name = global::A.W.A(34291);
-            this.bwf.Size = new System.Drawing.Size(1014, 92);
-            this.bwf.TabIndex = 5;
+            this.panelItems.Controls.Add(this.gridItems);
+            this.panelItems.Dock = System.Windows.Forms.DockStyle.Top;
+            this.panelItems.Location = new System.Drawing.Point(0, 502);
+            this.panelItems.Name = global::A.W.A(34291);
+            this.panelItems.Size = new System.Drawing.Size(1014, 92);
+            this.panelItems.TabIndex = 5;
             // 
             // gridItems
             // 
@@ -1349,16 +1349,16 @@ namespace GarroNex
             this.gridItems.Enter += new System.EventHandler(this.WorkorderItemArea_Enter);
             this.gridItems.MouseDown += new System.Windows.Forms.MouseEventHandler(this.gridItems_MouseDown);
             // 
-            // bwg
+            // panelLabor
             // 
-            this.bwg.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle;
-            this.bwg.Controls.Add(this.gridLabor);
-            this.bwg.Dock = System.Windows.Forms.DockStyle.Top;
-            this.bwg.Location = new System.Drawing.Point(212, 594);
-            this.bwg.Name = global::A.W.A(175557);
-            this.bwg.Size = new System.Drawing.Size(802, 69);
-            this.bwg.TabIndex = 6;
-            this.bwg.Visible = false;
+            this.panelLabor.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle;
+            this.panelLabor.Controls.Add(this.gridLabor);
+            this.panelLabor.Dock = System.Windows.Forms.DockStyle.Top;
+            this.panelLabor.Location = new System.Drawing.Point(212, 594);
+            this.panelLabor.Name = global::A.W.A(175557);
+            this.panelLabor.Size = new System.Drawing.Size(802, 69);
+            this.panelLabor.TabIndex = 6;
+            this.panelLabor.Visible = false;
             // 
             // gridLabor
             // 
@@ -1383,19 +1383,19 @@ namespace GarroNex
             this.gridLabor.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this.gridLabor_MouseEnterElement);
             this.gridLabor.Enter += new System.EventHandler(this.DetailAreaA_Enter);
             // 
-            // bwh
+            // panelParts
             // 
-            this.bwh.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle;
-            this.bwh.Controls.Add(this.gridPartRequests);
-            this.bwh.Controls.Add(this.gridParts);
-            this.bwh.Controls.Add(this.ccc);
-            this.bwh.Dock = System.Windows.Forms.DockStyle.Top;
-            this.bwh.Location = new System.Drawing.Point(212, 663);
-            this.bwh.Name = global::A.W.A(34446);
-            this.bwh.Size = new System.Drawing.Size(802, 42);
-            this.bwh.TabIndex = 7;
-            this.bwh.Visible = false;
-            this.bwh.SizeChanged += new System.EventHandler(this.myPanelResizeHandler);
+            this.panelParts.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle;
+            this.panelParts.Controls.Add(this.gridPartRequests);
+            this.panelParts.Controls.Add(this.gridParts);
+            this.panelParts.Controls.Add(this.ccc);
+            this.panelParts.Dock = System.Windows.Forms.DockStyle.Top;
+            this.panelParts.Location = new System.Drawing.Point(212, 663);
+            this.panelParts.Name = global::A.W.A(34446);
+            this.panelParts.Size = new System.Drawing.Size(802, 42);
+            this.panelParts.TabIndex = 7;
+            this.panelParts.Visible = false;
+            this.panelParts.SizeChanged += new System.EventHandler(this.myPanelResizeHandler);
             // 
             // gridPartRequests
             // 
@@ -1482,16 +1482,16 @@ namespace GarroNex
             this.cca.UseVisualStyleBackColor = true;
             this.cca.Click += new System.EventHandler(this.NewPart_Click);
             // 
-            // aPanel1
+            // panelExpenses
             // 
-            this.aPanel1.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle;
-            this.aPanel1.Controls.Add(this.ultraGrid1);
-            this.aPanel1.Dock = System.Windows.Forms.DockStyle.Top;
-            this.aPanel1.Location = new System.Drawing.Point(212, 705);
-            this.aPanel1.Name = global::A.W.A(175680);
-            this.aPanel1.Size = new System.Drawing.Size(802, 74);
-            this.aPanel1.TabIndex = 8;
-            this.aPanel1.Visible = false;
+            this.panelExpenses.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle;
+            this.panelExpenses.Controls.Add(this.ultraGrid1);
+            this.panelExpenses.Dock = System.Windows.Forms.DockStyle.Top;
+            this.panelExpenses.Location = new System.Drawing.Point(212, 705);
+            this.panelExpenses.Name = global::A.W.A(175680);
+            this.panelExpenses.Size = new System.Drawing.Size(802, 74);
+            this.panelExpenses.TabIndex = 8;
+            this.panelExpenses.Visible = false;
             // 
             // ultraGrid1
             // 
@@ -1514,19 +1514,19 @@ namespace GarroNex
             this.ultraGrid1.BeforeRowInsert += new Infragistics.Win.UltraWinGrid.BeforeRowInsertEventHandler(this.ultraGrid1_BeforeRowInsert);
             this.ultraGrid1.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this.E_MouseEnterElement);
             // 
-            // bwj
+            // panelOutsideService
             // 
-            this.bwj.AutoScroll = true;
-            this.bwj.Controls.Add(this.bzd);
-            this.bwj.Controls.Add(this.bzc);
-            this.bwj.Controls.Add(this.bzb);
-            this.bwj.Dock = System.Windows.Forms.DockStyle.Top;
-            this.bwj.Location = new System.Drawing.Point(212, 779);
-            this.bwj.Name = global::A.W.A(175724);
-            this.bwj.Size = new System.Drawing.Size(802, 312);
-            this.bwj.TabIndex = 9;
-            this.bwj.Visible = false;
-            this.bwj.SizeChanged += new System.EventHandler(this.DB);
+            this.panelOutsideService.AutoScroll = true;
+            this.panelOutsideService.Controls.Add(this.bzd);
+            this.panelOutsideService.Controls.Add(this.bzc);
+            this.panelOutsideService.Controls.Add(this.bzb);
+            this.panelOutsideService.Dock = System.Windows.Forms.DockStyle.Top;
+            this.panelOutsideService.Location = new System.Drawing.Point(212, 779);
+            this.panelOutsideService.Name = global::A.W.A(175724);
+            this.panelOutsideService.Size = new System.Drawing.Size(802, 312);
+            this.panelOutsideService.TabIndex = 9;
+            this.panelOutsideService.Visible = false;
+            this.panelOutsideService.SizeChanged += new System.EventHandler(this.DB);
             // 
             // bzd
             // 
@@ -1828,16 +1828,16 @@ namespace GarroNex
             this.bze.Text = global::A.W.A(178929);
             this.bze.WrapText = false;
             // 
-            // bwk
+            // panelScheduledUsers
             // 
-            this.bwk.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle;
-            this.bwk.Controls.Add(this.gridScheduledUsers);
-            this.bwk.Dock = System.Windows.Forms.DockStyle.Top;
-            this.bwk.Location = new System.Drawing.Point(212, 1091);
-            this.bwk.Name = global::A.W.A(179014);
-            this.bwk.Size = new System.Drawing.Size(802, 33);
-            this.bwk.TabIndex = 10;
-            this.bwk.Visible = false;
+            this.panelScheduledUsers.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle;
+            this.panelScheduledUsers.Controls.Add(this.gridScheduledUsers);
+            this.panelScheduledUsers.Dock = System.Windows.Forms.DockStyle.Top;
+            this.panelScheduledUsers.Location = new System.Drawing.Point(212, 1091);
+            this.panelScheduledUsers.Name = global::A.W.A(179014);
+            this.panelScheduledUsers.Size = new System.Drawing.Size(802, 33);
+            this.panelScheduledUsers.TabIndex = 10;
+            this.panelScheduledUsers.Visible = false;
             // 
             // gridScheduledUsers
             // 
@@ -1859,16 +1859,16 @@ namespace GarroNex
             this.gridScheduledUsers.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this._gridSchedule_MouseMove_ErrorTooltip);
             this.gridScheduledUsers.Enter += new System.EventHandler(this.DetailAreaB_Enter);
             // 
-            // bwl
+            // panelTasks
             // 
-            this.bwl.Controls.Add(this.tasksugrid);
-            this.bwl.Controls.Add(this.cad);
-            this.bwl.Dock = System.Windows.Forms.DockStyle.Top;
-            this.bwl.Location = new System.Drawing.Point(212, 1124);
-            this.bwl.Name = global::A.W.A(179047);
-            this.bwl.Size = new System.Drawing.Size(802, 24);
-            this.bwl.TabIndex = 11;
-            this.bwl.Visible = false;
+            this.panelTasks.Controls.Add(this.tasksugrid);
+            this.panelTasks.Controls.Add(this.cad);
+            this.panelTasks.Dock = System.Windows.Forms.DockStyle.Top;
+            this.panelTasks.Location = new System.Drawing.Point(212, 1124);
+            this.panelTasks.Name = global::A.W.A(179047);
+            this.panelTasks.Size = new System.Drawing.Size(802, 24);
+            this.panelTasks.TabIndex = 11;
+            this.panelTasks.Visible = false;
             // 
             // tasksugrid
             // 
@@ -1925,15 +1925,15 @@ namespace GarroNex
             this.cag.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
             this.cag.Click += new System.EventHandler(this.btnAddTaskGroup_Click);
             // 
-            // bwm
+            // panelTravel
             // 
-            this.bwm.Controls.Add(this.gridTravel);
-            this.bwm.Dock = System.Windows.Forms.DockStyle.Top;
-            this.bwm.Location = new System.Drawing.Point(212, 1148);
-            this.bwm.Name = global::A.W.A(179269);
-            this.bwm.Size = new System.Drawing.Size(802, 28);
-            this.bwm.TabIndex = 12;
-            this.bwm.Visible = false;
+            this.panelTravel.Controls.Add(this.gridTravel);
+            this.panelTravel.Dock = System.Windows.Forms.DockStyle.Top;
+            this.panelTravel.Location = new System.Drawing.Point(212, 1148);
+            this.panelTravel.Name = global::A.W.A(179269);
+            this.panelTravel.Size = new System.Drawing.Size(802, 28);
+            this.panelTravel.TabIndex = 12;
+            this.panelTravel.Visible = false;
             // 
             // gridTravel
             // 
@@ -1957,20 +1957,20 @@ namespace GarroNex
             this.gridTravel.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this.gridTravel_MouseEnterElement);
             this.gridTravel.Enter += new System.EventHandler(this.DetailAreaC_Enter);
             // 
-            // bwn
+            // panelUnit
             // 
-            this.bwn.AutoScroll = true;
-            this.bwn.Controls.Add(this.caj);
-            this.bwn.Controls.Add(this.byu);
-            this.bwn.Controls.Add(this.byv);
-            this.bwn.Controls.Add(this.bys);
-            this.bwn.Controls.Add(this.byt);
-            this.bwn.Dock = System.Windows.Forms.DockStyle.Top;
-            this.bwn.Location = new System.Drawing.Point(212, 1176);
-            this.bwn.Name = global::A.W.A(179309);
-            this.bwn.Size = new System.Drawing.Size(802, 267);
-            this.bwn.TabIndex = 13;
-            this.bwn.Visible = false;
+            this.panelUnit.AutoScroll = true;
+            this.panelUnit.Controls.Add(this.caj);
+            this.panelUnit.Controls.Add(this.byu);
+            this.panelUnit.Controls.Add(this.byv);
+            this.panelUnit.Controls.Add(this.bys);
+            this.panelUnit.Controls.Add(this.byt);
+            this.panelUnit.Dock = System.Windows.Forms.DockStyle.Top;
+            this.panelUnit.Location = new System.Drawing.Point(212, 1176);
+            this.panelUnit.Name = global::A.W.A(179309);
+            this.panelUnit.Size = new System.Drawing.Size(802, 267);
+            this.panelUnit.TabIndex = 13;
+            this.panelUnit.Visible = false;
             // 
             // caj
             // 
@@ -2033,25 +2033,25 @@ namespace GarroNex
             this.byt.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
             this.byt.Click += new System.EventHandler(this.AB);
             // 
-            // bwo
+            // panelButtons
             // 
-            this.bwo.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle;
-            this.bwo.Controls.Add(this.btnLoansPanel);
-            this.bwo.Controls.Add(this.btnSortCustomFields);
-            this.bwo.Controls.Add(this.btnOutsideServicePanel);
-            this.bwo.Controls.Add(this.btnExpensesPanel);
-            this.bwo.Controls.Add(this.btnTasksPanel);
-            this.bwo.Controls.Add(this.btnScheduledUsersPanel);
-            this.bwo.Controls.Add(this.btnTravelPanel);
-            this.bwo.Controls.Add(this.btnPartsPanel);
-            this.bwo.Controls.Add(this.btnUnitPanel);
-            this.bwo.Controls.Add(this.btnLaborPanel);
-            this.bwo.Dock = System.Windows.Forms.DockStyle.Left;
-            this.bwo.Location = new System.Drawing.Point(0, 594);
-            this.bwo.Name = global::A.W.A(179607);
-            this.bwo.Size = new System.Drawing.Size(202, 301);
-            this.bwo.TabIndex = 14;
-            this.bwo.SizeChanged += new System.EventHandler(this.D);
+            this.panelButtons.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle;
+            this.panelButtons.Controls.Add(this.btnLoansPanel);
+            this.panelButtons.Controls.Add(this.btnSortCustomFields);
+            this.panelButtons.Controls.Add(this.btnOutsideServicePanel);
+            this.panelButtons.Controls.Add(this.btnExpensesPanel);
+            this.panelButtons.Controls.Add(this.btnTasksPanel);
+            this.panelButtons.Controls.Add(this.btnScheduledUsersPanel);
+            this.panelButtons.Controls.Add(this.btnTravelPanel);
+            this.panelButtons.Controls.Add(this.btnPartsPanel);
+            this.panelButtons.Controls.Add(this.btnUnitPanel);
+            this.panelButtons.Controls.Add(this.btnLaborPanel);
+            this.panelButtons.Dock = System.Windows.Forms.DockStyle.Left;
+            this.panelButtons.Location = new System.Drawing.Point(0, 594);
+            this.panelButtons.Name = global::A.W.A(179607);
+            this.panelButtons.Size = new System.Drawing.Size(202, 301);
+            this.panelButtons.TabIndex = 14;
+            this.panelButtons.SizeChanged += new System.EventHandler(this.D);
             // 
             // btnLoansPanel
             // 
@@ -2184,15 +2184,15 @@ namespace GarroNex
             this.btnLaborPanel.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
             this.btnLaborPanel.Click += new System.EventHandler(this.LaborPanelButton_Click);
             // 
-            // bxo
+            // panelCustomFields
             // 
-            this.bxo.Controls.Add(this.ultraGridCustomFields);
-            this.bxo.Dock = System.Windows.Forms.DockStyle.Top;
-            this.bxo.Location = new System.Drawing.Point(212, 1443);
-            this.bxo.Name = global::A.W.A(180019);
-            this.bxo.Size = new System.Drawing.Size(802, 64);
-            this.bxo.TabIndex = 15;
-            this.bxo.Visible = false;
+            this.panelCustomFields.Controls.Add(this.ultraGridCustomFields);
+            this.panelCustomFields.Dock = System.Windows.Forms.DockStyle.Top;
+            this.panelCustomFields.Location = new System.Drawing.Point(212, 1443);
+            this.panelCustomFields.Name = global::A.W.A(180019);
+            this.panelCustomFields.Size = new System.Drawing.Size(802, 64);
+            this.panelCustomFields.TabIndex = 15;
+            this.panelCustomFields.Visible = false;
             // 
             // ultraGridCustomFields
             // 
@@ -2222,20 +2222,20 @@ namespace GarroNex
             // 
             // panelMain
             // 
-            this.panelMain.Controls.Add(this.cau);
-            this.panelMain.Controls.Add(this.bxo);
-            this.panelMain.Controls.Add(this.bwn);
-            this.panelMain.Controls.Add(this.bwm);
-            this.panelMain.Controls.Add(this.bwl);
-            this.panelMain.Controls.Add(this.bwk);
-            this.panelMain.Controls.Add(this.bwj);
-            this.panelMain.Controls.Add(this.aPanel1);
-            this.panelMain.Controls.Add(this.bwh);
-            this.panelMain.Controls.Add(this.bwg);
+            this.panelMain.Controls.Add(this.panelLoans);
+            this.panelMain.Controls.Add(this.panelCustomFields);
+            this.panelMain.Controls.Add(this.panelUnit);
+            this.panelMain.Controls.Add(this.panelTravel);
+            this.panelMain.Controls.Add(this.panelTasks);
+            this.panelMain.Controls.Add(this.panelScheduledUsers);
+            this.panelMain.Controls.Add(this.panelOutsideService);
+            this.panelMain.Controls.Add(this.panelExpenses);
+            this.panelMain.Controls.Add(this.panelParts);
+            this.panelMain.Controls.Add(this.panelLabor);
             this.panelMain.Controls.Add(this.splitter);
-            this.panelMain.Controls.Add(this.bwo);
-            this.panelMain.Controls.Add(this.bwf);
-            this.panelMain.Controls.Add(this.bwe);
+            this.panelMain.Controls.Add(this.panelButtons);
+            this.panelMain.Controls.Add(this.panelItems);
+            this.panelMain.Controls.Add(this.panelPreventiveMaintenance);
             this.panelMain.Controls.Add(this.panelQuote);
             this.panelMain.Controls.Add(this.panelService);
             this.panelMain.Controls.Add(this.panelHeader);
@@ -2246,16 +2246,16 @@ namespace GarroNex
             this.panelMain.Size = new System.Drawing.Size(1014, 895);
             this.panelMain.TabIndex = 0;
             // 
-            // cau
+            // panelLoans
             // 
-            this.cau.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle;
-            this.cau.Controls.Add(this.gridLoans);
-            this.cau.Dock = System.Windows.Forms.DockStyle.Top;
-            this.cau.Location = new System.Drawing.Point(212, 1507);
-            this.cau.Name = global::A.W.A(180125);
-            this.cau.Size = new System.Drawing.Size(802, 74);
-            this.cau.TabIndex = 17;
-            this.cau.Visible = false;
+            this.panelLoans.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle;
+            this.panelLoans.Controls.Add(this.gridLoans);
+            this.panelLoans.Dock = System.Windows.Forms.DockStyle.Top;
+            this.panelLoans.Location = new System.Drawing.Point(212, 1507);
+            this.panelLoans.Name = global::A.W.A(180125);
+            this.panelLoans.Size = new System.Drawing.Size(802, 74);
+            this.panelLoans.TabIndex = 17;
+            this.panelLoans.Visible = false;
             // 
             // gridLoans
             // 
@@ -2614,7 +2614,7 @@ namespace GarroNex
             this.byj.PerformLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cmbPreparedBy)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.byi)).EndInit();
-            this.bwe.ResumeLayout(false);
+            this.panelPreventiveMaintenance.ResumeLayout(false);
             this.caz.ResumeLayout(false);
             this.caz.PerformLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cbm)).EndInit();
@@ -2630,18 +2630,18 @@ namespace GarroNex
             ((System.ComponentModel.ISupportInitialize)(this.cbf)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.cbb)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.cbc)).EndInit();
-            this.bwf.ResumeLayout(false);
+            this.panelItems.ResumeLayout(false);
             ((System.ComponentModel.ISupportInitialize)(this.gridItems)).EndInit();
-            this.bwg.ResumeLayout(false);
+            this.panelLabor.ResumeLayout(false);
             ((System.ComponentModel.ISupportInitialize)(this.gridLabor)).EndInit();
-            this.bwh.ResumeLayout(false);
+            this.panelParts.ResumeLayout(false);
             ((System.ComponentModel.ISupportInitialize)(this.gridPartRequests)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.gridParts)).EndInit();
             this.ccc.ResumeLayout(false);
             this.ccc.PerformLayout();
-            this.aPanel1.ResumeLayout(false);
+            this.panelExpenses.ResumeLayout(false);
             ((System.ComponentModel.ISupportInitialize)(this.ultraGrid1)).EndInit();
-            this.bwj.ResumeLayout(false);
+            this.panelOutsideService.ResumeLayout(false);
             this.bzd.ResumeLayout(false);
             this.bzd.PerformLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cab)).EndInit();
@@ -2660,25 +2660,25 @@ namespace GarroNex
             ((System.ComponentModel.ISupportInitialize)(this.bzg)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.bzs)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.bzf)).EndInit();
-            this.bwk.ResumeLayout(false);
+            this.panelScheduledUsers.ResumeLayout(false);
             ((System.ComponentModel.ISupportInitialize)(this.gridScheduledUsers)).EndInit();
-            this.bwl.ResumeLayout(false);
+            this.panelTasks.ResumeLayout(false);
             ((System.ComponentModel.ISupportInitialize)(this.tasksugrid)).EndInit();
             this.cad.ResumeLayout(false);
             this.cad.PerformLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cmbTaskGroup)).EndInit();
-            this.bwm.ResumeLayout(false);
+            this.panelTravel.ResumeLayout(false);
             ((System.ComponentModel.ISupportInitialize)(this.gridTravel)).EndInit();
-            this.bwn.ResumeLayout(false);
-            this.bwn.PerformLayout();
+            this.panelUnit.ResumeLayout(false);
+            this.panelUnit.PerformLayout();
             ((System.ComponentModel.ISupportInitialize)(this.caj)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.byu)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.bys)).EndInit();
-            this.bwo.ResumeLayout(false);
-            this.bxo.ResumeLayout(false);
+            this.panelButtons.ResumeLayout(false);
+            this.panelCustomFields.ResumeLayout(false);
             ((System.ComponentModel.ISupportInitialize)(this.ultraGridCustomFields)).EndInit();
             this.panelMain.ResumeLayout(false);
-            this.cau.ResumeLayout(false);
+            this.panelLoans.ResumeLayout(false);
             ((System.ComponentModel.ISupportInitialize)(this.gridLoans)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.errorProvider)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.utmGarroNex)).EndInit();

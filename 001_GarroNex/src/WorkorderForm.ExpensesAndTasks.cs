@@ -196,12 +196,12 @@
   		{
           // The in-cell editor is sized to the panel, less 5 in width and 20 in height; with a 400
           // by 300 panel it opens at 395 by 280 and cannot grow past that.
-          e.StartWidth = aPanel1.Width - 5;
-          e.StartHeight=aPanel1.Height - 20; 
+          e.StartWidth = panelExpenses.Width - 5;
+          e.StartHeight=panelExpenses.Height - 20; 
   
           //Added 10.4.2.320 and -20 before: without setting maxheight the grid moves around Oct 2009 on entry to there
-          e.MaxHeight=aPanel1.Height - 20;   
-          e.MaxWidth=aPanel1.Width - 5;
+          e.MaxHeight=panelExpenses.Height - 20;   
+          e.MaxWidth=panelExpenses.Width - 5;
   		}
   
   		private void ultraGrid1_InitializeRow(object sender, Infragistics.Win.UltraWinGrid.InitializeRowEventArgs e)

@@ -81,7 +81,7 @@ namespace GarroNex
 		    switch (cdk)
 		    {
 		      case RootObjectTypes.WorkorderItemLabor:
-		        SetPanelVisible(bwg);
+		        SetPanelVisible(panelLabor);
 		        gridLabor.Focus();
 		        found = false;
 		        if (cdm != System.Guid.Empty)
@@ -102,7 +102,7 @@ namespace GarroNex
 		        break;
 
 		      case RootObjectTypes.WorkorderItem:
-		        SetPanelVisible(bwk);
+		        SetPanelVisible(panelScheduledUsers);
 		        gridScheduledUsers.Focus();
 		        found = false;
 		        if (cdm != System.Guid.Empty)
@@ -123,7 +123,7 @@ namespace GarroNex
 		        break;
 
 		      case RootObjectTypes.WorkorderItemLoan:
-			    SetPanelVisible(cau);
+			    SetPanelVisible(panelLoans);
 			    gridLoans.Focus();
 			    found = false;
 		        if (cdm != System.Guid.Empty)
@@ -146,7 +146,7 @@ namespace GarroNex
 		      case RootObjectTypes.WorkorderItemPart:
 		        // Messages run HB before the page is shown. The other cases do not.
 		        RefreshPartListDropDown();
-		        SetPanelVisible(bwh);
+		        SetPanelVisible(panelParts);
 		        gridParts.Focus();
 		        found = false;
 		        if (cdm != System.Guid.Empty)
@@ -167,7 +167,7 @@ namespace GarroNex
 		        break;
 
 		      case RootObjectTypes.WorkorderItemMiscExpense:
-		        SetPanelVisible(aPanel1);
+		        SetPanelVisible(panelExpenses);
 		        ultraGrid1.Focus();
 		        found = false;
 		        if (cdm != System.Guid.Empty)
@@ -189,12 +189,12 @@ namespace GarroNex
 
 		      // The order itself and tasks only switch pages and have no row to find.
 		      case RootObjectTypes.Workorder:
-		        SetPanelVisible(bwn);
+		        SetPanelVisible(panelUnit);
 		        bys.Focus();
 		        break;
 
 		      case RootObjectTypes.Task:
-		        SetPanelVisible(bwj);
+		        SetPanelVisible(panelOutsideService);
 		        break;
 		    }
         }

@@ -26,7 +26,7 @@ namespace GarroNex
             System.Drawing.Point pt = gridItems.ActiveCell.GetUIElement().Rect.Location;
             // The editor is sized to end 5 pixels short of the panel's right edge. For example,
             // with a panel 400 wide and the cell at x 120, the width is 275.
-            e.StartWidth = bwf.Width - 5 - pt.X;
+            e.StartWidth = panelItems.Width - 5 - pt.X;
             e.MaxWidth = e.StartWidth;
         }
 
@@ -338,8 +338,8 @@ namespace GarroNex
             System.Drawing.Point pt = gridLabor.ActiveCell.GetUIElement().Rect.Location;
             // The editor width and height are capped at the panel edge minus a margin. For
             // example, with a panel 300 high and the cell at y 80, the height is 200.
-            e.StartWidth = bwg.Width - 5 - pt.X;
-            e.StartHeight = bwg.Height - 20 - pt.Y;
+            e.StartWidth = panelLabor.Width - 5 - pt.X;
+            e.StartHeight = panelLabor.Height - 20 - pt.Y;
             e.MaxHeight = e.StartHeight;
             e.MaxWidth = e.StartWidth;
         }

@@ -398,14 +398,14 @@ namespace GarroNex
 		{
 			//Set the actual width and height of the displayed MultiLineText editor window.
 			//Make 5 pix smaller than workorder form so it hugs the border of the child form
-			e.StartWidth = bwm.Width - 5;
+			e.StartWidth = panelTravel.Width - 5;
 			// The editor size follows the form and is capped at that same size, so it never goes
 			// past the form's border.
-			e.StartHeight = bwm.Height - 20;
+			e.StartHeight = panelTravel.Height - 20;
 
 			//Limit the maximum size of the editor window to the same size
-			e.MaxHeight = bwm.Height - 20;
-			e.MaxWidth = bwm.Width - 5;
+			e.MaxHeight = panelTravel.Height - 20;
+			e.MaxWidth = panelTravel.Width - 5;
 		}
 
 		private void gridTravel_InitializeRow(object sender, InitializeRowEventArgs e)

@@ -126,16 +126,16 @@ namespace GarroNex
                 WorkorderUpdated(this, EventArgs.Empty);
         }
 
-        private void LaborPanelButton_Click(object sender, EventArgs e) { SetPanelVisible(bwg); }
-        private void UnitPanelButton_Click(object sender, EventArgs e) { SetPanelVisible(bwn); }
-        private void PartsPanelButton_Click(object sender, EventArgs e) { SetPanelVisible(bwh); }
-        private void TravelPanelButton_Click(object sender, EventArgs e) { SetPanelVisible(bwm); }
-        private void ScheduledUsersPanelButton_Click(object sender, EventArgs e) { SetPanelVisible(bwk); }
-        private void TasksPanelButton_Click(object sender, EventArgs e) { SetPanelVisible(bwl); }
-        private void ExpensesPanelButton_Click(object sender, EventArgs e) { SetPanelVisible(aPanel1); }
-        private void OutsideServicePanelButton_Click(object sender, EventArgs e) { SetPanelVisible(bwj); }
-        private void CustomFieldsPanelButton_Click(object sender, EventArgs e) { SetPanelVisible(bxo); }
-        private void LoansPanelButton_Click(object sender, EventArgs e) { SetPanelVisible(cau); }
+        private void LaborPanelButton_Click(object sender, EventArgs e) { SetPanelVisible(panelLabor); }
+        private void UnitPanelButton_Click(object sender, EventArgs e) { SetPanelVisible(panelUnit); }
+        private void PartsPanelButton_Click(object sender, EventArgs e) { SetPanelVisible(panelParts); }
+        private void TravelPanelButton_Click(object sender, EventArgs e) { SetPanelVisible(panelTravel); }
+        private void ScheduledUsersPanelButton_Click(object sender, EventArgs e) { SetPanelVisible(panelScheduledUsers); }
+        private void TasksPanelButton_Click(object sender, EventArgs e) { SetPanelVisible(panelTasks); }
+        private void ExpensesPanelButton_Click(object sender, EventArgs e) { SetPanelVisible(panelExpenses); }
+        private void OutsideServicePanelButton_Click(object sender, EventArgs e) { SetPanelVisible(panelOutsideService); }
+        private void CustomFieldsPanelButton_Click(object sender, EventArgs e) { SetPanelVisible(panelCustomFields); }
+        private void LoansPanelButton_Click(object sender, EventArgs e) { SetPanelVisible(panelLoans); }
 
         /// <summary>
         /// Colours a hideable control the way ColorAppearance colours an appearance: through its
@@ -202,7 +202,7 @@ namespace GarroNex
         {
             panelService.Visible = workorder.WorkorderType == WorkorderTypes.Service || workorder.WorkorderType == WorkorderTypes.TemplateService;
             panelQuote.Visible = workorder.WorkorderType == WorkorderTypes.Quote || workorder.WorkorderType == WorkorderTypes.TemplateQuote;
-            bwe.Visible = workorder.WorkorderType == WorkorderTypes.PreventiveMaintenance || workorder.WorkorderType == WorkorderTypes.TemplatePreventiveMaintenance;
+            panelPreventiveMaintenance.Visible = workorder.WorkorderType == WorkorderTypes.PreventiveMaintenance || workorder.WorkorderType == WorkorderTypes.TemplatePreventiveMaintenance;
             gridItems.DataSource = workorder.WorkorderItems;
             if (currentWorkorderItem != null)
                 BindWorkorderItem(currentWorkorderItem.ID.ToString());
@@ -270,7 +270,7 @@ namespace GarroNex
         /// </summary>
         private void PB()
         {
-            int size = bwo.Width >= 48 ? 32 : (bwo.Width >= 32 ? 24 : 16);
+            int size = panelButtons.Width >= 48 ? 32 : (panelButtons.Width >= 32 ? 24 : 16);
             WorkorderItem wi = currentWorkorderItem;
             btnLaborPanel.Appearance.Image = GetImageForGrid("WOItemLaborDT", size, wi != null && wi.HasLabor);
             btnUnitPanel.Appearance.Image = GetImageForGrid("WOItemUnitDT", size, wi != null && wi.HasUnit);
@@ -420,7 +420,7 @@ namespace GarroNex
         private void Y(object sender, EventArgs e)
         {
             if (WindowState == FormWindowState.Minimized) return;
-            int sup3rd = bwe.Width / 3;
+            int sup3rd = panelPreventiveMaintenance.Width / 3;
             cay.Width = sup3rd;
             caz.Width = sup3rd;
             cbo.Width = sup3rd;
@@ -430,7 +430,7 @@ namespace GarroNex
         private void DB(object sender, EventArgs e)
         {
             if (WindowState == FormWindowState.Minimized) return;
-            int sup3rd = bwj.Width / 3;
+            int sup3rd = panelOutsideService.Width / 3;
             bzb.Width = sup3rd;
             bzc.Width = sup3rd;
             bzd.Width = sup3rd;

@@ -169,8 +169,8 @@ namespace GarroNex
 			// When it is hidden the other grid fills the panel by docking.
 			if (gridPartRequests.Visible)
 			{
-				gridPartRequests.Height = bwh.Height / 3;
-				gridParts.Height = bwh.Height / 3 * 2;
+				gridPartRequests.Height = panelParts.Height / 3;
+				gridParts.Height = panelParts.Height / 3 * 2;
 			}
 		}
 
@@ -187,8 +187,8 @@ namespace GarroNex
 				// gridParts is docked Top with a fixed height while the request grid takes the remaining
 				// third. For a 600 pixel panel, gridPartRequests is 200 and gridParts is 400.
 				gridParts.Dock = System.Windows.Forms.DockStyle.Top;
-				gridPartRequests.Height = bwh.Height / 3;
-				gridParts.Height = bwh.Height / 3 * 2;
+				gridPartRequests.Height = panelParts.Height / 3;
+				gridParts.Height = panelParts.Height / 3 * 2;
 			}
 			else
 			{

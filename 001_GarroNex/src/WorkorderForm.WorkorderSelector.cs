@@ -15,13 +15,13 @@ namespace GarroNex
         //--------------------------------------------------------------
 		private void AfterUltraGridRowSizingStart(object sender, Infragistics.Win.UltraWinGrid.CancelableAutoSizeEditEventArgs e)
 		{
-			// The row-sizing editor's start and maximum size are both tied to cau's size, minus 5
-			// in width and 20 in height. For example, if cau is 400 by 300, the editor starts at
+			// The row-sizing editor's start and maximum size are both tied to panelLoans's size, minus 5
+			// in width and 20 in height. For example, if panelLoans is 400 by 300, the editor starts at
 			// 395 by 280 and can grow no larger.
-			e.StartWidth = cau.Width-5;
-			e.StartHeight = cau.Height-20;
-            e.MaxHeight = cau.Height - 20;
-            e.MaxWidth = cau.Width - 5;
+			e.StartWidth = panelLoans.Width-5;
+			e.StartHeight = panelLoans.Height-20;
+            e.MaxHeight = panelLoans.Height - 20;
+            e.MaxWidth = panelLoans.Width - 5;
 		}
         //--------------------------------------------------------------
 		private void E_InitializeRow(object sender, Infragistics.Win.UltraWinGrid.InitializeRowEventArgs e)

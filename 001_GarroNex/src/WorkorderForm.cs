@@ -121,7 +121,7 @@ namespace GarroNex
 			G();
 			BB();
 
-			SetPanelVisible(bwn);
+			SetPanelVisible(panelUnit);
 
             //Show cursor back to default
 			System.Windows.Forms.Cursor.Current = Cursors.Default;
@@ -464,9 +464,9 @@ namespace GarroNex
 
 			FormGridAutoCollapse();
 
-			// cdh may not exist yet, so it is checked before its height is copied from bwo.
+			// cdh may not exist yet, so it is checked before its height is copied from panelButtons.
 			if (cdh != null)
-				cdh.Height = bwo.Height;
+				cdh.Height = panelButtons.Height;
 
 			#endregion
 
@@ -486,7 +486,7 @@ namespace GarroNex
 				nHeight += gridItems.DisplayLayout.Bands[0].Header.Height;
 				if (nHeight > nMaxHeight)
 					nHeight = nMaxHeight;
-				bwf.Height = nHeight + nVerticalAdjustmentHeight;
+				panelItems.Height = nHeight + nVerticalAdjustmentHeight;
 			}
 		}
 
