@@ -185,19 +185,19 @@ namespace GarroNex
         private string ccr = "";                             // database key of the hidden controls
         private bool ccs;                                    // hide/unhide buttons are showing
         private List<Button> cct;                            // hide/unhide buttons
-        private PriorityPickList ccu;
-        private UnitPickList ccv;
-        private RatePickList ccw;
-        private PartPickList ccx;
+        private PriorityPickList prioritycache;
+        private UnitPickList unitcache;
+        private RatePickList ratecache;
+        private PartPickList partcache;
         private UserListScheduleable usercache;
-        private UserPickList ccz;
+        private UserPickList userpickcache;
         private TaxCodeList taxcodecache;
-        private VendorPickList cdb;
+        private VendorPickList vendorcache;
         private TaskPickList taskcache;
-        private LoanItemPickList cdd;
-        private PartWarehousePickList cde;
-        private WorkorderItemTypePickList cdf;
-        private List<Guid> cdg;                              // warehouses the user may use
+        private LoanItemPickList loanitemcache;
+        private PartWarehousePickList warehousecache;
+        private WorkorderItemTypePickList itemtypecache;
+        private List<Guid> userValidWarehouseIDs;            // warehouses the user may use
         private System.Windows.Forms.Panel cdh;
         private bool cdi;                                    // blocks re-entry of the checkbox handlers
         private WorkorderItem currentWorkorderItem;          // the work order item being edited

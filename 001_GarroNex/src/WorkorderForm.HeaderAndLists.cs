@@ -295,7 +295,7 @@ namespace GarroNex
           cmbPreparedBy.Items.Clear();
 
           Util.ComboBeginUpdate(cmbPreparedBy);
-          foreach (UserPickList.UserPickListInfo item in ccz)
+          foreach (UserPickList.UserPickListInfo item in userpickcache)
           {
             // Public, external and API users are never offered. An inactive user is skipped unless
             // that user is the quote's current preparer, so an existing quote keeps showing who
@@ -354,10 +354,10 @@ namespace GarroNex
             case WorkorderTypes.TemplateQuote:
               if (workorder.WorkorderQuote.PreparedByID != System.Guid.Empty)
               {
-                // This looks up the preparer's name in ccz by the ID's string form, so it expects
-                // that user to be in ccz. The item is added and selected here, so a saved preparer
+                // This looks up the preparer's name in userpickcache by the ID's string form, so it expects
+                // that user to be in userpickcache. The item is added and selected here, so a saved preparer
                 // still shows when FillPreparedByList is not called.
-                Infragistics.Win.ValueListItem nli1 = cmbPreparedBy.Items.Add(workorder.WorkorderQuote.PreparedByID, ccz[workorder.WorkorderQuote.PreparedByID.ToString()].Name);
+                Infragistics.Win.ValueListItem nli1 = cmbPreparedBy.Items.Add(workorder.WorkorderQuote.PreparedByID, userpickcache[workorder.WorkorderQuote.PreparedByID.ToString()].Name);
                 cmbPreparedBy.SelectedItem = nli1;
              
               }        

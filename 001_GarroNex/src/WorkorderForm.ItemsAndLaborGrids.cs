@@ -301,7 +301,7 @@ namespace GarroNex
             ValueList oVRate = new ValueList();
             oVRate.ValueListItems.Add(Guid.Empty, Util.NoSelectionString);
             //only selectable service rates
-            foreach (GARRATO.GarroNex.BLL.RatePickList.RatePickListInfo oRate in ccw)
+            foreach (GARRATO.GarroNex.BLL.RatePickList.RatePickListInfo oRate in ratecache)
             {
                 // Only selectable rates of the Service type can be picked.
                 if (oRate.Selectable && oRate.RateType == GARRATO.GarroNex.BLL.RateTypes.Service)
@@ -322,7 +322,7 @@ namespace GarroNex
                     {
                         // Rates already used on the workorder but no longer selectable stay shown,
                         // greyed, so existing rows keep their text.
-                        ValueListItem vli = oVRate.ValueListItems.Add(oLabor.ServiceRateID, ccw[oLabor.ServiceRateID].Name);
+                        ValueListItem vli = oVRate.ValueListItems.Add(oLabor.ServiceRateID, ratecache[oLabor.ServiceRateID].Name);
                         vli.Appearance.ForeColor = System.Drawing.SystemColors.GrayText;
                     }
                 }
@@ -435,7 +435,7 @@ namespace GarroNex
             }
 
             // A banking unit takes precedence, and its balance is shown instead of cch's.
-            if (unitID != Guid.Empty && ccv.Contains(unitID) && ccv[unitID].UsesBanking)
+            if (unitID != Guid.Empty && unitcache.Contains(unitID) && unitcache[unitID].UsesBanking)
             {
                 grid.DisplayLayout.Bands[0].Columns["_linkbankimage"].Hidden = false;
                 // The balance is fetched only when none is cached. The layout clears the cache

@@ -41,7 +41,7 @@ namespace GarroNex
 				// A unit with banking on takes priority over the client bank held in cch.
 				if (currentWorkorderItem.UnitID != System.Guid.Empty)
 				{
-					if (ccv[currentWorkorderItem.UnitID].UsesBanking)
+					if (unitcache[currentWorkorderItem.UnitID].UsesBanking)
 						suggestedbank = new TypeAndID(RootObjectTypes.Unit, currentWorkorderItem.UnitID);
 				}
 				//Current suggested bank is client or what's already set as bank
@@ -56,7 +56,7 @@ namespace GarroNex
 				}
 
 				//Get rate charge for this item
-				decimal currency = ccw[(System.Guid)e.Cell.Row.Cells[UltraGridUtil.grcserviceType].Value].Charge;
+				decimal currency = ratecache[(System.Guid)e.Cell.Row.Cells[UltraGridUtil.grcserviceType].Value].Charge;
 				// A bank record may already exist for this saved labor item even though its row
 				// shows no transaction id; in that case the existing id is linked and the user is
 				// not prompted again.
@@ -117,7 +117,7 @@ namespace GarroNex
 
 				if (currentWorkorderItem.UnitID != System.Guid.Empty)
 				{
-					if (ccv[currentWorkorderItem.UnitID].UsesBanking)
+					if (unitcache[currentWorkorderItem.UnitID].UsesBanking)
 						suggestedbank = new TypeAndID(RootObjectTypes.Unit, currentWorkorderItem.UnitID);
 				}
 				//Current suggested bank is client or what's already set as bank
@@ -130,7 +130,7 @@ namespace GarroNex
 				}
 
 				//Get rate charge for this item
-				decimal expense = ccw[(System.Guid)e.Cell.Row.Cells[UltraGridUtil.grtserviceType].Value].Charge;
+				decimal expense = ratecache[(System.Guid)e.Cell.Row.Cells[UltraGridUtil.grtserviceType].Value].Charge;
 				// Same as the labor grid: an existing bank record for this travel item is linked
 				// instead of banking it again.
 				System.Guid bankID = ServiceBankCheckAlreadyBanked.GetBankID(new System.Guid(e.Cell.Row.Cells[UltraGridUtil.grcID].Value.ToString()), RootObjectTypes.WorkorderItemTravel);
@@ -269,7 +269,7 @@ namespace GarroNex
 			// checks reject.
 			ValueListItem nullitem = rateList.ValueListItems.Add(System.Guid.Empty, Util.NoSelectionString);
 
-			foreach (RatePickList.RatePickListInfo rtinfo in ccw)
+			foreach (RatePickList.RatePickListInfo rtinfo in ratecache)
 			{
 				if (!rtinfo.Selectable)
 					continue;
@@ -290,7 +290,7 @@ namespace GarroNex
 					ValueListItem itmfound = rateList.FindByDataValue(titem.TravelRateID);
 					if (itmfound != null)
 						continue;
-					ValueListItem newVLitem = rateList.ValueListItems.Add(titem.TravelRateID, ccw[titem.TravelRateID].Name);
+					ValueListItem newVLitem = rateList.ValueListItems.Add(titem.TravelRateID, ratecache[titem.TravelRateID].Name);
 					newVLitem.Appearance.ForeColor = System.Drawing.SystemColors.GrayText;
 					continue;
 				}

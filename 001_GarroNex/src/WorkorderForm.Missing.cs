@@ -289,7 +289,7 @@ namespace GarroNex
         {
             bys.ClearList();
             Util.ComboBeginUpdate(bys);
-            foreach (UnitPickList.UnitPickListInfo u in ccv)
+            foreach (UnitPickList.UnitPickListInfo u in unitcache)
             {
                 if (!u.Active && u.ID != currentWorkorderItem.UnitID)
                     continue;
@@ -336,14 +336,14 @@ namespace GarroNex
         }
 
         /// <summary>
-        /// Active vendors from cdb, as the purchase order's vendor combo lists them; an inactive
+        /// Active vendors from vendorcache, as the purchase order's vendor combo lists them; an inactive
         /// one appears greyed only when it is the current choice.
         /// </summary>
         private void FillVendorCombo(GARRATO.WinForm.Controls.GZUltraComboEditor cb, Guid current)
         {
             cb.ClearList();
             Util.ComboBeginUpdate(cb);
-            foreach (VendorPickList.VendorPickListInfo v in cdb)
+            foreach (VendorPickList.VendorPickListInfo v in vendorcache)
             {
                 if (v.Active)
                     cb.Items.Add(v.ID, v.Name);
@@ -356,11 +356,11 @@ namespace GarroNex
         /// <summary>Item type pick list of the items grid, reloaded after the types were edited.</summary>
         private void FB()
         {
-            cdf = WorkorderItemTypePickList.GetList();
+            itemtypecache = WorkorderItemTypePickList.GetList();
             if (!gridItems.DisplayLayout.Bands[0].Columns.Exists("TypeID")) return;
             ValueList vl = new ValueList();
             vl.ValueListItems.Add(Guid.Empty, Util.NoSelectionString);
-            foreach (WorkorderItemTypePickList.WorkorderItemTypePickListInfo t in cdf)
+            foreach (WorkorderItemTypePickList.WorkorderItemTypePickListInfo t in itemtypecache)
             {
                 if (t.Active) vl.ValueListItems.Add(t.ID, t.Name);
             }
@@ -368,19 +368,19 @@ namespace GarroNex
             foreach (WorkorderItem wi in workorder.WorkorderItems)
             {
                 if (vl.FindByDataValue(wi.TypeID) == null)
-                    vl.ValueListItems.Add(wi.TypeID, cdf[wi.TypeID].Name).Appearance.ForeColor = System.Drawing.SystemColors.GrayText;
+                    vl.ValueListItems.Add(wi.TypeID, itemtypecache[wi.TypeID].Name).Appearance.ForeColor = System.Drawing.SystemColors.GrayText;
             }
             gridItems.DisplayLayout.Bands[0].Columns["TypeID"].ValueList = vl;
             gridItems.DisplayLayout.Bands[0].Columns["TypeID"].Style = Infragistics.Win.UltraWinGrid.ColumnStyle.DropDownValidate;
         }
 
-        /// <summary>Priority pick list of the items grid, from ccu.</summary>
+        /// <summary>Priority pick list of the items grid, from prioritycache.</summary>
         private void DB()
         {
             if (!gridItems.DisplayLayout.Bands[0].Columns.Exists("PriorityID")) return;
             ValueList vl = new ValueList();
             vl.ValueListItems.Add(Guid.Empty, Util.NoSelectionString);
-            foreach (PriorityPickList.PriorityPickListInfo p in ccu)
+            foreach (PriorityPickList.PriorityPickListInfo p in prioritycache)
             {
                 if (p.Active) vl.ValueListItems.Add(p.ID, p.Name);
             }
@@ -388,7 +388,7 @@ namespace GarroNex
             foreach (WorkorderItem wi in workorder.WorkorderItems)
             {
                 if (vl.FindByDataValue(wi.PriorityID) == null)
-                    vl.ValueListItems.Add(wi.PriorityID, ccu[wi.PriorityID].Name).Appearance.ForeColor = System.Drawing.SystemColors.GrayText;
+                    vl.ValueListItems.Add(wi.PriorityID, prioritycache[wi.PriorityID].Name).Appearance.ForeColor = System.Drawing.SystemColors.GrayText;
             }
             gridItems.DisplayLayout.Bands[0].Columns["PriorityID"].ValueList = vl;
             gridItems.DisplayLayout.Bands[0].Columns["PriorityID"].Style = Infragistics.Win.UltraWinGrid.ColumnStyle.DropDownValidate;
@@ -457,7 +457,7 @@ namespace GarroNex
             f.ShowDialog();
             if (f.ChangesMade)
             {
-                ccv = UnitPickList.GetListByClient(workorder.ClientID);
+                unitcache = UnitPickList.GetListByClient(workorder.ClientID);
                 Q();
             }
             f.Dispose();

@@ -63,7 +63,7 @@ namespace GarroNex
 			v.ValueListItems.Add((object)Guid.Empty, Util.NoSelectionString);
 
 			//Juno 8.2 - support active/deactivated settings for selectors where appropriate
-			foreach (GARRATO.GarroNex.BLL.PartWarehousePickList.PartWarehousePickListInfo w in cde)
+			foreach (GARRATO.GarroNex.BLL.PartWarehousePickList.PartWarehousePickListInfo w in warehousecache)
 			{
 				// Inactive warehouses stay in the list, greyed, so existing rows still show their
 				// names.
@@ -86,7 +86,7 @@ namespace GarroNex
 			gridPartRequests.DisplayLayout.Bands[0].Columns["Name"].ValueList = (IValueList)null;
 			v = new ValueList();
 			v.ValueListItems.Add((object)Guid.Empty, Util.NoSelectionString);
-			foreach (GARRATO.GarroNex.BLL.PartPickList.PartPickListInfo p in ccx)
+			foreach (GARRATO.GarroNex.BLL.PartPickList.PartPickListInfo p in partcache)
 			{
 				if (p.Active)
 				{
@@ -103,10 +103,10 @@ namespace GarroNex
 				{
 					// Parts already on the workorder but left out above as inactive are added back
 					// greyed, so the Name cell still shows their name and the value is kept on
-					// save. This lookup assumes every such part ID is in ccx.
+					// save. This lookup assumes every such part ID is in partcache.
 					if (v.FindByDataValue(p.PartID) == null)
 					{
-						GARRATO.GarroNex.BLL.PartPickList.PartPickListInfo pinfo = ccx[p.PartID];
+						GARRATO.GarroNex.BLL.PartPickList.PartPickListInfo pinfo = partcache[p.PartID];
 						var vi = v.ValueListItems.Add(p.PartID, pinfo.DisplayName(Util.GlobalSettings.DefaultPartDisplayFormat));
 						vi.Appearance.ForeColor = SystemColors.GrayText;
 					}
@@ -266,7 +266,7 @@ namespace GarroNex
 			gridLoans.DisplayLayout.Bands[0].Columns["LoanItemID"].ValueList = (IValueList)null;
 			ValueList v = new ValueList();
 			v.ValueListItems.Add((object)Guid.Empty, Util.NoSelectionString);
-			foreach (GARRATO.GarroNex.BLL.LoanItemPickList.LoanItemPickListInfo li in cdd)
+			foreach (GARRATO.GarroNex.BLL.LoanItemPickList.LoanItemPickListInfo li in loanitemcache)
 			{
 				// Only active items not yet tied to any workorder loan can be picked for a new
 				// loan.
@@ -285,8 +285,8 @@ namespace GarroNex
 					// save.
 					if (v.FindByDataValue(loan.LoanItemID) == null)
 					{
-						// Assumes every loan item ID on the workorder is in cdd.
-						var vi = v.ValueListItems.Add(loan.LoanItemID, cdd[loan.LoanItemID].Name + " " + cdd[loan.LoanItemID].Serial);
+						// Assumes every loan item ID on the workorder is in loanitemcache.
+						var vi = v.ValueListItems.Add(loan.LoanItemID, loanitemcache[loan.LoanItemID].Name + " " + loanitemcache[loan.LoanItemID].Serial);
 						vi.Appearance.ForeColor = SystemColors.GrayText;
 					}
 				}
@@ -369,7 +369,7 @@ namespace GarroNex
 				// Charge is quantity times the per-unit rate for the chosen rate kind, e.g. 3 days
 				// at 25.00 a day gives 75.00. Rate None returns above and leaves Charges as it
 				// was.
-				e.Cell.Row.Cells["Charges"].Value = quantity * cdd.RateValue(loanItemID, rate);
+				e.Cell.Row.Cells["Charges"].Value = quantity * loanitemcache.RateValue(loanItemID, rate);
 			}
 		}
 		#endregion

@@ -80,7 +80,7 @@ namespace GarroNex
 			//if we are not using inventory then no more processing is required
 			if (!GarroNex.Util.GlobalSettings.UseInventory) return;
 			//if it's not a serialized part then no more processing is required
-			if (!ccx[(Guid)row.Cells["PartID"].Value].TrackSerialNumber) return;
+			if (!partcache[(Guid)row.Cells["PartID"].Value].TrackSerialNumber) return;
 			//show it 
 			row.Cells["SerialNumber"].Hidden = false;
 			//setup a value list and load a list of serial numbers for the part selected in the cell
@@ -307,7 +307,7 @@ namespace GarroNex
 			Infragistics.Win.ValueList valueList2 = new Infragistics.Win.ValueList();
 			Infragistics.Win.ValueListItem valueListItem;
 			valueList2.ValueListItems.Add(Guid.Empty, Util.NoSelectionString);
-			foreach (RatePickList.RatePickListInfo info in ccw)
+			foreach (RatePickList.RatePickListInfo info in ratecache)
 			{
 				// Only selectable service rates are offered; travel and other rate types are left
 				// out.
@@ -327,7 +327,7 @@ namespace GarroNex
 						continue;
 					valueListItem = valueList2.ValueListItems.Add(
 						schedUser.ServiceRateID,
-						ccw[schedUser.ServiceRateID].Name);
+						ratecache[schedUser.ServiceRateID].Name);
 					valueListItem.Appearance.ForeColor = SystemColors.GrayText;
 				}
 			}

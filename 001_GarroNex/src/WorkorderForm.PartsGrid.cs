@@ -126,7 +126,7 @@ namespace GarroNex
             // unset rows still show matching text.
             Infragistics.Win.ValueListItem vliPartWarehouseNothing = valueList_PartWarehouse.ValueListItems.Add(System.Guid.Empty, Util.NoSelectionString);
 
-            foreach (PartWarehousePickList.PartWarehousePickListInfo pwp in cde)
+            foreach (PartWarehousePickList.PartWarehousePickListInfo pwp in warehousecache)
             {
                 if (pwp.Active)
                 {
@@ -202,7 +202,7 @@ namespace GarroNex
                 woip.PartWarehouseID = Util.CurrentUserDefaultPartWarehouseID;
             }
             //make sure we haven't got a 0000 or a invalid warehouse ID
-            if (!cdg.Contains(woip.PartWarehouseID))
+            if (!userValidWarehouseIDs.Contains(woip.PartWarehouseID))
             {
                 woip.PartWarehouseID = System.Guid.Empty;
             }
@@ -247,7 +247,7 @@ namespace GarroNex
             // The flag is raised before reloading so code reading it sees the part list as
             // refreshed.
             cdx = true;
-            ccx = PartPickList.GetAllParts();
+            partcache = PartPickList.GetAllParts();
         }
         #endregion
 
@@ -262,7 +262,7 @@ namespace GarroNex
             // Sorting is off while adding and turned on once at the end, so the list is sorted
             // only once.
             valueList3.SortStyle = ValueListSortStyle.None;
-            foreach (PartPickList.PartPickListInfo ppli in ccx)
+            foreach (PartPickList.PartPickListInfo ppli in partcache)
             {
                 if (ppli.Active)
                 {
@@ -278,7 +278,7 @@ namespace GarroNex
                 {
                     if (valueList3.FindByDataValue(woip.PartID) == null)
                     {
-                        Infragistics.Win.ValueListItem vli = valueList3.ValueListItems.Add(woip.PartID, ccx[woip.PartID].DisplayName(Util.GlobalSettings.DefaultPartDisplayFormat));
+                        Infragistics.Win.ValueListItem vli = valueList3.ValueListItems.Add(woip.PartID, partcache[woip.PartID].DisplayName(Util.GlobalSettings.DefaultPartDisplayFormat));
                         vli.Appearance.ForeColor = SystemColors.GrayText;
                     }
                 }
@@ -328,7 +328,7 @@ namespace GarroNex
                     //part was entered from scanner or typed into cell by hand by user
                     //scan for it by UPC and if found, fill in cells
                     bool foundItem = false;
-                    foreach (PartPickList.PartPickListInfo ppli in ccx)
+                    foreach (PartPickList.PartPickListInfo ppli in partcache)
                     {
                         // Compares against the exact cell text, so case and spacing must match the
                         // stored code. The first matching part wins and later duplicates are
@@ -447,7 +447,7 @@ namespace GarroNex
                 }
                 // Throws if the picked part ID is not in the cached part list. That is why the
                 // dropdown only offers IDs from that list plus parts already on the order.
-                e.Cell.Row.Cells[GarroNex.Util.A.L("B14C42C644E31DE53785112F")].Value = ccx[(Guid)e.Cell.Value].Retail;
+                e.Cell.Row.Cells[GarroNex.Util.A.L("B14C42C644E31DE53785112F")].Value = partcache[(Guid)e.Cell.Value].Retail;
 
                 //Set computed cells appropriately
                 _gridPart_InitializeRow_SerialNumberCell(e.Cell.Row);
@@ -491,7 +491,7 @@ namespace GarroNex
                         {
                             return;
                         }
-                        if (ccx[(Guid)e.Cell.Row.Cells[GarroNex.Util.A.L("5F10A3CC8E2EA7500FE2F2F0")].Value].TrackSerialNumber)
+                        if (partcache[(Guid)e.Cell.Row.Cells[GarroNex.Util.A.L("5F10A3CC8E2EA7500FE2F2F0")].Value].TrackSerialNumber)
                         {
                             // Serialized parts are forced to a quantity of exactly one per row.
                             // For example, entering 3 resets the cell to 1 and totals use 1.

@@ -309,7 +309,7 @@ namespace GarroNex
                     // limit the choice.
                     if (workorder.IsTemplate)
                     {
-                        ccw = RatePickList.GetListAllActiveRates();//don't exclude any rates
+                        ratecache = RatePickList.GetListAllActiveRates();//don't exclude any rates
                     }
                     else
                     {
@@ -318,11 +318,11 @@ namespace GarroNex
                         {
                             // Without a contract the general rate list is used; with one the list
                             // follows the resolved contract's ID.
-                            ccw = RatePickList.GetList(true);
+                            ratecache = RatePickList.GetList(true);
                         }
                         else
                         {
-                            ccw = RatePickList.GetListWithContract(workorder.ContractIDResolved());
+                            ratecache = RatePickList.GetListWithContract(workorder.ContractIDResolved());
                         }
                     }
 
@@ -368,7 +368,7 @@ namespace GarroNex
                 DialogResult dr = f.ShowDialog();
                 if (f.ChangesMade)
                 {
-                    ccu = PriorityPickList.GetList();
+                    prioritycache = PriorityPickList.GetList();
                     DB();
                 }
             }
@@ -501,7 +501,7 @@ namespace GarroNex
                 f.Dispose();
                 // Reloads the client's unit list so the newly created unit can be picked, then
                 // rebinds through Q().
-                ccv = UnitPickList.GetListByClient(workorder.ClientID);
+                unitcache = UnitPickList.GetListByClient(workorder.ClientID);
                 Q();
             }
             else if (key == global::A.W.A(172643))

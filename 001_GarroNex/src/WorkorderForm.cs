@@ -402,51 +402,51 @@ namespace GarroNex
 		{
 			//Everything gets loaded, some of these are checked for init
 			//priorities
-			ccu = PriorityPickList.GetList();
+			prioritycache = PriorityPickList.GetList();
 
 			//units (conditional on configuraiton)
-			ccv = UnitPickList.GetListByClient(workorder.ClientID);
+			unitcache = UnitPickList.GetListByClient(workorder.ClientID);
 
 			//Rates lists
 			if (workorder.IsTemplate == true)
 			{
 				// Templates get all active rates. Otherwise the rates come from the resolved
 				// contract when there is one.
-				ccw = RatePickList.GetListAllActiveRates();
+				ratecache = RatePickList.GetListAllActiveRates();
 			}
 			else
 			{
 				Contract c = workorder.ContractResolved();
 				if (c == null)
-					ccw = RatePickList.GetList(true);
+					ratecache = RatePickList.GetList(true);
 				else
-					ccw = RatePickList.GetListWithContract(workorder.ContractIDResolved());
+					ratecache = RatePickList.GetListWithContract(workorder.ContractIDResolved());
 			}
 
 			//Users
 			usercache = UserListScheduleable.GetList();
-			ccz = UserPickList.GetList(false);
+			userpickcache = UserPickList.GetList(false);
 
 			//tax codes
 			taxcodecache = TaxCodeList.GetList(workorder.ListOfTaxCodesSelected());
 
 			//Vendors
-			cdb = VendorPickList.GetList();
+			vendorcache = VendorPickList.GetList();
 
 			//Tasks
 			taskcache = TaskPickList.GetList();
 
 			//Loan items
-			cdd = LoanItemPickList.GetList(true);
+			loanitemcache = LoanItemPickList.GetList(true);
 
 			//Parts warehouse
-			cde = PartWarehousePickList.GetActiveOnlyListWithExceptions(workorder.ListOfPartWarehousesSelected());
+			warehousecache = PartWarehousePickList.GetActiveOnlyListWithExceptions(workorder.ListOfPartWarehousesSelected());
 
 			//Workorder item types
-			cdf = WorkorderItemTypePickList.GetList();
+			itemtypecache = WorkorderItemTypePickList.GetList();
 
 			//User's valid warehouse list
-			cdg = PartWarehouse.UserValidWarehouseIdList(User.CurrentThreadUserID, Guid.Empty);
+			userValidWarehouseIDs = PartWarehouse.UserValidWarehouseIdList(User.CurrentThreadUserID, Guid.Empty);
         }
 		
         private void FormResize(object sender, System.EventArgs e)
