@@ -209,15 +209,15 @@ namespace GarroNex
         private bool m_laborLayoutCompleted;                 // layout of each grid done once
         private string cdu;                                  // bank balance tooltip
         private bool m_travelLayoutCompleted;
-        private bool cdw;
-        private bool cdx;
-        private bool cdy;
+        private bool m_partsLayoutCompleted;
+        private bool m_partListRefreshed;
+        private bool m_scheduledUsersLayoutCompleted;
         private bool m_expensesLayoutCompleted;
         private bool m_tasksLayoutCompleted;
         private string tbChecklistToolbarTarget = "";        // key of the visible context toolbar
-        private bool cec;
+        private bool m_partRequestsLayoutCompleted;
         private bool m_hasAssignedCustomFields;              // the custom fields grid has fields to show
-        private bool ced;
+        private bool m_loansLayoutCompleted;
         #endregion
 
         public WorkorderForm()

@@ -14,7 +14,7 @@ namespace GarroNex
 		private void myGridInitHandlerApp(System.Object objectSent, Infragistics.Win.UltraWinGrid.InitializeLayoutEventArgs e)
 		{
 			//Prevent multiple grid initting, nothing to do if inventory isn't used or the grid isn't bound yet
-			if (!Util.GlobalSettings.UseInventory || cec || gridPartRequests.DisplayLayout.Bands[0].Columns.Count == 0)
+			if (!Util.GlobalSettings.UseInventory || m_partRequestsLayoutCompleted || gridPartRequests.DisplayLayout.Bands[0].Columns.Count == 0)
 				return;
 
 			gridPartRequests.DisplayLayout.Override.HeaderClickAction = HeaderClickAction.SortMulti;
@@ -122,7 +122,7 @@ namespace GarroNex
 			Util.SetAccessOnGrid(!workorder.IsWorkorderItemChildEditable(RootObjectTypes.WorkorderItemPartRequest), gridPartRequests, !workorder.IsWorkorderItemChildDeletable(RootObjectTypes.WorkorderItemPartRequest));
 			// Set last so that a failure partway through lets the next layout event run the setup
 			// again.
-			cec = true;
+			m_partRequestsLayoutCompleted = true;
 		}
 
 		private void myGridBeforeRowsDeletedHandler(System.Object objectSent, Infragistics.Win.UltraWinGrid.BeforeRowsDeletedEventArgs e)
@@ -214,7 +214,7 @@ namespace GarroNex
 		private void myGridInitHandlerLoan(System.Object objectSent, Infragistics.Win.UltraWinGrid.InitializeLayoutEventArgs e)
 		{
 			// Runs once per form and only after the grid has columns bound.
-			if (ced || gridLoans.DisplayLayout.Bands[0].Columns.Count == 0)
+			if (m_loansLayoutCompleted || gridLoans.DisplayLayout.Bands[0].Columns.Count == 0)
 				return;
 
 			bool deletable = workorder.IsWorkorderItemChildDeletable(RootObjectTypes.WorkorderItemLoan);
@@ -331,7 +331,7 @@ namespace GarroNex
 			Util.SetAccessOnGrid(!editable, gridLoans, !deletable);
 
 			//Finished doing setup
-			ced = true;
+			m_loansLayoutCompleted = true;
 		}
 
 		private void myLoanGridBeforeRowInsertHandler(object sender, BeforeRowInsertEventArgs e)

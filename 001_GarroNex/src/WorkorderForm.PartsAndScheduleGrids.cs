@@ -199,7 +199,7 @@ namespace GarroNex
 		private void _gridSchedule_InitializeLayout_SetSpecialLayoutProperties(object sender, Infragistics.Win.UltraWinGrid.InitializeLayoutEventArgs e)
 		{
 			// The layout is set only once per form; the flag is raised at the end of this method.
-			if(cdy) return;
+			if(m_scheduledUsersLayoutCompleted) return;
 			if(gridScheduledUsers.DisplayLayout.Bands[0].Columns.Count == 0)return;//often this event will fire twice and then throw an error if this test is not done
 			//methods set rights so that filtered workorders are readonly
 			bool userCanDelete = workorder.IsWorkorderItemChildDeletable(RootObjectTypes.WorkorderItem);
@@ -298,7 +298,7 @@ namespace GarroNex
 			//take care of user rights
 			Util.SetAccessOnGrid(!userCanEdit, gridScheduledUsers, !userCanDelete);
 			// Set last so a failure part way through lets the layout run again on the next event.
-			cdy = true;
+			m_scheduledUsersLayoutCompleted = true;
 		}
 		private void UserSetupValueDropDownList()
 		{

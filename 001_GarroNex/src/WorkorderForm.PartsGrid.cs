@@ -27,7 +27,7 @@ namespace GarroNex
             // Layout runs once. The flag is set at the end so grid rebinds do not rebuild columns.
             // It also waits until the band has columns, because every column lookup below would
             // fail on an empty band.
-            if (cdw || gridParts.DisplayLayout.Bands[0].Columns.Count == 0) return;
+            if (m_partsLayoutCompleted || gridParts.DisplayLayout.Bands[0].Columns.Count == 0) return;
 
             gridParts.DisplayLayout.Override.HeaderClickAction = HeaderClickAction.SortSingle;
             gridParts.DisplayLayout.Override.AllowAddNew = AllowAddNew.FixedAddRowOnTop;
@@ -180,7 +180,7 @@ namespace GarroNex
             // last blocks deletes separately.
             Util.SetAccessOnGrid(!workorder.IsWorkorderItemChildEditable(RootObjectTypes.WorkorderItemPart), gridParts, !workorder.IsWorkorderItemChildDeletable(RootObjectTypes.WorkorderItemPart));
 
-            cdw = true;
+            m_partsLayoutCompleted = true;
         }
 
         #endregion
@@ -246,7 +246,7 @@ namespace GarroNex
         {
             // The flag is raised before reloading so code reading it sees the part list as
             // refreshed.
-            cdx = true;
+            m_partListRefreshed = true;
             partcache = PartPickList.GetAllParts();
         }
         #endregion

@@ -376,19 +376,19 @@ namespace GarroNex
 			if (m_expensesLayoutCompleted == true)
 				Util.SaveGridLayout("WOI", "", "", ultraGrid1);
 
-			if (ced == true)
+			if (m_loansLayoutCompleted == true)
 				Util.SaveGridLayout("WOSchedUsers", "", "", gridLoans);
 
 			if (m_laborLayoutCompleted == true)
 				Util.SaveGridLayout("WOExpenses", "", "", gridLabor);
 
-			if (cdw == true)
+			if (m_partsLayoutCompleted == true)
 				Util.SaveGridLayout("WOAssetList", "", "", gridParts);
 
-			if (cec == true)
+			if (m_partRequestsLayoutCompleted == true)
 				Util.SaveGridLayout("WOLoanItems", "", "", gridPartRequests);
 
-			if (cdy == true)
+			if (m_scheduledUsersLayoutCompleted == true)
 				Util.SaveGridLayout("WOStdText", "", "", gridScheduledUsers);
 
 			if (m_tasksLayoutCompleted == true)
