@@ -81,10 +81,10 @@ namespace GarroNex
         private GARRATO.WinForm.Controls.GZDateTimePicker byp;
         private GARRATO.WinForm.Controls.GZUltraComboEditor cmbPreparedBy;
         private Infragistics.Win.UltraWinGrid.UltraGrid gridLabor;
-        private GARRATO.WinForm.Controls.GZUltraComboEditor bys;
-        private Infragistics.Win.Misc.UltraButton byt;
-        private GARRATO.WinForm.Controls.GZUltraComboEditor byu;
-        private Infragistics.Win.Misc.UltraButton byv;
+        private GARRATO.WinForm.Controls.GZUltraComboEditor cmbUnit;
+        private Infragistics.Win.Misc.UltraButton btnUnitEdit;
+        private GARRATO.WinForm.Controls.GZUltraComboEditor cmbUnitServiceType;
+        private Infragistics.Win.Misc.UltraButton btnUnitServiceTypeList;
         private Infragistics.Win.UltraWinGrid.UltraGrid gridTravel;
         private GARRATO.WinForm.Controls.GZDateTimePicker byx;
         private Infragistics.Win.UltraWinGrid.UltraGrid gridParts;

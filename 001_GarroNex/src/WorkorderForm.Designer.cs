@@ -272,10 +272,10 @@ namespace GarroNex
             gridTravel = new Infragistics.Win.UltraWinGrid.UltraGrid();
             panelUnit = new System.Windows.Forms.Panel();
             caj = new Infragistics.Win.UltraWinEditors.UltraTextEditor();
-            byu = new GARRATO.WinForm.Controls.GZUltraComboEditor();
-            byv = new Infragistics.Win.Misc.UltraButton();
-            bys = new GARRATO.WinForm.Controls.GZUltraComboEditor();
-            byt = new Infragistics.Win.Misc.UltraButton();
+            cmbUnitServiceType = new GARRATO.WinForm.Controls.GZUltraComboEditor();
+            btnUnitServiceTypeList = new Infragistics.Win.Misc.UltraButton();
+            cmbUnit = new GARRATO.WinForm.Controls.GZUltraComboEditor();
+            btnUnitEdit = new Infragistics.Win.Misc.UltraButton();
             panelButtons = new System.Windows.Forms.Panel();
             btnLoansPanel = new Infragistics.Win.Misc.UltraButton();
             btnSortCustomFields = new Infragistics.Win.Misc.UltraButton();
@@ -388,8 +388,8 @@ namespace GarroNex
             ((System.ComponentModel.ISupportInitialize)(this.gridTravel)).BeginInit();
             this.panelUnit.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.caj)).BeginInit();
-            ((System.ComponentModel.ISupportInitialize)(this.byu)).BeginInit();
-            ((System.ComponentModel.ISupportInitialize)(this.bys)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.cmbUnitServiceType)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.cmbUnit)).BeginInit();
             this.panelButtons.SuspendLayout();
             this.panelCustomFields.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.ultraGridCustomFields)).BeginInit();
@@ -1961,10 +1961,10 @@ namespace GarroNex
             // 
             this.panelUnit.AutoScroll = true;
             this.panelUnit.Controls.Add(this.caj);
-            this.panelUnit.Controls.Add(this.byu);
-            this.panelUnit.Controls.Add(this.byv);
-            this.panelUnit.Controls.Add(this.bys);
-            this.panelUnit.Controls.Add(this.byt);
+            this.panelUnit.Controls.Add(this.cmbUnitServiceType);
+            this.panelUnit.Controls.Add(this.btnUnitServiceTypeList);
+            this.panelUnit.Controls.Add(this.cmbUnit);
+            this.panelUnit.Controls.Add(this.btnUnitEdit);
             this.panelUnit.Dock = System.Windows.Forms.DockStyle.Top;
             this.panelUnit.Location = new System.Drawing.Point(212, 1176);
             this.panelUnit.Name = global::A.W.A(179309);
@@ -1984,54 +1984,54 @@ namespace GarroNex
             this.caj.Size = new System.Drawing.Size(773, 197);
             this.caj.TabIndex = 154;
             // 
-            // byu
+            // cmbUnitServiceType
             // 
-            this.byu.Location = new System.Drawing.Point(19, 37);
-            this.byu.Name = global::A.W.A(179353);
-            this.byu.Size = new System.Drawing.Size(288, 24);
-            this.byu.TabIndex = 153;
-            this.byu.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.U);
+            this.cmbUnitServiceType.Location = new System.Drawing.Point(19, 37);
+            this.cmbUnitServiceType.Name = global::A.W.A(179353);
+            this.cmbUnitServiceType.Size = new System.Drawing.Size(288, 24);
+            this.cmbUnitServiceType.TabIndex = 153;
+            this.cmbUnitServiceType.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.FillUnitServiceTypeList);
             // 
-            // byv
+            // btnUnitServiceTypeList
             // 
             UAY.TextHAlignAsString = global::A.W.A(2655);
-            this.byv.Appearance = UAY;
-            this.byv.ButtonStyle = Infragistics.Win.UIElementButtonStyle.ButtonSoft;
-            this.byv.Location = new System.Drawing.Point(19, 9);
-            this.byv.Name = global::A.W.A(179418);
-            this.byv.Size = new System.Drawing.Size(279, 28);
-            this.byv.TabIndex = 152;
-            this.byv.Tag = global::A.W.A(7011);
-            this.byv.Text = global::A.W.A(179485);
-            this.byv.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
-            this.byv.Click += new System.EventHandler(this.BB);
+            this.btnUnitServiceTypeList.Appearance = UAY;
+            this.btnUnitServiceTypeList.ButtonStyle = Infragistics.Win.UIElementButtonStyle.ButtonSoft;
+            this.btnUnitServiceTypeList.Location = new System.Drawing.Point(19, 9);
+            this.btnUnitServiceTypeList.Name = global::A.W.A(179418);
+            this.btnUnitServiceTypeList.Size = new System.Drawing.Size(279, 28);
+            this.btnUnitServiceTypeList.TabIndex = 152;
+            this.btnUnitServiceTypeList.Tag = global::A.W.A(7011);
+            this.btnUnitServiceTypeList.Text = global::A.W.A(179485);
+            this.btnUnitServiceTypeList.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
+            this.btnUnitServiceTypeList.Click += new System.EventHandler(this.UnitServiceTypeList_Click);
             // 
-            // bys
+            // cmbUnit
             // 
-            this.bys.Anchor = System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Left | System.Windows.Forms.AnchorStyles.Right;
-            this.bys.AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
-            this.bys.LimitToList = true;
-            this.bys.Location = new System.Drawing.Point(326, 37);
-            this.bys.Name = global::A.W.A(179526);
-            this.bys.Size = new System.Drawing.Size(466, 24);
-            this.bys.TabIndex = 151;
-            this.bys.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.R);
-            this.bys.SelectionChanged += new System.EventHandler(this.Z);
+            this.cmbUnit.Anchor = System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Left | System.Windows.Forms.AnchorStyles.Right;
+            this.cmbUnit.AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
+            this.cmbUnit.LimitToList = true;
+            this.cmbUnit.Location = new System.Drawing.Point(326, 37);
+            this.cmbUnit.Name = global::A.W.A(179526);
+            this.cmbUnit.Size = new System.Drawing.Size(466, 24);
+            this.cmbUnit.TabIndex = 151;
+            this.cmbUnit.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.FillUnitList);
+            this.cmbUnit.SelectionChanged += new System.EventHandler(this.Unit_SelectionChanged);
             // 
-            // byt
+            // btnUnitEdit
             // 
-            this.byt.Anchor = System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Left | System.Windows.Forms.AnchorStyles.Right;
+            this.btnUnitEdit.Anchor = System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Left | System.Windows.Forms.AnchorStyles.Right;
             UAZ.TextHAlignAsString = global::A.W.A(2655);
-            this.byt.Appearance = UAZ;
-            this.byt.ButtonStyle = Infragistics.Win.UIElementButtonStyle.ButtonSoft;
-            this.byt.Location = new System.Drawing.Point(326, 9);
-            this.byt.Name = global::A.W.A(179569);
-            this.byt.Size = new System.Drawing.Size(456, 28);
-            this.byt.TabIndex = 150;
-            this.byt.Tag = global::A.W.A(7011);
-            this.byt.Text = global::A.W.A(179588);
-            this.byt.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
-            this.byt.Click += new System.EventHandler(this.AB);
+            this.btnUnitEdit.Appearance = UAZ;
+            this.btnUnitEdit.ButtonStyle = Infragistics.Win.UIElementButtonStyle.ButtonSoft;
+            this.btnUnitEdit.Location = new System.Drawing.Point(326, 9);
+            this.btnUnitEdit.Name = global::A.W.A(179569);
+            this.btnUnitEdit.Size = new System.Drawing.Size(456, 28);
+            this.btnUnitEdit.TabIndex = 150;
+            this.btnUnitEdit.Tag = global::A.W.A(7011);
+            this.btnUnitEdit.Text = global::A.W.A(179588);
+            this.btnUnitEdit.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
+            this.btnUnitEdit.Click += new System.EventHandler(this.UnitEdit_Click);
             // 
             // panelButtons
             // 
@@ -2672,8 +2672,8 @@ namespace GarroNex
             this.panelUnit.ResumeLayout(false);
             this.panelUnit.PerformLayout();
             ((System.ComponentModel.ISupportInitialize)(this.caj)).EndInit();
-            ((System.ComponentModel.ISupportInitialize)(this.byu)).EndInit();
-            ((System.ComponentModel.ISupportInitialize)(this.bys)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.cmbUnitServiceType)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.cmbUnit)).EndInit();
             this.panelButtons.ResumeLayout(false);
             this.panelCustomFields.ResumeLayout(false);
             ((System.ComponentModel.ISupportInitialize)(this.ultraGridCustomFields)).EndInit();

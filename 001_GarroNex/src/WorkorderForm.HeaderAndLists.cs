@@ -23,11 +23,11 @@ namespace GarroNex
 			Util.BindField(ultraGrid1, global::A.W.A(11671), currentWorkorderItem, global::A.W.A(181426));
 			Util.BindField(tasksugrid, global::A.W.A(11671), currentWorkorderItem, global::A.W.A(137991));
 			Util.BindField(gridLoans, global::A.W.A(11671), currentWorkorderItem, global::A.W.A(181443));
-			Q();
+			FillUnitCombo();
 
-			Util.BindField(bys, global::A.W.A(3974), currentWorkorderItem, global::A.W.A(13436));
-			Util.BindField(byu, global::A.W.A(3974), currentWorkorderItem, global::A.W.A(36762));
-			V();
+			Util.BindField(cmbUnit, global::A.W.A(3974), currentWorkorderItem, global::A.W.A(13436));
+			Util.BindField(cmbUnitServiceType, global::A.W.A(3974), currentWorkorderItem, global::A.W.A(36762));
+			FillUnitServiceTypeCombo();
 
 			Util.BindField(bzs, global::A.W.A(3974), currentWorkorderItem.OutsideService, global::A.W.A(181454));
 			Util.BindField(bzu, global::A.W.A(3974), currentWorkorderItem.OutsideService, global::A.W.A(181483));
@@ -190,7 +190,7 @@ namespace GarroNex
 		      // The order itself and tasks only switch pages and have no row to find.
 		      case RootObjectTypes.Workorder:
 		        SetPanelVisible(panelUnit);
-		        bys.Focus();
+		        cmbUnit.Focus();
 		        break;
 
 		      case RootObjectTypes.Task:

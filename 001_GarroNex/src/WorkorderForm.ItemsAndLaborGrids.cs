@@ -429,9 +429,9 @@ namespace GarroNex
 
             Guid unitID = Guid.Empty;
             // With no unit selected, unitID stays empty and unit banking is skipped.
-            if (bys.Value != null)
+            if (cmbUnit.Value != null)
             {
-                unitID = (Guid)bys.Value;
+                unitID = (Guid)cmbUnit.Value;
             }
 
             // A banking unit takes precedence, and its balance is shown instead of cch's.

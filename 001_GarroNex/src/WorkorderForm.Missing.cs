@@ -285,38 +285,38 @@ namespace GarroNex
         }
 
         /// <summary>Unit combo: the client's units, an inactive one only when it is the item's.</summary>
-        private void Q()
+        private void FillUnitCombo()
         {
-            bys.ClearList();
-            Util.ComboBeginUpdate(bys);
+            cmbUnit.ClearList();
+            Util.ComboBeginUpdate(cmbUnit);
             foreach (UnitPickList.UnitPickListInfo u in unitcache)
             {
                 if (!u.Active && u.ID != currentWorkorderItem.UnitID)
                     continue;
-                Infragistics.Win.ValueListItem vli = bys.Items.Add(u.ID, u.UnitName(Util.GlobalSettings.DefaultUnitNameDisplayFormat));
+                Infragistics.Win.ValueListItem vli = cmbUnit.Items.Add(u.ID, u.UnitName(Util.GlobalSettings.DefaultUnitNameDisplayFormat));
                 if (!u.Active) vli.Appearance.ForeColor = System.Drawing.SystemColors.GrayText;
             }
-            Util.ComboEndUpdate(bys);
+            Util.ComboEndUpdate(cmbUnit);
         }
 
-        private void R() { Q(); }
+        private void FillUnitList() { FillUnitCombo(); }
 
         /// <summary>Unit service type combo: active types, an inactive one only when it is the item's.</summary>
-        private void V()
+        private void FillUnitServiceTypeCombo()
         {
-            byu.ClearList();
-            Util.ComboBeginUpdate(byu);
+            cmbUnitServiceType.ClearList();
+            Util.ComboBeginUpdate(cmbUnitServiceType);
             foreach (UnitServiceTypePickList.UnitServiceTypePickListInfo t in UnitServiceTypePickList.GetList())
             {
                 if (!t.Active && t.ID != currentWorkorderItem.WorkorderItemUnitServiceTypeID)
                     continue;
-                Infragistics.Win.ValueListItem vli = byu.Items.Add(t.ID, t.Name);
+                Infragistics.Win.ValueListItem vli = cmbUnitServiceType.Items.Add(t.ID, t.Name);
                 if (!t.Active) vli.Appearance.ForeColor = System.Drawing.SystemColors.GrayText;
             }
-            Util.ComboEndUpdate(byu);
+            Util.ComboEndUpdate(cmbUnitServiceType);
         }
 
-        private void U() { V(); }
+        private void FillUnitServiceTypeList() { FillUnitServiceTypeCombo(); }
 
         /// <summary>Outside service vendors: the repairer sent to and the shipper sent via.</summary>
         private void KB()
@@ -439,7 +439,7 @@ namespace GarroNex
         private void D(object sender, EventArgs e) { PB(); }
 
         /// <summary>Another unit picked: the bank column and its balance follow the unit.</summary>
-        private void Z(object sender, EventArgs e)
+        private void Unit_SelectionChanged(object sender, EventArgs e)
         {
             cdu = null;
             if (m_laborLayoutCompleted && workorder.WorkorderType == WorkorderTypes.Service) ShowBankColumn(gridLabor);
@@ -447,30 +447,30 @@ namespace GarroNex
         }
 
         /// <summary>Opens the picked unit, or a new one, and reloads the unit list when it changed.</summary>
-        private void AB(object sender, EventArgs e)
+        private void UnitEdit_Click(object sender, EventArgs e)
         {
             UnitInfoForm f = new UnitInfoForm();
-            if (bys.Value is Guid && (Guid)bys.Value != Guid.Empty)
-                f.UnitToEdit = Unit.GetItem((Guid)bys.Value);
+            if (cmbUnit.Value is Guid && (Guid)cmbUnit.Value != Guid.Empty)
+                f.UnitToEdit = Unit.GetItem((Guid)cmbUnit.Value);
             else
                 f.UnitToEdit = Unit.NewItem();
             f.ShowDialog();
             if (f.ChangesMade)
             {
                 unitcache = UnitPickList.GetListByClient(workorder.ClientID);
-                Q();
+                FillUnitCombo();
             }
             f.Dispose();
         }
 
         /// <summary>Edits the unit service types and reloads their list.</summary>
-        private void BB(object sender, EventArgs e)
+        private void UnitServiceTypeList_Click(object sender, EventArgs e)
         {
             GenericListForm f = new GenericListForm();
             f.GridDataSource = UnitServiceTypes.GetItems();
             f.ShowDialog();
             if (f.ChangesMade)
-                V();
+                FillUnitServiceTypeCombo();
         }
 
         private void CB(object sender, EventArgs e) { PB(); }

@@ -500,9 +500,9 @@ namespace GarroNex
                 DialogResult dr = f.ShowDialog();
                 f.Dispose();
                 // Reloads the client's unit list so the newly created unit can be picked, then
-                // rebinds through Q().
+                // rebinds through FillUnitCombo().
                 unitcache = UnitPickList.GetListByClient(workorder.ClientID);
-                Q();
+                FillUnitCombo();
             }
             else if (key == global::A.W.A(172643))
             {//Toggle focus                        
