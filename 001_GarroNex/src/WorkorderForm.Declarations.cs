@@ -107,10 +107,10 @@ namespace GarroNex
         private Infragistics.Win.Misc.UltraLabel bzp;
         private Infragistics.Win.UltraWinEditors.UltraCurrencyEditor bzq;
         private Infragistics.Win.Misc.UltraLabel bzr;
-        private GARRATO.WinForm.Controls.GZUltraComboEditor bzs;
-        private Infragistics.Win.Misc.UltraButton bzt;
-        private GARRATO.WinForm.Controls.GZUltraComboEditor bzu;
-        private Infragistics.Win.Misc.UltraButton bzv;
+        private GARRATO.WinForm.Controls.GZUltraComboEditor cmbVendorSentTo;
+        private Infragistics.Win.Misc.UltraButton btnVendorSentToEdit;
+        private GARRATO.WinForm.Controls.GZUltraComboEditor cmbVendorSentVia;
+        private Infragistics.Win.Misc.UltraButton btnVendorSentViaEdit;
         private Infragistics.Win.Misc.UltraLabel bzw;
         private GARRATO.WinForm.Controls.GZDateTimePicker bzx;
         private Infragistics.Win.Misc.UltraLabel bzy;

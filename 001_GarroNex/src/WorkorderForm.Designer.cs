@@ -248,8 +248,8 @@ namespace GarroNex
             bzr = new Infragistics.Win.Misc.UltraLabel();
             bzj = new Infragistics.Win.Misc.UltraLabel();
             bzi = new Infragistics.Win.UltraWinEditors.UltraTextEditor();
-            bzv = new Infragistics.Win.Misc.UltraButton();
-            bzu = new GARRATO.WinForm.Controls.GZUltraComboEditor();
+            btnVendorSentViaEdit = new Infragistics.Win.Misc.UltraButton();
+            cmbVendorSentVia = new GARRATO.WinForm.Controls.GZUltraComboEditor();
             bzb = new System.Windows.Forms.Panel();
             bzm = new Infragistics.Win.UltraWinEditors.UltraCurrencyEditor();
             bzn = new Infragistics.Win.Misc.UltraLabel();
@@ -257,8 +257,8 @@ namespace GarroNex
             bzl = new Infragistics.Win.Misc.UltraLabel();
             bzg = new Infragistics.Win.UltraWinEditors.UltraTextEditor();
             bzh = new Infragistics.Win.Misc.UltraLabel();
-            bzs = new GARRATO.WinForm.Controls.GZUltraComboEditor();
-            bzt = new Infragistics.Win.Misc.UltraButton();
+            cmbVendorSentTo = new GARRATO.WinForm.Controls.GZUltraComboEditor();
+            btnVendorSentToEdit = new Infragistics.Win.Misc.UltraButton();
             bzf = new Infragistics.Win.UltraWinEditors.UltraTextEditor();
             bze = new Infragistics.Win.Misc.UltraLabel();
             panelScheduledUsers = new System.Windows.Forms.Panel();
@@ -371,12 +371,12 @@ namespace GarroNex
             ((System.ComponentModel.ISupportInitialize)(this.bzo)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.bzq)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.bzi)).BeginInit();
-            ((System.ComponentModel.ISupportInitialize)(this.bzu)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.cmbVendorSentVia)).BeginInit();
             this.bzb.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.bzm)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.bzk)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.bzg)).BeginInit();
-            ((System.ComponentModel.ISupportInitialize)(this.bzs)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.cmbVendorSentTo)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.bzf)).BeginInit();
             this.panelScheduledUsers.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.gridScheduledUsers)).BeginInit();
@@ -1526,7 +1526,7 @@ namespace GarroNex
             this.panelOutsideService.Size = new System.Drawing.Size(802, 312);
             this.panelOutsideService.TabIndex = 9;
             this.panelOutsideService.Visible = false;
-            this.panelOutsideService.SizeChanged += new System.EventHandler(this.DB);
+            this.panelOutsideService.SizeChanged += new System.EventHandler(this.OutsideServicePanel_Resize);
             // 
             // bzd
             // 
@@ -1614,8 +1614,8 @@ namespace GarroNex
             this.bzc.Controls.Add(this.bzr);
             this.bzc.Controls.Add(this.bzj);
             this.bzc.Controls.Add(this.bzi);
-            this.bzc.Controls.Add(this.bzv);
-            this.bzc.Controls.Add(this.bzu);
+            this.bzc.Controls.Add(this.btnVendorSentViaEdit);
+            this.bzc.Controls.Add(this.cmbVendorSentVia);
             this.bzc.Dock = System.Windows.Forms.DockStyle.Left;
             this.bzc.Location = new System.Drawing.Point(240, 0);
             this.bzc.Name = global::A.W.A(176551);
@@ -1681,27 +1681,27 @@ namespace GarroNex
             this.bzi.TabIndex = 152;
             this.bzi.Tag = global::A.W.A(173017);
             // 
-            // bzv
+            // btnVendorSentViaEdit
             // 
             UAQ.TextHAlignAsString = global::A.W.A(2655);
-            this.bzv.Appearance = UAQ;
-            this.bzv.Location = new System.Drawing.Point(0, 14);
-            this.bzv.Name = global::A.W.A(177417);
-            this.bzv.Size = new System.Drawing.Size(115, 24);
-            this.bzv.TabIndex = 7;
-            this.bzv.Tag = global::A.W.A(173017);
-            this.bzv.Text = global::A.W.A(177508);
-            this.bzv.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
-            this.bzv.Click += new System.EventHandler(this.FB);
+            this.btnVendorSentViaEdit.Appearance = UAQ;
+            this.btnVendorSentViaEdit.Location = new System.Drawing.Point(0, 14);
+            this.btnVendorSentViaEdit.Name = global::A.W.A(177417);
+            this.btnVendorSentViaEdit.Size = new System.Drawing.Size(115, 24);
+            this.btnVendorSentViaEdit.TabIndex = 7;
+            this.btnVendorSentViaEdit.Tag = global::A.W.A(173017);
+            this.btnVendorSentViaEdit.Text = global::A.W.A(177508);
+            this.btnVendorSentViaEdit.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
+            this.btnVendorSentViaEdit.Click += new System.EventHandler(this.VendorSentViaEdit_Click);
             // 
-            // bzu
+            // cmbVendorSentVia
             // 
-            this.bzu.Anchor = System.Windows.Forms.AnchorStyles.Top;
-            this.bzu.Location = new System.Drawing.Point(-342, 14);
-            this.bzu.Name = global::A.W.A(177613);
-            this.bzu.Size = new System.Drawing.Size(58, 24);
-            this.bzu.TabIndex = 8;
-            this.bzu.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.X);
+            this.cmbVendorSentVia.Anchor = System.Windows.Forms.AnchorStyles.Top;
+            this.cmbVendorSentVia.Location = new System.Drawing.Point(-342, 14);
+            this.cmbVendorSentVia.Name = global::A.W.A(177613);
+            this.cmbVendorSentVia.Size = new System.Drawing.Size(58, 24);
+            this.cmbVendorSentVia.TabIndex = 8;
+            this.cmbVendorSentVia.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.FillVendorSentViaList);
             // 
             // bzb
             // 
@@ -1713,8 +1713,8 @@ namespace GarroNex
             this.bzb.Controls.Add(this.bzl);
             this.bzb.Controls.Add(this.bzg);
             this.bzb.Controls.Add(this.bzh);
-            this.bzb.Controls.Add(this.bzs);
-            this.bzb.Controls.Add(this.bzt);
+            this.bzb.Controls.Add(this.cmbVendorSentTo);
+            this.bzb.Controls.Add(this.btnVendorSentToEdit);
             this.bzb.Controls.Add(this.bzf);
             this.bzb.Controls.Add(this.bze);
             this.bzb.Dock = System.Windows.Forms.DockStyle.Left;
@@ -1782,28 +1782,28 @@ namespace GarroNex
             this.bzh.Text = global::A.W.A(178417);
             this.bzh.WrapText = false;
             // 
-            // bzs
+            // cmbVendorSentTo
             // 
-            this.bzs.Anchor = System.Windows.Forms.AnchorStyles.Top;
-            this.bzs.Location = new System.Drawing.Point(-642, 14);
-            this.bzs.Name = global::A.W.A(178510);
-            this.bzs.Size = new System.Drawing.Size(115, 24);
-            this.bzs.TabIndex = 6;
-            this.bzs.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.W);
-            this.bzs.ValueChanged += new System.EventHandler(this.CB);
+            this.cmbVendorSentTo.Anchor = System.Windows.Forms.AnchorStyles.Top;
+            this.cmbVendorSentTo.Location = new System.Drawing.Point(-642, 14);
+            this.cmbVendorSentTo.Name = global::A.W.A(178510);
+            this.cmbVendorSentTo.Size = new System.Drawing.Size(115, 24);
+            this.cmbVendorSentTo.TabIndex = 6;
+            this.cmbVendorSentTo.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.FillVendorSentToList);
+            this.cmbVendorSentTo.ValueChanged += new System.EventHandler(this.VendorSentTo_ValueChanged);
             // 
-            // bzt
+            // btnVendorSentToEdit
             // 
             UAR.TextHAlignAsString = global::A.W.A(2655);
-            this.bzt.Appearance = UAR;
-            this.bzt.Location = new System.Drawing.Point(0, 14);
-            this.bzt.Name = global::A.W.A(178597);
-            this.bzt.Size = new System.Drawing.Size(119, 24);
-            this.bzt.TabIndex = 5;
-            this.bzt.Tag = global::A.W.A(173017);
-            this.bzt.Text = global::A.W.A(178686);
-            this.bzt.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
-            this.bzt.Click += new System.EventHandler(this.EB);
+            this.btnVendorSentToEdit.Appearance = UAR;
+            this.btnVendorSentToEdit.Location = new System.Drawing.Point(0, 14);
+            this.btnVendorSentToEdit.Name = global::A.W.A(178597);
+            this.btnVendorSentToEdit.Size = new System.Drawing.Size(119, 24);
+            this.btnVendorSentToEdit.TabIndex = 5;
+            this.btnVendorSentToEdit.Tag = global::A.W.A(173017);
+            this.btnVendorSentToEdit.Text = global::A.W.A(178686);
+            this.btnVendorSentToEdit.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
+            this.btnVendorSentToEdit.Click += new System.EventHandler(this.VendorSentToEdit_Click);
             // 
             // bzf
             // 
@@ -2652,13 +2652,13 @@ namespace GarroNex
             ((System.ComponentModel.ISupportInitialize)(this.bzo)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.bzq)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.bzi)).EndInit();
-            ((System.ComponentModel.ISupportInitialize)(this.bzu)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.cmbVendorSentVia)).EndInit();
             this.bzb.ResumeLayout(false);
             this.bzb.PerformLayout();
             ((System.ComponentModel.ISupportInitialize)(this.bzm)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.bzk)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.bzg)).EndInit();
-            ((System.ComponentModel.ISupportInitialize)(this.bzs)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.cmbVendorSentTo)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.bzf)).EndInit();
             this.panelScheduledUsers.ResumeLayout(false);
             ((System.ComponentModel.ISupportInitialize)(this.gridScheduledUsers)).EndInit();

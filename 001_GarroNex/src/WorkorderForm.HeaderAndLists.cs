@@ -29,8 +29,8 @@ namespace GarroNex
 			Util.BindField(cmbUnitServiceType, global::A.W.A(3974), currentWorkorderItem, global::A.W.A(36762));
 			FillUnitServiceTypeCombo();
 
-			Util.BindField(bzs, global::A.W.A(3974), currentWorkorderItem.OutsideService, global::A.W.A(181454));
-			Util.BindField(bzu, global::A.W.A(3974), currentWorkorderItem.OutsideService, global::A.W.A(181483));
+			Util.BindField(cmbVendorSentTo, global::A.W.A(3974), currentWorkorderItem.OutsideService, global::A.W.A(181454));
+			Util.BindField(cmbVendorSentVia, global::A.W.A(3974), currentWorkorderItem.OutsideService, global::A.W.A(181483));
 			Util.BindField(bzg, global::A.W.A(3803), currentWorkorderItem.OutsideService, global::A.W.A(181514));
 			Util.BindField(bzi, global::A.W.A(3803), currentWorkorderItem.OutsideService, global::A.W.A(181533));
 			Util.BindField(bzf, global::A.W.A(3803), currentWorkorderItem.OutsideService, global::A.W.A(8544));
@@ -41,7 +41,7 @@ namespace GarroNex
 			Util.BindField(bzx, global::A.W.A(3974), currentWorkorderItem.OutsideService, global::A.W.A(181658));
 			Util.BindField(bzz, global::A.W.A(3974), currentWorkorderItem.OutsideService, global::A.W.A(181675));
 			Util.BindField(cab, global::A.W.A(3974), currentWorkorderItem.OutsideService, global::A.W.A(181690));
-			KB();
+			FillOutsideServiceVendorLists();
 			PrepareCustomFieldsGrid();
 			ShowHidePartRequestGrid();
 			PB();

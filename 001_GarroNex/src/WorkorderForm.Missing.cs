@@ -190,7 +190,7 @@ namespace GarroNex
             ServicePanel_Resize(null, null);
             QuotePanel_Resize(null, null);
             Y(null, null);
-            DB(null, null);
+            OutsideServicePanel_Resize(null, null);
             PB();
             cco = Visible;
         }
@@ -319,20 +319,20 @@ namespace GarroNex
         private void FillUnitServiceTypeList() { FillUnitServiceTypeCombo(); }
 
         /// <summary>Outside service vendors: the repairer sent to and the shipper sent via.</summary>
-        private void KB()
+        private void FillOutsideServiceVendorLists()
         {
-            W();
-            X();
+            FillVendorSentToList();
+            FillVendorSentViaList();
         }
 
-        private void W()
+        private void FillVendorSentToList()
         {
-            FillVendorCombo(bzs, currentWorkorderItem.OutsideService.VendorSentToID);
+            FillVendorCombo(cmbVendorSentTo, currentWorkorderItem.OutsideService.VendorSentToID);
         }
 
-        private void X()
+        private void FillVendorSentViaList()
         {
-            FillVendorCombo(bzu, currentWorkorderItem.OutsideService.VendorSentViaID);
+            FillVendorCombo(cmbVendorSentVia, currentWorkorderItem.OutsideService.VendorSentViaID);
         }
 
         /// <summary>
@@ -427,7 +427,7 @@ namespace GarroNex
         }
 
         /// <summary>Outside service panel: three equal columns.</summary>
-        private void DB(object sender, EventArgs e)
+        private void OutsideServicePanel_Resize(object sender, EventArgs e)
         {
             if (WindowState == FormWindowState.Minimized) return;
             int sup3rd = panelOutsideService.Width / 3;
@@ -473,12 +473,12 @@ namespace GarroNex
                 FillUnitServiceTypeCombo();
         }
 
-        private void CB(object sender, EventArgs e) { PB(); }
+        private void VendorSentTo_ValueChanged(object sender, EventArgs e) { PB(); }
 
         // The buttons beside the two vendor combos (sent to a repairer, sent via a shipper) open the
         // vendor picked there.
-        private void EB(object sender, EventArgs e) { EditVendor(bzs, VendorTypes.ThirdPartyRepair); }
-        private void FB(object sender, EventArgs e) { EditVendor(bzu, VendorTypes.Shipper); }
+        private void VendorSentToEdit_Click(object sender, EventArgs e) { EditVendor(cmbVendorSentTo, VendorTypes.ThirdPartyRepair); }
+        private void VendorSentViaEdit_Click(object sender, EventArgs e) { EditVendor(cmbVendorSentVia, VendorTypes.Shipper); }
 
         private void EditVendor(GARRATO.WinForm.Controls.GZUltraComboEditor cb, VendorTypes offered)
         {
