@@ -1336,10 +1336,10 @@ namespace GarroNex
             this.gridItems.Size = new System.Drawing.Size(1014, 92);
             this.gridItems.TabIndex = 0;
             this.gridItems.Text = global::A.W.A(175490);
-            this.gridItems.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.A);
+            this.gridItems.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.gridItems_InitializeLayout);
             this.gridItems.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this.E_InitializeRow);
             this.gridItems.AfterRowsDeleted += new System.EventHandler(this.gridItems_ActivateFirstRow);
-            this.gridItems.AfterRowResize += new Infragistics.Win.UltraWinGrid.RowEventHandler(this.B);
+            this.gridItems.AfterRowResize += new Infragistics.Win.UltraWinGrid.RowEventHandler(this.gridItems_AfterRowResize);
             this.gridItems.BeforeRowActivate += new Infragistics.Win.UltraWinGrid.RowEventHandler(this.gridItems_RowChanged);
             this.gridItems.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.gridItems_ClickCellButton);
             this.gridItems.BeforeAutoSizeEdit += new Infragistics.Win.UltraWinGrid.CancelableAutoSizeEditEventHandler(this.gridItems_BeforeAutoSizeEdit);
@@ -1372,7 +1372,7 @@ namespace GarroNex
             this.gridLabor.Size = new System.Drawing.Size(800, 67);
             this.gridLabor.TabIndex = 0;
             this.gridLabor.Text = global::A.W.A(34740);
-            this.gridLabor.AfterCellUpdate += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.B);
+            this.gridLabor.AfterCellUpdate += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.gridLabor_AfterCellUpdate);
             this.gridLabor.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.gridLabor_InitializeLayout);
             this.gridLabor.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this.gridLabor_InitializeRow);
             this.gridLabor.AfterRowsDeleted += new System.EventHandler(this.gridLabor_SetRowAddBypass);
@@ -1851,7 +1851,7 @@ namespace GarroNex
             this.gridScheduledUsers.Size = new System.Drawing.Size(800, 31);
             this.gridScheduledUsers.TabIndex = 3;
             this.gridScheduledUsers.Text = global::A.W.A(19854);
-            this.gridScheduledUsers.AfterCellUpdate += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.H);
+            this.gridScheduledUsers.AfterCellUpdate += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.gridScheduledUsers_AfterCellUpdate);
             this.gridScheduledUsers.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this._gridSchedule_InitializeLayout_SetSpecialLayoutProperties);
             this.gridScheduledUsers.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this._gridSchedule_InitializeRow_SetRowAccess);
             this.gridScheduledUsers.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this._gridSchedule_AfterCellActivate_F2_Delete_Row_Handler);
@@ -1947,7 +1947,7 @@ namespace GarroNex
             this.gridTravel.Size = new System.Drawing.Size(802, 28);
             this.gridTravel.TabIndex = 1;
             this.gridTravel.Text = global::A.W.A(58889);
-            this.gridTravel.AfterCellUpdate += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.E);
+            this.gridTravel.AfterCellUpdate += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.gridTravel_AfterCellUpdate);
             this.gridTravel.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.gridTravel_InitializeLayout);
             this.gridTravel.InitializeRow += new Infragistics.Win.UltraWinGrid.InitializeRowEventHandler(this.gridTravel_InitializeRow);
             this.gridTravel.AfterRowsDeleted += new System.EventHandler(this.OnDataChanged);

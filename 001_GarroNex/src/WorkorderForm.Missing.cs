@@ -354,7 +354,7 @@ namespace GarroNex
         }
 
         /// <summary>Item type pick list of the items grid, reloaded after the types were edited.</summary>
-        private void FB()
+        private void FillItemTypeValueList()
         {
             itemtypecache = WorkorderItemTypePickList.GetList();
             if (!gridItems.DisplayLayout.Bands[0].Columns.Exists("TypeID")) return;
@@ -375,7 +375,7 @@ namespace GarroNex
         }
 
         /// <summary>Priority pick list of the items grid, from prioritycache.</summary>
-        private void DB()
+        private void FillPriorityValueList()
         {
             if (!gridItems.DisplayLayout.Bands[0].Columns.Exists("PriorityID")) return;
             ValueList vl = new ValueList();
@@ -395,26 +395,26 @@ namespace GarroNex
         }
 
         /// <summary>Items grid layout: the saved layout (named as SaveGridLayoutsOnClosing saves it) and the pick lists.</summary>
-        private void A(object sender, InitializeLayoutEventArgs e)
+        private void gridItems_InitializeLayout(object sender, InitializeLayoutEventArgs e)
         {
             if (gridItems.DisplayLayout.Bands[0].Columns.Count == 0) return;
             gridItems.DisplayLayout.Override.HeaderClickAction = HeaderClickAction.SortSingle;
             gridItems.DisplayLayout.Override.AllowAddNew = AllowAddNew.FixedAddRowOnTop;
             gridItems.DisplayLayout.ScrollBounds = ScrollBounds.ScrollToLastItem;
             Util.FetchGridLayout("SG" + (workorder.IsTemplate ? "Template" : ""), "", gridItems);
-            FB();
-            DB();
+            FillItemTypeValueList();
+            FillPriorityValueList();
             Util.LocalizeGrid(gridItems);
             Util.SetTextColumnsNullable(gridItems);
             Util.SetAccessOnGrid(!workorder.IsWorkorderItemChildEditable(RootObjectTypes.WorkorderItem), gridItems, !workorder.IsWorkorderItemChildDeletable(RootObjectTypes.WorkorderItem));
         }
 
-        private void B(object sender, RowEventArgs e) { FormGridAutoCollapse(); }
+        private void gridItems_AfterRowResize(object sender, RowEventArgs e) { FormGridAutoCollapse(); }
 
         // Edits in the labor, travel and scheduled users grids mark the form changed.
-        private void B(object sender, CellEventArgs e) { ccm = true; }
-        private void E(object sender, CellEventArgs e) { ccm = true; }
-        private void H(object sender, CellEventArgs e) { ccm = true; }
+        private void gridLabor_AfterCellUpdate(object sender, CellEventArgs e) { ccm = true; }
+        private void gridTravel_AfterCellUpdate(object sender, CellEventArgs e) { ccm = true; }
+        private void gridScheduledUsers_AfterCellUpdate(object sender, CellEventArgs e) { ccm = true; }
 
         /// <summary>Preventive maintenance panel: three equal columns, as the other type panels.</summary>
         private void Y(object sender, EventArgs e)

@@ -340,7 +340,7 @@ namespace GarroNex
                 DialogResult dr = f.ShowDialog();
                 if (f.ChangesMade)
                 {
-                    FB();
+                    FillItemTypeValueList();
                 }
             }
             else if (key == global::A.W.A(31802))
@@ -369,7 +369,7 @@ namespace GarroNex
                 if (f.ChangesMade)
                 {
                     prioritycache = PriorityPickList.GetList();
-                    DB();
+                    FillPriorityValueList();
                 }
             }
             else if (key == global::A.W.A(172690))
