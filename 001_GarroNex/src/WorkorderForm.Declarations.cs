@@ -181,7 +181,7 @@ namespace GarroNex
         private bool ccl;
         private bool ccm;                                    // bindings done
         private Infragistics.Win.ControlContainerEditor ccn; // date editor of the loan grid
-        private bool cco;
+        private bool m_panelsSized;
         private string ccr = "";                             // database key of the hidden controls
         private bool ccs;                                    // hide/unhide buttons are showing
         private List<Button> cct;                            // hide/unhide buttons

@@ -1111,7 +1111,7 @@ namespace GarroNex
             this.panelPreventiveMaintenance.Size = new System.Drawing.Size(1014, 153);
             this.panelPreventiveMaintenance.TabIndex = 4;
             this.panelPreventiveMaintenance.Visible = false;
-            this.panelPreventiveMaintenance.SizeChanged += new System.EventHandler(this.Y);
+            this.panelPreventiveMaintenance.SizeChanged += new System.EventHandler(this.PreventiveMaintenancePanel_Resize);
             // 
             // caz
             // 
@@ -2051,7 +2051,7 @@ namespace GarroNex
             this.panelButtons.Name = global::A.W.A(179607);
             this.panelButtons.Size = new System.Drawing.Size(202, 301);
             this.panelButtons.TabIndex = 14;
-            this.panelButtons.SizeChanged += new System.EventHandler(this.D);
+            this.panelButtons.SizeChanged += new System.EventHandler(this.ButtonsPanel_Resize);
             // 
             // btnLoansPanel
             // 

@@ -44,7 +44,7 @@ namespace GarroNex
 			FillOutsideServiceVendorLists();
 			PrepareCustomFieldsGrid();
 			ShowHidePartRequestGrid();
-			PB();
+			SetPanelButtonImages();
 			// ccm is set only after all bindings and the following refresh calls have run.
 			ccm = true;
         }

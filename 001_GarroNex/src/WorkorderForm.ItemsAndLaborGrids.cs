@@ -43,7 +43,7 @@ namespace GarroNex
             // The item is added to the business collection directly, so the grid's own insert is
             // cancelled to keep it from adding a second row.
             e.Cancel = true;
-            D();
+            CommitDetailsAndBindActiveItem();
         }
 
         void gridItems_BeforeRowsDeleted(object sender, BeforeRowsDeletedEventArgs e)
@@ -64,7 +64,7 @@ namespace GarroNex
                 return;
             }
 
-            D();
+            CommitDetailsAndBindActiveItem();
         }
 
         void gridItems_ActivateFirstRow(object sender, EventArgs e)
@@ -75,7 +75,7 @@ namespace GarroNex
 
         void gridItems_RowChanged(object sender, RowEventArgs e)
         {
-            D();
+            CommitDetailsAndBindActiveItem();
         }
 
         void gridItems_MouseEnterElement(object sender, UIElementEventArgs e)

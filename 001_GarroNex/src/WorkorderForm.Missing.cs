@@ -184,21 +184,21 @@ namespace GarroNex
         /// Sizes the type panels and the panel buttons to the form. Until the form is shown the
         /// sizes are not final, so the Idle handler (FormMinimize) runs this again until then.
         /// </summary>
-        private void E()
+        private void ResizePanels()
         {
             HeaderPanel_Resize(null, null);
             ServicePanel_Resize(null, null);
             QuotePanel_Resize(null, null);
-            Y(null, null);
+            PreventiveMaintenancePanel_Resize(null, null);
             OutsideServicePanel_Resize(null, null);
-            PB();
-            cco = Visible;
+            SetPanelButtonImages();
+            m_panelsSized = Visible;
         }
 
         /// <summary>
         /// Shows the panel of the work order's type, binds the items grid and the first item.
         /// </summary>
-        private void G()
+        private void ShowTypePanelAndItems()
         {
             panelService.Visible = workorder.WorkorderType == WorkorderTypes.Service || workorder.WorkorderType == WorkorderTypes.TemplateService;
             panelQuote.Visible = workorder.WorkorderType == WorkorderTypes.Quote || workorder.WorkorderType == WorkorderTypes.TemplateQuote;
@@ -212,7 +212,7 @@ namespace GarroNex
         /// Panel buttons: loans, unit and outside service belong to service work orders only, and
         /// a button is hidden when the user's right to its records is below 2.
         /// </summary>
-        private void BB()
+        private void SetPanelButtonsVisible()
         {
             btnLoansPanel.Visible = workorder.IsServiceWorkorder;
             btnUnitPanel.Visible = workorder.IsServiceWorkorder;
@@ -232,7 +232,7 @@ namespace GarroNex
         /// Brings the closed / service completed boxes and the fields they govern in line with
         /// the work order, under the cdi guard so their handlers do not run.
         /// </summary>
-        private void Z()
+        private void SyncClosedAndServiceCompletedBoxes()
         {
             cdi = true;
             chkServiceCompleted.Checked = workorder.ServiceCompleted;
@@ -242,7 +242,7 @@ namespace GarroNex
             ccd.Visible = workorder.Closed;
             chkClosed.Visible = !workorder.Closed;
             bxm.ReadOnly = !workorder.ServiceCompleted;
-            PB();
+            SetPanelButtonImages();
         }
 
         /// <summary>
@@ -250,7 +250,7 @@ namespace GarroNex
         /// item changes, is deleted or another is added; once the grid has settled on its row,
         /// the detail area is bound to that row's item.
         /// </summary>
-        private void D()
+        private void CommitDetailsAndBindActiveItem()
         {
             foreach (UltraGrid g in new UltraGrid[] { gridLabor, gridTravel, gridParts, gridScheduledUsers, ultraGrid1, tasksugrid, gridPartRequests, gridLoans })
                 g.UpdateData();
@@ -268,7 +268,7 @@ namespace GarroNex
         /// The panel buttons' images at the size the button column allows, marked where the
         /// item has entries of that kind.
         /// </summary>
-        private void PB()
+        private void SetPanelButtonImages()
         {
             int size = panelButtons.Width >= 48 ? 32 : (panelButtons.Width >= 32 ? 24 : 16);
             WorkorderItem wi = currentWorkorderItem;
@@ -417,7 +417,7 @@ namespace GarroNex
         private void gridScheduledUsers_AfterCellUpdate(object sender, CellEventArgs e) { ccm = true; }
 
         /// <summary>Preventive maintenance panel: three equal columns, as the other type panels.</summary>
-        private void Y(object sender, EventArgs e)
+        private void PreventiveMaintenancePanel_Resize(object sender, EventArgs e)
         {
             if (WindowState == FormWindowState.Minimized) return;
             int sup3rd = panelPreventiveMaintenance.Width / 3;
@@ -436,7 +436,7 @@ namespace GarroNex
             bzd.Width = sup3rd;
         }
 
-        private void D(object sender, EventArgs e) { PB(); }
+        private void ButtonsPanel_Resize(object sender, EventArgs e) { SetPanelButtonImages(); }
 
         /// <summary>Another unit picked: the bank column and its balance follow the unit.</summary>
         private void Unit_SelectionChanged(object sender, EventArgs e)
@@ -473,7 +473,7 @@ namespace GarroNex
                 FillUnitServiceTypeCombo();
         }
 
-        private void VendorSentTo_ValueChanged(object sender, EventArgs e) { PB(); }
+        private void VendorSentTo_ValueChanged(object sender, EventArgs e) { SetPanelButtonImages(); }
 
         // The buttons beside the two vendor combos (sent to a repairer, sent via a shipper) open the
         // vendor picked there.

@@ -641,7 +641,7 @@ namespace GarroNex
                 // The save happens at once, so ticking the box commits the whole work order, not
                 // just the flag.
                 this.RecordUpdate(RecordActionType.SaveOnly);
-                Z();
+                SyncClosedAndServiceCompletedBoxes();
             }
         }
 
@@ -663,7 +663,7 @@ namespace GarroNex
                 ccd.Visible = false;
                 chkClosed.Visible = true;
                 cdi = false;
-                Z();
+                SyncClosedAndServiceCompletedBoxes();
                 return;
             }
 
@@ -730,7 +730,7 @@ namespace GarroNex
                 ccd.Checked = chkClosed.Checked;
                 cdi = false;
                 this.RecordUpdate(RecordActionType.SaveOnly);
-                Z();
+                SyncClosedAndServiceCompletedBoxes();
             }
         }
         #endregion

@@ -114,12 +114,12 @@ namespace GarroNex
 
 			FillListsForWorkorder();
 
-			cco = false;
+			m_panelsSized = false;
 
-			E();
+			ResizePanels();
 			RefreshPartList();
-			G();
-			BB();
+			ShowTypePanelAndItems();
+			SetPanelButtonsVisible();
 
 			SetPanelVisible(panelUnit);
 
@@ -127,7 +127,7 @@ namespace GarroNex
 			System.Windows.Forms.Cursor.Current = Cursors.Default;
 
 			HideContextToolbars();
-			Z();
+			SyncClosedAndServiceCompletedBoxes();
 
             //Collect form controls for hide/unhide functionality
             ccr = Name + ".WorkorderType." + workorder.WorkorderType.ToString() + ".HiddenCtrl";
@@ -212,7 +212,7 @@ namespace GarroNex
                 //Recollect hidden setting since the user may have toggled while in edit mode
                 CollectHiddenControls(ccr, this);
 
-                Z();
+                SyncClosedAndServiceCompletedBoxes();
 
                 //Now save the settings to font and such because the user could have edited the form
                 //as well
@@ -496,8 +496,8 @@ namespace GarroNex
 			
 			if (WS == FormWindowState.Minimized) return;
 
-			if (cco == false)
-				E();
+			if (m_panelsSized == false)
+				ResizePanels();
 		}
 
 		//Image for a grid at a given size, optionally marked as incomplete
