@@ -170,14 +170,14 @@ namespace GarroNex
         private System.Windows.Forms.Button cca;
         private System.Windows.Forms.Button ccb;
         private System.Windows.Forms.Panel ccc;
-        private Infragistics.Win.UltraWinEditors.UltraCheckEditor ccd;
+        private Infragistics.Win.UltraWinEditors.UltraCheckEditor chkClosedReadOnly;
         private Infragistics.Win.UltraWinEditors.UltraCheckEditor cce;
         #endregion
 
         #region Form state
         private TypeAndID cch;                               // bankable object the work order resolves to
         private ToolTip toolTip1 = new ToolTip();            // broken-rules tooltip of the grids
-        private bool ccj;                                    // closing without the save prompt
+        private bool m_closingWithoutPrompt;                 // closing without the save prompt
         private bool ccl;
         private bool ccm;                                    // bindings done
         private Infragistics.Win.ControlContainerEditor ccn; // date editor of the loan grid
@@ -199,7 +199,7 @@ namespace GarroNex
         private WorkorderItemTypePickList itemtypecache;
         private List<Guid> userValidWarehouseIDs;            // warehouses the user may use
         private System.Windows.Forms.Panel cdh;
-        private bool cdi;                                    // blocks re-entry of the checkbox handlers
+        private bool m_settingChecks;                        // blocks re-entry of the checkbox handlers
         private WorkorderItem currentWorkorderItem;          // the work order item being edited
         private RootObjectTypes cdk = RootObjectTypes.Workorder;
         private Guid cdl = Guid.Empty;

@@ -170,7 +170,7 @@ namespace GarroNex
             btnClientInfo = new Infragistics.Win.Misc.UltraButton();
             panelService = new System.Windows.Forms.Panel();
             bxh = new System.Windows.Forms.Panel();
-            ccd = new Infragistics.Win.UltraWinEditors.UltraCheckEditor();
+            chkClosedReadOnly = new Infragistics.Win.UltraWinEditors.UltraCheckEditor();
             chkClosed = new Infragistics.Win.UltraWinEditors.UltraCheckEditor();
             chkServiceCompleted = new Infragistics.Win.UltraWinEditors.UltraCheckEditor();
             bxg = new System.Windows.Forms.Panel();
@@ -319,7 +319,7 @@ namespace GarroNex
             ((System.ComponentModel.ISupportInitialize)(this.bws)).BeginInit();
             this.panelService.SuspendLayout();
             this.bxh.SuspendLayout();
-            ((System.ComponentModel.ISupportInitialize)(this.ccd)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.chkClosedReadOnly)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.chkClosed)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.chkServiceCompleted)).BeginInit();
             this.bxg.SuspendLayout();
@@ -732,7 +732,7 @@ namespace GarroNex
             // bxh
             // 
             this.bxh.BackColor = System.Drawing.SystemColors.Control;
-            this.bxh.Controls.Add(this.ccd);
+            this.bxh.Controls.Add(this.chkClosedReadOnly);
             this.bxh.Controls.Add(this.chkClosed);
             this.bxh.Controls.Add(this.chkServiceCompleted);
             this.bxh.Dock = System.Windows.Forms.DockStyle.Fill;
@@ -741,20 +741,20 @@ namespace GarroNex
             this.bxh.Size = new System.Drawing.Size(428, 82);
             this.bxh.TabIndex = 2;
             // 
-            // ccd
+            // chkClosedReadOnly
             // 
-            this.ccd.BackColor = System.Drawing.SystemColors.Control;
-            this.ccd.BackColorInternal = System.Drawing.SystemColors.Control;
-            this.ccd.Checked = true;
-            this.ccd.CheckState = System.Windows.Forms.CheckState.Checked;
-            this.ccd.Location = new System.Drawing.Point(6, 22);
-            this.ccd.Name = global::A.W.A(33641);
-            this.ccd.Size = new System.Drawing.Size(148, 18);
-            this.ccd.TabIndex = 155;
-            this.ccd.TabStop = false;
-            this.ccd.Tag = global::A.W.A(173017);
-            this.ccd.Text = global::A.W.A(33658);
-            this.ccd.CheckedChanged += new System.EventHandler(this.ClosedReadOnly_CheckedChanged);
+            this.chkClosedReadOnly.BackColor = System.Drawing.SystemColors.Control;
+            this.chkClosedReadOnly.BackColorInternal = System.Drawing.SystemColors.Control;
+            this.chkClosedReadOnly.Checked = true;
+            this.chkClosedReadOnly.CheckState = System.Windows.Forms.CheckState.Checked;
+            this.chkClosedReadOnly.Location = new System.Drawing.Point(6, 22);
+            this.chkClosedReadOnly.Name = global::A.W.A(33641);
+            this.chkClosedReadOnly.Size = new System.Drawing.Size(148, 18);
+            this.chkClosedReadOnly.TabIndex = 155;
+            this.chkClosedReadOnly.TabStop = false;
+            this.chkClosedReadOnly.Tag = global::A.W.A(173017);
+            this.chkClosedReadOnly.Text = global::A.W.A(33658);
+            this.chkClosedReadOnly.CheckedChanged += new System.EventHandler(this.ClosedReadOnly_CheckedChanged);
             // 
             // chkClosed
             // 
@@ -2589,7 +2589,7 @@ namespace GarroNex
             ((System.ComponentModel.ISupportInitialize)(this.bws)).EndInit();
             this.panelService.ResumeLayout(false);
             this.bxh.ResumeLayout(false);
-            ((System.ComponentModel.ISupportInitialize)(this.ccd)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.chkClosedReadOnly)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.chkClosed)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.chkServiceCompleted)).EndInit();
             this.bxg.ResumeLayout(false);

@@ -54,7 +54,7 @@ namespace GarroNex
                         }
                         m_ChangesMade = true;
                         OnWorkorderUpdated();
-                        ccj = true;
+                        m_closingWithoutPrompt = true;
                         Close();
                         return true;
 
@@ -65,13 +65,13 @@ namespace GarroNex
                             workorder.Save();
                             m_ChangesMade = true;
                             OnWorkorderUpdated();
-                            ccj = true;
+                            m_closingWithoutPrompt = true;
                             Close();
                             return true;
                         }
                         if (workorder.IsDirty && Util.PromptForBrokenRulesCancelSave() != DialogResult.Yes)
                             return false;
-                        ccj = true;
+                        m_closingWithoutPrompt = true;
                         Close();
                         return true;
 
@@ -111,7 +111,7 @@ namespace GarroNex
                 if (cause is AyConcurrencyException)
                 {
                     MessageBox.Show(cause.Message, "", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
-                    ccj = true;
+                    m_closingWithoutPrompt = true;
                     Close();
                     return false;
                 }
@@ -230,16 +230,16 @@ namespace GarroNex
 
         /// <summary>
         /// Brings the closed / service completed boxes and the fields they govern in line with
-        /// the work order, under the cdi guard so their handlers do not run.
+        /// the work order, under the m_settingChecks guard so their handlers do not run.
         /// </summary>
         private void SyncClosedAndServiceCompletedBoxes()
         {
-            cdi = true;
+            m_settingChecks = true;
             chkServiceCompleted.Checked = workorder.ServiceCompleted;
             chkClosed.Checked = workorder.Closed;
-            ccd.Checked = workorder.Closed;
-            cdi = false;
-            ccd.Visible = workorder.Closed;
+            chkClosedReadOnly.Checked = workorder.Closed;
+            m_settingChecks = false;
+            chkClosedReadOnly.Visible = workorder.Closed;
             chkClosed.Visible = !workorder.Closed;
             bxm.ReadOnly = !workorder.ServiceCompleted;
             SetPanelButtonImages();

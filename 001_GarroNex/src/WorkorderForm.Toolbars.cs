@@ -573,20 +573,20 @@ namespace GarroNex
 
 
         /// <summary>
-        /// cdi blocks re-entry. Every programmatic change to a checkbox is wrapped in cdi =
+        /// m_settingChecks blocks re-entry. Every programmatic change to a checkbox is wrapped in m_settingChecks =
         /// true/false so undoing the user's tick does not run this handler again.
         /// </summary>
         private void ServiceCompleted_CheckedChanged(object sender, System.EventArgs e)
         {
-            if (cdi) return;
+            if (m_settingChecks) return;
 
             // Completion is refused while part requests are on order or unordered, or loan items
             // are outstanding. The box is unticked and a message explains why.
             if (workorder.HasPartRequestsOnOrder && chkServiceCompleted.Checked)
             {
-                cdi = true;
+                m_settingChecks = true;
                 chkServiceCompleted.Checked = !chkServiceCompleted.Checked;//tick it back off
-                cdi = false;
+                m_settingChecks = false;
 
                 DialogResult dr = MessageBox.Show(Util._ControlText.GetLocalizedText(global::A.W.A(37447)), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
                 return;
@@ -595,9 +595,9 @@ namespace GarroNex
 
             if (workorder.HasPartRequestsUnOrdered && chkServiceCompleted.Checked)
             {
-                cdi = true;
+                m_settingChecks = true;
                 chkServiceCompleted.Checked = !chkServiceCompleted.Checked;//tick it back off
-                cdi = false;
+                m_settingChecks = false;
 
                 DialogResult dr = MessageBox.Show(Util._ControlText.GetLocalizedText(global::A.W.A(38630)), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
                 return;
@@ -607,9 +607,9 @@ namespace GarroNex
             {
                 if (chkServiceCompleted.Checked)
                 {
-                    cdi = true;
+                    m_settingChecks = true;
                     chkServiceCompleted.Checked = !chkServiceCompleted.Checked;//tick it back off
-                    cdi = false;
+                    m_settingChecks = false;
 
                     DialogResult dr = MessageBox.Show(Util._ControlText.GetLocalizedText(global::A.W.A(38717)), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
                     return;
@@ -627,9 +627,9 @@ namespace GarroNex
                     DialogResult dr__ = Util.PromptYesNoCancelFromLocaleKey(global::A.W.A(38802));
                     if (dr__ != DialogResult.Yes)
                     {
-                        cdi = true;
+                        m_settingChecks = true;
                         chkServiceCompleted.Checked = !chkServiceCompleted.Checked;//tick it back off
-                        cdi = false;
+                        m_settingChecks = false;
                         return;
                     }
                     workorder.SetAllPartsUsed();
@@ -647,22 +647,22 @@ namespace GarroNex
 
         private void ClosedReadOnly_CheckedChanged(object sender, System.EventArgs e)
         {
-            if (cdi) return;
+            if (m_settingChecks) return;
 
             //Hooked to Closed flag
             //supposed to be disabled from UI if cannot uncheck, so if it was unchecked and lands 
             //here for some reason then just don't pass on request, back to original value
 
-            if (!ccd.Checked)
+            if (!chkClosedReadOnly.Checked)
             {
-                cdi = true;
+                m_settingChecks = true;
                 Workorder.Reopen(workorder.ID);
                 workorder.Closed = false;
                 //Refresh items to reflect actual state and visibility
                 chkClosed.Checked = false;
-                ccd.Visible = false;
+                chkClosedReadOnly.Visible = false;
                 chkClosed.Visible = true;
-                cdi = false;
+                m_settingChecks = false;
                 SyncClosedAndServiceCompletedBoxes();
                 return;
             }
@@ -671,31 +671,31 @@ namespace GarroNex
         }
         private void Closed_CheckedChanged(object sender, System.EventArgs e)
         {
-            if (cdi) return;
+            if (m_settingChecks) return;
 
             // The status is captured before closing so N() runs only if closing changed it.
             System.Guid originalStatusID = workorder.WorkorderService.WorkorderStatusID;
 
             if (workorder.HasOutstandingLoanItems)
             {
-                cdi = true;
+                m_settingChecks = true;
                 chkClosed.Checked = !chkClosed.Checked;//tick it back off
-                cdi = false; DialogResult dr = MessageBox.Show(Util._ControlText.GetLocalizedText(global::A.W.A(38717)), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
+                m_settingChecks = false; DialogResult dr = MessageBox.Show(Util._ControlText.GetLocalizedText(global::A.W.A(38717)), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
                 return;
             }
             if (workorder.HasPartRequestsOnOrder)
             {
-                cdi = true;
+                m_settingChecks = true;
                 chkClosed.Checked = !chkClosed.Checked;//tick it back off
-                cdi = false;
+                m_settingChecks = false;
                 MessageBox.Show(Util._ControlText.GetLocalizedText(global::A.W.A(37447)), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
                 return;
             }
             if (workorder.HasPartRequestsUnOrdered)
             {
-                cdi = true;
+                m_settingChecks = true;
                 chkClosed.Checked = !chkClosed.Checked;//tick it back off
-                cdi = false;
+                m_settingChecks = false;
                 DialogResult dr = MessageBox.Show(Util._ControlText.GetLocalizedText(global::A.W.A(38630)), "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
                 return;
             }
@@ -708,9 +708,9 @@ namespace GarroNex
                     DialogResult dr__ = Util.PromptYesNoCancelFromLocaleKey(global::A.W.A(38802));
                     if (dr__ != DialogResult.Yes)
                     {
-                        cdi = true;
+                        m_settingChecks = true;
                         chkClosed.Checked = !chkClosed.Checked;//tick it back off
-                        cdi = false;
+                        m_settingChecks = false;
                         return;
                     }
                     workorder.SetAllPartsUsed();
@@ -724,11 +724,11 @@ namespace GarroNex
                 {
                     FillServiceStatusList();
                 }
-                // Syncs the read-only closed box under the cdi guard so its own handler does not
+                // Syncs the read-only closed box under the m_settingChecks guard so its own handler does not
                 // reopen the order.
-                cdi = true;
-                ccd.Checked = chkClosed.Checked;
-                cdi = false;
+                m_settingChecks = true;
+                chkClosedReadOnly.Checked = chkClosed.Checked;
+                m_settingChecks = false;
                 this.RecordUpdate(RecordActionType.SaveOnly);
                 SyncClosedAndServiceCompletedBoxes();
             }

@@ -335,7 +335,7 @@ namespace GarroNex
         private void FormCancelEvent(object sender, System.ComponentModel.CancelEventArgs e)
 		{
 			//If this is a close notification (called by us) then don't do anything but close
-			if (ccj == false)
+			if (m_closingWithoutPrompt == false)
 			{
 				//only prompt if it needs saving
 				if (!RecordUpdate(RecordActionType.PromptToSave))
