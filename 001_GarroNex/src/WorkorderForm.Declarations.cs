@@ -182,9 +182,9 @@ namespace GarroNex
         private bool ccm;                                    // bindings done
         private Infragistics.Win.ControlContainerEditor ccn; // date editor of the loan grid
         private bool m_panelsSized;
-        private string ccr = "";                             // database key of the hidden controls
-        private bool ccs;                                    // hide/unhide buttons are showing
-        private List<Button> cct;                            // hide/unhide buttons
+        private string hiddenControlsKey = "";               // database key of the hidden controls
+        private bool m_hideButtonsShowing;                   // hide/unhide buttons are showing
+        private List<Button> hideButtons;                    // hide/unhide buttons
         private PriorityPickList prioritycache;
         private UnitPickList unitcache;
         private RatePickList ratecache;
@@ -201,9 +201,9 @@ namespace GarroNex
         private System.Windows.Forms.Panel cdh;
         private bool m_settingChecks;                        // blocks re-entry of the checkbox handlers
         private WorkorderItem currentWorkorderItem;          // the work order item being edited
-        private RootObjectTypes cdk = RootObjectTypes.Workorder;
-        private Guid cdl = Guid.Empty;
-        private Guid cdm = Guid.Empty;
+        private RootObjectTypes m_goTo = RootObjectTypes.Workorder;
+        private Guid m_goToWorkorderItemID = Guid.Empty;
+        private Guid m_goToWorkorderItemSubItemID = Guid.Empty;
         private Workorder workorder;                         // the work order being edited
         private bool m_ChangesMade;                          // changes made
         private bool m_laborLayoutCompleted;                 // layout of each grid done once

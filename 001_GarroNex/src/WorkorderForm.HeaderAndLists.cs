@@ -54,17 +54,17 @@ namespace GarroNex
         {
 		    // Preventive maintenance orders open where they are, with no item or sub-item
 		    // selected.
-		    if (cdk == GARRATO.GarroNex.BLL.RootObjectTypes.WorkorderPreventiveMaintenance)
+		    if (m_goTo == GARRATO.GarroNex.BLL.RootObjectTypes.WorkorderPreventiveMaintenance)
 		    	return;
 
 		    bool found = false;
 		    // When the item ID is not found, or none was given, the first item row is activated.
 		    // If gridItems has no rows this throws.
-		    if (cdl != System.Guid.Empty)
+		    if (m_goToWorkorderItemID != System.Guid.Empty)
 		    {
 		      foreach (UltraGridRow row in gridItems.Rows)
 		      {
-		        if ((System.Guid)row.Cells[global::A.W.A(9769)].Value == cdl)
+		        if ((System.Guid)row.Cells[global::A.W.A(9769)].Value == m_goToWorkorderItemID)
 		        {
 		          row.Activate();
 		          found = true;
@@ -76,19 +76,19 @@ namespace GarroNex
 		      gridItems.Rows[0].Activate();
 
 		    // Each sub-item case does the same thing with its own grid: show the page, focus the
-		    // grid, activate the row whose ID is cdm, and otherwise the first row. An empty grid
+		    // grid, activate the row whose ID is m_goToWorkorderItemSubItemID, and otherwise the first row. An empty grid
 		    // is left with no active row.
-		    switch (cdk)
+		    switch (m_goTo)
 		    {
 		      case RootObjectTypes.WorkorderItemLabor:
 		        SetPanelVisible(panelLabor);
 		        gridLabor.Focus();
 		        found = false;
-		        if (cdm != System.Guid.Empty)
+		        if (m_goToWorkorderItemSubItemID != System.Guid.Empty)
 		        {
 		          foreach (UltraGridRow row in gridLabor.Rows)
 		          {
-		            if ((System.Guid)row.Cells[global::A.W.A(9769)].Value == cdm)
+		            if ((System.Guid)row.Cells[global::A.W.A(9769)].Value == m_goToWorkorderItemSubItemID)
 		            {
 		              row.Activate();
 		              found = true;
@@ -105,11 +105,11 @@ namespace GarroNex
 		        SetPanelVisible(panelScheduledUsers);
 		        gridScheduledUsers.Focus();
 		        found = false;
-		        if (cdm != System.Guid.Empty)
+		        if (m_goToWorkorderItemSubItemID != System.Guid.Empty)
 		        {
 		          foreach (UltraGridRow row in gridScheduledUsers.Rows)
 		          {
-		            if ((System.Guid)row.Cells[global::A.W.A(9769)].Value == cdm)
+		            if ((System.Guid)row.Cells[global::A.W.A(9769)].Value == m_goToWorkorderItemSubItemID)
 		            {
 		              row.Activate();
 		              found = true;
@@ -126,11 +126,11 @@ namespace GarroNex
 			    SetPanelVisible(panelLoans);
 			    gridLoans.Focus();
 			    found = false;
-		        if (cdm != System.Guid.Empty)
+		        if (m_goToWorkorderItemSubItemID != System.Guid.Empty)
 		        {
 		          foreach (UltraGridRow row in gridLoans.Rows)
 		          {
-		            if ((System.Guid)row.Cells[global::A.W.A(9769)].Value == cdm)
+		            if ((System.Guid)row.Cells[global::A.W.A(9769)].Value == m_goToWorkorderItemSubItemID)
 		            {
 		              row.Activate();
 		              found = true;
@@ -149,11 +149,11 @@ namespace GarroNex
 		        SetPanelVisible(panelParts);
 		        gridParts.Focus();
 		        found = false;
-		        if (cdm != System.Guid.Empty)
+		        if (m_goToWorkorderItemSubItemID != System.Guid.Empty)
 		        {
 		          foreach (UltraGridRow row in gridParts.Rows)
 		          {
-		            if ((System.Guid)row.Cells[global::A.W.A(9769)].Value == cdm)
+		            if ((System.Guid)row.Cells[global::A.W.A(9769)].Value == m_goToWorkorderItemSubItemID)
 		            {
 		              row.Activate();
 		              found = true;
@@ -170,11 +170,11 @@ namespace GarroNex
 		        SetPanelVisible(panelExpenses);
 		        ultraGrid1.Focus();
 		        found = false;
-		        if (cdm != System.Guid.Empty)
+		        if (m_goToWorkorderItemSubItemID != System.Guid.Empty)
 		        {
 		          foreach (UltraGridRow row in ultraGrid1.Rows)
 		          {
-		            if ((System.Guid)row.Cells[global::A.W.A(9769)].Value == cdm)
+		            if ((System.Guid)row.Cells[global::A.W.A(9769)].Value == m_goToWorkorderItemSubItemID)
 		            {
 		              row.Activate();
 		              found = true;
@@ -207,11 +207,11 @@ namespace GarroNex
 		{
 			get
 			{
-				return cdk;
+				return m_goTo;
 			}
 			set
 			{
-				cdk = value;
+				m_goTo = value;
 			}
 		}
 		/// <summary>
@@ -221,11 +221,11 @@ namespace GarroNex
 		{
 			get
 			{
-				return cdl;
+				return m_goToWorkorderItemID;
 			}
 			set
 			{
-				cdl = value;
+				m_goToWorkorderItemID = value;
 			}
 		}
 		/// <summary>
@@ -235,11 +235,11 @@ namespace GarroNex
 		{
 			get
 			{
-				return cdm;
+				return m_goToWorkorderItemSubItemID;
 			}
 			set
 			{
-				cdm = value;
+				m_goToWorkorderItemSubItemID = value;
 			}
 		}
 		/// <summary>

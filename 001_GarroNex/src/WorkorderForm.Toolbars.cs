@@ -465,9 +465,9 @@ namespace GarroNex
 
                 // These three fields say which record to open next: a Labor entry under the
                 // current item, with the new ID. I() then acts on them.
-                cdk = RootObjectTypes.WorkorderItemLabor;
-                cdl = currentWorkorderItem.ID;
-                cdm = newid;
+                m_goTo = RootObjectTypes.WorkorderItemLabor;
+                m_goToWorkorderItemID = currentWorkorderItem.ID;
+                m_goToWorkorderItemSubItemID = newid;
                 GoToStartLocation();
             }
             else if (key == global::A.W.A(4855))
@@ -506,7 +506,7 @@ namespace GarroNex
             }
             else if (key == global::A.W.A(172643))
             {//Toggle focus                        
-                ToggleHiding(!ccs);
+                ToggleHiding(!m_hideButtonsShowing);
             }
         }
 

@@ -130,11 +130,11 @@ namespace GarroNex
 			SyncClosedAndServiceCompletedBoxes();
 
             //Collect form controls for hide/unhide functionality
-            ccr = Name + ".WorkorderType." + workorder.WorkorderType.ToString() + ".HiddenCtrl";
+            hiddenControlsKey = Name + ".WorkorderType." + workorder.WorkorderType.ToString() + ".HiddenCtrl";
             // The recursive scan is skipped when no controls have been hidden at all.
             if (Util.GlobalSettings.HiddenControls.Count > 0)
             {
-                CollectHiddenControls(ccr, this);
+                CollectHiddenControls(hiddenControlsKey, this);
             }
 			
             //we're visible now bay-be!
@@ -187,30 +187,30 @@ namespace GarroNex
             if (HideAll == true)
             {
                 //cretae the control button collection
-                cct = new System.Collections.Generic.List<Button>();
+                hideButtons = new System.Collections.Generic.List<Button>();
                 //Locate and button all hideable controls
                 HideableChildFinder(this, HideAll);
-                ccs = true;
+                m_hideButtonsShowing = true;
                 //bring the buttons to front so they can be clicked
-                foreach (Button b in cct) b.BringToFront();
+                foreach (Button b in hideButtons) b.BringToFront();
             }
             else
             {
                 //Locate and button all hideable controls
                 HideableChildFinder(this, HideAll);
-                ccs = false;
+                m_hideButtonsShowing = false;
                 //Remove buttons
-                foreach (Button b in cct)
+                foreach (Button b in hideButtons)
                 {
                     // Each button is removed from the parent it was added to in
                     // HideableChildFinder, then disposed, so no stray buttons remain on the form.
                     b.Parent.Controls.Remove(b);
                     b.Dispose();
                 }
-                cct.Clear();
+                hideButtons.Clear();
 
                 //Recollect hidden setting since the user may have toggled while in edit mode
-                CollectHiddenControls(ccr, this);
+                CollectHiddenControls(hiddenControlsKey, this);
 
                 SyncClosedAndServiceCompletedBoxes();
 
@@ -282,7 +282,7 @@ namespace GarroNex
                     else
                         b.BackColor = Color.Red;
                     p.Parent.Controls.Add(b);
-                    cct.Add(b);
+                    hideButtons.Add(b);
                 }
 
                 foreach (Control c in p.Controls)
@@ -295,7 +295,7 @@ namespace GarroNex
             Control oc = b.Tag as Control;
 
             //formdbkey + sControl name
-            string fDBKey = ccr + ";" + oc.Name;
+            string fDBKey = hiddenControlsKey + ";" + oc.Name;
 
             // The button colour is the only record of the current state. Green means shown, so a
             // click on green hides the control and stores its key.
