@@ -86,7 +86,7 @@ namespace GarroNex
         private GARRATO.WinForm.Controls.GZUltraComboEditor cmbUnitServiceType;
         private Infragistics.Win.Misc.UltraButton btnUnitServiceTypeList;
         private Infragistics.Win.UltraWinGrid.UltraGrid gridTravel;
-        private GARRATO.WinForm.Controls.GZDateTimePicker byx;
+        private GARRATO.WinForm.Controls.GZDateTimePicker gridDatePicker;
         private Infragistics.Win.UltraWinGrid.UltraGrid gridParts;
         private Infragistics.Win.UltraWinGrid.UltraGrid gridScheduledUsers;
         private Infragistics.Win.UltraWinGrid.UltraGrid ultraGrid1;
@@ -175,12 +175,12 @@ namespace GarroNex
         #endregion
 
         #region Form state
-        private TypeAndID cch;                               // bankable object the work order resolves to
+        private TypeAndID bankableResolved;                  // bankable object the work order resolves to
         private ToolTip toolTip1 = new ToolTip();            // broken-rules tooltip of the grids
         private bool m_closingWithoutPrompt;                 // closing without the save prompt
         private bool ccl;
         private bool ccm;                                    // bindings done
-        private Infragistics.Win.ControlContainerEditor ccn; // date editor of the loan grid
+        private Infragistics.Win.ControlContainerEditor gridDateEditor; // date editor of the loan grid
         private bool m_panelsSized;
         private string hiddenControlsKey = "";               // database key of the hidden controls
         private bool m_hideButtonsShowing;                   // hide/unhide buttons are showing
@@ -207,7 +207,7 @@ namespace GarroNex
         private Workorder workorder;                         // the work order being edited
         private bool m_ChangesMade;                          // changes made
         private bool m_laborLayoutCompleted;                 // layout of each grid done once
-        private string cdu;                                  // bank balance tooltip
+        private string bankBalanceTooltip;                   // bank balance tooltip
         private bool m_travelLayoutCompleted;
         private bool m_partsLayoutCompleted;
         private bool m_partListRefreshed;

@@ -150,7 +150,7 @@ namespace GarroNex
             bwv = new Infragistics.Win.Misc.UltraLabel();
             bwz = new Infragistics.Win.Misc.UltraLabel();
             bxe = new Infragistics.Win.UltraWinEditors.UltraCheckEditor();
-            byx = new GARRATO.WinForm.Controls.GZDateTimePicker();
+            gridDatePicker = new GARRATO.WinForm.Controls.GZDateTimePicker();
             bwq = new System.Windows.Forms.Panel();
             cmbProject = new GARRATO.WinForm.Controls.GZUltraComboEditor();
             btnProjectEdit = new Infragistics.Win.Misc.UltraButton();
@@ -307,7 +307,7 @@ namespace GarroNex
             ((System.ComponentModel.ISupportInitialize)(this.bwy)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.bwu)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.bxe)).BeginInit();
-            ((System.ComponentModel.ISupportInitialize)(this.byx)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.gridDatePicker)).BeginInit();
             this.bwq.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cmbProject)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.cmbCategory)).BeginInit();
@@ -421,7 +421,7 @@ namespace GarroNex
             this.bwr.Controls.Add(this.bwv);
             this.bwr.Controls.Add(this.bwz);
             this.bwr.Controls.Add(this.bxe);
-            this.bwr.Controls.Add(this.byx);
+            this.bwr.Controls.Add(this.gridDatePicker);
             this.bwr.Dock = System.Windows.Forms.DockStyle.Fill;
             this.bwr.Location = new System.Drawing.Point(586, 0);
             this.bwr.Name = global::A.W.A(32396);
@@ -497,15 +497,15 @@ namespace GarroNex
             this.bxe.Tag = global::A.W.A(125684);
             this.bxe.Text = global::A.W.A(32985);
             // 
-            // byx
+            // gridDatePicker
             // 
-            this.byx.GZEnabled = true;
-            this.byx.GZReadOnly = false;
-            this.byx.Location = new System.Drawing.Point(120, 0);
-            this.byx.Name = global::A.W.A(9640);
-            this.byx.Size = new System.Drawing.Size(149, 24);
-            this.byx.TabIndex = 150;
-            this.byx.Visible = false;
+            this.gridDatePicker.GZEnabled = true;
+            this.gridDatePicker.GZReadOnly = false;
+            this.gridDatePicker.Location = new System.Drawing.Point(120, 0);
+            this.gridDatePicker.Name = global::A.W.A(9640);
+            this.gridDatePicker.Size = new System.Drawing.Size(149, 24);
+            this.gridDatePicker.TabIndex = 150;
+            this.gridDatePicker.Visible = false;
             // 
             // bwq
             // 
@@ -2575,7 +2575,7 @@ namespace GarroNex
             ((System.ComponentModel.ISupportInitialize)(this.bwy)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.bwu)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.bxe)).EndInit();
-            ((System.ComponentModel.ISupportInitialize)(this.byx)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.gridDatePicker)).EndInit();
             this.bwq.ResumeLayout(false);
             this.bwq.PerformLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cmbProject)).EndInit();

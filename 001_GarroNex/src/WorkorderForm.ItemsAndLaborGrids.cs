@@ -187,11 +187,11 @@ namespace GarroNex
             // Templates hide the second and third tax columns.
             gridLabor.DisplayLayout.Bands[0].Columns["Taxable2"].Hidden = workorder.IsTemplate;
 
-            if (bEditable) gridLabor.DisplayLayout.Bands[0].Columns["Taxable2"].Editor = ccn;
+            if (bEditable) gridLabor.DisplayLayout.Bands[0].Columns["Taxable2"].Editor = gridDateEditor;
 
             gridLabor.DisplayLayout.Bands[0].Columns["Taxable3"].Hidden = workorder.IsTemplate;
 
-            if (bEditable) gridLabor.DisplayLayout.Bands[0].Columns["Taxable3"].Editor = ccn;
+            if (bEditable) gridLabor.DisplayLayout.Bands[0].Columns["Taxable3"].Editor = gridDateEditor;
 
             gridLabor.DisplayLayout.Bands[0].Columns["Description"].Hidden = false;
 
@@ -210,7 +210,7 @@ namespace GarroNex
             if (workorder.WorkorderType == GARRATO.GarroNex.BLL.WorkorderTypes.Service)
             {
                 // The cached balance text is cleared, so ShowBankColumn fetches the balance again.
-                cdu = null;
+                bankBalanceTooltip = null;
                 ShowBankColumn(gridLabor);
             }
 
@@ -434,32 +434,32 @@ namespace GarroNex
                 unitID = (Guid)cmbUnit.Value;
             }
 
-            // A banking unit takes precedence, and its balance is shown instead of cch's.
+            // A banking unit takes precedence, and its balance is shown instead of bankableResolved's.
             if (unitID != Guid.Empty && unitcache.Contains(unitID) && unitcache[unitID].UsesBanking)
             {
                 grid.DisplayLayout.Bands[0].Columns["_linkbankimage"].Hidden = false;
                 // The balance is fetched only when none is cached. The layout clears the cache
                 // before calling this.
-                if (cdu == null)
+                if (bankBalanceTooltip == null)
                 {
-                    cdu = GARRATO.GarroNex.BLL.ServiceBankCurrentBalanceFetcher.GetItem(unitID, GARRATO.GarroNex.BLL.RootObjectTypes.Unit).DisplayBalances;
+                    bankBalanceTooltip = GARRATO.GarroNex.BLL.ServiceBankCurrentBalanceFetcher.GetItem(unitID, GARRATO.GarroNex.BLL.RootObjectTypes.Unit).DisplayBalances;
                 }
-                grid.DisplayLayout.Bands[0].Columns["_linkbankimage"].Header.ToolTipText = cdu;
+                grid.DisplayLayout.Bands[0].Columns["_linkbankimage"].Header.ToolTipText = bankBalanceTooltip;
                 return;
             }
 
-            if (cch != null)
+            if (bankableResolved != null)
             {
                 grid.DisplayLayout.Bands[0].Columns["_linkbankimage"].Hidden = false;
-                if (cdu == null)
+                if (bankBalanceTooltip == null)
                 {
-                    cdu = GARRATO.GarroNex.BLL.ServiceBankCurrentBalanceFetcher.GetItem(cch.ID, cch.RootObjectType).DisplayBalances;
+                    bankBalanceTooltip = GARRATO.GarroNex.BLL.ServiceBankCurrentBalanceFetcher.GetItem(bankableResolved.ID, bankableResolved.RootObjectType).DisplayBalances;
                 }
-                grid.DisplayLayout.Bands[0].Columns["_linkbankimage"].Header.ToolTipText = cdu;
+                grid.DisplayLayout.Bands[0].Columns["_linkbankimage"].Header.ToolTipText = bankBalanceTooltip;
                 return;
             }
 
-            // When neither the unit nor cch applies, the column stays hidden and its tooltip is
+            // When neither the unit nor bankableResolved applies, the column stays hidden and its tooltip is
             // cleared.
             grid.DisplayLayout.Bands[0].Columns["_linkbankimage"].Hidden = true;
             grid.DisplayLayout.Bands[0].Columns["_linkbankimage"].Header.ToolTipText = "";

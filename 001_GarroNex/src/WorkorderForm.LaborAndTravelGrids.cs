@@ -38,7 +38,7 @@ namespace GarroNex
 					return;
 				//Use unit ID if unit is set and unit is banked then use this as the default suggested bank
 				TypeAndID suggestedbank = null;
-				// A unit with banking on takes priority over the client bank held in cch.
+				// A unit with banking on takes priority over the client bank held in bankableResolved.
 				if (currentWorkorderItem.UnitID != System.Guid.Empty)
 				{
 					if (unitcache[currentWorkorderItem.UnitID].UsesBanking)
@@ -49,10 +49,10 @@ namespace GarroNex
 				{
 					// With no banked unit and no client bank there is nowhere to charge, so the
 					// click does nothing.
-					if (cch == null)
+					if (bankableResolved == null)
 						return;//no suggested, no banking id in use so no banking or banking transactions possible for this row
 
-					suggestedbank = cch;
+					suggestedbank = bankableResolved;
 				}
 
 				//Get rate charge for this item
@@ -123,10 +123,10 @@ namespace GarroNex
 				//Current suggested bank is client or what's already set as bank
 				if (suggestedbank == null)
 				{
-					if (cch == null)
+					if (bankableResolved == null)
 						return;//no suggested, no banking id in use so no banking or banking transactions possible for this row
 
-					suggestedbank = cch;
+					suggestedbank = bankableResolved;
 				}
 
 				//Get rate charge for this item
@@ -222,12 +222,12 @@ namespace GarroNex
 			// Templates have no real service, so the service type columns stay hidden for them.
 			gridTravel.DisplayLayout.Bands[0].Columns[UltraGridUtil.grserviceType].Hidden = workorder.IsTemplate;
 			if (isedit)
-				gridTravel.DisplayLayout.Bands[0].Columns[UltraGridUtil.grserviceType].Editor = ccn;
+				gridTravel.DisplayLayout.Bands[0].Columns[UltraGridUtil.grserviceType].Editor = gridDateEditor;
 
 			gridTravel.DisplayLayout.Bands[0].Columns[UltraGridUtil.grserviceTypeID].Hidden = workorder.IsTemplate;
 
 			if (isedit)
-				gridTravel.DisplayLayout.Bands[0].Columns[UltraGridUtil.grserviceTypeID].Editor = ccn;
+				gridTravel.DisplayLayout.Bands[0].Columns[UltraGridUtil.grserviceTypeID].Editor = gridDateEditor;
 
 			gridTravel.DisplayLayout.Bands[0].Columns[UltraGridUtil.grtserviceType].Hidden = false;
 
@@ -248,10 +248,10 @@ namespace GarroNex
 			gridTravel.DisplayLayout.Bands[0].Columns[UltraGridUtil.grttotal].Format = UltraGridUtil.gridNumberFormatString;
 			gridTravel.DisplayLayout.Bands[0].Columns[UltraGridUtil.grtExpense].Format = UltraGridUtil.gridNumberFormatString;
 
-			// Warranty work orders clear cdu and rebuild the numeric editors for this grid.
+			// Warranty work orders clear bankBalanceTooltip and rebuild the numeric editors for this grid.
 			if (workorder.WorkorderType == WorkorderTypes.Service)
 			{
-				cdu = null;
+				bankBalanceTooltip = null;
 				ShowBankColumn(gridTravel);
 			}
 

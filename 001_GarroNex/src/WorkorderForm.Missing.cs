@@ -441,7 +441,7 @@ namespace GarroNex
         /// <summary>Another unit picked: the bank column and its balance follow the unit.</summary>
         private void Unit_SelectionChanged(object sender, EventArgs e)
         {
-            cdu = null;
+            bankBalanceTooltip = null;
             if (m_laborLayoutCompleted && workorder.WorkorderType == WorkorderTypes.Service) ShowBankColumn(gridLabor);
             if (m_travelLayoutCompleted && workorder.WorkorderType == WorkorderTypes.Service) ShowBankColumn(gridTravel);
         }

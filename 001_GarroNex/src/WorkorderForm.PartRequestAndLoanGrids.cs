@@ -234,18 +234,18 @@ namespace GarroNex
 			gridLoans.DisplayLayout.Bands[0].Columns["Charges"].CellAppearance.TextHAlign = HAlign.Right;
 
 			gridLoans.DisplayLayout.Bands[0].Columns["OutDate"].Hidden = false;
-			// The date editor ccn is attached only when loans are editable, so read-only grids
+			// The date editor gridDateEditor is attached only when loans are editable, so read-only grids
 			// keep the default editor.
 			if (editable)
-				gridLoans.DisplayLayout.Bands[0].Columns["OutDate"].Editor = ccn;
+				gridLoans.DisplayLayout.Bands[0].Columns["OutDate"].Editor = gridDateEditor;
 
 			gridLoans.DisplayLayout.Bands[0].Columns["DueDate"].Hidden = false;
 			if (editable)
-				gridLoans.DisplayLayout.Bands[0].Columns["DueDate"].Editor = ccn;
+				gridLoans.DisplayLayout.Bands[0].Columns["DueDate"].Editor = gridDateEditor;
 
 			gridLoans.DisplayLayout.Bands[0].Columns["ReturnDate"].Hidden = false;
 			if (editable)
-				gridLoans.DisplayLayout.Bands[0].Columns["ReturnDate"].Editor = ccn;
+				gridLoans.DisplayLayout.Bands[0].Columns["ReturnDate"].Editor = gridDateEditor;
 
 			gridLoans.DisplayLayout.Bands[0].Columns["Notes"].Hidden = false;
 			gridLoans.DisplayLayout.Bands[0].Columns["Notes"].CellMultiLine = DefaultableBoolean.True;

@@ -232,10 +232,10 @@ namespace GarroNex
 			//setup notes
 			gridScheduledUsers.DisplayLayout.Bands[0].Columns["Note"].Hidden = workorder.IsTemplate;
 			if (userCanEdit)
-				gridScheduledUsers.DisplayLayout.Bands[0].Columns["Note"].Editor = ccn;
+				gridScheduledUsers.DisplayLayout.Bands[0].Columns["Note"].Editor = gridDateEditor;
 			gridScheduledUsers.DisplayLayout.Bands[0].Columns["DriveTimeString"].Hidden = workorder.IsTemplate;
 			if (userCanEdit)
-				gridScheduledUsers.DisplayLayout.Bands[0].Columns["DriveTimeString"].Editor = ccn;
+				gridScheduledUsers.DisplayLayout.Bands[0].Columns["DriveTimeString"].Editor = gridDateEditor;
 			//setup mileage
 			gridScheduledUsers.DisplayLayout.Bands[0].Columns["MileagePADtlString"].Hidden = false;
 			// MileagePADtlString is shown with the "N" number format.

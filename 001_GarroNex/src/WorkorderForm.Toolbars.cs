@@ -278,7 +278,7 @@ namespace GarroNex
                 }
                 else if (ActiveControl.GetType().Name == global::A.W.A(38543))
                 {
-                    ((GZDateTimePicker)ccn.EditingControl).Value = DBUtil.CurrentWorkingDateTime;
+                    ((GZDateTimePicker)gridDateEditor.EditingControl).Value = DBUtil.CurrentWorkingDateTime;
                 }
             }
             else if (key == global::A.W.A(32043))

@@ -48,11 +48,11 @@ namespace GarroNex
 			}
 
 			//Resolve Bankable object
-			cch = workorder.BankableResolved();
+			bankableResolved = workorder.BankableResolved();
 
 			//Instantiate and set editing conainer
-			ccn = new Infragistics.Win.ControlContainerEditor();
-			ccn.EditingControl = byx;
+			gridDateEditor = new Infragistics.Win.ControlContainerEditor();
+			gridDateEditor.EditingControl = gridDatePicker;
 
 			//Get one and only entry of associated item object that we need to view and/or edit
 			if (workorder.WorkorderItems.Count > 0)
