@@ -137,7 +137,7 @@ namespace GarroNex
         private Infragistics.Win.Misc.UltraButton btnLoansPanel;
         private System.Windows.Forms.Panel panelLoans;
         private Infragistics.Win.UltraWinGrid.UltraGrid gridLoans;
-        private GARRATO.WinForm.Controls.GZUltraComboEditor caw;
+        private GARRATO.WinForm.Controls.GZUltraComboEditor cmbQuoteStatus;
         private Infragistics.Win.Misc.UltraLabel cax;
         private System.Windows.Forms.Panel cay;
         private System.Windows.Forms.Panel caz;
@@ -148,13 +148,13 @@ namespace GarroNex
         private Infragistics.Win.UltraWinEditors.UltraComboEditor cbe;
         private Infragistics.Win.UltraWinEditors.UltraNumericEditor cbf;
         private Infragistics.Win.UltraWinEditors.UltraCheckEditor cbg;
-        private Infragistics.Win.UltraWinEditors.UltraComboEditor cbh;
+        private Infragistics.Win.UltraWinEditors.UltraComboEditor cmbDayOfWeek;
         private Infragistics.Win.Misc.UltraLabel cbi;
         private GARRATO.WinForm.Controls.GZDateTimePicker cbj;
         private Infragistics.Win.Misc.UltraLabel cbk;
         private GARRATO.WinForm.Controls.GZDateTimePicker cbl;
-        private GARRATO.WinForm.Controls.GZUltraComboEditor cbm;
-        private Infragistics.Win.Misc.UltraButton cbn;
+        private GARRATO.WinForm.Controls.GZUltraComboEditor cmbPMStatus;
+        private Infragistics.Win.Misc.UltraButton btnPMStatusList;
         private System.Windows.Forms.Panel cbo;
         private Infragistics.Win.Misc.UltraLabel cbp;
         private Infragistics.Win.UltraWinEditors.UltraTextEditor cbq;
@@ -164,7 +164,7 @@ namespace GarroNex
         private Infragistics.Win.UltraWinEditors.UltraTextEditor cbu;
         private Infragistics.Win.Misc.UltraLabel cbv;
         private Infragistics.Win.Misc.UltraLabel cbw;
-        private GARRATO.WinForm.Controls.GZUltraComboEditor cbx;
+        private GARRATO.WinForm.Controls.GZUltraComboEditor cmbRegion;
         private Infragistics.Win.Misc.UltraLabel cby;
         private System.Windows.Forms.Label cbz;
         private System.Windows.Forms.Button cca;

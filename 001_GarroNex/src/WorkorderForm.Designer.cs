@@ -161,7 +161,7 @@ namespace GarroNex
             bwp = new System.Windows.Forms.Panel();
             cce = new Infragistics.Win.UltraWinEditors.UltraCheckEditor();
             cbu = new Infragistics.Win.UltraWinEditors.UltraTextEditor();
-            cbx = new GARRATO.WinForm.Controls.GZUltraComboEditor();
+            cmbRegion = new GARRATO.WinForm.Controls.GZUltraComboEditor();
             cby = new Infragistics.Win.Misc.UltraLabel();
             cbw = new Infragistics.Win.Misc.UltraLabel();
             cbv = new Infragistics.Win.Misc.UltraLabel();
@@ -195,7 +195,7 @@ namespace GarroNex
             byn = new GARRATO.WinForm.Controls.GZDateTimePicker();
             can = new Infragistics.Win.Misc.UltraLabel();
             bym = new GARRATO.WinForm.Controls.GZDateTimePicker();
-            caw = new GARRATO.WinForm.Controls.GZUltraComboEditor();
+            cmbQuoteStatus = new GARRATO.WinForm.Controls.GZUltraComboEditor();
             byj = new System.Windows.Forms.Panel();
             cao = new Infragistics.Win.Misc.UltraLabel();
             cmbPreparedBy = new GARRATO.WinForm.Controls.GZUltraComboEditor();
@@ -203,15 +203,15 @@ namespace GarroNex
             byi = new Infragistics.Win.UltraWinEditors.UltraTextEditor();
             panelPreventiveMaintenance = new System.Windows.Forms.Panel();
             caz = new System.Windows.Forms.Panel();
-            cbm = new GARRATO.WinForm.Controls.GZUltraComboEditor();
-            cbn = new Infragistics.Win.Misc.UltraButton();
+            cmbPMStatus = new GARRATO.WinForm.Controls.GZUltraComboEditor();
+            btnPMStatusList = new Infragistics.Win.Misc.UltraButton();
             cbo = new System.Windows.Forms.Panel();
             cbk = new Infragistics.Win.Misc.UltraLabel();
             cbl = new GARRATO.WinForm.Controls.GZDateTimePicker();
             cbp = new Infragistics.Win.Misc.UltraLabel();
             cbj = new GARRATO.WinForm.Controls.GZDateTimePicker();
             cbi = new Infragistics.Win.Misc.UltraLabel();
-            cbh = new Infragistics.Win.UltraWinEditors.UltraComboEditor();
+            cmbDayOfWeek = new Infragistics.Win.UltraWinEditors.UltraComboEditor();
             cay = new System.Windows.Forms.Panel();
             cbg = new Infragistics.Win.UltraWinEditors.UltraCheckEditor();
             cbd = new Infragistics.Win.Misc.UltraLabel();
@@ -315,7 +315,7 @@ namespace GarroNex
             this.bwp.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cce)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.cbu)).BeginInit();
-            ((System.ComponentModel.ISupportInitialize)(this.cbx)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.cmbRegion)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.bws)).BeginInit();
             this.panelService.SuspendLayout();
             this.bxh.SuspendLayout();
@@ -335,17 +335,17 @@ namespace GarroNex
             this.byk.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.byn)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.bym)).BeginInit();
-            ((System.ComponentModel.ISupportInitialize)(this.caw)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.cmbQuoteStatus)).BeginInit();
             this.byj.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cmbPreparedBy)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.byi)).BeginInit();
             this.panelPreventiveMaintenance.SuspendLayout();
             this.caz.SuspendLayout();
-            ((System.ComponentModel.ISupportInitialize)(this.cbm)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.cmbPMStatus)).BeginInit();
             this.cbo.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cbl)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.cbj)).BeginInit();
-            ((System.ComponentModel.ISupportInitialize)(this.cbh)).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)(this.cmbDayOfWeek)).BeginInit();
             this.cay.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cbg)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.cbe)).BeginInit();
@@ -597,7 +597,7 @@ namespace GarroNex
             this.bwp.AutoScroll = true;
             this.bwp.Controls.Add(this.cce);
             this.bwp.Controls.Add(this.cbu);
-            this.bwp.Controls.Add(this.cbx);
+            this.bwp.Controls.Add(this.cmbRegion);
             this.bwp.Controls.Add(this.cby);
             this.bwp.Controls.Add(this.cbw);
             this.bwp.Controls.Add(this.cbv);
@@ -634,16 +634,16 @@ namespace GarroNex
             this.cbu.TabIndex = 154;
             this.cbu.Visible = false;
             // 
-            // cbx
+            // cmbRegion
             // 
-            this.cbx.AllowEmptySelection = false;
-            this.cbx.Anchor = System.Windows.Forms.AnchorStyles.Top;
-            this.cbx.Location = new System.Drawing.Point(195, 53);
-            this.cbx.Name = global::A.W.A(6365);
-            this.cbx.Size = new System.Drawing.Size(80, 24);
-            this.cbx.TabIndex = 156;
-            this.cbx.Visible = false;
-            this.cbx.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.FillRegionList);
+            this.cmbRegion.AllowEmptySelection = false;
+            this.cmbRegion.Anchor = System.Windows.Forms.AnchorStyles.Top;
+            this.cmbRegion.Location = new System.Drawing.Point(195, 53);
+            this.cmbRegion.Name = global::A.W.A(6365);
+            this.cmbRegion.Size = new System.Drawing.Size(80, 24);
+            this.cmbRegion.TabIndex = 156;
+            this.cmbRegion.Visible = false;
+            this.cmbRegion.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.FillRegionList);
             // 
             // cby
             // 
@@ -969,7 +969,7 @@ namespace GarroNex
             this.byk.Controls.Add(this.byn);
             this.byk.Controls.Add(this.can);
             this.byk.Controls.Add(this.bym);
-            this.byk.Controls.Add(this.caw);
+            this.byk.Controls.Add(this.cmbQuoteStatus);
             this.byk.Dock = System.Windows.Forms.DockStyle.Left;
             this.byk.Location = new System.Drawing.Point(278, 0);
             this.byk.Name = global::A.W.A(173613);
@@ -1028,18 +1028,18 @@ namespace GarroNex
             this.bym.TabIndex = 145;
             this.bym.Tag = global::A.W.A(125684);
             // 
-            // caw
+            // cmbQuoteStatus
             // 
-            this.caw.Anchor = System.Windows.Forms.AnchorStyles.Top;
-            this.caw.AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
-            this.caw.LimitToList = true;
-            this.caw.Location = new System.Drawing.Point(240, 74);
-            this.caw.MaxDropDownItems = 25;
-            this.caw.Name = global::A.W.A(125766);
-            this.caw.Size = new System.Drawing.Size(67, 24);
-            this.caw.SortStyle = Infragistics.Win.ValueListSortStyle.Ascending;
-            this.caw.TabIndex = 149;
-            this.caw.Tag = global::A.W.A(125684);
+            this.cmbQuoteStatus.Anchor = System.Windows.Forms.AnchorStyles.Top;
+            this.cmbQuoteStatus.AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
+            this.cmbQuoteStatus.LimitToList = true;
+            this.cmbQuoteStatus.Location = new System.Drawing.Point(240, 74);
+            this.cmbQuoteStatus.MaxDropDownItems = 25;
+            this.cmbQuoteStatus.Name = global::A.W.A(125766);
+            this.cmbQuoteStatus.Size = new System.Drawing.Size(67, 24);
+            this.cmbQuoteStatus.SortStyle = Infragistics.Win.ValueListSortStyle.Ascending;
+            this.cmbQuoteStatus.TabIndex = 149;
+            this.cmbQuoteStatus.Tag = global::A.W.A(125684);
             // 
             // byj
             // 
@@ -1115,47 +1115,47 @@ namespace GarroNex
             // 
             // caz
             // 
-            this.caz.Controls.Add(this.cbm);
-            this.caz.Controls.Add(this.cbn);
+            this.caz.Controls.Add(this.cmbPMStatus);
+            this.caz.Controls.Add(this.btnPMStatusList);
             this.caz.Dock = System.Windows.Forms.DockStyle.Fill;
             this.caz.Location = new System.Drawing.Point(586, 0);
             this.caz.Name = global::A.W.A(174216);
             this.caz.Size = new System.Drawing.Size(428, 153);
             this.caz.TabIndex = 2;
             // 
-            // cbm
+            // cmbPMStatus
             // 
-            this.cbm.Anchor = System.Windows.Forms.AnchorStyles.Top;
-            this.cbm.AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
+            this.cmbPMStatus.Anchor = System.Windows.Forms.AnchorStyles.Top;
+            this.cmbPMStatus.AutoCompleteMode = Infragistics.Win.AutoCompleteMode.SuggestAppend;
             UAJ.BackColor = System.Drawing.SystemColors.GrayText;
             UAI.Appearance = UAJ;
             UAI.DataValue = new System.Guid(global::A.W.A(10217));
             UAI.DisplayText = "";
-            this.cbm.Items.AddRange(new Infragistics.Win.ValueListItem[] {
+            this.cmbPMStatus.Items.AddRange(new Infragistics.Win.ValueListItem[] {
             UAI});
-            this.cbm.LimitToList = true;
-            this.cbm.Location = new System.Drawing.Point(276, 9);
-            this.cbm.MaxDropDownItems = 25;
-            this.cbm.Name = global::A.W.A(174237);
-            this.cbm.Size = new System.Drawing.Size(106, 24);
-            this.cbm.SortStyle = Infragistics.Win.ValueListSortStyle.Ascending;
-            this.cbm.TabIndex = 2;
-            this.cbm.Tag = global::A.W.A(125684);
-            this.cbm.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.FillPMStatusList);
+            this.cmbPMStatus.LimitToList = true;
+            this.cmbPMStatus.Location = new System.Drawing.Point(276, 9);
+            this.cmbPMStatus.MaxDropDownItems = 25;
+            this.cmbPMStatus.Name = global::A.W.A(174237);
+            this.cmbPMStatus.Size = new System.Drawing.Size(106, 24);
+            this.cmbPMStatus.SortStyle = Infragistics.Win.ValueListSortStyle.Ascending;
+            this.cmbPMStatus.TabIndex = 2;
+            this.cmbPMStatus.Tag = global::A.W.A(125684);
+            this.cmbPMStatus.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.FillPMStatusList);
             // 
-            // cbn
+            // btnPMStatusList
             // 
             UAK.TextHAlignAsString = global::A.W.A(2655);
-            this.cbn.Appearance = UAK;
-            this.cbn.Location = new System.Drawing.Point(3, 9);
-            this.cbn.Name = global::A.W.A(174280);
-            this.cbn.Size = new System.Drawing.Size(103, 25);
-            this.cbn.TabIndex = 3;
-            this.cbn.Tag = global::A.W.A(125684);
-            this.cbn.Text = global::A.W.A(34250);
-            this.cbn.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
-            this.cbn.WrapText = false;
-            this.cbn.Click += new System.EventHandler(this.PMStatusList_Click);
+            this.btnPMStatusList.Appearance = UAK;
+            this.btnPMStatusList.Location = new System.Drawing.Point(3, 9);
+            this.btnPMStatusList.Name = global::A.W.A(174280);
+            this.btnPMStatusList.Size = new System.Drawing.Size(103, 25);
+            this.btnPMStatusList.TabIndex = 3;
+            this.btnPMStatusList.Tag = global::A.W.A(125684);
+            this.btnPMStatusList.Text = global::A.W.A(34250);
+            this.btnPMStatusList.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
+            this.btnPMStatusList.WrapText = false;
+            this.btnPMStatusList.Click += new System.EventHandler(this.PMStatusList_Click);
             // 
             // cbo
             // 
@@ -1164,7 +1164,7 @@ namespace GarroNex
             this.cbo.Controls.Add(this.cbp);
             this.cbo.Controls.Add(this.cbj);
             this.cbo.Controls.Add(this.cbi);
-            this.cbo.Controls.Add(this.cbh);
+            this.cbo.Controls.Add(this.cmbDayOfWeek);
             this.cbo.Dock = System.Windows.Forms.DockStyle.Left;
             this.cbo.Location = new System.Drawing.Point(278, 0);
             this.cbo.Name = global::A.W.A(174325);
@@ -1223,13 +1223,13 @@ namespace GarroNex
             this.cbi.Text = global::A.W.A(174783);
             this.cbi.WrapText = false;
             // 
-            // cbh
+            // cmbDayOfWeek
             // 
-            this.cbh.Location = new System.Drawing.Point(221, 9);
-            this.cbh.Name = global::A.W.A(174888);
-            this.cbh.Size = new System.Drawing.Size(86, 24);
-            this.cbh.TabIndex = 155;
-            this.cbh.Tag = global::A.W.A(125684);
+            this.cmbDayOfWeek.Location = new System.Drawing.Point(221, 9);
+            this.cmbDayOfWeek.Name = global::A.W.A(174888);
+            this.cmbDayOfWeek.Size = new System.Drawing.Size(86, 24);
+            this.cmbDayOfWeek.TabIndex = 155;
+            this.cmbDayOfWeek.Tag = global::A.W.A(125684);
             // 
             // cay
             // 
@@ -2585,7 +2585,7 @@ namespace GarroNex
             this.bwp.PerformLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cce)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.cbu)).EndInit();
-            ((System.ComponentModel.ISupportInitialize)(this.cbx)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.cmbRegion)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.bws)).EndInit();
             this.panelService.ResumeLayout(false);
             this.bxh.ResumeLayout(false);
@@ -2609,7 +2609,7 @@ namespace GarroNex
             this.byk.PerformLayout();
             ((System.ComponentModel.ISupportInitialize)(this.byn)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.bym)).EndInit();
-            ((System.ComponentModel.ISupportInitialize)(this.caw)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.cmbQuoteStatus)).EndInit();
             this.byj.ResumeLayout(false);
             this.byj.PerformLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cmbPreparedBy)).EndInit();
@@ -2617,12 +2617,12 @@ namespace GarroNex
             this.panelPreventiveMaintenance.ResumeLayout(false);
             this.caz.ResumeLayout(false);
             this.caz.PerformLayout();
-            ((System.ComponentModel.ISupportInitialize)(this.cbm)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.cmbPMStatus)).EndInit();
             this.cbo.ResumeLayout(false);
             this.cbo.PerformLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cbl)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.cbj)).EndInit();
-            ((System.ComponentModel.ISupportInitialize)(this.cbh)).EndInit();
+            ((System.ComponentModel.ISupportInitialize)(this.cmbDayOfWeek)).EndInit();
             this.cay.ResumeLayout(false);
             this.cay.PerformLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cbg)).EndInit();

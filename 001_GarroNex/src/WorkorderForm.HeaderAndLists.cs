@@ -271,7 +271,7 @@ namespace GarroNex
 
         private void FillPMStatusList()
         {
-            Util.FillGZComboBoxWithNameIDList(global::A.W.A(36327), cbm, false, System.Guid.Empty, false);
+            Util.FillGZComboBoxWithNameIDList(global::A.W.A(36327), cmbPMStatus, false, System.Guid.Empty, false);
         }
 
         private void FillProjectList()
@@ -281,7 +281,7 @@ namespace GarroNex
 
         private void FillRegionList()
         {
-            Util.FillGZComboBoxWithNameIDList(global::A.W.A(9116), cbx, false, System.Guid.Empty, true);
+            Util.FillGZComboBoxWithNameIDList(global::A.W.A(9116), cmbRegion, false, System.Guid.Empty, true);
         }
 
         private void FillServiceStatusList()
@@ -318,7 +318,7 @@ namespace GarroNex
           Util.FillGZComboBoxWithNameIDList(global::A.W.A(117285), cmbProject, true, workorder.ProjectID, true);
           // The region list is filled only for templates.
           if (workorder.IsTemplate)
-            Util.FillGZComboBoxWithNameIDList(global::A.W.A(9116), cbx, true, workorder.RegionID, true);
+            Util.FillGZComboBoxWithNameIDList(global::A.W.A(9116), cmbRegion, true, workorder.RegionID, true);
           switch (workorder.WorkorderType)
           {
             case WorkorderTypes.Service:
@@ -328,7 +328,7 @@ namespace GarroNex
 
             case WorkorderTypes.PreventiveMaintenance:
             case WorkorderTypes.TemplatePreventiveMaintenance:
-              Util.FillGZComboBoxWithNameIDList(global::A.W.A(36327), cbm, true, workorder.WorkorderPreventiveMaintenance.WorkorderStatusID, false);
+              Util.FillGZComboBoxWithNameIDList(global::A.W.A(36327), cmbPMStatus, true, workorder.WorkorderPreventiveMaintenance.WorkorderStatusID, false);
               // These unit lists are built with Add each time, so calling this twice would list
               // every unit twice. cbb has no Hours entry, while cbe has one.
               Infragistics.Win.ValueListItem iDays = cbb.Items.Add(AyaUnitsOfTime.Days, Util._ControlText.GetLocalizedText(global::A.W.A(92798)));
@@ -340,14 +340,14 @@ namespace GarroNex
               cbe.Items.Add(AyaUnitsOfTime.Weeks, Util._ControlText.GetLocalizedText(global::A.W.A(92845)));
               Infragistics.Win.ValueListItem iMonths = cbe.Items.Add(AyaUnitsOfTime.Months, Util._ControlText.GetLocalizedText(global::A.W.A(92890)));
               Infragistics.Win.ValueListItem iyears = cbe.Items.Add(AyaUnitsOfTime.Years, Util._ControlText.GetLocalizedText(global::A.W.A(92939)));
-              Infragistics.Win.ValueListItem iSun = cbh.Items.Add(AyaDayOfWeek.Sunday, Util._ControlText.GetLocalizedText(global::A.W.A(92402)));
-              Infragistics.Win.ValueListItem Imon = cbh.Items.Add(AyaDayOfWeek.Monday, Util._ControlText.GetLocalizedText(global::A.W.A(92435)));
-              Infragistics.Win.ValueListItem iTue = cbh.Items.Add(AyaDayOfWeek.Tuesday, Util._ControlText.GetLocalizedText(global::A.W.A(92474)));
-              Infragistics.Win.ValueListItem iWed = cbh.Items.Add(AyaDayOfWeek.Wednesday, Util._ControlText.GetLocalizedText(global::A.W.A(92515)));
-              Infragistics.Win.ValueListItem iThur = cbh.Items.Add(AyaDayOfWeek.Thursday, Util._ControlText.GetLocalizedText(global::A.W.A(92560)));
-              Infragistics.Win.ValueListItem iFri = cbh.Items.Add(AyaDayOfWeek.Friday, Util._ControlText.GetLocalizedText(global::A.W.A(92603)));
-              Infragistics.Win.ValueListItem iSat = cbh.Items.Add(AyaDayOfWeek.Saturday, Util._ControlText.GetLocalizedText(global::A.W.A(92642)));
-              Infragistics.Win.ValueListItem iMNth = cbh.Items.Add(AyaDayOfWeek.AnyDayOfWeek, Util._ControlText.GetLocalizedText(global::A.W.A(92685)));
+              Infragistics.Win.ValueListItem iSun = cmbDayOfWeek.Items.Add(AyaDayOfWeek.Sunday, Util._ControlText.GetLocalizedText(global::A.W.A(92402)));
+              Infragistics.Win.ValueListItem Imon = cmbDayOfWeek.Items.Add(AyaDayOfWeek.Monday, Util._ControlText.GetLocalizedText(global::A.W.A(92435)));
+              Infragistics.Win.ValueListItem iTue = cmbDayOfWeek.Items.Add(AyaDayOfWeek.Tuesday, Util._ControlText.GetLocalizedText(global::A.W.A(92474)));
+              Infragistics.Win.ValueListItem iWed = cmbDayOfWeek.Items.Add(AyaDayOfWeek.Wednesday, Util._ControlText.GetLocalizedText(global::A.W.A(92515)));
+              Infragistics.Win.ValueListItem iThur = cmbDayOfWeek.Items.Add(AyaDayOfWeek.Thursday, Util._ControlText.GetLocalizedText(global::A.W.A(92560)));
+              Infragistics.Win.ValueListItem iFri = cmbDayOfWeek.Items.Add(AyaDayOfWeek.Friday, Util._ControlText.GetLocalizedText(global::A.W.A(92603)));
+              Infragistics.Win.ValueListItem iSat = cmbDayOfWeek.Items.Add(AyaDayOfWeek.Saturday, Util._ControlText.GetLocalizedText(global::A.W.A(92642)));
+              Infragistics.Win.ValueListItem iMNth = cmbDayOfWeek.Items.Add(AyaDayOfWeek.AnyDayOfWeek, Util._ControlText.GetLocalizedText(global::A.W.A(92685)));
               break;
 
             case WorkorderTypes.Quote:
@@ -364,12 +364,12 @@ namespace GarroNex
               
               // Quote statuses are added in a fixed order and the enum value is stored as each
               // item's data value.
-              Infragistics.Win.ValueListItem iWaiting = caw.Items.Add(WorkorderQuoteStatusTypes.Submitted, Util._ControlText.GetLocalizedText(global::A.W.A(95065)));
-              caw.Items.Add(WorkorderQuoteStatusTypes.New, Util._ControlText.GetLocalizedText(global::A.W.A(95144)));
-              Infragistics.Win.ValueListItem iWon = caw.Items.Add(WorkorderQuoteStatusTypes.Awarded, Util._ControlText.GetLocalizedText(global::A.W.A(95229)));
-              Infragistics.Win.ValueListItem iLost = caw.Items.Add(WorkorderQuoteStatusTypes.NotAwarded, Util._ControlText.GetLocalizedText(global::A.W.A(95314)));
-              Infragistics.Win.ValueListItem iPending = caw.Items.Add(WorkorderQuoteStatusTypes.InProgress, Util._ControlText.GetLocalizedText(global::A.W.A(95397)));
-              Infragistics.Win.ValueListItem iExpired = caw.Items.Add(WorkorderQuoteStatusTypes.NotAwarded2, Util._ControlText.GetLocalizedText(global::A.W.A(95468)));
+              Infragistics.Win.ValueListItem iWaiting = cmbQuoteStatus.Items.Add(WorkorderQuoteStatusTypes.Submitted, Util._ControlText.GetLocalizedText(global::A.W.A(95065)));
+              cmbQuoteStatus.Items.Add(WorkorderQuoteStatusTypes.New, Util._ControlText.GetLocalizedText(global::A.W.A(95144)));
+              Infragistics.Win.ValueListItem iWon = cmbQuoteStatus.Items.Add(WorkorderQuoteStatusTypes.Awarded, Util._ControlText.GetLocalizedText(global::A.W.A(95229)));
+              Infragistics.Win.ValueListItem iLost = cmbQuoteStatus.Items.Add(WorkorderQuoteStatusTypes.NotAwarded, Util._ControlText.GetLocalizedText(global::A.W.A(95314)));
+              Infragistics.Win.ValueListItem iPending = cmbQuoteStatus.Items.Add(WorkorderQuoteStatusTypes.InProgress, Util._ControlText.GetLocalizedText(global::A.W.A(95397)));
+              Infragistics.Win.ValueListItem iExpired = cmbQuoteStatus.Items.Add(WorkorderQuoteStatusTypes.NotAwarded2, Util._ControlText.GetLocalizedText(global::A.W.A(95468)));
               break;
           }
         }
@@ -455,16 +455,16 @@ namespace GarroNex
         {
               GenericListForm frm = new GenericListForm();
               WorkorderStatuses ws = WorkorderStatuses.GetItems();
-              frm.SelectedRecordID = cbm.Value;
+              frm.SelectedRecordID = cmbPMStatus.Value;
               frm.GridDataSource = ws;
               DialogResult dr = frm.ShowDialog();
 
               if (frm.ChangesMade)
               {
                 // The same clear, refill and reselect as for the service status, but for the
-                // preventive maintenance status and its combo cbm.
+                // preventive maintenance status and its combo cmbPMStatus.
                 workorder.WorkorderPreventiveMaintenance.WorkorderStatusID = System.Guid.Empty;
-                Util.FillGZComboBoxWithNameIDList(global::A.W.A(36327), cbm, false, System.Guid.Empty, false);
+                Util.FillGZComboBoxWithNameIDList(global::A.W.A(36327), cmbPMStatus, false, System.Guid.Empty, false);
                 workorder.WorkorderPreventiveMaintenance.WorkorderStatusID = (System.Guid)frm.SelectedRecordID;
               }
         }
@@ -516,8 +516,8 @@ namespace GarroNex
               cbu.Width = fieldwidth;
               cce.Width = sub3rd + fieldwidth - labelwidth;
               cby.Width = sub3rd + fieldwidth;
-              cbx.Left = sub3rd;
-              cbx.Width = fieldwidth;
+              cmbRegion.Left = sub3rd;
+              cmbRegion.Width = fieldwidth;
               bww.Width = sub3rd - labelwidth;
               bwx.Left = sub3rd;
               bwx.Width = fieldwidth;
@@ -602,8 +602,8 @@ namespace GarroNex
               byn.Left = sub3rd;
               byn.Width = fieldwidth;
 
-              caw.Left = sub3rd;
-              caw.Width = fieldwidth;
+              cmbQuoteStatus.Left = sub3rd;
+              cmbQuoteStatus.Width = fieldwidth;
               cax.Width = sub3rd - labelwidth;
 
               // Only the fields below this point get the extra 8 pixels.
