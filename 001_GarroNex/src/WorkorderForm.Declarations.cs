@@ -118,10 +118,10 @@ namespace GarroNex
         private Infragistics.Win.Misc.UltraLabel caa;
         private GARRATO.WinForm.Controls.GZDateTimePicker cab;
         private Infragistics.Win.UltraWinGrid.UltraGrid ultraGridCustomFields;
-        private System.Windows.Forms.Panel cad;
+        private System.Windows.Forms.Panel panelTaskGroup;
         private Infragistics.Win.UltraWinGrid.UltraGrid tasksugrid;
         private GARRATO.WinForm.Controls.GZUltraComboEditor cmbTaskGroup;
-        private Infragistics.Win.Misc.UltraButton cag;
+        private Infragistics.Win.Misc.UltraButton btnAddTaskGroup;
         private Infragistics.Win.UltraWinEditors.UltraCheckEditor chkServiceCompleted;
         private Infragistics.Win.UltraWinEditors.UltraCheckEditor chkClosed;
         private Infragistics.Win.UltraWinEditors.UltraTextEditor caj;
@@ -166,10 +166,10 @@ namespace GarroNex
         private Infragistics.Win.Misc.UltraLabel cbw;
         private GARRATO.WinForm.Controls.GZUltraComboEditor cmbRegion;
         private Infragistics.Win.Misc.UltraLabel cby;
-        private System.Windows.Forms.Label cbz;
-        private System.Windows.Forms.Button cca;
-        private System.Windows.Forms.Button ccb;
-        private System.Windows.Forms.Panel ccc;
+        private System.Windows.Forms.Label lblParts;
+        private System.Windows.Forms.Button btnNewPart;
+        private System.Windows.Forms.Button btnRefreshParts;
+        private System.Windows.Forms.Panel panelPartsToolbar;
         private Infragistics.Win.UltraWinEditors.UltraCheckEditor chkClosedReadOnly;
         private Infragistics.Win.UltraWinEditors.UltraCheckEditor cce;
         #endregion

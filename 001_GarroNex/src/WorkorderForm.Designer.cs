@@ -227,10 +227,10 @@ namespace GarroNex
             panelParts = new System.Windows.Forms.Panel();
             gridPartRequests = new Infragistics.Win.UltraWinGrid.UltraGrid();
             gridParts = new Infragistics.Win.UltraWinGrid.UltraGrid();
-            ccc = new System.Windows.Forms.Panel();
-            cbz = new System.Windows.Forms.Label();
-            ccb = new System.Windows.Forms.Button();
-            cca = new System.Windows.Forms.Button();
+            panelPartsToolbar = new System.Windows.Forms.Panel();
+            lblParts = new System.Windows.Forms.Label();
+            btnRefreshParts = new System.Windows.Forms.Button();
+            btnNewPart = new System.Windows.Forms.Button();
             panelExpenses = new System.Windows.Forms.Panel();
             ultraGrid1 = new Infragistics.Win.UltraWinGrid.UltraGrid();
             panelOutsideService = new System.Windows.Forms.Panel();
@@ -265,9 +265,9 @@ namespace GarroNex
             gridScheduledUsers = new Infragistics.Win.UltraWinGrid.UltraGrid();
             panelTasks = new System.Windows.Forms.Panel();
             tasksugrid = new Infragistics.Win.UltraWinGrid.UltraGrid();
-            cad = new System.Windows.Forms.Panel();
+            panelTaskGroup = new System.Windows.Forms.Panel();
             cmbTaskGroup = new GARRATO.WinForm.Controls.GZUltraComboEditor();
-            cag = new Infragistics.Win.Misc.UltraButton();
+            btnAddTaskGroup = new Infragistics.Win.Misc.UltraButton();
             panelTravel = new System.Windows.Forms.Panel();
             gridTravel = new Infragistics.Win.UltraWinGrid.UltraGrid();
             panelUnit = new System.Windows.Forms.Panel();
@@ -359,7 +359,7 @@ namespace GarroNex
             this.panelParts.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.gridPartRequests)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.gridParts)).BeginInit();
-            this.ccc.SuspendLayout();
+            this.panelPartsToolbar.SuspendLayout();
             this.panelExpenses.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.ultraGrid1)).BeginInit();
             this.panelOutsideService.SuspendLayout();
@@ -382,7 +382,7 @@ namespace GarroNex
             ((System.ComponentModel.ISupportInitialize)(this.gridScheduledUsers)).BeginInit();
             this.panelTasks.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.tasksugrid)).BeginInit();
-            this.cad.SuspendLayout();
+            this.panelTaskGroup.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cmbTaskGroup)).BeginInit();
             this.panelTravel.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.gridTravel)).BeginInit();
@@ -1388,7 +1388,7 @@ namespace GarroNex
             this.panelParts.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle;
             this.panelParts.Controls.Add(this.gridPartRequests);
             this.panelParts.Controls.Add(this.gridParts);
-            this.panelParts.Controls.Add(this.ccc);
+            this.panelParts.Controls.Add(this.panelPartsToolbar);
             this.panelParts.Dock = System.Windows.Forms.DockStyle.Top;
             this.panelParts.Location = new System.Drawing.Point(212, 663);
             this.panelParts.Name = global::A.W.A(34446);
@@ -1437,50 +1437,50 @@ namespace GarroNex
             this.gridParts.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this._gridPart_MouseMove_ErrorTooltip);
             this.gridParts.Enter += new System.EventHandler(this.PartsArea_Enter);
             // 
-            // ccc
+            // panelPartsToolbar
             // 
-            this.ccc.Controls.Add(this.cbz);
-            this.ccc.Controls.Add(this.ccb);
-            this.ccc.Controls.Add(this.cca);
-            this.ccc.Dock = System.Windows.Forms.DockStyle.Top;
-            this.ccc.Location = new System.Drawing.Point(0, 0);
-            this.ccc.Name = global::A.W.A(34539);
-            this.ccc.Size = new System.Drawing.Size(800, 20);
-            this.ccc.TabIndex = 7;
+            this.panelPartsToolbar.Controls.Add(this.lblParts);
+            this.panelPartsToolbar.Controls.Add(this.btnRefreshParts);
+            this.panelPartsToolbar.Controls.Add(this.btnNewPart);
+            this.panelPartsToolbar.Dock = System.Windows.Forms.DockStyle.Top;
+            this.panelPartsToolbar.Location = new System.Drawing.Point(0, 0);
+            this.panelPartsToolbar.Name = global::A.W.A(34539);
+            this.panelPartsToolbar.Size = new System.Drawing.Size(800, 20);
+            this.panelPartsToolbar.TabIndex = 7;
             // 
-            // cbz
+            // lblParts
             // 
-            this.cbz.AutoSize = true;
-            this.cbz.Font = new System.Drawing.Font(global::A.W.A(12177), 8.25F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.cbz.Location = new System.Drawing.Point(44, 4);
-            this.cbz.Name = global::A.W.A(34598);
-            this.cbz.Size = new System.Drawing.Size(226, 17);
-            this.cbz.TabIndex = 4;
-            this.cbz.Text = global::A.W.A(34482);
+            this.lblParts.AutoSize = true;
+            this.lblParts.Font = new System.Drawing.Font(global::A.W.A(12177), 8.25F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
+            this.lblParts.Location = new System.Drawing.Point(44, 4);
+            this.lblParts.Name = global::A.W.A(34598);
+            this.lblParts.Size = new System.Drawing.Size(226, 17);
+            this.lblParts.TabIndex = 4;
+            this.lblParts.Text = global::A.W.A(34482);
             // 
-            // ccb
+            // btnRefreshParts
             // 
-            this.ccb.FlatAppearance.BorderSize = 0;
-            this.ccb.FlatStyle = System.Windows.Forms.FlatStyle.Flat;
-            this.ccb.Image = ((System.Drawing.Image)(global::A.B.Refresh16));
-            this.ccb.Location = new System.Drawing.Point(22, 0);
-            this.ccb.Name = global::A.W.A(34635);
-            this.ccb.Size = new System.Drawing.Size(17, 17);
-            this.ccb.TabIndex = 6;
-            this.ccb.UseVisualStyleBackColor = true;
-            this.ccb.Click += new System.EventHandler(this.RefreshParts_Click);
+            this.btnRefreshParts.FlatAppearance.BorderSize = 0;
+            this.btnRefreshParts.FlatStyle = System.Windows.Forms.FlatStyle.Flat;
+            this.btnRefreshParts.Image = ((System.Drawing.Image)(global::A.B.Refresh16));
+            this.btnRefreshParts.Location = new System.Drawing.Point(22, 0);
+            this.btnRefreshParts.Name = global::A.W.A(34635);
+            this.btnRefreshParts.Size = new System.Drawing.Size(17, 17);
+            this.btnRefreshParts.TabIndex = 6;
+            this.btnRefreshParts.UseVisualStyleBackColor = true;
+            this.btnRefreshParts.Click += new System.EventHandler(this.RefreshParts_Click);
             // 
-            // cca
+            // btnNewPart
             // 
-            this.cca.FlatAppearance.BorderSize = 0;
-            this.cca.FlatStyle = System.Windows.Forms.FlatStyle.Flat;
-            this.cca.Image = ((System.Drawing.Image)(global::A.B.New16));
-            this.cca.Location = new System.Drawing.Point(0, 0);
-            this.cca.Name = global::A.W.A(34684);
-            this.cca.Size = new System.Drawing.Size(17, 17);
-            this.cca.TabIndex = 5;
-            this.cca.UseVisualStyleBackColor = true;
-            this.cca.Click += new System.EventHandler(this.NewPart_Click);
+            this.btnNewPart.FlatAppearance.BorderSize = 0;
+            this.btnNewPart.FlatStyle = System.Windows.Forms.FlatStyle.Flat;
+            this.btnNewPart.Image = ((System.Drawing.Image)(global::A.B.New16));
+            this.btnNewPart.Location = new System.Drawing.Point(0, 0);
+            this.btnNewPart.Name = global::A.W.A(34684);
+            this.btnNewPart.Size = new System.Drawing.Size(17, 17);
+            this.btnNewPart.TabIndex = 5;
+            this.btnNewPart.UseVisualStyleBackColor = true;
+            this.btnNewPart.Click += new System.EventHandler(this.NewPart_Click);
             // 
             // panelExpenses
             // 
@@ -1862,7 +1862,7 @@ namespace GarroNex
             // panelTasks
             // 
             this.panelTasks.Controls.Add(this.tasksugrid);
-            this.panelTasks.Controls.Add(this.cad);
+            this.panelTasks.Controls.Add(this.panelTaskGroup);
             this.panelTasks.Dock = System.Windows.Forms.DockStyle.Top;
             this.panelTasks.Location = new System.Drawing.Point(212, 1124);
             this.panelTasks.Name = global::A.W.A(179047);
@@ -1888,15 +1888,15 @@ namespace GarroNex
             this.tasksugrid.ClickCellButton += new Infragistics.Win.UltraWinGrid.CellEventHandler(this.tasksugrid_ClickCellButton);
             this.tasksugrid.MouseEnterElement += new Infragistics.Win.UIElementEventHandler(this.E_MouseEnterElement);
             // 
-            // cad
+            // panelTaskGroup
             // 
-            this.cad.Controls.Add(this.cmbTaskGroup);
-            this.cad.Controls.Add(this.cag);
-            this.cad.Dock = System.Windows.Forms.DockStyle.Top;
-            this.cad.Location = new System.Drawing.Point(0, 0);
-            this.cad.Name = global::A.W.A(179138);
-            this.cad.Size = new System.Drawing.Size(802, 83);
-            this.cad.TabIndex = 0;
+            this.panelTaskGroup.Controls.Add(this.cmbTaskGroup);
+            this.panelTaskGroup.Controls.Add(this.btnAddTaskGroup);
+            this.panelTaskGroup.Dock = System.Windows.Forms.DockStyle.Top;
+            this.panelTaskGroup.Location = new System.Drawing.Point(0, 0);
+            this.panelTaskGroup.Name = global::A.W.A(179138);
+            this.panelTaskGroup.Size = new System.Drawing.Size(802, 83);
+            this.panelTaskGroup.TabIndex = 0;
             // 
             // cmbTaskGroup
             // 
@@ -1911,19 +1911,19 @@ namespace GarroNex
             this.cmbTaskGroup.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.LoadTaskGroupCombo);
             this.cmbTaskGroup.EditorButtonClick += new Infragistics.Win.UltraWinEditors.EditorButtonEventHandler(this.btnSelectTaskGroup_Click);
             // 
-            // cag
+            // btnAddTaskGroup
             // 
-            this.cag.Anchor = System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Left | System.Windows.Forms.AnchorStyles.Right;
+            this.btnAddTaskGroup.Anchor = System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Left | System.Windows.Forms.AnchorStyles.Right;
             UAW.TextHAlignAsString = global::A.W.A(2655);
-            this.cag.Appearance = UAW;
-            this.cag.Location = new System.Drawing.Point(0, 0);
-            this.cag.Name = global::A.W.A(148291);
-            this.cag.Size = new System.Drawing.Size(459, 28);
-            this.cag.TabIndex = 7;
-            this.cag.Tag = global::A.W.A(7011);
-            this.cag.Text = global::A.W.A(179200);
-            this.cag.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
-            this.cag.Click += new System.EventHandler(this.btnAddTaskGroup_Click);
+            this.btnAddTaskGroup.Appearance = UAW;
+            this.btnAddTaskGroup.Location = new System.Drawing.Point(0, 0);
+            this.btnAddTaskGroup.Name = global::A.W.A(148291);
+            this.btnAddTaskGroup.Size = new System.Drawing.Size(459, 28);
+            this.btnAddTaskGroup.TabIndex = 7;
+            this.btnAddTaskGroup.Tag = global::A.W.A(7011);
+            this.btnAddTaskGroup.Text = global::A.W.A(179200);
+            this.btnAddTaskGroup.UseHotTracking = Infragistics.Win.DefaultableBoolean.True;
+            this.btnAddTaskGroup.Click += new System.EventHandler(this.btnAddTaskGroup_Click);
             // 
             // panelTravel
             // 
@@ -2637,8 +2637,8 @@ namespace GarroNex
             this.panelParts.ResumeLayout(false);
             ((System.ComponentModel.ISupportInitialize)(this.gridPartRequests)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.gridParts)).EndInit();
-            this.ccc.ResumeLayout(false);
-            this.ccc.PerformLayout();
+            this.panelPartsToolbar.ResumeLayout(false);
+            this.panelPartsToolbar.PerformLayout();
             this.panelExpenses.ResumeLayout(false);
             ((System.ComponentModel.ISupportInitialize)(this.ultraGrid1)).EndInit();
             this.panelOutsideService.ResumeLayout(false);
@@ -2664,8 +2664,8 @@ namespace GarroNex
             ((System.ComponentModel.ISupportInitialize)(this.gridScheduledUsers)).EndInit();
             this.panelTasks.ResumeLayout(false);
             ((System.ComponentModel.ISupportInitialize)(this.tasksugrid)).EndInit();
-            this.cad.ResumeLayout(false);
-            this.cad.PerformLayout();
+            this.panelTaskGroup.ResumeLayout(false);
+            this.panelTaskGroup.PerformLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cmbTaskGroup)).EndInit();
             this.panelTravel.ResumeLayout(false);
             ((System.ComponentModel.ISupportInitialize)(this.gridTravel)).EndInit();

@@ -176,7 +176,7 @@ namespace GarroNex
             }
 
 			//Back color
-			ccc.BackColor = Color.Honeydew;
+			panelPartsToolbar.BackColor = Color.Honeydew;
 
 			//We need to know when application is idle and then to resize
 			Application.Idle += new System.EventHandler(FormMinimize);
