@@ -222,9 +222,9 @@ namespace GarroNex
 			if (workorder.IsServiceWorkorder && Util._MainForm != null && Util._MainForm.frmMainSchedule != null)
 				this.WorkorderUpdated += Util._MainForm.frmMainSchedule.w_WorkorderUpdated;
 
-			// J runs on every idle tick while the form is open. Closing removes it so the closed
+			// OnApplicationIdle runs on every idle tick while the form is open. Closing removes it so the closed
 			// form no longer receives the event.
-			System.Windows.Forms.Application.Idle += new EventHandler(J);
+			System.Windows.Forms.Application.Idle += new EventHandler(OnApplicationIdle);
 		}
 
 		private void WorkorderFormLite_Closing(object sender, System.ComponentModel.CancelEventArgs e)
@@ -236,9 +236,9 @@ namespace GarroNex
 				e.Cancel = true;
 				return;
 			}
-			// A new EventHandler(J) removes the handler added at load, because delegate equality
+			// A new EventHandler(OnApplicationIdle) removes the handler added at load, because delegate equality
 			// compares the target and the method.
-			System.Windows.Forms.Application.Idle -= new EventHandler(J);
+			System.Windows.Forms.Application.Idle -= new EventHandler(OnApplicationIdle);
 
 			HideDetailToolbars();
 			this.SaveGridLayouts();

@@ -19,7 +19,7 @@ namespace GarroNex
         /// Idle handler: keeps the tools and fields read-only while the work order is completed,
         /// closed or only readable; SetReadOnly redoes nothing while that state is unchanged.
         /// </summary>
-        private void J(object sender, EventArgs e)
+        private void OnApplicationIdle(object sender, EventArgs e)
         {
             SetReadOnly(workorder.ServiceCompleted || workorder.Closed || workorder.Rights == SecurityLevelTypes.ReadOnly, false);
         }
