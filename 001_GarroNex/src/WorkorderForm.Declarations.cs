@@ -165,7 +165,7 @@ namespace GarroNex
         private Infragistics.Win.Misc.UltraLabel cbv;
         private Infragistics.Win.Misc.UltraLabel cbw;
         private GARRATO.WinForm.Controls.GZUltraComboEditor cmbRegion;
-        private Infragistics.Win.Misc.UltraLabel cby;
+        private Infragistics.Win.Misc.UltraLabel lblRegion;
         private System.Windows.Forms.Label lblParts;
         private System.Windows.Forms.Button btnNewPart;
         private System.Windows.Forms.Button btnRefreshParts;

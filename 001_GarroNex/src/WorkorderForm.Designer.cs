@@ -162,7 +162,7 @@ namespace GarroNex
             cce = new Infragistics.Win.UltraWinEditors.UltraCheckEditor();
             cbu = new Infragistics.Win.UltraWinEditors.UltraTextEditor();
             cmbRegion = new GARRATO.WinForm.Controls.GZUltraComboEditor();
-            cby = new Infragistics.Win.Misc.UltraLabel();
+            lblRegion = new Infragistics.Win.Misc.UltraLabel();
             cbw = new Infragistics.Win.Misc.UltraLabel();
             cbv = new Infragistics.Win.Misc.UltraLabel();
             byh = new System.Windows.Forms.CheckBox();
@@ -598,7 +598,7 @@ namespace GarroNex
             this.bwp.Controls.Add(this.cce);
             this.bwp.Controls.Add(this.cbu);
             this.bwp.Controls.Add(this.cmbRegion);
-            this.bwp.Controls.Add(this.cby);
+            this.bwp.Controls.Add(this.lblRegion);
             this.bwp.Controls.Add(this.cbw);
             this.bwp.Controls.Add(this.cbv);
             this.bwp.Controls.Add(this.byh);
@@ -645,17 +645,17 @@ namespace GarroNex
             this.cmbRegion.Visible = false;
             this.cmbRegion.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.FillRegionList);
             // 
-            // cby
+            // lblRegion
             // 
-            this.cby.Anchor = System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Left | System.Windows.Forms.AnchorStyles.Right;
-            this.cby.Location = new System.Drawing.Point(6, 61);
-            this.cby.Name = global::A.W.A(6382);
-            this.cby.Size = new System.Drawing.Size(120, 16);
-            this.cby.TabIndex = 157;
-            this.cby.Tag = global::A.W.A(7011);
-            this.cby.Text = global::A.W.A(6405);
-            this.cby.Visible = false;
-            this.cby.WrapText = false;
+            this.lblRegion.Anchor = System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Left | System.Windows.Forms.AnchorStyles.Right;
+            this.lblRegion.Location = new System.Drawing.Point(6, 61);
+            this.lblRegion.Name = global::A.W.A(6382);
+            this.lblRegion.Size = new System.Drawing.Size(120, 16);
+            this.lblRegion.TabIndex = 157;
+            this.lblRegion.Tag = global::A.W.A(7011);
+            this.lblRegion.Text = global::A.W.A(6405);
+            this.lblRegion.Visible = false;
+            this.lblRegion.WrapText = false;
             // 
             // cbw
             // 

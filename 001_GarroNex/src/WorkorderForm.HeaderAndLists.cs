@@ -515,7 +515,7 @@ namespace GarroNex
               cbu.Left = sub3rd;
               cbu.Width = fieldwidth;
               cce.Width = sub3rd + fieldwidth - labelwidth;
-              cby.Width = sub3rd + fieldwidth;
+              lblRegion.Width = sub3rd + fieldwidth;
               cmbRegion.Left = sub3rd;
               cmbRegion.Width = fieldwidth;
               bww.Width = sub3rd - labelwidth;
