@@ -142,7 +142,7 @@ namespace GarroNex
             Infragistics.Win.Appearance UEY = new Infragistics.Win.Appearance();
             Infragistics.Win.UltraWinToolbars.ButtonTool UEZ = new Infragistics.Win.UltraWinToolbars.ButtonTool(global::A.W.A(172643));
             panelHeader = new System.Windows.Forms.Panel();
-            bwr = new System.Windows.Forms.Panel();
+            panelHeaderRight = new System.Windows.Forms.Panel();
             cbq = new Infragistics.Win.UltraWinEditors.UltraTextEditor();
             cbr = new Infragistics.Win.Misc.UltraLabel();
             bwy = new Infragistics.Win.UltraWinEditors.UltraTextEditor();
@@ -151,14 +151,14 @@ namespace GarroNex
             bwz = new Infragistics.Win.Misc.UltraLabel();
             bxe = new Infragistics.Win.UltraWinEditors.UltraCheckEditor();
             gridDatePicker = new GARRATO.WinForm.Controls.GZDateTimePicker();
-            bwq = new System.Windows.Forms.Panel();
+            panelHeaderMiddle = new System.Windows.Forms.Panel();
             cmbProject = new GARRATO.WinForm.Controls.GZUltraComboEditor();
             btnProjectEdit = new Infragistics.Win.Misc.UltraButton();
             cmbCategory = new GARRATO.WinForm.Controls.GZUltraComboEditor();
             btnCategoryList = new Infragistics.Win.Misc.UltraButton();
             bwx = new Infragistics.Win.UltraWinEditors.UltraTextEditor();
             bww = new Infragistics.Win.Misc.UltraLabel();
-            bwp = new System.Windows.Forms.Panel();
+            panelHeaderLeft = new System.Windows.Forms.Panel();
             cce = new Infragistics.Win.UltraWinEditors.UltraCheckEditor();
             cbu = new Infragistics.Win.UltraWinEditors.UltraTextEditor();
             cmbRegion = new GARRATO.WinForm.Controls.GZUltraComboEditor();
@@ -169,50 +169,50 @@ namespace GarroNex
             bws = new Infragistics.Win.UltraWinEditors.UltraTextEditor();
             btnClientInfo = new Infragistics.Win.Misc.UltraButton();
             panelService = new System.Windows.Forms.Panel();
-            bxh = new System.Windows.Forms.Panel();
+            panelServiceRight = new System.Windows.Forms.Panel();
             chkClosedReadOnly = new Infragistics.Win.UltraWinEditors.UltraCheckEditor();
             chkClosed = new Infragistics.Win.UltraWinEditors.UltraCheckEditor();
             chkServiceCompleted = new Infragistics.Win.UltraWinEditors.UltraCheckEditor();
-            bxg = new System.Windows.Forms.Panel();
+            panelServiceMiddle = new System.Windows.Forms.Panel();
             bxm = new Infragistics.Win.UltraWinEditors.UltraTextEditor();
             bxn = new Infragistics.Win.Misc.UltraLabel();
             bxk = new Infragistics.Win.Misc.UltraLabel();
             bxl = new GARRATO.WinForm.Controls.GZDateTimePicker();
-            bxf = new System.Windows.Forms.Panel();
+            panelServiceLeft = new System.Windows.Forms.Panel();
             car = new Infragistics.Win.Misc.UltraLabel();
             cas = new GARRATO.WinForm.Controls.GZDateTimePicker();
             cmbServiceStatus = new GARRATO.WinForm.Controls.GZUltraComboEditor();
             btnServiceStatusList = new Infragistics.Win.Misc.UltraButton();
             panelQuote = new System.Windows.Forms.Panel();
-            byl = new System.Windows.Forms.Panel();
+            panelQuoteRight = new System.Windows.Forms.Panel();
             cak = new Infragistics.Win.Misc.UltraLabel();
             byp = new GARRATO.WinForm.Controls.GZDateTimePicker();
             cal = new Infragistics.Win.Misc.UltraLabel();
             byo = new GARRATO.WinForm.Controls.GZDateTimePicker();
-            byk = new System.Windows.Forms.Panel();
+            panelQuoteMiddle = new System.Windows.Forms.Panel();
             cax = new Infragistics.Win.Misc.UltraLabel();
             cam = new Infragistics.Win.Misc.UltraLabel();
             byn = new GARRATO.WinForm.Controls.GZDateTimePicker();
             can = new Infragistics.Win.Misc.UltraLabel();
             bym = new GARRATO.WinForm.Controls.GZDateTimePicker();
             cmbQuoteStatus = new GARRATO.WinForm.Controls.GZUltraComboEditor();
-            byj = new System.Windows.Forms.Panel();
+            panelQuoteLeft = new System.Windows.Forms.Panel();
             cao = new Infragistics.Win.Misc.UltraLabel();
             cmbPreparedBy = new GARRATO.WinForm.Controls.GZUltraComboEditor();
             cap = new Infragistics.Win.Misc.UltraLabel();
             byi = new Infragistics.Win.UltraWinEditors.UltraTextEditor();
             panelPreventiveMaintenance = new System.Windows.Forms.Panel();
-            caz = new System.Windows.Forms.Panel();
+            panelPreventiveMaintenanceRight = new System.Windows.Forms.Panel();
             cmbPMStatus = new GARRATO.WinForm.Controls.GZUltraComboEditor();
             btnPMStatusList = new Infragistics.Win.Misc.UltraButton();
-            cbo = new System.Windows.Forms.Panel();
+            panelPreventiveMaintenanceMiddle = new System.Windows.Forms.Panel();
             cbk = new Infragistics.Win.Misc.UltraLabel();
             cbl = new GARRATO.WinForm.Controls.GZDateTimePicker();
             cbp = new Infragistics.Win.Misc.UltraLabel();
             cbj = new GARRATO.WinForm.Controls.GZDateTimePicker();
             cbi = new Infragistics.Win.Misc.UltraLabel();
             cmbDayOfWeek = new Infragistics.Win.UltraWinEditors.UltraComboEditor();
-            cay = new System.Windows.Forms.Panel();
+            panelPreventiveMaintenanceLeft = new System.Windows.Forms.Panel();
             cbg = new Infragistics.Win.UltraWinEditors.UltraCheckEditor();
             cbd = new Infragistics.Win.Misc.UltraLabel();
             cbe = new Infragistics.Win.UltraWinEditors.UltraComboEditor();
@@ -234,14 +234,14 @@ namespace GarroNex
             panelExpenses = new System.Windows.Forms.Panel();
             ultraGrid1 = new Infragistics.Win.UltraWinGrid.UltraGrid();
             panelOutsideService = new System.Windows.Forms.Panel();
-            bzd = new System.Windows.Forms.Panel();
+            panelOutsideServiceRight = new System.Windows.Forms.Panel();
             caa = new Infragistics.Win.Misc.UltraLabel();
             cab = new GARRATO.WinForm.Controls.GZDateTimePicker();
             bzy = new Infragistics.Win.Misc.UltraLabel();
             bzz = new GARRATO.WinForm.Controls.GZDateTimePicker();
             bzw = new Infragistics.Win.Misc.UltraLabel();
             bzx = new GARRATO.WinForm.Controls.GZDateTimePicker();
-            bzc = new System.Windows.Forms.Panel();
+            panelOutsideServiceMiddle = new System.Windows.Forms.Panel();
             bzo = new Infragistics.Win.UltraWinEditors.UltraCurrencyEditor();
             bzp = new Infragistics.Win.Misc.UltraLabel();
             bzq = new Infragistics.Win.UltraWinEditors.UltraCurrencyEditor();
@@ -250,7 +250,7 @@ namespace GarroNex
             bzi = new Infragistics.Win.UltraWinEditors.UltraTextEditor();
             btnVendorSentViaEdit = new Infragistics.Win.Misc.UltraButton();
             cmbVendorSentVia = new GARRATO.WinForm.Controls.GZUltraComboEditor();
-            bzb = new System.Windows.Forms.Panel();
+            panelOutsideServiceLeft = new System.Windows.Forms.Panel();
             bzm = new Infragistics.Win.UltraWinEditors.UltraCurrencyEditor();
             bzn = new Infragistics.Win.Misc.UltraLabel();
             bzk = new Infragistics.Win.UltraWinEditors.UltraCurrencyEditor();
@@ -302,51 +302,51 @@ namespace GarroNex
             dockAreaBottom = new Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea();
             utmGarroNex = new Infragistics.Win.UltraWinToolbars.UltraToolbarsManager(components);
             this.panelHeader.SuspendLayout();
-            this.bwr.SuspendLayout();
+            this.panelHeaderRight.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cbq)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.bwy)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.bwu)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.bxe)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.gridDatePicker)).BeginInit();
-            this.bwq.SuspendLayout();
+            this.panelHeaderMiddle.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cmbProject)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.cmbCategory)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.bwx)).BeginInit();
-            this.bwp.SuspendLayout();
+            this.panelHeaderLeft.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cce)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.cbu)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.cmbRegion)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.bws)).BeginInit();
             this.panelService.SuspendLayout();
-            this.bxh.SuspendLayout();
+            this.panelServiceRight.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.chkClosedReadOnly)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.chkClosed)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.chkServiceCompleted)).BeginInit();
-            this.bxg.SuspendLayout();
+            this.panelServiceMiddle.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.bxm)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.bxl)).BeginInit();
-            this.bxf.SuspendLayout();
+            this.panelServiceLeft.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cas)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.cmbServiceStatus)).BeginInit();
             this.panelQuote.SuspendLayout();
-            this.byl.SuspendLayout();
+            this.panelQuoteRight.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.byp)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.byo)).BeginInit();
-            this.byk.SuspendLayout();
+            this.panelQuoteMiddle.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.byn)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.bym)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.cmbQuoteStatus)).BeginInit();
-            this.byj.SuspendLayout();
+            this.panelQuoteLeft.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cmbPreparedBy)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.byi)).BeginInit();
             this.panelPreventiveMaintenance.SuspendLayout();
-            this.caz.SuspendLayout();
+            this.panelPreventiveMaintenanceRight.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cmbPMStatus)).BeginInit();
-            this.cbo.SuspendLayout();
+            this.panelPreventiveMaintenanceMiddle.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cbl)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.cbj)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.cmbDayOfWeek)).BeginInit();
-            this.cay.SuspendLayout();
+            this.panelPreventiveMaintenanceLeft.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cbg)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.cbe)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.cbf)).BeginInit();
@@ -363,16 +363,16 @@ namespace GarroNex
             this.panelExpenses.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.ultraGrid1)).BeginInit();
             this.panelOutsideService.SuspendLayout();
-            this.bzd.SuspendLayout();
+            this.panelOutsideServiceRight.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cab)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.bzz)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.bzx)).BeginInit();
-            this.bzc.SuspendLayout();
+            this.panelOutsideServiceMiddle.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.bzo)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.bzq)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.bzi)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.cmbVendorSentVia)).BeginInit();
-            this.bzb.SuspendLayout();
+            this.panelOutsideServiceLeft.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.bzm)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.bzk)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.bzg)).BeginInit();
@@ -402,9 +402,9 @@ namespace GarroNex
             // 
             // panelHeader
             // 
-            this.panelHeader.Controls.Add(this.bwr);
-            this.panelHeader.Controls.Add(this.bwq);
-            this.panelHeader.Controls.Add(this.bwp);
+            this.panelHeader.Controls.Add(this.panelHeaderRight);
+            this.panelHeader.Controls.Add(this.panelHeaderMiddle);
+            this.panelHeader.Controls.Add(this.panelHeaderLeft);
             this.panelHeader.Dock = System.Windows.Forms.DockStyle.Top;
             this.panelHeader.Location = new System.Drawing.Point(0, 0);
             this.panelHeader.Name = global::A.W.A(32377);
@@ -412,21 +412,21 @@ namespace GarroNex
             this.panelHeader.TabIndex = 0;
             this.panelHeader.SizeChanged += new System.EventHandler(this.HeaderPanel_Resize);
             // 
-            // bwr
+            // panelHeaderRight
             // 
-            this.bwr.Controls.Add(this.cbq);
-            this.bwr.Controls.Add(this.cbr);
-            this.bwr.Controls.Add(this.bwy);
-            this.bwr.Controls.Add(this.bwu);
-            this.bwr.Controls.Add(this.bwv);
-            this.bwr.Controls.Add(this.bwz);
-            this.bwr.Controls.Add(this.bxe);
-            this.bwr.Controls.Add(this.gridDatePicker);
-            this.bwr.Dock = System.Windows.Forms.DockStyle.Fill;
-            this.bwr.Location = new System.Drawing.Point(586, 0);
-            this.bwr.Name = global::A.W.A(32396);
-            this.bwr.Size = new System.Drawing.Size(428, 131);
-            this.bwr.TabIndex = 2;
+            this.panelHeaderRight.Controls.Add(this.cbq);
+            this.panelHeaderRight.Controls.Add(this.cbr);
+            this.panelHeaderRight.Controls.Add(this.bwy);
+            this.panelHeaderRight.Controls.Add(this.bwu);
+            this.panelHeaderRight.Controls.Add(this.bwv);
+            this.panelHeaderRight.Controls.Add(this.bwz);
+            this.panelHeaderRight.Controls.Add(this.bxe);
+            this.panelHeaderRight.Controls.Add(this.gridDatePicker);
+            this.panelHeaderRight.Dock = System.Windows.Forms.DockStyle.Fill;
+            this.panelHeaderRight.Location = new System.Drawing.Point(586, 0);
+            this.panelHeaderRight.Name = global::A.W.A(32396);
+            this.panelHeaderRight.Size = new System.Drawing.Size(428, 131);
+            this.panelHeaderRight.TabIndex = 2;
             // 
             // cbq
             // 
@@ -507,20 +507,20 @@ namespace GarroNex
             this.gridDatePicker.TabIndex = 150;
             this.gridDatePicker.Visible = false;
             // 
-            // bwq
+            // panelHeaderMiddle
             // 
-            this.bwq.BackColor = System.Drawing.SystemColors.Control;
-            this.bwq.Controls.Add(this.cmbProject);
-            this.bwq.Controls.Add(this.btnProjectEdit);
-            this.bwq.Controls.Add(this.cmbCategory);
-            this.bwq.Controls.Add(this.btnCategoryList);
-            this.bwq.Controls.Add(this.bwx);
-            this.bwq.Controls.Add(this.bww);
-            this.bwq.Dock = System.Windows.Forms.DockStyle.Left;
-            this.bwq.Location = new System.Drawing.Point(278, 0);
-            this.bwq.Name = global::A.W.A(33036);
-            this.bwq.Size = new System.Drawing.Size(308, 131);
-            this.bwq.TabIndex = 1;
+            this.panelHeaderMiddle.BackColor = System.Drawing.SystemColors.Control;
+            this.panelHeaderMiddle.Controls.Add(this.cmbProject);
+            this.panelHeaderMiddle.Controls.Add(this.btnProjectEdit);
+            this.panelHeaderMiddle.Controls.Add(this.cmbCategory);
+            this.panelHeaderMiddle.Controls.Add(this.btnCategoryList);
+            this.panelHeaderMiddle.Controls.Add(this.bwx);
+            this.panelHeaderMiddle.Controls.Add(this.bww);
+            this.panelHeaderMiddle.Dock = System.Windows.Forms.DockStyle.Left;
+            this.panelHeaderMiddle.Location = new System.Drawing.Point(278, 0);
+            this.panelHeaderMiddle.Name = global::A.W.A(33036);
+            this.panelHeaderMiddle.Size = new System.Drawing.Size(308, 131);
+            this.panelHeaderMiddle.TabIndex = 1;
             // 
             // cmbProject
             // 
@@ -592,23 +592,23 @@ namespace GarroNex
             this.bww.Text = global::A.W.A(33240);
             this.bww.WrapText = false;
             // 
-            // bwp
+            // panelHeaderLeft
             // 
-            this.bwp.AutoScroll = true;
-            this.bwp.Controls.Add(this.cce);
-            this.bwp.Controls.Add(this.cbu);
-            this.bwp.Controls.Add(this.cmbRegion);
-            this.bwp.Controls.Add(this.lblRegion);
-            this.bwp.Controls.Add(this.cbw);
-            this.bwp.Controls.Add(this.cbv);
-            this.bwp.Controls.Add(this.byh);
-            this.bwp.Controls.Add(this.bws);
-            this.bwp.Controls.Add(this.btnClientInfo);
-            this.bwp.Dock = System.Windows.Forms.DockStyle.Left;
-            this.bwp.Location = new System.Drawing.Point(0, 0);
-            this.bwp.Name = global::A.W.A(33293);
-            this.bwp.Size = new System.Drawing.Size(278, 131);
-            this.bwp.TabIndex = 0;
+            this.panelHeaderLeft.AutoScroll = true;
+            this.panelHeaderLeft.Controls.Add(this.cce);
+            this.panelHeaderLeft.Controls.Add(this.cbu);
+            this.panelHeaderLeft.Controls.Add(this.cmbRegion);
+            this.panelHeaderLeft.Controls.Add(this.lblRegion);
+            this.panelHeaderLeft.Controls.Add(this.cbw);
+            this.panelHeaderLeft.Controls.Add(this.cbv);
+            this.panelHeaderLeft.Controls.Add(this.byh);
+            this.panelHeaderLeft.Controls.Add(this.bws);
+            this.panelHeaderLeft.Controls.Add(this.btnClientInfo);
+            this.panelHeaderLeft.Dock = System.Windows.Forms.DockStyle.Left;
+            this.panelHeaderLeft.Location = new System.Drawing.Point(0, 0);
+            this.panelHeaderLeft.Name = global::A.W.A(33293);
+            this.panelHeaderLeft.Size = new System.Drawing.Size(278, 131);
+            this.panelHeaderLeft.TabIndex = 0;
             // 
             // cce
             // 
@@ -718,9 +718,9 @@ namespace GarroNex
             // 
             // panelService
             // 
-            this.panelService.Controls.Add(this.bxh);
-            this.panelService.Controls.Add(this.bxg);
-            this.panelService.Controls.Add(this.bxf);
+            this.panelService.Controls.Add(this.panelServiceRight);
+            this.panelService.Controls.Add(this.panelServiceMiddle);
+            this.panelService.Controls.Add(this.panelServiceLeft);
             this.panelService.Dock = System.Windows.Forms.DockStyle.Top;
             this.panelService.Location = new System.Drawing.Point(0, 131);
             this.panelService.Name = global::A.W.A(33589);
@@ -729,17 +729,17 @@ namespace GarroNex
             this.panelService.Visible = false;
             this.panelService.SizeChanged += new System.EventHandler(this.ServicePanel_Resize);
             // 
-            // bxh
+            // panelServiceRight
             // 
-            this.bxh.BackColor = System.Drawing.SystemColors.Control;
-            this.bxh.Controls.Add(this.chkClosedReadOnly);
-            this.bxh.Controls.Add(this.chkClosed);
-            this.bxh.Controls.Add(this.chkServiceCompleted);
-            this.bxh.Dock = System.Windows.Forms.DockStyle.Fill;
-            this.bxh.Location = new System.Drawing.Point(586, 0);
-            this.bxh.Name = global::A.W.A(33610);
-            this.bxh.Size = new System.Drawing.Size(428, 82);
-            this.bxh.TabIndex = 2;
+            this.panelServiceRight.BackColor = System.Drawing.SystemColors.Control;
+            this.panelServiceRight.Controls.Add(this.chkClosedReadOnly);
+            this.panelServiceRight.Controls.Add(this.chkClosed);
+            this.panelServiceRight.Controls.Add(this.chkServiceCompleted);
+            this.panelServiceRight.Dock = System.Windows.Forms.DockStyle.Fill;
+            this.panelServiceRight.Location = new System.Drawing.Point(586, 0);
+            this.panelServiceRight.Name = global::A.W.A(33610);
+            this.panelServiceRight.Size = new System.Drawing.Size(428, 82);
+            this.panelServiceRight.TabIndex = 2;
             // 
             // chkClosedReadOnly
             // 
@@ -781,18 +781,18 @@ namespace GarroNex
             this.chkServiceCompleted.Text = global::A.W.A(33763);
             this.chkServiceCompleted.CheckedChanged += new System.EventHandler(this.ServiceCompleted_CheckedChanged);
             // 
-            // bxg
+            // panelServiceMiddle
             // 
-            this.bxg.BackColor = System.Drawing.SystemColors.Control;
-            this.bxg.Controls.Add(this.bxm);
-            this.bxg.Controls.Add(this.bxn);
-            this.bxg.Controls.Add(this.bxk);
-            this.bxg.Controls.Add(this.bxl);
-            this.bxg.Dock = System.Windows.Forms.DockStyle.Left;
-            this.bxg.Location = new System.Drawing.Point(278, 0);
-            this.bxg.Name = global::A.W.A(33834);
-            this.bxg.Size = new System.Drawing.Size(308, 82);
-            this.bxg.TabIndex = 1;
+            this.panelServiceMiddle.BackColor = System.Drawing.SystemColors.Control;
+            this.panelServiceMiddle.Controls.Add(this.bxm);
+            this.panelServiceMiddle.Controls.Add(this.bxn);
+            this.panelServiceMiddle.Controls.Add(this.bxk);
+            this.panelServiceMiddle.Controls.Add(this.bxl);
+            this.panelServiceMiddle.Dock = System.Windows.Forms.DockStyle.Left;
+            this.panelServiceMiddle.Location = new System.Drawing.Point(278, 0);
+            this.panelServiceMiddle.Name = global::A.W.A(33834);
+            this.panelServiceMiddle.Size = new System.Drawing.Size(308, 82);
+            this.panelServiceMiddle.TabIndex = 1;
             // 
             // bxm
             // 
@@ -834,18 +834,18 @@ namespace GarroNex
             this.bxl.TabIndex = 1;
             this.bxl.Tag = global::A.W.A(125684);
             // 
-            // bxf
+            // panelServiceLeft
             // 
-            this.bxf.BackColor = System.Drawing.SystemColors.Control;
-            this.bxf.Controls.Add(this.car);
-            this.bxf.Controls.Add(this.cas);
-            this.bxf.Controls.Add(this.cmbServiceStatus);
-            this.bxf.Controls.Add(this.btnServiceStatusList);
-            this.bxf.Dock = System.Windows.Forms.DockStyle.Left;
-            this.bxf.Location = new System.Drawing.Point(0, 0);
-            this.bxf.Name = global::A.W.A(34141);
-            this.bxf.Size = new System.Drawing.Size(278, 82);
-            this.bxf.TabIndex = 0;
+            this.panelServiceLeft.BackColor = System.Drawing.SystemColors.Control;
+            this.panelServiceLeft.Controls.Add(this.car);
+            this.panelServiceLeft.Controls.Add(this.cas);
+            this.panelServiceLeft.Controls.Add(this.cmbServiceStatus);
+            this.panelServiceLeft.Controls.Add(this.btnServiceStatusList);
+            this.panelServiceLeft.Dock = System.Windows.Forms.DockStyle.Left;
+            this.panelServiceLeft.Location = new System.Drawing.Point(0, 0);
+            this.panelServiceLeft.Name = global::A.W.A(34141);
+            this.panelServiceLeft.Size = new System.Drawing.Size(278, 82);
+            this.panelServiceLeft.TabIndex = 0;
             // 
             // car
             // 
@@ -895,9 +895,9 @@ namespace GarroNex
             // 
             // panelQuote
             // 
-            this.panelQuote.Controls.Add(this.byl);
-            this.panelQuote.Controls.Add(this.byk);
-            this.panelQuote.Controls.Add(this.byj);
+            this.panelQuote.Controls.Add(this.panelQuoteRight);
+            this.panelQuote.Controls.Add(this.panelQuoteMiddle);
+            this.panelQuote.Controls.Add(this.panelQuoteLeft);
             this.panelQuote.Dock = System.Windows.Forms.DockStyle.Top;
             this.panelQuote.Location = new System.Drawing.Point(0, 213);
             this.panelQuote.Name = global::A.W.A(173267);
@@ -906,18 +906,18 @@ namespace GarroNex
             this.panelQuote.Visible = false;
             this.panelQuote.SizeChanged += new System.EventHandler(this.QuotePanel_Resize);
             // 
-            // byl
+            // panelQuoteRight
             // 
-            this.byl.BackColor = System.Drawing.SystemColors.Control;
-            this.byl.Controls.Add(this.cak);
-            this.byl.Controls.Add(this.byp);
-            this.byl.Controls.Add(this.cal);
-            this.byl.Controls.Add(this.byo);
-            this.byl.Dock = System.Windows.Forms.DockStyle.Fill;
-            this.byl.Location = new System.Drawing.Point(586, 0);
-            this.byl.Name = global::A.W.A(173284);
-            this.byl.Size = new System.Drawing.Size(428, 136);
-            this.byl.TabIndex = 148;
+            this.panelQuoteRight.BackColor = System.Drawing.SystemColors.Control;
+            this.panelQuoteRight.Controls.Add(this.cak);
+            this.panelQuoteRight.Controls.Add(this.byp);
+            this.panelQuoteRight.Controls.Add(this.cal);
+            this.panelQuoteRight.Controls.Add(this.byo);
+            this.panelQuoteRight.Dock = System.Windows.Forms.DockStyle.Fill;
+            this.panelQuoteRight.Location = new System.Drawing.Point(586, 0);
+            this.panelQuoteRight.Name = global::A.W.A(173284);
+            this.panelQuoteRight.Size = new System.Drawing.Size(428, 136);
+            this.panelQuoteRight.TabIndex = 148;
             // 
             // cak
             // 
@@ -961,20 +961,20 @@ namespace GarroNex
             this.byo.TabIndex = 147;
             this.byo.Tag = global::A.W.A(125684);
             // 
-            // byk
+            // panelQuoteMiddle
             // 
-            this.byk.BackColor = System.Drawing.SystemColors.Control;
-            this.byk.Controls.Add(this.cax);
-            this.byk.Controls.Add(this.cam);
-            this.byk.Controls.Add(this.byn);
-            this.byk.Controls.Add(this.can);
-            this.byk.Controls.Add(this.bym);
-            this.byk.Controls.Add(this.cmbQuoteStatus);
-            this.byk.Dock = System.Windows.Forms.DockStyle.Left;
-            this.byk.Location = new System.Drawing.Point(278, 0);
-            this.byk.Name = global::A.W.A(173613);
-            this.byk.Size = new System.Drawing.Size(308, 136);
-            this.byk.TabIndex = 147;
+            this.panelQuoteMiddle.BackColor = System.Drawing.SystemColors.Control;
+            this.panelQuoteMiddle.Controls.Add(this.cax);
+            this.panelQuoteMiddle.Controls.Add(this.cam);
+            this.panelQuoteMiddle.Controls.Add(this.byn);
+            this.panelQuoteMiddle.Controls.Add(this.can);
+            this.panelQuoteMiddle.Controls.Add(this.bym);
+            this.panelQuoteMiddle.Controls.Add(this.cmbQuoteStatus);
+            this.panelQuoteMiddle.Dock = System.Windows.Forms.DockStyle.Left;
+            this.panelQuoteMiddle.Location = new System.Drawing.Point(278, 0);
+            this.panelQuoteMiddle.Name = global::A.W.A(173613);
+            this.panelQuoteMiddle.Size = new System.Drawing.Size(308, 136);
+            this.panelQuoteMiddle.TabIndex = 147;
             // 
             // cax
             // 
@@ -1041,19 +1041,19 @@ namespace GarroNex
             this.cmbQuoteStatus.TabIndex = 149;
             this.cmbQuoteStatus.Tag = global::A.W.A(125684);
             // 
-            // byj
+            // panelQuoteLeft
             // 
-            this.byj.AutoScroll = true;
-            this.byj.BackColor = System.Drawing.SystemColors.Control;
-            this.byj.Controls.Add(this.cao);
-            this.byj.Controls.Add(this.cmbPreparedBy);
-            this.byj.Controls.Add(this.cap);
-            this.byj.Controls.Add(this.byi);
-            this.byj.Dock = System.Windows.Forms.DockStyle.Left;
-            this.byj.Location = new System.Drawing.Point(0, 0);
-            this.byj.Name = global::A.W.A(173914);
-            this.byj.Size = new System.Drawing.Size(278, 136);
-            this.byj.TabIndex = 146;
+            this.panelQuoteLeft.AutoScroll = true;
+            this.panelQuoteLeft.BackColor = System.Drawing.SystemColors.Control;
+            this.panelQuoteLeft.Controls.Add(this.cao);
+            this.panelQuoteLeft.Controls.Add(this.cmbPreparedBy);
+            this.panelQuoteLeft.Controls.Add(this.cap);
+            this.panelQuoteLeft.Controls.Add(this.byi);
+            this.panelQuoteLeft.Dock = System.Windows.Forms.DockStyle.Left;
+            this.panelQuoteLeft.Location = new System.Drawing.Point(0, 0);
+            this.panelQuoteLeft.Name = global::A.W.A(173914);
+            this.panelQuoteLeft.Size = new System.Drawing.Size(278, 136);
+            this.panelQuoteLeft.TabIndex = 146;
             // 
             // cao
             // 
@@ -1102,9 +1102,9 @@ namespace GarroNex
             // 
             // panelPreventiveMaintenance
             // 
-            this.panelPreventiveMaintenance.Controls.Add(this.caz);
-            this.panelPreventiveMaintenance.Controls.Add(this.cbo);
-            this.panelPreventiveMaintenance.Controls.Add(this.cay);
+            this.panelPreventiveMaintenance.Controls.Add(this.panelPreventiveMaintenanceRight);
+            this.panelPreventiveMaintenance.Controls.Add(this.panelPreventiveMaintenanceMiddle);
+            this.panelPreventiveMaintenance.Controls.Add(this.panelPreventiveMaintenanceLeft);
             this.panelPreventiveMaintenance.Dock = System.Windows.Forms.DockStyle.Top;
             this.panelPreventiveMaintenance.Location = new System.Drawing.Point(0, 349);
             this.panelPreventiveMaintenance.Name = global::A.W.A(174205);
@@ -1113,15 +1113,15 @@ namespace GarroNex
             this.panelPreventiveMaintenance.Visible = false;
             this.panelPreventiveMaintenance.SizeChanged += new System.EventHandler(this.PreventiveMaintenancePanel_Resize);
             // 
-            // caz
+            // panelPreventiveMaintenanceRight
             // 
-            this.caz.Controls.Add(this.cmbPMStatus);
-            this.caz.Controls.Add(this.btnPMStatusList);
-            this.caz.Dock = System.Windows.Forms.DockStyle.Fill;
-            this.caz.Location = new System.Drawing.Point(586, 0);
-            this.caz.Name = global::A.W.A(174216);
-            this.caz.Size = new System.Drawing.Size(428, 153);
-            this.caz.TabIndex = 2;
+            this.panelPreventiveMaintenanceRight.Controls.Add(this.cmbPMStatus);
+            this.panelPreventiveMaintenanceRight.Controls.Add(this.btnPMStatusList);
+            this.panelPreventiveMaintenanceRight.Dock = System.Windows.Forms.DockStyle.Fill;
+            this.panelPreventiveMaintenanceRight.Location = new System.Drawing.Point(586, 0);
+            this.panelPreventiveMaintenanceRight.Name = global::A.W.A(174216);
+            this.panelPreventiveMaintenanceRight.Size = new System.Drawing.Size(428, 153);
+            this.panelPreventiveMaintenanceRight.TabIndex = 2;
             // 
             // cmbPMStatus
             // 
@@ -1157,19 +1157,19 @@ namespace GarroNex
             this.btnPMStatusList.WrapText = false;
             this.btnPMStatusList.Click += new System.EventHandler(this.PMStatusList_Click);
             // 
-            // cbo
+            // panelPreventiveMaintenanceMiddle
             // 
-            this.cbo.Controls.Add(this.cbk);
-            this.cbo.Controls.Add(this.cbl);
-            this.cbo.Controls.Add(this.cbp);
-            this.cbo.Controls.Add(this.cbj);
-            this.cbo.Controls.Add(this.cbi);
-            this.cbo.Controls.Add(this.cmbDayOfWeek);
-            this.cbo.Dock = System.Windows.Forms.DockStyle.Left;
-            this.cbo.Location = new System.Drawing.Point(278, 0);
-            this.cbo.Name = global::A.W.A(174325);
-            this.cbo.Size = new System.Drawing.Size(308, 153);
-            this.cbo.TabIndex = 1;
+            this.panelPreventiveMaintenanceMiddle.Controls.Add(this.cbk);
+            this.panelPreventiveMaintenanceMiddle.Controls.Add(this.cbl);
+            this.panelPreventiveMaintenanceMiddle.Controls.Add(this.cbp);
+            this.panelPreventiveMaintenanceMiddle.Controls.Add(this.cbj);
+            this.panelPreventiveMaintenanceMiddle.Controls.Add(this.cbi);
+            this.panelPreventiveMaintenanceMiddle.Controls.Add(this.cmbDayOfWeek);
+            this.panelPreventiveMaintenanceMiddle.Dock = System.Windows.Forms.DockStyle.Left;
+            this.panelPreventiveMaintenanceMiddle.Location = new System.Drawing.Point(278, 0);
+            this.panelPreventiveMaintenanceMiddle.Name = global::A.W.A(174325);
+            this.panelPreventiveMaintenanceMiddle.Size = new System.Drawing.Size(308, 153);
+            this.panelPreventiveMaintenanceMiddle.TabIndex = 1;
             // 
             // cbk
             // 
@@ -1231,20 +1231,20 @@ namespace GarroNex
             this.cmbDayOfWeek.TabIndex = 155;
             this.cmbDayOfWeek.Tag = global::A.W.A(125684);
             // 
-            // cay
+            // panelPreventiveMaintenanceLeft
             // 
-            this.cay.Controls.Add(this.cbg);
-            this.cay.Controls.Add(this.cbd);
-            this.cay.Controls.Add(this.cbe);
-            this.cay.Controls.Add(this.cbf);
-            this.cay.Controls.Add(this.cba);
-            this.cay.Controls.Add(this.cbb);
-            this.cay.Controls.Add(this.cbc);
-            this.cay.Dock = System.Windows.Forms.DockStyle.Left;
-            this.cay.Location = new System.Drawing.Point(0, 0);
-            this.cay.Name = global::A.W.A(174921);
-            this.cay.Size = new System.Drawing.Size(278, 153);
-            this.cay.TabIndex = 0;
+            this.panelPreventiveMaintenanceLeft.Controls.Add(this.cbg);
+            this.panelPreventiveMaintenanceLeft.Controls.Add(this.cbd);
+            this.panelPreventiveMaintenanceLeft.Controls.Add(this.cbe);
+            this.panelPreventiveMaintenanceLeft.Controls.Add(this.cbf);
+            this.panelPreventiveMaintenanceLeft.Controls.Add(this.cba);
+            this.panelPreventiveMaintenanceLeft.Controls.Add(this.cbb);
+            this.panelPreventiveMaintenanceLeft.Controls.Add(this.cbc);
+            this.panelPreventiveMaintenanceLeft.Dock = System.Windows.Forms.DockStyle.Left;
+            this.panelPreventiveMaintenanceLeft.Location = new System.Drawing.Point(0, 0);
+            this.panelPreventiveMaintenanceLeft.Name = global::A.W.A(174921);
+            this.panelPreventiveMaintenanceLeft.Size = new System.Drawing.Size(278, 153);
+            this.panelPreventiveMaintenanceLeft.TabIndex = 0;
             // 
             // cbg
             // 
@@ -1517,9 +1517,9 @@ namespace GarroNex
             // panelOutsideService
             // 
             this.panelOutsideService.AutoScroll = true;
-            this.panelOutsideService.Controls.Add(this.bzd);
-            this.panelOutsideService.Controls.Add(this.bzc);
-            this.panelOutsideService.Controls.Add(this.bzb);
+            this.panelOutsideService.Controls.Add(this.panelOutsideServiceRight);
+            this.panelOutsideService.Controls.Add(this.panelOutsideServiceMiddle);
+            this.panelOutsideService.Controls.Add(this.panelOutsideServiceLeft);
             this.panelOutsideService.Dock = System.Windows.Forms.DockStyle.Top;
             this.panelOutsideService.Location = new System.Drawing.Point(212, 779);
             this.panelOutsideService.Name = global::A.W.A(175724);
@@ -1528,21 +1528,21 @@ namespace GarroNex
             this.panelOutsideService.Visible = false;
             this.panelOutsideService.SizeChanged += new System.EventHandler(this.OutsideServicePanel_Resize);
             // 
-            // bzd
+            // panelOutsideServiceRight
             // 
-            this.bzd.AutoScroll = true;
-            this.bzd.BackColor = System.Drawing.SystemColors.Control;
-            this.bzd.Controls.Add(this.caa);
-            this.bzd.Controls.Add(this.cab);
-            this.bzd.Controls.Add(this.bzy);
-            this.bzd.Controls.Add(this.bzz);
-            this.bzd.Controls.Add(this.bzw);
-            this.bzd.Controls.Add(this.bzx);
-            this.bzd.Dock = System.Windows.Forms.DockStyle.Fill;
-            this.bzd.Location = new System.Drawing.Point(480, 0);
-            this.bzd.Name = global::A.W.A(175759);
-            this.bzd.Size = new System.Drawing.Size(322, 312);
-            this.bzd.TabIndex = 2;
+            this.panelOutsideServiceRight.AutoScroll = true;
+            this.panelOutsideServiceRight.BackColor = System.Drawing.SystemColors.Control;
+            this.panelOutsideServiceRight.Controls.Add(this.caa);
+            this.panelOutsideServiceRight.Controls.Add(this.cab);
+            this.panelOutsideServiceRight.Controls.Add(this.bzy);
+            this.panelOutsideServiceRight.Controls.Add(this.bzz);
+            this.panelOutsideServiceRight.Controls.Add(this.bzw);
+            this.panelOutsideServiceRight.Controls.Add(this.bzx);
+            this.panelOutsideServiceRight.Dock = System.Windows.Forms.DockStyle.Fill;
+            this.panelOutsideServiceRight.Location = new System.Drawing.Point(480, 0);
+            this.panelOutsideServiceRight.Name = global::A.W.A(175759);
+            this.panelOutsideServiceRight.Size = new System.Drawing.Size(322, 312);
+            this.panelOutsideServiceRight.TabIndex = 2;
             // 
             // caa
             // 
@@ -1604,23 +1604,23 @@ namespace GarroNex
             this.bzx.Size = new System.Drawing.Size(68, 24);
             this.bzx.TabIndex = 147;
             // 
-            // bzc
+            // panelOutsideServiceMiddle
             // 
-            this.bzc.AutoScroll = true;
-            this.bzc.BackColor = System.Drawing.SystemColors.Control;
-            this.bzc.Controls.Add(this.bzo);
-            this.bzc.Controls.Add(this.bzp);
-            this.bzc.Controls.Add(this.bzq);
-            this.bzc.Controls.Add(this.bzr);
-            this.bzc.Controls.Add(this.bzj);
-            this.bzc.Controls.Add(this.bzi);
-            this.bzc.Controls.Add(this.btnVendorSentViaEdit);
-            this.bzc.Controls.Add(this.cmbVendorSentVia);
-            this.bzc.Dock = System.Windows.Forms.DockStyle.Left;
-            this.bzc.Location = new System.Drawing.Point(240, 0);
-            this.bzc.Name = global::A.W.A(176551);
-            this.bzc.Size = new System.Drawing.Size(240, 312);
-            this.bzc.TabIndex = 1;
+            this.panelOutsideServiceMiddle.AutoScroll = true;
+            this.panelOutsideServiceMiddle.BackColor = System.Drawing.SystemColors.Control;
+            this.panelOutsideServiceMiddle.Controls.Add(this.bzo);
+            this.panelOutsideServiceMiddle.Controls.Add(this.bzp);
+            this.panelOutsideServiceMiddle.Controls.Add(this.bzq);
+            this.panelOutsideServiceMiddle.Controls.Add(this.bzr);
+            this.panelOutsideServiceMiddle.Controls.Add(this.bzj);
+            this.panelOutsideServiceMiddle.Controls.Add(this.bzi);
+            this.panelOutsideServiceMiddle.Controls.Add(this.btnVendorSentViaEdit);
+            this.panelOutsideServiceMiddle.Controls.Add(this.cmbVendorSentVia);
+            this.panelOutsideServiceMiddle.Dock = System.Windows.Forms.DockStyle.Left;
+            this.panelOutsideServiceMiddle.Location = new System.Drawing.Point(240, 0);
+            this.panelOutsideServiceMiddle.Name = global::A.W.A(176551);
+            this.panelOutsideServiceMiddle.Size = new System.Drawing.Size(240, 312);
+            this.panelOutsideServiceMiddle.TabIndex = 1;
             // 
             // bzo
             // 
@@ -1703,25 +1703,25 @@ namespace GarroNex
             this.cmbVendorSentVia.TabIndex = 8;
             this.cmbVendorSentVia.NeedMoreData += new GARRATO.WinForm.Controls.NeedMoreDataHandler(this.FillVendorSentViaList);
             // 
-            // bzb
+            // panelOutsideServiceLeft
             // 
-            this.bzb.AutoScroll = true;
-            this.bzb.BackColor = System.Drawing.SystemColors.Control;
-            this.bzb.Controls.Add(this.bzm);
-            this.bzb.Controls.Add(this.bzn);
-            this.bzb.Controls.Add(this.bzk);
-            this.bzb.Controls.Add(this.bzl);
-            this.bzb.Controls.Add(this.bzg);
-            this.bzb.Controls.Add(this.bzh);
-            this.bzb.Controls.Add(this.cmbVendorSentTo);
-            this.bzb.Controls.Add(this.btnVendorSentToEdit);
-            this.bzb.Controls.Add(this.bzf);
-            this.bzb.Controls.Add(this.bze);
-            this.bzb.Dock = System.Windows.Forms.DockStyle.Left;
-            this.bzb.Location = new System.Drawing.Point(0, 0);
-            this.bzb.Name = global::A.W.A(177702);
-            this.bzb.Size = new System.Drawing.Size(240, 312);
-            this.bzb.TabIndex = 0;
+            this.panelOutsideServiceLeft.AutoScroll = true;
+            this.panelOutsideServiceLeft.BackColor = System.Drawing.SystemColors.Control;
+            this.panelOutsideServiceLeft.Controls.Add(this.bzm);
+            this.panelOutsideServiceLeft.Controls.Add(this.bzn);
+            this.panelOutsideServiceLeft.Controls.Add(this.bzk);
+            this.panelOutsideServiceLeft.Controls.Add(this.bzl);
+            this.panelOutsideServiceLeft.Controls.Add(this.bzg);
+            this.panelOutsideServiceLeft.Controls.Add(this.bzh);
+            this.panelOutsideServiceLeft.Controls.Add(this.cmbVendorSentTo);
+            this.panelOutsideServiceLeft.Controls.Add(this.btnVendorSentToEdit);
+            this.panelOutsideServiceLeft.Controls.Add(this.bzf);
+            this.panelOutsideServiceLeft.Controls.Add(this.bze);
+            this.panelOutsideServiceLeft.Dock = System.Windows.Forms.DockStyle.Left;
+            this.panelOutsideServiceLeft.Location = new System.Drawing.Point(0, 0);
+            this.panelOutsideServiceLeft.Name = global::A.W.A(177702);
+            this.panelOutsideServiceLeft.Size = new System.Drawing.Size(240, 312);
+            this.panelOutsideServiceLeft.TabIndex = 0;
             // 
             // bzm
             // 
@@ -2569,62 +2569,62 @@ namespace GarroNex
             this.DragDrop += new System.Windows.Forms.DragEventHandler(this.myDragDropHandler);
             this.DragEnter += new System.Windows.Forms.DragEventHandler(this.myDragEnterHandler);
             this.panelHeader.ResumeLayout(false);
-            this.bwr.ResumeLayout(false);
-            this.bwr.PerformLayout();
+            this.panelHeaderRight.ResumeLayout(false);
+            this.panelHeaderRight.PerformLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cbq)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.bwy)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.bwu)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.bxe)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.gridDatePicker)).EndInit();
-            this.bwq.ResumeLayout(false);
-            this.bwq.PerformLayout();
+            this.panelHeaderMiddle.ResumeLayout(false);
+            this.panelHeaderMiddle.PerformLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cmbProject)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.cmbCategory)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.bwx)).EndInit();
-            this.bwp.ResumeLayout(false);
-            this.bwp.PerformLayout();
+            this.panelHeaderLeft.ResumeLayout(false);
+            this.panelHeaderLeft.PerformLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cce)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.cbu)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.cmbRegion)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.bws)).EndInit();
             this.panelService.ResumeLayout(false);
-            this.bxh.ResumeLayout(false);
+            this.panelServiceRight.ResumeLayout(false);
             ((System.ComponentModel.ISupportInitialize)(this.chkClosedReadOnly)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.chkClosed)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.chkServiceCompleted)).EndInit();
-            this.bxg.ResumeLayout(false);
-            this.bxg.PerformLayout();
+            this.panelServiceMiddle.ResumeLayout(false);
+            this.panelServiceMiddle.PerformLayout();
             ((System.ComponentModel.ISupportInitialize)(this.bxm)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.bxl)).EndInit();
-            this.bxf.ResumeLayout(false);
-            this.bxf.PerformLayout();
+            this.panelServiceLeft.ResumeLayout(false);
+            this.panelServiceLeft.PerformLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cas)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.cmbServiceStatus)).EndInit();
             this.panelQuote.ResumeLayout(false);
-            this.byl.ResumeLayout(false);
-            this.byl.PerformLayout();
+            this.panelQuoteRight.ResumeLayout(false);
+            this.panelQuoteRight.PerformLayout();
             ((System.ComponentModel.ISupportInitialize)(this.byp)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.byo)).EndInit();
-            this.byk.ResumeLayout(false);
-            this.byk.PerformLayout();
+            this.panelQuoteMiddle.ResumeLayout(false);
+            this.panelQuoteMiddle.PerformLayout();
             ((System.ComponentModel.ISupportInitialize)(this.byn)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.bym)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.cmbQuoteStatus)).EndInit();
-            this.byj.ResumeLayout(false);
-            this.byj.PerformLayout();
+            this.panelQuoteLeft.ResumeLayout(false);
+            this.panelQuoteLeft.PerformLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cmbPreparedBy)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.byi)).EndInit();
             this.panelPreventiveMaintenance.ResumeLayout(false);
-            this.caz.ResumeLayout(false);
-            this.caz.PerformLayout();
+            this.panelPreventiveMaintenanceRight.ResumeLayout(false);
+            this.panelPreventiveMaintenanceRight.PerformLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cmbPMStatus)).EndInit();
-            this.cbo.ResumeLayout(false);
-            this.cbo.PerformLayout();
+            this.panelPreventiveMaintenanceMiddle.ResumeLayout(false);
+            this.panelPreventiveMaintenanceMiddle.PerformLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cbl)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.cbj)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.cmbDayOfWeek)).EndInit();
-            this.cay.ResumeLayout(false);
-            this.cay.PerformLayout();
+            this.panelPreventiveMaintenanceLeft.ResumeLayout(false);
+            this.panelPreventiveMaintenanceLeft.PerformLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cbg)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.cbe)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.cbf)).EndInit();
@@ -2642,19 +2642,19 @@ namespace GarroNex
             this.panelExpenses.ResumeLayout(false);
             ((System.ComponentModel.ISupportInitialize)(this.ultraGrid1)).EndInit();
             this.panelOutsideService.ResumeLayout(false);
-            this.bzd.ResumeLayout(false);
-            this.bzd.PerformLayout();
+            this.panelOutsideServiceRight.ResumeLayout(false);
+            this.panelOutsideServiceRight.PerformLayout();
             ((System.ComponentModel.ISupportInitialize)(this.cab)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.bzz)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.bzx)).EndInit();
-            this.bzc.ResumeLayout(false);
-            this.bzc.PerformLayout();
+            this.panelOutsideServiceMiddle.ResumeLayout(false);
+            this.panelOutsideServiceMiddle.PerformLayout();
             ((System.ComponentModel.ISupportInitialize)(this.bzo)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.bzq)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.bzi)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.cmbVendorSentVia)).EndInit();
-            this.bzb.ResumeLayout(false);
-            this.bzb.PerformLayout();
+            this.panelOutsideServiceLeft.ResumeLayout(false);
+            this.panelOutsideServiceLeft.PerformLayout();
             ((System.ComponentModel.ISupportInitialize)(this.bzm)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.bzk)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.bzg)).EndInit();

@@ -495,9 +495,9 @@ namespace GarroNex
 
               //Make them an even third of the panel and then into the sub-parts
               int sup3rd = panelHeader.Width / 3;
-              bwp.Width = sup3rd;
-              bwq.Width = sup3rd;
-              bwr.Width = sup3rd;
+              panelHeaderLeft.Width = sup3rd;
+              panelHeaderMiddle.Width = sup3rd;
+              panelHeaderRight.Width = sup3rd;
 
               // Worked example for a 900-pixel panel: sup3rd = 300, sub3rd = 100, fieldwidth = 300
               // - 100 - 16 = 184 and labels get 100 - 16 = 84. Each field starts at sub3rd, so it
@@ -548,9 +548,9 @@ namespace GarroNex
               return;
             //Make them an even third of the panel and then into the sub-parts
             int sup3rd = panelService.Width / 3;
-            bxf.Width = sup3rd;
-            bxg.Width = sup3rd;
-            bxh.Width = sup3rd;
+            panelServiceLeft.Width = sup3rd;
+            panelServiceMiddle.Width = sup3rd;
+            panelServiceRight.Width = sup3rd;
             // The same split as the header panel: for a 900-pixel panel the labels are 84 wide and
             // the fields start at 100 and are 184 wide.
             int sub3rd = sup3rd / 3;
@@ -578,9 +578,9 @@ namespace GarroNex
                   return;
               //Make everything an equal third
               int sup3rd = panelQuote.Width / 3;
-              byj.Width = sup3rd;
-              byk.Width = sup3rd;
-              byl.Width = sup3rd;
+              panelQuoteLeft.Width = sup3rd;
+              panelQuoteMiddle.Width = sup3rd;
+              panelQuoteRight.Width = sup3rd;
               int sub3rd = sup3rd / 3;
 
 

@@ -421,9 +421,9 @@ namespace GarroNex
         {
             if (WindowState == FormWindowState.Minimized) return;
             int sup3rd = panelPreventiveMaintenance.Width / 3;
-            cay.Width = sup3rd;
-            caz.Width = sup3rd;
-            cbo.Width = sup3rd;
+            panelPreventiveMaintenanceLeft.Width = sup3rd;
+            panelPreventiveMaintenanceRight.Width = sup3rd;
+            panelPreventiveMaintenanceMiddle.Width = sup3rd;
         }
 
         /// <summary>Outside service panel: three equal columns.</summary>
@@ -431,9 +431,9 @@ namespace GarroNex
         {
             if (WindowState == FormWindowState.Minimized) return;
             int sup3rd = panelOutsideService.Width / 3;
-            bzb.Width = sup3rd;
-            bzc.Width = sup3rd;
-            bzd.Width = sup3rd;
+            panelOutsideServiceLeft.Width = sup3rd;
+            panelOutsideServiceMiddle.Width = sup3rd;
+            panelOutsideServiceRight.Width = sup3rd;
         }
 
         private void ButtonsPanel_Resize(object sender, EventArgs e) { SetPanelButtonImages(); }
