@@ -132,8 +132,8 @@ namespace GarroNex
 			// On this pass the only work is to put the cursor in the service grid's add-row for
 			// entry. Title and toolbar are not refreshed, and the flag is cleared so the next call
 			// does refresh them.
-			if (this.flag3) {
-				this.flag3 = false;
+			if (this.m_partAddedByBarcode) {
+				this.m_partAddedByBarcode = false;
 				this.dataGrid1.Rows.TemplateAddRow.Cells[global::A.W.A(36358)].Activate();
 				this.dataGrid1.PerformAction(UltraGridAction.EnterEditMode);
 				return;
@@ -261,9 +261,9 @@ namespace GarroNex
 						}
 						// The flag is set before Close, which is why the close that follows does
 						// not come back here asking to save.
-						this.flag1 = true;
+						this.m_closingWithoutPrompt = true;
 						this.Close();
-						this.flag7 = true;
+						this.m_ChangesMade = true;
 						return true;
 					case RecordActionType.SaveAndExit:
 						// IsSavable is false when the object is unchanged or has broken rules.
@@ -273,20 +273,20 @@ namespace GarroNex
 							this.workorder.ApplyEdit();
 							this.workorder.Save();
 							this.workorderUpdated.Invoke(this, null);
-							this.flag1 = true;
-							this.flag7 = true;
+							this.m_closingWithoutPrompt = true;
+							this.m_ChangesMade = true;
 							this.Close();
 							return true;
 						}
 						if (this.workorder.IsDirty) {
 							if (Util.PromptForBrokenRulesCancelSave() == DialogResult.Yes) {
-								this.flag1 = true;
+								this.m_closingWithoutPrompt = true;
 								this.Close();
 								return true;
 							}
 							return false;
 						}
-						this.flag1 = true;
+						this.m_closingWithoutPrompt = true;
 						this.Close();
 						return true;
 					case RecordActionType.SaveOnly:
@@ -340,7 +340,7 @@ namespace GarroNex
 									}
 								}
 							}
-							this.flag7 = true;
+							this.m_ChangesMade = true;
 							return true;
 						}
 						// Nothing savable means nothing was changed or rules are broken. Either
@@ -363,7 +363,7 @@ namespace GarroNex
 							this.workorder.ApplyEdit();
 							this.workorder.Save();
 							this.workorderUpdated.Invoke(this, null);
-							this.flag7 = true;
+							this.m_ChangesMade = true;
 							return true;
 						}
 						// If the object cannot be saved but is clean, there is nothing to lose, so
@@ -385,7 +385,7 @@ namespace GarroNex
 				}
 				if (cause is AyConcurrencyException) {
 					System.Windows.Forms.MessageBox.Show(cause.Message, "", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
-					this.flag1 = true;
+					this.m_closingWithoutPrompt = true;
 					this.Close();
 					return false;
 				}
@@ -426,7 +426,7 @@ namespace GarroNex
 		private void SetReadOnly(bool readOnly, bool force) {
 			// Unless forced, nothing is redone when the requested state matches the one last
 			// applied.
-			if (!force && this.flag2 == readOnly) {
+			if (!force && this.m_readOnlyApplied == readOnly) {
 				return;
 			}
 			this.ultraToolbarsManager1.BeginUpdate();
@@ -473,7 +473,7 @@ namespace GarroNex
 			}
 			this.checkEditor3.Enabled = this.workorder.IsCloseAllowed;
 			this.checkEditor2.Enabled = this.workorder.IsServiceCompletedEditable;
-			this.flag2 = readOnly;
+			this.m_readOnlyApplied = readOnly;
 			this.checkEditor3.Visible = true;
 			this.checkEditor4.Visible = false;
 			if (this.workorder.IsServiceWorkorder && this.workorder.IsReopenAllowed) {

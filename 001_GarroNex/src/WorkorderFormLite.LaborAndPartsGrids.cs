@@ -15,7 +15,7 @@ namespace GarroNex
         {
             // Runs once per grid: the flag is set at the end of this handler, and a band with no
             // columns means no data source yet, so the layout would have nothing to configure.
-            if (flag8 == true || ultraGrid7.DisplayLayout.Bands[0].Columns.Count == 0)
+            if (m_laborLayoutCompleted == true || ultraGrid7.DisplayLayout.Bands[0].Columns.Count == 0)
                 return;
             //Localize layout
             Util.GridPreLocalize("GridUIWorkorderLaborLite", ultraGrid7.DisplayLayout.Bands[0]);
@@ -131,7 +131,7 @@ namespace GarroNex
                 Util.GridRemoveDeleteButton(ultraGrid7);
             // Set last so a grid whose setup threw part way would run setup again on the next
             // layout event.
-            flag8 = true;
+            m_laborLayoutCompleted = true;
         }
         /// <summary>
         /// Builds the RateName dropdown from selectable labor or travel rates, then adds back any
@@ -191,11 +191,11 @@ namespace GarroNex
             GARRATO.GarroNex.BLL.WorkorderItemLabor newLaborItem = workorderItem.Labors.Add(workorderItem);
             //cancel new row
             e.Cancel = true;
-            flag7 = true;
+            m_ChangesMade = true;
         }
         private void LaborChanged(object sender, System.EventArgs e)
         {
-            flag7 = true;
+            m_ChangesMade = true;
         }
         private void _uWorkItems_InitializeRow(object sender, Infragistics.Win.UltraWinGrid.InitializeRowEventArgs e)
         {
@@ -213,7 +213,7 @@ namespace GarroNex
         private void _uSubItem_InitializeLayout(object sender, Infragistics.Win.UltraWinGrid.InitializeLayoutEventArgs e)
         {
             // Same once-only guard as the labor grid, using its own flag.
-            if (flag9 || dataGrid1.DisplayLayout.Bands[0].Columns.Count == 0)
+            if (m_partsLayoutCompleted || dataGrid1.DisplayLayout.Bands[0].Columns.Count == 0)
                 return;
             dataGrid1.DisplayLayout.Override.HeaderClickAction = HeaderClickAction.SortSingle;
             // The fixed add row on top is what raises BeforeRowInsert, where a part item is
@@ -300,7 +300,7 @@ namespace GarroNex
                 Util.GridAddDeleteButton(dataGrid1);
             else
                 Util.GridRemoveDeleteButton(dataGrid1);
-            flag9 = true;
+            m_partsLayoutCompleted = true;
         }
 
         private void _uSubItem_BeforeRowInsert(object sender, Infragistics.Win.UltraWinGrid.BeforeRowInsertEventArgs e)
@@ -317,11 +317,11 @@ namespace GarroNex
                 if (newPartItem.PartWarehouseID != Util.CurrentUserDefaultPartWarehouseID)
                     newPartItem.PartWarehouseID = Util.CurrentUserDefaultPartWarehouseID;
             }
-            flag7 = true;
+            m_ChangesMade = true;
         }
         private void PartChanged(object sender, System.EventArgs e)
         {
-            flag7 = true;
+            m_ChangesMade = true;
         }
         private void CreateNewPart(object sender, System.EventArgs e)
         {

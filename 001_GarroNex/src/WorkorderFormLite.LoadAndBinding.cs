@@ -55,11 +55,11 @@ namespace GarroNex
 		{
 			set
 			{
-				guid1 = value;
+				m_goToWorkorderItemID = value;
 			}
 			get
 			{
-				return guid1;
+				return m_goToWorkorderItemID;
 			}
 		}
 
@@ -71,11 +71,11 @@ namespace GarroNex
 		{
 			set
 			{
-				guid2 = value;
+				m_goToWorkorderItemSubItemID = value;
 			}
 			get
 			{
-				return guid2;
+				return m_goToWorkorderItemSubItemID;
 			}
 		}
 
@@ -98,7 +98,7 @@ namespace GarroNex
 		{
 			get
 			{
-				return flag7;
+				return m_ChangesMade;
 			}
 		}
 
@@ -229,9 +229,9 @@ namespace GarroNex
 
 		private void WorkorderFormLite_Closing(object sender, System.ComponentModel.CancelEventArgs e)
 		{
-			// When flag1 is false, the save prompt decides the outcome. A false result cancels the
+			// When m_closingWithoutPrompt is false, the save prompt decides the outcome. A false result cancels the
 			// close and skips saving layouts and customization.
-			if (!flag1 && !this.RecordUpdate(RecordActionType.PromptToSave))
+			if (!m_closingWithoutPrompt && !this.RecordUpdate(RecordActionType.PromptToSave))
 			{
 				e.Cancel = true;
 				return;
@@ -250,11 +250,11 @@ namespace GarroNex
 			Util.SaveGridLayout(global::A.W.A(35367), "", "", dataGrid);
 			// The sub-grids are saved only when their flags are set. The first grid is always
 			// saved.
-			if (flag8)
+			if (m_laborLayoutCompleted)
 				Util.SaveGridLayout(global::A.W.A(35404), "", "", ultraGrid7);
-			if (flag9)
+			if (m_partsLayoutCompleted)
 				Util.SaveGridLayout(global::A.W.A(35441), "", "", dataGrid1);
-			if (flag10)
+			if (m_scheduledUsersLayoutCompleted)
 				Util.SaveGridLayout(global::A.W.A(35478), "", "", dataGrid2);
 		}
 
@@ -438,33 +438,33 @@ namespace GarroNex
 		{
 			// Showing the panel that is already current does nothing, so its toolbar is not
 			// hidden.
-			if (panel13 != null && (object)panel13 == (object)newPanel)
+			if (pnlCurrentPanel != null && (object)pnlCurrentPanel == (object)newPanel)
 				return;
 
-			// text1 holds the key of a toolbar shown with the current panel. It is hidden and cleared
+			// tbChecklistToolbarTarget holds the key of a toolbar shown with the current panel. It is hidden and cleared
 			// before switching, so only one panel toolbar is ever visible.
-			if (text1 != "")
+			if (tbChecklistToolbarTarget != "")
 			{
-				ultraToolbarsManager1.Toolbars[text1].Visible = false;
-				text1 = "";
+				ultraToolbarsManager1.Toolbars[tbChecklistToolbarTarget].Visible = false;
+				tbChecklistToolbarTarget = "";
 			}
 
-			if (panel13 != null)
-				panel13.Visible = false;
+			if (pnlCurrentPanel != null)
+				pnlCurrentPanel.Visible = false;
 
 			newPanel.Dock = DockStyle.Fill;
 			newPanel.Visible = true;
 
-			panel13 = newPanel;
+			pnlCurrentPanel = newPanel;
 		}
 		#endregion
 
 		#region "BindData"
 		private void BindData()
 		{
-			// flag6 is true while binding runs, to mark changes made by loading fields rather than by
+			// m_updating is true while binding runs, to mark changes made by loading fields rather than by
 			// the user. The broken-rules call at the end happens while it is still true.
-			flag6 = true;
+			m_updating = true;
 
 			workorder.GetBrokenRulesCollection().ListChanged += new ListChangedEventHandler(BrokenRules_ListChanged);
 
@@ -533,7 +533,7 @@ namespace GarroNex
 			// on later changes.
 			BrokenRules_ListChanged(null, null);
 
-			flag6 = false;
+			m_updating = false;
 		}
 		#endregion
 
@@ -631,12 +631,12 @@ namespace GarroNex
 
 			//activate the appropriate row and set the subitem grid appropriately
 			bool found = false;
-			if (guid1 != System.Guid.Empty)
+			if (m_goToWorkorderItemID != System.Guid.Empty)
 			{
 				//find the appropriate row and click it
 				foreach (UltraGridRow gridRow in dataGrid.Rows)
 				{
-					if ((System.Guid)(gridRow.Cells[global::A.W.A(9769)].Value) == guid1)
+					if ((System.Guid)(gridRow.Cells[global::A.W.A(9769)].Value) == m_goToWorkorderItemID)
 					{
 						gridRow.Activate();
 						found = true;
@@ -659,11 +659,11 @@ namespace GarroNex
 
 			found = false;
 			//Then select a subitem within the agreed item
-			if (guid2 != System.Guid.Empty)
+			if (m_goToWorkorderItemSubItemID != System.Guid.Empty)
 			{
 				foreach (UltraGridRow gridRow in dataGrid1.Rows)
 				{
-					if ((System.Guid)(gridRow.Cells[global::A.W.A(9769)].Value) == guid2)
+					if ((System.Guid)(gridRow.Cells[global::A.W.A(9769)].Value) == m_goToWorkorderItemSubItemID)
 					{
 						gridRow.Activate();
 						found = true;

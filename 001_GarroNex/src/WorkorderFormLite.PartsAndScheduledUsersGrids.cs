@@ -94,7 +94,7 @@ namespace GarroNex
 
                         dataGrid1.EventManager.SetEnabled(GridEventIds.AfterCellUpdate, true);
                         // Set only for rows added by barcode, after events are switched back on.
-                        flag3 = true;
+                        m_partAddedByBarcode = true;
                     }
                     else
                     {
@@ -357,7 +357,7 @@ namespace GarroNex
         {
             // Set to true only at the end, so a layout pass that returns early is done again on
             // the next call.
-            if (flag10)
+            if (m_scheduledUsersLayoutCompleted)
                 return;
             // Nothing can be set up before the band has columns.
             if (dataGrid2.DisplayLayout.Bands[0].Columns.Count == 0)
@@ -432,7 +432,7 @@ namespace GarroNex
             else
                 Util.GridRemoveDeleteButton(dataGrid2);
 
-            flag10 = true;
+            m_scheduledUsersLayoutCompleted = true;
         }
 
         /// <summary>

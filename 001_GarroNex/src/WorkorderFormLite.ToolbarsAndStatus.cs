@@ -280,8 +280,8 @@ namespace GarroNex
                         // These three are set before the refresh, presumably so it can reselect
                         // the new labor item by type, parent ID and new ID.
                         rootObjectType = RootObjectTypes.WorkorderItemLabor;
-                        guid1 = workorderItem.ID;
-                        guid2 = newID;
+                        m_goToWorkorderItemID = workorderItem.ID;
+                        m_goToWorkorderItemSubItemID = newID;
                         SelectDefaultWorkorderItemSubitem();
                     }
                     break;
@@ -313,14 +313,14 @@ namespace GarroNex
         }
         private void DisplayToolbar(string toolbarKeyToDisplay)
         {
-            // Showing the toolbar that is already shown does nothing. An empty text1 means none is
+            // Showing the toolbar that is already shown does nothing. An empty tbChecklistToolbarTarget means none is
             // shown yet, so there is nothing to hide.
-            if (toolbarKeyToDisplay == text1)
+            if (toolbarKeyToDisplay == tbChecklistToolbarTarget)
                 return;
-            if (text1 != "")
-                ultraToolbarsManager1.Toolbars[text1].Visible = false;
-            text1 = toolbarKeyToDisplay;
-            ultraToolbarsManager1.Toolbars[text1].Visible = true;
+            if (tbChecklistToolbarTarget != "")
+                ultraToolbarsManager1.Toolbars[tbChecklistToolbarTarget].Visible = false;
+            tbChecklistToolbarTarget = toolbarKeyToDisplay;
+            ultraToolbarsManager1.Toolbars[tbChecklistToolbarTarget].Visible = true;
         }
         private void HideDetailToolbars()
         {
@@ -338,9 +338,9 @@ namespace GarroNex
 
         private void _ctrl_Chk_ServiceCompleted_CheckedChanged(object sender, System.EventArgs e)
         {
-            // While flag6 is true this handler returns at once, so the programmatic flips of
+            // While m_updating is true this handler returns at once, so the programmatic flips of
             // oi.Checked below do not re-enter the checks.
-            if (flag6)
+            if (m_updating)
                 return;
             // Only a change to checked is blocked here. Unchecking still proceeds to the save
             // further down even while part requests are on order.
@@ -348,13 +348,13 @@ namespace GarroNex
             {
                 if (checkEditor2.Checked)
                 {
-                    // The checkbox is put back by flipping it with flag6 raised, so the resulting
-                    // CheckedChanged returns at once. The previous flag6 value is restored rather
+                    // The checkbox is put back by flipping it with m_updating raised, so the resulting
+                    // CheckedChanged returns at once. The previous m_updating value is restored rather
                     // than cleared, in case the caller had already raised it.
-                    bool wasUpdating = flag6;
-                    flag6 = true;
+                    bool wasUpdating = m_updating;
+                    m_updating = true;
                     checkEditor2.Checked = !checkEditor2.Checked;
-                    flag6 = wasUpdating;
+                    m_updating = wasUpdating;
                     string s = Util._ControlText.GetLocalizedText("Cannot delete while there are part requests on order.");
                     MessageBox.Show(s, "", MessageBoxButtons.OK, MessageBoxIcon.Hand);
                     return;
@@ -364,10 +364,10 @@ namespace GarroNex
             {
                 if (checkEditor2.Checked)
                 {
-                    bool wasUpdating = flag6;
-                    flag6 = true;
+                    bool wasUpdating = m_updating;
+                    m_updating = true;
                     checkEditor2.Checked = !checkEditor2.Checked;
-                    flag6 = wasUpdating;
+                    m_updating = wasUpdating;
                     DialogResult result =
                         MessageBox.Show(
                         		Util._ControlText.GetLocalizedText("Cannot complete while there are open part requests awaiting ordering."), 
@@ -381,10 +381,10 @@ namespace GarroNex
             {
                 if (checkEditor2.Checked)
                 {
-                    bool wasUpdating = flag6;
-                    flag6 = true;
+                    bool wasUpdating = m_updating;
+                    m_updating = true;
                     checkEditor2.Checked = !checkEditor2.Checked;
-                    flag6 = wasUpdating;
+                    m_updating = wasUpdating;
                     DialogResult result =
                         MessageBox.Show(
                         		Util._ControlText.GetLocalizedText("Cannot complete while there are outstanding loan items."), 
@@ -408,10 +408,10 @@ namespace GarroNex
                         workorder.SetAllPartsUsed();
                     else
                     {
-                        bool wasUpdating = flag6;
-                        flag6 = true;
+                        bool wasUpdating = m_updating;
+                        m_updating = true;
                         checkEditor2.Checked = !checkEditor2.Checked;
-                        flag6 = wasUpdating;
+                        m_updating = wasUpdating;
                         return;
                     }
                 }
@@ -432,16 +432,16 @@ namespace GarroNex
         #region Invocing
         private void _ctrl_ButtonInvoicedByUser_CheckedChanged(object sender, System.EventArgs e)
         {
-            // This handler shares the flag6 guard with the other status handlers, so changes made
-            // while another handler holds flag6 are ignored.
-            if (flag6)
+            // This handler shares the m_updating guard with the other status handlers, so changes made
+            // while another handler holds m_updating are ignored.
+            if (m_updating)
                 return;
             // Only unchecking acts here. It reopens the record through Workorder.Reopen using the
             // ID, then mirrors that locally. The checked state is set from
-            // _ctrl_ButtonClosedByUser_ValueChanged under the flag6 guard.
+            // _ctrl_ButtonClosedByUser_ValueChanged under the m_updating guard.
             if (!checkEditor4.Checked)
             {
-                flag6 = true;
+                m_updating = true;
                 Workorder.Reopen(workorder.ID);
                 this.workorder.Closed = false;
                 this.checkEditor3.Checked = false;
@@ -449,7 +449,7 @@ namespace GarroNex
                 // after a reopen.
                 checkEditor4.Visible = false;
                 checkEditor3.Visible = true;
-                flag6 = false;
+                m_updating = false;
                 BindData();
             }
         }
@@ -459,14 +459,14 @@ namespace GarroNex
             // The loan check comes first here, while the completed handler checks part requests
             // first. The message a user sees therefore depends on which handler runs when several
             // conditions hold at once.
-            if (flag6)
+            if (m_updating)
                 return;
             if (workorder.HasOutstandingLoanItems)
             {
-                bool wasUpdating = flag6;
-                flag6 = true;
+                bool wasUpdating = m_updating;
+                m_updating = true;
                 checkEditor3.Checked = !checkEditor3.Checked;
-                flag6 = wasUpdating;
+                m_updating = wasUpdating;
                 DialogResult result =
                     MessageBox.Show
                     	(Util._ControlText.GetLocalizedText("Cannot complete while there are outstanding loan items."), 
@@ -477,10 +477,10 @@ namespace GarroNex
             }
             if (workorder.HasPartRequestsOnOrder)
             {
-                bool wasUpdating = flag6;
-                flag6 = true;
+                bool wasUpdating = m_updating;
+                m_updating = true;
                 checkEditor3.Checked = !checkEditor3.Checked;
-                flag6 = wasUpdating;
+                m_updating = wasUpdating;
                 DialogResult result =                    
                 	MessageBox.Show(Util._ControlText.GetLocalizedText("Cannot delete while there are part requests on order."),
                 	                "",
@@ -490,10 +490,10 @@ namespace GarroNex
             }
             if (workorder.HasPartRequestsUnOrdered)
             {
-                bool wasUpdating = flag6;
-                flag6 = true;
+                bool wasUpdating = m_updating;
+                m_updating = true;
                 checkEditor3.Checked = !checkEditor3.Checked;
-                flag6 = wasUpdating;
+                m_updating = wasUpdating;
                 DialogResult result =
                     MessageBox.Show(
                     	Util._ControlText.GetLocalizedText("Cannot complete while there are open part requests awaiting ordering."),
@@ -516,10 +516,10 @@ namespace GarroNex
                             workorder.SetAllPartsUsed();
                         else
                         {
-                            bool wasUpdating = flag6;
-                            flag6 = true;
+                            bool wasUpdating = m_updating;
+                            m_updating = true;
                             checkEditor3.Checked = !checkEditor3.Checked;
-                            flag6 = wasUpdating;
+                            m_updating = wasUpdating;
                             return;
                         }
                     }
@@ -528,11 +528,11 @@ namespace GarroNex
                     // checkbox showed.
                     workorder.ServiceCompleted = true;
                     workorder.Closed = this.checkEditor3.Checked;
-                    // ov is synced under flag6 so its own CheckedChanged handler does not reopen the
+                    // ov is synced under m_updating so its own CheckedChanged handler does not reopen the
                     // record.
-                    flag6 = true;
+                    m_updating = true;
                     this.checkEditor4.Checked = this.checkEditor3.Checked;
-                    flag6 = false;
+                    m_updating = false;
                     RecordUpdate(RecordActionType.SaveOnly);
                     BindData();
                 }

@@ -68,9 +68,9 @@ namespace GarroNex {
         private GZDateTimePicker dateTimePicker2;
         private WorkorderUpdated workorderUpdated;
         private TypeAndID typeAndId;
-        private bool flag1;
-        private bool flag2;
-        private bool flag3;
+        private bool m_closingWithoutPrompt;
+        private bool m_readOnlyApplied;
+        private bool m_partAddedByBarcode;
         private bool flag4;
         private ControlContainerEditor containerEditor;
         private bool flag5;
@@ -86,14 +86,14 @@ namespace GarroNex {
         private LoanItemPickList loanItemList;
         private PartWarehousePickList warehouseList;
         private WorkorderItemTypePickList workorderItemTypeList;
-        private Panel panel13;
-        private bool flag6;
+        private Panel pnlCurrentPanel;
+        private bool m_updating;
         private WorkorderItem workorderItem;
         private Workorder workorder;
-        private bool flag7;
-        private bool flag8;
-        private bool flag9;
-        private bool flag10;
+        private bool m_ChangesMade;
+        private bool m_laborLayoutCompleted;
+        private bool m_partsLayoutCompleted;
+        private bool m_scheduledUsersLayoutCompleted;
         /// <summary>
         /// Created with the form itself rather than in InitializeComponent, so it is not added to
         /// the components container.
@@ -106,13 +106,13 @@ namespace GarroNex {
         /// <summary>
         /// Guid.Empty serves as the starting value until a real identifier is assigned.
         /// </summary>
-        private Guid guid1 = System.Guid.Empty;
-        private Guid guid2 = System.Guid.Empty;
+        private Guid m_goToWorkorderItemID = System.Guid.Empty;
+        private Guid m_goToWorkorderItemSubItemID = System.Guid.Empty;
         /// <summary>
         /// Starts as an empty string rather than null, so string operations on it need no null
         /// check.
         /// </summary>
-        private string text1 = "";
+        private string tbChecklistToolbarTarget = "";
 
         /// <summary>
         /// All controls, toolbars and the tooltip manager are created and laid out in
