@@ -9,7 +9,7 @@ using Xunit;
 namespace GarroNex.Tests
 {
     // Shared fixture of the tests that need a real database: once per run it (re)creates a test
-    // database on the local Firebird 3 server from 008_GARRATOGarroNexBLL/db/schema.sql with
+    // database on the local Firebird 3 server from GARRATO.GarroNex.BLL/db/schema.sql with
     // isql-fb (as SYSDBA, password from /etc/firebird/3.0/SYSDBA.password), writes config.txt beside
     // the tests' GARRATO.Profile.dll pointing at it, starts the business layer, logs in as the
     // seeded administrator (admin/admin) and, as the desktop does, runs the program's schema upgrade
@@ -65,7 +65,7 @@ namespace GarroNex.Tests
             string db = "127.0.0.1:" + DbPath;
             Isql(pw, "DROP DATABASE;", db, false);
             Isql(pw, "CREATE DATABASE '" + db + "' PAGE_SIZE 16384 DEFAULT CHARACTER SET UTF8;", null, true);
-            Isql(pw, null, "-bail -i \"" + Path.Combine(RepoRoot, "008_GARRATOGarroNexBLL", "db", "schema.sql") + "\" " + db, true);
+            Isql(pw, null, "-bail -i \"" + Path.Combine(RepoRoot, "GARRATO.GarroNex.BLL", "db", "schema.sql") + "\" " + db, true);
 
             string cs = "DataSource=127.0.0.1;Port=3050;Database=" + DbPath + ";User=SYSDBA;Password=" + pw +
                         ";Dialect=3;Charset=UTF8;ServerType=0;Pooling=true";

@@ -15,7 +15,7 @@ using Xunit;
 namespace GarroNex.Tests
 {
 	/// <summary>
-	/// The schedule page (011 schedule.aspx) shows WebScheduleInfo's appointments through a day
+	/// The schedule page (ASP schedule.aspx) shows WebScheduleInfo's appointments through a day
 	/// view and a month view. The views validate their licence in their constructor; there is no
 	/// key, so the check refuses (first test). The other tests work from behind that check: the
 	/// views are made without running their licensed constructor (only the base control's), put on
@@ -44,7 +44,7 @@ namespace GarroNex.Tests
 			info.Activities.Add( appointment );
 		}
 
-		/// <summary>The day and month views as 011's schedule page builds them, over the given info.</summary>
+		/// <summary>The day and month views as ASP's schedule page builds them, over the given info.</summary>
 		private static string RenderSchedulePage( WebScheduleInfo info, out string monthHtml )
 		{
 			WebDayView dayView = BehindLicenceCheck<WebDayView>();

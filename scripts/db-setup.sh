@@ -5,7 +5,7 @@
 #
 # Run as root on Debian. Installs firebird3.0-server if missing, starts it, creates the database
 # file (GARRONEX_DB, default /var/lib/firebird/3.0/data/garronex.fdb) from
-# 008_GARRATOGarroNexBLL/db/schema.sql (schema version 4) when it is absent or --reset is given,
+# GARRATO.GarroNex.BLL/db/schema.sql (schema version 4) when it is absent or --reset is given,
 # and writes config.txt (ConnectionType DataBase, DataBaseType FireBird, FirebirdClient connection
 # string to 127.0.0.1 as SYSDBA) into OUTDIR (default <repo>/bin), beside GARRATO.Profile.dll.
 # The program's own schema upgrade then brings the database to the version it requires.
@@ -24,7 +24,7 @@ done
 REPO="$(cd "$(dirname "${BASH_SOURCE[0]}")/.." && pwd)"
 OUTDIR="${OUTDIR:-$REPO/bin}"
 mkdir -p "$OUTDIR" && OUTDIR=$(cd "$OUTDIR" && pwd)
-SCHEMA="$REPO/008_GARRATOGarroNexBLL/db/schema.sql"
+SCHEMA="$REPO/GARRATO.GarroNex.BLL/db/schema.sql"
 DB="${GARRONEX_DB:-/var/lib/firebird/3.0/data/garronex.fdb}"
 PWFILE=/etc/firebird/3.0/SYSDBA.password
 

@@ -1,5 +1,5 @@
 #!/usr/bin/env python3
-# Writes the blank placeholder .resx beside each 001 form whose designer code reads
+# Writes the blank placeholder .resx beside each GarroNex form whose designer code reads
 # resources.GetObject("key") through ComponentResourceManager(typeof(X)): every key it reads,
 # with a blank value of the type it casts to (transparent PNG bitmap, transparent icon, or null
 # for a stand-in type that has no stored form). A key given as a hidden string (A.W.A(n)) gets no
@@ -37,7 +37,7 @@ HEAD = '''<?xml version="1.0" encoding="utf-8"?>
   <resheader name="reader"><value>System.Resources.ResXResourceReader, System.Windows.Forms, Version=4.0.0.0, Culture=neutral, PublicKeyToken=b77a5c561934e089</value></resheader>
   <resheader name="writer"><value>System.Resources.ResXResourceWriter, System.Windows.Forms, Version=4.0.0.0, Culture=neutral, PublicKeyToken=b77a5c561934e089</value></resheader>
 '''
-for f in sorted(glob.glob('001_GarroNex/src/*.cs')):
+for f in sorted(glob.glob('GarroNex/src/*.cs')):
     s = open(f, encoding='utf-8-sig', errors='replace').read()
     if not re.search(r'ComponentResourceManager\(typeof\(', s): continue
     keys = {}

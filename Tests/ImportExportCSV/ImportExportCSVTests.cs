@@ -12,7 +12,7 @@ using static GarroNex.Tests.PluginDialogs;
 
 namespace GarroNex.Tests.ImportExportCSV
 {
-    // Plug-in 009 driven as the desktop host drives it: loaded from the host's plug-in folder the way
+    // Plug-in GarroNex.PlugIn.ImportExportCSV driven as the desktop host drives it: loaded from the host's plug-in folder the way
     // Util.LoadPluginsEx finds it, initialized, and given the menu commands; its dialogs are worked by a
     // timer inside their modal loops (needs an X display, e.g. xvfb-run). Each job reads or writes a
     // CSV file of the test's own on the database of DatabaseFixture.

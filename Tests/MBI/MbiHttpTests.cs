@@ -23,8 +23,8 @@ namespace GarroNex.Tests.MBI
         public MbiHostedApp()
         {
             new DatabaseFixture();
-            string src = Path.Combine(DatabaseFixture.RepoRoot, "010_GarroNexMBI", "src", "GarroNexMBI");
-            if (!File.Exists(Path.Combine(src, "bin", "GarroNexMBI.dll"))) throw new InvalidOperationException("010 is not built: " + src);
+            string src = Path.Combine(DatabaseFixture.RepoRoot, "GarroNexMBI", "src", "GarroNexMBI");
+            if (!File.Exists(Path.Combine(src, "bin", "GarroNexMBI.dll"))) throw new InvalidOperationException("GarroNexMBI is not built: " + src);
             if (Directory.Exists(Root)) Directory.Delete(Root, true);
             Copy(src, Root);
             Copy(Path.Combine(DatabaseFixture.RepoRoot, "Tests", "MBI", "behind"), Path.Combine(Root, "behind"));

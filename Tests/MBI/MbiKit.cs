@@ -13,7 +13,7 @@ using GARRATO.GarroNex.BLL;
 
 namespace GarroNex.Tests.MBI
 {
-    // Test data and page running for the mobile web app's tests (010).
+    // Test data and page running for the mobile web app's tests (GarroNexMBI).
     //
     // The licence allows no schedulable user (every check answers as unlicensed): saving one is
     // refused, and while one is active the business layer refuses to fetch work orders. So the
@@ -130,7 +130,7 @@ namespace GarroNex.Tests.MBI
             {
                 d.SetData(".appDomain", "*");
                 d.SetData(".appId", "GarroNexMBI-tests");
-                d.SetData(".appPath", Path.Combine(DatabaseFixture.RepoRoot, "010_GarroNexMBI", "src", "GarroNexMBI") + Path.DirectorySeparatorChar);
+                d.SetData(".appPath", Path.Combine(DatabaseFixture.RepoRoot, "GarroNexMBI", "src", "GarroNexMBI") + Path.DirectorySeparatorChar);
                 d.SetData(".appVPath", "/");
                 d.SetData(".hostingVirtualPath", "/");
                 d.SetData(".hostingInstallDir", Path.GetDirectoryName(typeof(object).Assembly.Location));

@@ -16,7 +16,7 @@ using static GarroNex.Tests.PluginDialogs;
 
 namespace GarroNex.Tests.PTI
 {
-    // Plug-in 002 (Peachtree) loaded from the host's plug-in folder, against the Peachtree stand-in's
+    // Plug-in GarroNex.PlugIn.PTI (Peachtree) loaded from the host's plug-in folder, against the Peachtree stand-in's
     // in-memory company (Connect.Company) and the database of DatabaseFixture. The database is
     // unlicensed, so the plug-in refuses its menus; each job is run from behind that check
     // through the plug-in's own Util, Map, MainForm and FixInvoiceProblems. Its cache readers find

@@ -5,7 +5,7 @@ using Xunit;
 
 namespace GarroNex.Tests.Profile
 {
-    // 007 reads config.txt from the folder of GARRATO.Profile.dll; each test writes that file.
+    // GARRATO.Profile reads config.txt from the folder of GARRATO.Profile.dll; each test writes that file.
     [Collection("config.txt")]
     public class ConnectionSettingsTests : IDisposable
     {

@@ -14,7 +14,7 @@ using static GarroNex.Tests.PluginDialogs;
 
 namespace GarroNex.Tests.QBI
 {
-    // Plug-in 003 (QuickBooks desktop) loaded from the host's plug-in folder, against the QBFC
+    // Plug-in GarroNex.PlugIn.QBI (QuickBooks desktop) loaded from the host's plug-in folder, against the QBFC
     // stand-in's in-memory company (QBSessionManager.Company) and the database of DatabaseFixture.
     // The database is unlicensed, so the plug-in refuses its menus; its integration ID (Util.QBID,
     // a Guid parsed from a hidden string) can't be parsed, so its pre-flight check stops there.

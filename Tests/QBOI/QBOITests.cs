@@ -19,7 +19,7 @@ using static GarroNex.Tests.PluginDialogs;
 
 namespace GarroNex.Tests.QBOI
 {
-    // Plug-in 004 (QuickBooks Online) loaded from the host's plug-in folder as the desktop loads a
+    // Plug-in GarroNex.PlugIn.QBOI (QuickBooks Online) loaded from the host's plug-in folder as the desktop loads a
     // plug-in, against the Intuit.Ipp stand-in's in-memory company (one realm per run, named in the
     // QBOI.tokens file beside the plug-in) and the database of DatabaseFixture. The database is
     // unlicensed, so the plug-in refuses its menus; each job is then run from behind that check:

@@ -5,7 +5,7 @@ Imports System.Text.RegularExpressions
 Imports System.Threading
 Imports GARRATO.GarroNex.BLL
 
-' The main web app (011) hosted as the README starts it (scripts/web-start.sh: nginx in front of
+' The main web app (ASP) hosted as the README starts it (scripts/web-start.sh: nginx in front of
 ' fastcgi-mono-server4) on loopback port 8094 (or GARRONEX_WEBTEST_PORT), from a copy of its app root whose config.txt points at
 ' a test database made once per run like Tests/DatabaseFixture.cs does: created from schema.sql with
 ' isql-fb, brought to the required schema by the program's own upgrade, as admin/admin.
@@ -26,7 +26,7 @@ Public Class WebApp
         Dim db As String = "127.0.0.1:" & DbPath
         Isql(pw, "DROP DATABASE;", db, False)
         Isql(pw, "CREATE DATABASE '" & db & "' PAGE_SIZE 16384 DEFAULT CHARACTER SET UTF8;", Nothing, True)
-        Isql(pw, Nothing, "-bail -i """ & Path.Combine(RepoRoot, "008_GARRATOGarroNexBLL", "db", "schema.sql") & """ " & db, True)
+        Isql(pw, Nothing, "-bail -i """ & Path.Combine(RepoRoot, "GARRATO.GarroNex.BLL", "db", "schema.sql") & """ " & db, True)
         Dim cs As String = "DataSource=127.0.0.1;Port=3050;Database=" & DbPath & ";User=SYSDBA;Password=" & pw & ";Dialect=3;Charset=UTF8;ServerType=0;Pooling=true"
         Dim config As String = Path.Combine(Path.GetDirectoryName(GetType(GARRATO.Profile.GarroNexConnectionSettings).Assembly.Location), "config.txt")
         File.WriteAllText(config, "<?xml version=""1.0"" encoding=""utf-8""?>" & vbLf & "<configuration>" & vbLf & vbTab & "<ConnectionType>DataBase</ConnectionType>" & vbLf &
@@ -42,8 +42,8 @@ Public Class WebApp
         Principal = Thread.CurrentPrincipal
         If Not Principal.Identity.IsAuthenticated Then Throw New InvalidOperationException("admin login failed on the test database")
 
-        Dim src As String = Path.Combine(RepoRoot, "011_ASP", "src")
-        If Not File.Exists(Path.Combine(src, "bin", "App.dll")) Then Throw New InvalidOperationException("011 is not built: " & src)
+        Dim src As String = Path.Combine(RepoRoot, "ASP", "src")
+        If Not File.Exists(Path.Combine(src, "bin", "App.dll")) Then Throw New InvalidOperationException("ASP is not built: " & src)
         If Directory.Exists(Root) Then Directory.Delete(Root, True)
         Copy(src, Root)
         File.Copy(config, Path.Combine(Root, "bin", "config.txt"), True)

@@ -1,4 +1,4 @@
-// Stand-in for Chilkat.Email, written from its callers (008 GenSMTPMessageDelivery, GenSMSMessageDelivery,
+// Stand-in for Chilkat.Email, written from its callers (GARRATO.GarroNex.BLL GenSMTPMessageDelivery, GenSMSMessageDelivery,
 // GenProcessClientNotifications): holds one message that MailMan.SendEmail hands to System.Net.Mail.
 using System.Collections.Generic;
 

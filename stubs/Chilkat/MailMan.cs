@@ -1,4 +1,4 @@
-// Stand-in for Chilkat.MailMan, written from its callers (008's notification senders): sends through
+// Stand-in for Chilkat.MailMan, written from its callers (GARRATO.GarroNex.BLL's notification senders): sends through
 // System.Net.Mail.SmtpClient and probes the server with a short SMTP dialogue (greeting, NOOP, QUIT).
 using System;
 using System.IO;

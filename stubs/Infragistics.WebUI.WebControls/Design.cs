@@ -1,5 +1,5 @@
 // Stand-in for the outside Infragistics.WebUI.Design attributes that the web schedule controls
-// of 012 carry; written from their callers (design-time metadata only).
+// of Infragistics.WebUI.WebSchedule carry; written from their callers (design-time metadata only).
 using System;
 
 namespace Infragistics.WebUI.Design

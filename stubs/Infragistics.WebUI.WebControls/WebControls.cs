@@ -1,6 +1,6 @@
 // Stand-in for the outside Infragistics.WebUI.WebControls base layer (WebControlBase,
 // SmartWebControl, SmartRenderer, SmartClientEvents, Image, BrowserTarget, ClientMachine) that the
-// web schedule controls of 012 build on; written from its callers in 012/013. It keeps property
+// web schedule controls of Infragistics.WebUI.WebSchedule build on; written from its callers in Infragistics.WebUI.WebSchedule and .Data. It keeps property
 // values and sub-objects in view state, drives the renderer the control creates, and writes the
 // control's client-side properties as a script array.
 using System;

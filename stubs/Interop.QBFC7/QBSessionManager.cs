@@ -1,5 +1,5 @@
 // Stand-in for QBSessionManager of Interop.QBFC7 (QuickBooks desktop's request/response SDK), written
-// from the calls of 003_GarroNexPlugInQBI. QuickBooks itself cannot be had: the session manager talks
+// from the calls of GarroNex.PlugIn.QBI. QuickBooks itself cannot be had: the session manager talks
 // to QBCompany, an in-memory company file that keeps what it is sent (customers, vendors, items,
 // accounts, classes, terms, templates, invoices) and answers queries from it. Tests reach it through
 // QBSessionManager.Company (replace it to start afresh; Add preloads lists that the plug-in only reads).

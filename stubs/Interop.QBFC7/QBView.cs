@@ -1,5 +1,5 @@
 // Stand-in for the COM objects of Interop.QBFC7 (QuickBooks desktop's request/response SDK), written
-// from the calls of 003_GarroNexPlugInQBI. One QBView serves any of the SDK's interfaces (Types.cs)
+// from the calls of GarroNex.PlugIn.QBI. One QBView serves any of the SDK's interfaces (Types.cs)
 // over plain data: an element is a Dictionary<string, object> keyed by member name, a list is a
 // List<object>, a value is one entry of its element. Request objects create their elements on first
 // use; returned objects (ret) answer null for what QuickBooks did not send, as the SDK does.

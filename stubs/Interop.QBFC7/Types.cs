@@ -1,5 +1,5 @@
 // Stand-in for the types of Interop.QBFC7 (QuickBooks desktop's request/response SDK), written from the
-// calls of 003_GarroNexPlugInQBI. Only the members the plug-in uses are declared. No class implements
+// calls of GarroNex.PlugIn.QBI. Only the members the plug-in uses are declared. No class implements
 // these interfaces: QBView (QBView.cs) serves each of them over the request/response data, and
 // QBCompany (QBSessionManager.cs) answers the requests from its in-memory lists.
 using System;

@@ -1,5 +1,5 @@
 // Part of the stand-in for the QuickBooks Online SDK (Intuit.Ipp), written from the calls in
-// 004_GarroNexPlugInQBOI: the in-memory company of one realm. It keeps what it is sent (copies, so the
+// GarroNex.PlugIn.QBOI: the in-memory company of one realm. It keeps what it is sent (copies, so the
 // caller's objects stay its own), assigns Ids and SyncTokens, applies sparse updates, refuses what the
 // service refuses (duplicate names, stale SyncTokens, unknown references) and reads the IDS query
 // subset the plug-in sends: SELECT * | fields FROM Entity [WHERE f = 'x' | f IN ('a','b') | f LIKE '%x%'

@@ -1,5 +1,5 @@
 // Stand-in for the entities of the QuickBooks Online SDK (Intuit.Ipp.Data), written from the
-// calls in 004_GarroNexPlugInQBOI: plain holders of the fields the plug-in reads and writes.
+// calls in GarroNex.PlugIn.QBOI: plain holders of the fields the plug-in reads and writes.
 using System;
 
 namespace Intuit.Ipp.Data

@@ -1,5 +1,5 @@
 // Stand-in for the service side of the QuickBooks Online SDK (Intuit.Ipp), written from the calls in
-// 004_GarroNexPlugInQBOI: context, OAuth 2 validator and token client, data and query services and the
+// GarroNex.PlugIn.QBOI: context, OAuth 2 validator and token client, data and query services and the
 // SDK's exceptions. Nothing goes over the network; every call is answered by the realm's in-memory
 // company (Company.cs).
 using System.Collections.ObjectModel;

@@ -1,5 +1,5 @@
 // Stand-in for the Peachtree accounting program's COM automation (PeachtreeAccounting), written from
-// the calls of 002_GarroNexPlugInPTI. There is no COM here: Connect hands out an application object
+// the calls of GarroNex.PlugIn.PTI. There is no COM here: Connect hands out an application object
 // over PeachwCompany, an in-memory company that keeps what is imported and exports what it holds.
 // Tests reach and seed it through Connect.Company (null = the accounting program is not running).
 using System;

@@ -1,5 +1,5 @@
 // Stand-in for the company data and the import/export objects of the Peachtree accounting program's
-// COM automation (PeachtreeAccounting), written from the calls of 002_GarroNexPlugInPTI. A record is a
+// COM automation (PeachtreeAccounting), written from the calls of GarroNex.PlugIn.PTI. A record is a
 // set of field ids with their values (several values for a field of repeated lines); the layouts say
 // where each field id stands in the program's XML files. Fields whose element the plug-in names in plain
 // text sit there; every other field is written as Field<id>.

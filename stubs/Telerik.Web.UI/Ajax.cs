@@ -1,4 +1,4 @@
-// Stand-in for Telerik.Web.UI (written from its callers in 011_ASP): ajax manager, loading panel, script manager,
+// Stand-in for Telerik.Web.UI (written from its callers in ASP): ajax manager, loading panel, script manager,
 // code block, form decorator and windows. Without the vendor's client library, ajax requests become full postbacks:
 // a small script gives $find(id).ajaxRequest(arg), context menus' show(e) and radopen(url, name).
 using System;

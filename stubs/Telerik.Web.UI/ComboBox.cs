@@ -1,4 +1,4 @@
-// Stand-in for Telerik.Web.UI (written from its callers in 011_ASP): RadComboBox over an HTML select.
+// Stand-in for Telerik.Web.UI (written from its callers in ASP): RadComboBox over an HTML select.
 using System;
 using System.Collections;
 using System.Collections.Specialized;

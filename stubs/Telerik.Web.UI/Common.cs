@@ -1,4 +1,4 @@
-// Stand-in for Telerik.Web.UI (written from its callers in 011_ASP): shared bases of the controls.
+// Stand-in for Telerik.Web.UI (written from its callers in ASP): shared bases of the controls.
 using System;
 using System.Collections;
 using System.Web;

@@ -1,4 +1,4 @@
-// Stand-in for Telerik.Web.UI (written from its callers in 011_ASP): RadGrid and its table view. The grid asks for
+// Stand-in for Telerik.Web.UI (written from its callers in ASP): RadGrid and its table view. The grid asks for
 // its data (NeedDataSource), renders an HTML table of it with paging, sorting, a simple filter row, in-place and form
 // editing, inserting and row selection, and raises the item events and commands the pages handle. Between requests
 // it rebuilds its rows from view state, so postback events of controls inside rows reach the page.

@@ -1,4 +1,4 @@
-// Stand-in for Telerik.Web.UI (written from its callers in 011_ASP): RadGrid's columns. Each column builds the
+// Stand-in for Telerik.Web.UI (written from its callers in ASP): RadGrid's columns. Each column builds the
 // controls of its cells (the same ones whether bound now or restored from view state) and fills them from data.
 using System;
 using System.Collections;

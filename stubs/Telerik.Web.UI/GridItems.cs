@@ -1,4 +1,4 @@
-// Stand-in for Telerik.Web.UI (written from its callers in 011_ASP): RadGrid's items (table rows) and event data.
+// Stand-in for Telerik.Web.UI (written from its callers in ASP): RadGrid's items (table rows) and event data.
 using System;
 using System.Collections;
 using System.Collections.Specialized;

@@ -1,4 +1,4 @@
-// Stand-in for Telerik.Web.UI (written from its callers in 011_ASP): date and time pickers over a text input.
+// Stand-in for Telerik.Web.UI (written from its callers in ASP): date and time pickers over a text input.
 using System;
 using System.Collections.Specialized;
 using System.Globalization;

@@ -1,4 +1,4 @@
-// Stand-in for Telerik.Web.UI (written from its callers in 011_ASP): RadMenu, RadContextMenu and their items.
+// Stand-in for Telerik.Web.UI (written from its callers in ASP): RadMenu, RadContextMenu and their items.
 using System;
 using System.Collections;
 using System.Web;

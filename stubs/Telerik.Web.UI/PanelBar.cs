@@ -1,4 +1,4 @@
-// Stand-in for Telerik.Web.UI (written from its callers in 011_ASP): RadPanelBar and RadButton.
+// Stand-in for Telerik.Web.UI (written from its callers in ASP): RadPanelBar and RadButton.
 using System;
 using System.Collections;
 using System.Web;

@@ -1,4 +1,4 @@
-// Stand-in for Telerik.Web.UI (written from its callers in 011_ASP): RadTabStrip, RadMultiPage and RadPageView.
+// Stand-in for Telerik.Web.UI (written from its callers in ASP): RadTabStrip, RadMultiPage and RadPageView.
 using System;
 using System.Collections;
 using System.Collections.Specialized;
