@@ -536,6 +536,7 @@ namespace GarroNex
                             {
                                 m_ClientToEdit.ApplyEdit();
                                 m_ClientToEdit = (Client)m_ClientToEdit.Save();
+                                initBindings();
                                 m_bChangesMade = true;
                                 return true;
                             }

@@ -1452,8 +1452,8 @@ namespace GarroNex
                     if (this.purchaseOrder.IsSavable)
                     {
                         this.purchaseOrder.ApplyEdit();
-                        // Save returns a new object, so it replaces the field and is bound again.
-                        // The other save paths close or start a new record instead.
+                        // Save returns a new object, so it replaces the field and is bound again,
+                        // as on the save prompt; the other save paths close or start a new record.
                         this.purchaseOrder = (PurchaseOrder)this.purchaseOrder.Save();
                         dataBind();
                         changesMade = true;
@@ -1475,7 +1475,8 @@ namespace GarroNex
                     if (this.purchaseOrder.IsSavable)
                     {
                         this.purchaseOrder.ApplyEdit();
-                        this.purchaseOrder.Save();
+                        this.purchaseOrder = (PurchaseOrder)this.purchaseOrder.Save();
+                        dataBind();
                         changesMade = true;
                         return true;
                     }

@@ -824,7 +824,8 @@ namespace GarroNex
               if(_PurchaseOrderReceiptToEdit.IsSavable)
               {
                 _PurchaseOrderReceiptToEdit.ApplyEdit();
-                _PurchaseOrderReceiptToEdit.Save();
+                _PurchaseOrderReceiptToEdit = (PurchaseOrderReceipt)_PurchaseOrderReceiptToEdit.Save();
+                BindForm();
                 _ChangesMade = true;
                 return true;
               }

@@ -1502,6 +1502,7 @@ namespace GarroNex
 										{
 											_Vendor.ApplyEdit();
 											_Vendor = (Vendor)_Vendor.Save();
+											SetupBindings();
 											_changesMade = true;
 										}
 										else
