@@ -194,6 +194,7 @@ namespace GarroNex
                 return;
             }
             WorkorderItemPart woip = currentWorkorderItem.Parts.Add(currentWorkorderItem);
+            e.Cancel = true;
             //Default to user pref warehouse part usage if set and user has access
             if (Util.CurrentUserDefaultPartWarehouseID != System.Guid.Empty && woip.PartWarehouseID != Util.CurrentUserDefaultPartWarehouseID)
             {
