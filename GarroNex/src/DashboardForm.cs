@@ -523,13 +523,19 @@ namespace GarroNex
         private void timer1_Tick(object sender, EventArgs e)
         {
             // The timer is stopped before the refresh so a slow load cannot stack further ticks.
-            // It restarts only while MainGridAutoRefresh is still set, so turning the setting off
-            // ends auto refresh until the form loads again.
+            // It restarts only while MainGridAutoRefresh is still set, also when the refresh throws,
+            // so turning the setting off ends auto refresh until the form loads again.
             timer1.Stop();
             if (GARRATO.GarroNex.BLL.AyaBizUtils.GlobalSettings.MainGridAutoRefresh)
             {
-                GetDashBoard();
-                timer1.Start();
+                try
+                {
+                    GetDashBoard();
+                }
+                finally
+                {
+                    timer1.Start();
+                }
             }
         }
         #endregion
