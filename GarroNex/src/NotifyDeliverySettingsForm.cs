@@ -874,8 +874,14 @@ namespace GarroNex
 					}
 					catch (System.Exception ex)
 					{
-						// On a save error the close continues and the changes are lost.
+						// On a save error the close continues only if the user agrees to lose the
+						// changes.
 						Util.ReportSQLError(ex);
+						if (Util.PromptForBrokenRulesCancelSave() != DialogResult.Yes)
+						{
+							e.Cancel = true;
+							return;
+						}
 					}			
 				}
 			}
