@@ -132,6 +132,7 @@ Partial Public Class ScheduleMarkerEdit
 
     Private Sub LoadSourceCB()
 
+        Me.cbSource.Items.Clear()
         Dim dt As Data.DataTable = Nothing
         ' A marker that follows another record offers only user sources; global, group, resource
         ' and work item sources are listed only when FollowID is empty.
