@@ -27,7 +27,7 @@ Partial Class dashboard
             sb = New StringBuilder
             ' The header row spans all five columns and shows the signed-in user's name. The list
             ' sections add their rows after it.
-            sb = sb.Append("<table  style=""width:98%;border-style: solid; border-width: 1px;""  cellspacing=""2"" cellpadding=""2"" ><tr><td colspan=""5"">" & System.Threading.Thread.CurrentPrincipal.Identity.Name & "</td></tr>")
+            sb = sb.Append("<table  style=""width:98%;border-style: solid; border-width: 1px;""  cellspacing=""2"" cellpadding=""2"" ><tr><td colspan=""5"">" & HttpUtility.HtmlEncode(System.Threading.Thread.CurrentPrincipal.Identity.Name) & "</td></tr>")
 
             If mydb.HasMyOverdueList Then
                 AppendDashBoardTable(mydb.myOverdueList, "OverdueWorkorders", sb)
@@ -54,7 +54,7 @@ Partial Class dashboard
         If mydb.CompPanelVisible Then
             sb = New StringBuilder
             ' Same layout as the personal table, headed by the company or region name.
-            sb = sb.Append("<table  style=""width:98%;border-style: solid; border-width: 1px;""  cellspacing=""2"" cellpadding=""2"" ><tr><td colspan=""5"">" & mydb.CurrentCompanyOrRegionName & "</td></tr>")
+            sb = sb.Append("<table  style=""width:98%;border-style: solid; border-width: 1px;""  cellspacing=""2"" cellpadding=""2"" ><tr><td colspan=""5"">" & HttpUtility.HtmlEncode(mydb.CurrentCompanyOrRegionName) & "</td></tr>")
 
 
             If mydb.HasCompNotAssignedList Then
@@ -118,7 +118,7 @@ Partial Class dashboard
                 sb = sb.Append("<td style=""width:15%; border-style: solid; border-width: 1px;""  colspan=""1"">")
                 LStatusUnKnown = True
                 sb = sb.Append("<a  href=""" & GetUrl(item.id) & """ target=_blank >")
-                sb = sb.Append(item.item)
+                sb = sb.Append(HttpUtility.HtmlEncode(item.item))
                 sb = sb.Append("</a>")
                 sb = sb.Append("</td>")
             Else
@@ -126,7 +126,7 @@ Partial Class dashboard
                     Continue For
                 Else
                     sb = sb.Append("<td style=""width:15%; border-style: solid; border-width: 1px;""  colspan=""1"">")
-                    sb = sb.Append(item.item)
+                    sb = sb.Append(HttpUtility.HtmlEncode(item.item))
                     sb = sb.Append("</td>")
 
                 End If
