@@ -881,6 +881,8 @@ namespace GARRATO.GarroNex.BLL
                         dr.Close();
                         throw new Exception(String.Format(LocalizedTextTable.GetLocalizedTextDirect("Error.DB.RecordModifiedExternally"), "Address", sModifier));
                     }
+                    dr.Close();
+                    throw new Exception(String.Format(LocalizedTextTable.GetLocalizedTextDirect("Error.DB.RecordModifiedExternally"), "Address", ModifierID.ToString()));
                 }
                 else
                     dr.Close();

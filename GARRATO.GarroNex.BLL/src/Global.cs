@@ -943,6 +943,8 @@ namespace GARRATO.GarroNex.BLL
 						dr.Close();
 						throw new Exception(string.Format(LocalizedTextTable.GetLocalizedTextDirect("Error.DB.RecordModifiedExternally"), "Global", sName));
 					}
+					dr.Close();
+					throw new Exception(string.Format(LocalizedTextTable.GetLocalizedTextDirect("Error.DB.RecordModifiedExternally"), "Global", ModUserID.ToString()));
 				}
 			}
 			dr.Close();

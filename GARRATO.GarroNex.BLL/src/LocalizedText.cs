@@ -262,6 +262,8 @@ namespace GARRATO.GarroNex.BLL
                         dr.Close();
                         throw new System.Exception(string.Format(LocalizedTextTable.GetLocalizedTextDirect("Error.DB.RecordModifiedExternally"), "Address", ModifierName));
                     }
+                    dr.Close();
+                    throw new System.Exception(string.Format(LocalizedTextTable.GetLocalizedTextDirect("Error.DB.RecordModifiedExternally"), "Address", ModifierKey.ToString()));
                 }
                 else
                 {
