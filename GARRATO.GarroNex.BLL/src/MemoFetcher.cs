@@ -92,8 +92,7 @@ namespace GARRATO.GarroNex.BLL
 			{
 				System.Text.StringBuilder sb = new System.Text.StringBuilder();
 				//Sender's name
-				UserPickList upl = UserPickList.GetListOfOneSpecificUser(FromID);
-				sb.Append(LocalizedTextTable.GetLocalizedTextDirect("Memo.Label.FromID", mLanguage) + ": " + (upl.Count==0 ? "-" : upl[0].Name) + "\r\n");
+				sb.Append(LocalizedTextTable.GetLocalizedTextDirect("Memo.Label.FromID", mLanguage) + ": " + From + "\r\n");
 				string sDate;
 				if(mCreated.Date.ToShortDateString() == DateTime.Today.ToShortDateString())
 				{
@@ -112,8 +111,7 @@ namespace GARRATO.GarroNex.BLL
 		{
 			get
 			{				
-				UserPickList upl = UserPickList.GetListOfOneSpecificUser(FromID);
-				return upl.Count==0 ? "-" : upl[0].Name;
+				return UserPickList.GetNameOfOneSpecificUser(FromID);
 			}
 		}
 

@@ -178,8 +178,7 @@ namespace GARRATO.GarroNex.BLL
                         }
                     case RootObjectTypes.User:
                         {
-                            UserPickList upl = UserPickList.GetListOfOneSpecificUser(crit.TID.ID);
-                            mName += upl.Count==0 ? "-" : upl[0].Name;
+                            mName += UserPickList.GetNameOfOneSpecificUser(crit.TID.ID);
                             break;
                         }
                     case RootObjectTypes.PurchaseOrder:

@@ -31,6 +31,13 @@ namespace GARRATO.GarroNex.BLL
 			return (UserPickList)DataPortal.Fetch(new Criteria(string.Empty, UserID, false, false));
 		}
 
+		/// <summary>The name of one user, or "-" for an ID no user holds any more (a deleted user).</summary>
+		public static string GetNameOfOneSpecificUser(Guid UserID)
+		{
+			UserPickList upl = GetListOfOneSpecificUser(UserID);
+			return upl.Count==0 ? "-" : upl[0].Name;
+		}
+
 		public static UserPickList GetList(string searchTerm, bool Regional)
 		{
 			return (UserPickList)DataPortal.Fetch(new Criteria(searchTerm, Guid.Empty, Regional, false));

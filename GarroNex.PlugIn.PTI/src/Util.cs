@@ -2960,8 +2960,7 @@ namespace GarroNex.PlugIn.PTI
                                         }
                                         if (sLaborTemplate.IndexOf("{#3100}") != -1)
                                         {
-                                            UserPickList upl = UserPickList.GetListOfOneSpecificUser(wil.UserID);
-                                            sLaborTemplate = sLaborTemplate.Replace("{#3100}", upl.Count==0 ? "-" : upl[0].Name);
+                                            sLaborTemplate = sLaborTemplate.Replace("{#3100}", UserPickList.GetNameOfOneSpecificUser(wil.UserID));
                                         }
                                         if (sLaborTemplate.IndexOf("{#3129}") != -1)
                                         {
@@ -3002,8 +3001,7 @@ namespace GarroNex.PlugIn.PTI
                                         }
                                         if (sTravelTemplate.IndexOf("{#3317}") != -1)
                                         {
-                                            UserPickList upl = UserPickList.GetListOfOneSpecificUser(wit.UserID);
-                                            sTravelTemplate = sTravelTemplate.Replace("{#3317}", upl.Count==0 ? "-" : upl[0].Name);
+                                            sTravelTemplate = sTravelTemplate.Replace("{#3317}", UserPickList.GetNameOfOneSpecificUser(wit.UserID));
                                         }
                                         if (sTravelTemplate.IndexOf("{#3344}") != -1)
                                         {
@@ -3073,8 +3071,7 @@ namespace GarroNex.PlugIn.PTI
                                         }
                                         if (sMiscExpenseTemplate.IndexOf("{#3637}") != -1)
                                         {
-                                            UserPickList upl = UserPickList.GetListOfOneSpecificUser(wim.UserID);
-                                            sMiscExpenseTemplate = sMiscExpenseTemplate.Replace("{#3637}", upl.Count==0 ? "-" : upl[0].Name);
+                                            sMiscExpenseTemplate = sMiscExpenseTemplate.Replace("{#3637}", UserPickList.GetNameOfOneSpecificUser(wim.UserID));
                                         }
 
                                         InvoiceAddMemo(sbNotes, sMiscExpenseTemplate);

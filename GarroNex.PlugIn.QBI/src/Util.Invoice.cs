@@ -357,8 +357,7 @@ namespace GarroNex.PlugIn.QBI
 
 										if (lineMemo.IndexOf(StringTable.GetString(3066)) != -1)
 										{
-											UserPickList upl = UserPickList.GetListOfOneSpecificUser(labor.UserID);
-											lineMemo = lineMemo.Replace(StringTable.GetString(3066), upl.Count==0 ? "-" : upl[0].Name);
+											lineMemo = lineMemo.Replace(StringTable.GetString(3066), UserPickList.GetNameOfOneSpecificUser(labor.UserID));
 										}
 
 										if (lineMemo.IndexOf(StringTable.GetString(3095)) != -1)
@@ -395,8 +394,7 @@ namespace GarroNex.PlugIn.QBI
 
 										if (lineMemo.IndexOf(StringTable.GetString(3283)) != -1)
 										{
-											UserPickList upl = UserPickList.GetListOfOneSpecificUser(travel.UserID);
-											lineMemo = lineMemo.Replace(StringTable.GetString(3283), upl.Count==0 ? "-" : upl[0].Name);
+											lineMemo = lineMemo.Replace(StringTable.GetString(3283), UserPickList.GetNameOfOneSpecificUser(travel.UserID));
 										}
 
 										if (lineMemo.IndexOf(StringTable.GetString(3310)) != -1)
@@ -455,8 +453,7 @@ namespace GarroNex.PlugIn.QBI
 
 										if (lineMemo.IndexOf(StringTable.GetString(3603)) != -1)
 										{
-											UserPickList upl = UserPickList.GetListOfOneSpecificUser(expense.UserID);
-											lineMemo = lineMemo.Replace(StringTable.GetString(3603), upl.Count==0 ? "-" : upl[0].Name);
+											lineMemo = lineMemo.Replace(StringTable.GetString(3603), UserPickList.GetNameOfOneSpecificUser(expense.UserID));
 										}
 
 										getInvoiceLine(invoiceAdd, lineMemo);

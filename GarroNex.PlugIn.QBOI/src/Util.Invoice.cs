@@ -211,7 +211,7 @@ namespace GarroNex.PlugIn.QBOI
                         s = Fill(s, "**SERVICE_FIELD_3", () => labor.ServiceRateQuantity.ToString());
                         s = Fill(s, "**SERVICE_FIELD_4", () => labor.NoChargeQuantity.ToString());
                         s = Fill(s, "**SERVICE_FIELD_5", () => AyaRateList[labor.ServiceRateID].Name);
-                        s = Fill(s, "**SERVICE_FIELD_6", () => { UserPickList upl = UserPickList.GetListOfOneSpecificUser(labor.UserID); return upl.Count==0 ? "-" : upl[0].Name; });
+                        s = Fill(s, "**SERVICE_FIELD_6", () => UserPickList.GetNameOfOneSpecificUser(labor.UserID));
                         s = Fill(s, "**SERVICE_FIELD_7", () => labor.ServiceDetails);
                         AddDescItem(lines, s);
                     }
@@ -227,7 +227,7 @@ namespace GarroNex.PlugIn.QBOI
                         s = Fill(s, "**TRAVEL_FIELD_3", () => travel.TravelRateQuantity.ToString());
                         s = Fill(s, "**TRAVEL_FIELD_4", () => travel.NoChargeQuantity.ToString());
                         s = Fill(s, "**TRAVEL_FIELD_5", () => AyaRateList[travel.TravelRateID].Name);
-                        s = Fill(s, "**TRAVEL_FIELD_6", () => { UserPickList upl = UserPickList.GetListOfOneSpecificUser(travel.UserID); return upl.Count==0 ? "-" : upl[0].Name; });
+                        s = Fill(s, "**TRAVEL_FIELD_6", () => UserPickList.GetNameOfOneSpecificUser(travel.UserID));
                         s = Fill(s, "**TRAVEL_FIELD_7", () => travel.TravelDetails);
                         s = Fill(s, "**TRAVEL_FIELD_8", () => travel.Distance.ToString());
                         AddDescItem(lines, s);
@@ -253,7 +253,7 @@ namespace GarroNex.PlugIn.QBOI
                         s = Fill(s, "**MISC_EXPENSE_FIELD_1", () => expense.ChargeAmount.ToString("c"));
                         s = Fill(s, "**MISC_EXPENSE_FIELD_2", () => expense.Name);
                         s = Fill(s, "**MISC_EXPENSE_FIELD_3", () => expense.Description);
-                        s = Fill(s, "**MISC_EXPENSE_FIELD_4", () => { UserPickList upl = UserPickList.GetListOfOneSpecificUser(expense.UserID); return upl.Count==0 ? "-" : upl[0].Name; });
+                        s = Fill(s, "**MISC_EXPENSE_FIELD_4", () => UserPickList.GetNameOfOneSpecificUser(expense.UserID));
                         AddDescItem(lines, s);
                     }
                 }
