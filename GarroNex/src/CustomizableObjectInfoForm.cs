@@ -325,6 +325,12 @@ namespace GarroNex
 		}
 		#region Save Handling
 
+		// At least one collection is savable and neither holds edits that break its rules.
+		private bool SavableWithNoBrokenEdits
+		{
+			get { return (mOCF.IsSavable || mLT.IsSavable) && (mOCF.IsValid || !mOCF.IsDirty) && (mLT.IsValid || !mLT.IsDirty); }
+		}
+
 		private bool PromptToSaveIfNeeded(RecordActionType actionToPerform)
 		{
 			//Commit any outstanding grid changes
@@ -336,7 +342,7 @@ namespace GarroNex
 					// Save is reached only when at least one collection is savable and neither has
 					// edits breaking its rules. Both get ApplyEdit before either Save, then mOCF is
 					// saved before mLT, so a failure in mOCF.Save leaves mLT unsaved and the form open.
-					if ((mOCF.IsSavable || mLT.IsSavable) && (mOCF.IsValid || !mOCF.IsDirty) && (mLT.IsValid || !mLT.IsDirty))
+					if (SavableWithNoBrokenEdits)
 					{
 						mLT.ApplyEdit();
 						mOCF.ApplyEdit();
@@ -391,7 +397,7 @@ namespace GarroNex
 						if (msgBoxResult == DialogResult.Cancel) return false;
 						if (msgBoxResult == DialogResult.Yes)
 						{
-							if ((mOCF.IsSavable || mLT.IsSavable) && (mOCF.IsValid || !mOCF.IsDirty) && (mLT.IsValid || !mLT.IsDirty))
+							if (SavableWithNoBrokenEdits)
 							{
 								mLT.ApplyEdit();
 								mOCF.ApplyEdit();

@@ -547,7 +547,6 @@ namespace GarroNex
 							if(LocaleToEdit.IsSavable)
 							{
 								_LocalizedTexts.ApplyEdit();
-								LocalizedTexts dummy;
 								
 								// Save returns a new object, so the field and the grid source must
 								// both switch to it in case the form stays open.
