@@ -447,12 +447,11 @@ namespace GarroNex.Tests.Desktop
             NoErrorsSince(fx, errors);
         }
 
-        [Fact]
-        public void CustomFieldEditorSavesAnObjectsFields()
+        // An object with no fields yet, as the custom fields screen's Edit button opens it: its
+        // first custom label in English and its ten default fields (not saved).
+        static ObjectCustomFields NewCustomizableObject(out string obj)
         {
-            // As the custom fields screen's Edit button opens an object with no fields yet: ten
-            // default fields and the object's custom labels.
-            string obj = "JBco" + Guid.NewGuid().ToString("N").Substring(0, 8);
+            obj = "JBco" + Guid.NewGuid().ToString("N").Substring(0, 8);
             LocalizedText t = LocalizedText.NewItem();
             t.Key = obj + ".Label.Custom1";
             t.Locale = "English";
@@ -460,15 +459,27 @@ namespace GarroNex.Tests.Desktop
             t.Save();
             ObjectCustomFields fields = ObjectCustomFields.GetItems(obj);
             for (int i = 1; i <= 10; i++) fields.Add(obj, "CustomizableObjectsForm_cf_" + i.ToString("00"));
+            return fields;
+        }
+
+        static bool OpenCustomFieldEditor(ObjectCustomFields fields, string obj)
+        {
+            CustomizableObjectInfoForm f = new CustomizableObjectInfoForm();
+            f.ObjectCustomFieldsToEdit = fields;
+            f.ObjectName = obj;
+            f.ShowDialog();
+            return true;
+        }
+
+        [Fact]
+        public void CustomFieldEditorSavesAnObjectsFields()
+        {
+            // As the custom fields screen's Edit button opens an object with no fields yet: ten
+            // default fields and the object's custom labels.
+            string obj;
+            ObjectCustomFields fields = NewCustomizableObject(out obj);
             int errors = fx.UiErrors.Count;
-            Modal<CustomizableObjectInfoForm, bool>(fx, () =>
-            {
-                CustomizableObjectInfoForm f = new CustomizableObjectInfoForm();
-                f.ObjectCustomFieldsToEdit = fields;
-                f.ObjectName = obj;
-                f.ShowDialog();
-                return true;
-            }, f =>
+            Modal<CustomizableObjectInfoForm, bool>(fx, () => OpenCustomFieldEditor(fields, obj), f =>
             {
                 Assert.True(ToolShown(f, "SaveAndExit"));
                 DesktopFixture.Field<UltraGrid>(f, "uOCF").Rows[0].Cells["FieldType"].Value = FormFieldDataTypes.TrueFalse;
@@ -483,24 +494,11 @@ namespace GarroNex.Tests.Desktop
         {
             // A field type changed while a label has lost its locale: Save and Exit asks whether to
             // revert (answered No) and keeps the form open, saving neither list.
-            string obj = "JBco" + Guid.NewGuid().ToString("N").Substring(0, 8);
-            LocalizedText t = LocalizedText.NewItem();
-            t.Key = obj + ".Label.Custom1";
-            t.Locale = "English";
-            t.DisplayText = "JB label";
-            t.Save();
-            ObjectCustomFields fields = ObjectCustomFields.GetItems(obj);
-            for (int i = 1; i <= 10; i++) fields.Add(obj, "CustomizableObjectsForm_cf_" + i.ToString("00"));
+            string obj;
+            ObjectCustomFields fields = NewCustomizableObject(out obj);
             fields = (ObjectCustomFields)fields.Save();
             int errors = fx.UiErrors.Count;
-            Modal<CustomizableObjectInfoForm, bool>(fx, () =>
-            {
-                CustomizableObjectInfoForm f = new CustomizableObjectInfoForm();
-                f.ObjectCustomFieldsToEdit = fields;
-                f.ObjectName = obj;
-                f.ShowDialog();
-                return true;
-            }, f =>
+            Modal<CustomizableObjectInfoForm, bool>(fx, () => OpenCustomFieldEditor(fields, obj), f =>
             {
                 DesktopFixture.Field<UltraGrid>(f, "uOCF").Rows[0].Cells["FieldType"].Value = FormFieldDataTypes.TrueFalse;
                 DesktopFixture.Field<LocalizedTexts>(f, "mLT")[0].Locale = "";
