@@ -18,11 +18,12 @@ Public Class AyaFileHandler
 		'write the binary file data out to the response stream
 		Dim cacheKey = context.Request.QueryString(BaseThemePage.QueryStr_CurrentItem)
 		Dim id As Guid = Guid.Empty
-		If Not String.IsNullOrEmpty(cacheKey) Then
-			id = New Guid(cacheKey)
+		If Not String.IsNullOrEmpty(cacheKey) AndAlso Not Guid.TryParse(cacheKey, id) Then
+			context.Response.StatusCode = 404
+			Exit Sub
 		End If
 		If context.Request.QueryString("action") = "Delete" Then
-			Util.DeleteAyaFile(context.Response, id, context.Request.UrlReferrer.ToString)
+			Util.DeleteAyaFile(context.Response, id, If(context.Request.UrlReferrer Is Nothing, context.Request.ApplicationPath, context.Request.UrlReferrer.ToString))
 			Exit Sub
 		End If
 		Util.WriteAyaFileToResponse(context.Response, id)
