@@ -346,6 +346,7 @@ Partial Class GenericList
                 ' Save returns the collection to use from now on, so the result replaces the
                 ' field.
                 _DataSource = DirectCast(DataSource, CSLA.BusinessCollectionBase).Save
+                Session(SESS_DATASOURCE) = _DataSource
             Catch ex As Exception
                 SetErrors(Util.ReportSQLError(ex), False)
                 args.Canceled = True
@@ -406,6 +407,7 @@ Partial Class GenericList
 
             'All good, save
             _DataSource = CType(DataSource, CSLA.BusinessCollectionBase).Save
+            Session(SESS_DATASOURCE) = _DataSource
             Return (True)
         Else
 
