@@ -88,7 +88,7 @@ Partial Public Class ClientClientServiceRequests
         Title = Util.LocaleText("Client Client Service Requests")
         mnu.Items.FindItemByValue("new").Visible = AyaBizUtils.Right(AyaBizUtils.RIGHTS_RELATED_CLIENTSERVICEREQUESTS) > 2
 
-        mnu.Items.FindItemByValue("refresh").Visible = AyaBizUtils.Right(AyaBizUtils.RIGHTS_RELATED_CLIENTDEPARTMENTS) > 1
+        mnu.Items.FindItemByValue("refresh").Visible = AyaBizUtils.Right(AyaBizUtils.RIGHTS_RELATED_CLIENTSERVICEREQUESTS) > 1
     End Sub
 
     Protected Sub Page_LoadComplete(ByVal sender As Object, ByVal e As System.EventArgs)
