@@ -10,7 +10,7 @@ Partial Public Class FollowUpSelector
         ' level 2 can only open existing follow-ups.
         If AyaBizUtils.Right(Rights.FollowUp) < 2 Then Util.Denied(Context)
 
-        Me.FillCombo()
+        If Not IsPostBack Then Me.FillCombo()
 
         If AyaBizUtils.Right(Rights.FollowUp) < 3 Then
             btnNew.Visible = False
