@@ -169,9 +169,10 @@ FreshLoad:
                         ' with their errors.
                         If IsItemSaved() = True Then
                             'Get new instance of object and reload the fields
+                            Dim RefreshId As Guid = CurrentLoanItem.ID
                             Session.Remove("LoanItemEdit-mLoanItem")
                             mLoanItem = Nothing
-                            Response.Redirect("LoanItemEdit.aspx")
+                            Response.Redirect("LoanItemEdit.aspx?loanitemid=" & RefreshId.ToString())
                         End If
                     Case GARRATO.GarroNex.BLL.AyaBizUtils.CommonIcon.Audit
                         Util.PopupAlert(Page, Util.RecordHistoryText(CurrentLoanItem.Creator, CurrentLoanItem.Modifier, CurrentLoanItem.Created, CurrentLoanItem.Modified), " ")
@@ -181,7 +182,7 @@ FreshLoad:
                 ' output verb second.
                 Dim s As String() = Master.AyMessage.Message.Split(","c) 'SendOnly or verb from standard bitmapmenu SendMenuInteractiveWord, SendMenuInteractivePDF, etc.
                 If (s(0) <> "SendOnly") Then 'If the verb is SendOnly the user has changed the destination to Email so avoid opening the document after save occurs
-                    Util.Report(Page, s(1), GARRATO.GarroNex.BLL.UnitList.ReportKey, GARRATO.GarroNex.BLL.LoanItemList.GetListForSingleItem(CurrentLoanItem.ID))
+                    Util.Report(Page, s(1), GARRATO.GarroNex.BLL.LoanItemList.ReportKey, GARRATO.GarroNex.BLL.LoanItemList.GetListForSingleItem(CurrentLoanItem.ID))
                 End If
         End Select
     End Sub
