@@ -97,6 +97,8 @@ Partial Class ClientNotesEdit
                 Dim item As Hashtable = Util.GridExtractValues(e.Item)
                 If item(M.A(45145)) Is Nothing Then Exit Sub
                 CurrentClientNotes.Remove(item(M.A(45145)).ToString())
+                mClientNotes = CType(CurrentClientNotes.Save(), ClientNotes)
+                Session(M.A(73651)) = mClientNotes
             Case M.A(24395)
                 Dim insertedItem As GridDataInsertItem = TryCast(e.Item, GridDataInsertItem)
                 If (insertedItem Is Nothing) Then Exit Sub
