@@ -105,10 +105,8 @@ Partial Public Class ReportView
 
     Friend Shared Sub SetRTLSetting(report As XtraReport, rtl As Boolean)
         If rtl Then
-            DirectCast(report.Watermark, DevExpress.XtraPrinting.Drawing.PageWatermark).Text = "RTL Report"
-            DirectCast(report.Watermark, DevExpress.XtraPrinting.Drawing.PageWatermark).Font = New Font("Arial", 72, FontStyle.Bold)
-            DirectCast(report.Watermark, DevExpress.XtraPrinting.Drawing.PageWatermark).TextTransparency = 128
-            DirectCast(report.Watermark, DevExpress.XtraPrinting.Drawing.PageWatermark).ShowBehind = False
+            report.RightToLeft = DevExpress.XtraReports.UI.RightToLeft.Yes
+            report.RightToLeftLayout = DevExpress.XtraReports.UI.RightToLeftLayout.Yes
         Else
             DirectCast(report.Watermark, DevExpress.XtraPrinting.Drawing.PageWatermark).Text = ""
 

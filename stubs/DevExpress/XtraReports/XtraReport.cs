@@ -13,6 +13,10 @@ using DevExpress.XtraReports.UserDesigner;
 
 namespace DevExpress.XtraReports.UI
 {
+    public enum RightToLeft { Inherit, No, Yes }
+
+    public enum RightToLeftLayout { No, Yes }
+
     public abstract class XtraReportBase : Band
     {
         private BandCollection bands;
@@ -37,6 +41,10 @@ namespace DevExpress.XtraReports.UI
         public override BandKind BandKind { get { return BandKind.None; } }
 
         public PageWatermark Watermark { get { return watermark; } }
+
+        public RightToLeft RightToLeft { get; set; }
+
+        public RightToLeftLayout RightToLeftLayout { get; set; }
 
         public PrintingSystem PrintingSystem
         {
