@@ -162,6 +162,10 @@ Partial Public Class WorkorderEdit
         End If
 
         'Security level
+        If CurrentWorkorder Is Nothing Then
+            Util.Denied(Context)
+            Exit Sub
+        End If
         fAppRitem = CInt(CurrentWorkorder.Rights)
         ' Rights below 2 mean no read access. Client and head-office accounts are always refused.
         If Util.CurrentUser.IsClientOrHeadOfficeAccount OrElse fAppRitem < 2 Then Util.Denied(Context)
