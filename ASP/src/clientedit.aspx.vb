@@ -36,9 +36,8 @@ Partial Class ClientEdit
             Dim strIncomingID As String = Request.QueryString(ApplicationAssumptions.QueryStringClientID)
             Dim incomingID As Guid = Guid.Empty
             If Not String.IsNullOrEmpty(strIncomingID) Then
-                ' A malformed id makes the Guid constructor throw FormatException here, outside
-                ' the Try below.
-                incomingID = New Guid(strIncomingID)
+                ' A malformed id is treated the same as no id.
+                Guid.TryParse(strIncomingID, incomingID)
             End If
             mClient = CType(Session(SK_Client), BLL.Client)
             If Not (mClient Is Nothing) Then
@@ -104,8 +103,9 @@ Partial Class ClientEdit
             'Make sure stale session dirty object is removed
             Session.Remove(SK_Client)
 
-            ' On a first request Page_Init has not set mShowCustomFields, so this branch takes
-            ' StyleV3.
+            ' On a first request Page_Init builds no custom fields (LoadUI does), so only ask
+            ' whether any is visible.
+            mShowCustomFields = Util.ShowCustomFields(BizObject.Client)
             If Not mShowCustomFields Then
                 divC1.Attributes.Add(Constants.Style, StyleV3)
                 divC2.Attributes.Add(Constants.Style, StyleV3)
