@@ -155,7 +155,7 @@ Partial Class ClientServiceRequests
                 ' instead of a new request window.
                 If mid = Guid.Empty Then
                     divError.Visible = True
-                    phErrors.Controls.Add(New LiteralControl("sel_Mandant"))
+                    phErrors.Controls.Add(New LiteralControl(Util.LocaleText("sel_Mandant")))
                     Return
                 End If
                 divError.Visible = False
