@@ -18,7 +18,7 @@ Public Class dynimage
         Select Case fmt
             Case "dyn1"
 
-                Dim bmpTemp As Bitmap = New Bitmap(context.Server.MapPath("images/navhead_title.gif"))
+                Using bmpTemp As Bitmap = New Bitmap(context.Server.MapPath("images/navhead_title.gif"))
                 ' The color value is a signed 32-bit ARGB integer with alpha in the high byte, so
                 ' -16776961 (0xFF0000FF) is opaque blue. A missing or non-numeric value throws.
                 Dim newColor As Color = Color.FromArgb(Integer.Parse(context.Request.QueryString("color")))
@@ -29,6 +29,7 @@ Public Class dynimage
                 Using objMemStream As New MemoryStream()
                     bmpTemp.Save(objMemStream, ImageFormat.Png)
                     objMemStream.WriteTo(context.Response.OutputStream)
+                End Using
                 End Using
 
         End Select
