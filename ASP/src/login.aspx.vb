@@ -107,7 +107,7 @@ Partial Public Class Login
                 Session(A.M.A(22800)) = System.Threading.Thread.CurrentPrincipal
                 HttpContext.Current.User = CType(Session(A.M.A(22800)), System.Security.Principal.IPrincipal)
                 'Now log the user in to the form:
-                Dim tick As New System.Web.Security.FormsAuthenticationTicket(Util.CurrentUserID.ToString, False, 999999)
+                Dim tick As New System.Web.Security.FormsAuthenticationTicket(Util.CurrentUserID.ToString, False, Session.Timeout)
                 Dim cook As New System.Web.HttpCookie(System.Web.Security.FormsAuthentication.FormsCookieName, System.Web.Security.FormsAuthentication.Encrypt(tick))
                 Response.Cookies.Add(cook)
                 If Util.CurrentUser.IsClientOrHeadOfficeAccount Then
