@@ -224,7 +224,7 @@ Partial Public Class maingrid
                             sbc.Append("<")
                             sbc.Append(c.ColumnName)
                             sbc.Append(" value=""")
-                            sbc.Append(vr(c).ToString)
+                            sbc.Append(System.Security.SecurityElement.Escape(vr(c).ToString))
                             sbc.Append("""/>")
                         Next
 
@@ -247,7 +247,7 @@ Partial Public Class maingrid
                                     sbc.Append("<")
                                     sbc.Append(c.ColumnName)
                                     sbc.Append(" value=""")
-                                    sbc.Append(drGroup(c).ToString)
+                                    sbc.Append(System.Security.SecurityElement.Escape(drGroup(c).ToString))
                                     sbc.Append("""/>")
                                 Next
 
@@ -258,7 +258,7 @@ Partial Public Class maingrid
                                         sbc.Append("<")
                                         sbc.Append(c.ColumnName)
                                         sbc.Append(" value=""")
-                                        sbc.Append(drName(c).ToString)
+                                        sbc.Append(System.Security.SecurityElement.Escape(drName(c).ToString))
                                         sbc.Append("""/>")
                                     Next
                                     sbc.Append("</" & _COLVIEWFILTERITEMTAG & ">")
@@ -860,7 +860,7 @@ Partial Public Class maingrid
                     End Select
                 End If
 
-                h.Text = _OpenInNewWindowHyperLinkPrefix & ngv.Display & _OpenInNewWindowHyperLinkSuffix
+                h.Text = _OpenInNewWindowHyperLinkPrefix & HttpUtility.HtmlEncode(ngv.Display) & _OpenInNewWindowHyperLinkSuffix
                 h.Target = "_blank"
                 Continue For
             End If
@@ -868,7 +868,7 @@ Partial Public Class maingrid
 
             Dim h1 As HyperLink = TryCast(di(col).Controls(0), HyperLink)
             ' The link text is the URL with the view prefix removed.
-            h1.Text = _OpenInNewWindowHyperLinkPrefix & h1.NavigateUrl.Replace(_WBIViewPrefix, "") & _OpenInNewWindowHyperLinkSuffix
+            h1.Text = _OpenInNewWindowHyperLinkPrefix & HttpUtility.HtmlEncode(h1.NavigateUrl.Replace(_WBIViewPrefix, "")) & _OpenInNewWindowHyperLinkSuffix
             ' URLs containing the edit marker get the edit prefix and all others get the view
             ' prefix. The StartsWith checks keep a prefix from being added twice.
             If h1.NavigateUrl.Contains(_WBIEditNoPrefix) Then
