@@ -184,8 +184,8 @@ Public Class MemoComposer
                 Next
 
 
-                Session.Remove(CacheKeyRoot & Request.QueryString(QueryStr_CurrentItem))
-                Session.Remove(CacheKeyRoot & "MemoRecipients" & Request.QueryString(QueryStr_CurrentItem))
+                Session.Remove(CacheKeyRoot & Me.CurrentMemo.ID.ToString)
+                Session.Remove(CacheKeyRoot & "MemoRecipients" & Me.CurrentMemo.ID.ToString)
 
                 CloseMe()
         End Select
