@@ -372,9 +372,9 @@ Partial Class nav
         item.Target = DefaultPageTarget
         item.NavigateUrl = NavUrl
         item.Text = Text
-        ' An empty ImagePath leaves ImageUrl unset. Any other value is appended to "Images/nav/".
+        ' An empty ImagePath leaves ImageUrl unset. Any other value is used as given.
         If Not String.IsNullOrEmpty(ImagePath) Then
-            item.ImageUrl = "Images/nav/" & ImagePath
+            item.ImageUrl = ImagePath
         End If
         Return item
     End Function
@@ -415,9 +415,9 @@ Partial Class nav
         Dim item As New RadPanelItem()
         item.Text = Text
         item.Value = Value
-        ' The prefix is applied even when ImagePath is empty. No Target or NavigateUrl is set, so
+        ' ImagePath is used as given, even when empty. No Target or NavigateUrl is set, so
         ' the item acts as a group header unless the caller sets one.
-        item.ImageUrl = "Images/nav/" & ImagePath
+        item.ImageUrl = ImagePath
         Return item
 
     End Function
