@@ -20,7 +20,7 @@ Public Class RatesView
         Dim rateNoun As String = Util.LocaleText("Schedule.Rate")
         Dim rateTypeLocale As String = Util.LocaleText("Rate.RateType")
         Dim rateTypeTime As String = Util.LocaleText("Rate.RateType.Time")
-        Dim rateTypeItem As String = Util.LocaleText("Rate.RateType.Time")
+        Dim rateTypeItem As String = Util.LocaleText("Rate.RateType.Item")
         Dim chargeLocale As String = Util.LocaleText("Common.Charge")
         Dim costLocale As String = Util.LocaleText("Common.Cost")
         Dim accountNumberLocale As String = Util.LocaleText("Rate.AccountNumber")
@@ -34,7 +34,7 @@ Public Class RatesView
         'Rates list
         For Each r As Rate In rateList
             s.Append("<div class='divSectionHeader'>")
-            s.Append(r.Name)
+            s.Append(Server.HtmlEncode(r.Name))
             s.Append("<div class='divSectionHeaderRight'>")
             s.Append("</div></div><div class='divSectionData'><table class='TableData' width = '100%'>")
             s.Append("<tr><td class='tdHead'>")
@@ -60,7 +60,7 @@ Public Class RatesView
             s.Append("<tr><td class='tdHead'>")
             s.Append(accountNumberLocale)
             s.Append("</td><td>")
-            s.Append(r.AccountNumber)
+            s.Append(Server.HtmlEncode(r.AccountNumber))
             s.Append("<tr><td class='tdHead'>")
             s.Append(descriptionLocale)
             s.Append("</td><td>")
