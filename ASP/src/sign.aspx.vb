@@ -16,6 +16,7 @@ Public Class sign
                     Response.ContentType = "image/png"
                     'Save the image to the OutputStream.
                     o.SignatureBitmap.Save(Response.OutputStream, System.Drawing.Imaging.ImageFormat.Png)
+                    Response.End()
 
 
                 End If
