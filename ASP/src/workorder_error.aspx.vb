@@ -6,8 +6,8 @@ Partial Public Class HandleError
         Dim x As Exception = Application("LastException")
         Application.Remove("LastException")
         If x IsNot Nothing Then
-            litError.Text = x.Message
-            litStack.Text = x.StackTrace.Replace(vbCrLf, "</BR>")
+            litError.Text = Server.HtmlEncode(x.Message)
+            litStack.Text = Server.HtmlEncode(x.StackTrace).Replace(vbCrLf, "</BR>")
 
         End If
 
