@@ -77,7 +77,8 @@ Partial Class ClientNotesEdit
         note.Notes = notes.Text
         Dim wodate As RadDateTimePicker = e.Item.FindControl(M.A(73872))
         note.NoteDate = wodate.DbSelectedDate
-        CurrentClientNotes.Save()
+        mClientNotes = CType(CurrentClientNotes.Save(), ClientNotes)
+        Session(M.A(73651)) = mClientNotes
     End Sub
 
     Protected Sub Grid_ItemCommand(ByVal source As Object, ByVal e As GridCommandEventArgs)
