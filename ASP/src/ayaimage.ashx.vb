@@ -6,10 +6,10 @@ Partial Public Class AyaImage
 
         Dim idGuid As Guid = Guid.Empty
 
-        ' A missing or empty id passes Guid.Empty on, and a malformed id makes the Guid
-        ' constructor throw.
-        If Not String.IsNullOrEmpty(id) Then
-            idGuid = New Guid(id)
+        ' A missing or empty id passes Guid.Empty on; a malformed id is not found.
+        If Not String.IsNullOrEmpty(id) AndAlso Not Guid.TryParse(id, idGuid) Then
+            context.Response.StatusCode = 404
+            Exit Sub
         End If
         Util.WriteAyaImageToResponse(context.Response, idGuid)
     End Sub
