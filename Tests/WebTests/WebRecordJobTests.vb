@@ -113,6 +113,31 @@ Public Class WebRecordJobTests
         Assert.Equal("attached 2718", file.Body)
     End Sub
 
+    ' a file or image link whose id is no Guid finds no file
+    <Fact>
+    Public Sub FileAndImageLinks_MalformedId_AreNotFound()
+        Dim b = Browser.Admin()
+        Assert.Equal(HttpStatusCode.NotFound, b.Get("AyaFileHandler.ashx?id=notes2718").Status)
+        Assert.Equal(HttpStatusCode.NotFound, b.Get("AyaImage.ashx?id=dot2718").Status)
+    End Sub
+
+    ' an attached file's delete, asked for with no referring page, deletes the file and sends the browser on
+    <Fact>
+    Public Sub AttachedFile_DeleteWithoutReferrer_DeletesTheFile()
+        Dim c = NewClient("Delete Owner 6021")
+        Dim w As WikiPage = WikiPage.GetItem(New TypeAndID(RootObjectTypes.Client, c.ID))
+        Dim f As AyaFile = AyaFile.NewItem()
+        f.RootObjectID = w.ID
+        f.RootObjectType = RootObjectTypes.WikiPage
+        f.Name = "old6021.txt"
+        f.SetContent(System.Text.Encoding.UTF8.GetBytes("old 6021"))
+        f = CType(f.Save(), AyaFile)
+        Dim r = Browser.Admin().Get("AyaFileHandler.ashx?id=" & f.ID.ToString() & "&action=Delete")
+        Assert.Equal(HttpStatusCode.Found, r.Status)
+        app.UseAdmin()
+        Assert.Empty(AyaFileList.GetList(w.ID))
+    End Sub
+
     ' the meter readings page's report menu opens the report viewer over the unit's readings
     <Fact>
     Public Sub ReportView_FromTheReportMenu_ShowsTheReadings()
