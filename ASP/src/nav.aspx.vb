@@ -387,7 +387,7 @@ Partial Class nav
         item.Text = Text
         If String.IsNullOrEmpty(ImagePath) Then
         Else
-            item.ImageUrl = "Images/nav/" & ImagePath
+            item.ImageUrl = ImagePath
         End If
         Return item
     End Function
@@ -399,7 +399,7 @@ Partial Class nav
         item.NavigateUrl = NavUrl
         item.Text = Text
         If Not String.IsNullOrEmpty(ImagePath) Then
-            item.ImageUrl = "Images/nav/" & ImagePath
+            item.ImageUrl = ImagePath
         End If
         Return item
     End Function
