@@ -40,7 +40,7 @@ Public Class RatesView
             s.Append("<tr><td class='tdHead'>")
             s.Append(regionLocale)
             s.Append("</td><td>")
-            s.Append(regions(r.RegionID))
+            s.Append(Server.HtmlEncode(regions(r.RegionID)))
             s.Append("<tr><td class='tdHead'>")
             s.Append(rateNoun)
             s.Append("</td><td>")
