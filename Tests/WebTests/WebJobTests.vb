@@ -39,6 +39,15 @@ Public Class WebJobTests
         Assert.Contains("help.aspx?topic=", r.Body)
     End Sub
 
+    ' each item's icon is the image path its caller names (Images/... or Images/nav/...), once
+    <Fact>
+    Public Sub Navigation_ItemIconsUseTheImagePathsAsNamed()
+        Dim r = Browser.Admin().Get("nav.aspx")
+        Assert.Contains("src=""/Images/tools.png""", r.Body)
+        Assert.Contains("src=""/Images/nav/PartsSmall.png""", r.Body)
+        Assert.DoesNotContain("Images/nav/Images/", r.Body)
+    End Sub
+
     <Fact>
     Public Sub Dashboard_Shows()
         Dim r = Browser.Admin().Get("dashboard.aspx")
@@ -65,6 +74,19 @@ Public Class WebJobTests
         Assert.Equal(HttpStatusCode.OK, r.Status)
         Assert.Contains("<option selected=""selected"" value=""25"">", r.Body)
         Assert.Contains("Gridtest Plumbing 4711", r.Body)
+    End Sub
+
+    ' a record's name in a link column is shown as text, not taken as markup
+    <Fact>
+    Public Sub MainGrid_LinkColumn_ShowsANameWithMarkupAsText()
+        app.UseAdmin()
+        Dim c As Client = Client.NewItem()
+        c.Name = "Bold & Co <b>4712</b>"
+        c.Save()
+        Dim r = Browser.Admin().Get("maingrid.aspx?l=ClientList")
+        Assert.Equal(HttpStatusCode.OK, r.Status)
+        Assert.Contains(">Bold &amp; Co &lt;b&gt;4712&lt;/b&gt;<", r.Body)
+        Assert.DoesNotContain("<b>4712</b>", r.Body)
     End Sub
 
     <Fact>

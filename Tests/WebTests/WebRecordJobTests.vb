@@ -62,6 +62,37 @@ Public Class WebRecordJobTests
         Assert.Contains("85.50", r.Body)
     End Sub
 
+    ' a rate of the other type than service (an item rate) is shown with the item type's label (the
+    ' test database holds no locale texts, so the page shows the label's key)
+    <Fact>
+    Public Sub Rates_ItemRate_ShowsTheItemTypeLabel()
+        app.UseAdmin()
+        Dim rates As Rates = Rates.GetItems(False)
+        Dim rt As Rate = rates.Add()
+        rt.Name = "Mileage 1619"
+        rt.RateType = RateTypes.Travel
+        rates.Save()
+        Dim r = Browser.Admin().Get("rates.aspx")
+        Dim section As String = Regex.Match(r.Body, "Mileage 1619<.*?</table>", RegexOptions.Singleline).Value
+        Assert.Contains("<td>Rate.RateType.Item<tr>", section)
+    End Sub
+
+    ' a rate's name and account number are shown as text, not taken as markup
+    <Fact>
+    Public Sub Rates_NameAndAccountNumberWithMarkup_ShownAsText()
+        app.UseAdmin()
+        Dim rates As Rates = Rates.GetItems(False)
+        Dim rt As Rate = rates.Add()
+        rt.Name = "Labour <b>1620</b>"
+        rt.AccountNumber = "Acct <i>1620</i>"
+        rates.Save()
+        Dim r = Browser.Admin().Get("rates.aspx")
+        Assert.Contains("Labour &lt;b&gt;1620&lt;/b&gt;", r.Body)
+        Assert.Contains("Acct &lt;i&gt;1620&lt;/i&gt;", r.Body)
+        Assert.DoesNotContain("<b>1620</b>", r.Body)
+        Assert.DoesNotContain("<i>1620</i>", r.Body)
+    End Sub
+
     <Fact>
     Public Sub Help_ShowsVersionAndSupportInfo()
         Dim r = Browser.Admin().Get("help.aspx?topic=Client")
