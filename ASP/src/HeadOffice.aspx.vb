@@ -28,7 +28,7 @@ Partial Class HeadOfficeEdit
             Dim sID As String = Request.QueryString(A.M.A(22856))
             Dim gID As Guid = Guid.Empty
             If Not String.IsNullOrEmpty(sID) Then
-                gID = New Guid(sID)
+                Guid.TryParse(sID, gID)
             End If
 
             'Try to fetch object from Session if available

@@ -8,12 +8,10 @@ Inherits BaseEditPage
     Protected ReadOnly Property CurrentLoanItem() As GARRATO.GarroNex.BLL.LoanItem
         Get
             If mLoanItem Is Nothing Then
-                ' A malformed loanitemid throws here, because the Guid constructor only accepts a
-                ' valid Guid string.
                 Dim StrId As String = Request.QueryString("loanitemid")
                 Dim Id As Guid = Guid.Empty
                 If Not String.IsNullOrEmpty(StrId) Then
-                    Id = New Guid(StrId)
+                    Guid.TryParse(StrId, Id)
                 End If
                 ' The session slot holds one loan item per session, whatever the id on the URL. A
                 ' URL with no id reuses the cached object.

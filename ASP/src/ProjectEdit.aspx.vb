@@ -15,7 +15,7 @@ Partial Public Class ProjectEdit
                 ' none is held.
                 Dim ProjectID As String = Request.QueryString.Item(M.A(22856))
                 Dim id As Guid = Guid.Empty
-                If Not String.IsNullOrEmpty(ProjectID) Then id = New Guid(ProjectID)
+                If Not String.IsNullOrEmpty(ProjectID) Then Guid.TryParse(ProjectID, id)
                 mProject = CType(Session.Item(M.A(125338)), Project)
                 ' A session project for a different id than the one requested is replaced, so a
                 ' stale record from an earlier page is not edited.

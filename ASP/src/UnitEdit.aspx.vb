@@ -19,8 +19,7 @@ Partial Public Class UnitEdit
             If Not (mUnit Is Nothing) Then Return mUnit
             Dim id As Guid = Guid.Empty
             Dim sParam As String = Request.QueryString("id")
-            ' A malformed id makes the Guid constructor throw a FormatException.
-            If Not String.IsNullOrEmpty(sParam) Then id = New Guid(sParam)
+            If Not String.IsNullOrEmpty(sParam) Then Guid.TryParse(sParam, id)
             mUnit = Session("UnitEDIT")
             ' With no id in the query string, the session copy is reused, so a new unsaved unit
             ' survives postbacks. A session copy whose ID differs from the query id is replaced.

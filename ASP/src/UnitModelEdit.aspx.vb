@@ -15,8 +15,7 @@ Public Class UnitModelEdit
             Dim su As String = Request.QueryString("ID")
             Dim g As Guid = Guid.Empty
             If Not String.IsNullOrEmpty(su) Then
-                ' A malformed ID makes the Guid constructor throw a FormatException.
-                g = New Guid(su)
+                Guid.TryParse(su, g)
             End If
 
             ' A cached record whose ID differs from the query string belongs to another record, so
