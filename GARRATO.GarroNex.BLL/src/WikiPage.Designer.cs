@@ -570,7 +570,7 @@ namespace GARRATO.GarroNex.BLL
                             {
                                 sb.Append("<a href=\"AyaFileHandler.ashx?id=");
                                 sb.Append(fi.LT_O_AyaFile.Value.ToString());
-                                sb.Append("&d=1\" onClick=\"return confirm_delete();\">");
+                                sb.Append("&action=Delete\" onClick=\"return confirm_delete();\">");
                                 sb.Append("<img src=\"graphics/Delete16.png\">");
                                 sb.Append("</a>");
 

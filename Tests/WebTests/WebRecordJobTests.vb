@@ -152,9 +152,9 @@ Public Class WebRecordJobTests
         Assert.Equal(HttpStatusCode.NotFound, b.Get("AyaImage.ashx?id=dot2718").Status)
     End Sub
 
-    ' an attached file's delete, asked for with no referring page, deletes the file and sends the browser on
+    ' the wiki page's delete link of an attached file, followed with no referring page, deletes the file and sends the browser on
     <Fact>
-    Public Sub AttachedFile_DeleteWithoutReferrer_DeletesTheFile()
+    Public Sub AttachedFile_WikiDeleteLinkWithoutReferrer_DeletesTheFile()
         Dim c = NewClient("Delete Owner 6021")
         Dim w As WikiPage = WikiPage.GetItem(New TypeAndID(RootObjectTypes.Client, c.ID))
         Dim f As AyaFile = AyaFile.NewItem()
@@ -163,7 +163,9 @@ Public Class WebRecordJobTests
         f.Name = "old6021.txt"
         f.SetContent(System.Text.Encoding.UTF8.GetBytes("old 6021"))
         f = CType(f.Save(), AyaFile)
-        Dim r = Browser.Admin().Get("AyaFileHandler.ashx?id=" & f.ID.ToString() & "&action=Delete")
+        Dim b = Browser.Admin()
+        Dim page = b.Get("wiki.aspx" & TypeAndID.ToAyaURLQueryParameter(RootObjectTypes.Client, c.ID))
+        Dim r = b.Get(System.Net.WebUtility.HtmlDecode(Regex.Match(page.Body, "<a href=""(AyaFileHandler\.ashx\?id=" & f.ID.ToString() & "&[^""]+)"" onClick").Groups(1).Value))
         Assert.Equal(HttpStatusCode.Found, r.Status)
         app.UseAdmin()
         Assert.Empty(AyaFileList.GetList(w.ID))
