@@ -18,6 +18,15 @@ Public Class WebRecordJobTests
         Return CType(c.Save(), Client)
     End Function
 
+    Private Function NewAttachedFile(w As WikiPage, name As String, text As String) As AyaFile
+        Dim f As AyaFile = AyaFile.NewItem()
+        f.RootObjectID = w.ID
+        f.RootObjectType = RootObjectTypes.WikiPage
+        f.Name = name
+        f.SetContent(System.Text.Encoding.UTF8.GetBytes(text))
+        Return CType(f.Save(), AyaFile)
+    End Function
+
     <Fact>
     Public Sub WorkorderNew_FindsTheClient_AndOpensTheNewServiceWorkorder()
         Dim c = NewClient("Wonew Heating 3141")
@@ -124,12 +133,7 @@ Public Class WebRecordJobTests
             img.SetContent(ms.ToArray())
         End Using
         img = CType(img.Save(), AyaFile)
-        Dim f As AyaFile = AyaFile.NewItem()
-        f.RootObjectID = w.ID
-        f.RootObjectType = RootObjectTypes.WikiPage
-        f.Name = "notes2718.txt"
-        f.SetContent(System.Text.Encoding.UTF8.GetBytes("attached 2718"))
-        f.Save()
+        NewAttachedFile(w, "notes2718.txt", "attached 2718")
         w.SetContent("Wiki text 2718 [AyaImage:" & img.ID.ToString() & "]")
         w.Save()
 
@@ -157,12 +161,7 @@ Public Class WebRecordJobTests
     Public Sub AttachedFile_WikiDeleteLinkWithoutReferrer_DeletesTheFile()
         Dim c = NewClient("Delete Owner 6021")
         Dim w As WikiPage = WikiPage.GetItem(New TypeAndID(RootObjectTypes.Client, c.ID))
-        Dim f As AyaFile = AyaFile.NewItem()
-        f.RootObjectID = w.ID
-        f.RootObjectType = RootObjectTypes.WikiPage
-        f.Name = "old6021.txt"
-        f.SetContent(System.Text.Encoding.UTF8.GetBytes("old 6021"))
-        f = CType(f.Save(), AyaFile)
+        Dim f As AyaFile = NewAttachedFile(w, "old6021.txt", "old 6021")
         Dim b = Browser.Admin()
         Dim page = b.Get("wiki.aspx" & TypeAndID.ToAyaURLQueryParameter(RootObjectTypes.Client, c.ID))
         Dim r = b.Get(System.Net.WebUtility.HtmlDecode(Regex.Match(page.Body, "<a href=""(AyaFileHandler\.ashx\?id=" & f.ID.ToString() & "&[^""]+)"" onClick").Groups(1).Value))
