@@ -307,6 +307,35 @@ Public Class WebRecordJobTests
         Assert.Contains("Urgent request 4242", r.Body)
         Assert.Matches("background-color:Red;[^>]*>\s*Emergency", r.Body)
     End Sub
+
+    ' the follow-up selector's OK opens the follow-up chosen in its list, not the first one
+    <Fact>
+    Public Sub FollowUp_OK_OpensTheChosenFollowUp()
+        Dim c = NewClient("Follow-up Client 3131")
+        Dim ids As New List(Of Guid)
+        For Each name In {"Call back 3131", "Visit 3131"}
+            Dim m As ScheduleMarker = ScheduleMarker.NewItem()
+            m.Name = name
+            m.FollowID = c.ID
+            m.FollowType = RootObjectTypes.Client
+            m.ScheduleMarkerSourceType = ScheduleMarkerSourceTypes.User
+            m.SourceID = User.CurrentThreadUserID
+            m.StartDate = DateTime.Today.AddDays(1)
+            m.StopDate = DateTime.Today.AddDays(2)
+            ids.Add(CType(m.Save(), ScheduleMarker).ID)
+        Next
+        Dim b = Browser.Admin()
+        Dim page As String = "followupselector.aspx?id=" & c.ID.ToString() & "&type=" & CInt(RootObjectTypes.Client).ToString()
+        Dim r = b.Get(page)
+        Assert.Equal(HttpStatusCode.OK, r.Status)
+        Dim combo As String = Regex.Match(r.Body, "<select name=""([^""]*cbScheduleMarkerID)""").Groups(1).Value
+        Dim visit As String = Regex.Match(r.Body, "<option value=""([^""]*)"">\s*Visit 3131\s*</option>").Groups(1).Value
+        Assert.NotEqual("", visit)
+        r = b.Send(page, Browser.PostBack(r.Body, combo, visit, "btnOK.x", "2", "btnOK.y", "2"))
+        Assert.Equal(HttpStatusCode.OK, r.Status)
+        Assert.Contains(ids(1).ToString(), r.Body)
+        Assert.DoesNotContain(ids(0).ToString(), r.Body)
+    End Sub
 End Class
 
 ' The jobs that a hidden string or a right the database never holds stops: each test asserts what the code does.
@@ -363,38 +392,6 @@ Public Class WebStoppedJobTests
         Assert.Equal(HttpStatusCode.InternalServerError, r.Status)
         Assert.Contains("System.NullReferenceException", r.Body)
         Assert.Contains("at ScheduleMarkerEdit.SetControlValues", r.Body)
-    End Sub
-
-    ' the follow-up selector's OK opens the follow-up chosen in its list, not the first one
-    <Fact>
-    Public Sub FollowUp_OK_OpensTheChosenFollowUp()
-        app.UseAdmin()
-        Dim c As Client = Client.NewItem()
-        c.Name = "Follow-up Client 3131"
-        c = CType(c.Save(), Client)
-        Dim ids As New List(Of Guid)
-        For Each name In {"Call back 3131", "Visit 3131"}
-            Dim m As ScheduleMarker = ScheduleMarker.NewItem()
-            m.Name = name
-            m.FollowID = c.ID
-            m.FollowType = RootObjectTypes.Client
-            m.ScheduleMarkerSourceType = ScheduleMarkerSourceTypes.User
-            m.SourceID = User.CurrentThreadUserID
-            m.StartDate = DateTime.Today.AddDays(1)
-            m.StopDate = DateTime.Today.AddDays(2)
-            ids.Add(CType(m.Save(), ScheduleMarker).ID)
-        Next
-        Dim b = Browser.Admin()
-        Dim page As String = "followupselector.aspx?id=" & c.ID.ToString() & "&type=" & CInt(RootObjectTypes.Client).ToString()
-        Dim r = b.Get(page)
-        Assert.Equal(HttpStatusCode.OK, r.Status)
-        Dim combo As String = Regex.Match(r.Body, "<select name=""([^""]*cbScheduleMarkerID)""").Groups(1).Value
-        Dim visit As String = Regex.Match(r.Body, "<option value=""([^""]*)"">\s*Visit 3131\s*</option>").Groups(1).Value
-        Assert.NotEqual("", visit)
-        r = b.Send(page, Browser.PostBack(r.Body, combo, visit, "btnOK.x", "2", "btnOK.y", "2"))
-        Assert.Equal(HttpStatusCode.OK, r.Status)
-        Assert.Contains(ids(1).ToString(), r.Body)
-        Assert.DoesNotContain(ids(0).ToString(), r.Body)
     End Sub
 
     ' the pick list (business list) page looks its grid's colour columns up by names the compiled page
