@@ -132,6 +132,7 @@ public class UIUserFormSetting: BusinessBase
 
         private void Fetch(SafeDataReader dr)
         {
+            mUserID = dr.GetGuid("aUserID");
             mFormName = dr.GetString("aFormName");
             if (AyaBizUtils.GlobalX.DBSchemaVersion > 82)
                 mLayout = dr.GetString("ALAYOUT");

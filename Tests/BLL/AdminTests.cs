@@ -101,5 +101,22 @@ namespace GarroNex.Tests.BLL
             Assert.Contains("Error.Object.RequiredFieldEmpty,Project.Label.Name", p.BrokenRulesText);
             Assert.ThrowsAny<Exception>(() => p.Save());
         }
+
+        [Fact]
+        public void AnotherUsersFormSettingIsSavedUnderThatUser()
+        {
+            Guid other = Guid.NewGuid();
+            string form = "Form" + Guid.NewGuid().ToString("N");
+            UIUserFormSettings settings = UIUserFormSettings.NewItems();
+            UIUserFormSetting s = settings.Add(form);
+            s.UserID = other;
+            s.Layout = "first";
+            settings.Save();
+
+            settings = UIUserFormSettings.GetItems(other);
+            settings[form].Layout = "second";
+            settings.Save();
+            Assert.Equal("second", UIUserFormSettings.GetItems(other)[form].Layout);
+        }
     }
 }
