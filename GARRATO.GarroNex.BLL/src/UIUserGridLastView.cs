@@ -480,6 +480,7 @@ namespace GARRATO.GarroNex.BLL
 
         private void Fetch(SafeDataReader dr)
         {
+            mUserID = dr.GetGuid("aUserID");
             mGridKey = dr.GetString("aGridKey");
 
             //watch out.. we have code inside the viewxml that removes the contact fields for certain grids
