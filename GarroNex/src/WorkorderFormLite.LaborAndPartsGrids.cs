@@ -309,6 +309,8 @@ namespace GarroNex
                 return;
             //when a user clicks to add a new row, create a new part item, add it to the workorder item selected.... 
             GARRATO.GarroNex.BLL.WorkorderItemPart newPartItem = workorderItem.Parts.Add(workorderItem);
+            //cancel new row
+            e.Cancel = true;
             //set to users default part warehouse
             if (Util.CurrentUserDefaultPartWarehouseID != Guid.Empty)
             {
