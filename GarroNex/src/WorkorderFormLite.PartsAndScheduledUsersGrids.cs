@@ -222,9 +222,11 @@ namespace GarroNex
                 //Serialized parts are always one per row
                 if (partList[(Guid)row.Cells[global::A.W.A(37987)].Value].TrackSerialNumber && quantity != 1m)
                 {
-                    // Writing 1 here re-enters this handler with quantity 1, which does the stock
-                    // check; the outer call then checks again with the same value.
+                    // 1 is written with the event switched off, so the write does not re-enter
+                    // this handler and the stock check below runs once, for quantity 1.
+                    dataGrid1.EventManager.SetEnabled(GridEventIds.AfterCellUpdate, false);
                     row.Cells[global::A.W.A(38027)].Value = 1.0m;
+                    dataGrid1.EventManager.SetEnabled(GridEventIds.AfterCellUpdate, true);
                     quantity = 1m;
                 }
 
