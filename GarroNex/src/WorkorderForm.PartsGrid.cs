@@ -495,10 +495,14 @@ namespace GarroNex
                         if (partcache[(Guid)e.Cell.Row.Cells[GarroNex.Util.A.L("5F10A3CC8E2EA7500FE2F2F0")].Value].TrackSerialNumber)
                         {
                             // Serialized parts are forced to a quantity of exactly one per row.
-                            // For example, entering 3 resets the cell to 1 and totals use 1.
+                            // For example, entering 3 resets the cell to 1 and totals use 1. The 1
+                            // is written with AfterCellUpdate off, so the write does not re-enter
+                            // this handler and stock is checked once.
                             if (qty != new decimal(1))
                             {
+                                gridParts.EventManager.SetEnabled(Infragistics.Win.UltraWinGrid.GridEventIds.AfterCellUpdate, false);
                                 e.Cell.Row.Cells[GarroNex.Util.A.L("F702F1BA89317635BF23BD59")].Value = new decimal(1.0);
+                                gridParts.EventManager.SetEnabled(Infragistics.Win.UltraWinGrid.GridEventIds.AfterCellUpdate, true);
                                 qty = 1;
                             }
 
