@@ -662,7 +662,7 @@ namespace GarroNex
 
         private void LoadSecurityGroupList()
         {
-            GARRATO.GarroNex.BLL.GenericNVList nv = GARRATO.GarroNex.BLL.GenericNVList.GetList("Widget", "ID", "Name", true, false, false);
+            GARRATO.GarroNex.BLL.GenericNVList nv = GARRATO.GarroNex.BLL.GenericNVList.GetList("aSecurityGroup", "aID", "aName", false, false, false);
             cbSecurityGroup.ClearList();
 
             Util.ComboBeginUpdate(cbSecurityGroup);

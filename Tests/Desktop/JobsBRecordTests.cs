@@ -10,7 +10,8 @@ namespace GarroNex.Tests.Desktop
     // Record editors of vendors, projects, purchase orders and receipts, regions and security groups,
     // each opened as the program opens it (Util.EditRecord): it shows the record from the database,
     // saves what is entered, and a new record without its required field shows the business
-    // layer's broken-rule message. The purchase order's restock requests add order lines.
+    // layer's broken-rule message. The purchase order's restock requests add order lines. The grid
+    // filter's editor offers the security groups.
     [Collection("Desktop")]
     public class JobsBRecordTests
     {
@@ -164,6 +165,17 @@ namespace GarroNex.Tests.Desktop
             });
             Assert.Equal(changed, SecurityGroup.GetItem(g.ID).Name);
             NoErrorsSince(fx, errors);
+        }
+
+        [Fact]
+        public void GridFilterEditorOffersTheSecurityGroups()
+        {
+            SecurityGroup g = SecurityGroup.NewItem();
+            g.Name = Name("group");
+            g = (SecurityGroup)g.Save();
+            // The filter's "security group only" choice lists the groups it may be kept to.
+            Modal<GridFilterInfoForm, bool>(fx, () => { using (var f = new GridFilterInfoForm { GridFilterToEdit = GridFilter.NewItem() }) f.ShowDialog(); return true; },
+                f => Assert.Contains(((Infragistics.Win.UltraWinEditors.UltraComboEditor)C(f, "cbSecurityGroup")).Items, i => g.ID.Equals(i.DataValue)));
         }
 
         [Fact]
