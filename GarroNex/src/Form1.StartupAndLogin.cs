@@ -379,8 +379,14 @@ namespace GarroNex
                                     {
                                         //disable item click events while the checked item is restored
                                         this.explorerBar.EventManager.SetEnabled(Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarEventIds.ItemClicked, false);
-                                        this.explorerBar.SelectedGroup.Items[lastViewLastChild].Checked = true;
-                                        this.explorerBar.EventManager.SetEnabled(Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarEventIds.ItemClicked, true);
+                                        try
+                                        {
+                                            this.explorerBar.SelectedGroup.Items[lastViewLastChild].Checked = true;
+                                        }
+                                        finally
+                                        {
+                                            this.explorerBar.EventManager.SetEnabled(Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarEventIds.ItemClicked, true);
+                                        }
                                     }
                                 }
 
