@@ -451,9 +451,9 @@ namespace GarroNex
 					if(!((UltraGridBase)grid).DisplayLayout.Bands[0].Columns.Exists(A.W.A(78050)))
 					{
 						((UltraGridBase)grid).DisplayLayout.Bands[0].Columns[A.W.A(78270)].Hidden=true;//make int field invisible
-						GenerateColorColumn(false);
-					}else
 						GenerateColorColumn(true);
+					}else
+						GenerateColorColumn(false);
 				}
 
 				//test for another possibility
