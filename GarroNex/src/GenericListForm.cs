@@ -466,9 +466,9 @@ namespace GarroNex
 					if(!((UltraGridBase)grid).DisplayLayout.Bands[0].Columns.Exists(A.W.A(78050)))
 					{
 						((UltraGridBase)grid).DisplayLayout.Bands[0].Columns[A.W.A(78281)].Hidden=true;//make int field invisible
-						GenerateColorColumn(false);
-					}else
 						GenerateColorColumn(true);
+					}else
+						GenerateColorColumn(false);
 				}
 				//if there's a multiline comment field, make editable
 				if(((UltraGridBase)grid).DisplayLayout.Bands[0].Columns.Exists(A.W.A(8544)))
