@@ -9,14 +9,15 @@ export MONO_DEBUG=no-gdb-backtrace
 dotnet build GarroNex.sln -v q -nologo || exit 1
 runner=$(ls ~/.nuget/packages/xunit.runner.console/*/tools/net48/xunit.console.exe | tail -1)
 total=0; failed=0; skipped=0; rc=0
-# With no display, the runs share one X server, started here and waited for (it writes its display
-# number once it takes connections) and ended on exit.
-if [ -z "$DISPLAY" ]; then
-  xfd=$(mktemp); Xvfb -displayfd 3 -screen 0 1280x1024x24 -nolisten tcp 3>"$xfd" 2>/dev/null & xpid=$!
-  trap 'kill $xpid 2>/dev/null; wait $xpid; rm -f "$xfd"' EXIT
-  for i in $(seq 300); do [ -s "$xfd" ] && break; sleep 0.1; done
-  [ -s "$xfd" ] || { echo "Xvfb did not start"; exit 1; }
-  export DISPLAY=:$(head -1 "$xfd")
+# The runs share one X server of their own (not a DISPLAY the caller may have set, which may not
+# answer yet), started here, waited for until a client connects, and ended on exit.
+xfd=$(mktemp); Xvfb -displayfd 3 -screen 0 1280x1024x24 -nolisten tcp 3>"$xfd" 2>/dev/null & xpid=$!
+trap 'kill $xpid 2>/dev/null; wait $xpid; rm -f "$xfd"' EXIT
+for i in $(seq 300); do [ -s "$xfd" ] && break; sleep 0.1; done
+[ -s "$xfd" ] || { echo "Xvfb did not start"; exit 1; }
+export DISPLAY=:$(head -1 "$xfd")
+if command -v xdotool >/dev/null; then
+  for i in $(seq 300); do xdotool getdisplaygeometry >/dev/null 2>&1 && break; sleep 0.1; done
 fi
 # The desktop start tests run in a process of their own: the program's start installs
 # application-wide handlers that the other suites must not inherit; the licence check's exit, in another.
@@ -27,12 +28,12 @@ for run in "Tests/bin/GarroNex.Tests.dll -noclass $start" "Tests/bin/GarroNex.Te
   set -- $run; dll=$1; shift
   [ -f "$dll" ] || continue
   # libgdiplus can abort in a font's finalizer (a double free in fontconfig), seldom and at no fixed
-  # test: a run that a signal ended before its summary runs once more
+  # test, and the X server may refuse a connection once: a run that ended before its summary runs once more
   for try in 1 2; do
     out=$(mono "$runner" "$dll" "$@" -noshadow -parallel none 2>&1); r=$?
     echo "$out"
-    [ $try = 1 ] && [ $r -gt 128 ] && ! echo "$out" | grep -qE "Total: [0-9]+" || break
-    echo "(the run ended on signal $((r - 128)); running it again)"
+    [ $try = 1 ] && ! echo "$out" | grep -qE "Total: [0-9]+" || break
+    echo "(the run ended with code $r before its summary; running it again)"
   done
   line=$(echo "$out" | grep -E "Total: [0-9]+" | tail -1)
   t=$(echo "$line" | sed -E 's/.*Total: ([0-9]+).*/\1/'); f=$(echo "$line" | sed -E 's/.*Failed: ([0-9]+).*/\1/')

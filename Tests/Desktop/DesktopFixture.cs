@@ -9,8 +9,8 @@ using Xunit;
 
 namespace GarroNex.Tests.Desktop
 {
-    // Shared fixture of the desktop tests (run under Xvfb: scripts/build-and-test.sh starts xvfb-run
-    // when no DISPLAY is set). It takes the test database and administrator login of DatabaseFixture
+    // Shared fixture of the desktop tests (run under Xvfb: scripts/build-and-test.sh starts an X server
+    // of its own). It takes the test database and administrator login of DatabaseFixture
     // and runs one UI thread (STA, with its own message loop) on which every form is created and
     // driven: call Ui(() => ...) from a test. On that thread a watcher answers the modal dialogs
     // that the program opens (message boxes, its own dialogs): a test may drive a dialog through
