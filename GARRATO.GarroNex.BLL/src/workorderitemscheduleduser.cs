@@ -408,14 +408,20 @@ namespace GARRATO.GarroNex.BLL
             if(d.TimeZoneOffset!=0)
             {
                 DateTime dt=frd.StartDate.Date;
-                dt=dt.ToUniversalTime(); //convert to utc by first telling it that what it is is local (which it is, it's from the database)
-                dt=dt.AddHours(d.TimeZoneOffset);//client time offset in hours from utc, can be fractional
-                StartdateAdjusted=dt.ToString();
+                if(!frd.StartDate.IsEmpty)//an empty date stays empty, as below
+                {
+                    dt=dt.ToUniversalTime(); //convert to utc by first telling it that what it is is local (which it is, it's from the database)
+                    dt=dt.AddHours(d.TimeZoneOffset);//client time offset in hours from utc, can be fractional
+                    StartdateAdjusted=dt.ToString();
+                }
 
                 dt=frd.StopDate.Date;
-                dt=dt.ToUniversalTime(); //convert to utc by first telling it that what it is is local (which it is, it's from the database)
-                dt=dt.AddHours(d.TimeZoneOffset);//client time offset in hours from utc, can be fractional
-                StopdateAdjusted=dt.ToString();
+                if(!frd.StopDate.IsEmpty)
+                {
+                    dt=dt.ToUniversalTime(); //convert to utc by first telling it that what it is is local (which it is, it's from the database)
+                    dt=dt.AddHours(d.TimeZoneOffset);//client time offset in hours from utc, can be fractional
+                    StopdateAdjusted=dt.ToString();
+                }
 
 
             }

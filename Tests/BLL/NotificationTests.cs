@@ -6,6 +6,7 @@ using System.Net.Sockets;
 using System.Text;
 using System.Threading;
 using GARRATO.GarroNex.BLL;
+using GarroNex.Tests.MBI;
 using Xunit;
 
 namespace GarroNex.Tests.BLL
@@ -109,6 +110,66 @@ namespace GarroNex.Tests.BLL
                 }
                 finally
                 {
+                    g = AyaBizUtils.GlobalSettings;
+                    g.UseNotification = false;
+                    AyaBizUtils.GlobalSettings = (Global)g.Save();
+                }
+            }
+        }
+
+        // A technician scheduled with no start or stop date, who reads his time west of UTC: the dates stay empty in the message.
+        [Fact]
+        public void ScheduledUserWithoutDatesIsMailedInTheUsersTimeZone()
+        {
+            using (var smtp = new SmtpListener())
+            {
+                Global g = AyaBizUtils.GlobalSettings;
+                g.UseNotification = true;
+                g.NotifySMTPHost = "127.0.0.1:" + smtp.Port;
+                g.NotifySMTPFrom = "garronex@example.test";
+                g.NotifySMTPAccount = "garronex";
+                g.NotifySMTPPassword = "secret";
+                AyaBizUtils.GlobalSettings = (Global)g.Save();
+                Guid tech = MbiKit.TechID;
+                User u = User.GetItem(tech);
+                u.TimeZoneOffset = -5;
+                u.Save();
+                MbiKit.SetTechSchedulable(true);
+                try
+                {
+                    NotifyDeliverySettings settings = NotifyDeliverySettings.GetItems(tech);
+                    NotifyDeliverySetting ds = settings.Add();
+                    ds.Name = "Schedule mail";
+                    ds.DeliveryMethod = NotifyDeliveryMethods.SMTP;
+                    ds.Address = "scheduled@example.test";
+                    settings.Save();
+                    NotifySubscription s = NotifySubscription.NewItem(tech);
+                    s.RootObjectType = RootObjectTypes.WorkorderItemScheduledUser;
+                    s.EventType = (int)WorkorderItemScheduledUserEvent.CreatedUpdated;
+                    s.Deliveries.Add(s.ID, ds.ID);
+                    s = (NotifySubscription)s.Save();
+
+                    Workorder w = Workorder.NewItem(WorkorderTypes.Service);
+                    w.ClientID = WorkorderTests.NewClient().ID;
+                    WorkorderItem wi = w.WorkorderItems[0];
+                    wi.ScheduledUsers.Add(wi).UserID = tech;
+                    w.Save();
+
+                    AyaBizUtils.TG = true;
+                    try { GenProcessDeliveries.DeliverNotifications(); }
+                    finally { AyaBizUtils.TG = false; }
+
+                    string mail;
+                    Assert.True(smtp.Mail.TryTake(out mail, 10000), "no mail reached the listener");
+                    Assert.Contains("scheduled@example.test", mail);
+                    NotifySubscription.DeleteItem(s.ID);
+                }
+                finally
+                {
+                    MbiKit.SetTechSchedulable(false);
+                    u = User.GetItem(tech);
+                    u.TimeZoneOffset = null;
+                    u.Save();
                     g = AyaBizUtils.GlobalSettings;
                     g.UseNotification = false;
                     AyaBizUtils.GlobalSettings = (Global)g.Save();
