@@ -3188,7 +3188,7 @@ namespace GARRATO.GarroNex.BLL
             WorkorderDescriptionFetcher WOa = WorkorderDescriptionFetcher.GetItem(d.RootObjectID);
 
             CSLA.SmartDate dtTimeBasedWork = WOa.CloseByDate;
-            if (d.TimeZoneOffset != 0)
+            if (d.TimeZoneOffset != 0 && !WOa.CloseByDate.IsEmpty)
             {
                 dtTimeBasedWork.Date = (WOa.CloseByDate.Date.ToUniversalTime()).AddHours(d.TimeZoneOffset);
             }
