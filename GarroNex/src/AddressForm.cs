@@ -1012,6 +1012,11 @@ namespace GarroNex
                             this._address.CancelEdit();
                         }
                     }
+                    else
+                    {
+                        // Nothing changed: the edit begun in AddressToEdit is ended all the same.
+                        this._address.CancelEdit();
+                    }
                     return true;
                 default:
                     return false;

@@ -69,6 +69,24 @@ namespace GarroNex.Tests.Desktop
         }
 
         [Fact]
+        public void AddressDialogClosedUnchangedEndsItsEdit()
+        {
+            // Opened and closed by the window's close button with nothing changed: the edit the
+            // dialog began on the address is ended, not left open.
+            Client c = Client.NewItem();
+            c.Name = Name("address client");
+            c = (Client)c.Save();
+            Modal<AddressForm, bool>(fx, () =>
+            {
+                AddressForm af = new AddressForm(true, false, AyaBizUtils.Right("Object.Client") < 3);
+                af.AddressToEdit = c.GoToAddress;
+                af.ShowDialog();
+                return true;
+            }, f => f.Close());
+            Assert.False(c.GoToAddress.IsEditing);
+        }
+
+        [Fact]
         public void HeadOfficeEditorShowsAndSaves()
         {
             HeadOffice h = HeadOffice.NewItem();
