@@ -857,32 +857,38 @@ namespace GarroNex
 
 				if (_FormBizObj.IsDirty)
 				{
-					// An object that cannot be saved always cancels the close, whatever the dialog
-					// returns. The user has to correct the data first.
+					// An object that cannot be saved is not saved: Yes closes the form and loses the
+					// changes, No cancels the close so the user can correct the data first.
 					if (!_FormBizObj.IsSavable)
 					{
-						DialogResult dr = System.Windows.Forms.MessageBox.Show("{91POINT}Some entered data is incomplete or invalid\r\nClosing now will result in losing any changes made\r\n\r\nContinue with close (Selecting No will return form to allow completing the data)");
-						e.Cancel = true;
-						return;
-					}
-					try
-					{
-						// The saved object replaces the old one, and ChangesMade is set only after
-						// a successful save.
-						this._FormBizObj=(NotifyDeliverySettings)this._FormBizObj.Save();
-						bChangesMade = true;
-					}
-					catch (System.Exception ex)
-					{
-						// On a save error the close continues only if the user agrees to lose the
-						// changes.
-						Util.ReportSQLError(ex);
-						if (Util.PromptForBrokenRulesCancelSave() != DialogResult.Yes)
+						DialogResult dr = System.Windows.Forms.MessageBox.Show("{91POINT}Some entered data is incomplete or invalid\r\nClosing now will result in losing any changes made\r\n\r\nContinue with close (Selecting No will return form to allow completing the data)", "", MessageBoxButtons.YesNo);
+						if (dr != DialogResult.Yes)
 						{
 							e.Cancel = true;
 							return;
 						}
-					}			
+					}
+					else
+					{
+						try
+						{
+							// The saved object replaces the old one, and ChangesMade is set only after
+							// a successful save.
+							this._FormBizObj=(NotifyDeliverySettings)this._FormBizObj.Save();
+							bChangesMade = true;
+						}
+						catch (System.Exception ex)
+						{
+							// On a save error the close continues only if the user agrees to lose the
+							// changes.
+							Util.ReportSQLError(ex);
+							if (Util.PromptForBrokenRulesCancelSave() != DialogResult.Yes)
+							{
+								e.Cancel = true;
+								return;
+							}
+						}
+					}
 				}
 			}
 

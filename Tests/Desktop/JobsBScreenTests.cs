@@ -410,6 +410,26 @@ namespace GarroNex.Tests.Desktop
         }
 
         [Fact]
+        public void NotifyDeliverySettingsDialogClosesWithInvalidDataOnYes()
+        {
+            // A setting's name cleared (a broken rule) and the dialog closed: it asks whether to
+            // close and lose the changes; Yes closes it at once, unsaved.
+            NotifyDeliverySetting n = NewDeliverySetting(DayOfWeek.Wednesday, true, true);
+            int dialogs = fx.Dialogs.Count;
+            Modal<NotifyDeliverySettingsForm, bool>(fx, () => { new NotifyDeliverySettingsForm().ShowDialog(); return true; }, f =>
+            {
+                SelectDeliverySetting(f, n.Name).Cells["Name"].Value = "";
+                fx.DialogAnswer = DialogResult.Yes;
+                f.Close();
+            });
+            Assert.Single(fx.Dialogs.GetRange(dialogs, fx.Dialogs.Count - dialogs), d => d.Contains("incomplete or invalid"));
+            string saved = null;
+            foreach (NotifyDeliverySetting x in NotifyDeliverySettings.GetItems(User.CurrentThreadUserID))
+                if (x.ID == n.ID) saved = x.Name;
+            Assert.Equal(n.Name, saved);
+        }
+
+        [Fact]
         public void LocaleEditorShowsAndSavesALocalesTexts()
         {
             // A locale other than the default, as the locales screen opens it: the administrator
