@@ -1049,12 +1049,12 @@ namespace GarroNex
 			UpdateSetObjects();
 
 
-			// The hidden "EventWindows" cell holds the row's EventWindowSet. If it is null, _CurrentEWS
-			// keeps the previous row's set, so the panel still shows and edits that set.
+			// The hidden "EventWindows" cell holds the row's EventWindowSet. If it is null (the add
+			// row), _CurrentEWS is null too, so the panel edits no set until a row with one is active.
 			EventWindowSet ews = (EventWindowSet)_FormGrid.ActiveRow.Cells["EventWindows"].Value;
+			_CurrentEWS = ews;
 			if (ews != null)
 			{
-				_CurrentEWS = ews;
 				UpdateUiFromSet();
 			}
 
