@@ -397,8 +397,9 @@ namespace GarroNex
                 {
 					Infragistics.Win.UltraWinToolbars.ComboBoxTool cbTool = ((Infragistics.Win.UltraWinToolbars.ComboBoxTool)(this.mainMenu.Tools["SecurityLevel"]));
 
-					// The combo value is cast straight to the enum. setupTB selects index 0, so a
-					// value is present unless the user clears the combo.
+					// setupTB selects index 0, but the user may clear the combo or type text that
+					// matches no level: then there is no level to apply and nothing changes.
+					if (!(cbTool.Value is SecurityLevelTypes)) break;
 					SecurityLevelTypes slNewLevel = (SecurityLevelTypes)cbTool.Value;
 
 					foreach (UserRight r in this.bizSecurityGroup.Rights)

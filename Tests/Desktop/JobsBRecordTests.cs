@@ -168,6 +168,22 @@ namespace GarroNex.Tests.Desktop
         }
 
         [Fact]
+        public void SecurityGroupApplyToAllWithClearedLevelChangesNothing()
+        {
+            // The level combo cleared, then "apply to all": no right changes and nothing fails.
+            SecurityGroup g = SecurityGroup.NewItem();
+            g.Name = Name("group");
+            g = (SecurityGroup)g.Save();
+            SecurityLevelTypes first = g.Rights[0].SecurityLevel;
+            Edit<SecurityGroupInfoForm>(fx, RootObjectTypes.SecurityGroup, g.ID, f =>
+            {
+                ((Infragistics.Win.UltraWinToolbars.ComboBoxTool)DesktopFixture.Field<Infragistics.Win.UltraWinToolbars.UltraToolbarsManager>(f, "mainMenu").Tools["SecurityLevel"]).Value = null;
+                Tool(f, "SecurityLevelApplyToAll");
+                Assert.Equal(first, f.SecurityGroupToEdit.Rights[0].SecurityLevel);
+            });
+        }
+
+        [Fact]
         public void GridFilterEditorOffersTheSecurityGroups()
         {
             SecurityGroup g = SecurityGroup.NewItem();
