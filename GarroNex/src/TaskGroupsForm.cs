@@ -655,6 +655,8 @@ namespace GarroNex
     private void utmMain_ToolValueChanged(object sender, Infragistics.Win.UltraWinToolbars.ToolEventArgs e)
     {
       //User selected an item from the combo tool directly, go to it:
+      // A cleared combo, or typed text that matches no group, holds no Guid: nothing to go to.
+      if (!(((Infragistics.Win.UltraWinToolbars.ComboBoxTool)e.Tool).Value is Guid)) return;
       Guid gDat = (Guid)((Infragistics.Win.UltraWinToolbars.ComboBoxTool)e.Tool).Value;
       // Guid.Empty is the "no selection" entry added by ResetTaskGroupFormField, so picking it
       // does nothing.
