@@ -1311,7 +1311,7 @@ namespace GarroNex
 			Util.BindField(this.txtPhone2, "Text", _Vendor, "Phone2");
 
 			//string column
-			Util.BindField(this.txtMailToAddress, "Text", _Vendor, "MailToAddress");
+			Util.BindField(this.txtMailToAddress, "Text", _Vendor, "Email");
 
 			//string column
 			Util.BindField(this.txtFax, "Text", _Vendor, "Fax");

@@ -35,6 +35,23 @@ namespace GarroNex.Tests.Desktop
         }
 
         [Fact]
+        public void VendorEditorShowsAndSavesTheEmail()
+        {
+            Vendor v = Vendor.NewItem();
+            v.Name = Name("vendor");
+            v.Email = "sales@example.com";
+            v = (Vendor)v.Save();
+            Edit<VendorInfoForm>(fx, RootObjectTypes.Vendor, v.ID, f =>
+            {
+                // The email box that the "Edit email address" tool shows.
+                Showing("sales@example.com", C(f, "txtMailToAddress"));
+                Enter(C(f, "txtMailToAddress"), "Text", "orders@example.com");
+                Tool(f, "toolSaveAndExit");
+            });
+            Assert.Equal("orders@example.com", Vendor.GetItem(v.ID).Email);
+        }
+
+        [Fact]
         public void ProjectEditorShowsAndSaves()
         {
             Project p = Project.NewItem();
