@@ -1596,8 +1596,8 @@ namespace GarroNex
             Point p = rtfContent.ScrollPos;
 
             // Matches are taken from a snapshot of the text. In view mode a replaced link changes
-            // the text length, so later match indexes in that snapshot may no longer line up with
-            // the control.
+            // the text length, so the record links are walked from the last to the first, which
+            // leaves the indexes of those still to come in line with the control.
             string s = rtfContent.Text;
             rtfContent.BeginUpdate();
 
@@ -1613,8 +1613,9 @@ namespace GarroNex
             }
 
             m = AyaBizUtils.rxAyaLinks.Matches(s);
-            foreach (Match ma in m)
+            for (int i = m.Count - 1; i >= 0; i--)
             {
+                Match ma = m[i];
                 if (!_EditMode)
                 {
                     //need to strip the aya links and replace with a readable description of the URL

@@ -155,6 +155,34 @@ namespace GarroNex.Tests.Desktop
         }
 
         [Fact]
+        public void WikiPageShowsEachRecordLinkByItsName()
+        {
+            Region a = Region.NewItem();
+            a.Name = Name("first linked region");
+            a = (Region)a.Save();
+            Region b = Region.NewItem();
+            b.Name = Name("second");
+            b = (Region)b.Save();
+            TypeAndID ta = new TypeAndID(RootObjectTypes.Region, a.ID), tb = new TypeAndID(RootObjectTypes.Region, b.ID);
+            string la = ta.ToAyaURL(), lb = tb.ToAyaURL();
+            fx.Ui(() =>
+            {
+                // A page viewed (not edited) shows each record link as the record's name, the link
+                // kept hidden after it (FormatData, as the page's load runs it; Mono's rich text
+                // box drops hidden text).
+                using (WikiInfoForm f = new WikiInfoForm(false))
+                {
+                    RichTextBox rtf = (RichTextBox)C(f, "rtfContent");
+                    rtf.Text = "See " + la + " and " + lb + " here.";
+                    typeof(WikiInfoForm).GetField("_HandleLinks", BindingFlags.Instance | BindingFlags.NonPublic).SetValue(f, true);
+                    DesktopFixture.Call(f, "FormatData");
+                    Assert.Equal("See " + NameFetcher.GetItem(ta).RecordName + " and " + NameFetcher.GetItem(tb).RecordName + " here.",
+                        rtf.Text.Replace("#" + la, "").Replace("#" + lb, ""));
+                }
+            });
+        }
+
+        [Fact]
         public void LicenceViewShowsTheDatabaseHasNoKey()
         {
             // Form1's licence tool (A.W.A(58483)) opens GlobalxForm, which shows AyaBizUtils.View().
