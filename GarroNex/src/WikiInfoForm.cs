@@ -1223,8 +1223,10 @@ namespace GarroNex
                     SetControlFontStyle(FontStyle.Bold, false);
                 }
                 // Syncs the button to the real result, since a mixed selection may not end up
-                // fully bold.
-                btnBold.Checked = rtfContent.SelectionFont.Bold;
+                // fully bold. A selection of more than one font has no selection font, and the
+                // button keeps the state the click gave it.
+                if (rtfContent.SelectionFont != null)
+                    btnBold.Checked = rtfContent.SelectionFont.Bold;
             }
         }
 
