@@ -1242,7 +1242,8 @@ namespace GarroNex
                 {
                     SetControlFontStyle(FontStyle.Italic, false);
                 }
-                btnItalic.Checked = rtfContent.SelectionFont.Italic;
+                if (rtfContent.SelectionFont != null)
+                    btnItalic.Checked = rtfContent.SelectionFont.Italic;
             }
         }
 
@@ -1258,7 +1259,8 @@ namespace GarroNex
                 {
                     SetControlFontStyle(FontStyle.Underline, false);
                 }
-                btnUnderline.Checked = rtfContent.SelectionFont.Underline;
+                if (rtfContent.SelectionFont != null)
+                    btnUnderline.Checked = rtfContent.SelectionFont.Underline;
             }
         }
 
