@@ -295,7 +295,6 @@ namespace GarroNex
             CTSaveNew1,
             CTCancel1,
             CTDelete1,
-            CTDuplicateToolbarButton,
             CSViewToolBarButton,
             CTDuplicateToolBarButton});
 
