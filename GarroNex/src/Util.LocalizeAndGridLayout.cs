@@ -349,13 +349,15 @@ namespace GarroNex
                                 column.Header.Caption = column.Header.Tag.ToString();
                         }
                     }
-
-                    Grid.EventManager.SetEnabled(GridEventIds.HeaderClickAction, true);
                 }
                 catch (Exception ex)
                 {
                     log.Error(global::A.W.A(155874), ex);
                     DialogResult result = MessageBox.Show(global::A.W.A(155905) + ex.Message);
+                }
+                finally
+                {
+                    Grid.EventManager.SetEnabled(GridEventIds.HeaderClickAction, true);
                 }
             }
 

@@ -74,6 +74,23 @@ namespace GarroNex.Tests.Desktop
         }
 
         [Fact]
+        public void ClickOnAListsColumnHeaderFetchesTheListAgain()
+        {
+            object before = fx.Ui(() =>
+            {
+                // The administrator has no stored layout for the list.
+                ListRow("glMaster", "ExplorerBarItem_0", "");
+                UltraGridColumn first = Grid.DisplayLayout.Bands[0].Columns.Cast<UltraGridColumn>().First(c => !c.Hidden);
+                DataGridView view = Grid.Controls.OfType<DataGridView>().Single();
+                DesktopFixture.Call(view, "OnColumnHeaderMouseClick", new DataGridViewCellMouseEventArgs(view.Columns[first.Key].Index, -1, 0, 0, new MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)));
+                return Grid.DataSource;
+            });
+            fx.Pump(500);
+            // The list sorts in the database: a header click fetches it again.
+            Assert.NotSame(before, fx.Ui(() => Grid.DataSource));
+        }
+
+        [Fact]
         public void MemoListOpensTheMemoInTheReader()
         {
             Memo m = Memo.NewItem();
