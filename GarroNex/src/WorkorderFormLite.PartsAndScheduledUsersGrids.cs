@@ -376,7 +376,7 @@ namespace GarroNex
                 column.SortIndicator = SortIndicator.Disabled;
             }
 
-            dataGrid2.DisplayLayout.Bands[0].Columns[global::A.W.A(37634)].Hidden = true;
+            dataGrid2.DisplayLayout.Bands[0].Columns[global::A.W.A(37634)].Hidden = false;
             dataGrid2.DisplayLayout.Bands[0].Columns[global::A.W.A(37738)].Hidden = false;
             dataGrid2.DisplayLayout.Bands[0].Columns[global::A.W.A(38391)].Hidden = workorder.IsTemplate;
             dataGrid2.DisplayLayout.Bands[0].Columns[global::A.W.A(38391)].Editor = containerEditor;
