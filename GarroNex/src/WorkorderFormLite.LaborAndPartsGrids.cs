@@ -37,7 +37,7 @@ namespace GarroNex
             }
             //field specific settings....
             ///////////////////////////////
-            ultraGrid7.DisplayLayout.Bands[0].Columns["UserName"].Hidden = true;
+            ultraGrid7.DisplayLayout.Bands[0].Columns["UserName"].Hidden = false;
             ultraGrid7.DisplayLayout.Bands[0].Columns["TaxRateName"].Hidden = false;
             // Templates carry no actual times, so start and end columns are only shown on real
             // work orders.
