@@ -189,7 +189,7 @@ namespace GarroNex
             {
                 if (tid.RootObjectType == BLL.RootObjectTypes.Client)
                 {
-                    sCriteria = "WORKORDERITEM.WORKORDERID='" + tid.ID.ToString().ToUpper() + "'";
+                    sCriteria = "SOLDTOCUSTOMERID='" + tid.ID.ToString().ToUpper() + "'";
                     _MainForm.UltraExplorerBar1.SelectedGroup = _MainForm.UltraExplorerBar1.Groups["Inventory"];
                     // The check-state event is switched off while the item is checked, so its
                     // handler does not run. It is switched back on right after.
