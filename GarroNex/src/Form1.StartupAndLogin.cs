@@ -363,10 +363,11 @@ namespace GarroNex
                                 UltraTree MyTree = (UltraTree)this.explorerBar.Groups[lastViewGroup].Container.Controls[0];
                                 MyTree.ExpandAll();
 
-                                // An empty saved node falls back to the first node of the tree.
+                                // An empty saved node, or one no longer in the tree, falls back to the
+                                // first node of the tree.
                                 UltraTreeNode node = MyTree.Nodes[0];
                                 if (lastViewTreeNode != "")
-                                    node = MyTree.GetNodeByKey(lastViewTreeNode);
+                                    node = MyTree.GetNodeByKey(lastViewTreeNode) ?? node;
                                 node.Selected = true;
                                 node.BringIntoView(true);
                             }
